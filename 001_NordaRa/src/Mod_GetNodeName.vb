@@ -1,0 +1,11 @@
+Module MOD_GetNodeName
+
+    ''' <summary>
+    ''' The node text is the label, a colon and the value, e.g. "Länge: 120".
+    ''' </summary>
+    Public Function GetNodeName(ByVal Deutsch As String, ByVal Value As String) As TreeNode
+        Dim T As New TreeNode(Deutsch & ": " & Value)
+        Return T
+    End Function
+
+End Module

@@ -1,0 +1,49 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents mnuexit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DruckerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuIntermec As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuLaser As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSatoauto As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSatoPuffer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBluhmauto As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtteilelaenge As System.Windows.Forms.TextBox
+    Friend WithEvents grpkapphöheab As System.Windows.Forms.GroupBox
+    Friend WithEvents txtkappab As System.Windows.Forms.TextBox
+    Friend WithEvents grpkapphöhean As System.Windows.Forms.GroupBox
+    Friend WithEvents txtkappan As System.Windows.Forms.TextBox
+    Friend WithEvents DirectorySearcher1 As System.DirectoryServices.DirectorySearcher
+    Friend WithEvents cmdteilhinzufuegen As System.Windows.Forms.Button
+    Friend WithEvents XMLErzeugenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents txtXpos As System.Windows.Forms.TextBox
+    Friend WithEvents txtQuamevex As System.Windows.Forms.ComboBox
+    Friend WithEvents cmdQuamevexAnAnlegen As System.Windows.Forms.Button
+    Friend WithEvents optQuamevexPosAnzahl As System.Windows.Forms.RadioButton
+    Friend WithEvents txtBabposEnde As System.Windows.Forms.TextBox
+    Friend WithEvents txtBabposAnfang As System.Windows.Forms.TextBox
+    Friend WithEvents optBabposKeine As System.Windows.Forms.RadioButton
+    Friend WithEvents grpZwischenwinkelAb As System.Windows.Forms.GroupBox
+    Friend WithEvents txtZwischenwinkelAb As System.Windows.Forms.TextBox
+    Friend WithEvents grpZwischenwinkelAn As System.Windows.Forms.GroupBox
+    Friend WithEvents txtZwischenwinkelAn As System.Windows.Forms.TextBox
+    Friend WithEvents txtQuamevexAnzahl As System.Windows.Forms.TextBox
+    Friend WithEvents txtQuamevexSchritte As System.Windows.Forms.TextBox
+    Friend WithEvents optQuamevexPosAbstand As System.Windows.Forms.RadioButton
+    Friend WithEvents SetStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DataSet1 As Datensatzgenerator.DataSet1
+    Friend WithEvents cmdstabhinzufügen As System.Windows.Forms.Button
+    Friend WithEvents lststabeinfügen As System.Windows.Forms.ComboBox
+    Friend WithEvents lstrohlänge As System.Windows.Forms.ComboBox
+    Friend WithEvents dgvStabdaten As System.Windows.Forms.DataGridView
+    Friend WithEvents BearbeitungenBindingSource As System.Windows.Forms.BindingSource
+    Friend WithEvents StabdatenBindingSource As System.Windows.Forms.BindingSource
+    Friend WithEvents dgvTeiledaten As System.Windows.Forms.DataGridView
+    Friend WithEvents TeiledatenBindingSource As System.Windows.Forms.BindingSource
+    Friend WithEvents dgvBearbeitungen As System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridViewTextBoxColumn16 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents cmdQuamevexAbAnlegen As System.Windows.Forms.Button
+End Class

@@ -1,0 +1,57 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents cmdStabKopieren As System.Windows.Forms.Button
+    Friend WithEvents chkAnfangEndeKoppeln As System.Windows.Forms.CheckBox
+    Friend WithEvents PfadangabenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DatensatzToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProfildatenbankToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SetSpeichernUnterMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SetLadenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SetLeeren As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DataSet2 As Datensatzgenerator.DataSet2
+    Friend WithEvents optQuamevexPosAnzahlSymetrisch As System.Windows.Forms.RadioButton
+    Friend WithEvents optStahlManCalc As System.Windows.Forms.RadioButton
+    Friend WithEvents optStahlAutoCalc As System.Windows.Forms.RadioButton
+    Friend WithEvents txtStahleinschubtiefe As System.Windows.Forms.TextBox
+    Friend WithEvents txtStahllaenge As System.Windows.Forms.TextBox
+    Friend WithEvents cmbStahlNr As System.Windows.Forms.ComboBox
+    Friend WithEvents SortiererToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents txtWagenNr As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents StartFachNrToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents txtFachNr As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents MaxFächerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents txtMaxFächer As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents ScanToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents KonfigurationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuOhneDrucker As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents SaveFileDialog As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents mnuZebraAutomatisch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuZebraPuffer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StahldatenBindingSource As System.Windows.Forms.BindingSource
+    Friend WithEvents FKTeiledatenBearbeitungenBindingSource As System.Windows.Forms.BindingSource
+    Friend WithEvents chkdateinameprofilname As System.Windows.Forms.CheckBox
+    Friend WithEvents mnuImaje As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DataSet31 As Datensatzgenerator.DataSet3
+    Friend WithEvents cmdWinkel_ID As System.Windows.Forms.Button
+    Friend WithEvents cmdUpdateStahl As System.Windows.Forms.Button
+    Friend WithEvents cmdQuamevexMitte As System.Windows.Forms.Button
+    Friend WithEvents txtKorrTiefe As System.Windows.Forms.TextBox
+    Friend WithEvents FachnummernTypToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents chkNummernTyp1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents chkNummernTyp11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClickTimer As Timer
+    Friend WithEvents txtmouse As TextBox
+    Friend WithEvents cmdTeilUp As Button
+    Friend WithEvents cmdStabDown As Button
+    Friend WithEvents cmdStabUp As Button
+    Friend WithEvents mnuImaje2 As ToolStripMenuItem
+    Friend WithEvents mnuIntermec2 As ToolStripMenuItem
+    Friend WithEvents mnuLaser2 As ToolStripMenuItem
+End Class

@@ -1,0 +1,57 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lstAbGehrung As ComboBox
+    Friend WithEvents lstStahl As ComboBox
+    Friend WithEvents TableLayoutPanel2 As TableLayoutPanel
+    Friend WithEvents TableLayoutPanel7 As TableLayoutPanel
+    Friend WithEvents KeyToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripLabel7 As ToolStripLabel
+    Friend WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Friend WithEvents ToolStripLabel6 As ToolStripLabel
+    Friend WithEvents cmbRohlaengeStahl As ToolStripComboBox
+    Friend WithEvents cmdUpdateTeil As Button
+    Friend WithEvents cmdTeilDown As Button
+    Friend WithEvents cmdTeilKopieren As Button
+    Friend WithEvents TableLayoutPanel16 As TableLayoutPanel
+    Friend WithEvents TableLayoutPanel17 As TableLayoutPanel
+    Friend WithEvents TableLayoutPanel18 As TableLayoutPanel
+    Friend WithEvents TableLayoutPanel19 As TableLayoutPanel
+    Friend WithEvents TableLayoutPanel20 As TableLayoutPanel
+    Friend WithEvents mnuToshiba As ToolStripMenuItem
+    Friend WithEvents mnuToDo As ToolStripMenuItem
+    Friend WithEvents ToDoBindingSource As BindingSource
+    Friend WithEvents NotizBindingSource As BindingSource
+    Friend WithEvents cmdRange As Button
+    Friend WithEvents TableLayoutPanel10 As TableLayoutPanel
+    Friend WithEvents panDraw As Panel
+    Friend WithEvents GrafikElementeDataSet As GrafikElementeDataSet
+    Friend WithEvents LayerBindingSource As BindingSource
+    Friend WithEvents LinienBindingSource As BindingSource
+    Friend WithEvents ProfilBindingSource As BindingSource
+    Friend WithEvents cmdQuamevexStahl As Button
+    Friend WithEvents ProjektpfadToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents WagenNr0ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents XML2ProdToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents TeileNr As DataGridViewTextBoxColumn
+    Friend WithEvents LaengeDataGridViewTextBoxColumn As DataGridViewTextBoxColumn
+    Friend WithEvents OnCutIDDataGridViewTextBoxColumn As DataGridViewTextBoxColumn
+    Friend WithEvents OffCutIDDataGridViewTextBoxColumn As DataGridViewTextBoxColumn
+    Friend WithEvents AnGehrungDataGridViewTextBoxColumn As DataGridViewTextBoxColumn
+    Friend WithEvents AbGehrungDataGridViewTextBoxColumn As DataGridViewTextBoxColumn
+    Friend WithEvents KappHoeheAnschnittDataGridViewTextBoxColumn As DataGridViewTextBoxColumn
+    Friend WithEvents KappHoeheAbschnittDataGridViewTextBoxColumn As DataGridViewTextBoxColumn
+    Friend WithEvents TeilOrder As DataGridViewTextBoxColumn
+    Friend WithEvents StabIDDataGridViewTextBoxColumn As DataGridViewTextBoxColumn
+    Friend WithEvents TeilIDDataGridViewTextBoxColumn1 As DataGridViewTextBoxColumn
+    Friend WithEvents StabIDDataGridViewTextBoxColumn1 As DataGridViewTextBoxColumn
+    Friend WithEvents StabOrder As DataGridViewTextBoxColumn
+    Friend WithEvents ProfilnameDataGridViewTextBoxColumn As DataGridViewTextBoxColumn
+    Friend WithEvents RohlaengeDataGridViewTextBoxColumn As DataGridViewTextBoxColumn
+    Friend WithEvents RestlaengeDataGridViewTextBoxColumn As DataGridViewTextBoxColumn
+    Friend WithEvents Bezeichnung As DataGridViewTextBoxColumn
+    Friend WithEvents DefaultValues As DefaultValues
+    Friend WithEvents ZustaendigkeitBindingSource As BindingSource
+    Friend WithEvents DefaultErrorBindingSource As BindingSource
+    Friend WithEvents KategorieBindingSource As BindingSource
+End Class

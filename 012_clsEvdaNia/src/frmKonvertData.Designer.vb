@@ -1,0 +1,214 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmKonvertData
+    Inherits System.Windows.Forms.Form
+
+    'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Wird vom Windows Form-Designer benötigt.
+    Private components As System.ComponentModel.IContainer
+
+    'Hinweis: Die folgende Prozedur ist für den Windows Form-Designer erforderlich.
+    'Das Bearbeiten ist mit dem Windows Form-Designer möglich.  
+    'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmKonvertData))
+        Me.Panel1 = New System.Windows.Forms.Panel()
+        Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
+        Me.mnuFormeln = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuMacroliste = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuAktivOnOff = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuExit = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ImageList3 = New System.Windows.Forms.ImageList(Me.components)
+        Me.grid = New C1.Win.C1TrueDBGrid.C1TrueDBGrid()
+        Me.mnuContextGrid = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.mnuPopUpInsertLine = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuPopUpDeleteLine = New System.Windows.Forms.ToolStripMenuItem()
+        Me.lblSPS = New System.Windows.Forms.Label()
+        Me.MenuStrip1.SuspendLayout()
+        CType(Me.grid, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.mnuContextGrid.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Panel1
+        '
+        Me.Panel1.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.Panel1.Location = New System.Drawing.Point(0, 582)
+        Me.Panel1.Name = "Panel1"
+        Me.Panel1.Size = New System.Drawing.Size(1086, 80)
+        Me.Panel1.TabIndex = 45
+        '
+        'MenuStrip1
+        '
+        Me.MenuStrip1.ImageScalingSize = New System.Drawing.Size(20, 20)
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuFormeln, Me.mnuMacroliste, Me.mnuAktivOnOff, Me.mnuExit})
+        Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
+        Me.MenuStrip1.Name = "MenuStrip1"
+        Me.MenuStrip1.Size = New System.Drawing.Size(1086, 28)
+        Me.MenuStrip1.TabIndex = 44
+        Me.MenuStrip1.Text = "MenuStrip1"
+        '
+        'mnuFormeln
+        '
+        Me.mnuFormeln.Name = "mnuFormeln"
+        Me.mnuFormeln.Size = New System.Drawing.Size(75, 24)
+        Me.mnuFormeln.Text = "Formeln"
+        '
+        'mnuMacroliste
+        '
+        Me.mnuMacroliste.Name = "mnuMacroliste"
+        Me.mnuMacroliste.Size = New System.Drawing.Size(90, 24)
+        Me.mnuMacroliste.Text = "Macroliste"
+        '
+        'mnuAktivOnOff
+        '
+        Me.mnuAktivOnOff.Name = "mnuAktivOnOff"
+        Me.mnuAktivOnOff.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.S), System.Windows.Forms.Keys)
+        Me.mnuAktivOnOff.Size = New System.Drawing.Size(97, 24)
+        Me.mnuAktivOnOff.Text = "Edit On/Off"
+        '
+        'mnuExit
+        '
+        Me.mnuExit.Name = "mnuExit"
+        Me.mnuExit.Size = New System.Drawing.Size(45, 24)
+        Me.mnuExit.Text = "Exit"
+        '
+        'ImageList3
+        '
+        Me.ImageList3.ImageStream = CType(resources.GetObject("ImageList3.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        Me.ImageList3.TransparentColor = System.Drawing.Color.Transparent
+        Me.ImageList3.Images.SetKeyName(0, "HFTSETBIT")
+        Me.ImageList3.Images.SetKeyName(1, "Table")
+        Me.ImageList3.Images.SetKeyName(2, "Folder")
+        Me.ImageList3.Images.SetKeyName(3, "FolderBlue")
+        Me.ImageList3.Images.SetKeyName(4, "FolderYellow")
+        Me.ImageList3.Images.SetKeyName(5, "AchsMinFast")
+        Me.ImageList3.Images.SetKeyName(6, "AchsMinSlow")
+        Me.ImageList3.Images.SetKeyName(7, "AchsMaxSlow")
+        Me.ImageList3.Images.SetKeyName(8, "AchsMaxFast")
+        Me.ImageList3.Images.SetKeyName(9, "AchsStart")
+        Me.ImageList3.Images.SetKeyName(10, "AchsStop")
+        Me.ImageList3.Images.SetKeyName(11, "AchsReset")
+        Me.ImageList3.Images.SetKeyName(12, "AchsEichen")
+        Me.ImageList3.Images.SetKeyName(13, "Ende")
+        Me.ImageList3.Images.SetKeyName(14, "Freigabe0")
+        Me.ImageList3.Images.SetKeyName(15, "Stop")
+        Me.ImageList3.Images.SetKeyName(16, "Starttext")
+        Me.ImageList3.Images.SetKeyName(17, "GrPos")
+        Me.ImageList3.Images.SetKeyName(18, "Ein")
+        Me.ImageList3.Images.SetKeyName(19, "Start")
+        Me.ImageList3.Images.SetKeyName(20, "Autom")
+        Me.ImageList3.Images.SetKeyName(21, "StepEinAus")
+        Me.ImageList3.Images.SetKeyName(22, "StepWeiter")
+        Me.ImageList3.Images.SetKeyName(23, "PageDown")
+        Me.ImageList3.Images.SetKeyName(24, "PageUp")
+        Me.ImageList3.Images.SetKeyName(25, "WARTUNGDONE")
+        Me.ImageList3.Images.SetKeyName(26, "MAXCOUNTER")
+        Me.ImageList3.Images.SetKeyName(27, "MAXTIME")
+        Me.ImageList3.Images.SetKeyName(28, "SORTTOOLNO")
+        Me.ImageList3.Images.SetKeyName(29, "SORTWARTUNG")
+        Me.ImageList3.Images.SetKeyName(30, "NEWMAINT")
+        Me.ImageList3.Images.SetKeyName(31, "PGUP")
+        Me.ImageList3.Images.SetKeyName(32, "PGDOWN")
+        Me.ImageList3.Images.SetKeyName(33, "button")
+        Me.ImageList3.Images.SetKeyName(34, "PauseStart")
+        Me.ImageList3.Images.SetKeyName(35, "PauseStop")
+        Me.ImageList3.Images.SetKeyName(36, "Wartung")
+        Me.ImageList3.Images.SetKeyName(37, "PLUS")
+        Me.ImageList3.Images.SetKeyName(38, "Load")
+        Me.ImageList3.Images.SetKeyName(39, "Save")
+        Me.ImageList3.Images.SetKeyName(40, "NOK")
+        Me.ImageList3.Images.SetKeyName(41, "OK")
+        '
+        'grid
+        '
+        Me.grid.ContextMenuStrip = Me.mnuContextGrid
+        Me.grid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grid.Images.Add(CType(resources.GetObject("grid.Images"), System.Drawing.Image))
+        Me.grid.Location = New System.Drawing.Point(0, 28)
+        Me.grid.Name = "grid"
+        Me.grid.PreviewInfo.Location = New System.Drawing.Point(0, 0)
+        Me.grid.PreviewInfo.Size = New System.Drawing.Size(0, 0)
+        Me.grid.PreviewInfo.ZoomFactor = 75.0R
+        Me.grid.PrintInfo.PageSettings = CType(resources.GetObject("grid.PrintInfo.PageSettings"), System.Drawing.Printing.PageSettings)
+        Me.grid.PropBag = resources.GetString("grid.PropBag")
+        Me.grid.Size = New System.Drawing.Size(1086, 526)
+        Me.grid.TabIndex = 47
+        '
+        'mnuContextGrid
+        '
+        Me.mnuContextGrid.ImageScalingSize = New System.Drawing.Size(20, 20)
+        Me.mnuContextGrid.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuPopUpInsertLine, Me.mnuPopUpDeleteLine})
+        Me.mnuContextGrid.Name = "mnuContextGrid"
+        Me.mnuContextGrid.Size = New System.Drawing.Size(154, 52)
+        '
+        'mnuPopUpInsertLine
+        '
+        Me.mnuPopUpInsertLine.Name = "mnuPopUpInsertLine"
+        Me.mnuPopUpInsertLine.Size = New System.Drawing.Size(153, 24)
+        Me.mnuPopUpInsertLine.Text = "Insert Line"
+        '
+        'mnuPopUpDeleteLine
+        '
+        Me.mnuPopUpDeleteLine.Name = "mnuPopUpDeleteLine"
+        Me.mnuPopUpDeleteLine.Size = New System.Drawing.Size(153, 24)
+        Me.mnuPopUpDeleteLine.Text = "Delete Line"
+        '
+        'lblSPS
+        '
+        Me.lblSPS.BackColor = System.Drawing.Color.OrangeRed
+        Me.lblSPS.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblSPS.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.lblSPS.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.2!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblSPS.ForeColor = System.Drawing.Color.Yellow
+        Me.lblSPS.Location = New System.Drawing.Point(0, 554)
+        Me.lblSPS.Name = "lblSPS"
+        Me.lblSPS.Size = New System.Drawing.Size(1086, 28)
+        Me.lblSPS.TabIndex = 48
+        Me.lblSPS.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.lblSPS.Visible = False
+        '
+        'frmKonvertData
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 16.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(1086, 662)
+        Me.Controls.Add(Me.grid)
+        Me.Controls.Add(Me.lblSPS)
+        Me.Controls.Add(Me.Panel1)
+        Me.Controls.Add(Me.MenuStrip1)
+        Me.KeyPreview = True
+        Me.Name = "frmKonvertData"
+        Me.Text = "Konverter"
+        Me.MenuStrip1.ResumeLayout(False)
+        Me.MenuStrip1.PerformLayout()
+        CType(Me.grid, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.mnuContextGrid.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents mnuExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImageList3 As System.Windows.Forms.ImageList
+    Friend WithEvents grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents mnuContextGrid As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuPopUpInsertLine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPopUpDeleteLine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFormeln As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMacroliste As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents lblSPS As System.Windows.Forms.Label
+    Friend WithEvents mnuAktivOnOff As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,49 @@
+Public Class frmStatus
+
+    ''' <summary>
+    ''' Repaints the label at once instead of waiting for the message loop to handle the paint
+    ''' request.
+    ''' </summary>
+    Public Sub showStatus(ByVal Status As String)
+        Try
+            lblStatus.Text = Status
+            lblStatus.Refresh()
+            lblStatus.Update()
+
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' Only raises the stop flag, and closing the window raises it too.
+    ''' </summary>
+    Private Sub btnStop_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnStop.Click
+        Try
+            modTpyParser.stopParsing = True
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+    Private Sub frmStatus_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        Try
+            modTpyParser.stopParsing = True
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Private Sub frmStatus_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        Try
+
+            ' Keeps a 150-pixel gap above the bottom-anchored button.
+            lblStatus.Height = btnStop.Top - 150
+
+        Catch ex As Exception
+
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,51 @@
+Partial Class frmBDAStart
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents mnuPrint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SplitMain As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitProdzahlen As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitAuswahl As System.Windows.Forms.SplitContainer
+    Friend WithEvents lblDatum As System.Windows.Forms.Label
+    Friend WithEvents gAllg As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents SplitMeldungen As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitProduktionzeiten As System.Windows.Forms.SplitContainer
+    Private WithEvents c1Chart1 As C1.Win.C1Chart.C1Chart
+    Friend WithEvents mnuRefresh As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cboSchicht As System.Windows.Forms.ComboBox
+    Friend WithEvents cboBediener As System.Windows.Forms.ComboBox
+    Friend WithEvents lblSchicht As System.Windows.Forms.Label
+    Friend WithEvents lblBediener As System.Windows.Forms.Label
+    Friend WithEvents cboMachine As System.Windows.Forms.ComboBox
+    Friend WithEvents lblMaschine As System.Windows.Forms.Label
+    Friend WithEvents cboArea As System.Windows.Forms.ComboBox
+    Friend WithEvents lblArea As System.Windows.Forms.Label
+    Friend WithEvents SplitTopLeft As System.Windows.Forms.SplitContainer
+    Friend WithEvents gMeld As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents gProdStat As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents gProd As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents mnuEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsNewMachnie As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeleteCurrentMachine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMachine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuUebersichten As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWoche As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMonat As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuJahr As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tmrRefresh As System.Windows.Forms.Timer
+    Friend WithEvents dtDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents tmrBringToFront As System.Windows.Forms.Timer
+    Friend WithEvents mnuSetCurrentMachineCircleTime As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPrintChart As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPrintFormular As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProduktionsanzeige As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProdanzeigeProduktionszahlen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProdanzeigeBearbeitungszahlen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProdanzeigeWartungszahlen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents gToollist As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents gTool As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents mnuExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExportToExcel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExportToMDB As System.Windows.Forms.ToolStripMenuItem
+End Class

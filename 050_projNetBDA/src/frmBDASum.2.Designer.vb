@@ -1,0 +1,49 @@
+Partial Class frmBDASum
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents mnuPrint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRefresh As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SplitMain As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitProdzahlen As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitAuswahl As System.Windows.Forms.SplitContainer
+    Friend WithEvents cboArea As System.Windows.Forms.ComboBox
+    Friend WithEvents lblArea As System.Windows.Forms.Label
+    Friend WithEvents cboMachine As System.Windows.Forms.ComboBox
+    Friend WithEvents lblMaschine As System.Windows.Forms.Label
+    Friend WithEvents cboSchicht As System.Windows.Forms.ComboBox
+    Friend WithEvents cboBediener As System.Windows.Forms.ComboBox
+    Friend WithEvents lblSchicht As System.Windows.Forms.Label
+    Friend WithEvents lblBediener As System.Windows.Forms.Label
+    Friend WithEvents lblDatum As System.Windows.Forms.Label
+    Friend WithEvents gAllg As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents SplitMeldungen As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitTopLeft As System.Windows.Forms.SplitContainer
+    Friend WithEvents gMeld As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents gProdStat As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents SplitProduktionzeiten As System.Windows.Forms.SplitContainer
+    Friend WithEvents gProd As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Private WithEvents c1Chart1 As C1.Win.C1Chart.C1Chart
+    Friend WithEvents cboWahl As System.Windows.Forms.ComboBox
+    Friend WithEvents mnuPrintChart As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPrintFormular As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProduktionsanzeige As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProdanzeigeProduktionszahlen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProdanzeigeBearbeitungszahlen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProdanzeigeWartungszahlen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents gToollist As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents gTool As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents mnuExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExportToExcel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExportToMDB As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPrintUebersicht As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPrintMeldungen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPrintProduktionszahlen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProdanzeigeTeilezahlen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents gPieceReady As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents mnuProdanzeigeGroup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProdanzeigeGroupJob As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProdanzeigeGroupProfile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProdanzeigeGroupColor As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,3 @@
+Partial Class frmLicenses
+
+End Class

@@ -1,0 +1,6 @@
+Imports projRuntimeControls.modRuntimeControls
+Imports projNetMain.Utils
+
+Partial Class clsHandleRuntimeControls
+
+End Class
