@@ -31,7 +31,7 @@ namespace AxprojProfilPicDxf
             {
                 throw new AxHost.InvalidActiveXStateException("get_Mirror", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            return ocx.Mirror;
+            return ocx.get_Mirror();
         }
 
         public virtual object LoadProfilBearbeitungsPicture(string profilname)

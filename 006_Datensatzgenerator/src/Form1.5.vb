@@ -453,7 +453,7 @@ Partial Public Class Form1
                     position += CDbl(txtQuamevexSchritte.Text)
                 Next
             End If
-            Visualisierung.Aktualisieren()
+            Visualisierung.t()
         End If
     End Sub
 

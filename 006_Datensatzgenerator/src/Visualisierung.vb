@@ -24,7 +24,7 @@ Module Visualisierung
             ' This shifts every shape down 20 px, so the part outline occupies y = 40 to 70.
             Dim yverschiebe As Single = 20
             Dim startx As Double
-            Dim endx As Double
+            Dim endx As Single
 
             ' Cut IDs 3 to 5 keep their own shape. Otherwise a 90° miter or ID 2 gives the square
             ' end (2), and anything else gives the angled end (1).
@@ -125,7 +125,7 @@ Module Visualisierung
 
             'Bearbeitungswerkzeuge eintragen'
             Dim j As Integer
-            Dim tempposition As Double
+            Dim tempposition As Single
             ' Rows.Count includes rows still marked Deleted until changes are accepted, so deleted
             ' rows must be skipped. Reading their fields throws.
             For j = 0 To Form1.DataSet1.Bearbeitungen.Count - 1
@@ -156,7 +156,7 @@ Module Visualisierung
                 xstep = _XMarkPos / 0.22857142857142856
                 ' _XMarkPos is used directly as a panel x coordinate, with neither scaling nor the
                 ' 5 px offset.
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftgrün, _XMarkPos, 10 + yverschiebe, _XMarkPos, 60 + yverschiebe)
+                Form1.panZeichen.CreateGraphics.DrawLine(stiftgrün, CSng(_XMarkPos), 10 + yverschiebe, CSng(_XMarkPos), 60 + yverschiebe)
             End If
 
         Catch ex As Exception

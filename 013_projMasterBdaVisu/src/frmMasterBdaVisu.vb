@@ -213,7 +213,7 @@ Public Class frmMasterBdaVisu
          cBase.WriteStyleIconInfoToCtrlTag(mnuSubVersion, projStyleIcons.StyleIcons.DefIconNames.coffeY, -1)
 
          cBase.WriteStyleIconInfoToCtrlTag(mnuData, projStyleIcons.StyleIcons.DefIconNames.statistic, -1)
-         cBase.WriteStyleIconInfoToCtrlTag(mnuRefresh, projStyleIcons.StyleIcons.DefIconNames.refreshIco, -1)
+         cBase.WriteStyleIconInfoToCtrlTag(mnuRefresh, projStyleIcons.StyleIcons.DefIconNames.Refresh, -1)
 
          cBase.WriteStyleIconInfoToCtrlTag(mnuExit, projStyleIcons.StyleIcons.DefIconNames.powerDown, -1)
 

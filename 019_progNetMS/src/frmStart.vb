@@ -340,7 +340,7 @@ Public Class frmStart
                 mnuItText = "Profildaten"
                 langId = "~mnu.txt.Notify~" & mnuItText
                 mnuItText = cBuild.resStr(mnuItText, langId)
-                mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.ProfilData, 24), AddressOf mnuNotify_profil)
+                mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.FrmIcon_ProfilData, 24), AddressOf mnuNotify_profil)
                 mnuIt.BackColor = Color.LightGray
                 mnuIt = mnuNotify.Items.Add("")
                 mnuIt.BackColor = Color.LightGray
@@ -351,7 +351,7 @@ Public Class frmStart
                 mnuItText = "Nachfertigung"
                 langId = "~mnu.txt.Notify~" & mnuItText
                 mnuItText = cBuild.resStr(mnuItText, langId)
-                mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.Nachfertigung, 24), AddressOf mnuNotify_nachf)
+                mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.FrmIcon_ReCut, 24), AddressOf mnuNotify_nachf)
                 mnuIt.BackColor = Color.LightGray
             End If
 
@@ -367,7 +367,7 @@ Public Class frmStart
                 mnuItText = "Produktionsdaten"
                 langId = "~mnu.txt.Notify~" & mnuItText
                 mnuItText = cBuild.resStr(mnuItText, langId)
-                mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.ProduktionsDaten, 24), AddressOf mnuNotify_ProdEnable)
+                mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.FrmIcon_ProdData, 24), AddressOf mnuNotify_ProdEnable)
                 mnuIt.BackColor = Color.LightGray
             End If
 
@@ -375,7 +375,7 @@ Public Class frmStart
                 mnuItText = "Reorganisation Aufträge"
                 langId = "~mnu.txt.Notify~" & mnuItText
                 mnuItText = cBuild.resStr(mnuItText, langId)
-                mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.ProduktionsDaten, 24), AddressOf mnuNotify_ReorderJob)
+                mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.FrmIcon_ProdData, 24), AddressOf mnuNotify_ReorderJob)
                 mnuIt.BackColor = Color.LightGray
             End If
 
@@ -394,7 +394,7 @@ Public Class frmStart
                 mnuItText = "Konverterdaten"
                 langId = "~mnu.txt.Notify~" & mnuItText
                 mnuItText = cBuild.resStr(mnuItText, langId)
-                mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.ConvertierungsDaten, 24), AddressOf mnuNotify_ConvData)
+                mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.Frmicon_Convert, 24), AddressOf mnuNotify_ConvData)
                 mnuIt.BackColor = Color.LightGray
             End If
 
@@ -423,9 +423,9 @@ Public Class frmStart
                 ' The same BDA caption opens the master view when flagMasterBDA is set, and the
                 ' plain BDA view otherwise.
                 If flagMasterBDA Then
-                    mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.BDA, 24), AddressOf mnuNotify_Masterbda)
+                    mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.FrmIcon_BDA, 24), AddressOf mnuNotify_Masterbda)
                 Else
-                    mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.BDA, 24), AddressOf mnuNotify_bda)
+                    mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.FrmIcon_BDA, 24), AddressOf mnuNotify_bda)
                 End If
                 mnuIt.BackColor = Color.LightGray
                 'Wartung nur, wenn es die entsprechende configDAta gibt.
@@ -438,7 +438,7 @@ Public Class frmStart
                         mnuItText = "Wartung"
                         langId = "~mnu.txt.Notify~" & mnuItText
                         mnuItText = cBuild.resStr(mnuItText, langId)
-                        mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.Wartung, 24), AddressOf mnuNotify_Wartung)
+                        mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.Bda_Wartung, 24), AddressOf mnuNotify_Wartung)
                         mnuIt.BackColor = Color.LightGray
                         ' This path shows Eingangskontrolle only when BDA is on and MachineVersion
                         ' is above zero. With BDA off, the Else branch adds it instead.
@@ -448,7 +448,7 @@ Public Class frmStart
                             mnuItText = "Eingangskontrolle"
                             langId = "~mnu.txt.Notify~" & mnuItText
                             mnuItText = cBuild.resStr(mnuItText, langId)
-                            mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.Wartung, 24), AddressOf mnuNotify_InpMaintenance)
+                            mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.Bda_Wartung, 24), AddressOf mnuNotify_InpMaintenance)
                             mnuIt.BackColor = Color.LightGray
 
                         End If
@@ -480,13 +480,13 @@ Public Class frmStart
                             mnuItText = "Pause Start"
                             langId = "~mnu.txt.Notify~" & mnuItText
                             mnuItText = cBuild.resStr(mnuItText, langId)
-                            mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.PauseStart, 24), AddressOf mnuNotify_PauseStart)
+                            mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.Bda_PauseStart, 24), AddressOf mnuNotify_PauseStart)
                             mnuIt.BackColor = Color.LightGray
 
                             mnuItText = "Pause Stop"
                             langId = "~mnu.txt.Notify~" & mnuItText
                             mnuItText = cBuild.resStr(mnuItText, langId)
-                            mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.PauseStop, 24), AddressOf mnuNotify_PauseStop)
+                            mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.Bda_PauseStop, 24), AddressOf mnuNotify_PauseStop)
                             mnuIt.BackColor = Color.LightGray
                         End If
 
@@ -504,7 +504,7 @@ Public Class frmStart
                     mnuItText = "Eingangkontrolle"
                     langId = "~mnu.txt.Notify~" & mnuItText
                     mnuItText = cBuild.resStr(mnuItText, langId)
-                    mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.Wartung, 24), AddressOf mnuNotify_InpMaintenance)
+                    mnuIt = mnuNotify.Items.Add(mnuItText, cAppData.GetImageFromStyleImageList(projStyleIcons.StyleIcons.DefIconNames.Bda_Wartung, 24), AddressOf mnuNotify_InpMaintenance)
                     mnuIt.BackColor = Color.LightGray
 
                 End If

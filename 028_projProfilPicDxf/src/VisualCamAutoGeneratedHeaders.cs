@@ -103,7 +103,7 @@ namespace projProfilPicDxf
     [Guid("0DEADF22-493B-4D34-82AE-AD74BDF1004A")]
     [ClassInterface(ClassInterfaceType.None)]
     [ComSourceInterfaces("projProfilPicDxf.__ctrlProfilPicDxf\0\0")]
-    public class ctrlProfilPicDxfClass : _ctrlProfilPicDxf, ctrlProfilPicDxf, __ctrlProfilPicDxf_Event
+    public partial class ctrlProfilPicDxfClass : _ctrlProfilPicDxf, ctrlProfilPicDxf, __ctrlProfilPicDxf_Event
     {
         /// <summary>
         /// Mirror is a COM property, so the getter and setter share dispatch id 1745027203 and

@@ -179,7 +179,7 @@ namespace projProfilPicDxf
         }
         public void Dispose()
         {
-            Finalize();
+            Release();
             System.GC.SuppressFinalize(this);
         }
     }

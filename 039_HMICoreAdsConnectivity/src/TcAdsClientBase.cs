@@ -811,7 +811,7 @@ namespace HMI.Core.AdsConnectivity
 
             // Only this overload prefixes the message with a class name; the exception overload
             // writes the message as given.
-            this.Logger.Write("Class " + nameof(TcAdsConnection) + ", " + message, logLevel, this.GetType().Name);
+            this.Logger.Write("Class " + nameof(TcAdsClientBase) + ", " + message, logLevel, this.GetType().Name);
         }
 
         protected void Log(string message, LogLevel logLevel, Exception ex)

@@ -8,7 +8,7 @@ namespace ADSOCXLib
 	/// Klasse AdsOcxClass.
 	/// </summary>
 	[ComImport, Guid("40DD8EA3-284B-11D0-A7B0-0020AFF929F4"), TypeLibType(TypeLibTypeFlags.FCanCreate | TypeLibTypeFlags.FControl), ClassInterface(ClassInterfaceType.None), ComSourceInterfaces("ADSOCXLib._DAdsOcxEvents\0\0")]
-	public class AdsOcxClass : _DAdsOcx, AdsOcx, _DAdsOcxEvents_Event
+	public partial class AdsOcxClass : _DAdsOcx, AdsOcx, _DAdsOcxEvents_Event
 	{
 		/// <summary>
 		/// Every member here is an extern call into the COM control. The runtime dispatches it by

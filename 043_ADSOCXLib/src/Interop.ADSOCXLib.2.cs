@@ -15,7 +15,7 @@ namespace ADSOCXLib
     [System.Runtime.InteropServices.InterfaceTypeAttribute(((short)(2)))]
     [System.Runtime.InteropServices.GuidAttribute("40DD8EA1-284B-11D0-A7B0-0020AFF929F4")]
     [System.Runtime.InteropServices.ComImportAttribute()]
-    public interface _DAdsOcx
+    public partial interface _DAdsOcx
     {
         /// <summary>
         /// Every member has InternalCall and PreserveSig, so the int result comes back as returned

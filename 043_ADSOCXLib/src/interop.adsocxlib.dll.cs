@@ -3057,9 +3057,9 @@ namespace ADSOCXLib
 
         public void Dispose()
         {
-            // Finalize is called here directly. Suppressing finalization afterwards keeps the
-            // collector from calling it a second time for this instance.
-            Finalize();
+            // Release runs here directly. Suppressing finalization afterwards keeps the
+            // collector from running it a second time for this instance.
+            Release();
             GC.SuppressFinalize(this);
         }
     }

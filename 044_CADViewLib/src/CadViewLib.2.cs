@@ -11,48 +11,48 @@ namespace CADViewLib {
         
         /// <summary>Proxy for method EntName</summary>
         [System.Runtime.InteropServices.DispIdAttribute(202)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [return: System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.BStr)]
         string EntName();
         
         /// <summary>Proxy for method AddEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(203)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         void AddEntity([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity AEntity);
         
         /// <summary>Proxy for method CreateEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(204)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         void CreateEntity();
         
         /// <summary>Proxy for method FreeEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(205)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         void FreeEntity();
         
         /// <summary>Proxy for method GetBoxPoints</summary>
         [System.Runtime.InteropServices.DispIdAttribute(206)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         bool GetBoxPoints([System.Runtime.InteropServices.InAttribute()] bool Full);
         
         /// <summary>Proxy for method GetThickness</summary>
         [System.Runtime.InteropServices.DispIdAttribute(207)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         double GetThickness();
         
         /// <summary>Proxy for method SetLType</summary>
         [System.Runtime.InteropServices.DispIdAttribute(221)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         void SetLType([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity Value);
         
         /// <summary>Proxy for method SetLWeight</summary>
         [System.Runtime.InteropServices.DispIdAttribute(222)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         void SetLWeight([System.Runtime.InteropServices.InAttribute()] int Value);
         
         /// <summary>Proxy for method AssignEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(224)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         void AssignEntity([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity Source);
     }
     
@@ -65,12 +65,12 @@ namespace CADViewLib {
         
         /// <summary>Proxy for method OnDraw</summary>
         [System.Runtime.InteropServices.DispIdAttribute(201)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         void OnDraw();
         
         /// <summary>Proxy for method OnBoxPointProc</summary>
         [System.Runtime.InteropServices.DispIdAttribute(202)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         void OnBoxPointProc([System.Runtime.InteropServices.InAttribute()] double X, [System.Runtime.InteropServices.InAttribute()] double Y, [System.Runtime.InteropServices.InAttribute()] double Z);
     }
     
@@ -92,58 +92,58 @@ namespace CADViewLib {
         
         /// <summary>Proxy for method EntName</summary>
         [System.Runtime.InteropServices.DispIdAttribute(202)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [return: System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.BStr)]
         public virtual extern string EntName();
         
         /// <summary>Proxy for method AddEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(203)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void AddEntity([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity AEntity);
         
         /// <summary>Proxy for method CreateEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(204)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void CreateEntity();
         
         /// <summary>Proxy for method FreeEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(205)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void FreeEntity();
         
         /// <summary>Proxy for method GetBoxPoints</summary>
         [System.Runtime.InteropServices.DispIdAttribute(206)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern bool GetBoxPoints([System.Runtime.InteropServices.InAttribute()] bool Full);
         
         /// <summary>Proxy for method GetThickness</summary>
         [System.Runtime.InteropServices.DispIdAttribute(207)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern double GetThickness();
         
         /// <summary>Proxy for method SetLType</summary>
         [System.Runtime.InteropServices.DispIdAttribute(221)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void SetLType([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity Value);
         
         /// <summary>Proxy for method SetLWeight</summary>
         [System.Runtime.InteropServices.DispIdAttribute(222)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void SetLWeight([System.Runtime.InteropServices.InAttribute()] int Value);
         
         /// <summary>Proxy for method AssignEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(224)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void AssignEntity([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity Source);
         
         /// <summary>Proxy for method Iterate</summary>
         [System.Runtime.InteropServices.DispIdAttribute(303)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void Iterate([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Converter AConverter);
         
         /// <summary>Proxy for method FindPicture</summary>
         [System.Runtime.InteropServices.DispIdAttribute(501)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void FindPicture([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Converter AConverter);
     }
 
@@ -157,82 +157,82 @@ namespace CADViewLib {
         
         /// <summary>Proxy for method EntName</summary>
         [System.Runtime.InteropServices.DispIdAttribute(202)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [return: System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.BStr)]
         public virtual extern string EntName();
         
         /// <summary>Proxy for method AddEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(203)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void AddEntity([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity AEntity);
         
         /// <summary>Proxy for method CreateEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(204)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void CreateEntity();
         
         /// <summary>Proxy for method FreeEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(205)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void FreeEntity();
         
         /// <summary>Proxy for method GetBoxPoints</summary>
         [System.Runtime.InteropServices.DispIdAttribute(206)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern bool GetBoxPoints([System.Runtime.InteropServices.InAttribute()] bool Full);
         
         /// <summary>Proxy for method GetThickness</summary>
         [System.Runtime.InteropServices.DispIdAttribute(207)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern double GetThickness();
         
         /// <summary>Proxy for method SetLType</summary>
         [System.Runtime.InteropServices.DispIdAttribute(221)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void SetLType([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity Value);
         
         /// <summary>Proxy for method SetLWeight</summary>
         [System.Runtime.InteropServices.DispIdAttribute(222)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void SetLWeight([System.Runtime.InteropServices.InAttribute()] int Value);
         
         /// <summary>Proxy for method AssignEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(224)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void AssignEntity([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity Source);
         
         /// <summary>Proxy for method Attrib</summary>
         [System.Runtime.InteropServices.DispIdAttribute(401)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [return: System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)]
         public virtual extern CADViewLib.Attrib Attrib([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.BStr)] string S, [System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.OutAttribute()] ref tagFPoint P);
         
         /// <summary>Proxy for method FindBlock</summary>
         [System.Runtime.InteropServices.DispIdAttribute(402)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [return: System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)]
         public virtual extern CADViewLib.Block FindBlock([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Converter AConverter, [System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.BStr)] string AName);
         
         /// <summary>Proxy for method GetMatrix</summary>
         [System.Runtime.InteropServices.DispIdAttribute(403)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void GetMatrix([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.OutAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Struct)] ref object Matrix);
         
         /// <summary>Proxy for method RealColor</summary>
         [System.Runtime.InteropServices.DispIdAttribute(404)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [return: System.Runtime.InteropServices.ComAliasNameAttribute("stdole.OLE_COLOR")]
         public virtual extern uint RealColor([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.ComAliasNameAttribute("stdole.OLE_COLOR")] uint AColor);
         
         /// <summary>Proxy for method RealLayer</summary>
         [System.Runtime.InteropServices.DispIdAttribute(405)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [return: System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)]
         public virtual extern CADViewLib.Layer RealLayer();
         
         /// <summary>Proxy for method SetMatrix</summary>
         [System.Runtime.InteropServices.DispIdAttribute(406)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void SetMatrix([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Struct)] object Matrix);
     }
 
@@ -246,48 +246,48 @@ namespace CADViewLib {
         
         /// <summary>Proxy for method EntName</summary>
         [System.Runtime.InteropServices.DispIdAttribute(202)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [return: System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.BStr)]
         public virtual extern string EntName();
         
         /// <summary>Proxy for method AddEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(203)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void AddEntity([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity AEntity);
         
         /// <summary>Proxy for method CreateEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(204)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void CreateEntity();
         
         /// <summary>Proxy for method FreeEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(205)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void FreeEntity();
         
         /// <summary>Proxy for method GetBoxPoints</summary>
         [System.Runtime.InteropServices.DispIdAttribute(206)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern bool GetBoxPoints([System.Runtime.InteropServices.InAttribute()] bool Full);
         
         /// <summary>Proxy for method GetThickness</summary>
         [System.Runtime.InteropServices.DispIdAttribute(207)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern double GetThickness();
         
         /// <summary>Proxy for method SetLType</summary>
         [System.Runtime.InteropServices.DispIdAttribute(221)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void SetLType([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity Value);
         
         /// <summary>Proxy for method SetLWeight</summary>
         [System.Runtime.InteropServices.DispIdAttribute(222)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void SetLWeight([System.Runtime.InteropServices.InAttribute()] int Value);
         
         /// <summary>Proxy for method AssignEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(224)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void AssignEntity([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity Source);
     }
 
@@ -301,53 +301,53 @@ namespace CADViewLib {
         
         /// <summary>Proxy for method EntName</summary>
         [System.Runtime.InteropServices.DispIdAttribute(202)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [return: System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.BStr)]
         public virtual extern string EntName();
         
         /// <summary>Proxy for method AddEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(203)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void AddEntity([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity AEntity);
         
         /// <summary>Proxy for method CreateEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(204)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void CreateEntity();
         
         /// <summary>Proxy for method FreeEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(205)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void FreeEntity();
         
         /// <summary>Proxy for method GetBoxPoints</summary>
         [System.Runtime.InteropServices.DispIdAttribute(206)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern bool GetBoxPoints([System.Runtime.InteropServices.InAttribute()] bool Full);
         
         /// <summary>Proxy for method GetThickness</summary>
         [System.Runtime.InteropServices.DispIdAttribute(207)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern double GetThickness();
         
         /// <summary>Proxy for method SetLType</summary>
         [System.Runtime.InteropServices.DispIdAttribute(221)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void SetLType([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity Value);
         
         /// <summary>Proxy for method SetLWeight</summary>
         [System.Runtime.InteropServices.DispIdAttribute(222)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void SetLWeight([System.Runtime.InteropServices.InAttribute()] int Value);
         
         /// <summary>Proxy for method AssignEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(224)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void AssignEntity([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity Source);
         
         /// <summary>Proxy for method Iterate</summary>
         [System.Runtime.InteropServices.DispIdAttribute(301)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void Iterate([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Converter AConverter);
     }
     
@@ -361,83 +361,83 @@ namespace CADViewLib {
         
         /// <summary>Proxy for method EntName</summary>
         [System.Runtime.InteropServices.DispIdAttribute(202)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [return: System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.BStr)]
         public virtual extern string EntName();
         
         /// <summary>Proxy for method AddEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(203)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void AddEntity([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity AEntity);
         
         /// <summary>Proxy for method CreateEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(204)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void CreateEntity();
         
         /// <summary>Proxy for method FreeEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(205)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void FreeEntity();
         
         /// <summary>Proxy for method GetBoxPoints</summary>
         [System.Runtime.InteropServices.DispIdAttribute(206)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern bool GetBoxPoints([System.Runtime.InteropServices.InAttribute()] bool Full);
         
         /// <summary>Proxy for method GetThickness</summary>
         [System.Runtime.InteropServices.DispIdAttribute(207)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern double GetThickness();
         
         /// <summary>Proxy for method SetLType</summary>
         [System.Runtime.InteropServices.DispIdAttribute(221)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void SetLType([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity Value);
         
         /// <summary>Proxy for method SetLWeight</summary>
         [System.Runtime.InteropServices.DispIdAttribute(222)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void SetLWeight([System.Runtime.InteropServices.InAttribute()] int Value);
         
         /// <summary>Proxy for method AssignEntity</summary>
         [System.Runtime.InteropServices.DispIdAttribute(224)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void AssignEntity([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Entity Source);
         
         /// <summary>Proxy for method Iterate</summary>
         [System.Runtime.InteropServices.DispIdAttribute(301)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void Iterate([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(UnmanagedType.Interface)] CADViewLib.Converter AConverter);
         
         /// <summary>Proxy for method GetArea</summary>
         [System.Runtime.InteropServices.DispIdAttribute(401)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern double GetArea();
         
         /// <summary>Proxy for property Arrows</summary>
         [System.Runtime.InteropServices.DispIdAttribute(408)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern tagFPoint get_Arrows([System.Runtime.InteropServices.InAttribute()] int Index);
         
         /// <summary>Proxy for property Arrows</summary>
         [System.Runtime.InteropServices.DispIdAttribute(408)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern void set_Arrows([System.Runtime.InteropServices.InAttribute()] int Index, [System.Runtime.InteropServices.InAttribute()] tagFPoint Value);
         
         /// <summary>Proxy for property DottedPoints</summary>
         [System.Runtime.InteropServices.DispIdAttribute(410)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern tagFPoint get_DottedPoints([System.Runtime.InteropServices.InAttribute()] int Index);
         
         /// <summary>Proxy for property Points</summary>
         [System.Runtime.InteropServices.DispIdAttribute(418)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern tagFPoint get_Points([System.Runtime.InteropServices.InAttribute()] int Index);
         
         /// <summary>Proxy for property PolyFaceVertexIndexes</summary>
         [System.Runtime.InteropServices.DispIdAttribute(420)]
-        [System.Runtime.InteropServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public virtual extern TPolyFaceVertexIndexes get_PolyFaceVertexIndexes([System.Runtime.InteropServices.InAttribute()] int Index);
     }
 }

@@ -253,7 +253,7 @@ namespace CADViewLib
     /// </summary>
     public void Dispose()
     {
-      Finalize();
+      Release();
       System.GC.SuppressFinalize(this);
     }
   }
@@ -290,7 +290,7 @@ namespace CADViewLib
 
     public void Dispose()
     {
-      Finalize();
+      Release();
       System.GC.SuppressFinalize(this);
     }
   }
@@ -327,7 +327,7 @@ namespace CADViewLib
 
     public void Dispose()
     {
-      Finalize();
+      Release();
       System.GC.SuppressFinalize(this);
     }
   }
@@ -490,7 +490,7 @@ namespace CADViewLib
 
     public void Dispose()
     {
-      Finalize();
+      Release();
       System.GC.SuppressFinalize(this);
     }
   }
@@ -718,7 +718,7 @@ namespace CADViewLib
 
     public void Dispose()
     {
-      Finalize();
+      Release();
       System.GC.SuppressFinalize(this);
     }
   }

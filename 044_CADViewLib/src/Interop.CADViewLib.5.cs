@@ -150,7 +150,7 @@ namespace CADViewLib
     }
     public void Dispose()
     {
-      Finalize();
+      Release();
       GC.SuppressFinalize(this);
     }
   }
@@ -284,7 +284,7 @@ namespace CADViewLib
     }
     public void Dispose()
     {
-      Finalize();
+      Release();
       GC.SuppressFinalize(this);
     }
   }
@@ -465,7 +465,7 @@ namespace CADViewLib
     }
     public void Dispose()
     {
-      Finalize();
+      Release();
       GC.SuppressFinalize(this);
     }
   }

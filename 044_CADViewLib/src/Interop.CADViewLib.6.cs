@@ -85,7 +85,7 @@ namespace CADViewLib {
     [System.Runtime.InteropServices.TypeLibTypeAttribute(System.Runtime.InteropServices.TypeLibTypeFlags.FCanCreate)]
     [System.Runtime.InteropServices.ClassInterfaceAttribute(System.Runtime.InteropServices.ClassInterfaceType.None)]
     [System.Runtime.InteropServices.ComSourceInterfacesAttribute("CADViewLib.IArcEvents\0\0")]
-    public class ArcClass : IArc, Arc, IArcEvents_Event {
+    public partial class ArcClass : IArc, Arc, IArcEvents_Event {
         
         /// <summary>
         /// BStr marshalling means the component hands over a BSTR, and the marshaller converts it

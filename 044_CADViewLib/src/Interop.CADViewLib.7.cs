@@ -26,15 +26,8 @@ namespace CADViewLib
 	}
 
 
-	public delegate void IArcEvents_OnDrawEventHandler();
 
-	/// <summary>
-	/// All four arguments are passed by ref, so a handler can write back a point, its type and the
-	/// prompt.
-	/// </summary>
-	public delegate void IArcEvents_OnBoxPointProcEventHandler([global::System.Runtime.InteropServices.ComAliasNameAttribute("CADViewLib.wireFloat")] ref System.Single pPointX, [global::System.Runtime.InteropServices.ComAliasNameAttribute("CADViewLib.wireFloat")] ref System.Single pPointY, ref int nPointType, [global::System.Runtime.InteropServices.ComAliasNameAttribute("CADViewLib.wireBSTR")] ref object bstrPromptInfo);
 
-	public delegate void IArcEvents_OnIterateEventHandler(int nIterateCount);
 
 
 	// OK: Event provider class
@@ -268,7 +261,7 @@ namespace CADViewLib
 		public void Dispose()
 		{
 			//释放相应的资源  
-			Finalize();
+			Release();
 			//阻止GC调用析构函数释放  
 			System.GC.SuppressFinalize(this);
 		}

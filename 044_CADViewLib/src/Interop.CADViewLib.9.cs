@@ -131,6 +131,8 @@ namespace CADViewLib
         alxClient = 5,
 
         alxCustom = 6,
+
+        taCenter = 7,
     }
 
     [System.Runtime.InteropServices.Guid("5D5335C5-5F51-4AE8-B121-C7E8E7961ADE")]
@@ -227,6 +229,8 @@ namespace CADViewLib
         dmBlack = 1,
 
         dmGray = 2,
+
+        dmZBuffer = 3,
     }
 
     [System.Runtime.InteropServices.Guid("FDDF9A53-C867-477B-9E02-157328099F4E")]
@@ -438,6 +442,11 @@ namespace CADViewLib
         tbZoomOut = 3,
 
         tbFitToWindow = 4,
+
+        /// <summary>
+        /// The name projNetSlide uses for tbFitToWindow.
+        /// </summary>
+        btFitToScreen = tbFitToWindow,
 
         tbColored = 5,
 

@@ -5,21 +5,16 @@ namespace CADViewLib {
     
     #region Delegate for the Event 'OnBoxPointProc'
     /// <summary>
-    /// The point arrives as two ints. _useThisPoint is passed by ref, so the value a handler leaves
-    /// in it is handed back to the raiser.
+    /// The point arrives as X, Y and Z, in the order of IGroupEvents.OnBoxPointProc.
     /// </summary>
-    public delegate void IGroupEvents_OnBoxPointProcEventHandler(
-        int _pointX, 
-        int _pointY, 
-        ref bool _useThisPoint);
+    public delegate void IGroupEvents_OnBoxPointProcEventHandler(double X, double Y, double Z);
     #endregion
     
     #region Delegate for the Event 'OnIterate'
     /// <summary>
-    /// _exitNow is passed by ref, so the raiser reads back whatever a handler wrote into it.
+    /// The entity reached by the iteration is passed on as it arrives.
     /// </summary>
-    public delegate void IGroupEvents_OnIterateEventHandler(
-        ref bool _exitNow);
+    public delegate void IGroupEvents_OnIterateEventHandler(object Entity);
     #endregion
     
     #region EventProvider class for managing the Connection Point
@@ -299,27 +294,12 @@ namespace CADViewLib {
         /// running it a second time.
         /// </summary>
         public void Dispose() {
-            this.Finalize();
+            Release();
             System.GC.SuppressFinalize(this);
         }
         #endregion
         
     }
-    #endregion
-    
-    #region Delegate for the Event 'OnDraw'
-    public delegate void IInsertEvents_OnDrawEventHandler();
-    #endregion
-    
-    #region Delegate for the Event 'OnBoxPointProc'
-    /// <summary>
-    /// This has the same shape as the group box-point delegate. The ref flag carries the handler's
-    /// answer back to the raiser.
-    /// </summary>
-    public delegate void IInsertEvents_OnBoxPointProcEventHandler(
-        int _pointX, 
-        int _pointY, 
-        ref bool _useThisPoint);
     #endregion
     
     #region EventProvider class for managing the Connection Point
@@ -501,7 +481,7 @@ namespace CADViewLib {
         /// This runs the finalizer's work now and keeps the collector from repeating it.
         /// </summary>
         public void Dispose() {
-            this.Finalize();
+            Release();
             System.GC.SuppressFinalize(this);
         }
         #endregion
@@ -518,20 +498,16 @@ namespace CADViewLib {
     
     #region Delegate for the Event 'OnBoxPointProc'
     /// <summary>
-    /// _useThisPoint is by ref. The handler's final write to it is what the raiser sees.
+    /// The point arrives as X, Y and Z, in the order of ICircleEvents.OnBoxPointProc.
     /// </summary>
-    public delegate void ICircleEvents_OnBoxPointProcEventHandler(
-        int _pointX, 
-        int _pointY, 
-        ref bool _useThisPoint);
+    public delegate void ICircleEvents_OnBoxPointProcEventHandler(double X, double Y, double Z);
     #endregion
     
     #region Delegate for the Event 'OnIterate'
     /// <summary>
-    /// _exitNow is by ref. A handler writes it, and the raiser reads it after the call returns.
+    /// The entity reached by the iteration is passed on as it arrives.
     /// </summary>
-    public delegate void ICircleEvents_OnIterateEventHandler(
-        ref bool _exitNow);
+    public delegate void ICircleEvents_OnIterateEventHandler(object Entity);
     #endregion
     
     #region EventProvider class for managing the Connection Point
@@ -772,7 +748,7 @@ namespace CADViewLib {
         /// This runs the finalizer's cleanup directly, then suppresses the finalizer.
         /// </summary>
         public void Dispose() {
-            this.Finalize();
+            Release();
             System.GC.SuppressFinalize(this);
         }
         #endregion
@@ -789,12 +765,9 @@ namespace CADViewLib {
     
     #region Delegate for the Event 'OnBoxPointProc'
     /// <summary>
-    /// Unlike the other box-point delegates, the point arrives as one int rather than as X and Y.
-    /// _useThisPoint is still passed back by ref.
+    /// The point arrives as X, Y and Z, like the other box-point delegates.
     /// </summary>
-    public delegate void IEntityEvents_OnBoxPointProcEventHandler(
-        int _point, 
-        ref bool _useThisPoint);
+    public delegate void IEntityEvents_OnBoxPointProcEventHandler(double X, double Y, double Z);
     #endregion
     
     #region EventProvider class for managing the Connection Point
@@ -974,7 +947,7 @@ namespace CADViewLib {
         /// This runs the finalizer's work and then keeps the collector from running it again.
         /// </summary>
         public void Dispose() {
-            this.Finalize();
+            Release();
             System.GC.SuppressFinalize(this);
         }
         #endregion

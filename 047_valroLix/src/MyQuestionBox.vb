@@ -133,13 +133,13 @@ Public Class MyQuestionBox
             'Icons zuweisen
             If VisuInBeckhoffstyle(-1) Then
                 Me.picInfotext.Image = myDataClass.ConnBuilder.StyleIcons.ImageScalToSize(True,
-                                                                                         projStyleIcons.StyleIcons.DefIconNames.Info32,
+                                                                                         projStyleIcons.StyleIcons.DefIconNames.Info,
                                                                                          32, 32, False)
                 Me.picQuestionmark.Image = myDataClass.ConnBuilder.StyleIcons.ImageScalToSize(True,
                                                                                          projStyleIcons.StyleIcons.DefIconNames.QuestionMark32,
                                                                                          32, 32, False)
             Else
-                Me.picInfotext.Image = myDataClass.ConnBuilder.StyleIcons.GetImageFromStyleImageList(False, projStyleIcons.StyleIcons.DefIconNames.Info32, 32)
+                Me.picInfotext.Image = myDataClass.ConnBuilder.StyleIcons.GetImageFromStyleImageList(False, projStyleIcons.StyleIcons.DefIconNames.Info, 32)
                 Me.picQuestionmark.Image = myDataClass.ConnBuilder.StyleIcons.GetImageFromStyleImageList(False, projStyleIcons.StyleIcons.DefIconNames.QuestionMark32, 32)
             End If
 
@@ -199,13 +199,13 @@ Public Class MyQuestionBox
             ' In this branch the information box uses 48 px icons, where the question dialog uses
             ' 32 px.
             Me.picInfotext.Image = myDataClass.ConnBuilder.StyleIcons.ImageScalToSize(True,
-                                                                                     projStyleIcons.StyleIcons.DefIconNames.Info32,
+                                                                                     projStyleIcons.StyleIcons.DefIconNames.Info,
                                                                                      48, 48, False)
             Me.picQuestionmark.Image = myDataClass.ConnBuilder.StyleIcons.ImageScalToSize(True,
                                                                                      projStyleIcons.StyleIcons.DefIconNames.QuestionMark32,
                                                                                      48, 48, False)
         Else
-            Me.picInfotext.Image = myDataClass.ConnBuilder.StyleIcons.GetImageFromStyleImageList(False, projStyleIcons.StyleIcons.DefIconNames.Info32, 32)
+            Me.picInfotext.Image = myDataClass.ConnBuilder.StyleIcons.GetImageFromStyleImageList(False, projStyleIcons.StyleIcons.DefIconNames.Info, 32)
             Me.picQuestionmark.Image = myDataClass.ConnBuilder.StyleIcons.GetImageFromStyleImageList(False, projStyleIcons.StyleIcons.DefIconNames.QuestionMark32, 32)
         End If
         ' Both pictures sit at the same spot, so only one may be visible.

@@ -590,16 +590,16 @@ Friend Class frmPrintformat
             cBase.WriteStyleIconInfoToCtrlTag(mnuExit, StyleIcons.DefIconNames.CancelGrayRed32, -1)
 
             cBase.WriteStyleIconInfoToCtrlTag(mnuNew, StyleIcons.DefIconNames.FileTyp257, -1)
-            cBase.WriteStyleIconInfoToCtrlTag(mnuImport, StyleIcons.DefIconNames.Import24, -1)
+            cBase.WriteStyleIconInfoToCtrlTag(mnuImport, StyleIcons.DefIconNames.Import, -1)
             cBase.WriteStyleIconInfoToCtrlTag(mnuSave, StyleIcons.DefIconNames.SaveCurr28, -1)
             cBase.WriteStyleIconInfoToCtrlTag(mnuSaveAs, StyleIcons.DefIconNames.SaveAs32, -1)
-            cBase.WriteStyleIconInfoToCtrlTag(mnuDelete, StyleIcons.DefIconNames.Delete24, -1)
+            cBase.WriteStyleIconInfoToCtrlTag(mnuDelete, StyleIcons.DefIconNames.Delete, -1)
 
-            cBase.WriteStyleIconInfoToCtrlTag(mnuTestPrint, StyleIcons.DefIconNames.Printer24, -1)
+            cBase.WriteStyleIconInfoToCtrlTag(mnuTestPrint, StyleIcons.DefIconNames.Printer, -1)
             cBase.WriteStyleIconInfoToCtrlTag(mnuDownload, StyleIcons.DefIconNames.Player_Play2_24, -1)
 
             cBase.WriteStyleIconInfoToCtrlTag(mnuImportFromDB, StyleIcons.DefIconNames.SQL16, -1)
-            cBase.WriteStyleIconInfoToCtrlTag(mnuImportFromProdFile, StyleIcons.DefIconNames.FolderOpen24, -1)
+            cBase.WriteStyleIconInfoToCtrlTag(mnuImportFromProdFile, StyleIcons.DefIconNames.FolderOpen, -1)
 
             cBase.WriteStyleIconInfoToCtrlTag(mnuImportFormat, StyleIcons.DefIconNames.FolderImport24, -1)
 
@@ -608,7 +608,7 @@ Friend Class frmPrintformat
             cBase.WriteStyleIconInfoToCtrlTag(mnuVersion, StyleIcons.DefIconNames.Label_2_16, -1)
             cBase.WriteStyleIconInfoToCtrlTag(mnuSubVersion, StyleIcons.DefIconNames.Label_2_16, -1)
 
-            cBase.WriteStyleIconInfoToCtrlTag(cMnuDelete, StyleIcons.DefIconNames.Delete24, -1)
+            cBase.WriteStyleIconInfoToCtrlTag(cMnuDelete, StyleIcons.DefIconNames.Delete, -1)
 
         Catch ex As Exception
         End Try
@@ -619,7 +619,7 @@ Friend Class frmPrintformat
             ' The help image is set on the first display and whenever the style setting changes.
             If (flag_BeckhoffStyle <> VisuInBeckhoffstyle(cBase, -1) OrElse Not bFirstDisplayDone) Then
                 flag_BeckhoffStyle = VisuInBeckhoffstyle(cBase, -1)
-                lblInfo.Image = cBase.GetImageFromStyleImageList(StyleIcons.DefIconNames.Help32, 16)
+                lblInfo.Image = cBase.GetImageFromStyleImageList(StyleIcons.DefIconNames.Help, 16)
             End If
         Catch ex As Exception
         End Try

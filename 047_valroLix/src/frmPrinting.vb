@@ -1038,7 +1038,7 @@ Partial Friend Class frmPrinting
             cBase.resAddUserFkt(FRMRESFKEYS_MAIN, LOCFRMRESFKEY_PRINTTODESKTOP, StyleIcons.DefIconNames.DESKTOP)
             cBase.resAddUserFkt(FRMRESFKEYS_MAIN, LOCFRMRESFKEY_DELFILTER, StyleIcons.DefIconNames.RESET)
 
-            cBase.resAddUserFkt(FRMRESFKEYS_MAIN, LOCFRMRESFKEY_REFRESHFRM, StyleIcons.DefIconNames.REFRESHICON)
+            cBase.resAddUserFkt(FRMRESFKEYS_MAIN, LOCFRMRESFKEY_REFRESHFRM, StyleIcons.DefIconNames.Refresh)
 
             cBase.resAddUserFkt(FRMRESFKEYS_MAIN, LOCFRMRESFKEY_EXIT, StyleIcons.DefIconNames.EXITAPPL)
 
@@ -1046,7 +1046,7 @@ Partial Friend Class frmPrinting
             cBase.WriteStyleIconInfoToCtrlTag(mnuData, StyleIcons.DefIconNames.DBTABLE)
             cBase.WriteStyleIconInfoToCtrlTag(mnuExit, StyleIcons.DefIconNames.EXITAPPL)
             cBase.WriteStyleIconInfoToCtrlTag(mnuDelFilter, StyleIcons.DefIconNames.RESET)
-            cBase.WriteStyleIconInfoToCtrlTag(mnuRefresh, StyleIcons.DefIconNames.REFRESHICON)
+            cBase.WriteStyleIconInfoToCtrlTag(mnuRefresh, StyleIcons.DefIconNames.Refresh)
             cBase.WriteStyleIconInfoToCtrlTag(mnuVersion, StyleIcons.DefIconNames.VERSION)
             cBase.WriteStyleIconInfoToCtrlTag(mnuSubVersion, StyleIcons.DefIconNames.VERSION)
 

@@ -110,15 +110,15 @@ Partial Class frmBDASum
     Public Sub setFixProperties()
         Try
             app.WriteStyleIconInfoToCtrlTag(Me.mnuExport, projStyleIcons.StyleIcons.DefIconNames.Export, -1)
-            app.WriteStyleIconInfoToCtrlTag(Me.mnuExportToExcel, projStyleIcons.StyleIcons.DefIconNames.ExportExcel, -1)
-            app.WriteStyleIconInfoToCtrlTag(Me.mnuExportToMDB, projStyleIcons.StyleIcons.DefIconNames.ExportDatabase, -1)
+            app.WriteStyleIconInfoToCtrlTag(Me.mnuExportToExcel, projStyleIcons.StyleIcons.DefIconNames.Bda_ExportToExcel, -1)
+            app.WriteStyleIconInfoToCtrlTag(Me.mnuExportToMDB, projStyleIcons.StyleIcons.DefIconNames.Bda_ExportToDatabase, -1)
 
             app.WriteStyleIconInfoToCtrlTag(Me.mnuProduktionsanzeige, projStyleIcons.StyleIcons.DefIconNames.Dashboard, -1)
-            app.WriteStyleIconInfoToCtrlTag(Me.mnuProdanzeigeProduktionszahlen, projStyleIcons.StyleIcons.DefIconNames.DBProdNumbers, -1)
-            app.WriteStyleIconInfoToCtrlTag(Me.mnuProdanzeigeWartungszahlen, projStyleIcons.StyleIcons.DefIconNames.DBServiceNumbers, -1)
-            app.WriteStyleIconInfoToCtrlTag(Me.mnuProdanzeigeBearbeitungszahlen, projStyleIcons.StyleIcons.DefIconNames.DBInPiecePenetration, -1)
-            app.WriteStyleIconInfoToCtrlTag(Me.mnuProdanzeigeTeilezahlen, projStyleIcons.StyleIcons.DefIconNames.DBNumbOfNestedItems, -1)
-            app.WriteStyleIconInfoToCtrlTag(Me.mnuMeldungenSummiert, projStyleIcons.StyleIcons.DefIconNames.MsgSummed, -1)
+            app.WriteStyleIconInfoToCtrlTag(Me.mnuProdanzeigeProduktionszahlen, projStyleIcons.StyleIcons.DefIconNames.Bda_ProduktionCounts, -1)
+            app.WriteStyleIconInfoToCtrlTag(Me.mnuProdanzeigeWartungszahlen, projStyleIcons.StyleIcons.DefIconNames.Bda_WartungZahlen, -1)
+            app.WriteStyleIconInfoToCtrlTag(Me.mnuProdanzeigeBearbeitungszahlen, projStyleIcons.StyleIcons.DefIconNames.Bda_SummenBearb, -1)
+            app.WriteStyleIconInfoToCtrlTag(Me.mnuProdanzeigeTeilezahlen, projStyleIcons.StyleIcons.DefIconNames.Bda_SummenTeile, -1)
+            app.WriteStyleIconInfoToCtrlTag(Me.mnuMeldungenSummiert, projStyleIcons.StyleIcons.DefIconNames.Bda_MeldungSummiert, -1)
 
             app.WriteStyleIconInfoToCtrlTag(Me.mnuPrint, projStyleIcons.StyleIcons.DefIconNames.Print, -1)
             app.WriteStyleIconInfoToCtrlTag(Me.mnuPrintChart, projStyleIcons.StyleIcons.DefIconNames.PrintChart, -1)
@@ -128,7 +128,7 @@ Partial Class frmBDASum
             app.WriteStyleIconInfoToCtrlTag(Me.mnuPrintProduktionszahlen, projStyleIcons.StyleIcons.DefIconNames.PrintProductionNumbers, -1)
             app.WriteStyleIconInfoToCtrlTag(Me.mnuPrintUebersicht, projStyleIcons.StyleIcons.DefIconNames.PrintReportList, -1)
 
-            app.WriteStyleIconInfoToCtrlTag(Me.Scale11ToolStripMenuItem, projStyleIcons.StyleIcons.DefIconNames.Zoom, -1)
+            app.WriteStyleIconInfoToCtrlTag(Me.Scale11ToolStripMenuItem, projStyleIcons.StyleIcons.DefIconNames.Bda_Zoom1To1, -1)
             app.WriteStyleIconInfoToCtrlTag(Me.mnuRefresh, projStyleIcons.StyleIcons.DefIconNames.Refresh, -1)
             app.WriteStyleIconInfoToCtrlTag(Me.mnuExit, projStyleIcons.StyleIcons.DefIconNames.CloseWindow, -1)
 

@@ -243,7 +243,7 @@ Partial Public Class clsADS
     ''' Reads a BOOL array starting offset bytes past the symbol's start. It returns 0 on success
     ''' and 1 on failure.
     ''' </summary>
-    Friend Overloads Overridable Function ReadFromPLC(ByVal SPSVarName As String, ByVal offset As Long, ByRef bool() As Boolean, Optional ByVal maxValues As Integer = 0, Optional ByVal silent As Boolean = False) As Long
+    Friend Overridable Function ReadFromPLC(ByVal SPSVarName As String, ByVal offset As Long, ByRef bool() As Boolean, Optional ByVal maxValues As Integer = 0, Optional ByVal silent As Boolean = False) As Long
 
         Dim AdsSymbolInfo1 As ITcAdsSymbol
         Dim dValues32(0) As Int32
@@ -315,7 +315,7 @@ Partial Public Class clsADS
     ''' Reads a whole symbol as 4-byte integers from its start. The symbol's data type is not
     ''' checked.
     ''' </summary>
-    Friend Overloads Overridable Function ReadFromPLC(ByVal SPSVarName As String, ByRef val() As Integer, Optional ByVal silent As Boolean = False) As Long
+    Friend Overridable Function ReadFromPLC(ByVal SPSVarName As String, ByRef val() As Integer, Optional ByVal silent As Boolean = False) As Long
 
         Dim AdsSymbolInfo1 As ITcAdsSymbol
         Dim dValues32(0) As Int32

@@ -5,9 +5,6 @@ Imports System.IO
 Partial Public Class clsADS
 
 
-    Friend Property isRunning As Boolean
-
-
     Private Sub tmrUpdate_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrUpdate.Tick
         Dim ux As clsAdsConnData
         Dim sopt As String

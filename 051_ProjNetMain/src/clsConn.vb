@@ -15,8 +15,8 @@ Friend Class clsConn
     Friend FileNameWithoutExt As String
     Friend viewType As enumViewType
     Friend updateType As enumUpdateType
-    Friend filetype As projTpyParser.clsConnBuilder.enumConnFileType
-    Friend region As projTpyParser.clsConnBuilder.enumRegion
+    Friend filetype As ProjNetMain.clsConnBuilder.enumConnFileType
+    Friend region As ProjNetMain.clsConnBuilder.enumRegion
     Friend regionStr As String
     Friend appPath As String
     Friend flagUpdate As Boolean

@@ -503,7 +503,7 @@ DoState:
             If res Is Nothing Then
                 res = New clsResource("")
             End If
-            res.addUserFkt(fktName, subFktName, projStyleIcons.StyleIcons.DefIconNames.ImageNone)
+            res.addUserFkt(fktName, subFktName, projStyleIcons.StyleIcons.DefIconNames.NULL)
 
         Catch ex As Exception
             cLog.msgBoxComm(ex, "Error addUserFkt:", True)

@@ -5,8 +5,6 @@ Imports ProjStyleIcons.projIcons
 
 Partial Public Class clsConnBuilder
 
-    Private Declare Function GetTickCount Lib "kernel32" () As Long
-
     '' PLC Error List
 
     Public Function handleFkt(fkt As String) As Long

@@ -110,6 +110,13 @@ Partial Public Class clsConnBuilder
 #Region "--- Parameter Value changed handling --"
 
     Public Delegate Function Delegate_PreCallShutDown() As Integer
+    Public Delegate Sub userLoginEventHandler(ByVal userName As String, ByVal UserRights As enumUserRights, ByVal language As enumLanguageID, ByVal hideSystem As Integer)
+    Public Delegate Sub changeLanguageEventHandler(ByVal langId As enumLanguageID, ByVal langString As String)
+    Public Delegate Sub changeStyleEventHandler(ByVal styleID As Integer)
+    Public Delegate Sub userTextEventHandler(ByVal userText As String, ByVal parameter As String)
+    Public Delegate Sub changeMaschdatValueEventHandler(ByVal filename As String, ByVal parameter As String)
+    Public Delegate Sub refreshResourceAfterEditEventHandler()
+    Public Delegate Sub applicationEndEventHandler()
 
 #End Region
 

@@ -2,8 +2,8 @@ Partial Public Class clsConnBuilder
 
     Public preCallFunction_ShutDown As Delegate_PreCallShutDown
 
-    Public Event errLine As errLineEventHandler
-    Public Event evUserFkt As evUserFktEventHandler
+    Public Event errLine As clsFormRes.errLineEventHandler
+    Public Event evUserFkt As clsFormRes.evUserFktEventHandler
     Public Event userLogin As userLoginEventHandler
     Public Event changeLanguage As changeLanguageEventHandler
     Public Event changeStyle As changeStyleEventHandler

@@ -515,7 +515,7 @@ Friend Class clsFktButton
                                 If uf.FuncStr IsNot Nothing Then
                                     ' A picture is looked up only when no user function is
                                     ' defined, or it is defined without a default icon.
-                                    If uf.DefIcon = DefIconNames.Off Then
+                                    If uf.DefIcon = DefIconNames.NULL Then
                                         cRow.Item("Image") = existImageInDynamicPicFolder(text, image)
                                     End If
                                 Else
@@ -1213,7 +1213,7 @@ Friend Class clsFktButton
     Public Sub addUserFkt(ByVal fktName As String, ByVal subFktName As String, Optional ByVal fireDownAndUpEvent As Boolean = False)
         Try
 
-            res.addUserFkt(fktName, subFktName, DefIconNames.Off) 'no icon...
+            res.addUserFkt(fktName, subFktName, DefIconNames.NULL) 'no icon...
 
         Catch ex As Exception
 

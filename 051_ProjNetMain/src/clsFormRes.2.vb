@@ -16,11 +16,6 @@ Imports System.ComponentModel.Design
 
 Partial Public Class clsFormRes
 
-    Dim mnuTmpHelp As New ToolStripMenuItem
-    Dim mnuTmp1 As New ToolStripMenuItem
-    Dim mnuTmp2 As New ToolStripMenuItem
-    Dim mnuTmp3 As New ToolStripMenuItem
-    Dim mnuRootHome As New ToolStripMenuItem
     Dim flagSave As Boolean = False
     Public isActive As Boolean = False
     Friend colMouseMoveCtrl As Collection = New Collection

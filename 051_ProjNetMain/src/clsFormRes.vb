@@ -91,11 +91,11 @@ Partial Public Class clsFormRes
     Private Shared cAds As clsADS
     Private colCtrl As Collection
 
-    Private WithEvents mnuTmpHelp As ToolStripMenuItem
-    Private WithEvents mnuTmp1 As ToolStripMenuItem
-    Private WithEvents mnuTmp2 As ToolStripMenuItem
-    Private WithEvents mnuTmp3 As ToolStripMenuItem
-    Private WithEvents mnuRootHome As ToolStripMenuItem
+    Private WithEvents mnuTmpHelp As New ToolStripMenuItem
+    Private WithEvents mnuTmp1 As New ToolStripMenuItem
+    Private WithEvents mnuTmp2 As New ToolStripMenuItem
+    Private WithEvents mnuTmp3 As New ToolStripMenuItem
+    Private WithEvents mnuRootHome As New ToolStripMenuItem
     Private withoutSystemMenu As Boolean
     Private objFocus As Control
     Private currLangStr As String
@@ -106,8 +106,7 @@ Partial Public Class clsFormRes
     Private WithEvents c1Touch As C1.Win.TouchToolKit.C1TouchEventProvider
 
     Private MouseWheelObj As Control
-    Private cHelpToolTips As clsHelpToolTips,
-            colMouseMoveCtrl As Collection
+    Private cHelpToolTips As clsHelpToolTips
 
     Private menuHelpOnOff As ToolStripItem
     Private lostFocusAction As Short

@@ -582,8 +582,6 @@ Partial Public Class clsGridRes
             ' Reading Handle creates the window if it does not exist yet.
             SendMessage(Me.Handle, EM_SETTABSTOPS, CInt(cTabs), tabStops(LBound(tabStops)))
         End Sub
-        Private Sub myCellEditor_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Validating
-        End Sub
 
     End Class
 

@@ -7,6 +7,9 @@ Partial Public Class clsGridRes
     Public Event updateAfterTouchInput As updateAfterTouchInputEventHandler
     Public Event refreshGridAfterEdit As refreshGridAfterEditEventHandler
     Public Event cellDataChanged As cellDataChangedEventHandler
+    Public Delegate Sub updateAfterTouchInputEventHandler(ByVal row As Integer, ByVal col As Integer)
+    Public Delegate Sub refreshGridAfterEditEventHandler()
+    Public Delegate Sub cellDataChangedEventHandler()
     Public calcValue As calcValueType = calcValueType.None
     Property cellValueChanged As Boolean = False  'Dirty Flag
 

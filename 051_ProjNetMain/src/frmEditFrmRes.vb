@@ -436,7 +436,7 @@ Friend Class frmEditFrmRes
             ' a default icon, Image is overwritten with "$$$\" plus the icon name, and ImageSize
             ' and ImageConnectVar are cleared.
             Dim uFktData As userFktData = res.getUserFkt(key)
-            If uFktData.DefIcon <> StyleIcons.DefIconNames.Unknown Then
+            If uFktData.DefIcon <> StyleIcons.DefIconNames.NULL Then
                 grid.Item(grid.Row, "Image") = "$$$\" & uFktData.DefIcon.ToString
                 grid.Item(grid.Row, "ImageSize") = ""
                 grid.Item(grid.Row, "ImageConnectVar") = ""
@@ -492,7 +492,7 @@ Friend Class frmEditFrmRes
                 ufkt = f.edit(ufkt)
                 grid.Item(grid.Row, e.ColIndex) = ufkt
                 Dim uFktData As userFktData = res.getUserFkt(ufkt)
-                If uFktData.DefIcon <> StyleIcons.DefIconNames.Unknown Then
+                If uFktData.DefIcon <> StyleIcons.DefIconNames.NULL Then
                     grid.Item(grid.Row, "Image") = "$$$\" & uFktData.DefIcon.ToString
                     grid.Item(grid.Row, "ImageSize") = ""
                     grid.Item(grid.Row, "ImageConnectVar") = ""

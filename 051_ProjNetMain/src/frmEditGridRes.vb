@@ -1087,8 +1087,8 @@ Friend Class frmEditGridRes
             cAppData = New clsAppData
 
             cAppData.WriteStyleIconInfoToCtrlTag(mnuSave, projStyleIcons.StyleIcons.DefIconNames.SaveGreen, -1)
-            cAppData.WriteStyleIconInfoToCtrlTag(mnuColumnStyle, projStyleIcons.StyleIcons.DefIconNames.ColumnTable, -1)
-            cAppData.WriteStyleIconInfoToCtrlTag(mnuGridStyle, projStyleIcons.StyleIcons.DefIconNames.GridStyle, -1)
+            cAppData.WriteStyleIconInfoToCtrlTag(mnuColumnStyle, projStyleIcons.StyleIcons.DefIconNames.Table_ColStyle, -1)
+            cAppData.WriteStyleIconInfoToCtrlTag(mnuGridStyle, projStyleIcons.StyleIcons.DefIconNames.Table_GridStyle, -1)
             cAppData.WriteStyleIconInfoToCtrlTag(mnuPrint, projStyleIcons.StyleIcons.DefIconNames.Print, -1)
             cAppData.WriteStyleIconInfoToCtrlTag(mnuExport, projStyleIcons.StyleIcons.DefIconNames.Export, -1)
             cAppData.WriteStyleIconInfoToCtrlTag(mnuDeleteUnusedColumns, projStyleIcons.StyleIcons.DefIconNames.MinusTable, -1)

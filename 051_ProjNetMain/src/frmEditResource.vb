@@ -231,7 +231,7 @@ Friend Class frmEditResource
         Try
             'Init Icons
             Dim cA As New clsAppData
-            cA.WriteStyleIconInfoToCtrlTag(mnuLanguageResource, StyleIcons.DefIconNames.Languages, -1)
+            cA.WriteStyleIconInfoToCtrlTag(mnuLanguageResource, StyleIcons.DefIconNames.Language, -1)
             cA.WriteStyleIconInfoToCtrlTag(mnuGenerateNewLanguage, StyleIcons.DefIconNames.languageAdd, -1)
             cA.WriteStyleIconInfoToCtrlTag(mnuGenerateDBString, StyleIcons.DefIconNames.Translate, -1)
             cA.WriteStyleIconInfoToCtrlTag(mnuDeleteLanguage, StyleIcons.DefIconNames.LanguageDelete, -1)

@@ -263,7 +263,7 @@ Friend Class frmErrorList
             ' form in resF_evUserFkt.
             resF.setFktButtonText(Keys.F12, 0, "Ende", getImageDef("Ende", ""), "ErrorList", "Ende", False)
 
-            resF.addUserFkt("ErrorList", "Show", False, projStyleIcons.StyleIcons.DefIconNames.None)
+            resF.addUserFkt("ErrorList", "Show", False, projStyleIcons.StyleIcons.DefIconNames.NULL)
 
             ' resF must exist before either grid resource object, because both take it. If this
             ' block fails earlier, resGHist is built with resF as Nothing.

@@ -447,16 +447,16 @@ Partial Friend Class frmMain
                 If aktClsConn.region = clsConnBuilder.enumRegion.SPSHand Then
 
                     If e.Col = aktClsConn.colPrimaryKey Then
-                        fenbeFen.setCellStyle(e)
+                        cHand.setCellStyle(e)
                     End If
                     If e.Col = aktClsConn.colFunktion Then
-                        fenbeFen.setBorder(e)
+                        cHand.setBorder(e)
                     End If
                     If e.Col = aktClsConn.colRastend Then
-                        fenbeFen.setRastend(e)
+                        cHand.setRastend(e)
                     End If
                     If e.Col = aktClsConn.colInput Then
-                        fenbeFen.setInput(e)
+                        cHand.setInput(e)
                     End If
                 End If
             End If

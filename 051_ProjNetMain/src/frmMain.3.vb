@@ -29,7 +29,7 @@ Partial Friend Class frmMain
         Try
             If modConnBuilder.aktClsConn IsNot Nothing Then
                 If modConnBuilder.aktClsConn.region = clsConnBuilder.enumRegion.SPSHand Then
-                    fenbeFen.setRowStyle(e)
+                    cHand.setRowStyle(e)
                 End If
             End If
         Catch ex As Exception
@@ -148,7 +148,7 @@ Partial Friend Class frmMain
             If modConnBuilder.aktClsConn IsNot Nothing Then
                 Select Case modConnBuilder.aktClsConn.region
                     Case clsConnBuilder.enumRegion.SPSHand
-                        fenbeFen.OwnerDraw(sender, e)
+                        cHand.OwnerDraw(sender, e)
                     Case clsConnBuilder.enumRegion.Maschdat
                         showDropDownText(e)
                     Case clsConnBuilder.enumRegion.Maschkonst
@@ -168,7 +168,7 @@ Partial Friend Class frmMain
                 If e.KeyCode = Keys.Enter Then
                     ' Manual bits are set only when manualSetBitRule is above 1.
                     If manualSetBitRule > 1 Then
-                        fenbeFen.setBit(grid.Row)
+                        cHand.setBit(grid.Row)
                         e.Handled = True
                     End If
                 End If
@@ -331,7 +331,7 @@ Partial Friend Class frmMain
                 End If
                 ' Runs on every key release in SPSHand, not only Enter, so a bit set by Enter in
                 ' KeyDown is held only while the key is down.
-                fenbeFen.clearBit()
+                cHand.clearBit()
             End If
 
         Catch ex As Exception
@@ -463,7 +463,7 @@ Partial Friend Class frmMain
                 ' button is held.
                 If col = aktClsConn.colFunktion Then
                     If manualSetBitRule > 1 Then
-                        fenbeFen.setBit(row)
+                        cHand.setBit(row)
                     End If
                 End If
                 ' Rastend toggles only when the set rule allows it and edit mode is checked. The
@@ -471,13 +471,13 @@ Partial Friend Class frmMain
                 If col = modConnBuilder.aktClsConn.colRastend Then
                     If manualSetBitRule > 1 Then
                         If mnuEditOnOff.Checked Then
-                            fenbeFen.toggleRastend(row)
+                            cHand.toggleRastend(row)
                         End If
                     End If
                     grid.RefetchRow(row)
                 End If
                 If col = modConnBuilder.aktClsConn.colInput Then
-                    fenbeFen.getInput(row)
+                    cHand.getInput(row)
                 End If
 
             End If
@@ -494,7 +494,7 @@ Partial Friend Class frmMain
                 Dim row As Integer = grid.RowContaining(e.Y)
                 ' Cleared before the row check, so releasing the mouse outside any cell still
                 ' clears a bit set in MouseDown.
-                fenbeFen.clearBit()
+                cHand.clearBit()
                 If row < 0 Then Exit Sub
                 grid.RefetchRow(row)
             End If
@@ -506,7 +506,7 @@ Partial Friend Class frmMain
         Try
             If modConnBuilder.aktClsConn Is Nothing Then Exit Sub
             If modConnBuilder.aktClsConn.region = clsConnBuilder.enumRegion.SPSHand Then
-                fenbeFen.rowChange(grid1.Row)
+                cHand.rowChange(grid1.Row)
             End If
 
         Catch ex As Exception

@@ -2,7 +2,7 @@ Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
 
 
-    Public Overridable Overloads Function rebind(ByVal indexColData As Integer) As Integer
+    Public Overridable Function rebind(ByVal indexColData As Integer) As Integer
         'Werte in grid1 eintragen
         Try
             Dim c As clsConn
@@ -80,7 +80,7 @@ sprung:
             cLog.msgBoxComm(ex, True)
         End Try
     End Function
-    Public Overridable Overloads Function rebind(ByVal clsID As String) As Integer
+    Public Overridable Function rebind(ByVal clsID As String) As Integer
         'Datengrid für Logdateien einstellen
         Dim intRet As Int32 = 1
         Try

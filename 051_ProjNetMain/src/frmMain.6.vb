@@ -414,7 +414,7 @@ l3:
             ' Controller values are polled only in the SPSHand region. Ticks are skipped while the
             ' form is hidden or no connection is active.
             If aktClsConn.region = clsConnBuilder.enumRegion.SPSHand Then
-                fenbeFen.readPLCValues(False)
+                cHand.readPLCValues(False)
             End If
 
 

@@ -8,7 +8,7 @@ Partial Friend Class frmMain
     ''' Dispatches function-button and menu events by fktName and subFktName. Each block swallows
     ''' its own exceptions, so one failing action does not stop the blocks after it.
     ''' </summary>
-    Private Sub cFormRes_evUserFkt(ByRef e As ProjFip.clsFormRes.evUserFktArgs) Handles cFormRes.evUserFkt
+    Private Sub cFormRes_evUserFkt(ByRef e As ProjNetMain.clsFormRes.evUserFktArgs) Handles cFormRes.evUserFkt
         Try
             Try
                 If aktClsConn IsNot Nothing Then
@@ -22,9 +22,9 @@ Partial Friend Class frmMain
 
                             If e.subFktName = "setBit" Then
                                 If e.buttonUp Then
-                                    fenbeFen.clearBit()
+                                    cHand.clearBit()
                                 Else
-                                    fenbeFen.setBit(grid1.Row) 'Click
+                                    cHand.setBit(grid1.Row) 'Click
                                 End If
                                 ' Returning here keeps the press out of the general dispatch
                                 ' below.
@@ -35,7 +35,7 @@ Partial Friend Class frmMain
                                 If e.buttonUp Then
                                     'nix
                                 Else
-                                    fenbeFen.toggleRastend(grid1.Row)
+                                    cHand.toggleRastend(grid1.Row)
                                 End If
                                 Exit Sub
                             End If
@@ -44,7 +44,7 @@ Partial Friend Class frmMain
                                 If e.buttonUp Then
                                     'nix
                                 Else
-                                    fenbeFen.getInput(grid1.Row)
+                                    cHand.getInput(grid1.Row)
                                 End If
                                 Exit Sub
                             End If

@@ -157,8 +157,8 @@ Friend Class frmNCIKanal
             gridRPara2.Splits(0).Caption = toolTipText
 
             '*** UserFunktionen definieren ***
-            resF.addUserFkt("NCI-Kanal", "FunktionKanal1", False, StyleIcons.DefIconNames.None)
-            resF.addUserFkt("NCI-Kanal", "FunktionKanal2", False, StyleIcons.DefIconNames.None)
+            resF.addUserFkt("NCI-Kanal", "FunktionKanal1", False, StyleIcons.DefIconNames.NULL)
+            resF.addUserFkt("NCI-Kanal", "FunktionKanal2", False, StyleIcons.DefIconNames.NULL)
 
             ' F12 is bound to the "Ende" subfunction, which resF_evUserFkt handles only on
             ' button-up.
@@ -203,7 +203,7 @@ Friend Class frmNCIKanal
     ''' The colours are applied even when the label ends up hidden. An empty bereich together with
     ''' an empty meldetext hides the label.
     ''' </summary>
-    Private Sub resF_errLine(ByVal e As projStyleIcons.clsFormRes.evErrLineArgs) Handles resF.errLine
+    Private Sub resF_errLine(ByVal e As ProjNetMain.clsFormRes.evErrLineArgs) Handles resF.errLine
         Try
             lblSPS.BackColor = e.backColor
             lblSPS.ForeColor = e.foreColor
@@ -226,7 +226,7 @@ Friend Class frmNCIKanal
 
     End Sub
 
-    Private Sub resF_evUserFkt(ByRef e As projStyleIcons.clsFormRes.evUserFktArgs) Handles resF.evUserFkt
+    Private Sub resF_evUserFkt(ByRef e As ProjNetMain.clsFormRes.evUserFktArgs) Handles resF.evUserFkt
         Try
             '** Antwort auf EvMsgBox
             If e.msgBoxResult = MsgBoxResult.Ok Then

@@ -199,12 +199,12 @@ Friend Class frmVerfolgungShowTeile
 
             resF.setFktButtonText(Keys.F12, 0, "Ende", getImageDef("Ende", ""), "Teileverfolgung", "EndeTeile", False)
 
-            resF.addUserFkt("Teileverfolgung", "EditOnOff", False, projStyleIcons.StyleIcons.DefIconNames.None)
-            resF.addUserFkt("Teileverfolgung", "InitPos", False, projStyleIcons.StyleIcons.DefIconNames.None)
-            resF.addUserFkt("Teileverfolgung", "InsTeil", False, projStyleIcons.StyleIcons.DefIconNames.None)
-            resF.addUserFkt("Teileverfolgung", "DelTeil", False, projStyleIcons.StyleIcons.DefIconNames.None)
-            resF.addUserFkt("Teileverfolgung", "ShowNextPosition", False, projStyleIcons.StyleIcons.DefIconNames.None)
-            resF.addUserFkt("Teileverfolgung", "ShowPrevPosition", False, projStyleIcons.StyleIcons.DefIconNames.None)
+            resF.addUserFkt("Teileverfolgung", "EditOnOff", False, projStyleIcons.StyleIcons.DefIconNames.NULL)
+            resF.addUserFkt("Teileverfolgung", "InitPos", False, projStyleIcons.StyleIcons.DefIconNames.NULL)
+            resF.addUserFkt("Teileverfolgung", "InsTeil", False, projStyleIcons.StyleIcons.DefIconNames.NULL)
+            resF.addUserFkt("Teileverfolgung", "DelTeil", False, projStyleIcons.StyleIcons.DefIconNames.NULL)
+            resF.addUserFkt("Teileverfolgung", "ShowNextPosition", False, projStyleIcons.StyleIcons.DefIconNames.NULL)
+            resF.addUserFkt("Teileverfolgung", "ShowPrevPosition", False, projStyleIcons.StyleIcons.DefIconNames.NULL)
 
             ' The production-data entry appears only when flagProdDatOnOff is positive.
             If flagProdDatOnOff > 0 Then

@@ -106,7 +106,7 @@ Friend Class frmEditProd
     ''' </summary>
     Public Sub setFixProperties()
         Try
-            app.resAddUserFkt("EditProduktion", "Show", projStyleIcons.StyleIcons.DefIconNames.Edit1)
+            app.resAddUserFkt("EditProduktion", "Show", projStyleIcons.StyleIcons.DefIconNames.Edit)
         Catch ex As Exception
 
         End Try
@@ -148,7 +148,7 @@ Friend Class frmEditProd
                     '               F12    = Ende ( Close Form )
                     resF.setFktButtonText(System.Windows.Forms.Keys.F1, 0, _
                               "Insert", _
-                             DefIconNames.Add1, "EditProduktion", _
+                             DefIconNames.Add, "EditProduktion", _
                               "Insert", False)
                     resF.setFktButtonText(System.Windows.Forms.Keys.F2, 0, _
                          "Delete Selection", _

@@ -161,7 +161,7 @@ Friend Class frmNachfertigung
             ResF.setFktButtonText(Keys.F2, 0, "Delete Zeile", projStyleIcons.StyleIcons.DefIconNames.LoeschenZeile, FRMRESFKEYS_MAIN, "delZeile", False)
             ResF.setFktButtonText(Keys.F3, 0, "Delete Anwahl", projStyleIcons.StyleIcons.DefIconNames.Loeschen, FRMRESFKEYS_MAIN, "delWahl", False)
             ResF.setFktButtonText(Keys.F5, 0, "add Selection", projStyleIcons.StyleIcons.DefIconNames.Add, FRMRESFKEYS_MAIN, "addNachfSelRow", False)
-            ResF.setFktButtonText(Keys.F6, 0, "Generate Nachfertigung", projStyleIcons.StyleIcons.DefIconNames.Job, FRMRESFKEYS_MAIN, LOCFRMRESFKEY_GENRECUT, False)
+            ResF.setFktButtonText(Keys.F6, 0, "Generate Nachfertigung", projStyleIcons.StyleIcons.DefIconNames.Job_Job, FRMRESFKEYS_MAIN, LOCFRMRESFKEY_GENRECUT, False)
             ResF.setFktButtonText(Keys.F12, 0, "Exit", projStyleIcons.StyleIcons.DefIconNames.Exit_S, FRMRESFKEYS_MAIN, "Exit", False)
             inputMsgAddName = app.resStr("Losname (Max. 20 Zeichen):")
         Catch ex As Exception
@@ -398,7 +398,7 @@ Friend Class frmNachfertigung
             '
             ' Icon - setzen
             app.WriteStyleIconInfoToCtrlTag(mnuAddSelect, projStyleIcons.StyleIcons.DefIconNames.Add, -1)
-            app.WriteStyleIconInfoToCtrlTag(mnuNachf, projStyleIcons.StyleIcons.DefIconNames.Job, -1)
+            app.WriteStyleIconInfoToCtrlTag(mnuNachf, projStyleIcons.StyleIcons.DefIconNames.Job_Job, -1)
             app.WriteStyleIconInfoToCtrlTag(mnuDateiNeuLaden, projStyleIcons.StyleIcons.DefIconNames.DateiNeuLaden, -1)
 
             app.WriteStyleIconInfoToCtrlTag(mnuDeleteFilter, projStyleIcons.StyleIcons.DefIconNames.Filter, -1)
@@ -408,7 +408,7 @@ Friend Class frmNachfertigung
             ' Popup-menu
             app.WriteStyleIconInfoToCtrlTag(mnuPopUpAddSelectedRow, projStyleIcons.StyleIcons.DefIconNames.Add, -1)
             app.WriteStyleIconInfoToCtrlTag(mnuPopUpDelFilter, projStyleIcons.StyleIcons.DefIconNames.Filter, -1)
-            app.WriteStyleIconInfoToCtrlTag(mnuPopUpGenNachf, projStyleIcons.StyleIcons.DefIconNames.Job, -1)
+            app.WriteStyleIconInfoToCtrlTag(mnuPopUpGenNachf, projStyleIcons.StyleIcons.DefIconNames.Job_Job, -1)
             app.WriteStyleIconInfoToCtrlTag(mnuPopUpDelNachfZeile, projStyleIcons.StyleIcons.DefIconNames.LoeschenZeile, -1)
             app.WriteStyleIconInfoToCtrlTag(mnuPopUpXMLDateiNachladen, projStyleIcons.StyleIcons.DefIconNames.DateiNeuLaden, -1)
         Catch ex As Exception

@@ -223,7 +223,7 @@ Partial Public Class StyleIcons
         Machine_SwitchOn
         Machine_SwitchOff
         Machine_MakeEmpty
-        Machine_StationEmmty
+        Machine_StationEmpty
         Machine_WartungsPos
         Machine_StartGrundPos
         Job_Job              ' Job (begin of job group icons)
@@ -365,6 +365,207 @@ Partial Public Class StyleIcons
         FrmIcon_ToolData
         FrmIcon_TeileVerf
         ''' <summary>
+        ''' From here on the names the callers use for an image that is kept under another key.
+        ''' Each one is mapped to its "Group_Key" in iconKeyOf below.
+        ''' </summary>
+        Abmelden
+        ACCEPT
+        ActExit
+        add_document
+        add_to_cart
+        AddNew
+        AddSelection
+        AddSelectionPopUp
+        air_ingang_eingezaehlt
+        application_chart_line
+        ApplicationFileOpen
+        Arrow4
+        arrowTurnCcwGreen
+        AUTOSIZECOL
+        Barcode24
+        BaseFolder
+        batchstart
+        BDAEditor
+        Berechnung
+        black_printing_icon
+        ButtonOK
+        CancelGrayRed32
+        chart_bar
+        chat
+        Checked
+        Checkout
+        Clear
+        close
+        CloseForm
+        closegr
+        ClosePanel
+        CloseWindow
+        coffeY
+        ColumnSize
+        compile
+        Configuration
+        ConnectVar
+        ConnectVarDyn
+        CopyAll
+        CopyBack
+        Dashboard
+        DateiNeuLaden
+        DBTABLE
+        DELETE_RED
+        DeleteFilter
+        DeleteFull
+        DeleteRow
+        DESKTOP
+        document_edit
+        DOCUMENT_INFORMATION
+        DONAU
+        DOTChecker
+        downloadRedo
+        EditProfil
+        EditStahldaten
+        edittext
+        eraser
+        EventLogComment
+        exchange
+        [Exit]
+        Exit_Quit
+        Exit_S
+        EXITAPPL
+        expander
+        Explorer
+        EYE_OPEN
+        FACTORY
+        ffto_chart_business
+        File
+        FileExplorerNew
+        filehdd
+        filenet
+        FileTyp257
+        FILTER_REMOVE
+        FilterText
+        Financial_Files_icon
+        first
+        flCaptionArrow_24_withCaption
+        FolderImport24
+        foreign_language_icon
+        ftbfolder_gr
+        GearList
+        GenJob
+        graph_business_pie
+        Handeingabe
+        Helpbook
+        IconFavorites
+        IE
+        INFORMATION
+        INVALID
+        iSymbExit
+        iSymbList
+        iSymbNew
+        iSymbSave
+        job_details_icon
+        konstruktion_Worker_Construction_icon2_40
+        Label_2_16
+        languageAdd
+        LanguageDelete
+        Laser
+        last
+        LICENSE
+        Lieferpapiere
+        LIGHT_BULB
+        Liste
+        Loeschen
+        LoeschenZeile
+        MainForm24
+        Message
+        MinusTable
+        msginfoimp
+        NachfertigungEntfernen
+        [New]
+        next_
+        ok
+        online
+        OPEN
+        openFileFree
+        Optimized
+        pencil
+        Pfeil_Rechts
+        pie_chart
+        Player_Play2_24
+        powerDown
+        presentation
+        previous
+        PrintChart
+        PrintFormular
+        PrintMessages
+        PrintProductionNumbers
+        PrintProductionTimes
+        PrintReportList
+        process_play
+        Profildaten
+        Profilliste
+        ProgramExit
+        PROPERTIES
+        properties_icon
+        Question16
+        QuestionMark32
+        quickboot
+        ReadFromMachine
+        RefreshData
+        Release
+        RELOAD
+        Reload25
+        Remove
+        RESET
+        resources_icon
+        RessourcenFormDynForms
+        RessourcenFormExit
+        RessourcenFormGridSys
+        RessourcenFormLanguageResource
+        RessourcenFormPLC
+        RessourcenFormPLCComm
+        RessourcenFormSave
+        RessourcenFormSetting
+        RUNNING
+        Save
+        SaveAs32
+        SaveCurr28
+        SaveDataset
+        SaveGreen
+        Scan_Picture_export_Symbol_48
+        Scanner
+        searchtoolbar_icon
+        SettingsGears
+        SETTOFACTORYSETTING
+        Shutdown
+        Shutdown_48x48_icon
+        SQL16
+        star
+        StartAnlageAbschn
+        StartProcess
+        statistic
+        Step_into_icon
+        Stop1
+        systemstart
+        TargetFolder
+        Television
+        text
+        ToggleEdit
+        tractor
+        Translate
+        uncheck
+        Unchecked
+        UpdatePict
+        USBFolder
+        User_group3_icon
+        UserDyn
+        USERFunktion
+        Users_Male_Light_icon
+        VERSION
+        VersionInfo
+        View
+        ViewGroup
+        WEBService
+        ''' <summary>
         ''' MAX must stay the last member, because every range check and search loop stops at it.
         ''' </summary>
         MAX
@@ -373,6 +574,127 @@ Partial Public Class StyleIcons
 
     ' ----------------------------------------------------------------------------
     ' #### variables ####
+
+    ''' <summary>
+    ''' "Group_Key" of the image that each of the added DefIconNames shows; a bare key belongs to
+    ''' the base group. Every other name is split as it stands.
+    ''' </summary>
+    Private Shared ReadOnly iconKeyOf As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
+        {"coffeY", "About"}, {"Label_2_16", "About"}, {"VERSION", "About"}, {"VersionInfo", "About"},
+        {"ACCEPT", "Apply"}, {"ButtonOK", "Apply"}, {"Checked", "Apply"}, {"ok", "Apply"},
+        {"process_play", "BackupGo"}, {"quickboot", "BackupGo"},
+        {"application_chart_line", "Bda_Chart"}, {"chart_bar", "Bda_Chart"},
+        {"graph_business_pie", "Bda_Chart"}, {"pie_chart", "Bda_Chart"},
+        {"DONAU", "Browser"}, {"IE", "Browser"}, {"WEBService", "Browser"},
+        {"Berechnung", "Calculator"},
+        {"online", "CallClient"},
+        {"CancelGrayRed32", "CancelCross"},
+        {"AUTOSIZECOL", "ColumnOpti"}, {"ColumnSize", "ColumnOpti"},
+        {"add_to_cart", "Connect"}, {"ConnectVar", "Connect"}, {"ConnectVarDyn", "Connect"},
+        {"RessourcenFormPLCComm", "Connect"},
+        {"SQL16", "ConnectToSql"},
+        {"CopyBack", "Copy"},
+        {"CopyAll", "CopyAdd"},
+        {"DBTABLE", "Database"},
+        {"DELETE_RED", "Delete"}, {"Loeschen", "Delete"},
+        {"NachfertigungEntfernen", "DeleteData"},
+        {"Checkout", "Deselect"}, {"Remove", "Deselect"}, {"uncheck", "Deselect"}, {"Unchecked", "Deselect"},
+        {"Liste", "Details"},
+        {"DESKTOP", "Display"}, {"EYE_OPEN", "Display"}, {"View", "Display"}, {"ViewGroup", "Display"},
+        {"closegr", "DocCancel"},
+        {"DeleteFull", "DocCancelAll"},
+        {"document_edit", "DocEdit"}, {"edittext", "DocEdit"}, {"text", "DocEdit"},
+        {"Release", "DocEnable"},
+        {"batchstart", "DocNew"},
+        {"expander", "DocTree"},
+        {"downloadRedo", "DownLoad"}, {"Player_Play2_24", "DownLoad"},
+        {"RessourcenFormDynForms", "DynForms"},
+        {"Handeingabe", "Edit"}, {"pencil", "Edit"},
+        {"close", "ExitCross"}, {"INVALID", "ExitCross"},
+        {"ActExit", "ExitDoor"}, {"CloseForm", "ExitDoor"}, {"ClosePanel", "ExitDoor"},
+        {"CloseWindow", "ExitDoor"}, {"Exit", "ExitDoor"}, {"Exit_Quit", "ExitDoor"}, {"Exit_S", "ExitDoor"},
+        {"EXITAPPL", "ExitDoor"}, {"iSymbExit", "ExitDoor"}, {"powerDown", "ExitDoor"},
+        {"ProgramExit", "ExitDoor"}, {"RessourcenFormExit", "ExitDoor"}, {"Shutdown", "ExitDoor"},
+        {"Shutdown_48x48_icon", "ExitDoor"},
+        {"ffto_chart_business", "Export"},
+        {"IconFavorites", "Favorit"}, {"star", "Favorit"},
+        {"FilterText", "Filter"},
+        {"Clear", "FilterDelete"}, {"DeleteFilter", "FilterDelete"}, {"eraser", "FilterDelete"},
+        {"FILTER_REMOVE", "FilterDelete"}, {"RESET", "FilterDelete"},
+        {"TargetFolder", "Folder"},
+        {"filenet", "FolderNet"},
+        {"ApplicationFileOpen", "FolderOpen"}, {"FileExplorerNew", "FolderOpen"}, {"OPEN", "FolderOpen"},
+        {"openFileFree", "FolderOpen"},
+        {"BaseFolder", "FolderProfile"}, {"ftbfolder_gr", "FolderProfile"}, {"tractor", "FolderProfile"},
+        {"Explorer", "FolderSearch"},
+        {"USBFolder", "FolderUsb"},
+        {"MainForm24", "Form"},
+        {"BDAEditor", "FrmIcon_Edit"},
+        {"Helpbook", "Help"}, {"Question16", "Help"}, {"QuestionMark32", "Help"},
+        {"chat", "Hints"}, {"LIGHT_BULB", "Hints"},
+        {"FolderImport24", "Import"},
+        {"iSymbList", "ImportConvert"},
+        {"INFORMATION", "Info"},
+        {"DOCUMENT_INFORMATION", "InfoPage"},
+        {"AddNew", "Insert"},
+        {"job_details_icon", "Job_Job"},
+        {"GenJob", "Job_JobInsert"},
+        {"LICENSE", "KeyAdd"},
+        {"foreign_language_icon", "Language"}, {"languageAdd", "Language"}, {"LanguageDelete", "Language"},
+        {"RessourcenFormLanguageResource", "Language"}, {"Translate", "Language"},
+        {"Optimized", "LengthOpti"},
+        {"EventLogComment", "Logdatei"}, {"msginfoimp", "Logdatei"},
+        {"FACTORY", "Machine"}, {"Laser", "Machine"},
+        {"StartProcess", "Machine_AStart"},
+        {"Stop1", "Machine_AStop"},
+        {"last", "Media_ArrowLast"},
+        {"previous", "Media_ArrowLeft"},
+        {"next_", "Media_ArrowRight"},
+        {"first", "Media_ArrowStart"},
+        {"add_document", "NewFile"}, {"File", "NewFile"}, {"FileTyp257", "NewFile"}, {"iSymbNew", "NewFile"},
+        {"New", "NewFile"},
+        {"RessourcenFormGridSys", "OptiGrid"},
+        {"Profildaten", "Prf_Data"},
+        {"EditProfil", "Prf_Edit"},
+        {"Profilliste", "Prf_Liste"},
+        {"EditStahldaten", "Prf_Stahl"},
+        {"Barcode24", "Print"}, {"black_printing_icon", "Print"}, {"exchange", "Print"},
+        {"PrintChart", "Print"}, {"PrintFormular", "Print"}, {"PrintMessages", "Print"},
+        {"PrintProductionNumbers", "Print"}, {"PrintProductionTimes", "Print"}, {"PrintReportList", "Print"},
+        {"RUNNING", "Print"},
+        {"Financial_Files_icon", "ProdFile"}, {"Lieferpapiere", "ProdFile"},
+        {"Message", "Prop_Msg"},
+        {"UserDyn", "Prop_UserFkt"}, {"USERFunktion", "Prop_UserFkt"},
+        {"flCaptionArrow_24_withCaption", "PushOnOff"}, {"ToggleEdit", "PushOnOff"},
+        {"arrowTurnCcwGreen", "Refresh"}, {"DateiNeuLaden", "Refresh"}, {"RefreshData", "Refresh"},
+        {"RELOAD", "Refresh"}, {"Reload25", "Refresh"}, {"UpdatePict", "Refresh"},
+        {"resources_icon", "Resource"},
+        {"iSymbSave", "SaveToDisk"}, {"RessourcenFormSave", "SaveToDisk"}, {"Save", "SaveToDisk"},
+        {"SaveCurr28", "SaveToDisk"}, {"SaveDataset", "SaveToDisk"}, {"SaveGreen", "SaveToDisk"},
+        {"SaveAs32", "SaveToDiskAs"},
+        {"compile", "SaveToHD"}, {"filehdd", "SaveToHD"},
+        {"Scan_Picture_export_Symbol_48", "Scan"}, {"Scanner", "Scan"},
+        {"searchtoolbar_icon", "Search"},
+        {"DOTChecker", "SelectAll"},
+        {"AddSelection", "SelectData"}, {"AddSelectionPopUp", "SelectData"},
+        {"Pfeil_Rechts", "SelectNext"}, {"Step_into_icon", "SelectNext"},
+        {"Configuration", "Settings"}, {"PROPERTIES", "Settings"}, {"properties_icon", "Settings"},
+        {"RessourcenFormSetting", "Settings"}, {"SettingsGears", "Settings"},
+        {"SETTOFACTORYSETTING", "Settings"},
+        {"StartAnlageAbschn", "StatusAnlage"},
+        {"GearList", "StatusGears"},
+        {"Dashboard", "StatusGraph"}, {"presentation", "StatusGraph"}, {"statistic", "StatusGraph"},
+        {"MinusTable", "Table_ColDelete"},
+        {"DeleteRow", "Table_DeleteRow"}, {"LoeschenZeile", "Table_DeleteRow"},
+        {"Arrow4", "Table_EditCell"},
+        {"RessourcenFormPLC", "TC3Plc"}, {"Television", "TC3Plc"},
+        {"air_ingang_eingezaehlt", "TeileVerf"},
+        {"konstruktion_Worker_Construction_icon2_40", "Tools"},
+        {"systemstart", "ToolsSystem"},
+        {"ReadFromMachine", "UpLoad"},
+        {"User_group3_icon", "UserList"},
+        {"Abmelden", "UserLogin"}, {"Users_Male_Light_icon", "UserLogin"}
+    }
 
     Private iconSizeBkhf As Integer = 48
     ''' <summary>
@@ -907,13 +1229,19 @@ Partial Public Class StyleIcons
         Return sTmp
     End Function
 
+    Private Shared Function iconKey(ByVal sName As String) As String
+        Dim sKey As String = Nothing
+        If iconKeyOf.TryGetValue(sName, sKey) Then Return sKey
+        Return sName
+    End Function
+
     Private Function getImageData(ByVal imgName As StyleIcons.DefIconNames) As String()
         Dim sTmp() As String = Nothing
 
         Try
             ' The part before the first "_" names the group and the next part is the ImageList
             ' key, so "Table_Sum" gives {"Table", "Sum"}. Callers read only these two slots.
-            sTmp = imgName.ToString.Split("_"c)
+            sTmp = iconKey(imgName.ToString).Split("_"c)
             ' A name without "_" belongs to the base group, so "Add" becomes {"Base", "Add",
             ' Nothing}. ReDim Preserve to upper bound 2 gives three slots, and only the first two
             ' are read.
@@ -933,7 +1261,7 @@ Partial Public Class StyleIcons
         Try
             ' This is the same split as the enum overload. A Nothing name throws here, and the
             ' function returns Nothing.
-            sTmp = imgName.Split("_"c)
+            sTmp = iconKey(imgName).Split("_"c)
             If sTmp.Length = 1 Then
                 ReDim Preserve sTmp(2)
                 sTmp(1) = sTmp(0)

@@ -24,9 +24,9 @@ Public Class frmImageViewer
 
             cmbSelect.Items.Clear()
 
-            ' The list runs from About to 300 inclusive, so a combo index maps to About plus that
+            ' The list runs from About to the last member before MAX, so a combo index maps to About plus that
             ' index. A value with no named member is listed as its number.
-            For ppD = StyleIcons.DefIconNames.About To CType(300, StyleIcons.DefIconNames)
+            For ppD = StyleIcons.DefIconNames.About To StyleIcons.DefIconNames.MAX - 1
                 cmbSelect.Items.Add(ppD.ToString)
             Next
 
@@ -56,8 +56,8 @@ Public Class frmImageViewer
             If cmbSelect.SelectedItem.ToString.Length > 0 Then
 
                 ' Finds the enum value whose name equals the selected text. If nothing matches,
-                ' ppD is left at 300 when the loop ends.
-                For ppD = StyleIcons.DefIconNames.About To CType(299, StyleIcons.DefIconNames)
+                ' ppD is left at MAX - 1 when the loop ends.
+                For ppD = StyleIcons.DefIconNames.About To StyleIcons.DefIconNames.MAX - 2
                     If ppD.ToString = cmbSelect.SelectedItem Then
                         Exit For
                     End If
@@ -173,7 +173,7 @@ Public Class frmImageViewer
                 ListViewBkf.Visible = True
                 ListViewWin7.Visible = True
 
-                For ppD = StyleIcons.DefIconNames.About To CType(299, StyleIcons.DefIconNames)
+                For ppD = StyleIcons.DefIconNames.About To StyleIcons.DefIconNames.MAX - 2
                     Try
                         Try
                             ' The image key and the item's image key are the same name, which
