@@ -1,5 +1,5 @@
 Imports System.Xml
-Module modTpy
+Public Module modTpy
 
     ''' <summary>
     ''' colProperty is always replaced by a new collection. hasPropertys is only ever set to True,

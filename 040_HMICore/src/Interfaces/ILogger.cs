@@ -10,6 +10,7 @@ namespace HMI.Core.Interfaces
         /// Debug log level
         /// </summary>
         Debug,
+        Verbose = Debug,
         /// <summary>
         /// Error log level
         /// </summary>
@@ -26,6 +27,7 @@ namespace HMI.Core.Interfaces
         /// Warning log level
         /// </summary>
         Warning,
+        Warn = Warning,
         /// <summary>
         /// Log level not defined
         /// </summary>
