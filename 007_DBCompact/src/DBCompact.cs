@@ -40,7 +40,7 @@ namespace DB_Compact
 				{
 					sTargetFile = sSourceFile;
 					// Prefixes the file name, e.g. C:\d\a.mdb becomes C:\d\_a.mdb.
-					sTargetFile = sTargetFile.Insert(sTargetFile.LastIndexOf("\\") + 1, "_");
+					sTargetFile = sTargetFile.Insert(sTargetFile.LastIndexOf(Path.DirectorySeparatorChar) + 1, "_");
 				}
 
 				string sSourceConn = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + sSourceFile + ";";

@@ -5,6 +5,7 @@ using ADODB;
 using Microsoft.VisualBasic;
 namespace projGetConnectionString
 {
+    [System.Runtime.InteropServices.ProgId("projGetConnectionString.clsGetConnectionString")]
     public class clsGetConnectionString
     {
  
@@ -26,7 +27,7 @@ namespace projGetConnectionString
             try
             {
 
-                MSDASC.DataLinks oDataLinks = (MSDASC.DataLinks)Activator.CreateInstance(Type.GetTypeFromCLSID(new Guid("2206CDB2-19C1-11D1-89E0-00C04FD7A829")));
+                MSDASC.DataLinks oDataLinks = new MSDASC.DataLinks();
 
                 OleDbConnection cnn = new OleDbConnection();
 

@@ -27,9 +27,11 @@ public class CtrlNetPictureBoxTests
             form.Show();
             PictureBox pic = (PictureBox)ctrl.Controls["pic"];
 
+            bool loaded = false;
+            pic.LoadCompleted += (s, e) => loaded = true;
             ctrl.fileName = file;
             Stopwatch sw = Stopwatch.StartNew();
-            while (pic.Image == null && sw.ElapsedMilliseconds < 10000)
+            while (!loaded && sw.ElapsedMilliseconds < 10000)
                 Application.DoEvents();
             Application.DoEvents();
             return pic.Bounds;

@@ -55,7 +55,7 @@ Public Class frmCompressMdb
                     ' compaction is skipped. Only the test-table check runs.
                     If Not File.Exists(ldb) Then
                         Try
-                            Dim objJet As Object = Activator.CreateInstance(Type.GetTypeFromProgID("JRO.JetEngine"))
+                            Dim objJet As Object = CreateObject("JRO.JetEngine")
                             If objJet IsNot Nothing Then
                                 Dim tempMDB1, tempMDB2 As String
                                 ' A leftover copy from an earlier run is removed first, because
@@ -94,7 +94,7 @@ Public Class frmCompressMdb
                                 Else
                                     If msg Then MsgBox("Error MDB not found!", MsgBoxStyle.SystemModal)
                                 End If
-                                Runtime.InteropServices.Marshal.ReleaseComObject(objJet)
+                                If Runtime.InteropServices.Marshal.IsComObject(objJet) Then Runtime.InteropServices.Marshal.ReleaseComObject(objJet)
                                 objJet = Nothing
                             End If
                         Catch ex As Exception
