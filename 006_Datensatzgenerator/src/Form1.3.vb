@@ -223,7 +223,12 @@ Partial Public Class Form1
         ' Grids show rows in insertion order through the StabOrder and TeilOrder counters, not in
         ' key order.
         StabdatenBindingSource.Sort = "StabOrder ASC"
-        TeiledatenBindingSource.Sort = "TeilOrder ASC"
+        ' Mono's BindingSource cannot sort the related part list while no bar is loaded (it finds no
+        ' TeilOrder column), so there the parts keep their insertion order.
+        Try
+            TeiledatenBindingSource.Sort = "TeilOrder ASC"
+        Catch ex As ArgumentException
+        End Try
         lstStahl.SelectedIndex = 0
         SpeichernLaden.Settings_laden()
         Winkel_ID_Change(True)

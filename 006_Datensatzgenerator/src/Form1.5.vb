@@ -365,7 +365,7 @@ Partial Public Class Form1
         My.Forms.FormToDo.ToDoBindingSource = ToDoBindingSource
         My.Forms.FormToDo.NotizBindingSource = NotizBindingSource
         Dim frmToDo As FormToDo = Nothing
-        If frmToDo Is Nothing OrElse frmToDo.IsDisposed Then frmToDo = New FormToDo
+        If frmToDo Is Nothing OrElse frmToDo.IsDisposed Then frmToDo = My.Forms.FormToDo
         If Not Variablen.FormToDo_show Then
             frmToDo.Show()
             Variablen.FormToDo_show = True

@@ -28,7 +28,14 @@ Partial Public Class ctrlProfilDXFVisu
     Private bFirstStart As Boolean = True
     Private actBearbData As processingData = New processingData
     Private actDxfPath As String = ""
+    ''' <summary>
+    ''' Keyed by the full tool number WkzNr.
+    ''' </summary>
     Private dicToolConfig As Dictionary(Of Long, toolConfigData) = New Dictionary(Of Long, toolConfigData)
+    ''' <summary>
+    ''' Maps a tool number to a value added to the safety tool depth. When it is empty, no special
+    ''' tool is drawn.
+    ''' </summary>
     Private dicSpezConfig As Dictionary(Of Long, Double) = New Dictionary(Of Long, Double)
     Private dicNCParameter As Dictionary(Of Integer, String) = New Dictionary(Of Integer, String)
     Private extConfigData As externalConfigData = New externalConfigData

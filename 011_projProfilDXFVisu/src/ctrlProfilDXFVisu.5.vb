@@ -10,9 +10,6 @@ Imports projProfilDXFVisu.modGlobal
 Partial Public Class ctrlProfilDXFVisu
     Inherits System.Windows.Forms.UserControl
 
-    Friend WithEvents cmbParameter As System.Windows.Forms.ComboBox
-    Friend WithEvents picVisuDxf As System.Windows.Forms.PictureBox
-
     Private sDBConnectionString As String
     Dim profilPic As dxfLoaded
     ''' <summary>
@@ -25,16 +22,6 @@ Partial Public Class ctrlProfilDXFVisu
     ''' </summary>
     Dim markPic() As dxfLoaded
     Dim actVisual As visualingData
-    Dim actBearbData As processingData
-    ''' <summary>
-    ''' Keyed by the full tool number WkzNr.
-    ''' </summary>
-    Dim dicToolConfig As Dictionary(Of Long, toolConfigData)
-    ''' <summary>
-    ''' Maps a tool number to a value added to the safety tool depth. When it is empty, no special
-    ''' tool is drawn.
-    ''' </summary>
-    Dim dicSpezConfig As Dictionary(Of Long, Double)
     ''' <summary>
     ''' Config key passed to getToolPicPath to find tool pictures.
     ''' </summary>
@@ -522,8 +509,8 @@ Partial Public Class ctrlProfilDXFVisu
                 If modDxf.ImportDXF(toolPicPath, toolPic(I).dxfData, True) Then
                     toolPic(I).dxfData.RefData.refX_mm = CSng(yPrePos)
                     toolPic(I).dxfData.RefData.refY_mm = CSng(zPrePos)
-                    toolPic(I).dxfData.RefData.d = CSng(depth)
-                    toolPic(I).dxfData.RefData.r = CSng(rot)
+                    toolPic(I).dxfData.RefData.ToolDistance = CSng(depth)
+                    toolPic(I).dxfData.RefData.ToolAngle = CSng(rot)
                     ' Zoom comes from the profile only when its reference data is Ok. Otherwise it
                     ' is 1.
                     If profilPic.dxfData.RefData.Ok Then
@@ -572,9 +559,9 @@ Partial Public Class ctrlProfilDXFVisu
                     If toolPic(I).filename = tool Then
                         toolPic(I).dxfData.RefData.refX_mm = CSng(xPos)
                         toolPic(I).dxfData.RefData.refY_mm = CSng(yPos)
-                        toolPic(I).dxfData.RefData.d = 0 'Accumulate stroke in the moveTool function
+                        toolPic(I).dxfData.RefData.ToolDistance = 0 'Accumulate stroke in the moveTool function
                         bReady = True
-                        MergeToolDXF(picVisuDxf, toolPic(I).dxfData, toolPic(I).dxfData.RefData.r, toolPic(I).picColor, toolPic(I).picSign)
+                        MergeToolDXF(picVisuDxf, toolPic(I).dxfData, toolPic(I).dxfData.RefData.ToolAngle, toolPic(I).picColor, toolPic(I).picSign)
                         Exit For
                     End If
                 Next I
@@ -586,9 +573,9 @@ Partial Public Class ctrlProfilDXFVisu
                         toolPic(I).dxfData.RefData.refY_mm = CSng(yPos)
                         ' The safety picture goes back to its stored sv depth rather than 0, so
                         ' its offset from tool length and pre-stroke is kept.
-                        toolPic(I).dxfData.RefData.d = toolPic(I).dxfData.RefData.sv 'Accumulate stroke in the moveTool function
+                        toolPic(I).dxfData.RefData.ToolDistance = toolPic(I).dxfData.RefData.StartValue 'Accumulate stroke in the moveTool function
                         ' Test für bearbeitungsebene
-                        MergeToolDXF(picVisuDxf, toolPic(I).dxfData, toolPic(I).dxfData.RefData.r, toolPic(I).picColor, toolPic(I).picSign)
+                        MergeToolDXF(picVisuDxf, toolPic(I).dxfData, toolPic(I).dxfData.RefData.ToolAngle, toolPic(I).picColor, toolPic(I).picSign)
                         bReady = True
                         Exit For
                     End If
@@ -640,9 +627,9 @@ Partial Public Class ctrlProfilDXFVisu
                                     toolPic(I).dxfData.RefData.refY_mm = CSng(zPrePos)
                                     ' Example: wkzLen 50, vorsp 20 and depth 10 give sv -30 and d
                                     ' -20.
-                                    toolPic(I).dxfData.RefData.sv = CSng(-wkzLen + vorsp)
-                                    toolPic(I).dxfData.RefData.d = CSng(depth - wkzLen + vorsp)
-                                    toolPic(I).dxfData.RefData.r = CSng(rot)
+                                    toolPic(I).dxfData.RefData.StartValue = CSng(-wkzLen + vorsp)
+                                    toolPic(I).dxfData.RefData.ToolDistance = CSng(depth - wkzLen + vorsp)
+                                    toolPic(I).dxfData.RefData.ToolAngle = CSng(rot)
 
                                     toolPic(I).picColor = colour
                                     toolPic(I).picSign = toolText
@@ -687,9 +674,9 @@ Partial Public Class ctrlProfilDXFVisu
             markPic(I).dxfData.RefData.yBound = profilPic.dxfData.RefData.yBound
             markPic(I).dxfData.RefData.refX_mm = yPos
             markPic(I).dxfData.RefData.refY_mm = zPos
-            markPic(I).dxfData.RefData.d = depth
+            markPic(I).dxfData.RefData.ToolDistance = depth
 
-            markPic(I).dxfData.RefData.r = CSng(rot)
+            markPic(I).dxfData.RefData.ToolAngle = CSng(rot)
             markPic(I).picColor = colour
             markPic(I).picKind = kind
             markPic(I).picSign = markingText
@@ -707,7 +694,7 @@ Partial Public Class ctrlProfilDXFVisu
                     If depth <> 0 Then
                         ' With a nonzero depth the tool moves to the marking's X11/Y21 point.
                         ' Otherwise it moves to its reference point.
-                        moveToolPicture(moveToolPic, markPic(I).dxfData.RefData.X11, markPic(I).dxfData.RefData.Y21)
+                        moveToolPicture(moveToolPic, markPic(I).dxfData.RefData.DotPointX, markPic(I).dxfData.RefData.DotPointY)
                     Else
                         moveToolPicture(moveToolPic, markPic(I).dxfData.RefData.refX_mm, markPic(I).dxfData.RefData.refY_mm)
                     End If

@@ -6,8 +6,6 @@ Partial Public Class ctrlProfilDXFVisu
 
     Public Event VisuDataChanged As VisuDataChangedEventHandler
 
-    Private Const CFG_TOOLPATH As String = "WkzBearb"
-    Private Const CFG_SPZTOOLPATH As String = "SpzBearb"
 
     Private Const CFGFILE_TOOLS As String = "DxfToolCfg"
     Private Const CFGFILE_SPEZIAL As String = "DxfSpzCfg"
@@ -22,7 +20,6 @@ Partial Public Class ctrlProfilDXFVisu
 
     Private iConfigDataSelection As Integer
     Private sMachineProjectCode As String
-    Private sDBConnectionString As String
 
     Private cAppData As clsAppData
 
@@ -36,13 +33,9 @@ Partial Public Class ctrlProfilDXFVisu
     Private bUseProperties As Boolean
     Private bShowAddDatafields As Boolean
 
-    Private profilPic As dxfLoaded
 
-    Private toolPic() As dxfLoaded
-    Private markPic() As dxfLoaded
 
     Private actLoading As visualingData
-    Private actVisual As visualingData
 
     Private mousePoint As mousePointInPic
 

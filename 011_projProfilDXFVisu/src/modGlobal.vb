@@ -45,6 +45,27 @@ Module modGlobal
         REFRESH_VISU = 100
     End Enum
 
+    ''' <summary>
+    ''' States of the display pipeline in visualingData.BackgroundState, run by the refresh timer:
+    ''' idle, new profile requested, import of the current file, redraw.
+    ''' </summary>
+    Public Enum ProcessStates
+        tiPrepareForDisplay = 0
+        tiLoadProfil = 10
+        tiReady = 50
+        tiPrepareForAddPathDisplay = 100
+    End Enum
+
+    ''' <summary>
+    ''' Marker kinds of Paint_MarkingPoint for a single position parameter: a line through the
+    ''' Y position, a line through the Z position, the approach direction of the tool angle.
+    ''' </summary>
+    Public Enum ProcessingParameterTypes
+        tiYPos = 2
+        tiZPos = 3
+        tiWkzWinkel = 4
+    End Enum
+
     Public Class visualingData
         Implements ICloneable
         Public PrfName As String

@@ -201,7 +201,7 @@ Public Class FormMain
                     DBLesen.DBLesenMain_Abfrage_NCParameter()
                 End If
             Else
-                DBSchreiben.DBSchreiben(False)
+                DBSchreiben.DBSchreiben_Standard(False)
                 If pblnValueNULL = True Then
                     DBLesen.DBLesenMain()
                 End If
@@ -309,7 +309,7 @@ Public Class FormMain
             DBSchreiben.DBSchreiben_NCAbfrage("If")
             DBLesen.DBLesenMain_Abfrage_NCParameter()
         Else
-            DBSchreiben.DBSchreiben(False)
+            DBSchreiben.DBSchreiben_Standard(False)
             DBLesen.DBLesenMain()
         End If
 
@@ -378,7 +378,7 @@ Public Class FormMain
                 DBSchreiben.DBSchreiben_NCAbfrage("Or")
                 DBLesen.DBLesenMain_Abfrage_NCParameter()
             Else
-                DBSchreiben.DBSchreiben(False)
+                DBSchreiben.DBSchreiben_Standard(False)
                 DBLesen.DBLesenMain()
             End If
         End If

@@ -7,10 +7,37 @@ Public Class frmListDir
     Dim t As DataTable = Nothing
     Dim maximized As Boolean = False
 
+    ''' <summary>
+    ''' Set by a caller after showIt: a release then copies the job without the Release flag.
+    ''' </summary>
+    Public flagLoadOnly As Boolean = False
+    Dim sExtension As String = ".xml"
+
+    ''' <summary>
+    ''' Lists the jobs of source (empty keeps the current folder) with the given extension (empty
+    ''' gives .xml) for copying or releasing to destination (empty keeps the current folder).
+    ''' </summary>
+    Public Sub showIt(ByVal source As String, ByVal extension As String, ByVal destination As String)
+        Try
+            flagLoadOnly = False
+            If source <> "" Then modListDir.sDir = source
+            If destination <> "" Then modListDir.dDir = destination
+            If extension = "" Then
+                sExtension = ".xml"
+            Else
+                sExtension = "." & extension.TrimStart("*"c, "."c)
+            End If
+            fListDir = Me
+            refreshIt()
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
     Public Sub refreshIt()
         Try
             Dim files() As String
-            files = Directory.GetFiles(modListDir.sDir, "*.xml")
+            files = Directory.GetFiles(modListDir.sDir, "*" & sExtension)
 
             MnuInfoText.Text = "Source: " + modListDir.sDir + vbNewLine + "Dest: " + modListDir.dDir
 
@@ -295,7 +322,7 @@ Public Class frmListDir
         Try
             Dim sDatei As String = grid.Item("Datei", e.RowIndex).Value
             ' A double-click copies the file with Release set, the same as F2.
-            freigabe(sDatei, False, True)
+            freigabe(sDatei, False, Not flagLoadOnly)
             dsv(e.RowIndex).Delete()
         Catch ex As Exception
 
@@ -318,7 +345,7 @@ Public Class frmListDir
             ' With no explicit row selection, only the current row is processed.
             If grid.SelectedRows.Count = 0 Then
                 sDatei = grid.CurrentRow.Cells("Datei").Value
-                freigabe(sDatei, False, True)
+                freigabe(sDatei, False, Not flagLoadOnly)
                 dsv(grid.CurrentRow.Index).Delete()
             Else
                 Dim a As Integer
@@ -327,7 +354,7 @@ Public Class frmListDir
                 While grid.SelectedRows.Count <> 0
                     a = grid.SelectedRows.Item(0).Index
                     sDatei = grid.Item("Datei", a).Value
-                    freigabe(sDatei, False, True)
+                    freigabe(sDatei, False, Not flagLoadOnly)
                     ' The grid is bound to dsv, so a grid row index is also the index into the
                     ' view, including while a filter is active.
                     dsv(a).Delete()
@@ -509,6 +536,45 @@ Public Class frmListDir
 
                 End If
             End If
+
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Private Sub frmListDir_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        Try
+            saveFrmSize()
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Writes the window's Height, Top and Left to the app config, where loadFrmSize reads them at
+    ''' the next start. A maximized or minimized window keeps the last saved values.
+    ''' </summary>
+    Private Sub saveFrmSize()
+        Try
+            If Me.WindowState <> FormWindowState.Normal Then Exit Sub
+
+            Dim cfa As System.Configuration.Configuration
+            cfa = System.Configuration.ConfigurationManager.OpenExeConfiguration(System.Configuration.ConfigurationUserLevel.None)
+
+            For Each k As String In New String() {"Height", "Top", "Left"}
+                Dim v As String = ""
+                Select Case k
+                    Case "Height" : v = Me.Height.ToString
+                    Case "Top" : v = Me.Top.ToString
+                    Case "Left" : v = Me.Left.ToString
+                End Select
+                If cfa.AppSettings.Settings(k) Is Nothing Then
+                    cfa.AppSettings.Settings.Add(k, v)
+                Else
+                    cfa.AppSettings.Settings(k).Value = v
+                End If
+            Next
+            cfa.Save()
 
         Catch ex As Exception
 

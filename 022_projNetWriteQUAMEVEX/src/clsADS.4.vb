@@ -11,7 +11,6 @@ Partial Public Class clsADS
 
     '*** Variables ***
 
-    Friend isRunning As Boolean
 
 #Region "Write"
     Public Overridable Function WriteToPLC(ByVal SPSVarName As String, ByVal value As Object, Optional ByVal silent As Boolean = False) As Long

@@ -317,8 +317,8 @@ Partial Friend Class frmEditConvertData
         Try
             ' After this block, flag_PrivalixStyle matches the current project style.
             ' setEditEnable passes it when scaling the menu icon.
-            If flag_PrivalixStyle <> VisuInPrivalixstyle(cBase) OrElse Not bFirstDisplayDone Then
-                flag_PrivalixStyle = VisuInPrivalixstyle(cBase)
+            If flag_PrivalixStyle <> VisuInBeckhoffstyle(cBase) OrElse Not bFirstDisplayDone Then
+                flag_PrivalixStyle = VisuInBeckhoffstyle(cBase)
             End If
 
         Catch
@@ -439,7 +439,7 @@ Partial Friend Class frmEditConvertData
 
             mnuEditOnOff.Checked = setEnable
             If setEnable Then
-                Call VisuInPrivalixstyle(y)
+                Call VisuInBeckhoffstyle(y)
                 mnuEditOnOff.Image = cBase.ConnBuilder.StyleIcons.ImageScalToSize(flag_PrivalixStyle, DefIconNames.uncheck, y, y)
                 '* is it the service table
                 If mnuServiceTab.Checked Then
@@ -456,7 +456,7 @@ Partial Friend Class frmEditConvertData
                 gridMacroName.AddCellStyle(CellStyleFlag.CurrentCell, gridStyle)
                 gridSetColumsLocked(gridMacroName, True, False, True)
             Else
-                Call VisuInPrivalixstyle(y)
+                Call VisuInBeckhoffstyle(y)
                 mnuEditOnOff.Image = cBase.ConnBuilder.StyleIcons.ImageScalToSize(flag_PrivalixStyle, DefIconNames.eraser, y, y)
                 Call setDataEditEnable(False)
                 gridSetColumsLocked(gridFormeln, False, True, True)

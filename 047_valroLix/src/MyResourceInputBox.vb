@@ -186,7 +186,7 @@ Public Class MyResourceInputBox
                 Dim imgVisu As Integer = -1
                 ' The icon is 48 or 32 pixels. The picture box auto-sizes, so its size depends on
                 ' this choice.
-                If modLanreTec.VisuInBeckhoffstyle(imgVisu) Then
+                If modABTools.VisuInBeckhoffstyle(imgVisu) Then
                     '
                     Me.pbGetFileName.Image = clA.ConnBuilder.StyleIcons.ImageScalToSize(True, projStyleIcons.StyleIcons.DefIconNames.ApplicationFileOpen, 48, 48, False)
                     '

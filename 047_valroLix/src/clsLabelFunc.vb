@@ -5,6 +5,7 @@ Imports valroLix.modABTools
 ''' opens the label reprint and label format forms
 ''' </summary>
 ''' <remarks></remarks>
+<System.Runtime.InteropServices.ProgId("valroLix.clsLabelFunc")>
 Public Class clsLabelFunc
 
     ' Declarations
@@ -39,7 +40,7 @@ Public Class clsLabelFunc
 
     End Sub
 
-    Public Sub ShowRePrintLabelMnu(ByVal applPath As String,
+    Public Sub ShowRePrintLabelMnu(Optional ByVal applPath As String = Nothing,
                                    Optional ByVal comPLCWithVB6Struct As Boolean = False)
 
         Try

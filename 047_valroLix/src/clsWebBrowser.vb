@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Wraps one frmWebbrowser; failures go to ShowHint instead of the caller.
 ''' </summary>
+<System.Runtime.InteropServices.ProgId("valroLix.clsWebBrowser")>
 Public Class clsWebBrowser
 
     Private fWebBrowser As frmWebbrowser
@@ -20,7 +21,7 @@ Public Class clsWebBrowser
 
 #Region "Methods"
 
-    Public Sub ShowWebBrowserMask(applPath As String, Optional ByVal webSide As String = "", Optional ByVal withPlcReq As Boolean = False)
+    Public Sub ShowWebBrowserMask(Optional applPath As String = Nothing, Optional ByVal webSide As String = "", Optional ByVal withPlcReq As Boolean = False)
         Try
             ' If construction failed, fWebBrowser is Nothing and this ends in the hint below.
             fWebBrowser.ShowWebBrowser(applPath, webSide, withPlcReq)

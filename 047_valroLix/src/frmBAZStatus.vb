@@ -2,7 +2,8 @@ Imports ProjNetMain
 Imports C1.Win.C1TrueDBGrid
 Imports System.Xml
 
-Friend Class frmBAZStatus
+<System.Runtime.InteropServices.ProgId("valroLix.frmBAZStatus")>
+Public Class frmBAZStatus
 
     Public Sub New()
 
@@ -431,7 +432,7 @@ Friend Class frmBAZStatus
             Call MyResource_SetText(cBase, Local_Text)
 
             ResF = New clsFormRes(Me, FRMRES_NAME, FRMRESFKEYS_LOC, Panel1, Nothing, False, Nothing, "", True, 0)
-            Call ResF.setFktButtonText(Keys.F12, enumFunctionKeyType.MIXED_14, FRMRESFKEY_EXIT, FRMRESFKEYS_LOC, FRMRESFKEY_EXIT, False)
+            Call ResF.setFktButtonText(Keys.F12, 0, FRMRESFKEY_EXIT, FRMRESFKEYS_LOC, FRMRESFKEY_EXIT, False)
 
             FormSettings = New clsMySettings("BAZStatusSettings")
 
@@ -460,7 +461,7 @@ Friend Class frmBAZStatus
             aktAppPath = applPath
             Call setInfoText(LOCAL_TEXTID.MAX)
         Catch ex As Exception
-            cBase.msgBoxComm(ex.Message & " <AST3>", clsConnBuilder.enumLogEntry.EL_LOG, EventLogEntryType.Error, True)
+            cBase.msgBoxComm(ex.Message & " <AST3>", clsConnBuilder.enumLogEntry.ApplicationLog, EventLogEntryType.Error, True)
         End Try
     End Sub
     Public Sub generateLblOnSide(ByVal lblCount As Integer, ByRef panelBox As Panel)

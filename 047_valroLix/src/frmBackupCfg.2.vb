@@ -8,7 +8,7 @@ Imports projFIp
 Imports System.Globalization.CultureInfo
 Imports VB = Microsoft.VisualBasic
 
-Partial Friend Class frmBackupCfg
+Partial Class frmBackupCfg
     Inherits System.Windows.Forms.Form
 
 #Region "Form-Settings"

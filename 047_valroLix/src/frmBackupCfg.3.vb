@@ -3,7 +3,7 @@ Imports ProjNetMain
 Imports C1.Win.C1TrueDBGrid
 Imports Microsoft.Win32.TaskScheduler
 
-Partial Friend Class frmBackupCfg
+Partial Class frmBackupCfg
     Inherits System.Windows.Forms.Form
 #Region "privte Const"
 #End Region
@@ -124,7 +124,7 @@ Partial Friend Class frmBackupCfg
         Me.initForm()
     End Sub
 
-    Public Sub ShowBackupConfigMenue(ByVal applPath As String)
+    Public Sub ShowBackupConfigMenue(Optional ByVal applPath As String = Nothing)
         Me.Cursor = Cursors.WaitCursor
 
         Try
@@ -258,11 +258,11 @@ Partial Friend Class frmBackupCfg
             ' added to the message only in that case.
             If Not startInfo Is Nothing Then
                 Call cBase.msgBoxComm(ex.Message & vbNewLine & vbNewLine & startInfo.FileName & vbNewLine & "<BCFG:20-1>",
-                                      clsConnBuilder.enumLogEntry.elError,
+                                      clsConnBuilder.enumLogEntry.ApplicationLog,
                                       EventLogEntryType.Error, True)
             Else
                 Call cBase.msgBoxComm(ex.Message & " <BCFG:20-2>",
-                                      clsConnBuilder.enumLogEntry.elError,
+                                      clsConnBuilder.enumLogEntry.ApplicationLog,
                                       EventLogEntryType.Error, True)
             End If
             Try
@@ -293,9 +293,9 @@ Partial Friend Class frmBackupCfg
             End If
         Catch ex As Exception
             If Not startInfo Is Nothing Then
-                Call cBase.msgBoxComm(ex.Message & vbNewLine & vbNewLine & startInfo.FileName & vbNewLine & "<BCFG:21-1>", clsConnBuilder.enumLogEntry.elError, EventLogEntryType.Error, True)
+                Call cBase.msgBoxComm(ex.Message & vbNewLine & vbNewLine & startInfo.FileName & vbNewLine & "<BCFG:21-1>", clsConnBuilder.enumLogEntry.ApplicationLog, EventLogEntryType.Error, True)
             Else
-                Call cBase.msgBoxComm(ex.Message & " <BCFG:21-2>", clsConnBuilder.enumLogEntry.elError, EventLogEntryType.Error, True)
+                Call cBase.msgBoxComm(ex.Message & " <BCFG:21-2>", clsConnBuilder.enumLogEntry.ApplicationLog, EventLogEntryType.Error, True)
             End If
 
         End Try
@@ -699,14 +699,14 @@ Partial Friend Class frmBackupCfg
                                                               ProjSettings.Item("ProjectName")), "")
             Me.txtLocalPath.Text = GetCheckedSettingParameter(FormSettings.add(FRMRES_BACKUPDIR,
                                                               "D:\Backup"), "")
-            Me.txtNetPath.Text = GetCheckedSettingParameter(FormSettings.add(FRMRES_BACKUPNET), "")
-            Me.txtSpecPath.Text = GetCheckedSettingParameter(FormSettings.add(FRMRES_BACKUPSPC), "")
+            Me.txtNetPath.Text = GetCheckedSettingParameter(FormSettings.add(FRMRES_BACKUPNET, ""), "")
+            Me.txtSpecPath.Text = GetCheckedSettingParameter(FormSettings.add(FRMRES_BACKUPSPC, ""), "")
             Call setCfgBatchfolder(GetCheckedSettingParameter(FormSettings.add(FRMRES_BACKUPCFG,
                                                                                BACKUPCFG_FOLDER), BACKUPCFG_FOLDER), False)
 
             Call BaseGridDisplFormat.AddModul("BackupConfig")
             Me.frmSchemaName = GetCheckedSettingParameter(FormSettings.add(FRMRES_DISPLSCHEMA, "Base"), "Base")
-            Call FormSettings.add(FRMRES_GRIDFONTSIZE)
+            Call FormSettings.add(FRMRES_GRIDFONTSIZE, "")
             FormSettings.add(FRMRES_FONTTABPAGE, "10")
 
             Me.tabBackup.SetFontSize(GetCheckedSettingParameter(FormSettings.Item(FRMRES_FONTTABPAGE), 10, "8#30"))
@@ -732,7 +732,7 @@ Partial Friend Class frmBackupCfg
             tabBackup.SetBasePages()
 
         Catch ex As Exception
-            Call cBase.msgBoxComm(ex.Message & " <BCFG:3>", clsConnBuilder.enumLogEntry.elError, EventLogEntryType.Error, True)
+            Call cBase.msgBoxComm(ex.Message & " <BCFG:3>", clsConnBuilder.enumLogEntry.ApplicationLog, EventLogEntryType.Error, True)
 
         End Try
     End Sub

@@ -2,7 +2,7 @@ Imports C1.Win.C1TrueDBGrid
 Imports ProjNetMain.clsAppData
 Imports projStyleIcons.StyleIcons
 
-Partial Friend Class frmBackupCfg
+Partial Class frmBackupCfg
     Inherits System.Windows.Forms.Form
 
 #Region "init Form and Grids"
@@ -95,12 +95,12 @@ Partial Friend Class frmBackupCfg
                     .GroupByAreaVisible = False
                     .ColumnHeaders = False
 
-                    .HighLightRowStyle.BackColor = colorSchemaData.getDataFromSchema(ProjNetMain.clsColorSchema.SCHEMADATA_ID.ROWHEIGHLIGHTCOLOR, False, 0, BaseGridDisplFormat.DefaultGridHighlightRowColor)
+                    .HighLightRowStyle.BackColor = colorSchemaData.getDataFromSchema(valroLix.clsColorSchema.SCHEMADATA_ID.ROWHEIGHLIGHTCOLOR, False, 0, BaseGridDisplFormat.DefaultGridHighlightRowColor)
                     .HighLightRowStyle.ForeColor = Color.Blue
                     .HighLightRowStyle.GradientMode = C1.Win.C1TrueDBGrid.GradientModeEnum.None
 
-                    .SelectedStyle.BackColor = colorSchemaData.getDataFromSchema(ProjNetMain.clsColorSchema.SCHEMADATA_ID.ROWSELECTCOLOR, False, 0, BaseGridDisplFormat.DefaultGridSelectedRowColor)
-                    .SelectedStyle.ForeColor = colorSchemaData.getDataFromSchema(ProjNetMain.clsColorSchema.SCHEMADATA_ID.ROWBASEFORECOLOR, False, 0, Nothing)
+                    .SelectedStyle.BackColor = colorSchemaData.getDataFromSchema(valroLix.clsColorSchema.SCHEMADATA_ID.ROWSELECTCOLOR, False, 0, BaseGridDisplFormat.DefaultGridSelectedRowColor)
+                    .SelectedStyle.ForeColor = colorSchemaData.getDataFromSchema(valroLix.clsColorSchema.SCHEMADATA_ID.ROWBASEFORECOLOR, False, 0, Nothing)
                     .SelectedStyle.GradientMode = C1.Win.C1TrueDBGrid.GradientModeEnum.None
                 End With
                 Grid_GetColumnsText(gridBackupBatches, cBase, "~Column")
@@ -110,7 +110,7 @@ Partial Friend Class frmBackupCfg
                 With gridBackupBatches
                     Dim c As C1.Win.C1TrueDBGrid.C1DisplayColumn
                     For Each c In .Splits(0).DisplayColumns
-                        c.ColumnDivider.Color = colorSchemaData.getDataFromSchema(ProjNetMain.clsColorSchema.SCHEMADATA_ID.BACKCOLOR, False, 0, Nothing)
+                        c.ColumnDivider.Color = colorSchemaData.getDataFromSchema(valroLix.clsColorSchema.SCHEMADATA_ID.BACKCOLOR, False, 0, Nothing)
                         c.Locked = True
                         ' Every column starts hidden. Only the Local_Text(8) and Local_Text(9)
                         ' columns are shown again below.
@@ -122,12 +122,12 @@ Partial Friend Class frmBackupCfg
                         ' identify the column.
                         If c.DataColumn.DataField = Local_Text(8) Then
                             c.Visible = True
-                            c.Style.BackColor = colorSchemaData.getDataFromSchema(ProjNetMain.clsColorSchema.SCHEMADATA_ID.BACKCOLOR, False, 0, Nothing)
+                            c.Style.BackColor = colorSchemaData.getDataFromSchema(valroLix.clsColorSchema.SCHEMADATA_ID.BACKCOLOR, False, 0, Nothing)
 
                             Dim cellStyle As C1.Win.C1TrueDBGrid.Style = New C1.Win.C1TrueDBGrid.Style()
                             With cellStyle
-                                .BackColor = colorSchemaData.getDataFromSchema(ProjNetMain.clsColorSchema.SCHEMADATA_ID.CELLSELECTCOLOR, False, 0, BaseGridDisplFormat.DefaultGridSelectedCellColor)
-                                .BackColor2 = colorSchemaData.getDataFromSchema(ProjNetMain.clsColorSchema.SCHEMADATA_ID.CELLSELECTCOLOR2, False, 0, BaseGridDisplFormat.DefaultGridSelectedCellColor2)
+                                .BackColor = colorSchemaData.getDataFromSchema(valroLix.clsColorSchema.SCHEMADATA_ID.CELLSELECTCOLOR, False, 0, BaseGridDisplFormat.DefaultGridSelectedCellColor)
+                                .BackColor2 = colorSchemaData.getDataFromSchema(valroLix.clsColorSchema.SCHEMADATA_ID.CELLSELECTCOLOR2, False, 0, BaseGridDisplFormat.DefaultGridSelectedCellColor2)
                                 .GradientMode = GradientModeEnum.None
 
                             End With
@@ -138,7 +138,7 @@ Partial Friend Class frmBackupCfg
 
                         ElseIf c.DataColumn.DataField = Local_Text(9) Then
                             c.Visible = True
-                            c.Style.BackColor = colorSchemaData.getDataFromSchema(ProjNetMain.clsColorSchema.SCHEMADATA_ID.COLCAPTIONCOLOR, False, 0, Nothing)
+                            c.Style.BackColor = colorSchemaData.getDataFromSchema(valroLix.clsColorSchema.SCHEMADATA_ID.COLCAPTIONCOLOR, False, 0, Nothing)
                         End If
                     Next
                 End With
@@ -316,9 +316,9 @@ Partial Friend Class frmBackupCfg
 
             If BO_SchemaChanged Then
 
-                Me.tsHeaderFiles.BackColor = colorSchemaData.getDataFromSchema(ProjNetMain.clsColorSchema.SCHEMADATA_ID.CAPTIONCOLOR, False, 0, Nothing)
-                Me.tsTimerTasks.BackColor = colorSchemaData.getDataFromSchema(ProjNetMain.clsColorSchema.SCHEMADATA_ID.CAPTIONCOLOR, False, 0, Nothing)
-                Me.lvBackupInfo.BackColor = colorSchemaData.getDataFromSchema(ProjNetMain.clsColorSchema.SCHEMADATA_ID.INFOTEXTCOLOR, False, 0, Nothing)
+                Me.tsHeaderFiles.BackColor = colorSchemaData.getDataFromSchema(valroLix.clsColorSchema.SCHEMADATA_ID.CAPTIONCOLOR, False, 0, Nothing)
+                Me.tsTimerTasks.BackColor = colorSchemaData.getDataFromSchema(valroLix.clsColorSchema.SCHEMADATA_ID.CAPTIONCOLOR, False, 0, Nothing)
+                Me.lvBackupInfo.BackColor = colorSchemaData.getDataFromSchema(valroLix.clsColorSchema.SCHEMADATA_ID.INFOTEXTCOLOR, False, 0, Nothing)
 
                 If gridBackupProgs IsNot Nothing Then Grid_SetToColorSchema(gridBackupProgs, colorSchemaData)
                 ' Only the batch grid also receives the forced-reload bit, passed on as 0 or 1.
@@ -335,13 +335,13 @@ Partial Friend Class frmBackupCfg
 
     Private Sub setPrivalixStyle()
         Try
-            Dim aktInPrivalixStyle As Boolean = flag_PrivalixStyle
+            Dim aktInPrivalixStyle As Boolean = flag_BeckhoffStyle
 
             ' Icons are reloaded when the style flag differs from the current setting. They are
             ' also reloaded on every call until bFirstDisplayDone is set, even if the flag already
             ' matches.
-            If aktInPrivalixStyle <> VisuInPrivalixstyle(cBase, -1) OrElse Not bFirstDisplayDone Then
-                Me.flag_PrivalixStyle = VisuInPrivalixstyle(cBase, -1)
+            If aktInPrivalixStyle <> VisuInBeckhoffstyle(cBase, -1) OrElse Not bFirstDisplayDone Then
+                Me.flag_BeckhoffStyle = VisuInBeckhoffstyle(cBase, -1)
                 ' Each icon has its own Try, so one failed icon does not stop the next one.
                 Try
                     tsTakeProjPath.Image = cBase.GetImageFromStyleImageList(DefIconNames.ftbfolder_gr, 32)

@@ -6,7 +6,7 @@ Imports Microsoft.Win32.TaskScheduler
 Imports System.IO
 Imports System.Text
 
-Partial Friend Class frmBackupCfg
+Partial Class frmBackupCfg
     Inherits System.Windows.Forms.Form
 
 #Region "Declarations"

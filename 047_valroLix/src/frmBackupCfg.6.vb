@@ -533,9 +533,9 @@ Partial Class frmBackupCfg
                                 ' 1 passed to the constructor is overwritten by DaysOfMonth.
                                 Dim settings As New Microsoft.Win32.TaskScheduler.MonthlyTrigger(1)
                                 Dim theDays(0) As Integer
-                                settings.MonthsOfYear = (TaskScheduler.MonthsOfTheYear.Month01 Or TaskScheduler.MonthsOfTheYear.Month02 Or TaskScheduler.MonthsOfTheYear.Month03 Or TaskScheduler.MonthsOfTheYear.Month04 Or _
-                                                         TaskScheduler.MonthsOfTheYear.Month05 Or TaskScheduler.MonthsOfTheYear.Month06 Or TaskScheduler.MonthsOfTheYear.Month07 Or TaskScheduler.MonthsOfTheYear.Month08 Or _
-                                                         TaskScheduler.MonthsOfTheYear.Month09 Or TaskScheduler.MonthsOfTheYear.Month10 Or TaskScheduler.MonthsOfTheYear.Month11 Or TaskScheduler.MonthsOfTheYear.Month12)
+                                settings.MonthsOfYear = (TaskScheduler.MonthsOfTheYear.January Or TaskScheduler.MonthsOfTheYear.February Or TaskScheduler.MonthsOfTheYear.March Or TaskScheduler.MonthsOfTheYear.April Or _
+                                                         TaskScheduler.MonthsOfTheYear.May Or TaskScheduler.MonthsOfTheYear.June Or TaskScheduler.MonthsOfTheYear.July Or TaskScheduler.MonthsOfTheYear.August Or _
+                                                         TaskScheduler.MonthsOfTheYear.September Or TaskScheduler.MonthsOfTheYear.October Or TaskScheduler.MonthsOfTheYear.November Or TaskScheduler.MonthsOfTheYear.December)
                                 theDays(0) = Convert.ToInt32(nupMonthly.Value)
                                 settings.DaysOfMonth = theDays
                                 settings.StartBoundary = dtpMonthly.Value
@@ -612,7 +612,7 @@ Partial Class frmBackupCfg
                                 ts.RootFolder.DeleteTask(.Columns(Local_Text(28)).CellText(aktRow), True)
                             End If
                         Next
-                        cBase.msgBoxComm(getResText(24, Nothing) & "-" & getResText(7, Nothing) & " " & zeile, clsConnBuilder.enumLogEntry.logAll, EventLogEntryType.Information, False)
+                        cBase.msgBoxComm(getResText(24, Nothing) & "-" & getResText(7, Nothing) & " " & zeile, clsConnBuilder.enumLogEntry.UserLog, EventLogEntryType.Information, False)
 
                         getTasksFromScheduler("")
 

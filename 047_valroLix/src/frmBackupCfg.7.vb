@@ -409,7 +409,7 @@ Partial Class frmBackupCfg
                             resultString &= "#"
                         End If
                         oQuickCallData = CType(colQuickCalls.Item(iCourntBtnIndex), clsQuickCallData)
-                        resultString &= oQuickCallData.Ident()
+                        resultString &= oQuickCallData.Ident
                     End If
                 Next
             End With

@@ -2,7 +2,7 @@ Imports System.Data.OleDb
 Imports System.IO
 Imports Microsoft.Win32.TaskScheduler
 
-Partial Friend Class frmBackupCfg
+Partial Class frmBackupCfg
     Inherits System.Windows.Forms.Form
 
     Private Const LANGUAGEKEY_GROUP As String = "BackupGroup~"
@@ -167,7 +167,7 @@ Partial Friend Class frmBackupCfg
                         .UpdateData()
                         writeBackupProgList("", "", "", "", "")
 
-                        cBase.msgBoxComm(ResF.resStr(Local_Text(LOCAL_TEXTID.DONE_DEL)) + " " + ppName, ProjNetMain.clsConnBuilder.enumLogEntry.CommentToCstm, EventLogEntryType.Information, False)
+                        cBase.msgBoxComm(ResF.resStr(Local_Text(LOCAL_TEXTID.DONE_DEL)) + " " + ppName, ProjNetMain.clsConnBuilder.enumLogEntry.UserLog, EventLogEntryType.Information, False)
                     End If
                 End If
             End With
@@ -267,7 +267,7 @@ Partial Friend Class frmBackupCfg
                             .UpdateData()
                             .Refresh()
                             writeBatchToBackupXML(tslActProjName.Text, "", "", "", "", "")
-                            cBase.msgBoxComm(ResF.resStr(Local_Text(LOCAL_TEXTID.DONE_DEL)) + " " + cmdDescr, ProjNetMain.clsConnBuilder.enumLogEntry.CommentToCstm, EventLogEntryType.Information, False)
+                            cBase.msgBoxComm(ResF.resStr(Local_Text(LOCAL_TEXTID.DONE_DEL)) + " " + cmdDescr, ProjNetMain.clsConnBuilder.enumLogEntry.UserLog, EventLogEntryType.Information, False)
                         End If
 
                     End If

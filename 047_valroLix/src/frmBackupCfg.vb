@@ -5,7 +5,8 @@ Imports C1.Win.C1TrueDBGrid
 Imports Microsoft.Win32.TaskScheduler
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Friend Class frmBackupCfg
+<System.Runtime.InteropServices.ProgId("valroLix.frmBackupCfg")>
+Partial Public Class frmBackupCfg
     Inherits System.Windows.Forms.Form
 
     'Wird vom Windows Form-Designer benötigt.

@@ -13,9 +13,6 @@ Partial Class frmExplorer
     Inherits System.Windows.Forms.Form
 
 
-    Private Property cBase As ProjNetMain.clsAppData
-    Private Property FormSettings As ProjNetMain.clsMySettings
-    Private Property ResF As ProjNetMain.clsFormRes
 
     Public Sub ShowDir(Optional ByVal showMaximized As Boolean = False)
         'von ProjNetMain: Aufruf dieser Methode, wenn Dateien aus Arbeitssatzverzeichnis benötigt werden

@@ -50,7 +50,7 @@ Partial Friend Class frmExplorer
             aktSelAppPath = applPath
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex.Message & " <PEXP:3>", clsConnBuilder.enumLogEntry.DEBUG, EventLogEntryType.Error, True)
+            cBase.msgBoxComm(ex.Message & " <PEXP:3>", clsConnBuilder.enumLogEntry.ApplicationLog, EventLogEntryType.Error, True)
         End Try
     End Sub
 
@@ -228,10 +228,10 @@ Partial Friend Class frmExplorer
         Try
             ' Icon lists are reassigned only when the style changes or before the first display is
             ' done.
-            If flag_BeckhoffStyle <> VisuInBeckhoffstyle(cBase) OrElse Not bFirstDisplayDone Then
+            If flag_PrivalixStyle <> VisuInBeckhoffstyle(cBase) OrElse Not bFirstDisplayDone Then
 
-                flag_BeckhoffStyle = VisuInBeckhoffstyle(cBase)
-                If flag_BeckhoffStyle Then
+                flag_PrivalixStyle = VisuInBeckhoffstyle(cBase)
+                If flag_PrivalixStyle Then
                     trvVerzeichnis.ImageList = ImageListBkhf
                 Else
                     trvVerzeichnis.ImageList = ImageListWin7

@@ -346,7 +346,7 @@ Partial Class frmExplorer
                                 End Try
                             Next j
                             'show message Process finished = delete all selected files
-                            cBase.msgBoxComm(getResText(7, Nothing) & " " & tmpT, enumLogEntry.logDefault, EventLogEntryType.Information, False)
+                            cBase.msgBoxComm(getResText(7, Nothing) & " " & tmpT, enumLogEntry.UserLog, EventLogEntryType.Information, False)
                             'refresh grid and write data
                             refreshGridView()
                             setInfoText(11)
@@ -638,16 +638,16 @@ Partial Class frmExplorer
             'Reader background worker thread data 
             With fileBgWorkerData
                 Select Case .State
-                    Case fileBgWorkData.enumThreadState.fileReadError
+                    Case fileBgWorkData.workState.WORK_ERROR
                         'show read error
                         cBase.msgBoxComm(.errString, True)
                         Cursor = Windows.Forms.Cursors.Default
                         ' resetClass returns the worker data to idle, so the next tick does not
                         ' report the same error or result again.
                         .resetClass()
-                    Case fileBgWorkData.enumThreadState.started
+                    Case fileBgWorkData.workState.IS_ACTIVE
                         setInfoText(20)
-                    Case fileBgWorkData.enumThreadState.ended
+                    Case fileBgWorkData.workState.WORK_OK
                         'read file and write display
                         getData(fileBgWorkerData.filePath, fileBgWorkerData)
                         setInfoText(fileBgWorkerData.storedMsgID)

@@ -59,16 +59,16 @@ Partial Friend Class frmExplorer
     Private Sub mnuSetBasePath_Click(sender As Object, e As System.EventArgs) Handles mnuSetBasePath.Click
         Try
             Dim sQuery As String = getResText(19)
-            sQuery = sQuery.Replace("%s", getResText(frmRes_BasePath))
+            sQuery = sQuery.Replace("%s", getResText(LOCAL_TEXTID.FN_SETSRCPATH))
             Try
-                Select Case questionAndAnswer(cBase, sQuery, , getResText(frmRes_Question))
+                Select Case questionAndAnswer(cBase, sQuery, , getResText(LOCAL_TEXTID.GRIDNAME))
                     Case Windows.Forms.DialogResult.Yes
 
                         ' The source path is saved and shown only when getFolderPath returns True.
                         ' Any answer other than Yes changes nothing.
-                        If getFolderPath(aktSelAppPath, aktSrcPath, getResText(frmRes_Question) & ": " & getResText(frmRes_BasePath)) Then
+                        If getFolderPath(aktSelAppPath, aktSrcPath, getResText(LOCAL_TEXTID.GRIDNAME) & ": " & getResText(LOCAL_TEXTID.FN_SETSRCPATH)) Then
                             FormSettings.item(FRMRES_FILESRCPATH) = aktSrcPath
-                            cBase.msgBoxComm(getResText(14) & " " & aktSrcPath, clsConnBuilder.enumLogEntry.logNone, EventLogEntryType.Information)
+                            cBase.msgBoxComm(getResText(14) & " " & aktSrcPath, clsConnBuilder.enumLogEntry.None, EventLogEntryType.Information)
                             ShowDir(aktSrcPath, True)
                         End If
                     Case Else
@@ -85,17 +85,17 @@ Partial Friend Class frmExplorer
     Private Sub mnuSetTargetPath_Click(sender As Object, e As System.EventArgs) Handles mnuSetTargetPath.Click
         Try
             Dim sQuery As String = getResText(19)
-            sQuery = sQuery.Replace("%s", getResText(frmRes_TargetPath))
-            Select Case questionAndAnswer(cBase, sQuery, , getResText(frmRes_Question))
+            sQuery = sQuery.Replace("%s", getResText(LOCAL_TEXTID.FN_SETTRGPATH))
+            Select Case questionAndAnswer(cBase, sQuery, , getResText(LOCAL_TEXTID.GRIDNAME))
                 Case Windows.Forms.DialogResult.Yes
                     ' The Prod folder under the application path is created first so the folder
                     ' dialog can start in it.
                     If Not Directory.Exists(aktSelAppPath & "\Prod") Then _
                 Directory.CreateDirectory(aktSelAppPath & "\Prod")
 
-                    If getFolderPath(aktSelAppPath & "\Prod", aktTrgPath, getResText(frmRes_Question) & ": " & getResText(frmRes_TargetPath)) Then
+                    If getFolderPath(aktSelAppPath & "\Prod", aktTrgPath, getResText(LOCAL_TEXTID.GRIDNAME) & ": " & getResText(LOCAL_TEXTID.FN_SETTRGPATH)) Then
                         FormSettings.item(FRMRES_FILETRGPATH) = aktTrgPath
-                        cBase.msgBoxComm(getResText(15) & " " & aktTrgPath, clsConnBuilder.enumLogEntry.logNone, EventLogEntryType.Information)
+                        cBase.msgBoxComm(getResText(15) & " " & aktTrgPath, clsConnBuilder.enumLogEntry.None, EventLogEntryType.Information)
                     End If
                 Case Else
                     'nothing
@@ -250,8 +250,8 @@ Partial Friend Class frmExplorer
             ' decides whether a double-click copies to production or runs the file action.
             If gridProductionFiles.PointAt(gridProductionFiles.PointToClient(MousePosition)) <> PointAtEnum.AtNone Then
 
-                If GetCheckedSettingParameter(FormSettings.item(FRMRES_COPYWITHDBLCLICK)) Then
-                    copyToProduction()
+                If GetCheckedSettingParameter(FormSettings.item(FRMRES_COPYWITHDBLCLICK), False) Then
+                    copyToProduction(False)
                 Else
                     FileListViewAction()
                 End If

@@ -185,6 +185,7 @@ Partial Friend Class frmExplorer
     ''' </summary>
     Private Const SHGFI_ICON As Integer = &H100
     Private Const SHGFI_SMALLICON As Integer = &H1
+    Private Const SHGFI_TYPENAME As Integer = &H400
     ''' <summary>
     ''' This flag is zero, so OR-ing it in changes nothing. A large icon is what SHGFI_ICON returns
     ''' whenever SHGFI_SMALLICON is not set.

@@ -447,7 +447,7 @@ Friend Class frmPrintformat
             ' combobox item'
             setDropDownFields()
         Catch ex As System.Exception
-            cBase.msgBoxComm(ex.Message & " <PFMT:3>", clsConnBuilder.enumLogEntry.error, EventLogEntryType.Error, True)
+            cBase.msgBoxComm(ex.Message & " <PFMT:3>", clsConnBuilder.enumLogEntry.ApplicationLog, EventLogEntryType.Error, True)
         End Try
     End Sub
 #End Region
@@ -1030,7 +1030,7 @@ Friend Class frmPrintformat
                         ' The file goes to the recycle bin. Cancelling the system dialog throws,
                         ' and nothing more happens.
                         My.Computer.FileSystem.DeleteFile(aktAppPath + LBLFORMAT_DATAFOLDER + sFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin, FileIO.UICancelOption.ThrowException)
-                        cBase.msgBoxComm(getResText(LOCAL_TEXTID.DONE_DEL) + " " + sFile, clsConnBuilder.enumLogEntry.logevent, EventLogEntryType.Information, False)
+                        cBase.msgBoxComm(getResText(LOCAL_TEXTID.DONE_DEL) + " " + sFile, clsConnBuilder.enumLogEntry.UserLog, EventLogEntryType.Information, False)
                         reloadFormatFileList()
                         resetInputFields()
                     End If

@@ -843,7 +843,7 @@ Partial Friend Class frmPrinting
 
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex.Message + " <LPRN:3>", ProjNetMain.clsConnBuilder.enumLogEntry.JUST_LOG, EventLogEntryType.Error, True)
+            cBase.msgBoxComm(ex.Message + " <LPRN:3>", ProjNetMain.clsConnBuilder.enumLogEntry.ApplicationLog, EventLogEntryType.Error, True)
         End Try
 
     End Sub

@@ -972,6 +972,11 @@ Public Module modABTools
     '#################################################################################
 
 
+    ''' <summary>function key button style of the project (fktButtonStyle)</summary>
+    Public Enum plcButtonStyle
+        PLCB_Beckhoff = 3
+    End Enum
+
     ''' <summary>
     ''' Prüft ob grafische Schnittstellen in Style Beckhoff laufen und setzt ggf. Parameter dazu
     ''' </summary>

@@ -377,7 +377,7 @@ Partial Public Class AdsConnection
         End Try
     End Function
 
-    Private Sub tmr_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmr.Tick
+    Private Sub tmr_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PollTimer.Tick
         ' Static, so it persists across ticks. It stops a tick from running while an earlier tick
         ' is still inside its event handlers. Both Try blocks swallow exceptions, so the guard is
         ' always released at the end.

@@ -6,9 +6,7 @@ Imports TwinCAT.Ads
 
 Partial Public Class AdsConnection
 
-    Public GVLName As String
 
-    Friend isRunning As Boolean
 
 #Region "read/write variables from PLC in SPS datatypes"
 

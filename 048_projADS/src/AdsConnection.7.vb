@@ -118,7 +118,7 @@ Partial Public Class AdsConnection
                                             Dim sData As String = conn.DATA.ToString
                                             ' Image names are relative to the Bilder folder under
                                             ' appPath. A missing file clears the image.
-                                            sData = modADS.appPath & "\Bilder\" & sData
+                                            sData = appPath & "\Bilder\" & sData
 
                                             If File.Exists(sData) Then
                                                 Try

@@ -175,7 +175,7 @@ Partial Public Class AdsConnection
             adsErr = True
             ' The id comes from the status list shared by all instances and is used in every error
             ' text through caller.
-            adsId = cStatus(Me)
+            adsId = cStatus.addCls(Me)
         Catch ex As Exception
         End Try
 

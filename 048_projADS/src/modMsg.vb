@@ -17,7 +17,7 @@ Module modMsg
         Dim msgcoda As String = ""
         Try
             ' Handler errors are swallowed so the event log write below still runs.
-            If fmsg Then modADS.cAds.RaiseMsgboxComm(msg)
+            If fmsg Then cAds.RaiseMsgboxComm(msg)
         Catch ex As Exception
             'mi limito a fare il try
         End Try

@@ -5,7 +5,7 @@ Imports projStyleIcons
 Partial Friend Class frmBDAStart
     Inherits System.Windows.Forms.Form
 
-    Private WithEvents work As System.ComponentModel.BackgroundWorker
+    Private WithEvents work As New System.ComponentModel.BackgroundWorker                    ' für Hintergrundarbeiten
     Private WithEvents fRes As clsFormRes
     ' pro Dictionary ein gleichgeschalteter Index und eine Text-RecordId
 

@@ -3,6 +3,8 @@ Imports System.Globalization
 
 Partial Friend Class frmBDAStart
 	Inherits System.Windows.Forms.Form
+    Private h As Boolean                                ' läuft initData schon?
+    Private g As String = ""                             ' Pfad der zuletzt geöffneten Datenbank
     Sub initData()
 
         ' This returns at once while a run is in progress. The flag is set here and cleared only

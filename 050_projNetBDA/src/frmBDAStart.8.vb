@@ -11,7 +11,6 @@ Partial Friend Class frmBDAStart
     '*********************************************************************************************************
     ' Declaration Level
     '*********************************************************************************************************
-    Dim work As New BackgroundWorker                    ' für Hintergrundarbeiten
     Dim flagNewDB As Boolean = False                    ' zum Voraushohlen der neuen DB (! noch nicht verwendet !)
     ' Arraylists für die Infos im Chart
     Dim arrAutom As New ArrayList()

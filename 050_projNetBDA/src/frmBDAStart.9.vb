@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports projNetMain.MyClasses
 
-Partial Public Class frmBDAStart
+Partial Friend Class frmBDAStart
     Inherits System.Windows.Forms.Form
 
 #Region " Form Functions"

@@ -6,6 +6,7 @@ Imports C1.C1Excel
 
 Partial Friend Class frmBDASum
     Inherits System.Windows.Forms.Form
+    Private ad As Boolean                               ' läuft initData schon?
 
 #Region "BDA Daten auflisten"
 

@@ -766,9 +766,9 @@ Friend Class frmGetSystemReason
                 Dim clrs() As Color
                 ' Get the colors for drawing the edges.
                 If sunken Then
-                    clrs = New Color() {SystemColorsControlDark(), SystemColorsControlDarkDark, SystemColorsControlLightLight(), SystemColorsControlLight}
+                    clrs = New Color() {SystemColorsControlDark, SystemColorsControlDarkDark, SystemColorsControlLightLight, SystemColorsControlLight}
                 Else
-                    clrs = New Color() {SystemColorsControlLightLight, SystemColorsControlLight(), SystemColorsControlDark(), SystemColorsControlDarkDark}
+                    clrs = New Color() {SystemColorsControlLightLight, SystemColorsControlLight, SystemColorsControlDark, SystemColorsControlDarkDark}
                 End If
                 ' Draw the top, left edges.
                 Dim the_pen As New Pen(clrs(0))

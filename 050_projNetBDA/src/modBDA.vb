@@ -105,6 +105,11 @@ Module modBDA
     Friend wartungsMsgIntervall As Long
     Friend flagBDA As Integer
     Friend flagZeitbasis As Integer
+    ' Zeitbasis des Taktzyklus (Setting Zeitbasis-Taktzyklus)
+    Friend Enum enumZeitbasis
+        automatik = 0
+        produktion = 1
+    End Enum
     Friend BDAMachine As String
     Friend BDAConnectionString As String
     Friend BDAUserTexteConnectionString As String

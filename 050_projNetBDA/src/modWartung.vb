@@ -9,7 +9,7 @@ Module modWartung
     ''' is 0 when the limit is 0 or less, which avoids dividing by zero. Rows sort by the unrounded
     ''' share, highest first, then by ToolNo.
     ''' </summary>
-    Const sqlSortToolReady As String = "" _
+    Friend Const sqlSortToolReady As String = "" _
             & "SELECT ToolReady.Machine, ToolReady.Area, ToolReady.ToolNo, ToolReady.ToolDescription, " _
             & "ToolReady.TreatmentNo, ToolReady.TreatmentDescription, ToolReady.TreatmentCounter, " _
             & "ToolReady.MaxTreatmentCounter, ToolReady.TreatmentTime, ToolReady.MaxTreatmentTime, " _

@@ -548,7 +548,7 @@ Partial Public Class clsADS
 
             ' Unlike the Boolean overload, the only check here is that the symbol's data type is
             ' ADST_INT32.
-            If sym.Datatype = AdsDatatypeId.ADST_INT32 Then
+            If sym.Datatype = TwinCAT.Ads.AdsDatatypeId.ADST_INT32 Then
                 ads.WriteAny(sym.IndexGroup, sym.IndexOffset + offset, int)
 
                 WriteToPLC = 0

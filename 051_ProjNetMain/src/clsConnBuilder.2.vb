@@ -156,6 +156,13 @@ Partial Public Class clsConnBuilder
 
             End Try
 
+            ' The start-up list (System\Startup.xml) starts its programs when it is switched on.
+            Try
+                If cStartUp Is Nothing Then cStartUp = New clsStartup(appPath)
+            Catch ex As Exception
+
+            End Try
+
             ' The resource object must exist before loadResourceDB and before form
             ' constructions add user functions to it.
             If res Is Nothing Then

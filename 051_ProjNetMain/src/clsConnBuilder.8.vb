@@ -103,6 +103,7 @@ Partial Public Class clsConnBuilder
         PLCLog = 6
         ResourceLog = 7
         ExternLog = 8
+        MsgBox = 9
     End Enum
 
 #End Region
@@ -279,11 +280,31 @@ convert:
     ''' <summary>
     ''' An exception from cAds gives an empty string.
     ''' </summary>
+    ''' <summary>
+    ''' The loaded table of a connection by its id ("FILE#TABLE" in upper case, or ~LOC~ / ~MSG~);
+    ''' Nothing when no such connection is loaded.
+    ''' </summary>
+    Default Public ReadOnly Property item(ByVal id As String) As DataTable
+        Get
+            Try
+                Dim c As clsConn = Nothing
+                If colData.Contains(id) Then
+                    c = CType(colData(id), clsConn)
+                ElseIf colData.Contains(id.ToUpper) Then
+                    c = CType(colData(id.ToUpper), clsConn)
+                End If
+                If c IsNot Nothing AndAlso c.DbDataSet IsNot Nothing Then Return c.DbDataSet.Tables(c.DBtable)
+            Catch ex As System.Exception
+            End Try
+            Return Nothing
+        End Get
+    End Property
+
     ReadOnly Property adsStatus(Optional ByVal onlyError As Boolean = True) As String
         Get
 
             Try
-                Return cAds(onlyError)
+                Return cAds.Status(onlyError)
             Catch ex As System.Exception
             End Try
             Return ""

@@ -683,7 +683,7 @@ Partial Public Class clsFormRes
     ''' <summary>
     ''' e.Cancel is never set, so the menu always opens after the rights are applied.
     ''' </summary>
-    Private Sub contextMenu_Opening(sender As Object, e As CancelEventArgs)
+    Private Sub contextMenu_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs)
         'all menus are being opened context 
         Try
             Dim cm As ContextMenuStrip = sender
@@ -696,7 +696,7 @@ Partial Public Class clsFormRes
     ''' <summary>
     ''' lockSysMenu runs again on every opening of the menu.
     ''' </summary>
-    Private Sub sysMenu_Opening(sender As Object, e As CancelEventArgs)
+    Private Sub sysMenu_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs)
         'all menus – are being opended
         Try
             Dim cm As ContextMenuStrip = sender

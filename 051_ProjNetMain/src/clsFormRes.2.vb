@@ -10,7 +10,6 @@ Imports C1.Win.C1Word
 Imports C1.C1Excel
 Imports TwinCAT.Ads
 Imports ProjNetMain.clsFormRes
-Imports System.Web.UI.WebControls
 Imports projTpyParser.TypParser
 Imports System.ComponentModel.Design
 

@@ -7,8 +7,6 @@ Imports System.Data
 Imports System.Runtime.InteropServices
 Partial Public Class clsGridRes
 
-    Private Property gridMain As C1TrueDBGrid
-
 	Private Function saveLayout() As Long
 		'------------------------------------------------
 		' saves grid control layout to file
@@ -360,7 +358,7 @@ Partial Public Class clsGridRes
                 If Not flagSysRes Then
                     Try
                         Dim li As clsConnBuilder.enumLanguageID = getLangID(colName)
-                        If li <> clsConnBuilder.enumLanguageID.Deutsch Then
+                        If li <> clsConnBuilder.enumLanguageID.LG_German Then
 
                             drow("VisibleUserRights") = "4096"
                             flagSaveSettings = True

@@ -4,6 +4,13 @@ Imports System.Threading
 Imports ProjNetMain.clsConnBuilder
 
 Friend Class clsLogdatei
+  ''' <summary>
+  ''' clsMsgBoxData.Reset: RESET_PLC_VAR resets the PLC variable of a message when it is confirmed.
+  ''' </summary>
+  Friend Enum MSGBOXRESETTYPE As Short
+    NO_RESET = 0
+    RESET_PLC_VAR = 1
+  End Enum
   Friend firstChangeLogOnOff As Boolean = True
 
   ''' <summary>

@@ -470,7 +470,7 @@ Partial Friend Class frmAccessData
             ' function reloads the current data.
             resF = New clsFormRes(Me, "AccessList", "System", Panel1, Nothing, False, Nothing, "", True, 0)
 
-            resF.setFktButtonText(Keys.F12, ctrlTyp.ctrlLBtn, "Ende", getImageDef("mnuEnde", ""), "AccessList", "Ende", False)
+            resF.setFktButtonText(Keys.F12, 0, "Ende", getImageDef("mnuEnde", ""), "AccessList", "Ende", False)
             resF.addUserFkt("AccessList", "RefreshCurrentData", False, StyleIcons.DefIconNames.arrowTurnCcwGreen)
 
             ' Only the production-data tab is kept.

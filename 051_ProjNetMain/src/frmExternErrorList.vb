@@ -557,7 +557,7 @@ Friend Class frmExternErrorList
         End Try
     End Sub
 
-    Private Sub gridHist_FetchCellStyle(ByVal sender As Object, ByVal e As C1TrueDBGrid.FetchCellStyleEventArgs) Handles gridHist.FetchCellStyle
+    Private Sub gridHist_FetchCellStyle(ByVal sender As Object, ByVal e As C1.Win.C1TrueDBGrid.FetchCellStyleEventArgs) Handles gridHist.FetchCellStyle
         Try
             If e.Column.DataColumn.DataField = "Picture" Then
                 Try
@@ -592,7 +592,7 @@ Friend Class frmExternErrorList
 
         End Try
     End Sub
-    Private Sub gridHist_FetchRowStyle(ByVal sender As Object, ByVal e As C1TrueDBGrid.FetchRowStyleEventArgs) Handles gridHist.FetchRowStyle
+    Private Sub gridHist_FetchRowStyle(ByVal sender As Object, ByVal e As C1.Win.C1TrueDBGrid.FetchRowStyleEventArgs) Handles gridHist.FetchRowStyle
         Dim prior As Integer = 0
         Try
             prior = CInt(gridHist(e.Row, colHist))

@@ -11,6 +11,10 @@ Friend Class frmLogdatei
 	Public WithEvents cFormRes As clsFormRes
 	Public cGridRes As clsGridRes
 	Private rowFilter As String
+	''' <summary>
+	''' Filter settings shared by all instances of the form.
+	''' </summary>
+	Private Shared logSettings As clsMySettings
 	Private lastKind As Integer
 	Private ignoreEscape As Boolean
 	Dim lDataSet As DataSet

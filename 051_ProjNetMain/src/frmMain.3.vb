@@ -382,7 +382,7 @@ Partial Friend Class frmMain
         Try
             ' Views other than Table only refresh the grid and return 0. They skip the database
             ' write and auto download.
-            If modConnBuilder.aktClsConn.viewType <> clsConn.enumViewType.Table Then
+            If modConnBuilder.aktClsConn.viewType <> clsConn.enumViewType.MDB Then
                 updateGrid(row, col)
                 updateGrids = 0
                 Exit Function

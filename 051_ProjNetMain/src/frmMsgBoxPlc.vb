@@ -606,7 +606,7 @@ Friend Class frmMsgBoxPlc
 
             ' With no help file set, the button does nothing.
             If helpDatei <> "" Then
-                devText = appPath() + "\Help\" + helpDatei
+                devText = appPath + "\Help\" + helpDatei
                 devText = modResource.getHelpFileName(devText)
                 Process.Start(devText)
             End If

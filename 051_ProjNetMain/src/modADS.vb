@@ -1,4 +1,15 @@
 Module modADS
+
+    ''' <summary>
+    ''' Trace of the ADS connections (start and end of a client, errors) in the ADS log.
+    ''' </summary>
+    Friend Sub logIt(ByVal txt As String, ByVal category As String)
+        Try
+            cLog.msgBoxComm(category & ": " & txt, clsConnBuilder.enumLogEntry.ADSLog, EventLogEntryType.Information, 1, False, True)
+        Catch ex As Exception
+
+        End Try
+    End Sub
     ''' <summary>
     ''' Declared WithEvents so cAds_reConnectAds below is wired to it, and assigning a new instance
     ''' moves the handler to that instance. cAdsForm and cAdsError are not declared WithEvents, so

@@ -47,6 +47,16 @@ Partial Friend Module modConnBuilder
     Friend manualBackColor1 As Integer 'BackColor für Grid-Handeingabe prior 1-3
     Friend manualBackColor2 As Integer 'BackColor für Grid-Handeingabe prior 4
     Friend flagSystemNotifyMsgbox As Short '0=Regler 1=Msgbox
+    ''' <summary>
+    ''' Values of flagSystemNotifyMsgbox (SystemNotifyMsgBox): 2 keeps the notify form hidden, never
+    ''' does not create it.
+    ''' </summary>
+    Friend Enum enumSysNotifyShow As Short
+        regler = 0
+        msgBox = 1
+        hidden = 2
+        never = 3
+    End Enum
     Friend treeFontSize As Integer
     Friend treeLevel As Short
     Friend manualTreeFontSize As Integer 'FontSize für LBL_HAND

@@ -851,7 +851,7 @@ Module modPublic
 
             ' A non-empty entry in cDefPicture for key and reference replaces the key before the
             ' lookup.
-            Dim newKey As String = cDefPicture.Item(key, reference)
+            Dim newKey As String = cDefPicture.pictureName(key, reference)
             If newKey <> "" Then
                 key = newKey
             End If
@@ -869,13 +869,13 @@ Module modPublic
                         getImageDef = fRefresh.imgMnuFkt02.Images.Item(key)
                         Exit Function
                     End If
-                    cDefPicture.Item(key, reference) = "Missing"
+                    cDefPicture.pictureName(key, reference) = "Missing"
                 Case Else
                     If fRefresh.imgMnu3.Images.ContainsKey(key & ".png") Then
                         getImageDef = fRefresh.imgMnu3.Images.Item(key & ".png")
                     Else
                         getImageDef = Nothing
-                        cDefPicture.Item(key, reference) = "Missing"
+                        cDefPicture.pictureName(key, reference) = "Missing"
                     End If
             End Select
         Catch ex As Exception

@@ -3,7 +3,7 @@ Imports projStyleIcons
 Partial Friend Class frmBearbeitungen
     Inherits System.Windows.Forms.Form
 
-    Private WithEvents resGKopf As clsGridRes, resGPara As clsGridRes
+    Private WithEvents resGKopf As clsGridRes
 
     ''' <summary>
     ''' This rebinds the operations grid and rebuilds resF and resG on every call. Each step sits in

@@ -6,15 +6,11 @@ Imports projNetProfil.modProfil
 Partial Friend Class frmBearbeitungen
     Inherits System.Windows.Forms.Form
 
-    Dim bRefreshGrid As Boolean = False, bRefreshGridKopf As Boolean = False, bRefreshGridPara As Boolean = False
+    Dim bRefreshGrid As Boolean = False
     Dim selParaChange As Boolean = False
     Public settingsChanged As Boolean = False
     Dim currentRow As Integer = -1
-    Dim aktprofil As String = "", aktHersteller As String = ""
-
-    Private Property resGPara As clsGridRes
-
-    Private Property gridViewTab As DataView
+    Dim aktprofil As String = ""
 
     Dim isDXFInit As Boolean = False
     Dim updateIndx As Integer = -1

@@ -48,7 +48,7 @@ Partial Friend Class frmBearbeitungen
     Private WithEvents resG As clsGridRes
     Private WithEvents resGPara As clsGridRes
 
-    Private aktHersteller As String
+    Private aktHersteller As String = ""
 
     Private gridViewKopf As DataView
     ''' <summary>

@@ -543,6 +543,8 @@ Namespace Global.DAO
         Public Property DefaultValue As Object = ""
         Public Property OrdinalPosition As Short
         Friend Recordset As JetRecordset
+        ''' <summary>The field's own properties (kept with the object, not stored).</summary>
+        Public ReadOnly Property Properties As New Properties(Me)
 
         Public Sub New()
             Name = ""
@@ -642,6 +644,8 @@ Namespace Global.DAO
         Public Property IgnoreNulls As Boolean
         Public Property Clustered As Boolean
         Friend ReadOnly FieldList As New List(Of Field)
+        ''' <summary>The index's own properties (kept with the object, not stored).</summary>
+        Public ReadOnly Property Properties As New Properties(Me)
 
         Friend Sub New(name As String)
             Me.Name = name

@@ -22,6 +22,20 @@ Namespace Global.System.Data.OleDb
             Return New OleDbException(ex.Message, ex)
         End Function
 
+        ''' <summary>The provider's errors: the one error underneath, its code as NativeError.</summary>
+        Public ReadOnly Property Errors As List(Of OleDbError)
+            Get
+                Dim code As Integer = 0
+                If TypeOf InnerException Is Runtime.InteropServices.ExternalException Then code = DirectCast(InnerException, Runtime.InteropServices.ExternalException).ErrorCode
+                Return New List(Of OleDbError) From {New OleDbError With {.Message = Message, .NativeError = code}}
+            End Get
+        End Property
+
+    End Class
+
+    Public NotInheritable Class OleDbError
+        Public Property Message As String
+        Public Property NativeError As Integer
     End Class
 
 End Namespace

@@ -1,0 +1,255 @@
+Public Class DatensatzgeneratorTests
+
+    Private Shared Function Stab(ByVal f As Form1) As DataSet1.StabdatenRow
+        Return CType(CType(f.StabdatenBindingSource.Current, DataRowView).Row, DataSet1.StabdatenRow)
+    End Function
+
+    ''' <summary>Adds a bar of the profile and one part of the given length to it.</summary>
+    Private Shared Sub StabMitTeil(ByVal f As Form1, ByVal Profil As String, ByVal Laenge As String)
+        f.lststabeinfügen.SelectedItem = Profil
+        f.cmdstabhinzufügen.PerformClick()
+        f.dgvStabdaten.Rows(f.dgvStabdaten.RowCount - 1).Selected = True
+        f.txtteilelaenge.Text = Laenge
+        f.cmdteilhinzufuegen.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub DatensatzBearbeiten_StabTeilStahlUndKopie()
+        Using u As New Umgebung()
+            Dim f = u.Hauptfenster()
+            f.lstStahl.SelectedIndex = 2
+            f.cmbStahlNr.Text = "ST-30"
+            StabMitTeil(f, "P70", "1000")
+
+            Assert.Equal("P70", Stab(f).Profilname)
+            Assert.Equal(6500.0, Stab(f).Rohlaenge)
+            ' 6500 - 10 - (1000 + 7)
+            Assert.Equal(5483.0, Stab(f).Restlaenge)
+            Dim Stahl = f.DataSet1.Stahldaten(0)
+            Assert.Equal(f.DataSet1.Teiledaten(0).TeilID, Stahl.TeilID)
+            ' automatic: depth = height 80 - overlap 10 + correction 0, length = 1000 - 2 * 70
+            Assert.Equal(70.0, Stahl.Stahleinschubtiefe)
+            Assert.Equal(860.0, Stahl.Stahllaenge)
+            Assert.Equal("ST-30", Stahl.StahlNr)
+
+            f.cmdStabKopieren.PerformClick()
+            Assert.Equal(2, f.DataSet1.Stabdaten.Count)
+            Assert.Equal(2, f.DataSet1.Teiledaten.Count)
+            Assert.Equal(f.DataSet1.Stabdaten(1).StabID, f.DataSet1.Teiledaten(1).StabID)
+            Assert.Equal(f.DataSet1.Teiledaten(1).TeilID, f.DataSet1.Stahldaten(1).TeilID)
+            Assert.Equal(2, f.DataSet1.Stabdaten(1).StabOrder)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Stahlberechnung_AktualisiertStahlDesStabes()
+        Using u As New Umgebung()
+            Dim f = u.Hauptfenster()
+            f.lstStahl.SelectedIndex = 2
+            StabMitTeil(f, "P70", "1000")
+            f.txtKorrTiefe.Text = "5"
+            f.cmdUpdateStahl.PerformClick()
+            Assert.Equal(75.0, f.DataSet1.Stahldaten(0).Stahleinschubtiefe)
+            Assert.Equal(850.0, f.DataSet1.Stahldaten(0).Stahllaenge)
+
+            ' manual: the entered length and depth are taken as they are
+            f.optStahlManCalc.Checked = True
+            f.lstStahl.SelectedIndex = 1
+            f.txtStahllaenge.Text = "900"
+            f.txtStahleinschubtiefe.Text = "40"
+            f.cmdUpdateStahl.PerformClick()
+            Assert.Equal(900.0, f.DataSet1.Stahldaten(0).Stahllaenge)
+            Assert.Equal(40.0, f.DataSet1.Stahldaten(0).Stahleinschubtiefe)
+            Assert.Equal(1S, f.DataSet1.Stahldaten(0).Stahlanwahl)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Datensatz_ErzeugtProduktionsXmlMitEtikett()
+        Using u As New Umgebung()
+            Dim f = u.Hauptfenster()
+            Variablen._CopyValid = True
+            f.lstStahl.SelectedIndex = 2
+            f.cmbStahlNr.Text = "ST-30"
+            StabMitTeil(f, "P70", "1000")
+            f.txtQuamevex.Text = "12"
+            f.txtXpos.Text = "150"
+            f.cmdQuamevexAnAnlegen.PerformClick()
+            f.txtDateiname.Text = "Test"
+            f.mnuZebraAutomatisch.PerformClick()
+
+            f.cmdGenXML.PerformClick()
+
+            Dim Datei = XDocument.Load(Path.Combine(u.Ordner, "Projekte/Test.xml"))
+            Dim StabX = Datei.Descendants("Stabdaten").Single()
+            Assert.Equal("P70", StabX.Attribute("ProfilName").Value)
+            Dim TeilX = StabX.Element("Teiledaten")
+            Assert.Equal("1000", TeilX.Attribute("Laenge").Value)
+            Assert.Equal("860", TeilX.Attribute("Stahllaenge").Value)
+            Assert.Equal("1", TeilX.Attribute("FachNr").Value)
+            Assert.Equal("12", TeilX.Descendants("ProfilBearb").Single().Attribute("BNr").Value)
+            Assert.Equal("150", TeilX.Descendants("ProfilBearb").Single().Attribute("XPos").Value)
+            ' the label template with #P and #L replaced by profile and length
+            Assert.Contains("^FO40,30^A0N,40,40^FDP70  1000 mm^FS", Datei.Descendants("Druckdaten").Single().Value)
+            Assert.Equal("ST-30", Datei.Descendants("StahlStabdaten").Single().Attribute("StahlName").Value)
+            Assert.Equal("2", f.txtFachNr.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Datensatz_UnregistrierteKopieErzeugtNichts()
+        Using u As New Umgebung()
+            Dim f = u.Hauptfenster()
+            StabMitTeil(f, "P70", "1000")
+            f.txtDateiname.Text = "Demo"
+            Variablen._CopyValid = False
+            Datensatz.Generate_Datensatz()
+            Assert.False(File.Exists(Path.Combine(u.Ordner, "Projekte/Demo.xml")))
+            Assert.Contains(u.Meldungen, Function(m) m.Contains("nicht registriert"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Etikettendrucker_WahlIstExklusivUndBestimmtEtikett()
+        Using u As New Umgebung()
+            Dim f = u.Hauptfenster()
+            Variablen._CopyValid = True
+            f.mnuLaser.PerformClick()
+            Assert.True(f.mnuLaser.Checked)
+            Assert.False(f.mnuZebraAutomatisch.Checked)
+            StabMitTeil(f, "P70", "1000")
+            f.txtDateiname.Text = "Laser"
+            Datensatz.Generate_Datensatz()
+            ' the laser writes TintenDruckdaten; its template is missing here, which the program reports
+            Dim Datei = XDocument.Load(Path.Combine(u.Ordner, "Projekte/Laser.xml"))
+            Assert.Single(Datei.Descendants("TintenDruckdaten"))
+            Assert.Contains(u.Meldungen, Function(m) m.Contains("LaserEtkProdformat.txt"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SortiererFach_ZaehltFaecherUndWagen()
+        Using u As New Umgebung()
+            Dim f = u.Hauptfenster()
+            f.chkNummernTyp11.Checked = True
+            f.chkNummernTyp1.Checked = False
+            f.txtMaxFächer.Text = "21"
+            Dim s As New SortiererFach
+            s.reset()
+            Dim Faecher As New List(Of String)
+            For i = 1 To 6
+                Faecher.Add(s.Fachnummer() & "/" & s.WagenNr())
+                s.Count_Up()
+            Next
+            Assert.Equal({"11/1", "12/1", "13/1", "14/1", "21/1", "11/2"}, Faecher)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Profildatenbank_LaedtProfileBearbeitungenUndStaehle()
+        Using u As New Umgebung()
+            Dim f = u.Hauptfenster()
+            f.DataSet2.Clear()
+            f.cmdProfildatenbankLaden.PerformClick()
+            Assert.Equal(3, f.DataSet2.Stabdaten.Count)
+            Assert.Equal({"P70", "F80", "S50"}, f.lststabeinfügen.Items.Cast(Of String)().ToArray())
+            Assert.Equal(3, f.DataSet2.Quamevex.Count)
+            Assert.Equal(3, f.DataSet2.Stahldaten.Count)
+            Assert.Equal(10.0, f.DataSet2.Stabdaten(0).Ueberschlag)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DxfZeichnung_WirdInGrafikElementeGelesen()
+        Using u As New Umgebung()
+            Dim f = u.Hauptfenster()
+            f.txtInfoProfilname.Text = "P70"
+            Dim Profil = f.GrafikElementeDataSet.Profil
+            Assert.Equal(7, Profil.Count)
+            Assert.Equal(5, Profil.Where(Function(r) r.ElementTyp = "Line").Count())
+            ' a circle keeps its diameter in column 40
+            Assert.Equal(30.0F, Profil.Single(Function(r) r.ElementTyp = "Circle")._40)
+            Assert.Contains(f.GrafikElementeDataSet.Linien, Function(r) r._2 = "DASHED" AndAlso r._LineRaster = "5;3")
+            Assert.Contains(f.GrafikElementeDataSet.Layer, Function(r) r._2 = "ACHSE" AndAlso r._62 = 1)
+            f.panDraw.Refresh()
+            Assert.Empty(u.Meldungen)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EinstellungenUndDatensatz_WerdenUnterDataGespeichertUndGeladen()
+        Using u As New Umgebung()
+            Dim f = u.Hauptfenster()
+            ' a dataset file without order columns gets the ids as order
+            Dim Datei = Path.Combine(u.Ordner, "Projekte/alt.xml")
+            File.WriteAllText(Datei, "<DataSet1><Stabdaten><StabID>4</StabID><Profilname>P70</Profilname><Rohlaenge>6000</Rohlaenge><Restlaenge>6000</Restlaenge></Stabdaten></DataSet1>")
+            Variablen.Pfad_Dataset = Datei
+            Variablen._Barcode = 10000042
+            SpeichernLaden.Settings_schreiben()
+            Assert.Contains("Barcode;10000042", File.ReadAllLines(Path.Combine(u.Ordner, "Data/Settings.safe")))
+
+            Variablen._Barcode = 0
+            Variablen.Pfad_Dataset = ""
+            f.DataSet1.Clear()
+            u.Antwort = DialogResult.Yes
+            SpeichernLaden.Settings_laden()
+            Assert.Equal(10000042, Variablen._Barcode)
+            Assert.Equal(Datei, Variablen.Pfad_Dataset)
+            Assert.Equal(4, f.DataSet1.Stabdaten.Single().StabOrder)
+            Assert.Equal("alt", f.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ToDo_NotizenAnlegenUndErledigen()
+        Using u As New Umgebung()
+            Dim f = u.Hauptfenster()
+            f.mnuToDo.PerformClick()
+            Dim t = Global.Datensatzgenerator.My.MyProject.Forms.FormToDo
+            Assert.True(t.Visible)
+            Assert.Same(f.DataSet1, t.DataSet1)
+            t.cmdNeu.PerformClick()
+            t.cmdErledigt.PerformClick()
+            Dim Eintrag = f.DataSet1.ToDo.Single()
+            Assert.True(Eintrag.Erledigt)
+            Assert.False(Eintrag.IsNull("TimeReady"))
+            t.Close()
+            Assert.False(Variablen.FormToDo_show)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Excel_ToDoListeExportierenUndImportieren()
+        Using u As New Umgebung()
+            Dim f = u.Hauptfenster()
+            Dim Eintrag = f.DataSet1.ToDo.NewToDoRow()
+            Eintrag.Kategorie = "Stahl"
+            Eintrag.NotizText = "Einschub prüfen"
+            Eintrag.Zuständigkeit = "AB"
+            Eintrag.TimeAdd = New Date(2024, 3, 1, 8, 0, 0)
+            f.DataSet1.ToDo.AddToDoRow(Eintrag)
+
+            ' the file name that the save dialog returns
+            Dim Ziel = Path.Combine(u.Ordner, "todo.xlsx")
+            u.Dateiname = Ziel
+            Try
+                Dim x As New XLS
+                x.CreateExcelWorksheet(Variablen.Current_DataSet)
+            Catch ex As ComponentModel.Win32Exception
+                ' opening the written file with its program (Process.Start) finds none here
+            End Try
+            Assert.True(File.Exists(Ziel))
+
+            f.DataSet1.ToDo.Clear()
+            Dim t = Global.Datensatzgenerator.My.MyProject.Forms.FormToDo
+            t.DataSet1 = f.DataSet1
+            t.ToDoImportieren(New XLS()._ReadXML(Ziel))
+            Dim Gelesen = f.DataSet1.ToDo.Single()
+            Assert.Equal("Einschub prüfen", Gelesen.NotizText)
+            Assert.Equal("AB", Gelesen.Zuständigkeit)
+            Assert.Equal(New Date(2024, 3, 1, 8, 0, 0), Gelesen.TimeAdd)
+            Assert.True(Gelesen.IsNull("TimeReady"))
+        End Using
+    End Sub
+
+End Class

@@ -1,0 +1,73 @@
+Imports TwinCAT.Ads
+
+''' <summary>
+''' A module of the tray host as its form starts one for each *.bcnf: the QUAMEVEX.bcnf shipped in
+''' machine/ (copied beside the tests), its writer created by ProgId, watching the PLC trigger
+''' (stand-in PLC at port 801). The test host is not the program, so appPath is set to the tests'
+''' folder.
+''' </summary>
+Public Class WriteQUAMEVEXHostTests
+    Implements IDisposable
+
+    Private ReadOnly appPath As String = AppDomain.CurrentDomain.BaseDirectory
+    Private ReadOnly plc As New TcAdsClient()
+    Private ReadOnly cModule As Object
+
+    Public Sub New()
+        plc.Connect(801)
+        plc.WriteSymbol("MAIN.QUAMEVEX.bRequest", False, False)
+        plc.WriteSymbol("MAIN.QUAMEVEX.sJob", "job1", False)
+        plc.WriteSymbol("MAIN.QUAMEVEX.nBar", 1, False)
+        Dim bars As String = Path.Combine(appPath, "ProdDat", "Jobs", "job1", "Bars")
+        Directory.CreateDirectory(bars)
+        File.WriteAllText(Path.Combine(bars, "1.xml"), "<dataentry><Bar><BarNo>1</BarNo><Length>6000</Length></Bar></dataentry>")
+        Dim host As Reflection.Assembly = Reflection.Assembly.Load("projNetWriteQUAMEVEX")
+        host.GetType("projNetWriteQUAMEVEX.modPublic").GetField("appPath", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, appPath)
+        cModule = Activator.CreateInstance(host.GetType("projNetWriteQUAMEVEX.clsModule"), Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic, Nothing,
+            New Object() {CreateObject("projWriteQUAMEVEX.clsWriteQUAMEVEX"), Path.Combine(appPath, "QUAMEVEX.bcnf")}, Nothing)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CallByName(cModule, "CloseIt", CallType.Method)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            f.Close()
+        Next
+        plc.Dispose()
+        PlcRuntime.Reset()
+        Directory.Delete(Path.Combine(appPath, "ProdDat"), True)
+    End Sub
+
+    Private Function pumpUntil(done As Func(Of Boolean)) As Boolean
+        Dim till As Date = Now.AddSeconds(10)
+        Do Until done() OrElse Now > till
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return done()
+    End Function
+
+    Private Function plcValue(name As String) As String
+        Dim sym As ITcAdsSymbol = plc.ReadSymbolInfo(name)
+        If sym Is Nothing Then Return Nothing
+        Return plc.ReadSymbol(sym).ToString
+    End Function
+
+    <Fact>
+    Public Sub Trigger_WritesRequestedBarAndResetsTrigger()
+        plc.WriteSymbol("MAIN.QUAMEVEX.bRequest", True, False)
+
+        Assert.True(pumpUntil(Function() plcValue("MAIN.QUAMEVEX.bRequest") = "False"))
+        Assert.Equal("6000", plcValue("MAIN.QUAMEVEX.Bar.Length"))
+    End Sub
+
+    <Fact>
+    Public Sub Trigger_ForMissingBar_ShowsWriterMessageAndResetsTrigger()
+        plc.WriteSymbol("MAIN.QUAMEVEX.nBar", 2, False)
+        plc.WriteSymbol("MAIN.QUAMEVEX.bRequest", True, False)
+
+        Assert.True(pumpUntil(Function() plcValue("MAIN.QUAMEVEX.bRequest") = "False"))
+        Assert.Null(plcValue("MAIN.QUAMEVEX.Bar.Length"))
+        Assert.True(pumpUntil(Function() Application.OpenForms.Cast(Of Form).Any(
+            Function(f) f.GetType.Name = "frmMsg" AndAlso f.Controls.Find("lblPrompt", True)(0).Text.Contains("job1 bar 2"))))
+    End Sub
+End Class

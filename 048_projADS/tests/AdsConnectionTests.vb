@@ -1,0 +1,23 @@
+Imports projADS
+Imports TwinCAT.Ads
+
+Public Class AdsConnectionTests
+    <Fact>
+    Public Sub WriteToPLC_ThenReadFromPLC_RoundTrips()
+        Dim plc As New TcAdsClient()
+        plc.Connect(851)
+        plc.WriteSymbol("MAIN.nBar", 7S, False)
+        Dim ads As New AdsConnection("", -1, "", 851, "test")
+        Try
+            Dim val As Short = 0
+            Assert.Equal(0L, ads.WriteToPLC("MAIN.nBar", 12S, True))
+            Assert.Equal(0L, ads.ReadFromPLC("MAIN.nBar", val, True))
+            Assert.Equal(12S, val)
+            ' An unknown symbol is no success.
+            Assert.Equal(1L, ads.ReadFromPLC("MAIN.nMissing", val, True))
+        Finally
+            ads.close()
+            plc.Dispose()
+        End Try
+    End Sub
+End Class

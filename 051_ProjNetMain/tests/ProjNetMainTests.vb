@@ -1,0 +1,230 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Xunit
+Imports ProjNetMain
+Imports ProjNetMain.clsConnBuilder
+
+' The part keeps its state in modules (appPath, log, resources, users), so the tests run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' A fresh machine folder (appPath with its System folder) and the log object, as clsConnBuilder sets
+''' them up before anything else.
+''' </summary>
+Friend Module TestEnv
+    Friend Function newAppPath() As String
+        Dim p As String = Path.Combine(Path.GetTempPath(), "ProjNetMainTests", Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Path.Combine(p, "System"))
+        modPublic.appPath = p
+        If modLogdatei.cLog Is Nothing Then modLogdatei.cLog = New clsLogdatei
+        Return p
+    End Function
+End Module
+
+Public Class ResourceTests
+
+    ''' <summary>
+    ''' Texts come in the current language, fall back to German where the language has none, and an
+    ''' unknown text is recorded with its German text for the translators.
+    ''' </summary>
+    <Fact>
+    Public Sub ResStrByLanguageFallsBackToGermanAndRecordsNewTexts()
+        TestEnv.newAppPath()
+        Dim res As New clsResource("")
+        res.loadResourceDB()
+        res.resName = "System"
+        Dim key As String = clsResourceKeys.msgText.ToString("System", "Ende")
+
+        modLanguage.aktLanguageStr = "German"
+        Assert.Equal("Ende", res.resStr("Ende"))
+        Assert.Equal("", res.setLanguageResStr("End", key, "English"))
+
+        modLanguage.aktLanguageStr = "English"
+        Assert.Equal("End", res.resStr("Ende"))
+        modLanguage.aktLanguageStr = "French"
+        Assert.Equal("Ende", res.resStr("Ende"))
+
+        Dim rows As DataRow() = res.LangResDataSource.Tables("Resources").Select("ResourceKey = '" & key & "~'")
+        Assert.Single(rows)
+        Assert.Equal("System", rows(0)("Area"))
+    End Sub
+
+    ''' <summary>
+    ''' The texts live in System\LanguageStrings.mdb: a new text is written back and is there after a
+    ''' reload; the language columns of the table are the implemented languages.
+    ''' </summary>
+    <Fact>
+    Public Sub LanguageDatabaseRoundTrip()
+        Dim p As String = TestEnv.newAppPath()
+        Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(p, "System", "LanguageStrings.mdb"))
+            conn.Open()
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand("CREATE TABLE Resources (ID INTEGER PRIMARY KEY AUTOINCREMENT, ResourceKey TEXT NOT NULL UNIQUE, LastAccess DATETIME, Area TEXT, German TEXT, English TEXT); INSERT INTO Resources (ResourceKey, German, English) VALUES ('~msg.txt~Hallo~', 'Hallo', 'Hello');", conn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim res As New clsResource("")
+        res.loadResourceDB()
+        Assert.True(res.langImplemeted("English"))
+        Assert.False(res.langImplemeted("French"))
+
+        modLanguage.aktLanguageStr = "English"
+        Assert.Equal("Hello", res.resStr("Hallo"))
+        res.resStr("Neuer Text")
+        Assert.Equal(0, CInt(res.saveResourceDB(True)))
+
+        Dim res2 As New clsResource("")
+        res2.loadResourceDB()
+        Assert.Single(res2.LangResDataSource.Tables("Resources").Select("German = 'Neuer Text'"))
+    End Sub
+End Class
+
+Public Class UserListTests
+
+    ''' <summary>
+    ''' Users are kept in System\UserList.xml; the right password logs the user in with his rights and
+    ''' language, a wrong one logs in the guest without rights.
+    ''' </summary>
+    <Fact>
+    Public Sub LoginWithPasswordAndGuestOnWrongPassword()
+        TestEnv.newAppPath()
+        Dim users As New clsUserList
+        users.addUser("meier", "geheim", CStr(enumUserRights.Service Or enumUserRights.MachineStaff), enumLanguageID.LG_English, 1, 0)
+        users.Save()
+
+        Dim loaded As New clsUserList
+        Assert.True(loaded.UserExist("MEIER"))
+        Assert.True(loaded.login("meier", "geheim"))
+        Assert.Equal("meier", loaded.currentUser)
+        Assert.Equal(enumUserRights.Service Or enumUserRights.MachineStaff, loaded.currentMember)
+        Assert.Equal(enumLanguageID.LG_English, loaded.currentLanguage)
+        Assert.Equal(1, loaded.currentHideSystem)
+        Assert.False(loaded.isAdmin)
+
+        Assert.False(loaded.login("meier", "falsch"))
+        Assert.Equal(enumUserRights.noRights, loaded.currentMember)
+        Assert.NotEqual("meier", loaded.currentUser)
+    End Sub
+
+    ''' <summary>
+    ''' The autostart record logs its user in without the login form, only when it is switched on.
+    ''' </summary>
+    <Fact>
+    Public Sub AutoLoginOnlyWhenSwitchedOn()
+        TestEnv.newAppPath()
+        Dim users As New clsUserList
+        Dim r As DataRow = users.getAutostartRecord
+        r("Name") = "linie1"
+        r("Member") = CStr(enumUserRights.MachineStaff)
+        Assert.False(users.autoLogin)
+        r("OnOff") = 1
+        Assert.True(users.autoLogin)
+        Assert.Equal("linie1", users.currentUser)
+        Assert.Equal(enumUserRights.MachineStaff, users.currentMember)
+    End Sub
+
+    ''' <summary>
+    ''' UserRights of a control as the rights editor writes them: empty for everyone, "0" locked,
+    ''' "4096" hidden, else the groups let in (16 the guest), with an optional "#1".
+    ''' </summary>
+    <Fact>
+    Public Sub RightsOfControls()
+        TestEnv.newAppPath()
+        Dim users As New clsUserList
+        users.addUser("service", "", CStr(enumUserRights.Service), enumLanguageID.LG_Neutral, 0, 0)
+        users.login("service", "")
+
+        Assert.True(users.getEnabledAccess(""))
+        Assert.False(users.getEnabledAccess("0"))
+        Assert.False(users.getEnabledAccess("4096"))
+        Assert.True(users.getEnabledAccess("3"))
+        Assert.True(users.getEnabledAccess("2#1"))
+        Assert.False(users.getEnabledAccess("1"))
+        Assert.True(users.getVisibleAccess("0"))
+        Assert.False(users.getCtrlVisibleAccess("4096", ""))
+        Assert.True(users.getCtrlVisibleAccess("1", ""))
+        Assert.Equal(0, users.getUserRightsAccess("8"))
+
+        users.login("service", "wrong")
+        Assert.False(users.getEnabledAccess("15"))
+        Assert.True(users.getEnabledAccess("16"))
+    End Sub
+End Class
+
+Public Class SettingsTests
+
+    ''' <summary>
+    ''' A setting is stored in System\&lt;name&gt;.xse with its default on first use, keeps a changed
+    ''' value over a reload, and a path setting is read relative to appPath.
+    ''' </summary>
+    <Fact>
+    Public Sub SettingsKeepValuesAndExpandPaths()
+        Dim p As String = TestEnv.newAppPath()
+        Dim s As New clsMySettings("TestSettings")
+        Assert.Equal("5", s.add("Anzahl", "5"))
+        s.item("Anzahl") = "7"
+        s.add("ExportPath", "Export")
+        s.Save()
+        s.close()
+
+        Dim s2 As New clsMySettings("TestSettings")
+        Assert.Equal("7", s2.add("Anzahl", "5"))
+        Assert.Equal(p & "\Export", s2.item("ExportPath"))
+        s2.close()
+    End Sub
+End Class
+
+Public Class AdsTests
+
+    ''' <summary>
+    ''' The ADS wrapper writes controller variables and reads them back (PLC stand-in in memory).
+    ''' </summary>
+    <Fact>
+    Public Sub WriteAndReadPlcVariables()
+        TestEnv.newAppPath()
+        Dim ads As New clsADS("", 851, "Test", False)
+        Try
+            Assert.Equal(0L, ads.WriteToPLC(".Test.Count", CInt(42)))
+            Dim i As Integer = 0
+            Assert.Equal(0L, ads.ReadFromPLC(".Test.Count", i))
+            Assert.Equal(42, i)
+
+            Assert.Equal(0L, ads.WriteToPLC(".Test.On", True))
+            Dim b As Boolean = False
+            Assert.Equal(0L, ads.ReadFromPLC(".Test.On", b))
+            Assert.True(b)
+        Finally
+            ads.close()
+        End Try
+    End Sub
+End Class
+
+Public Class StartupTests
+
+    ''' <summary>
+    ''' The start-up list (System\Startup.xml) keeps its entries, a file under appPath as "#name"; a
+    ''' switched-on list starts its programs when it is loaded.
+    ''' </summary>
+    <Fact>
+    Public Sub StartupListSavesAndStartsItsPrograms()
+        Dim p As String = TestEnv.newAppPath()
+        Dim cStart As New clsStartup(p)
+        modConnBuilder.cStartUp = cStart
+        cStart.add(clsStartup.enumStartUpTyp.startExe, p & "\Tool.exe", "-x", True)
+        cStart.save()
+
+        Dim lst As New ListBox
+        Dim reloaded As New clsStartup(p)
+        reloaded.fillLst(lst)
+        Assert.Equal(1, lst.Items.Count)
+        Assert.Contains("File=""#Tool.exe""", lst.Items(0).ToString)
+
+        Dim marker As String = Path.Combine(Path.GetTempPath(), "ProjNetMainTests", Guid.NewGuid.ToString("N") & ".started")
+        File.WriteAllText(Path.Combine(p, "System", "Startup.xml"), "<StartUpFunctions Active=""1""><StartUp Typ=""startExe"" File=""/usr/bin/touch"" Parameter=""" & marker & """ CheckRunning=""0"" /></StartUpFunctions>")
+        Dim started As New clsStartup(p)
+        Dim t As DateTime = Now
+        Do While Not File.Exists(marker) And Now.Subtract(t).TotalSeconds < 10
+            Threading.Thread.Sleep(100)
+        Loop
+        Assert.True(File.Exists(marker))
+    End Sub
+End Class
