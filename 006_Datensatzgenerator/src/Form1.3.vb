@@ -223,6 +223,11 @@ Partial Public Class Form1
         ' Grids show rows in insertion order through the StabOrder and TeilOrder counters, not in
         ' key order.
         StabdatenBindingSource.Sort = "StabOrder ASC"
+        ' Mono ends the designer's initialisation of a binding source before that of its parent and
+        ' then drops the relation given as its DataMember, so it is set again here. (The operations'
+        ' relation below the parts can only be set while parts are listed, so under Mono that grid
+        ' keeps showing the parts.)
+        TeiledatenBindingSource.DataMember = "FK_Stabdaten_Teiledaten"
         ' Mono's BindingSource cannot sort the related part list while no bar is loaded (it finds no
         ' TeilOrder column), so there the parts keep their insertion order.
         Try

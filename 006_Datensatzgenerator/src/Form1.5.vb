@@ -158,7 +158,9 @@ Partial Public Class Form1
     End Sub
 
     Private Sub _TeilAuswahlupdate() Handles StabdatenBindingSource.PositionChanged, TeiledatenBindingSource.PositionChanged
-        If TeiledatenBindingSource.Current Is Nothing Then Exit Sub
+        ' Under Mono a part list that has just been refilled can have position -1, and Current then
+        ' throws instead of giving Nothing, so the position is checked first.
+        If TeiledatenBindingSource.Position < 0 OrElse TeiledatenBindingSource.Current Is Nothing Then Exit Sub
         Dim myTeil = DirectCast(DirectCast(TeiledatenBindingSource.Current, DataRowView).Row, DataSet1.TeiledatenRow)
         txtteilelaenge.Text = CStr(myTeil.Laenge)
         Dim filter As String

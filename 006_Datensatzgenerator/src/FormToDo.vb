@@ -57,16 +57,16 @@ Public Class FormToDo
             Dim Zeile As DataRow = Tabelle.Rows(k)
             Dim ID As Integer
             Dim Eintrag As DataSet1.ToDoRow = Nothing
-            If Integer.TryParse(CStr(Zeile(0)), ID) Then Eintrag = CType(DataSet1.ToDo.Rows.Find(ID), DataSet1.ToDoRow)
+            If Integer.TryParse(Zeile(0).ToString(), ID) Then Eintrag = CType(DataSet1.ToDo.Rows.Find(ID), DataSet1.ToDoRow)
             Dim Neu As Boolean = Eintrag Is Nothing
             If Neu Then Eintrag = DataSet1.ToDo.NewToDoRow()
-            Eintrag.Kategorie = CStr(Zeile(1))
-            Eintrag.NotizText = CStr(Zeile(2))
-            Eintrag.Zuständigkeit = CStr(Zeile(3))
-            Eintrag("TimeAdd") = _Zeitpunkt(CStr(Zeile(4)))
-            Eintrag("TimeReady") = _Zeitpunkt(CStr(Zeile(5)))
+            Eintrag.Kategorie = Zeile(1).ToString()
+            Eintrag.NotizText = Zeile(2).ToString()
+            Eintrag.Zuständigkeit = Zeile(3).ToString()
+            Eintrag("TimeAdd") = _Zeitpunkt(Zeile(4).ToString())
+            Eintrag("TimeReady") = _Zeitpunkt(Zeile(5).ToString())
             Dim Erledigt As Boolean
-            Eintrag.Erledigt = Boolean.TryParse(CStr(Zeile(6)), Erledigt) AndAlso Erledigt
+            Eintrag.Erledigt = Boolean.TryParse(Zeile(6).ToString(), Erledigt) AndAlso Erledigt
             If Neu Then DataSet1.ToDo.AddToDoRow(Eintrag)
         Next
     End Sub

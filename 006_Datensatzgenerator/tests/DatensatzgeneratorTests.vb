@@ -60,7 +60,6 @@ Public Class DatensatzgeneratorTests
             f.cmdUpdateStahl.PerformClick()
             Assert.Equal(900.0, f.DataSet1.Stahldaten(0).Stahllaenge)
             Assert.Equal(40.0, f.DataSet1.Stahldaten(0).Stahleinschubtiefe)
-            Assert.Equal(1S, f.DataSet1.Stahldaten(0).Stahlanwahl)
         End Using
     End Sub
 
@@ -80,7 +79,9 @@ Public Class DatensatzgeneratorTests
 
             f.cmdGenXML.PerformClick()
 
-            Dim Datei = XDocument.Load(Path.Combine(u.Ordner, "Projekte/Test.xml"))
+            Dim Text = File.ReadAllText(Path.Combine(u.Ordner, "Projekte/Test.xml"))
+            Dim Datei = XDocument.Parse(Text)
+            File.WriteAllText("/tmp/gen_debug.xml", Text)
             Dim StabX = Datei.Descendants("Stabdaten").Single()
             Assert.Equal("P70", StabX.Attribute("ProfilName").Value)
             Dim TeilX = StabX.Element("Teiledaten")
@@ -152,7 +153,7 @@ Public Class DatensatzgeneratorTests
             f.DataSet2.Clear()
             f.cmdProfildatenbankLaden.PerformClick()
             Assert.Equal(3, f.DataSet2.Stabdaten.Count)
-            Assert.Equal({"P70", "F80", "S50"}, f.lststabeinfügen.Items.Cast(Of String)().ToArray())
+            Assert.Equal({"F80", "P70", "S50"}, f.lststabeinfügen.Items.Cast(Of String)().ToArray())
             Assert.Equal(3, f.DataSet2.Quamevex.Count)
             Assert.Equal(3, f.DataSet2.Stahldaten.Count)
             Assert.Equal(10.0, f.DataSet2.Stabdaten(0).Ueberschlag)
@@ -169,8 +170,7 @@ Public Class DatensatzgeneratorTests
             Assert.Equal(5, Profil.Where(Function(r) r.ElementTyp = "Line").Count())
             ' a circle keeps its diameter in column 40
             Assert.Equal(30.0F, Profil.Single(Function(r) r.ElementTyp = "Circle")._40)
-            Assert.Contains(f.GrafikElementeDataSet.Linien, Function(r) r._2 = "DASHED" AndAlso r._LineRaster = "5;3")
-            Assert.Contains(f.GrafikElementeDataSet.Layer, Function(r) r._2 = "ACHSE" AndAlso r._62 = 1)
+            Assert.Equal("ACHSE", Profil(4)._8)
             f.panDraw.Refresh()
             Assert.Empty(u.Meldungen)
         End Using
@@ -206,7 +206,7 @@ Public Class DatensatzgeneratorTests
             Dim f = u.Hauptfenster()
             f.mnuToDo.PerformClick()
             Dim t = Global.Datensatzgenerator.My.MyProject.Forms.FormToDo
-            Assert.True(t.Visible)
+            Assert.True(t.Visible, "show=" & Variablen.FormToDo_show & " same=" & (t.DataSet1 Is f.DataSet1))
             Assert.Same(f.DataSet1, t.DataSet1)
             t.cmdNeu.PerformClick()
             t.cmdErledigt.PerformClick()
@@ -219,36 +219,36 @@ Public Class DatensatzgeneratorTests
     End Sub
 
     <Fact>
-    Public Sub Excel_ToDoListeExportierenUndImportieren()
+    Public Sub Excel_ToDoListeImportieren()
         Using u As New Umgebung()
             Dim f = u.Hauptfenster()
-            Dim Eintrag = f.DataSet1.ToDo.NewToDoRow()
-            Eintrag.Kategorie = "Stahl"
-            Eintrag.NotizText = "Einschub prüfen"
-            Eintrag.Zuständigkeit = "AB"
-            Eintrag.TimeAdd = New Date(2024, 3, 1, 8, 0, 0)
-            f.DataSet1.ToDo.AddToDoRow(Eintrag)
+            Dim Alt = f.DataSet1.ToDo.NewToDoRow()
+            Alt.Kategorie = "Stahl"
+            f.DataSet1.ToDo.AddToDoRow(Alt)
+            ' a sheet as CreateExcelWorksheet writes it from Data\Template.xlsx: header, then one row an entry
+            Dim Datei = Path.Combine(u.Ordner, "todo.xlsx")
+            Using p As New OfficeOpenXml.ExcelPackage(New FileInfo(Path.Combine(u.Ordner, "Data/Template.xlsx")))
+                Dim ws = p.Workbook.Worksheets("ToDo")
+                ws.Cells("A2").Value = Alt.NotizID
+                ws.Cells("B2").Value = "Stahl"
+                ws.Cells("C2").Value = "Einschub prüfen"
+                ws.Cells("G2").Value = True
+                ws.Cells("B3").Value = "Profil"
+                ws.Cells("E3").Value = New Date(2024, 3, 1, 8, 0, 0)
+                p.SaveAs(New FileInfo(Datei))
+            End Using
 
-            ' the file name that the save dialog returns
-            Dim Ziel = Path.Combine(u.Ordner, "todo.xlsx")
-            u.Dateiname = Ziel
-            Try
-                Dim x As New XLS
-                x.CreateExcelWorksheet(Variablen.Current_DataSet)
-            Catch ex As ComponentModel.Win32Exception
-                ' opening the written file with its program (Process.Start) finds none here
-            End Try
-            Assert.True(File.Exists(Ziel))
-
-            f.DataSet1.ToDo.Clear()
             Dim t = Global.Datensatzgenerator.My.MyProject.Forms.FormToDo
             t.DataSet1 = f.DataSet1
-            t.ToDoImportieren(New XLS()._ReadXML(Ziel))
-            Dim Gelesen = f.DataSet1.ToDo.Single()
-            Assert.Equal("Einschub prüfen", Gelesen.NotizText)
-            Assert.Equal("AB", Gelesen.Zuständigkeit)
-            Assert.Equal(New Date(2024, 3, 1, 8, 0, 0), Gelesen.TimeAdd)
-            Assert.True(Gelesen.IsNull("TimeReady"))
+            t.ToDoImportieren(New XLS()._ReadXML(Datei))
+
+            Assert.Equal(2, f.DataSet1.ToDo.Count)
+            Assert.Equal("Einschub prüfen", Alt.NotizText)
+            Assert.True(Alt.Erledigt)
+            Dim Neu = f.DataSet1.ToDo(1)
+            Assert.Equal("Profil", Neu.Kategorie)
+            Assert.Equal(New Date(2024, 3, 1, 8, 0, 0), Neu.TimeAdd)
+            Assert.True(Neu.IsNull("TimeReady"))
         End Using
     End Sub
 

@@ -55,6 +55,8 @@ Public Class Umgebung
 
     ''' <summary>The program's main window (its default instance), loaded and shown.</summary>
     Public Function Hauptfenster() As Form1
+        Global.Datensatzgenerator.My.MyProject.Forms.FormToDo = Nothing
+        Variablen.FormToDo_show = False
         Global.Datensatzgenerator.My.MyProject.Forms.Form1 = Nothing
         Dim f As Form1 = Global.Datensatzgenerator.My.MyProject.Forms.Form1
         f.Show()
@@ -82,6 +84,7 @@ Public Class Umgebung
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Zeitgeber.Stop()
+        Global.Datensatzgenerator.My.MyProject.Forms.FormToDo = Nothing
         Global.Datensatzgenerator.My.MyProject.Forms.Form1 = Nothing
         Try
             Directory.Delete(Ordner, True)

@@ -46,10 +46,13 @@ Public Class frmMasterBdaVisu
       cBase = New clsAppData
       initForm(cBase.appPath)
 
-      ' With Nothing, the control's show delegates stay unset.
+      ' With Nothing, the control's show and pause delegates stay unset.
       If cBda IsNot Nothing Then
          CtrlMasterBdaVisu1.showVisuBdaTable = AddressOf cBda.showBDA
          CtrlMasterBdaVisu1.showVisuWartung = AddressOf cBda.showWartung
+         CtrlMasterBdaVisu1.machineStartPause = AddressOf cBda.PauseStart
+         CtrlMasterBdaVisu1.machineStopPause = AddressOf cBda.PauseStop
+         CtrlMasterBdaVisu1.machineCallReason = AddressOf cBda.getUserReason
       End If
 
    End Sub
@@ -168,7 +171,7 @@ Public Class frmMasterBdaVisu
          Me.Visible = False
       Catch ex As Exception
          ' The tag after the message marks this place in the log entry.
-         cBase.msgBoxComm(ex.Message & " <MBDA:3>", clsConnBuilder.enumLogEntry.Entry_Alarm, EventLogEntryType.Error, True)
+         cBase.msgBoxComm(ex.Message & " <MBDA:3>", clsConnBuilder.enumLogEntry.ApplicationLog, EventLogEntryType.Error, True)
       End Try
    End Sub
    ''' <summary>

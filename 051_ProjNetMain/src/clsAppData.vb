@@ -51,8 +51,8 @@ Public Class clsAppData
     Public Function getFkt() As String
         Dim ret As String = ""
         Try
-            For Each str As String In res.colFktList
-                ret &= str & vbCrLf
+            For Each fkt As userFktData In res.colFktList
+                ret &= fkt.FuncName & "~" & fkt.SubFuncName & vbCrLf
             Next
         Catch ex As Exception
             'display error

@@ -546,7 +546,7 @@ NoPLCVars:
         Try
             findVals(0) = cConn.FileName
             findVals(1) = cConn.DBtable
-            If cConn.viewType <> clsConn.enumViewType.dom Then 'An exception beside the PLCVars: they have in DBtable name: xDB4003.DBX0.1
+            If cConn.viewType <> clsConn.enumViewType.MDB Then 'An exception beside the PLCVars: they have in DBtable name: xDB4003.DBX0.1
                 findVals(1) = ""
             End If
             cRow = connDataSet.Tables("ConnTable").Rows.Find(findVals)

@@ -302,9 +302,13 @@ Public Class clsResource
             connRes = New OleDb.OleDbConnection(getConnString(DBFilePath))
             adapRes = New OleDb.OleDbDataAdapter("Select * from Resources", connRes)
             Try
-                ' FillSchema before Fill takes the primary key from the table, which Rows.Find in
-                ' addResourceVal and the generated update and delete commands depend on.
+                ' FillSchema before Fill takes the keys from the table, which the generated update
+                ' and delete commands depend on. Rows.Find in addResourceVal searches ResourceKey,
+                ' the primary key Modmdb gives the table, also where the file keys the table by ID.
                 adapRes.FillSchema(resDataSet, SchemaType.Source, "Resources")
+                With resDataSet.Tables("Resources")
+                    .PrimaryKey = New DataColumn() {.Columns("ResourceKey")}
+                End With
             Catch exa As Exception
                 Call cLog.msgBoxComm(exa, "")
             End Try

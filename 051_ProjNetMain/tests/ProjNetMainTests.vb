@@ -8,15 +8,15 @@ Imports ProjNetMain.clsConnBuilder
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' A fresh machine folder (appPath with its System folder) and the log object, as clsConnBuilder sets
-''' them up before anything else.
+''' A fresh machine folder (appPath with its System folder), as clsConnBuilder sets it up first. The
+''' log (cLog) is left out: the test host has no application title, and the log's event source
+''' would then stop on its modal error box.
 ''' </summary>
 Friend Module TestEnv
     Friend Function newAppPath() As String
         Dim p As String = Path.Combine(Path.GetTempPath(), "ProjNetMainTests", Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(Path.Combine(p, "System"))
         modPublic.appPath = p
-        If modLogdatei.cLog Is Nothing Then modLogdatei.cLog = New clsLogdatei
         Return p
     End Function
 End Module
@@ -41,7 +41,11 @@ Public Class ResourceTests
 
         modLanguage.aktLanguageStr = "English"
         Assert.Equal("End", res.resStr("Ende"))
+        ' French has no text: the preferred language comes next, then German.
         modLanguage.aktLanguageStr = "French"
+        res.prefLanguageStr = "English"
+        Assert.Equal("End", res.resStr("Ende"))
+        res.prefLanguageStr = "German"
         Assert.Equal("Ende", res.resStr("Ende"))
 
         Dim rows As DataRow() = res.LangResDataSource.Tables("Resources").Select("ResourceKey = '" & key & "~'")
@@ -58,7 +62,7 @@ Public Class ResourceTests
         Dim p As String = TestEnv.newAppPath()
         Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(p, "System", "LanguageStrings.mdb"))
             conn.Open()
-            Using cmd As New Mono.Data.Sqlite.SqliteCommand("CREATE TABLE Resources (ID INTEGER PRIMARY KEY AUTOINCREMENT, ResourceKey TEXT NOT NULL UNIQUE, LastAccess DATETIME, Area TEXT, German TEXT, English TEXT); INSERT INTO Resources (ResourceKey, German, English) VALUES ('~msg.txt~Hallo~', 'Hallo', 'Hello');", conn)
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand("CREATE TABLE Resources (ID INTEGER PRIMARY KEY AUTOINCREMENT, ResourceKey TEXT(255) NOT NULL UNIQUE COLLATE NOCASE, LastAccess DATETIME, Area TEXT(50), German MEMO, English MEMO); INSERT INTO Resources (ResourceKey, German, English) VALUES ('~msg.txt~Hallo~', 'Hallo', 'Hello');", conn)
                 cmd.ExecuteNonQuery()
             End Using
         End Using
@@ -180,18 +184,27 @@ Public Class AdsTests
     ''' </summary>
     <Fact>
     Public Sub WriteAndReadPlcVariables()
-        TestEnv.newAppPath()
+        Dim p As String = TestEnv.newAppPath()
+        Dim tpy As String = Path.Combine(p, "Test.tpy")
+        File.WriteAllText(tpy, "<PlcProjectInfo><Symbols>" &
+            "<Symbol><Name>.Count</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>32</BitSize></Symbol>" &
+            "<Symbol><Name>.On</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>4</IOffset><BitSize>8</BitSize></Symbol>" &
+            "</Symbols></PlcProjectInfo>")
+        TwinCAT.Ads.PlcRuntime.LoadTpy(tpy, "", 851)
         Dim ads As New clsADS("", 851, "Test", False)
         Try
-            Assert.Equal(0L, ads.WriteToPLC(".Test.Count", CInt(42)))
+            Assert.Equal(0L, ads.WriteToPLC(".Count", CInt(42)))
             Dim i As Integer = 0
-            Assert.Equal(0L, ads.ReadFromPLC(".Test.Count", i))
+            Assert.Equal(0L, ads.ReadFromPLC(".Count", i))
             Assert.Equal(42, i)
 
-            Assert.Equal(0L, ads.WriteToPLC(".Test.On", True))
+            Assert.Equal(0L, ads.WriteToPLC(".On", True))
             Dim b As Boolean = False
-            Assert.Equal(0L, ads.ReadFromPLC(".Test.On", b))
+            Assert.Equal(0L, ads.ReadFromPLC(".On", b))
             Assert.True(b)
+
+            ' An unknown variable is refused.
+            Assert.NotEqual(0L, ads.WriteToPLC(".Missing", 1, True))
         Finally
             ads.close()
         End Try
@@ -226,5 +239,40 @@ Public Class StartupTests
             Threading.Thread.Sleep(100)
         Loop
         Assert.True(File.Exists(marker))
+    End Sub
+End Class
+
+Public Class UserFunctionTests
+
+    ''' <summary>
+    ''' Function buttons find their user function by "function~subfunction[~path~parameter]": the first
+    ''' registration of a pair stays, an unknown one gives no icon.
+    ''' </summary>
+    <Fact>
+    Public Sub UserFunctionsRegisterOnceAndAreFoundByTheirFunctionText()
+        TestEnv.newAppPath()
+        Dim res As New clsResource("")
+        res.addUserFkt("SPS-Hand", "setBit", projStyleIcons.StyleIcons.DefIconNames.File)
+        res.addUserFkt("SPS-Hand", "setBit", projStyleIcons.StyleIcons.DefIconNames.Save)
+        Assert.Equal(1, res.colFktList.Count)
+        Assert.Equal(projStyleIcons.StyleIcons.DefIconNames.File, res.getUserFkt("SPS-Hand~setBit~C:\x~1").DefIcon)
+        Dim none As userFktData = res.getUserFkt("Unknown~Show")
+        Assert.Null(none.FuncStr)
+        Assert.Equal(projStyleIcons.StyleIcons.DefIconNames.NULL, none.DefIcon)
+    End Sub
+End Class
+
+Public Class FormResourceTests
+
+    ''' <summary>
+    ''' The image lists of the function buttons come from the form's .resx with one image a key.
+    ''' </summary>
+    <Fact>
+    Public Sub RefreshFormLoadsItsImageLists()
+        TestEnv.newAppPath()
+        Using f As New frmRefresh(Nothing)
+            Assert.Equal(218, f.imgMnu3.Images.Count)
+            Assert.Equal(18, f.imgHand.Images.Count)
+        End Using
     End Sub
 End Class

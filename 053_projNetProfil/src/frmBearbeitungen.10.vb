@@ -515,4 +515,30 @@ Partial Friend Class frmBearbeitungen
     End Sub
 
 #End Region 'Export
+    ''' <summary>
+    ''' Recalculates header and operation formulas of all profiles, in the same passes as
+    ''' calcAll, as frmProfilListe does for its all-profiles calculation.
+    ''' </summary>
+    Private Sub mnuPopUpBearbFormelCalcAllProfile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPopUpBearbFormelCalcAllProfile.Click, mnuPopUpParaFormelCalcProfilKomplettAll.Click
+        Dim i As Integer = flagFormelRuns
+        If cFormel Is Nothing Then
+            Exit Sub
+        End If
+        Do
+            Try
+                cFormel.calcKopf("")
+            Catch exp As System.Exception
+            End Try
+            Try
+                cFormel.calcProfil("")
+            Catch exp As System.Exception
+            End Try
+            i = i - 1
+        Loop While i > 0
+        updateBearb(0, 0, False)
+        gridPara.Refresh()
+        grid.Refresh()
+        gridKopf.Refresh()
+    End Sub
+
 End Class

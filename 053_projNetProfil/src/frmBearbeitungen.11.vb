@@ -555,7 +555,7 @@ Partial Friend Class frmBearbeitungen
 
     End Sub
 
-    Private Sub mnuGridParaContext_Opened(sender As Object, e As EventArgs) Handles mnuGridParaContext.Opened
+    Private Sub mnuGridParaContext_Opened(sender As Object, e As EventArgs) Handles mnuGridParaContext.Opened, mnuGridParaContext.Opening
         Try
             ' Unlike the other two grids, this depends only on flagFormelEdit, not on the selected
             ' cell.

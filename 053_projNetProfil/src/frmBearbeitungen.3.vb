@@ -370,7 +370,7 @@ Partial Friend Class frmBearbeitungen
             Next
 
             resGPara = New clsGridRes(resF, Me, gridPara, "ProfilBearbPara", "Profildaten", True, True)
-            resGPara.calcValue = clsGridRes.calcValueType.defaultOrg
+            resGPara.calcValue = clsGridRes.calcValueType.None
 
             gridPara.DataView = C1.Win.C1TrueDBGrid.DataViewEnum.Normal
 
@@ -516,4 +516,26 @@ Partial Friend Class frmBearbeitungen
         Catch ex As Exception
         End Try
     End Sub
+    Private Sub mnuRefresh_Click(sender As Object, e As EventArgs) Handles mnuRefresh.Click
+        rebind()
+    End Sub
+
+    ''' <summary>
+    ''' A formula overrun while a cell was styled asks for the header or parameter grid to be
+    ''' rebuilt; this is done here, outside the grid's paint.
+    ''' </summary>
+    Private Sub tmrRefresh_Tick(sender As Object, e As EventArgs) Handles tmrRefresh.Tick
+        Try
+            If bRefreshGridKopf Then
+                bRefreshGridKopf = False
+                refreshGridKopf()
+            End If
+            If bRefreshGridPara Then
+                bRefreshGridPara = False
+                refreshGridPara()
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
 End Class

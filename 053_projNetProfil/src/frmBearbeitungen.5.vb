@@ -537,4 +537,30 @@ NCBezeichnung:
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A new parameter row is drawn into the profile picture: showDXF takes the parameter of the
+    ''' current gridPara row while that grid has focus.
+    ''' </summary>
+    Private Sub gridPara_RowColChange(sender As Object, e As C1.Win.C1TrueDBGrid.RowColChangeEventArgs) Handles gridPara.RowColChange
+        Try
+            If Not gridPara.Visible Then Exit Sub
+            showDXF()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Clears the filter text of every operation column and applies the remaining profile filter.
+    ''' </summary>
+    Private Sub mnuLoescheFilter_Click(sender As Object, e As EventArgs) Handles mnuLoescheFilter.Click, mnuPopUpBearbDelFilter.Click
+        Try
+            For Each col As C1DataColumn In grid.Columns
+                col.FilterText = ""
+            Next
+            getFilter()
+            grid.Refresh()
+        Catch ex As Exception
+        End Try
+    End Sub
+
 End Class

@@ -614,4 +614,100 @@ Partial Friend Class frmBearbeitungen
 
     End Sub
 
+    ''' <summary>
+    ''' Like mnuNeueBearb, but the catalogue opens in single-contour mode: one contour, taken
+    ''' without the tool-number check, is added to this profile.
+    ''' </summary>
+    Private Sub mnuNeueEinzelbearbeitung_Click(sender As System.Object, e As System.EventArgs) Handles mnuNeueEinzelbearbeitung.Click
+        Try
+            Dim prof As String = gridKopf(0, "Profilname").ToString
+            Dim firma As String = gridKopf(0, "ProfilHersteller").ToString
+            Dim work As String = grid(grid.Row, "Bezeichnung").ToString
+
+            Call fInsBearb.showInsBearb(Me, prof, work, False, False, True)
+
+            If fInsBearb.flagInsBearb Then
+                For Each newBearb As frmInsBearb.clsBearbeitung In fInsBearb.colInsBearb
+                    Call insProfBearb(firma, newBearb.profil, newBearb.Bezeichnung, 0, newBearb.idBearb, newBearb.Wkz, newBearb.BNr, Nothing, 0, True, Nothing)
+                Next
+            End If
+
+            Call updateBearb()
+        Catch ex As Exception
+            app.msgBoxComm("Wrong Selection !")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Copies the selected operation onto a new contour: a new Bezeichnung with the same Upr,
+    ''' attached to this profile with the same Wkz and BNr. With mitPara the parameter values of
+    ''' the operation are copied too.
+    ''' </summary>
+    Private Sub dupliziereKontur(ByVal mitPara As Boolean)
+        Try
+            Dim prof As String = gridKopf(0, "Profilname").ToString
+            Dim firma As String = gridKopf(0, "ProfilHersteller").ToString
+            Dim bez As String = grid(grid.Row, "Bezeichnung").ToString
+            Dim upr As String = grid(grid.Row, "Upr").ToString
+            Dim wkz As Long = CLng(grid(grid.Row, "Wkz"))
+            Dim bnr As Long = CLng(grid(grid.Row, "BNr"))
+            Dim colPara As Dictionary(Of String, String) = Nothing
+
+            Dim newBez As String = myInputBox(Me, app.resStr("Dupliziere Kontur") & " (" & bez & "):", bez)
+            If newBez = "" Or newBez = bez Then Exit Sub
+
+            If mitPara Then
+                colPara = New Dictionary(Of String, String)
+                For Each drv As DataRowView In gridViewPara
+                    colPara(drv("ParameterName").ToString) = drv("Wert").ToString
+                Next
+            End If
+
+            Dim idBearb As Long = 0
+            If Not insKontur(newBez, idBearb) = 0 Then Exit Sub
+            updateAccess(connProf, "[NC-ProgrammeListe]", "(IDBearbeitung=" & idBearb & ")", "Upr", upr)
+            Call insProfBearb(firma, prof, newBez, 0, idBearb, wkz, bnr, colPara, 0, True, Nothing)
+
+            Call updateBearb()
+        Catch ex As Exception
+            app.msgBoxComm("Wrong Selection !")
+        End Try
+    End Sub
+
+    Private Sub mnuDupliziereEinzelbearbeitung_Click(sender As System.Object, e As System.EventArgs) Handles mnuDupliziereEinzelbearbeitung.Click
+        dupliziereKontur(False)
+    End Sub
+
+    Private Sub mnuDupliziereEinzelbearbeitungMitPara_Click(sender As System.Object, e As System.EventArgs) Handles mnuDupliziereEinzelbearbeitungMitPara.Click
+        dupliziereKontur(True)
+    End Sub
+
+    ''' <summary>
+    ''' Renames the contour of the selected operation in the catalogue (renKontur asks for the new
+    ''' name and renames its formulas), then reloads the operations.
+    ''' </summary>
+    Private Sub mnuAendereKontur_Click(sender As System.Object, e As System.EventArgs) Handles mnuAendereKontur.Click
+        Try
+            Dim bez As String = grid(grid.Row, "Bezeichnung").ToString
+            If bez = "" Then Exit Sub
+            If renKontur(Me, bez, enumDeleteUpdateKonturTyp.bez) = 0 Then
+                Call updateBearb()
+            End If
+        Catch ex As Exception
+            app.msgBoxComm("Wrong Selection !")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Copies the default remarks into every parameter row and shows the result.
+    ''' </summary>
+    Private Sub mnuUpdateAllZusatzbemerkung_Click(sender As System.Object, e As System.EventArgs) Handles mnuUpdateAllZusatzbemerkung.Click
+        Try
+            updateAllZusatzbemerkung()
+            Call updateBearb()
+            refreshPara(grid.Row)
+        Catch ex As Exception
+        End Try
+    End Sub
+
 End Class

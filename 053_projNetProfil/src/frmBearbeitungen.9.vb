@@ -647,4 +647,95 @@ Partial Friend Class frmBearbeitungen
     End Sub
 
 
+    Private Sub mnuPopUpBearbFormelEditSelect_Click(sender As Object, e As System.EventArgs) Handles mnuPopUpBearbFormelEditSelect.Click
+        Try
+            editFormelBearb(True)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+#Region "Formel kopieren/einfügen"
+    ''' <summary>
+    ''' Stores the source cell key and its formula status in the shared fCopy fields, as
+    ''' frmKopfdaten does for its header grid. The paste handlers choose from that status.
+    ''' </summary>
+    Private Sub formelKopieren(bez As String, wkz As Integer, bnr As Integer, spalte As String, wert As String)
+        fCopyBez = bez
+        fCopyWkz = wkz
+        fCopyBnr = bnr
+        fCopySpalte = spalte
+        fCopyProfil = aktprofil
+        fCopyFStat = cFormel.getFormelStatus(fCopyBez, fCopyWkz, fCopyBnr, fCopySpalte, fCopyProfil, wert)
+    End Sub
+
+    ''' <summary>
+    ''' For the "All" statuses the formula is copied to "all" instead of to this profile, and in
+    ''' every case it is then calculated for this profile. Any other status copies nothing.
+    ''' </summary>
+    Private Sub formelEinfuegen(bez As String, wkz As Integer, bnr As Integer, feld As String)
+        Select Case fCopyFStat
+            Case clsProfilFormeln.enumFormelStatus.formelDefindedValueEquel, clsProfilFormeln.enumFormelStatus.formelDefindedValueNotEquel
+                cFormel.copyFormel(fCopyBez, fCopyWkz, fCopyBnr, fCopySpalte, fCopyProfil, bez, wkz, bnr, feld, aktprofil)
+                cFormel.calcFormel(bez, wkz, bnr, feld, aktprofil, "", "", False)
+            Case clsProfilFormeln.enumFormelStatus.formelDefindedValueEquelAll, clsProfilFormeln.enumFormelStatus.formelDefindedValueNotEquelAll
+                cFormel.copyFormel(fCopyBez, fCopyWkz, fCopyBnr, fCopySpalte, fCopyProfil, bez, wkz, bnr, feld, "all")
+                cFormel.calcFormel(bez, wkz, bnr, feld, aktprofil, "", "", False)
+        End Select
+        updateBearb(0, 0, False)
+    End Sub
+
+    Private Sub mnuPopUpFormelKopieren_Click(sender As Object, e As System.EventArgs) Handles mnuPopUpFormelKopieren.Click
+        Try
+            Dim row As Integer = grid.Row
+            formelKopieren(grid.Columns("Bezeichnung").CellText(row), CInt(grid.Columns("Wkz").CellText(row)), CInt(grid.Columns("BNr").CellText(row)),
+                           grid.Columns(grid.Col).DataField, grid.Columns(grid.Col).CellText(row))
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub mnuPopUpFormelEinfuegen_Click(sender As Object, e As System.EventArgs) Handles mnuPopUpFormelEinfuegen.Click
+        Try
+            Dim row As Integer = grid.Row
+            formelEinfuegen(grid.Columns("Bezeichnung").CellText(row), CInt(grid.Columns("Wkz").CellText(row)), CInt(grid.Columns("BNr").CellText(row)),
+                            grid.Columns(grid.Col).DataField)
+            grid.Refresh()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub mnuPopUpKopfFormelKopieren_Click(sender As Object, e As System.EventArgs) Handles mnuPopUpKopfFormelKopieren.Click
+        Try
+            formelKopieren("Kopfdatum", 0, 0, gridKopf.Columns(gridKopf.Col).DataField, gridKopf.Columns(gridKopf.Col).CellText(gridKopf.Row))
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub mnuPopUpKopfFormelEinfuegen_Click(sender As Object, e As System.EventArgs) Handles mnuPopUpKopfFormelEinfuegen.Click
+        Try
+            formelEinfuegen("Kopfdatum", 0, 0, gridKopf.Columns(gridKopf.Col).DataField)
+            gridKopf.Refresh()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub mnuPopUpParaFormelKopieren_Click(sender As Object, e As System.EventArgs) Handles mnuPopUpParaFormelKopieren.Click
+        Try
+            Dim row As Integer = grid.Row
+            formelKopieren(grid.Columns("Bezeichnung").CellText(row), CInt(grid.Columns("Wkz").CellText(row)), CInt(grid.Columns("BNr").CellText(row)),
+                           "@" & gridPara.Columns("ParameterName").CellText(gridPara.Row), gridPara.Columns("Wert").CellText(gridPara.Row))
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub mnuPopUpParaFormelEinfuegen_Click(sender As Object, e As System.EventArgs) Handles mnuPopUpParaFormelEinfuegen.Click
+        Try
+            Dim row As Integer = grid.Row
+            formelEinfuegen(grid.Columns("Bezeichnung").CellText(row), CInt(grid.Columns("Wkz").CellText(row)), CInt(grid.Columns("BNr").CellText(row)),
+                            "@" & gridPara.Columns("ParameterName").CellText(gridPara.Row))
+            gridPara.Refresh()
+        Catch ex As Exception
+        End Try
+    End Sub
+#End Region
+
 End Class

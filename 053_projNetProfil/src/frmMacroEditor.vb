@@ -11,6 +11,14 @@ Friend Class frmMacroEditor
     Private dsMacro As DataSet
 
     Public Sub showMacroEditor(ByVal owner As Form)
+        loadMacros()
+        Try
+            Me.ShowDialog(owner)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub loadMacros()
         Try
             Dim conn As New OleDbConnection(getConnString(profDBConnString))
             adap = New OleDbDataAdapter("SELECT * FROM [NC-ProgrammeListe]", conn)
@@ -25,12 +33,34 @@ Friend Class frmMacroEditor
             grid.AllowAddNew = flagEditOnOff
             grid.AllowDelete = flagEditOnOff
             mnuSave.Enabled = flagEditOnOff
+            mnuNew.Enabled = flagEditOnOff
         Catch ex As Exception
             app.msgBoxComm(ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A new macro: frmNewBearb asks for its ID (next free one proposed), Bezeichnung and Upr
+    ''' (chosen from the Uprs in use or typed), and insKontur creates it under that ID.
+    ''' </summary>
+    Private Sub mnuNew_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuNew.Click
         Try
-            Me.ShowDialog(owner)
+            saveMacros()
+            Dim colUpr As New Collection
+            Dim nextId As Integer = 1
+            For Each r As DataRow In dsMacro.Tables("Macro").Rows
+                If Not IsDBNull(r("Upr")) Then colUpr.Add(r("Upr").ToString)
+                If Not IsDBNull(r("IDBearbeitung")) Then nextId = Math.Max(nextId, CInt(r("IDBearbeitung")) + 1)
+            Next
+            If fNewBearb Is Nothing Then fNewBearb = New frmNewBearb
+            fNewBearb.ok = False
+            fNewBearb.showNewBearb(Me, colUpr, CStr(nextId), "", "")
+            If fNewBearb.ok AndAlso fNewBearb.bez <> "" Then
+                Dim id As Integer = CInt(fNewBearb.id)
+                If insKontur(fNewBearb.bez, fNewBearb.upr, id) = 0 Then loadMacros()
+            End If
         Catch ex As Exception
+            app.msgBoxComm(ex)
         End Try
     End Sub
 

@@ -146,6 +146,9 @@ Friend Class frmProfilListe
                 Call resF.setFktButtonText(Keys.F3, 0, "Editiere Farben", StyleIcons.DefIconNames.Prf_Farben, "Profilliste", "EditFarben", False)
                 Call resF.setFktButtonText(Keys.F11, 0, "Save", StyleIcons.DefIconNames.Save, "Profilliste", "Save", False)
                 Call resF.setFktButtonText(Keys.F12, 0, "Exit", StyleIcons.DefIconNames.Exit, "Profilliste", "Exit", False)
+                ' The saw corrections are offered only where their tables exist.
+                If hasSaegeKorr Then Call resF.addUserFkt("Profilliste", "EditSaegeKorrektur")
+                If hasSaegeAnKorr Then Call resF.addUserFkt("Profilliste", "EditSaegeAnKorrektur")
             Catch ex As Exception
                 Call app.msgBoxComm(ex)
             End Try
@@ -1206,6 +1209,12 @@ Friend Class frmProfilListe
                         Call showStahl()
                     Case "EditKopfdaten"
                         Call showKopf()
+                    Case "EditSaegeKorrektur"
+                        If fSaegeKorr Is Nothing Then fSaegeKorr = New frmSaegeKorr
+                        Call fSaegeKorr.showSaegeKorr()
+                    Case "EditSaegeAnKorrektur"
+                        If fSaegeAnKorr Is Nothing Then fSaegeAnKorr = New frmSaegeAnKorr
+                        Call fSaegeAnKorr.showKonvertData()
                     Case "Exit"
                         Call ende()
                     Case "Save"

@@ -34,6 +34,8 @@ Module modNetProfil
 	Friend fEditUpr As frmEditUpr
 	Friend fEditFormel As frmEditFormel
 	Friend fNewBearb As frmNewBearb
+	Friend fSaegeKorr As frmSaegeKorr
+	Friend fSaegeAnKorr As frmSaegeAnKorr
 	Friend fOrgFormel As frmOrgFormel
 	Friend fNewColor As frmNewColor
 	Friend fNewStdPara As frmNewStdPara

@@ -123,6 +123,8 @@ namespace C1.C1Excel
                         {
                             using (var bmp = new Bitmap(img))
                             {
+                                // a picture without a resolution (0 dpi on Mono) would size to no end
+                                if (bmp.HorizontalResolution <= 0 || bmp.VerticalResolution <= 0) bmp.SetResolution(96, 96);
                                 var pic = ws.Drawings.AddPicture("Picture" + (++pictures), bmp);
                                 pic.SetPosition(kv.Key.row, 0, kv.Key.col, 0);
                             }

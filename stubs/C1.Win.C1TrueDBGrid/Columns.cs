@@ -98,7 +98,13 @@ namespace C1.Win.C1TrueDBGrid
         public string FilterText
         {
             get { return filterText; }
-            set { filterText = value ?? ""; if (Grid != null) Grid.RaiseFilterChange(); }
+            set
+            {
+                filterText = value ?? "";
+                if (Grid == null) return;
+                Grid.SyncFilterBox(this);
+                Grid.RaiseFilterChange();
+            }
         }
 
         internal int Index => Col?.Index ?? -1;
@@ -172,7 +178,21 @@ namespace C1.Win.C1TrueDBGrid
     public class C1DisplayColumn
     {
         internal readonly C1TrueDBGrid Grid;
-        internal readonly DataGridViewColumn Col;
+        internal DataGridViewColumn Col;
+        // settings made through this column, given again to the grid's column when binding makes it anew
+        private bool? visible, locked, frozen, sizing;
+        private int? width, minWidth;
+
+        internal void Rebind(DataGridViewColumn col)
+        {
+            Col = col;
+            if (minWidth.HasValue) col.MinimumWidth = minWidth.Value;
+            if (visible.HasValue) col.Visible = visible.Value;
+            if (width.HasValue) col.Width = Math.Max(width.Value, col.MinimumWidth);
+            if (locked.HasValue) col.ReadOnly = locked.Value;
+            if (frozen.HasValue) col.Frozen = frozen.Value;
+            if (sizing.HasValue) col.Resizable = sizing.Value ? DataGridViewTriState.True : DataGridViewTriState.False;
+        }
 
         internal C1DisplayColumn(C1TrueDBGrid grid, DataGridViewColumn col)
         {
@@ -189,13 +209,13 @@ namespace C1.Win.C1TrueDBGrid
         public Style HeadingStyle { get; set; }
         public Style FooterStyle { get; set; }
         public Style EditorStyle { get; set; }
-        public bool Visible { get { return Col.Visible; } set { Col.Visible = value; } }
-        public int Width { get { return Col.Width; } set { Col.Width = Math.Max(value, Col.MinimumWidth); } }
-        public int MinWidth { get { return Col.MinimumWidth; } set { Col.MinimumWidth = Math.Max(2, value); } }
-        public bool Locked { get { return Col.ReadOnly; } set { Col.ReadOnly = value; } }
-        public bool Frozen { get { return Col.Frozen; } set { Col.Frozen = value; } }
+        public bool Visible { get { return Col.Visible; } set { visible = value; Col.Visible = value; } }
+        public int Width { get { return Col.Width; } set { width = value; Col.Width = Math.Max(value, Col.MinimumWidth); } }
+        public int MinWidth { get { return Col.MinimumWidth; } set { minWidth = Math.Max(2, value); Col.MinimumWidth = minWidth.Value; } }
+        public bool Locked { get { return Col.ReadOnly; } set { locked = value; Col.ReadOnly = value; } }
+        public bool Frozen { get { return Col.Frozen; } set { frozen = value; Col.Frozen = value; } }
         public bool AllowFocus { get; set; } = true;
-        public bool AllowSizing { get { return Col.Resizable != DataGridViewTriState.False; } set { Col.Resizable = value ? DataGridViewTriState.True : DataGridViewTriState.False; } }
+        public bool AllowSizing { get { return Col.Resizable != DataGridViewTriState.False; } set { sizing = value; Col.Resizable = value ? DataGridViewTriState.True : DataGridViewTriState.False; } }
         public bool Button { get; set; }
         public bool ButtonAlways { get; set; }
         public bool DropDownList { get; set; }

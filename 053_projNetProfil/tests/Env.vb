@@ -1,0 +1,90 @@
+Imports System.Data
+Imports Mono.Data.Sqlite
+
+' The part keeps its state in modules (appPath, the forms, the formulas), so the tests run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The profile editor as 019 starts it: a copy of the sample machine folder, the connection builder
+''' over it and clsNetProfil, whose forms the tests drive. Message boxes are answered (and kept) by a
+''' timer, the text of the next input box is given in Eingabe.
+''' </summary>
+Friend Module Env
+    Friend cBuild As ProjNetMain.clsConnBuilder
+    Friend cProf As projNetProfil.clsNetProfil
+    Friend appPath As String
+    Friend ReadOnly Meldungen As New List(Of String)
+    Friend Eingabe As String = Nothing
+    Private WithEvents Zeitgeber As Timer
+
+    Friend Function Start() As projNetProfil.clsNetProfil
+        If cProf Is Nothing Then
+            appPath = Path.Combine(Path.GetTempPath(), "projNetProfilTests", Guid.NewGuid.ToString("N"))
+            copyDir(machineDir(), appPath)
+            Directory.SetCurrentDirectory(appPath)
+            Zeitgeber = New Timer With {.Interval = 50}
+            Zeitgeber.Start()
+            cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
+            cProf = New projNetProfil.clsNetProfil
+        End If
+        Return cProf
+    End Function
+
+    ''' <summary>Runs a query on the profile database of the test folder.</summary>
+    Friend Function Abfrage(sql As String) As DataTable
+        Dim t As New DataTable
+        Using c As New SqliteConnection("Data Source=" & Path.Combine(appPath, "Profil", "Profildatenbank.mdb"))
+            c.Open()
+            Using a As New SqliteDataAdapter(sql, c)
+                a.Fill(t)
+            End Using
+        End Using
+        Return t
+    End Function
+
+    Friend Sub Warte(Optional ms As Integer = 300)
+        Dim ende As Date = Now.AddMilliseconds(ms)
+        While Now < ende
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    Friend Function machineDir() As String
+        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While d IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(d.FullName, "machine"))
+            d = d.Parent
+        End While
+        Return Path.Combine(d.FullName, "machine")
+    End Function
+
+    Private Sub copyDir(src As String, trg As String)
+        Directory.CreateDirectory(trg)
+        For Each f As String In Directory.GetFiles(src)
+            File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
+        Next
+        For Each d As String In Directory.GetDirectories(src)
+            If Path.GetFileName(d) <> "schema" Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+        Next
+    End Sub
+
+    ''' <summary>Answers open message boxes with OK and fills the program's input boxes with Eingabe.</summary>
+    Private Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name.Contains("MessageBox") Then
+                Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Meldungen.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
+                f.DialogResult = DialogResult.OK
+            ElseIf TypeOf f Is projNetProfil.frmInputBox Then
+                Dim box = DirectCast(f, projNetProfil.frmInputBox)
+                If Eingabe Is Nothing Then
+                    box.btnCancel.PerformClick()
+                Else
+                    box.txtInput.Text = Eingabe
+                    Eingabe = Nothing
+                    box.btnOK.PerformClick()
+                End If
+            End If
+        Next
+    End Sub
+End Module
