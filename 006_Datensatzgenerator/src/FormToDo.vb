@@ -49,7 +49,7 @@ Public Class FormToDo
 
     ''' <summary>
     ''' Takes the rows of an exported list (columns NotizID, Kategorie, NotizText, Zuständigkeit,
-    ''' TimeAdd, TimeReady, Erledigt; the first row is the header). A row whose NotizID is already in
+    ''' TimeAdd, TimeReady, Erledigt as True or 1; the first row is the header). A row whose NotizID is already in
     ''' the list updates that entry; any other row becomes a new entry.
     ''' </summary>
     Public Sub ToDoImportieren(ByVal Tabelle As DataTable)
@@ -66,7 +66,7 @@ Public Class FormToDo
             Eintrag("TimeAdd") = _Zeitpunkt(Zeile(4).ToString())
             Eintrag("TimeReady") = _Zeitpunkt(Zeile(5).ToString())
             Dim Erledigt As Boolean
-            Eintrag.Erledigt = Boolean.TryParse(Zeile(6).ToString(), Erledigt) AndAlso Erledigt
+            Eintrag.Erledigt = (Boolean.TryParse(Zeile(6).ToString(), Erledigt) AndAlso Erledigt) OrElse Zeile(6).ToString() = "1"
             If Neu Then DataSet1.ToDo.AddToDoRow(Eintrag)
         Next
     End Sub

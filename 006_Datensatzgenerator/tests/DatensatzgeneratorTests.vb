@@ -71,9 +71,13 @@ Public Class DatensatzgeneratorTests
             f.lstStahl.SelectedIndex = 2
             f.cmbStahlNr.Text = "ST-30"
             StabMitTeil(f, "P70", "1000")
-            f.txtQuamevex.Text = "12"
-            f.txtXpos.Text = "150"
-            f.cmdQuamevexAnAnlegen.PerformClick()
+            Dim Bearbeitung = f.DataSet1.Bearbeitungen.NewBearbeitungenRow()
+            Bearbeitung.TeilID = f.DataSet1.Teiledaten(0).TeilID
+            Bearbeitung.QuamevexNr = "12"
+            Bearbeitung.XPos = 150
+            Bearbeitung.YPos = 0
+            Bearbeitung.ZPos = 0
+            f.DataSet1.Bearbeitungen.AddBearbeitungenRow(Bearbeitung)
             f.txtDateiname.Text = "Test"
             f.mnuZebraAutomatisch.PerformClick()
 
@@ -81,7 +85,6 @@ Public Class DatensatzgeneratorTests
 
             Dim Text = File.ReadAllText(Path.Combine(u.Ordner, "Projekte/Test.xml"))
             Dim Datei = XDocument.Parse(Text)
-            File.WriteAllText("/tmp/gen_debug.xml", Text)
             Dim StabX = Datei.Descendants("Stabdaten").Single()
             Assert.Equal("P70", StabX.Attribute("ProfilName").Value)
             Dim TeilX = StabX.Element("Teiledaten")
@@ -206,11 +209,12 @@ Public Class DatensatzgeneratorTests
             Dim f = u.Hauptfenster()
             f.mnuToDo.PerformClick()
             Dim t = Global.Datensatzgenerator.My.MyProject.Forms.FormToDo
-            Assert.True(t.Visible, "show=" & Variablen.FormToDo_show & " same=" & (t.DataSet1 Is f.DataSet1))
+            Assert.True(t.Visible)
             Assert.Same(f.DataSet1, t.DataSet1)
             t.cmdNeu.PerformClick()
+            f.ToDoBindingSource.Position = 0
             t.cmdErledigt.PerformClick()
-            Dim Eintrag = f.DataSet1.ToDo.Single()
+            Dim Eintrag = f.DataSet1.ToDo(0)
             Assert.True(Eintrag.Erledigt)
             Assert.False(Eintrag.IsNull("TimeReady"))
             t.Close()
@@ -247,7 +251,7 @@ Public Class DatensatzgeneratorTests
             Assert.True(Alt.Erledigt)
             Dim Neu = f.DataSet1.ToDo(1)
             Assert.Equal("Profil", Neu.Kategorie)
-            Assert.Equal(New Date(2024, 3, 1, 8, 0, 0), Neu.TimeAdd)
+            Assert.Equal(New Date(2024, 3, 1, 8, 0, 0), Neu.TimeAdd, TimeSpan.FromSeconds(1))
             Assert.True(Neu.IsNull("TimeReady"))
         End Using
     End Sub

@@ -25,6 +25,9 @@ Public Class ListJobsTests
     End Sub
 
     Private Function Open() As frmListDir
+        ' The program's start (doCommand) sets the folders before the form loads.
+        modListDir.sDir = src
+        modListDir.dDir = dst
         Dim f As New frmListDir
         f.Show()
         Application.DoEvents()

@@ -4,6 +4,12 @@ Friend Class frmInstall
     Private Sub frmInstall_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Try
+            ' restartAdmin starts the elevated copy with /Admin.
+            If Command().ToUpper.Contains("/ADMIN") Then startAdmin = True
+        Catch ex As Exception
+
+        End Try
+        Try
             ' When startAdmin is set, a missing admin right only shows a warning. Otherwise the
             ' tool restarts elevated and this process ends at once.
             If startAdmin Then

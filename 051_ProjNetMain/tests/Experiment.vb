@@ -6,6 +6,7 @@ Public Class ExperimentTests
     Public Sub Forms()
         TestEnv.newAppPath()
         Dim msgs As New List(Of String)
+        modLogdatei.cLog = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(clsLogdatei)), clsLogdatei)
         Dim makers As New Dictionary(Of String, Func(Of Form)) From {
             {"frmRefresh", Function() New frmRefresh(Nothing)},
             {"frmMain", Function() New frmMain(New frmRefresh(Nothing))},

@@ -171,7 +171,7 @@ namespace C1.Win.TouchToolKit
         private void OnDoubleClick(object sender, EventArgs e) => DoubleTapped?.Invoke(this, Args<DoubleTappedEventArgs>(sender, ((Control)sender).PointToClient(Cursor.Position)));
         private void OnEnter(object sender, EventArgs e) => PointerEntered?.Invoke(this, Args<PointerEventArgs>(sender, ((Control)sender).PointToClient(Cursor.Position)));
         private void OnLeave(object sender, EventArgs e) => PointerExited?.Invoke(this, Args<PointerEventArgs>(sender, ((Control)sender).PointToClient(Cursor.Position)));
-        private void OnCaptureLost(object sender, EventArgs e) { if (down) { down = false; PointerCaptureLost?.Invoke(this, Args<PointerEventArgs>(sender, downPos)); } }
+        private void OnCaptureLost(object sender, EventArgs e) { if (down && !((Control)sender).Capture && Control.MouseButtons == MouseButtons.None) { down = false; PointerCaptureLost?.Invoke(this, Args<PointerEventArgs>(sender, downPos)); } }
 
         protected override void Dispose(bool disposing)
         {

@@ -1,0 +1,2 @@
+' The test project reaches the Friend forms and modules of this part.
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("projNetBDA.Tests")>
