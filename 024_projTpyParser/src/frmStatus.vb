@@ -17,6 +17,22 @@ Public Class frmStatus
     End Sub
 
     ''' <summary>
+    ''' With refresh False only the text is set and the label repaints with the next message loop, so
+    ''' fast callers are not slowed by a repaint for every message.
+    ''' </summary>
+    Public Sub showStatus(ByVal Status As String, ByVal refresh As Boolean)
+        Try
+            If refresh Then
+                showStatus(Status)
+            Else
+                lblStatus.Text = Status
+            End If
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Only raises the stop flag, and closing the window raises it too.
     ''' </summary>
     Private Sub btnStop_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnStop.Click

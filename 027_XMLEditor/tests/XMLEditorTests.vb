@@ -168,6 +168,23 @@ Public Class XMLEditorTests
         Assert.Equal("100", Grid(0, 1).ToString())
     End Sub
 
+    <Fact>
+    Public Sub SaveWritesTheEditedTableBackToTheFile()
+        System.IO.File.WriteAllText(file,
+            "<?xml version=""1.0""?><dataentry><Achse><index>0</index><Speed>100</Speed></Achse></dataentry>")
+        Open()
+        Grid.Focus()
+        Grid.CurrentCell = Grid.Rows(0).Cells(1)
+        Assert.True(Grid.BeginEdit(True))
+        Grid.EditingControl.Text = "300"
+        Grid.NotifyCurrentCellDirty(True)
+        Assert.True(Grid.EndEdit())
+        Click("SaveToolStripMenuItem")
+        Dim doc As New XmlDocument()
+        doc.Load(file)
+        Assert.Equal("300", doc.SelectSingleNode("/dataentry/Achse/Speed").InnerText)
+    End Sub
+
     ' After the tree view is built the DataSet also holds the tree's tables, whose Node column
     ' cannot be written as XML: the write reports the error instead of sending anything.
     <Fact>

@@ -1,4 +1,7 @@
-Module modListErrors
+''' <summary>
+''' Built once, in projAutostart beside frmListErrors that calls it; ListErrors starts that form.
+''' </summary>
+Public Module modListErrors
 
 
     Friend Enum enumLogEntry
@@ -12,11 +15,11 @@ Module modListErrors
         ResourceLog = 7
         ExternLog = 8
     End Enum
-    Friend fListErrors As frmListErrors
+    Public fListErrors As frmListErrors
     Public Declare Auto Function GetAsyncKeyState Lib "user32.dll" _
 (ByVal nVirtKey As System.Windows.Forms.Keys) As Short
-    Friend sDir As String = ""
-    Friend dDir As String = ""
+    Public sDir As String = ""
+    Public dDir As String = ""
 
 
     ''' <summary>
@@ -206,9 +209,10 @@ Module modListErrors
 
     ''' <summary>
     ''' Gathers every log, numbers the rows newest first and writes the DataSet as XML named by the
-    ''' current time.
+    ''' current time. Given a day (exportDailyEvents), only that day's entries are written, to a file
+    ''' named by the day, yyyyMMdd.ev.
     ''' </summary>
-    Friend Sub exportEvents()
+    Public Sub exportEvents(Optional ByVal day As String = "")
         Dim eventsSources As New Collection
         Dim i As Integer
         Dim regValue As String = ""
@@ -292,6 +296,16 @@ Module modListErrors
             Catch ex As Exception
             End Try
 
+            If day <> "" Then
+                Dim d As Date = CDate(day).Date
+                For Each r As DataRow In dt.Select()
+                    If CDate(r("Time")).Date <> d Then r.Delete()
+                Next
+                dt.AcceptChanges()
+                ds.WriteXml(dirToExport + "\" + Format(d, "yyyyMMdd") + ".ev")
+                Exit Try
+            End If
+
             ' Copy all protocolls
             ds.WriteXml(dirToExport + "\" + Format(Now, "yyyyMMdd-HHmmss") + ".ev")
 
@@ -357,7 +371,7 @@ Module modListErrors
     ''' <summary>
     ''' Returns False when the identity or role check throws.
     ''' </summary>
-    Friend Function isAdmin() As Boolean
+    Private Function isAdmin() As Boolean
         Dim retVal As Boolean = False
         Try
             Dim identity As System.Security.Principal.WindowsIdentity = System.Security.Principal.WindowsIdentity.GetCurrent()
@@ -371,5 +385,77 @@ Module modListErrors
 
     End Function
 
+
+    ''' <summary>
+    ''' Exports the entries of one day (a date string, e.g. yesterday's short date) to yyyyMMdd.ev.
+    ''' </summary>
+    Public Sub exportDailyEvents(ByVal day As String)
+        Try
+            exportEvents(day)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Opens the event list, or brings the open one to the front. A file (.ev or a Windows XML
+    ''' export) is imported in place of reading the local logs.
+    ''' </summary>
+    Public Sub showErrors(ByVal owner As Form, ByVal file As String)
+        Try
+            sDir = file
+            If fListErrors Is Nothing Then
+                ' Load reads sDir: empty reads the logs, else the file is imported.
+                fListErrors = New frmListErrors
+                fListErrors.Show(owner)
+            Else
+                fListErrors.WindowState = FormWindowState.Normal
+                fListErrors.BringToFront()
+                If file <> "" Then fListErrors.importEV(file)
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Clears every event log of this computer; a log that cannot be cleared is left as it is.
+    ''' </summary>
+    Public Sub deleteAllEvents()
+        For Each l As EventLog In EventLog.GetEventLogs()
+            Try
+                l.Clear()
+            Catch ex As Exception
+            End Try
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Fills User, Message and Detail of r from the tags of an imported event text, as addRow does
+    ''' for a local entry; a text without tags leaves r as it is. A provider named proj* or prog*
+    ''' becomes the entry type.
+    ''' </summary>
+    Friend Sub addRowText(ByVal text As String, ByVal r As DataRow)
+        Try
+            Dim tagText = Function(tag As String) As String
+                              Dim a As Integer = text.IndexOf("<" & tag & ">")
+                              If a < 0 Then Return Nothing
+                              a += tag.Length + 2
+                              Dim b As Integer = text.IndexOf("</" & tag & ">")
+                              If b > a Then Return text.Substring(a, b - a)
+                              Return ""
+                          End Function
+            Dim v As String
+            v = tagText("User")
+            If v IsNot Nothing Then r("User") = v
+            v = tagText("Msg")
+            If v IsNot Nothing Then r("Message") = IIf(v = "", "See Detail!", v.Trim)
+            v = tagText("Detail")
+            If v IsNot Nothing Then r("Detail") = v.Trim
+            Dim src As String = r("Protocol").ToString
+            If src.ToUpper.StartsWith("PROJ") Or src.ToUpper.StartsWith("PROG") Then
+                r("EntryType") = src
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
 
 End Module

@@ -1,6 +1,6 @@
 Imports System.IO
 Imports System.Security.Principal
-Module modInstall
+Public Module modInstall
     Friend simulation As Boolean = False
     Friend startAdmin As Boolean
     Friend winpath As String = "C:\WINDOWS"
@@ -552,7 +552,7 @@ Module modInstall
         End Try
 
     End Sub
-    Friend Sub ExtractCABFile(ByVal cabFile As String, ByVal targetDirectory As String)
+    Public Sub ExtractCABFile(ByVal cabFile As String, ByVal targetDirectory As String)
         Try
             Dim wrkstr As String = ""
             wrkstr = "extract.exe " & Chr(34) & cabFile & Chr(34) & " *.*  /y" & " /l " & Chr(34) & targetDirectory & Chr(34)

@@ -1276,4 +1276,14 @@ nextProcess:
     End Sub
 
 
+    ''' <summary>
+    ''' Writes a trace line of the start-up list editing to the console, with the time of day.
+    ''' </summary>
+    Friend Sub debugToConsole(ByVal text As String)
+        Try
+            Console.WriteLine(Format(Now, "HH:mm:ss.fff") & " " & text)
+        Catch ex As Exception
+        End Try
+    End Sub
+
 End Class

@@ -3,7 +3,7 @@
 ''' of each filter menu item is kept in its Tag as "1" or "0" and read back by converting the Tag to
 ''' Boolean, so "1" is on and "0" or an empty Tag is off; the OK image only mirrors that state.
 ''' </summary>
-Friend Class frmListErrors
+Public Class frmListErrors
     Private ds As New DataSet
     Private WithEvents dsv As DataView
     Private t As DataTable = Nothing
@@ -1139,7 +1139,7 @@ Friend Class frmListErrors
     ''' is rebuilt with addConnTable(ds, True) and the read is repeated. If the table is still
     ''' empty, the file is read as a Windows XML event export.
     ''' </summary>
-    Private Sub importEV(ByVal FileName As String)
+    Public Sub importEV(ByVal FileName As String)
         Dim importedXml As Boolean = False
         Dim i As Integer = 1
 

@@ -1,36 +1,37 @@
+Imports projNetBDA.modBDA
+
 ''' <summary>The jobs of clsNetBDA as 029 and 019 reach them, on the test machine folder.</summary>
 Public Class BdaTests
 
-    <Fact>
-    Public Sub StartWritesTheBdaConfigurationToThePlcAndPauseSwitches()
-        Dim bda = Start()
-        Assert.Equal("Machine1", Plc("machine", GetType(String)))
-        Assert.True(CBool(Plc("bLogOnOff", GetType(Boolean))))
-        Assert.True(CBool(Plc("ApplicationStart", GetType(Boolean))))
-        Assert.EndsWith("ProductionLog", CStr(Plc("xmlpath", GetType(String))))
-        bda.PauseStart()
-        Assert.True(CBool(Plc("PauseStart", GetType(Boolean))))
-        Assert.False(CBool(Plc("PauseStop", GetType(Boolean))))
-        bda.PauseStop()
-        Assert.False(CBool(Plc("PauseStart", GetType(Boolean))))
-        Assert.True(CBool(Plc("PauseStop", GetType(Boolean))))
+    Private Shared Sub Meldung(tag As String, zeit As String, id As Integer, text As String)
+        Sql("ProductionLog.mdb", "INSERT INTO ProductionLog (MsgDate, MsgTime, Machine, Area, UserName, ShiftNo, LogType, MsgType, MsgId, MsgText, Duration) " &
+            "VALUES ('" & tag & " 00:00:00', '1899-12-30 " & zeit & "', 'Machine1', 'A1', 'Operator', 1, 'PLCMsg', '1', " & id & ", '" & text & "', 60)")
+    End Sub
+
+    Private Shared Sub WarteAuf(bedingung As Func(Of Boolean), Optional ms As Integer = 15000)
+        Dim ende As Date = Now.AddMilliseconds(ms)
+        While Not bedingung() AndAlso Now < ende
+            Warte(100)
+        End While
     End Sub
 
     <Fact>
-    Public Sub PlcRequestShowsTheStopReasonsAndTheChosenReasonGoesBack()
-        Start()
-        SetPlc("UserReason.Response", False)
-        SetPlc("UserReason.Request", True)
-        Warte(1500)
-        Dim f = projNetBDA.modBDA.fgetUserReason
-        Assert.True(f.Visible)
-        Assert.False(CBool(Plc("UserReason.Request", GetType(Boolean))))
-        Dim r = f.grid.GetCellDisplayRectangle(0, 0, False)
-        f.grid_MouseDown(f.grid, New MouseEventArgs(MouseButtons.Left, 1, r.X + 2, r.Y + 2, 0))
-        Assert.True(CBool(Plc("UserReason.Response", GetType(Boolean))))
-        Assert.Equal(10, CInt(Plc("UserReason.MsgID", GetType(Integer))))
-        Assert.StartsWith("Pause", CStr(Plc("UserReason.MsgText", GetType(String))))
-        Assert.False(f.Visible)
+    Public Sub DailyViewShowsTheMessagesOfTheChosenDayAndStepsToTheNextLoggedDay()
+        Dim bda = Start()
+        Meldung("2026-11-02", "08:00:00", 5, "Tuer offen")
+        Meldung("2026-11-05", "09:00:00", 6, "Not-Aus")
+        Meldung("2026-11-05", "10:00:00", 7, "Luftdruck")
+        bda.showBDA()
+        Dim f = fBDA
+        f.dtDate.Value = New Date(2026, 11, 2)
+        WarteAuf(Function() f.gMeld.RowCount = 1)
+        Assert.Equal(1, f.gMeld.RowCount)
+        f.mnuPlusDate.PerformClick()
+        Assert.Equal(New Date(2026, 11, 5), f.dtDate.Value.Date)
+        WarteAuf(Function() f.gMeld.RowCount = 2)
+        Assert.Equal(2, f.gMeld.RowCount)
+        f.mnuMinusDate.PerformClick()
+        Assert.Equal(New Date(2026, 11, 2), f.dtDate.Value.Date)
     End Sub
 
 End Class

@@ -4,16 +4,14 @@ Imports Mono.Data.Sqlite
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' BDA as 029 starts it: a copy of the sample machine folder, the PLC symbols of .productionConfig
-''' on the PLC stand-in, the connection builder over the folder and clsNetBDA. Message boxes are
-''' answered (and kept) by a timer.
+''' BDA as 029 starts it: a copy of the sample machine folder, the connection builder over it and
+''' clsNetBDA. Message boxes are answered (and kept) by a timer.
 ''' </summary>
 Friend Module Env
     Friend cBuild As ProjNetMain.clsConnBuilder
     Friend cBda As projNetBDA.clsNetBDA
     Friend appPath As String
     Friend ReadOnly Meldungen As New List(Of String)
-    Private client As TwinCAT.Ads.TcAdsClient
     Private WithEvents Zeitgeber As Timer
 
     Friend Function Start() As projNetBDA.clsNetBDA
@@ -22,9 +20,6 @@ Friend Module Env
             copyDir(machineDir(), appPath)
             Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
             Directory.SetCurrentDirectory(appPath)
-            TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bda.tpy"), "", 801)
-            client = New TwinCAT.Ads.TcAdsClient()
-            client.Connect(801)
             Zeitgeber = New Timer With {.Interval = 50}
             Zeitgeber.Start()
             cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
@@ -32,14 +27,6 @@ Friend Module Env
         End If
         Return cBda
     End Function
-
-    Friend Function Plc(name As String, t As Type) As Object
-        Return client.ReadSymbol(".productionConfig." & name, t, False)
-    End Function
-
-    Friend Sub SetPlc(name As String, value As Object)
-        client.WriteSymbol(".productionConfig." & name, value, False)
-    End Sub
 
     ''' <summary>Runs SQL on a database of the test folder's System folder.</summary>
     Friend Function Sql(db As String, text As String) As DataTable

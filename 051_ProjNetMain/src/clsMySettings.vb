@@ -24,7 +24,33 @@ Public Class clsMySettings
         Return name
     End Function
 
+    ''' <summary>
+    ''' The folder whose System folder holds the settings file: the program's appPath, shared by all
+    ''' settings of the program.
+    ''' </summary>
+    Public Property appPath() As String
+        Get
+            Return modPublic.appPath
+        End Get
+        Set(ByVal value As String)
+            modPublic.appPath = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' For a program that names its own folder, e.g. New("Autostart", appPath): the settings are
+    ''' read from appPath\System\SettingsName.xse.
+    ''' </summary>
+    Public Sub New(ByVal SettingsName As String, ByVal appPath As String)
+        Me.appPath = appPath
+        init(SettingsName)
+    End Sub
+
     Public Sub New(ByVal SettingsName As String)
+        init(SettingsName)
+    End Sub
+
+    Private Sub init(ByVal SettingsName As String)
         ' Names are registered once. A duplicate only shows a message; the instance still loads
         ' but is not registered.
         If dicSetRes Is Nothing Then
@@ -246,7 +272,7 @@ Public Class clsMySettings
         Return dataSetSetting
 
     End Function
-    Friend Function Save(Optional ByVal fireEvent As Boolean = False) As Long
+    Public Function Save(Optional ByVal fireEvent As Boolean = False) As Long
         Save = Nothing
         saveSettings(fireEvent)
 
@@ -256,10 +282,10 @@ Public Class clsMySettings
     ''' <summary>
     ''' The table bound through DataMember has the same name as the settings.
     ''' </summary>
-    Friend Function DataSource() As Data.DataSet
+    Public Function DataSource() As Data.DataSet
         Return dataSetSetting
     End Function
-    Friend Function DataMember() As String
+    Public Function DataMember() As String
         Return name
     End Function
     Public Sub Edit()
@@ -579,7 +605,7 @@ Public Class clsMySettings
             add = defaultValue
         End Try
     End Function
-    Friend Function Reorganize() As Long
+    Public Function Reorganize() As Long
         Dim erg As Boolean = False
         Dim newFktLayout As Integer = 0
 

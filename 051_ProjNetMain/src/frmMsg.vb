@@ -1,6 +1,6 @@
-Friend Class frmMsg
+Public Class frmMsg
 
-    Friend OK As Boolean = False
+    Public OK As Boolean = False
     Friend okButtonPressed As okFunction = Nothing
     Friend cancelButtonPressed As okFunction = Nothing
     Friend plc As String = ""

@@ -364,7 +364,12 @@ Friend Class frmFlexProdanzeige
 
 
         Try
-            sQuery = app.getQueryText(conn, QueryName, defQueryText)
+            ' The OleDb stand-in is linked into each part, so 051 takes its own connection class:
+            ' it gets one on the same file.
+            Dim connMain As Object = Activator.CreateInstance(GetType(ProjNetMain.clsAppData).Assembly.GetType("System.Data.OleDb.OleDbConnection"), conn.ConnectionString)
+            connMain.Open()
+            sQuery = app.getQueryText(connMain, QueryName, defQueryText)
+            connMain.Close()
         Catch ex As Exception
         End Try
 

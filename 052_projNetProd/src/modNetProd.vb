@@ -91,6 +91,16 @@ Module modNetProd
     Friend Const DRIVE_REMOTE As Integer = 4
     Friend Const DRIVE_CDROM As Integer = 5
     Friend Const DRIVE_RAMDISK As Integer = 6
+
+    Friend Enum DRIVE_TYPE
+        DRIVE_UNKNOWN = modNetProd.DRIVE_UNKNOWN
+        DRIVE_NO_ROOT_DIR = modNetProd.DRIVE_NO_ROOT_DIR
+        DRIVE_REMOVABLE = modNetProd.DRIVE_REMOVABLE
+        DRIVE_FIXED = modNetProd.DRIVE_FIXED
+        DRIVE_REMOTE = modNetProd.DRIVE_REMOTE
+        DRIVE_CDROM = modNetProd.DRIVE_CDROM
+        DRIVE_RAMDISK = modNetProd.DRIVE_RAMDISK
+    End Enum
     '****************************************************
     '****************************************************
 

@@ -49,7 +49,7 @@ Namespace Global.System.Data.OleDb
             For Each t As Type In New Type() {GetType(JetNow), GetType(JetDate), GetType(JetUCase), GetType(JetLCase), GetType(JetLen),
                                              GetType(JetVal), GetType(JetMid2), GetType(JetMid3), GetType(JetNz1), GetType(JetNz2),
                                              GetType(JetCStr), GetType(JetCInt), GetType(JetCLng), GetType(JetCDbl), GetType(JetInstr2), GetType(JetFormat), GetType(JetLeft), GetType(JetRight), GetType(JetDateDiff),
-                                             GetType(JetYear), GetType(JetMonth), GetType(JetDay)}
+                                             GetType(JetYear), GetType(JetMonth), GetType(JetDay), GetType(JetFirst)}
                 SqliteFunction.RegisterFunction(t)
             Next
         End Sub
@@ -507,10 +507,12 @@ Namespace Global.System.Data.OleDb
     <SqliteFunction(Name:="FORMAT", Arguments:=2, FuncType:=FunctionType.Scalar)>
     Friend Class JetFormat : Inherits SqliteFunction
         Public Overrides Function Invoke(args() As Object) As Object
-            If args(0) Is Nothing OrElse IsDBNull(args(0)) Then Return DBNull.Value
+            ' Jet formats Null as an empty text (052's queries keep unfinished lots by Format([Fertig])='').
+            If args(0) Is Nothing OrElse IsDBNull(args(0)) Then Return ""
             Dim fmt As String = If(args(1) Is Nothing OrElse IsDBNull(args(1)), "", args(1).ToString())
             Dim d As DateTime
             If TypeOf args(0) Is String AndAlso DateTime.TryParseExact(CStr(args(0)), JetSql.DateFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then
+                If String.Equals(fmt, "Short Date", StringComparison.OrdinalIgnoreCase) Then Return d.ToShortDateString()
                 ' VBA date formats: m is the month (n the minute) unless it follows an hour.
                 Dim net As String = Regex.Replace(fmt, "(?<![hH]\W?)m+", Function(mm As Match) mm.Value.ToUpperInvariant())
                 net = net.Replace("n", "m").Replace("/", "'/'")
@@ -553,6 +555,19 @@ Namespace Global.System.Data.OleDb
         Public Overrides Function Invoke(args() As Object) As Object
             If args(1) Is Nothing OrElse IsDBNull(args(1)) OrElse args(2) Is Nothing OrElse IsDBNull(args(2)) Then Return DBNull.Value
             Return Microsoft.VisualBasic.DateAndTime.DateDiff(args(0).ToString(), ToDate(args(1)), ToDate(args(2)))
+        End Function
+    End Class
+
+    ' First(x): the value of the first row of a group.
+    <SqliteFunction(Name:="FIRST", Arguments:=1, FuncType:=FunctionType.Aggregate)>
+    Friend Class JetFirst : Inherits SqliteFunction
+        Public Overrides Sub [Step](args() As Object, stepNumber As Integer, ByRef contextData As Object)
+            If contextData Is Nothing Then contextData = New Object() {args(0)}
+        End Sub
+
+        Public Overrides Function Final(contextData As Object) As Object
+            If contextData Is Nothing Then Return DBNull.Value
+            Return CType(contextData, Object())(0)
         End Function
     End Class
 

@@ -3,3 +3,40 @@ CREATE TABLE LosNamen (
   ID INTEGER PRIMARY KEY AUTOINCREMENT,
   LosName TEXT(255) COLLATE NOCASE
 );
+-- 052 projNetProd: the production lots, bars, pieces, tools and labels (frmNetProd, frmEditProd,
+-- frmNachfertigung, frmReorderJob, frmFlexProdanzeige, modNetProd.delJob/delSelectedTermin).
+ALTER TABLE LosNamen ADD COLUMN LadeDatum DATETIME;
+CREATE TABLE StabDaten (
+  ID INT, LosName TEXT(50) COLLATE NOCASE, StabNr INT, Laufbahn SMALLINT,
+  Bezeichnung TEXT(255) COLLATE NOCASE, ProfilName TEXT(50) COLLATE NOCASE, Farbe TEXT(50) COLLATE NOCASE,
+  RohLaenge DOUBLE, ResteLaenge DOUBLE, ResteKennung SMALLINT,
+  Freigabe DATETIME, Stornierung DATETIME, Fertig DATETIME
+);
+CREATE TABLE TeileDaten (
+  LosName TEXT(50) COLLATE NOCASE, StabNr INT, TeileNr INT, Bezeichnung TEXT(255) COLLATE NOCASE,
+  TeileLaenge DOUBLE, AnGehrung DOUBLE, AbGehrung DOUBLE, Barcode TEXT(50) COLLATE NOCASE,
+  FensterNr INT, WagenTyp SMALLINT, WagenNr INT, FachNr INT, Kommission TEXT(50) COLLATE NOCASE,
+  StahlAnwahl SMALLINT, StahlTeileNr INT, Fertig DATETIME
+);
+CREATE TABLE Werkzeugdaten (
+  LosName TEXT(50) COLLATE NOCASE, StabNr INT, TeileNr INT, WerkzNr INT, BearbNr INT, WerkzPos DOUBLE,
+  UPR TEXT(50) COLLATE NOCASE, Bezeichnung TEXT(255) COLLATE NOCASE
+);
+CREATE TABLE Druckdaten (
+  LosName TEXT(50) COLLATE NOCASE, StabNr INT, TeileNr INT, Etikettendaten MEMO
+);
+CREATE TABLE StahlLosNamen (
+  ID INTEGER PRIMARY KEY AUTOINCREMENT, LosName TEXT(50) COLLATE NOCASE, LadeDatum DATETIME
+);
+CREATE TABLE StahlStabDaten (
+  ID INT, LosName TEXT(50) COLLATE NOCASE, StabNr INT, Bezeichnung TEXT(255) COLLATE NOCASE,
+  ProfilName TEXT(50) COLLATE NOCASE, RohLaenge DOUBLE, Freigabe DATETIME, Stornierung DATETIME, Fertig DATETIME
+);
+CREATE TABLE StahlTeileDaten (
+  LosName TEXT(50) COLLATE NOCASE, StabNr INT, TeileNr INT, PVCLosName TEXT(50) COLLATE NOCASE, PVCTeileNr INT,
+  Bezeichnung TEXT(255) COLLATE NOCASE, TeileLaenge DOUBLE, Fertig DATETIME
+);
+CREATE TABLE StahlWerkzeugdaten (
+  LosName TEXT(50) COLLATE NOCASE, StabNr INT, TeileNr INT, WerkzNr INT, BearbNr INT, WerkzPos DOUBLE,
+  UPR TEXT(50) COLLATE NOCASE, Bezeichnung TEXT(255) COLLATE NOCASE
+);
