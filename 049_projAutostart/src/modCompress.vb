@@ -37,7 +37,7 @@ Module modCompress
         dbEngine = Nothing
         ' DAO 3.6 is created late bound. If it is not registered the result is Nothing and the
         ' function returns False, so the file is treated as undamaged.
-        dbEngine = Activator.CreateInstance(Type.GetTypeFromProgID("DAO.DBEngine.36"))
+        dbEngine = CreateObject("DAO.DBEngine.36")
         If dbEngine Is Nothing Then
             Exit Function
         End If
@@ -440,7 +440,7 @@ Module modCompress
                         End If
                         Dim jet As Object = Nothing
                         Try
-                            jet = Activator.CreateInstance(Type.GetTypeFromProgID("JRO.JetEngine"))
+                            jet = CreateObject("JRO.JetEngine")
                             If Not jet Is Nothing Then
                                 Try
                                     ' Leftovers from an earlier run are removed first, because
@@ -2027,7 +2027,7 @@ nextDB:
                         Dim jet = Nothing
                         Try
                             msgboxComm("   => Compress database : " & fProg, False)
-                            jet = Activator.CreateInstance(Type.GetTypeFromProgID("JRO.JetEngine"))
+                            jet = CreateObject("JRO.JetEngine")
                             If Not jet Is Nothing Then
                                 Try
                                     ' Leftovers from an earlier run are removed, because File.Copy

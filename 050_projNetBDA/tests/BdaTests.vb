@@ -3,11 +3,6 @@ Imports projNetBDA.modBDA
 ''' <summary>The jobs of clsNetBDA as 029 and 019 reach them, on the test machine folder.</summary>
 Public Class BdaTests
 
-    Private Shared Sub Meldung(tag As String, zeit As String, id As Integer, text As String)
-        Sql("ProductionLog.mdb", "INSERT INTO ProductionLog (MsgDate, MsgTime, Machine, Area, UserName, ShiftNo, LogType, MsgType, MsgId, MsgText, Duration) " &
-            "VALUES ('" & tag & " 00:00:00', '1899-12-30 " & zeit & "', 'Machine1', 'A1', 'Operator', 1, 'PLCMsg', '1', " & id & ", '" & text & "', 60)")
-    End Sub
-
     Private Shared Sub WarteAuf(bedingung As Func(Of Boolean), Optional ms As Integer = 15000)
         Dim ende As Date = Now.AddMilliseconds(ms)
         While Not bedingung() AndAlso Now < ende
@@ -18,9 +13,6 @@ Public Class BdaTests
     <Fact>
     Public Sub DailyViewShowsTheMessagesOfTheChosenDayAndStepsToTheNextLoggedDay()
         Dim bda = Start()
-        Meldung("2026-11-02", "08:00:00", 5, "Tuer offen")
-        Meldung("2026-11-05", "09:00:00", 6, "Not-Aus")
-        Meldung("2026-11-05", "10:00:00", 7, "Luftdruck")
         bda.showBDA()
         Dim f = fBDA
         f.dtDate.Value = New Date(2026, 11, 2)
@@ -32,6 +24,91 @@ Public Class BdaTests
         Assert.Equal(2, f.gMeld.RowCount)
         f.mnuMinusDate.PerformClick()
         Assert.Equal(New Date(2026, 11, 2), f.dtDate.Value.Date)
+    End Sub
+
+    <Fact>
+    Public Sub ExcelExportWritesOneSheetPerGridOfTheShownDay()
+        Dim bda = Start()
+        bda.showBDA()
+        Dim f = fBDA
+        f.dtDate.Value = New Date(2026, 10, 12)
+        WarteAuf(Function() f.gMeld.RowCount = 1)
+        f.mnuExportToExcel.PerformClick()
+        Dim datei = Path.Combine(appPath, "ExcelExport", "2026 10 12.xls")
+        Assert.True(File.Exists(datei))
+        Dim book As New C1.C1Excel.C1XLBook()
+        book.Load(datei)
+        Assert.Equal("2026 10 12", book.Sheets(0).Name)
+        Assert.NotNull(book.Sheets(f.gMeld.Caption))
+    End Sub
+
+    <Fact>
+    Public Sub AutomaticExportWritesEachLoggedDayWhileTheViewIsHidden()
+        Dim bda = Start()
+        fBDA.Hide()
+        fRefresh.tmrRefresh.Interval = 200
+        Dim datei = Path.Combine(appPath, "ExcelExport", "2026 09 01.xls")
+        Dim ende As Date = Now.AddSeconds(60)
+        While Not File.Exists(datei) AndAlso Now < ende
+            Warte(200)
+            fRefresh.tmrRefresh.Interval = 200
+        End While
+        Assert.True(File.Exists(datei), datei)
+    End Sub
+
+    <Fact>
+    Public Sub MdbExportCopiesTheLogIntoANewDatabase()
+        Start()
+        Dim ziel = Path.Combine(appPath, "Export", "Kopie.mdb")
+        fExport.setSource(Path.Combine(appPath, "System", "ProductionLog.mdb"))
+        fExport.txtDest.Text = ziel
+        fExport.btnStart.PerformClick()
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & ziel)
+            c.Open()
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand("SELECT COUNT(*) FROM ProductionLog WHERE MsgText = 'Export'", c)
+                Assert.Equal(1L, CLng(cmd.ExecuteScalar()))
+            End Using
+        End Using
+        Assert.Equal(1, Sql("ProductionLog.mdb", "SELECT * FROM ProductionLog WHERE MsgText = 'Export'").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub WeekSumsListTheLoggedWeeks()
+        Dim bda = Start()
+        bda.showBDA()
+        fBDA.mnuWoche.PerformClick()
+        Dim f = fBDASum
+        WarteAuf(Function() f.cboWahl.Items.Count > 0)
+        Assert.True(f.Visible)
+        Assert.Contains(f.cboWahl.Items.Cast(Of Object)(), Function(o) o.ToString().Contains("28"))
+    End Sub
+
+    <Fact>
+    Public Sub MaintenanceChartShowsTheToolsAndMaintenanceDoneRestartsTheCounters()
+        Dim bda = Start()
+        bda.showWartung()
+        Dim f = fShowWartungChart
+        Assert.True(f.Visible)
+        Dim row = f.dtTools.Rows.Cast(Of DataRow)().First(Function(r) CInt(r("ToolNo")) = 10000)
+        Assert.Equal(200.0, Val(row("Percent").ToString()))
+        fShowWartung.maintenanceDone(10000, -1)
+        Dim t = Sql("ProductionLog.mdb", "SELECT TreatmentCounter, DeleteDate FROM ToolReady WHERE ToolNo = 10000")
+        Assert.Equal(0L, CLng(t.Rows(0)(0)))
+        Assert.False(IsDBNull(t.Rows(0)(1)))
+        Dim log = Sql("ProductionLog.mdb", "SELECT MsgText FROM ProductionLog WHERE LogType = 'MaintenanceDoneMsg' AND MsgId = 10000")
+        Assert.Equal("Saegeblatt", log.Rows(0)(0).ToString())
+    End Sub
+
+    <Fact>
+    Public Sub StartSeedsTheReasonsAndEditedReasonsAreSaved()
+        Dim bda = Start()
+        Assert.Equal(8, Sql("BDA-UserTexte.mdb", "SELECT * FROM UserReasons").Rows.Count)
+        bda.editUserReason()
+        Dim f = fEditUserReason
+        Assert.True(f.Visible)
+        dsUR.Tables("UserReasons").Rows(1)("MsgText") = "Werkzeugwechsel"
+        f.btnSave.PerformClick()
+        Assert.Equal("Werkzeugwechsel", Sql("BDA-UserTexte.mdb", "SELECT MsgText FROM UserReasons WHERE ID = 2").Rows(0)(0).ToString())
     End Sub
 
 End Class

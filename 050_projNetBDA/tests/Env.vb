@@ -20,6 +20,16 @@ Friend Module Env
             copyDir(machineDir(), appPath)
             Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
             Directory.SetCurrentDirectory(appPath)
+            ' The log of the test days, there before the view first reads its date lists.
+            For Each m As String() In {({"2026-11-02", "08:00:00", "5", "Tuer offen"}), ({"2026-11-05", "09:00:00", "6", "Not-Aus"}),
+                                       ({"2026-11-05", "10:00:00", "7", "Luftdruck"}), ({"2026-10-12", "08:00:00", "8", "Saege"}),
+                                       ({"2026-09-01", "08:00:00", "9", "Kuehlung"}), ({"2026-08-03", "11:00:00", "10", "Export"}),
+                                       ({"2026-07-06", "08:00:00", "11", "Woche"})}
+                Sql("ProductionLog.mdb", "INSERT INTO ProductionLog (MsgDate, MsgTime, Machine, Area, UserName, ShiftNo, LogType, MsgType, MsgId, MsgText, Duration) " &
+                    "VALUES ('" & m(0) & " 00:00:00', '1899-12-30 " & m(1) & "', 'Machine1', 'A1', 'Operator', 1, 'PLCMsg', '1', " & m(2) & ", '" & m(3) & "', 60)")
+            Next
+            Sql("ProductionLog.mdb", "INSERT INTO ToolReady (Machine, Area, ToolNo, ToolDescription, TreatmentNo, TreatmentDescription, TreatmentCounter, MaxTreatmentCounter, TreatmentTime, MaxTreatmentTime, Visible) " &
+                "VALUES ('Machine1', 'A1', 10000, 'Saegeblatt', -1, 'Wechsel', 20, 10, 0, 0, -1)")
             Zeitgeber = New Timer With {.Interval = 50}
             Zeitgeber.Start()
             cBuild = New ProjNetMain.clsConnBuilder(appPath, "")

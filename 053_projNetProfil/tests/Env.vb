@@ -21,6 +21,9 @@ Friend Module Env
         If cProf Is Nothing Then
             appPath = Path.Combine(Path.GetTempPath(), "projNetProfilTests", Guid.NewGuid.ToString("N"))
             copyDir(machineDir(), appPath)
+            ' The editor's menus are for supervisors: the automatic login of the test folder gets that right.
+            Dim users As String = Path.Combine(appPath, "System", "UserList.xml")
+            File.WriteAllText(users, File.ReadAllText(users).Replace("<Member>8</Member>", "<Member>9</Member>"))
             Directory.SetCurrentDirectory(appPath)
             Zeitgeber = New Timer With {.Interval = 50}
             Zeitgeber.Start()
@@ -75,6 +78,12 @@ Friend Module Env
                 Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Meldungen.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
                 f.DialogResult = DialogResult.OK
+            ElseIf f.Name = "frmMsgBox" AndAlso f.Visible Then
+                ' The program's own message window (ProjNetMain's msgBoxComm).
+                Dim m = f.Controls.Find("lblMsg", True)
+                Meldungen.Add(If(m.Length > 0, m(0).Text, f.Text))
+                Dim ok = f.Controls.Find("btnOK", True)
+                If ok.Length > 0 Then DirectCast(ok(0), Button).PerformClick() Else f.Hide()
             ElseIf TypeOf f Is projNetProfil.frmInputBox Then
                 Dim box = DirectCast(f, projNetProfil.frmInputBox)
                 If Eingabe Is Nothing Then

@@ -14,6 +14,7 @@ namespace C1.Win.C1TrueDBGrid
         public int Count => rows.Count;
         public DataGridViewRow this[int index] => rows[index];
         public bool Contains(DataGridViewRow row) => rows.Contains(row);
+        public int Add(params object[] values) => rows.Add(values);
 
         /// <summary>True when a row's first cell shows the text.</summary>
         public bool Contains(string text)

@@ -43,8 +43,9 @@ namespace C1.Win.C1TrueDBGrid
         private string caption = "", dataField = "", numberFormat = "", filterText = "";
 
         public C1DataColumn() { }
-        public C1DataColumn(string caption, Type dataType) { this.caption = caption; DataType = dataType; }
-        public C1DataColumn(string caption, string dataField, Type dataType) { this.caption = caption; this.dataField = dataField; DataType = dataType; }
+        public C1DataColumn(string caption, Type dataType) { this.caption = caption; DataType = dataType; dataTypeSet = true; }
+        public C1DataColumn(string caption, string dataField, Type dataType) { this.caption = caption; this.dataField = dataField; DataType = dataType; dataTypeSet = true; }
+        private readonly bool dataTypeSet;
 
         internal void Attach(C1TrueDBGrid grid, DataGridViewColumn col)
         {
@@ -53,6 +54,7 @@ namespace C1.Win.C1TrueDBGrid
             if (dataField != "") col.DataPropertyName = dataField;
             if (numberFormat != "") col.DefaultCellStyle.Format = numberFormat;
             if (string.IsNullOrEmpty(col.Name)) col.Name = dataField != "" ? dataField : caption;
+            if (col.ValueType == null && dataTypeSet) col.ValueType = DataType;
         }
 
         public string Caption { get { return Col != null ? Col.HeaderText : caption; } set { caption = value ?? ""; if (Col != null) Col.HeaderText = caption; } }

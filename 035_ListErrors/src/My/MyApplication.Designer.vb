@@ -17,7 +17,7 @@ Namespace My
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
         Protected Overrides Sub OnCreateMainForm()
-            Me.MainForm = My.Forms.frmListErrors
+            Me.MainForm = New Global.projAutostart.frmListErrors
         End Sub
     End Class
 End Namespace

@@ -41,13 +41,13 @@ Namespace My
             ' The destination defaults to a "prod" folder beside the executable, then one beside
             ' its parent folder, else the executable folder. /DEST or /D can override it below.
             Try
-                ListErrors.dDir = My.Application.Info.DirectoryPath
-                If IO.Directory.Exists(ListErrors.dDir & "\prod") Then
-                    ListErrors.dDir = ListErrors.dDir & "\prod"
+                projAutostart.dDir = My.Application.Info.DirectoryPath
+                If IO.Directory.Exists(projAutostart.dDir & "\prod") Then
+                    projAutostart.dDir = projAutostart.dDir & "\prod"
                 Else
-                    S = IO.Directory.GetParent(ListErrors.dDir).FullName
+                    S = IO.Directory.GetParent(projAutostart.dDir).FullName
                     If IO.Directory.Exists(S & "\prod") Then
-                        ListErrors.dDir = S & "\prod"
+                        projAutostart.dDir = S & "\prod"
                     End If
                 End If
             Catch ex As Exception
@@ -79,7 +79,7 @@ Namespace My
                         S = S.Replace("/SOURCE=", "")
                         S = S.Trim
                         If IO.Directory.Exists(S) Then
-                            ListErrors.sDir = S
+                            projAutostart.sDir = S
                             searchDir = True
                         End If
                     End If
@@ -87,7 +87,7 @@ Namespace My
                         S = S.Replace("/S=", "")
                         S = S.Trim
                         If IO.Directory.Exists(S) Then
-                            ListErrors.sDir = S
+                            projAutostart.sDir = S
                             searchDir = True
                         End If
                     End If
@@ -95,7 +95,7 @@ Namespace My
                         S = S.Replace("S=", "")
                         S = S.Trim
                         If IO.Directory.Exists(S) Then
-                            ListErrors.sDir = S
+                            projAutostart.sDir = S
                             searchDir = True
                         End If
                     End If
@@ -103,14 +103,14 @@ Namespace My
                         S = S.Replace("/DEST=", "")
                         S = S.Trim
                         If IO.Directory.Exists(S) Then
-                            ListErrors.dDir = S
+                            projAutostart.dDir = S
                         End If
                     End If
                     If S.Contains("/D=") Then
                         S = S.Replace("/D=", "")
                         S = S.Trim
                         If IO.Directory.Exists(S) Then
-                            ListErrors.dDir = S
+                            projAutostart.dDir = S
                         End If
                     End If
                     If S.Contains("/E") Then
@@ -118,7 +118,7 @@ Namespace My
                         S = S.Trim
                         ' On first launch, End stops the process before the window opens. In a
                         ' running copy the window stays open.
-                        ListErrors.exportEvents()
+                        projAutostart.exportEvents()
                         If nextInstance = False Then
 
                             End
@@ -128,11 +128,11 @@ Namespace My
                     ' ToLower is needed because S was uppercased. The file is imported only into
                     ' an already running window.
                     If S.ToLower.EndsWith(".ev") Then
-                        ListErrors.sDir = S
+                        projAutostart.sDir = S
 
                         If nextInstance Then
                             Try
-                                ListErrors.fListErrors.importEV(ListErrors.sDir)
+                                projAutostart.fListErrors.importEV(projAutostart.sDir)
                             Catch ex As Exception
 
                             End Try

@@ -1,0 +1,134 @@
+Imports Mono.Data.Sqlite
+
+' The part keeps its state in modules (appPath, the forms, the PLC client), so the tests run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Production as 019 starts it: a copy of the sample machine folder with a few lots in prog.mdb, the
+''' re-cut structure on the PLC stand-in, the connection builder over the folder and clsNetProd.
+''' Message boxes are answered (and kept) by a timer; DialogAction answers the next modal dialog.
+''' </summary>
+Friend Module Env
+    Friend cBuild As ProjNetMain.clsConnBuilder
+    Friend cProd As projNetProd.clsNetProd
+    Friend appPath As String
+    Friend ReadOnly Meldungen As New List(Of String)
+    Friend DialogAction As Action(Of Form)
+    Private client As TwinCAT.Ads.TcAdsClient
+    Private WithEvents Zeitgeber As Timer
+
+    ' Lots: A1 not released (bar 1 P70 weiss with pieces 1, 2; bar 2 P80 without colour, piece 3),
+    ' B2 released, C3 finished on 2026-02-01, D4 and E5 not released, F6 not released (for the re-order).
+    Private Const Daten As String =
+        "INSERT INTO LosNamen (LosName, LadeDatum) VALUES ('A1','2026-03-01 08:00:00'),('B2','2026-03-02 08:00:00'),('C3','2026-01-30 08:00:00'),('D4','2026-03-03 08:00:00'),('E5','2026-03-04 08:00:00'),('F6','2026-03-05 08:00:00');" &
+        "INSERT INTO StabDaten (ID, LosName, StabNr, Laufbahn, Bezeichnung, ProfilName, Farbe, RohLaenge, Freigabe, Fertig) VALUES " &
+        "(1,'A1',1,0,'Rahmen','P70','weiss',6000,NULL,NULL),(2,'A1',2,0,'Fluegel','P80',NULL,6000,NULL,NULL)," &
+        "(7,'B2',1,0,'Rahmen','P70','weiss',6000,'2026-03-02 09:00:00',NULL),(3,'C3',1,0,'Rahmen','P70','weiss',6000,'2026-01-31 09:00:00','2026-02-01 10:00:00')," &
+        "(4,'D4',1,0,'Rahmen','P70','weiss',6000,NULL,NULL),(5,'E5',1,0,'Rahmen','P60','grau',6000,NULL,NULL),(6,'E5',2,0,'Rahmen','P60','grau',6000,NULL,NULL)," &
+        "(8,'F6',1,0,'Pfosten','P90','rot',6500,NULL,NULL);" &
+        "INSERT INTO TeileDaten (LosName, StabNr, TeileNr, Bezeichnung, TeileLaenge, AnGehrung, AbGehrung, Barcode, FensterNr) VALUES " &
+        "('A1',1,1,'Oben',1200,45,45,'BC-A1-1',7),('A1',1,2,'Unten',1200,45,45,'BC-A1-2',7),('A1',2,3,'Links',800,90,90,'BC-A1-3',8)," &
+        "('B2',1,1,'Oben',1000,45,45,'BC-B2-1',1),('B2',1,2,'Unten',1000,45,45,'BC-B2-2',1),('C3',1,1,'Oben',900,90,90,'BC-C3-1',1)," &
+        "('D4',1,1,'Oben',700,90,90,'BC-D4-1',1),('E5',1,1,'Oben',500,90,90,'BC-E5-1',1),('E5',2,2,'Unten',500,90,90,'BC-E5-2',1)," &
+        "('F6',1,1,'Mitte',2000,90,90,'BC-F6-1',1),('F6',1,2,'Mitte',2100,90,90,'BC-F6-2',1);" &
+        "INSERT INTO Druckdaten (LosName, StabNr, TeileNr, Etikettendaten) VALUES ('D4',1,1,'Etikett D4');"
+
+    Friend Function Start() As projNetProd.clsNetProd
+        If cProd Is Nothing Then
+            appPath = Path.Combine(Path.GetTempPath(), "projNetProdTests", Guid.NewGuid.ToString("N"))
+            copyDir(machineDir(), appPath)
+            Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
+            Directory.SetCurrentDirectory(appPath)
+            Sql("prog.mdb", Daten)
+            ' The re-cut requests come from MAIN.stReCut of the PLC.
+            Dim xse As String = Path.Combine(appPath, "System", "Nachfertigung.xse")
+            File.WriteAllText(xse, File.ReadAllText(xse).Replace("<Setting>PLCStructureNameReCut</Setting>" & vbLf & "    <Value />",
+                                                                 "<Setting>PLCStructureNameReCut</Setting>" & vbLf & "    <Value>MAIN.stReCut</Value>"))
+            ' TwinCAT 3 (registry key and setting): the builder talks to the PLC stand-in on port 851.
+            Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
+            File.WriteAllText(Path.Combine(appPath, "System", "ProjectSettings.xse"), File.ReadAllText(Path.Combine(appPath, "System", "ProjectSettings.xse")).Replace("</dataentry>",
+                "  <ProjectSettings index=""1""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf & "</dataentry>"))
+            TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "recut.tpy"), "", 851)
+            TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
+            client = New TwinCAT.Ads.TcAdsClient()
+            client.Connect(851)
+            Zeitgeber = New Timer With {.Interval = 50}
+            Zeitgeber.Start()
+            cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
+            cProd = New projNetProd.clsNetProd
+        End If
+        Return cProd
+    End Function
+
+    Friend Function Plc(name As String, t As Type) As Object
+        Return client.ReadSymbol("MAIN.stReCut." & name, t, False)
+    End Function
+
+    Friend Sub SetPlc(name As String, value As Object)
+        client.WriteSymbol("MAIN.stReCut." & name, value, False)
+    End Sub
+
+    ''' <summary>Runs SQL on a database of the test folder's System folder.</summary>
+    Friend Function Sql(db As String, text As String) As DataTable
+        Dim t As New DataTable
+        Using c As New SqliteConnection("Data Source=" & Path.Combine(appPath, "System", db))
+            c.Open()
+            Using a As New SqliteDataAdapter(text, c)
+                a.Fill(t)
+            End Using
+        End Using
+        Return t
+    End Function
+
+    Friend Sub Warte(Optional ms As Integer = 300)
+        Dim ende As Date = Now.AddMilliseconds(ms)
+        While Now < ende
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    ''' <summary>Makes the grid row holding value in column the current row.</summary>
+    Friend Sub Waehle(grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid, column As String, value As String)
+        For r As Integer = 0 To grid.Rows.Count - 1
+            If Convert.ToString(grid(r, column)) = value Then
+                grid.Row = r
+                Return
+            End If
+        Next
+        Throw New Exception(value & " not in " & column)
+    End Sub
+
+    Friend Function machineDir() As String
+        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While d IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(d.FullName, "machine"))
+            d = d.Parent
+        End While
+        Return Path.Combine(d.FullName, "machine")
+    End Function
+
+    Private Sub copyDir(src As String, trg As String)
+        Directory.CreateDirectory(trg)
+        For Each f As String In Directory.GetFiles(src)
+            File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
+        Next
+        For Each d As String In Directory.GetDirectories(src)
+            If Path.GetFileName(d) <> "schema" AndAlso Path.GetFileName(d) <> "system" Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+        Next
+    End Sub
+
+    ''' <summary>Answers open message boxes with OK and keeps their text; hands a modal dialog to DialogAction.</summary>
+    Private Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name.Contains("MessageBox") Then
+                Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Meldungen.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
+                f.DialogResult = DialogResult.OK
+            ElseIf f.Modal AndAlso DialogAction IsNot Nothing Then
+                Dim a = DialogAction
+                DialogAction = Nothing
+                a(f)
+            End If
+        Next
+    End Sub
+End Module
