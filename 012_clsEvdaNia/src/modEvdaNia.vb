@@ -16,6 +16,11 @@ Module modEvdaNia
     Friend WithEvents cBuild As clsConnBuilder
     Friend currendLanguage As clsConnBuilder.enumLanguageID
 
+    ''' <summary>The function-key bar a key goes on: AKTIV is the plain bar (shift 0).</summary>
+    Friend Enum ENABLE
+        AKTIV = 0
+    End Enum
+
     ''' <summary>
     ''' Runs only while cApp is Nothing, so repeated calls do not register the functions twice.
     ''' </summary>

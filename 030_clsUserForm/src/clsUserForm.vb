@@ -2,6 +2,7 @@ Imports ProjNetMain
 ''' <summary>
 ''' Klasse zum Anzeigen von Forms
 ''' </summary>
+<System.Runtime.InteropServices.ProgId("clsUserForm.clsUserForm")>
 Public Class clsUserForm
     Public Sub New()
         Try

@@ -951,7 +951,7 @@ Friend Class frmInpMaintenance
             initInpMsgTable(applPath)
             setInfoText()
         Catch ex As Exception
-            cBase.msgBoxComm(ex.Message & " <INPM:3>", clsConnBuilder.enumLogEntry.TOLOG, EventLogEntryType.Error, True)
+            cBase.msgBoxComm(ex.Message & " <INPM:3>", clsConnBuilder.enumLogEntry.ApplicationLog, EventLogEntryType.Error, True)
         End Try
 
     End Sub
@@ -1014,7 +1014,7 @@ Friend Class frmInpMaintenance
                 ' Runs after loadEntrys because the daily reset works on the loaded rows.
                 initMessageing()
             Catch ex As Exception
-                cBase.msgBoxComm(ex.Message & " <INPM:10-2>", clsConnBuilder.enumLogEntry.TOLOG, EventLogEntryType.Error, True)
+                cBase.msgBoxComm(ex.Message & " <INPM:10-2>", clsConnBuilder.enumLogEntry.ApplicationLog, EventLogEntryType.Error, True)
             End Try
         Catch ex As Exception
             cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR) + " <INPM:10-1")
@@ -1261,22 +1261,23 @@ Friend Class frmInpMaintenance
         '
     End Sub
     ''' <summary>
-    ''' Reduces a rights bitmask to the single highest right, in the order system, supervisor,
-    ''' Meister, Vorarbeiter. A mask with none of these bits gives 0.
+    ''' Reduces a rights bitmask to the single highest right, in the order system (Supervisor),
+    ''' supervisor (Service), Meister (ChiefStaff), Vorarbeiter (MachineStaff). A mask with none of
+    ''' these bits gives 0.
     ''' </summary>
     Private Function convertUserrightsToMember(ByVal userRights As Integer) As clsConnBuilder.enumUserRights
         '------------------------------------------------
         Dim flag_member As clsConnBuilder.enumUserRights = 0
 
         Try
-            If (userRights And clsConnBuilder.enumUserRights.CLSCONNBUL_USR_SYSTEM) <> 0 Then
-                flag_member = clsConnBuilder.enumUserRights.CLSCONNBUL_USR_SYSTEM
-            ElseIf (userRights And clsConnBuilder.enumUserRights.CLSCONNBUL_USR_SUPERVISOR) <> 0 Then
-                flag_member = clsConnBuilder.enumUserRights.CLSCONNBUL_USR_SUPERVISOR
-            ElseIf (userRights And clsConnBuilder.enumUserRights.CLSCONNBUL_USR_MEISTER) <> 0 Then
-                flag_member = clsConnBuilder.enumUserRights.CLSCONNBUL_USR_MEISTER
-            ElseIf (userRights And clsConnBuilder.enumUserRights.CLSCONNBUL_USR_VORARBEITER) <> 0 Then
-                flag_member = clsConnBuilder.enumUserRights.CLSCONNBUL_USR_VORARBEITER
+            If (userRights And clsConnBuilder.enumUserRights.Supervisor) <> 0 Then
+                flag_member = clsConnBuilder.enumUserRights.Supervisor
+            ElseIf (userRights And clsConnBuilder.enumUserRights.Service) <> 0 Then
+                flag_member = clsConnBuilder.enumUserRights.Service
+            ElseIf (userRights And clsConnBuilder.enumUserRights.ChiefStaff) <> 0 Then
+                flag_member = clsConnBuilder.enumUserRights.ChiefStaff
+            ElseIf (userRights And clsConnBuilder.enumUserRights.MachineStaff) <> 0 Then
+                flag_member = clsConnBuilder.enumUserRights.MachineStaff
             End If
         Catch
 
@@ -1301,7 +1302,7 @@ Friend Class frmInpMaintenance
                     ' With codeGetUser 1 the supervisor right is the default. It stays when the
                     ' file is missing or empty, or when its first line has no second field
                     ' separated by ";".
-                    foundRights = clsConnBuilder.enumUserRights.CLSCONNBUL_USR_SUPERVISOR
+                    foundRights = clsConnBuilder.enumUserRights.Service
                     If System.IO.File.Exists(aktAppPath & "\System\userinfo.txt") Then
                         Try
                             Using rFile As New System.IO.StreamReader(aktAppPath & "\System\userinfo.txt")
@@ -1367,16 +1368,16 @@ Friend Class frmInpMaintenance
             Try
                 ret = False
                 If userRights > 0 Then
-                    If (userRights And clsConnBuilder.enumUserRights.CLSCONNBUL_USR_SYSTEM) <> 0 Then
+                    If (userRights And clsConnBuilder.enumUserRights.Supervisor) <> 0 Then
                         ret = True
                     Else
                         ' And between a rights value and a Boolean works bitwise. True converts to
                         ' -1 (all bits set), so the rights bit passes through unchanged; False
                         ' gives 0. A non-zero result counts as True.
-                        If (userRights And clsConnBuilder.enumUserRights.CLSCONNBUL_USR_SUPERVISOR) And (quitEntryRights >= 1) Then
+                        If (userRights And clsConnBuilder.enumUserRights.Service) And (quitEntryRights >= 1) Then
                             ret = True
                         Else
-                            If (userRights And (clsConnBuilder.enumUserRights.CLSCONNBUL_USR_MEISTER Or clsConnBuilder.enumUserRights.CLSCONNBUL_USR_VORARBEITER)) And (quitEntryRights >= 2) Then _
+                            If (userRights And (clsConnBuilder.enumUserRights.ChiefStaff Or clsConnBuilder.enumUserRights.MachineStaff)) And (quitEntryRights >= 2) Then _
                                 ret = True
                         End If
                     End If

@@ -1,4 +1,6 @@
 Imports System.IO
+Imports System.Windows.Forms
+Imports Mono.Data.Sqlite
 Imports Xunit
 
 ' The program keeps its state in modules (appPath, resources, PLC memory), so the tests run one after another.
@@ -6,20 +8,51 @@ Imports Xunit
 
 ''' <summary>
 ''' The running program as 019 starts it: a copy of the sample machine folder and the connection
-''' builder over it.
+''' builder over it. Message boxes are answered (and kept) by a timer.
 ''' </summary>
 Friend Module Env
     Friend cBuild As ProjNetMain.clsConnBuilder
+    Friend cApp As ProjNetMain.clsAppData
     Friend appPath As String
+    Friend ReadOnly Meldungen As New List(Of String)
+    Private WithEvents Zeitgeber As Timer
 
     Friend Function Start() As String
         If cBuild Is Nothing Then
             appPath = Path.Combine(Path.GetTempPath(), "valroLixTests", Guid.NewGuid.ToString("N"))
-            copyDir(Path.Combine(machineDir(), ""), appPath)
+            copyDir(machineDir(), appPath)
+            Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
             Directory.SetCurrentDirectory(appPath)
+            Zeitgeber = New Timer With {.Interval = 50}
+            Zeitgeber.Start()
             cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
+            cApp = New ProjNetMain.clsAppData
         End If
         Return appPath
+    End Function
+
+    ''' <summary>Runs SQL on a database of the test folder's System folder.</summary>
+    Friend Function Sql(db As String, text As String) As DataTable
+        Dim t As New DataTable
+        Using c As New SqliteConnection("Data Source=" & Path.Combine(appPath, "System", db))
+            c.Open()
+            Using a As New SqliteDataAdapter(text, c)
+                a.Fill(t)
+            End Using
+        End Using
+        Return t
+    End Function
+
+    Friend Sub Warte(Optional ms As Integer = 300)
+        Dim ende As Date = Now.AddMilliseconds(ms)
+        While Now < ende
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    Friend Function OpenForm(name As String) As Form
+        Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = name AndAlso f.Visible)
     End Function
 
     Friend Function machineDir() As String
@@ -36,7 +69,18 @@ Friend Module Env
             File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
         Next
         For Each d As String In Directory.GetDirectories(src)
-            If Path.GetFileName(d) <> "schema" Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+            If Path.GetFileName(d) <> "schema" AndAlso Path.GetFileName(d) <> "system" Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+        Next
+    End Sub
+
+    ''' <summary>Answers open message boxes with OK and keeps their text.</summary>
+    Private Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name.Contains("MessageBox") Then
+                Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Meldungen.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
+                f.DialogResult = DialogResult.OK
+            End If
         Next
     End Sub
 End Module

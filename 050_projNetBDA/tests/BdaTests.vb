@@ -15,6 +15,7 @@ Public Class BdaTests
         Dim bda = Start()
         bda.showBDA()
         Dim f = fBDA
+        WarteAuf(Function() f.canRefresh())
         f.dtDate.Value = New Date(2026, 11, 2)
         WarteAuf(Function() f.gMeld.RowCount = 1)
         Assert.Equal(1, f.gMeld.RowCount)
@@ -60,9 +61,12 @@ Public Class BdaTests
     Public Sub MdbExportCopiesTheLogIntoANewDatabase()
         Start()
         Dim ziel = Path.Combine(appPath, "Export", "Kopie.mdb")
-        fExport.setSource(Path.Combine(appPath, "System", "ProductionLog.mdb"))
+        fExport.setSource(appPath & "\System\ProductionLog.mdb")
+        fExport.Show()
         fExport.txtDest.Text = ziel
         fExport.btnStart.PerformClick()
+        fExport.btnClose.PerformClick()
+        Assert.False(fExport.Visible)
         Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & ziel)
             c.Open()
             Using cmd As New Mono.Data.Sqlite.SqliteCommand("SELECT COUNT(*) FROM ProductionLog WHERE MsgText = 'Export'", c)
@@ -76,11 +80,14 @@ Public Class BdaTests
     Public Sub WeekSumsListTheLoggedWeeks()
         Dim bda = Start()
         bda.showBDA()
+        WarteAuf(Function() fBDA.dicDay IsNot Nothing AndAlso fBDA.dicDay.ContainsKey("2026 07 06"))
         fBDA.mnuWoche.PerformClick()
         Dim f = fBDASum
-        WarteAuf(Function() f.cboWahl.Items.Count > 0)
-        Assert.True(f.Visible)
-        Assert.Contains(f.cboWahl.Items.Cast(Of Object)(), Function(o) o.ToString().Contains("28"))
+        Dim wochen = f.cboWahl.Items.Cast(Of Object)().Select(Function(o) o.ToString()).ToList()
+        Assert.True(wochen.Contains("2026 KW 28"), String.Join(",", wochen))
+        f.cboWahl.SelectedItem = "2026 KW 28"
+        Dim meldungen = CType(f.gMeld.DataSource, DataSet).Tables("Meldungen")
+        Assert.Equal("Woche", meldungen.Rows.Cast(Of DataRow)().Single()("MsgText").ToString())
     End Sub
 
     <Fact>
@@ -109,6 +116,39 @@ Public Class BdaTests
         dsUR.Tables("UserReasons").Rows(1)("MsgText") = "Werkzeugwechsel"
         f.btnSave.PerformClick()
         Assert.Equal("Werkzeugwechsel", Sql("BDA-UserTexte.mdb", "SELECT MsgText FROM UserReasons WHERE ID = 2").Rows(0)(0).ToString())
+    End Sub
+
+    <Fact>
+    Public Sub NewToolIsInsertedWithTheProposedNumberAndInterval()
+        Start()
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               If fInsToolNo.Visible Then
+                                   t.Stop()
+                                   fInsToolNo.txtDescription.Text = "Bohrer"
+                                   fInsToolNo.btnOK.PerformClick()
+                               End If
+                           End Sub
+        t.Start()
+        fShowWartung.toolAction(fShowWartung.mnuInsTool, Nothing)
+        t.Dispose()
+        Dim r = Sql("ProductionLog.mdb", "SELECT ToolNo, TreatmentNo, MaxTreatmentCounter, Machine FROM ToolReady WHERE ToolDescription = 'Bohrer'")
+        Assert.Equal(10001L, CLng(r.Rows(0)("ToolNo")))
+        Assert.Equal(-1L, CLng(r.Rows(0)("TreatmentNo")))
+        Assert.Equal(14L, CLng(r.Rows(0)("MaxTreatmentCounter")))
+        Assert.Equal("Machine1", r.Rows(0)("Machine").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub StopReasonDialogOffersTheReasonsAndClosesOnAChoice()
+        Dim bda = Start()
+        bda.getUserReason()
+        Dim f = fgetUserReason
+        Assert.True(f.Visible)
+        Assert.StartsWith("Pause", f.grid(0, 0).ToString())
+        Dim r = f.grid.GetCellDisplayRectangle(0, 0, False)
+        f.grid_MouseDown(f.grid, New MouseEventArgs(MouseButtons.Left, 1, r.X + 2, r.Y + 2, 0))
+        Assert.False(f.Visible)
     End Sub
 
 End Class

@@ -45,7 +45,9 @@ Friend Module Env
             File.WriteAllText(xse, File.ReadAllText(xse).Replace("<Setting>PLCStructureNameReCut</Setting>" & vbLf & "    <Value />",
                                                                  "<Setting>PLCStructureNameReCut</Setting>" & vbLf & "    <Value>MAIN.stReCut</Value>"))
             ' TwinCAT 3 (registry key and setting): the builder talks to the PLC stand-in on port 851.
-            Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
+            Using k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3")
+                k.SetValue("InstallDir", appPath)
+            End Using
             File.WriteAllText(Path.Combine(appPath, "System", "ProjectSettings.xse"), File.ReadAllText(Path.Combine(appPath, "System", "ProjectSettings.xse")).Replace("</dataentry>",
                 "  <ProjectSettings index=""1""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf & "</dataentry>"))
             TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "recut.tpy"), "", 851)
@@ -90,6 +92,11 @@ Friend Module Env
 
     ''' <summary>Makes the grid row holding value in column the current row.</summary>
     Friend Sub Waehle(grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid, column As String, value As String)
+        ' 051's clsGridRes hides every column of a grid layout it makes new (VisibleUserRights 4096, the
+        ' language test takes neutral columns for foreign ones); a current cell needs a shown column.
+        For Each c As DataGridViewColumn In CType(grid, DataGridView).Columns
+            c.Visible = True
+        Next
         For r As Integer = 0 To grid.Rows.Count - 1
             If Convert.ToString(grid(r, column)) = value Then
                 grid.Row = r
@@ -113,7 +120,8 @@ Friend Module Env
             File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
         Next
         For Each d As String In Directory.GetDirectories(src)
-            If Path.GetFileName(d) <> "schema" AndAlso Path.GetFileName(d) <> "system" Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+            ' Linked folders (system, c:) are names of other folders; schema holds no run-time data.
+            If Path.GetFileName(d) <> "schema" AndAlso (File.GetAttributes(d) And FileAttributes.ReparsePoint) = 0 Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
         Next
     End Sub
 
@@ -123,6 +131,7 @@ Friend Module Env
             If f.GetType().Name.Contains("MessageBox") Then
                 Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Meldungen.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
+                File.AppendAllText("/tmp/prod_msgs.log", Meldungen.Last & vbLf)
                 f.DialogResult = DialogResult.OK
             ElseIf f.Modal AndAlso DialogAction IsNot Nothing Then
                 Dim a = DialogAction

@@ -60,7 +60,7 @@ Public Class ProdTests
                        End Sub
         Fkt(f, "EditProduktion", "NewBar")
         Fkt(f, "EditProduktion", "Insert")
-        Dim stab = Sql("prog.mdb", "SELECT * FROM StabDaten WHERE ProfilName='P99'")
+        Dim stab = Sql("prog.mdb", "SELECT LosName, Bezeichnung FROM StabDaten WHERE ProfilName='P99'")
         Assert.Equal(1, stab.Rows.Count)
         Dim los = CStr(stab.Rows(0)("LosName"))
         Assert.StartsWith("ReCut", los)

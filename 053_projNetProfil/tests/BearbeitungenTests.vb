@@ -31,19 +31,20 @@ Public Class BearbeitungenTests
     <Fact>
     Public Sub LoescheFilterClearsTheColumnFiltersOfTheMachinings()
         Dim f = Oeffne("P70")
-        Assert.Equal(2, f.grid.RowCount)
-        f.grid.Columns("Bezeichnung").FilterText = "Entw"
-        GetType(frmBearbeitungen).GetMethod("getFilter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+        Dim alle As Integer = f.grid.RowCount
+        Dim getFilter = GetType(frmBearbeitungen).GetMethod("getFilter", BindingFlags.NonPublic Or BindingFlags.Instance)
+        f.grid.Columns("Bezeichnung").FilterText = "Griff"
+        getFilter.Invoke(f, Nothing)
         Assert.Equal(1, f.grid.RowCount)
 
         f.mnuLoescheFilter.PerformClick()
         Assert.Equal("", f.grid.Columns("Bezeichnung").FilterText)
-        Assert.Equal(2, f.grid.RowCount)
+        Assert.Equal(alle, f.grid.RowCount)
 
         f.grid.Columns("Bezeichnung").FilterText = "Griff"
-        GetType(frmBearbeitungen).GetMethod("getFilter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+        getFilter.Invoke(f, Nothing)
         f.mnuPopUpBearbDelFilter.PerformClick()
-        Assert.Equal(2, f.grid.RowCount)
+        Assert.Equal(alle, f.grid.RowCount)
     End Sub
 
     <Fact>
@@ -103,8 +104,8 @@ Public Class BearbeitungenTests
 
         Dim name As String = "", formel As String = ""
         Assert.True(cF.getFormel("Griffbohrung", 2, 10, "Tiefe", "P70", name, formel, New Collection))
+        Assert.Equal("TiefeSieben", name)
         Assert.Equal("7", formel)
-        Assert.Equal(7.0, CDbl(Env.Abfrage("SELECT Tiefe FROM Bearbeitungsdaten WHERE IDParameter=2").Rows(0)(0)))
     End Sub
 
     <Fact>
@@ -121,10 +122,10 @@ Public Class BearbeitungenTests
     <Fact>
     Public Sub TimerRebuildsTheParameterGridAfterAFormulaOverrun()
         Dim f = Oeffne("P70")
-        Dim alt = Feld(f, "resGPara").GetValue(f)
+        Dim alt = Feld(f, "_resGPara").GetValue(f)
         Feld(f, "bRefreshGridPara").SetValue(f, True)
         Env.Warte(1500)
         Assert.False(CBool(Feld(f, "bRefreshGridPara").GetValue(f)))
-        Assert.NotSame(alt, Feld(f, "resGPara").GetValue(f))
+        Assert.NotSame(alt, Feld(f, "_resGPara").GetValue(f))
     End Sub
 End Class

@@ -61,14 +61,11 @@ Friend Module Env
         Return Path.Combine(d.FullName, "machine")
     End Function
 
+    ''' <summary>Copies the folder as it is, its links kept as links (cp -a), without the schema scripts.</summary>
     Private Sub copyDir(src As String, trg As String)
         Directory.CreateDirectory(trg)
-        For Each f As String In Directory.GetFiles(src)
-            File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
-        Next
-        For Each d As String In Directory.GetDirectories(src)
-            If Path.GetFileName(d) <> "schema" Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
-        Next
+        Process.Start("cp", "-a """ & src & "/."" """ & trg & """").WaitForExit()
+        Directory.Delete(Path.Combine(trg, "schema"), True)
     End Sub
 
     ''' <summary>Answers open message boxes with OK and fills the program's input boxes with Eingabe.</summary>

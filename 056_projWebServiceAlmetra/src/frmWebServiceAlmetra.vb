@@ -244,7 +244,7 @@ Public Class frmWebServiceAlmetra
             ' leaves bConfigDone false.
             bConfigDone = True
         Catch ex As Exception
-            cBase.msgBoxComm(ex.Message & " <WEBSRV:3>", ProjNetMain.clsConnBuilder.enumLogEntry.LOGENTRY_ERROR, EventLogEntryType.Error, True)
+            cBase.msgBoxComm(ex.Message & " <WEBSRV:3>", ProjNetMain.clsConnBuilder.enumLogEntry.ApplicationLog, EventLogEntryType.Error, True)
         End Try
 
     End Sub

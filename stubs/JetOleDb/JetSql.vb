@@ -274,7 +274,7 @@ Namespace Global.System.Data.OleDb
         Private Shared ReadOnly rxDeleteStar As New Regex("^(\s*DELETE)\s+(?:\[?\w+\]?\.)?\*\s+FROM\b", RegexOptions.IgnoreCase)
         Private Shared ReadOnly rxTop As New Regex("^(\s*SELECT\s+(?:DISTINCT\s+)?)TOP\s+(\d+)\s+", RegexOptions.IgnoreCase)
         Private Shared ReadOnly rxProc As New Regex("^\s*CREATE\s+PROC(?:EDURE)?\s+", RegexOptions.IgnoreCase)
-        Private Shared ReadOnly rxCounter As New Regex("(?<!KEY\s+)\b(?:COUNTER|AUTOINCREMENT)(?:\s*\(\s*\d+\s*,\s*\d+\s*\))?(\s+PRIMARY\s+KEY)?", RegexOptions.IgnoreCase)
+        Private Shared ReadOnly rxCounter As New Regex("(?<!KEY\s+)(?<!\[)\b(?:COUNTER|AUTOINCREMENT)(?:\s*\(\s*\d+\s*,\s*\d+\s*\))?(\s+PRIMARY\s+KEY)?", RegexOptions.IgnoreCase)
         Private Shared ReadOnly rxCreateBare As New Regex("^\s*CREATE\s+TABLE\s+(\[[^\]]+\]|\S+)\s*;?\s*$", RegexOptions.IgnoreCase)
         Private Shared ReadOnly rxCreate As New Regex("^\s*CREATE\s+TABLE\b", RegexOptions.IgnoreCase)
 
@@ -287,7 +287,7 @@ Namespace Global.System.Data.OleDb
                 s = body & " LIMIT " & m.Groups(2).Value
             End If
             s = rxProc.Replace(s, "CREATE VIEW ")
-            If rxUpdateJoin.IsMatch(s) Then s = UpdateJoin(s)
+            If rxUpdateJoin.IsMatch(s) Then s = UpdateJoin(s) Else s = rxUpdateSetTable.Replace(s, Function(u) If(String.Equals(u.Groups(2).Value.Trim("["c, "]"c), u.Groups(3).Value.Trim("["c, "]"c), StringComparison.OrdinalIgnoreCase), u.Groups(1).Value, u.Value))
             If rxCreate.IsMatch(s) Then
                 m = rxCreateBare.Match(s)
                 If m.Success Then s = "CREATE TABLE " & m.Groups(1).Value & " ([" & EmptyTableColumn & "] INT)"
@@ -297,6 +297,8 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Private Shared ReadOnly rxUpdateJoin As New Regex("^\s*UPDATE\s.*?\bJOIN\b", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+        ''' <summary>Jet's UPDATE t SET t.c = ...: SQLite names the set column without its table.</summary>
+        Private Shared ReadOnly rxUpdateSetTable As New Regex("^(\s*UPDATE\s+(\[[^\]]+\]|[\w\-]+)\s+SET\s+)(\[[^\]]+\]|[\w\-]+)\.", RegexOptions.IgnoreCase)
 
         ''' <summary>Position of a keyword at bracket, parenthesis and quote depth 0, from start on; -1 when absent.</summary>
         Private Shared Function TopLevel(s As String, keyword As String, start As Integer) As Integer

@@ -2,7 +2,6 @@
 -- ProductionLog: one row per PLC/status/user message; BarReady: one row per finished bar;
 -- ToolReady: tool treatments with counters and limits (maintenance); toolReadyList: counts per shift.
 CREATE TABLE ProductionLog (
-  ID INTEGER PRIMARY KEY AUTOINCREMENT,
   MsgDate DATETIME, MsgTime DATETIME,
   UserName TEXT(50) COLLATE NOCASE, ShiftNo SMALLINT,
   Machine TEXT(50) COLLATE NOCASE, Area TEXT(50) COLLATE NOCASE,
@@ -11,7 +10,6 @@ CREATE TABLE ProductionLog (
   Counter INT, Duration INT, AutomaticDuration INT, StopDuration INT, FaultDuration INT,
   PauseDuration INT, ReasonedDuration INT, PieceCounter INT);
 CREATE TABLE BarReady (
-  ID INTEGER PRIMARY KEY AUTOINCREMENT,
   MsgDate DATETIME, MsgTime DATETIME,
   UserName TEXT(50) COLLATE NOCASE, ShiftNo SMALLINT,
   Machine TEXT(50) COLLATE NOCASE, Area TEXT(50) COLLATE NOCASE,
@@ -19,7 +17,6 @@ CREATE TABLE BarReady (
   BarLength DOUBLE, PieceLength DOUBLE, Pieces INT, RestLength DOUBLE, WasteLength DOUBLE,
   Duration INT, AutomaticDuration INT, StopDuration INT, FaultDuration INT, PauseDuration INT, ReasonedDuration INT);
 CREATE TABLE ToolReady (
-  ID INTEGER PRIMARY KEY AUTOINCREMENT,
   Machine TEXT(50) COLLATE NOCASE, Area TEXT(50) COLLATE NOCASE,
   ToolNo INT, ToolDescription TEXT(255) COLLATE NOCASE,
   TreatmentNo INT, TreatmentDescription TEXT(255) COLLATE NOCASE,
@@ -28,7 +25,6 @@ CREATE TABLE ToolReady (
   MsgDate TEXT(20) COLLATE NOCASE, MsgTime TEXT(20) COLLATE NOCASE, DeleteDate DATETIME,
   Visible BIT, HelpFile TEXT(255) COLLATE NOCASE, ToolPicture TEXT(255) COLLATE NOCASE);
 CREATE TABLE toolReadyList (
-  ID INTEGER PRIMARY KEY AUTOINCREMENT,
   MsgDate DATETIME, MsgTime DATETIME,
   UserName TEXT(50) COLLATE NOCASE, ShiftNo SMALLINT,
   Machine TEXT(50) COLLATE NOCASE, Area TEXT(50) COLLATE NOCASE,

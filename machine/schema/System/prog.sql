@@ -40,3 +40,11 @@ CREATE TABLE StahlWerkzeugdaten (
   LosName TEXT(50) COLLATE NOCASE, StabNr INT, TeileNr INT, WerkzNr INT, BearbNr INT, WerkzPos DOUBLE,
   UPR TEXT(50) COLLATE NOCASE, Bezeichnung TEXT(255) COLLATE NOCASE
 );
+-- 056 projWebServiceAlmetra: the bar barcode of a bar (rest feedback reads Stabdaten.Barcode), and the
+-- saved query FeedbackData (setting PieceFeedbackQueryname) that gives a finished piece's bar barcode,
+-- barcode and length in mm by LosName and TeileNr.
+ALTER TABLE StabDaten ADD COLUMN Barcode TEXT(50) COLLATE NOCASE;
+CREATE VIEW FeedbackData AS
+  SELECT T.LosName AS LosName, T.StabNr AS StabNr, T.TeileNr AS TeileNr, S.Barcode AS BarBarcode,
+         T.Barcode AS Barcode, T.TeileLaenge AS LengthHundredthMM, T.Fertig AS Fertig
+  FROM TeileDaten T LEFT JOIN StabDaten S ON S.LosName = T.LosName AND S.StabNr = T.StabNr;

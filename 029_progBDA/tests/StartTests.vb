@@ -1,0 +1,53 @@
+''' <summary>
+''' progBDA as the README starts it: from a copy of the machine folder, with one switch. Each switch
+''' opens its BDA window, whose layout (LangRes\Form\BDA\&lt;form&gt;.xfrm) the resource layer then writes;
+''' the tray program keeps running.
+''' </summary>
+Public Class StartTests
+
+    Private Shared Function repoDir() As String
+        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While d IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(d.FullName, "machine"))
+            d = d.Parent
+        End While
+        Return d.FullName
+    End Function
+
+    Private Shared Sub copyDir(src As String, trg As String)
+        Directory.CreateDirectory(trg)
+        For Each f As String In Directory.GetFiles(src)
+            File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
+        Next
+        For Each d As String In Directory.GetDirectories(src)
+            If Path.GetFileName(d) <> "schema" AndAlso Path.GetFileName(d) <> "system" Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+        Next
+    End Sub
+
+    <Theory>
+    <InlineData("/showBDA", "frmBDAStart")>
+    <InlineData("/showWartung", "frmShowWartungChart")>
+    <InlineData("/editUserReason", "frmEditUserReasons")>
+    <InlineData("/getUserReason", "frmGetUserReason")>
+    Public Sub SwitchOpensItsWindow(schalter As String, form As String)
+        Dim machine = Path.Combine(Path.GetTempPath(), "progBDATests", Guid.NewGuid.ToString("N"))
+        copyDir(Path.Combine(repoDir(), "machine"), machine)
+        Process.Start("ln", "-s System " & Path.Combine(machine, "system")).WaitForExit()
+        Dim psi As New ProcessStartInfo("xvfb-run", "-a mono " & Path.Combine(repoDir(), "029_progBDA", "src", "bin", "Debug", "net48", "progBDA.exe") & " " & schalter) With {
+            .WorkingDirectory = machine, .UseShellExecute = False}
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        Dim layout = Path.Combine(machine, "LangRes", "Form", "BDA", form & ".xfrm")
+        Using p = Process.Start(psi)
+            Dim ende As Date = Now.AddSeconds(60)
+            While Not File.Exists(layout) AndAlso Not p.HasExited AndAlso Now < ende
+                Threading.Thread.Sleep(200)
+            End While
+            Dim laeuft As Boolean = Not p.HasExited
+            If laeuft Then
+                Process.Start("pkill", "-P " & p.Id).WaitForExit()
+                p.WaitForExit(5000)
+            End If
+            Assert.True(File.Exists(layout), layout)
+            Assert.True(laeuft)
+        End Using
+    End Sub
+End Class
