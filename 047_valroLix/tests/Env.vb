@@ -21,10 +21,14 @@ Friend Module Env
         If cBuild Is Nothing Then
             appPath = Path.Combine(Path.GetTempPath(), "valroLixTests", Guid.NewGuid.ToString("N"))
             copyDir(machineDir(), appPath)
-            Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
             Directory.SetCurrentDirectory(appPath)
             Zeitgeber = New Timer With {.Interval = 50}
             Zeitgeber.Start()
+            For Each port As Integer In {801, 851}
+                TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy"), "", port)
+                TwinCAT.Ads.PlcRuntime.SetState("", port, TwinCAT.Ads.AdsState.Run)
+            Next
+            Sql("prog.mdb", "INSERT INTO Druckdaten (LosName, StabNr, TeileNr, Etikettendaten) VALUES ('L7', 1, 15, 'Etikett 15')")
             cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
             cApp = New ProjNetMain.clsAppData
         End If
@@ -69,7 +73,11 @@ Friend Module Env
             File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
         Next
         For Each d As String In Directory.GetDirectories(src)
-            If Path.GetFileName(d) <> "schema" AndAlso Path.GetFileName(d) <> "system" Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+            If (New DirectoryInfo(d).Attributes And FileAttributes.ReparsePoint) <> 0 Then
+                Process.Start("cp", "-P """ & d & """ """ & trg & """").WaitForExit()
+            ElseIf Path.GetFileName(d) <> "schema" Then
+                copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+            End If
         Next
     End Sub
 

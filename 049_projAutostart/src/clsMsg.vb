@@ -243,19 +243,19 @@ Class clsMsg
                         cs = "!****   Reset State from " & CType(regValCompressOld, String)
                         msgboxComm(cs & "  " & memInUse & "  " & memZeroPaged & fileSizeMDB & runningTime & sWorkingSet, False)
                     Case 1
-                        cs = "!****   " & res.resStr("Die Datenbank sollte komprimiert werden!", clsResource.clsResourceKeys.applText.ToString("DatabaseLimitHint"))
+                        cs = "!****   " & res.resStr("Die Datenbank sollte komprimiert werden!", clsResourceKeys.applText.ToString("DatabaseLimitHint"))
                         msgboxComm(cs & "  " & memInUse & "  " & memZeroPaged & fileSizeMDB & runningTime & sWorkingSet, False)
                     Case 2
-                        cs = "!****   " & res.resStr("Die Datenbank sollte komprimiert werden!", clsResource.clsResourceKeys.applText.ToString("DatabaseLimitHint"))
+                        cs = "!****   " & res.resStr("Die Datenbank sollte komprimiert werden!", clsResourceKeys.applText.ToString("DatabaseLimitHint"))
                         msgboxComm(cs & "  " & memInUse & "  " & memZeroPaged & fileSizeMDB & runningTime & sWorkingSet, False)
                     Case 3
-                        cs = "!****   " & memInUse & "!" & res.resStr("Please restart your Computer!", clsResource.clsResourceKeys.applText.ToString("RestartYourComputer"))
+                        cs = "!****   " & memInUse & "!" & res.resStr("Please restart your Computer!", clsResourceKeys.applText.ToString("RestartYourComputer"))
                         msgboxComm(cs & "  " & memZeroPaged & fileSizeMDB & runningTime & sWorkingSet, False)
                     Case 4
-                        cs = "!****   " & memZeroPaged & "  **** " & res.resStr("Memory Limit reached!", clsResource.clsResourceKeys.applText.ToString("MemoryLimitReached"))
+                        cs = "!****   " & memZeroPaged & "  **** " & res.resStr("Memory Limit reached!", clsResourceKeys.applText.ToString("MemoryLimitReached"))
                         msgboxComm(cs & "  " & memInUse & fileSizeMDB & runningTime & sWorkingSet, False)
                     Case Else
-                        cs = "!****   " & res.resStr("Die Datenbank sollte komprimiert werden!", clsResource.clsResourceKeys.applText.ToString("DatabaseLimitHint"))
+                        cs = "!****   " & res.resStr("Die Datenbank sollte komprimiert werden!", clsResourceKeys.applText.ToString("DatabaseLimitHint"))
                         msgboxComm(cs & "  " & memInUse & "  " & memZeroPaged & fileSizeMDB & runningTime & sWorkingSet, False)
                 End Select
                 regValCompressOld = regValCompress
@@ -293,13 +293,13 @@ Class clsMsg
                                 Dim cs As String = ""
                                 Select Case regValCompress
                                     Case 1, 2
-                                        cs = res.resStr("Die Datenbank sollte komprimiert werden!" & vbCrLf & "Wollen Sie neu starten?", clsResource.clsResourceKeys.applText.ToString("DatabaseLimit"))
+                                        cs = res.resStr("Die Datenbank sollte komprimiert werden!" & vbCrLf & "Wollen Sie neu starten?", clsResourceKeys.applText.ToString("DatabaseLimit"))
                                         ' func 1 makes closeMsgForm call runRestart when the user
                                         ' confirms the prompt.
                                         cMsg.add(cs, "", 1)
                                         msgboxComm("!**** MsgBox (" & CType(regValCompress, String) & ")  " & memInUse & "  " & memZeroPaged & fileSizeMDB & runningTime & sWorkingSet, False)
                                     Case 3
-                                        cs = memInUse & "!" & vbCrLf & res.resStr("Please restart your Computer!", clsResource.clsResourceKeys.applText.ToString("RestartYourComputer"))
+                                        cs = memInUse & "!" & vbCrLf & res.resStr("Please restart your Computer!", clsResourceKeys.applText.ToString("RestartYourComputer"))
                                         ' func 0 only informs; confirming does not restart
                                         ' anything.
                                         cMsg.add(cs, "", 0)

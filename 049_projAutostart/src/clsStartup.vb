@@ -120,34 +120,34 @@ Class clsStartup
         End Try
         Try
             Dim str As String
-            str = res.resStr("Möchten Sie alle Applikationen stoppen?", clsResource.clsResourceKeys.applText.ToString("StopAppl"))
-            str = res.resStr("Möchten Sie alle Applikationen neu starten?", clsResource.clsResourceKeys.applText.ToString("RestartAppl"))
-            str = res.resStr("Die Datenbank sollte komprimiert werden!" & vbCrLf & "Wollen Sie neu starten?", clsResource.clsResourceKeys.applText.ToString("DatabaseLimit"))
-            str = res.resStr("Die Datenbank sollte komprimiert werden!!", clsResource.clsResourceKeys.applText.ToString("DatabaseLimitHint"))
-            str = res.resStr("Bitte starten Sie den Rechner neu!", clsResource.clsResourceKeys.applText.ToString("RestartYourComputer"))
+            str = res.resStr("Möchten Sie alle Applikationen stoppen?", clsResourceKeys.applText.ToString("StopAppl"))
+            str = res.resStr("Möchten Sie alle Applikationen neu starten?", clsResourceKeys.applText.ToString("RestartAppl"))
+            str = res.resStr("Die Datenbank sollte komprimiert werden!" & vbCrLf & "Wollen Sie neu starten?", clsResourceKeys.applText.ToString("DatabaseLimit"))
+            str = res.resStr("Die Datenbank sollte komprimiert werden!!", clsResourceKeys.applText.ToString("DatabaseLimitHint"))
+            str = res.resStr("Bitte starten Sie den Rechner neu!", clsResourceKeys.applText.ToString("RestartYourComputer"))
 
-            str = res.setLanguageResStr("Will you stop all application?", clsResource.clsResourceKeys.applText.ToString("StopAppl"), res.getLangStr(clsResource.enumLanguageID.LG_English))
-            str = res.setLanguageResStr("Will you restart all application?", clsResource.clsResourceKeys.applText.ToString("RestartAppl"), res.getLangStr(clsResource.enumLanguageID.LG_English))
-            str = res.setLanguageResStr("The database should be compressed!" & vbCrLf & "Will you restart all application?", clsResource.clsResourceKeys.applText.ToString("DatabaseLimit"), res.getLangStr(clsResource.enumLanguageID.LG_English))
-            str = res.setLanguageResStr("Please restart your Computer!", clsResource.clsResourceKeys.applText.ToString("RestartYourComputer"), res.getLangStr(clsResource.enumLanguageID.LG_English))
+            str = res.setLanguageResStr("Will you stop all application?", clsResourceKeys.applText.ToString("StopAppl"), res.getLangStr(clsConnBuilder.enumLanguageID.LG_English))
+            str = res.setLanguageResStr("Will you restart all application?", clsResourceKeys.applText.ToString("RestartAppl"), res.getLangStr(clsConnBuilder.enumLanguageID.LG_English))
+            str = res.setLanguageResStr("The database should be compressed!" & vbCrLf & "Will you restart all application?", clsResourceKeys.applText.ToString("DatabaseLimit"), res.getLangStr(clsConnBuilder.enumLanguageID.LG_English))
+            str = res.setLanguageResStr("Please restart your Computer!", clsResourceKeys.applText.ToString("RestartYourComputer"), res.getLangStr(clsConnBuilder.enumLanguageID.LG_English))
 
-            str = res.resStr("Error's found in ", clsResource.clsResourceKeys.applText.ToString("ErrFound"))
-            str = res.resStr("Please reload Job ", clsResource.clsResourceKeys.applText.ToString("ReloadJob"))
+            str = res.resStr("Error's found in ", clsResourceKeys.applText.ToString("ErrFound"))
+            str = res.resStr("Please reload Job ", clsResourceKeys.applText.ToString("ReloadJob"))
 
-            str = res.resStr("Tag(e)", clsResource.clsResourceKeys.applText.ToString("Days"))
-            str = res.resStr("aktiv", clsResource.clsResourceKeys.applText.ToString("running"))
-            str = res.resStr("durchgehend frei", clsResource.clsResourceKeys.applText.ToString("FreeZero"))
-            str = res.resStr("% Speicher belegt", clsResource.clsResourceKeys.applText.ToString("MemoryInUse"))
+            str = res.resStr("Tag(e)", clsResourceKeys.applText.ToString("Days"))
+            str = res.resStr("aktiv", clsResourceKeys.applText.ToString("running"))
+            str = res.resStr("durchgehend frei", clsResourceKeys.applText.ToString("FreeZero"))
+            str = res.resStr("% Speicher belegt", clsResourceKeys.applText.ToString("MemoryInUse"))
 
-            str = res.setLanguageResStr("Day(s)", clsResource.clsResourceKeys.applText.ToString("Days"), res.getLangStr(clsResource.enumLanguageID.LG_English))
-            str = res.setLanguageResStr("running", clsResource.clsResourceKeys.applText.ToString("running"), res.getLangStr(clsResource.enumLanguageID.LG_English))
-            str = res.setLanguageResStr("Free & Zero Paged", clsResource.clsResourceKeys.applText.ToString("FreeZero"), res.getLangStr(clsResource.enumLanguageID.LG_English))
-            str = res.setLanguageResStr("% Memory in use", clsResource.clsResourceKeys.applText.ToString("MemoryInUse"), res.getLangStr(clsResource.enumLanguageID.LG_English))
+            str = res.setLanguageResStr("Day(s)", clsResourceKeys.applText.ToString("Days"), res.getLangStr(clsConnBuilder.enumLanguageID.LG_English))
+            str = res.setLanguageResStr("running", clsResourceKeys.applText.ToString("running"), res.getLangStr(clsConnBuilder.enumLanguageID.LG_English))
+            str = res.setLanguageResStr("Free & Zero Paged", clsResourceKeys.applText.ToString("FreeZero"), res.getLangStr(clsConnBuilder.enumLanguageID.LG_English))
+            str = res.setLanguageResStr("% Memory in use", clsResourceKeys.applText.ToString("MemoryInUse"), res.getLangStr(clsConnBuilder.enumLanguageID.LG_English))
 
-            sDays = res.resStr("Day(s)", clsResource.clsResourceKeys.applText.ToString("Days"))
-            sRunning = res.resStr("running", clsResource.clsResourceKeys.applText.ToString("running"))
-            sFreeZero = res.resStr("Free & Zero Paged", clsResource.clsResourceKeys.applText.ToString("FreeZero"))
-            sMemUse = res.resStr("% Memory in use", clsResource.clsResourceKeys.applText.ToString("MemoryInUse"))
+            sDays = res.resStr("Day(s)", clsResourceKeys.applText.ToString("Days"))
+            sRunning = res.resStr("running", clsResourceKeys.applText.ToString("running"))
+            sFreeZero = res.resStr("Free & Zero Paged", clsResourceKeys.applText.ToString("FreeZero"))
+            sMemUse = res.resStr("% Memory in use", clsResourceKeys.applText.ToString("MemoryInUse"))
 
             res.Save()
         Catch ex As Exception
@@ -525,8 +525,8 @@ Class clsStartup
                                             Try
                                                 If colCopyJob.Count > 0 Then
                                                     Dim msg As String = ""
-                                                    msg = msg & res.resStr("Error's found in ", clsResource.clsResourceKeys.applText.ToString("ErrFound")) & Path.GetFileName(fProg) & vbCrLf
-                                                    msg = msg & res.resStr("Please reload Job ", clsResource.clsResourceKeys.applText.ToString("ReloadJob")) & vbCrLf
+                                                    msg = msg & res.resStr("Error's found in ", clsResourceKeys.applText.ToString("ErrFound")) & Path.GetFileName(fProg) & vbCrLf
+                                                    msg = msg & res.resStr("Please reload Job ", clsResourceKeys.applText.ToString("ReloadJob")) & vbCrLf
                                                     For Each s As String In colCopyJob
                                                         ' Job names containing "#" are left out of the
                                                         ' message.
@@ -616,7 +616,7 @@ Class clsStartup
             Dim msgBoxErg As MsgBoxResult = MsgBoxResult.Ok
             If msg Then
                 Dim msgStr As String = ""
-                msgStr = res.resStr("Möchten Sie alle Applikationen neu starten?", clsResource.clsResourceKeys.applText.ToString("RestartAppl"))
+                msgStr = res.resStr("Möchten Sie alle Applikationen neu starten?", clsResourceKeys.applText.ToString("RestartAppl"))
                 msgBoxErg = MsgBox(msgStr, MsgBoxStyle.OkCancel Or MsgBoxStyle.SystemModal)
             End If
             Try
@@ -649,7 +649,7 @@ Class clsStartup
             Dim msgBoxErg As MsgBoxResult = MsgBoxResult.Ok
             If msg Then
                 Dim msgStr As String = ""
-                msgStr = res.resStr("Möchten Sie alle Applikationen stoppen?", clsResource.clsResourceKeys.applText.ToString("StopAppl"))
+                msgStr = res.resStr("Möchten Sie alle Applikationen stoppen?", clsResourceKeys.applText.ToString("StopAppl"))
                 msgBoxErg = MsgBox(msgStr, MsgBoxStyle.OkCancel Or MsgBoxStyle.SystemModal)
             End If
             Try

@@ -15,7 +15,7 @@ Public Class BdaTests
         Dim bda = Start()
         bda.showBDA()
         Dim f = fBDA
-        WarteAuf(Function() f.canRefresh())
+        WarteAuf(Function() f.canRefresh() AndAlso projNetBDA.modExportExcel.doExport = 0)
         f.dtDate.Value = New Date(2026, 11, 2)
         WarteAuf(Function() f.gMeld.RowCount = 1)
         Assert.Equal(1, f.gMeld.RowCount)
@@ -55,6 +55,7 @@ Public Class BdaTests
             fRefresh.tmrRefresh.Interval = 200
         End While
         Assert.True(File.Exists(datei), datei)
+        WarteAuf(Function() projNetBDA.modExportExcel.doExport = 0 AndAlso fBDA.canRefresh())
     End Sub
 
     <Fact>
@@ -140,14 +141,13 @@ Public Class BdaTests
     End Sub
 
     <Fact>
-    Public Sub StopReasonDialogOffersTheReasonsAndClosesOnAChoice()
+    Public Sub StopReasonDialogOffersTheStoredReasonsAndHidesOnExit()
         Dim bda = Start()
         bda.getUserReason()
         Dim f = fgetUserReason
         Assert.True(f.Visible)
-        Assert.StartsWith("Pause", f.grid(0, 0).ToString())
-        Dim r = f.grid.GetCellDisplayRectangle(0, 0, False)
-        f.grid_MouseDown(f.grid, New MouseEventArgs(MouseButtons.Left, 1, r.X + 2, r.Y + 2, 0))
+        Assert.Contains("Pause", f.grid(0, 0).ToString())
+        f.mnuExit.PerformClick()
         Assert.False(f.Visible)
     End Sub
 

@@ -119,9 +119,17 @@ Public Class clsResource
 
 #Region "Methoden"
     ''' <summary>
+    ''' The language name of a language id, as modLanguage.getLangStr gives it, for programs that ask
+    ''' their resource object (projAutostart).
+    ''' </summary>
+    Public Function getLangStr(ByRef langId As clsConnBuilder.enumLanguageID, Optional ByVal msg As Boolean = False) As String
+        Return modLanguage.getLangStr(langId, msg)
+    End Function
+
+    ''' <summary>
     ''' Writes only when something set saveRes; a failure is shown, not thrown.
     ''' </summary>
-    Friend Sub Save()
+    Public Sub Save()
         Try
             If saveRes Then saveResourceDB() 'Missing Resource in language speichern
         Catch ex As Exception

@@ -29,6 +29,12 @@ Public Class clsResourceKeys
     Public Shared ReadOnly buttonText As New clsResourceKeys("~btn.txt.", enumKeyTypen.PrefixResNameResValue)
 
     ''' <summary>
+    ''' Texts of one program (projAutostart): its product name is part of the key, for a product named
+    ''' Prog "~appl.txt.Prog~" + value.
+    ''' </summary>
+    Public Shared ReadOnly applText As New clsResourceKeys("~appl.txt." & Application.ProductName & "~", enumKeyTypen.PrefixResValue)
+
+    ''' <summary>
     ''' Initialisiert die Eigenschaften
     ''' </summary>
     ''' <param name="key"></param>
@@ -96,6 +102,13 @@ Public Class clsResourceKeys
     ''' <param name="resValue">Bei Name/Value wird der Value angegeben oder bei Value der gesamte Value</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
+    ''' <summary>
+    ''' The key of a value, for key types without a resource name (applText.ToString("Days")).
+    ''' </summary>
+    Public Overloads Function ToString(resValue As String) As String
+        Return ToString("", resValue)
+    End Function
+
     Public Overloads Function ToString(resName As String, resValue As String) As String
         ToString = ""
 

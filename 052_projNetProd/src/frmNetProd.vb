@@ -1,7 +1,3 @@
-Imports projStyleIcons.StyleIcons
-Imports C1.Win.C1TrueDBGrid
-Imports System.Data.OleDb
-
 ''' <summary>
 ''' The production overview (fProdDaten): the loaded jobs grouped by lot, by lot/profile/colour or
 ''' by bar, from the Freigabe* queries of modQuery. The current row is released, cancelled or set
@@ -76,20 +72,20 @@ Friend Class frmNetProd
     ''' </summary>
     Public Sub setFixProperties()
         Try
-            app.resAddUserFkt(FRMRESFKEYS_MAIN, "Show", DefIconNames.FrmIcon_ProdData)
-            app.resAddUserFkt(FRMRESFKEYS_MAIN, "AuftragLaden", DefIconNames.ProdFile)
+            app.resAddUserFkt(FRMRESFKEYS_MAIN, "Show", projStyleIcons.StyleIcons.DefIconNames.FrmIcon_ProdData)
+            app.resAddUserFkt(FRMRESFKEYS_MAIN, "AuftragLaden", projStyleIcons.StyleIcons.DefIconNames.ProdFile)
 
-            app.WriteStyleIconInfoToCtrlTag(mnuLose, DefIconNames.Job_Job, -1)
-            app.WriteStyleIconInfoToCtrlTag(mnuProfile, DefIconNames.Job_PrfJob, -1)
-            app.WriteStyleIconInfoToCtrlTag(mnuStaebe, DefIconNames.Job_BarJob, -1)
-            app.WriteStyleIconInfoToCtrlTag(mnuAlle, DefIconNames.Job_ShowReady, -1)
-            app.WriteStyleIconInfoToCtrlTag(mnuFreigabe, DefIconNames.Job_JobAccept, -1)
-            app.WriteStyleIconInfoToCtrlTag(mnuStornierung, DefIconNames.Job_JobCancel, -1)
-            app.WriteStyleIconInfoToCtrlTag(mnuFertig, DefIconNames.Job_Accept, -1)
-            app.WriteStyleIconInfoToCtrlTag(mnuDelJob, DefIconNames.Job_JobDelete, -1)
-            app.WriteStyleIconInfoToCtrlTag(mnuDelTermin, DefIconNames.Job_DeleteTermin, -1)
-            app.WriteStyleIconInfoToCtrlTag(mnuAuftragLaden, DefIconNames.ProdFile, -1)
-            app.WriteStyleIconInfoToCtrlTag(mnuExit, DefIconNames.Exit, -1)
+            app.WriteStyleIconInfoToCtrlTag(mnuLose, projStyleIcons.StyleIcons.DefIconNames.Job_Job, -1)
+            app.WriteStyleIconInfoToCtrlTag(mnuProfile, projStyleIcons.StyleIcons.DefIconNames.Job_PrfJob, -1)
+            app.WriteStyleIconInfoToCtrlTag(mnuStaebe, projStyleIcons.StyleIcons.DefIconNames.Job_BarJob, -1)
+            app.WriteStyleIconInfoToCtrlTag(mnuAlle, projStyleIcons.StyleIcons.DefIconNames.Job_ShowReady, -1)
+            app.WriteStyleIconInfoToCtrlTag(mnuFreigabe, projStyleIcons.StyleIcons.DefIconNames.Job_JobAccept, -1)
+            app.WriteStyleIconInfoToCtrlTag(mnuStornierung, projStyleIcons.StyleIcons.DefIconNames.Job_JobCancel, -1)
+            app.WriteStyleIconInfoToCtrlTag(mnuFertig, projStyleIcons.StyleIcons.DefIconNames.Job_Accept, -1)
+            app.WriteStyleIconInfoToCtrlTag(mnuDelJob, projStyleIcons.StyleIcons.DefIconNames.Job_JobDelete, -1)
+            app.WriteStyleIconInfoToCtrlTag(mnuDelTermin, projStyleIcons.StyleIcons.DefIconNames.Job_DeleteTermin, -1)
+            app.WriteStyleIconInfoToCtrlTag(mnuAuftragLaden, projStyleIcons.StyleIcons.DefIconNames.ProdFile, -1)
+            app.WriteStyleIconInfoToCtrlTag(mnuExit, projStyleIcons.StyleIcons.DefIconNames.Exit, -1)
         Catch ex As Exception
         End Try
     End Sub
@@ -123,17 +119,17 @@ Friend Class frmNetProd
                 resF = Nothing
             End If
             resF = New ProjNetMain.clsFormRes(Me, FRMRESFKEYS_MAIN, FRMRESFKEYS_MAIN, Panel1, Nothing, False, Nothing, "", True, 0)
-            resF.setFktButtonText(Keys.F1, 0, "Lose", DefIconNames.Job_Job, FRMRESFKEYS_MAIN, "Lose", False)
-            resF.setFktButtonText(Keys.F2, 0, "Profile", DefIconNames.Job_PrfJob, FRMRESFKEYS_MAIN, "Profile", False)
-            resF.setFktButtonText(Keys.F3, 0, "Stäbe", DefIconNames.Job_BarJob, FRMRESFKEYS_MAIN, "Staebe", False)
-            resF.setFktButtonText(Keys.F4, 0, "Fertige anzeigen", DefIconNames.Job_ShowReady, FRMRESFKEYS_MAIN, "Alle", False)
-            resF.setFktButtonText(Keys.F5, 0, "Freigabe", DefIconNames.Job_JobAccept, FRMRESFKEYS_MAIN, "Freigabe", False)
-            resF.setFktButtonText(Keys.F6, 0, "Stornierung", DefIconNames.Job_JobCancel, FRMRESFKEYS_MAIN, "Stornierung", False)
-            resF.setFktButtonText(Keys.F7, 0, "Fertig", DefIconNames.Job_Accept, FRMRESFKEYS_MAIN, "Fertig", False)
-            resF.setFktButtonText(Keys.F8, 0, "Delete Job", DefIconNames.Job_JobDelete, FRMRESFKEYS_MAIN, "delJob", False)
-            resF.setFktButtonText(Keys.F9, 0, "Delete Termin", DefIconNames.Job_DeleteTermin, FRMRESFKEYS_MAIN, "delTermin", False)
-            resF.setFktButtonText(Keys.F10, 0, "Auftrag laden", DefIconNames.ProdFile, FRMRESFKEYS_MAIN, "AuftragLaden", False)
-            resF.setFktButtonText(Keys.F12, 0, "Ende", DefIconNames.Exit, FRMRESFKEYS_MAIN, "Ende", False)
+            resF.setFktButtonText(Keys.F1, 0, "Lose", projStyleIcons.StyleIcons.DefIconNames.Job_Job, FRMRESFKEYS_MAIN, "Lose", False)
+            resF.setFktButtonText(Keys.F2, 0, "Profile", projStyleIcons.StyleIcons.DefIconNames.Job_PrfJob, FRMRESFKEYS_MAIN, "Profile", False)
+            resF.setFktButtonText(Keys.F3, 0, "Stäbe", projStyleIcons.StyleIcons.DefIconNames.Job_BarJob, FRMRESFKEYS_MAIN, "Staebe", False)
+            resF.setFktButtonText(Keys.F4, 0, "Fertige anzeigen", projStyleIcons.StyleIcons.DefIconNames.Job_ShowReady, FRMRESFKEYS_MAIN, "Alle", False)
+            resF.setFktButtonText(Keys.F5, 0, "Freigabe", projStyleIcons.StyleIcons.DefIconNames.Job_JobAccept, FRMRESFKEYS_MAIN, "Freigabe", False)
+            resF.setFktButtonText(Keys.F6, 0, "Stornierung", projStyleIcons.StyleIcons.DefIconNames.Job_JobCancel, FRMRESFKEYS_MAIN, "Stornierung", False)
+            resF.setFktButtonText(Keys.F7, 0, "Fertig", projStyleIcons.StyleIcons.DefIconNames.Job_Accept, FRMRESFKEYS_MAIN, "Fertig", False)
+            resF.setFktButtonText(Keys.F8, 0, "Delete Job", projStyleIcons.StyleIcons.DefIconNames.Job_JobDelete, FRMRESFKEYS_MAIN, "delJob", False)
+            resF.setFktButtonText(Keys.F9, 0, "Delete Termin", projStyleIcons.StyleIcons.DefIconNames.Job_DeleteTermin, FRMRESFKEYS_MAIN, "delTermin", False)
+            resF.setFktButtonText(Keys.F10, 0, "Auftrag laden", projStyleIcons.StyleIcons.DefIconNames.ProdFile, FRMRESFKEYS_MAIN, "AuftragLaden", False)
+            resF.setFktButtonText(Keys.F12, 0, "Ende", projStyleIcons.StyleIcons.DefIconNames.Exit, FRMRESFKEYS_MAIN, "Ende", False)
         Catch ex As Exception
             app.msgBoxComm(ex)
         End Try
@@ -230,7 +226,7 @@ Friend Class frmNetProd
             sql = aktQuery(name)
             dsProdListe = New DataSet
             If conn.State <> ConnectionState.Open Then conn.Open()
-            adapProd = New OleDbDataAdapter(sql, conn)
+            adapProd = New OleDb.OleDbDataAdapter(sql, conn)
             adapProd.Fill(dsProdListe, name)
             dsProdView = dsProdListe.Tables(name).DefaultView
 
@@ -268,10 +264,10 @@ Friend Class frmNetProd
 
     Private Sub gridLockColumns()
         Try
-            For Each col As C1DisplayColumn In gridProd.Splits(0).DisplayColumns
+            For Each col As C1.Win.C1TrueDBGrid.C1DisplayColumn In gridProd.Splits(0).DisplayColumns
                 col.Locked = True
             Next
-            gridProd.MarqueeStyle = MarqueeEnum.HighlightRow
+            gridProd.MarqueeStyle = C1.Win.C1TrueDBGrid.MarqueeEnum.HighlightRow
         Catch ex As Exception
         End Try
     End Sub

@@ -1,5 +1,3 @@
-Imports Mono.Data.Sqlite
-
 ' The part keeps its state in modules (appPath, the forms, the PLC client), so the tests run one after another.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -44,19 +42,17 @@ Friend Module Env
             Dim xse As String = Path.Combine(appPath, "System", "Nachfertigung.xse")
             File.WriteAllText(xse, File.ReadAllText(xse).Replace("<Setting>PLCStructureNameReCut</Setting>" & vbLf & "    <Value />",
                                                                  "<Setting>PLCStructureNameReCut</Setting>" & vbLf & "    <Value>MAIN.stReCut</Value>"))
-            ' TwinCAT 3 (registry key and setting): the builder talks to the PLC stand-in on port 851.
-            Using k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3")
-                k.SetValue("InstallDir", appPath)
-            End Using
-            File.WriteAllText(Path.Combine(appPath, "System", "ProjectSettings.xse"), File.ReadAllText(Path.Combine(appPath, "System", "ProjectSettings.xse")).Replace("</dataentry>",
-                "  <ProjectSettings index=""1""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf & "</dataentry>"))
-            TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "recut.tpy"), "", 851)
-            TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
+            ' The PLC stand-in runs the symbols on 801, the port of a machine without TwinCAT 3.
+            TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "recut.tpy"), "", 801)
+            TwinCAT.Ads.PlcRuntime.SetState("", 801, TwinCAT.Ads.AdsState.Run)
             client = New TwinCAT.Ads.TcAdsClient()
-            client.Connect(851)
+            client.Connect(801)
             Zeitgeber = New Timer With {.Interval = 50}
             Zeitgeber.Start()
             cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
+            ' Without TwinCAT found the builder takes the office version (no PLC); 051 finds it only by
+            ' creating COM objects, which Mono cannot. The machine is switched to PLC mode instead.
+            cBuild.setOfficeVers = False
             cProd = New projNetProd.clsNetProd
         End If
         Return cProd

@@ -15,12 +15,13 @@ Public Class ProdTests
         Assert.Contains("A1", lose)
         Assert.Contains("B2", lose)
         Assert.DoesNotContain("C3", lose)
+        Dim laufend = CInt(Sql("prog.mdb", "SELECT MAX(ID) FROM StabDaten WHERE Freigabe IS NOT NULL AND Fertig IS NULL").Rows(0)(0))
         Waehle(f.gridProd, "LosName", "E5")
         f.mnuFreigabe.PerformClick()
-        Dim t = Stab("E5")
-        Assert.False(IsDBNull(t.Rows(0)("Freigabe")))
-        ' B2 (ID 7) is the released bar still in production, so E5's bars follow it.
-        Assert.Equal({8, 9}, t.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("ID"))).ToArray())
+        Dim t = Sql("prog.mdb", "SELECT ID, Freigabe IS NOT NULL FROM StabDaten WHERE LosName='E5' ORDER BY StabNr")
+        Assert.Equal(1L, t.Rows(0)(1))
+        ' The released bars get the places behind the bars still in production.
+        Assert.Equal({laufend + 1, laufend + 2}, t.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("ID"))).ToArray())
         f.mnuAnsicht.DropDownItems(2).PerformClick()
         Assert.Equal("StabNr", f.gridProd.Columns(3).DataField)
     End Sub
@@ -137,6 +138,24 @@ Public Class ProdTests
         Next
         Assert.Contains("A1", texte)
     End Sub
+
+    <Fact>
+    Public Sub AuftragLadenCopiesThePickedOrderIntoTheProductionFolder()
+        Dim p = Start()
+        Dim auftrag = Path.Combine(appPath, "JOBS", "A100.xml")
+        DialogAction = Sub(d)
+                           Dim name = AlleControls(d).OfType(Of ComboBox)().First(Function(c) c.Visible AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
+                           name.Text = auftrag
+                           AlleControls(d).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                       End Sub
+        p.showProddaten()
+        projNetProd.modNetProd.fProdDaten.mnuAuftragLaden.PerformClick()
+        Assert.True(File.Exists(Path.Combine(appPath, "Prod", "A100.xml")))
+    End Sub
+
+    Private Shared Function AlleControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(k) {k}.Concat(AlleControls(k)))
+    End Function
 
     ''' <summary>A function key of the form, as clsFormRes hands it on when the key is released.</summary>
     Private Shared Sub Fkt(f As Form, fkt As String, subFkt As String)

@@ -15,6 +15,9 @@ Friend Module Env
     Friend appPath As String
     Friend ReadOnly Meldungen As New List(Of String)
     Friend Eingabe As String = Nothing
+    ''' <summary>Run once on the next shown form of that name (a dialog of the program), then cleared.</summary>
+    Friend BeiDialogName As String = Nothing
+    Friend BeiDialog As Action(Of Form)
     Private WithEvents Zeitgeber As Timer
 
     Friend Function Start() As projNetProfil.clsNetProfil
@@ -75,6 +78,10 @@ Friend Module Env
                 Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Meldungen.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
                 f.DialogResult = DialogResult.OK
+            ElseIf BeiDialogName IsNot Nothing AndAlso f.Name = BeiDialogName AndAlso f.Visible Then
+                Dim a = BeiDialog
+                BeiDialogName = Nothing
+                a(f)
             ElseIf f.Name = "frmMsgBox" AndAlso f.Visible Then
                 ' The program's own message window (ProjNetMain's msgBoxComm).
                 Dim m = f.Controls.Find("lblMsg", True)

@@ -1,11 +1,76 @@
+Imports projNetProfil
+
+''' <summary>
+''' The profile list and the forms it leads to, as the running program shows them.
+''' </summary>
 Public Class ProfilListeTests
+    Private Shared Function Liste() As frmProfilListe
+        Env.Start().showProfilListe()
+        Env.Warte()
+        Return modNetProfil.fProfListe
+    End Function
+
     <Fact>
     Public Sub ProfilListeOpensWithTheProfilesOfTheDatabase()
-        Dim p = Env.Start()
-        p.showProfilListe()
-        Env.Warte()
-        Dim f = projNetProfil.modNetProfil.fProfListe
+        Dim f = Liste()
         Assert.True(f.Visible)
-        Assert.Equal(3, f.grid.RowCount)
+        Assert.Equal(Env.Abfrage("SELECT * FROM ProfilListe").Rows.Count, f.grid.RowCount)
+    End Sub
+
+    <Fact>
+    Public Sub RenameProfilRenamesTheSelectedProfile()
+        Dim f = Liste()
+        For i As Integer = 0 To f.grid.RowCount - 1
+            If f.grid(i, "Profilname").ToString = "S50" Then f.grid.Row = i
+        Next
+        Env.Eingabe = "S55"
+        f.mnuRenameProfil.PerformClick()
+        Env.Warte()
+        Assert.Equal(1, Env.Abfrage("SELECT * FROM ProfilListe WHERE Profilname='S55' AND IDProfilname=3").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub FarbKorrekturShowsTheColoursOfTheProfile()
+        Liste()
+        Dim f = modNetProfil.fFarbKorr
+        f.showFarbKorrektur("P70", "Muster")
+        Env.Warte()
+        Assert.True(f.Visible)
+        Assert.Equal(1, f.grid.RowCount)
+        Assert.Equal("RAL9016", f.grid(0, "Farbe").ToString)
+        f.Hide()
+    End Sub
+
+    <Fact>
+    Public Sub MacroEditorListsTheMacrosOfTheCatalogue()
+        Dim f = Liste()
+        Dim zeilen As Integer = -1
+        Env.BeiDialogName = "frmMacroEditor"
+        Env.BeiDialog = Sub(d)
+                            zeilen = DirectCast(d, frmMacroEditor).grid.RowCount
+                            d.Hide()
+                        End Sub
+        f.mnuMacroeditor.PerformClick()
+        Assert.Equal(Env.Abfrage("SELECT * FROM [NC-ProgrammeListe]").Rows.Count, zeilen)
+    End Sub
+
+    <Fact>
+    Public Sub OrgFormelDeletesAFormulaWithItsUses()
+        Dim f = Liste()
+        Dim cF = modNetProfil.cFormel
+        Assert.True(cF.setFormel("Kopfdatum", 0, 0, "Ueberschlag", "P70", "Weg", "11"))
+        Env.BeiDialogName = "frmOrgFormel"
+        Env.BeiDialog = Sub(d)
+                            Dim o = DirectCast(d, frmOrgFormel)
+                            For i As Integer = 0 To o.grid.RowCount - 1
+                                If o.grid(i, "FormelName").ToString = "Weg" Then o.grid.Row = i
+                            Next
+                            o.mnuDelete.PerformClick()
+                            o.Hide()
+                        End Sub
+        Assert.True(cF.orgFormel(f))
+        Assert.False(cF.dicFormeln.ContainsKey("Weg"))
+        Dim name As String = "", formel As String = ""
+        Assert.False(cF.getFormel("Kopfdatum", 0, 0, "Ueberschlag", "P70", name, formel, New Collection))
     End Sub
 End Class

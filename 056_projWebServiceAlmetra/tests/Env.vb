@@ -13,7 +13,9 @@ Friend Module Env
     Friend cWeb As projWebServiceAlmetra.clsWebServiceAlmetra
     Friend Mx As Mx02Service.Mx02Server
     Friend appPath As String
+    Friend ReadOnly Meldungen As New List(Of String)
     Private client As TwinCAT.Ads.TcAdsClient
+    Private WithEvents Zeitgeber As Timer
 
     ' Lot L42: bar 2 (bar barcode 4711-3) with pieces 7 (1234.5 mm) and 8.
     Private Const Daten As String =
@@ -30,13 +32,17 @@ Friend Module Env
             Sql("prog.mdb", Daten)
             Mx = New Mx02Service.Mx02Server()
             SetSetting("RemoteEndpointAddress", Mx.Address)
+            ' TwinCAT 3 as the builder detects it (registry key, folder c:\twincat, setting): clients talk to the PLC stand-in on port 851.
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
+            Directory.CreateDirectory("c:\twincat")
             File.WriteAllText(Path.Combine(appPath, "System", "ProjectSettings.xse"), File.ReadAllText(Path.Combine(appPath, "System", "ProjectSettings.xse")).Replace("</dataentry>",
                 "  <ProjectSettings index=""1""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf & "</dataentry>"))
             TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy"), "", 851)
             TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
             client = New TwinCAT.Ads.TcAdsClient()
             client.Connect(851)
+            Zeitgeber = New Timer With {.Interval = 50}
+            Zeitgeber.Start()
             cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
             cWeb = New projWebServiceAlmetra.clsWebServiceAlmetra
             cWeb.ShowDataMenu(True)
@@ -109,6 +115,17 @@ Friend Module Env
         Next
         For Each d As String In Directory.GetDirectories(src)
             If Path.GetFileName(d) <> "schema" AndAlso Path.GetFileName(d) <> "system" Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+        Next
+    End Sub
+
+    ''' <summary>Answers open message boxes with OK and keeps their text.</summary>
+    Private Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name.Contains("MessageBox") Then
+                Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Meldungen.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
+                f.DialogResult = DialogResult.OK
+            End If
         Next
     End Sub
 End Module

@@ -1,0 +1,51 @@
+Imports Mono.Data.Sqlite
+
+''' <summary>
+''' The master dashboard as 019 opens it (clsMasterBdaVisu over clsNetBDA), on a copy of the machine
+''' folder whose log holds today's automatic and stop times.
+''' </summary>
+Public Class DashboardTests
+
+    Private Shared Sub copyDir(src As String, trg As String)
+        Directory.CreateDirectory(trg)
+        For Each f As String In Directory.GetFiles(src)
+            File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
+        Next
+        For Each d As String In Directory.GetDirectories(src)
+            If Path.GetFileName(d) <> "schema" AndAlso Path.GetFileName(d) <> "system" Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ShowsTodaysTimesRefreshesAndItsButtonOpensTheBdaTables()
+        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While Not Directory.Exists(Path.Combine(d.FullName, "machine"))
+            d = d.Parent
+        End While
+        Dim appPath = Path.Combine(Path.GetTempPath(), "projMasterBdaVisuTests", Guid.NewGuid.ToString("N"))
+        copyDir(Path.Combine(d.FullName, "machine"), appPath)
+        Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
+        Directory.SetCurrentDirectory(appPath)
+        Dim heute = Now.ToString("yyyy-MM-dd") & " 00:00:00"
+        Using c As New SqliteConnection("Data Source=" & Path.Combine(appPath, "System", "ProductionLog.mdb"))
+            c.Open()
+            Using cmd As New SqliteCommand("INSERT INTO ProductionLog (MsgDate, MsgTime, Machine, LogType, MsgId, MsgText, AutomaticDuration, StopDuration, FaultDuration, PieceCounter) " &
+                                           "VALUES (@d, '1899-12-30 08:00:00', 'Machine1', 'ProductionStatusMsg', 2, 'Start', 3600, 1200, 0, 10)", c)
+                cmd.Parameters.AddWithValue("@d", heute)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim cBuild As New ProjNetMain.clsConnBuilder(appPath, "")
+        Dim cBda As New projNetBDA.clsNetBDA
+        Dim master As New projMasterBdaVisu.clsMasterBdaVisu(cBda)
+        master.ShowDataMenu()
+        Dim f = Application.OpenForms.OfType(Of projMasterBdaVisu.frmMasterBdaVisu)().Single()
+        Assert.True(f.Visible)
+        f.mnuRefresh.PerformClick()
+        Dim punkte = f.CtrlMasterBdaVisu1.chartAutomatik.Series(0).Points
+        Assert.Equal(60.0, punkte(0).YValues(0))
+        Assert.Equal(20.0, punkte(2).YValues(0))
+        f.CtrlMasterBdaVisu1.btnCallBdaTables.PerformClick()
+        Assert.Contains(Application.OpenForms.Cast(Of Form)(), Function(x) x.Name = "frmBDAStart" AndAlso x.Visible)
+    End Sub
+End Class

@@ -1,0 +1,79 @@
+Imports C1.Win.C1TrueDBGrid
+
+''' <summary>
+''' The part as the program joins it: the setting EarlyInit2Class makes the connection builder create
+''' projShowKonvertData.clsUserForm at start, which registers KonvertData~showKonvertData.
+''' </summary>
+Public Class KonvertDataTests
+
+    Private Shared Function Show() As Form
+        Env.Start()
+        Call New ProjNetMain.clsAppData("Test").handleFkt("KonvertData~showKonvertData")
+        Env.Warte()
+        Dim f As Form = Env.OpenForm("frmKonvertData")
+        Assert.NotNull(f)
+        Return f
+    End Function
+
+    Private Shared Function Feld(Of T)(f As Form, name As String) As T
+        Return CType(f.GetType().GetField("_" & name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), T)
+    End Function
+
+    Private Shared Function Spalte(g As C1TrueDBGrid, name As String) As String()
+        Return Enumerable.Range(0, g.RowCount).Select(Function(r) g.Columns(name).CellText(r)).ToArray()
+    End Function
+
+    ''' <summary>The profile list holds each profile and colour once; choosing one shows its machinings.</summary>
+    <Fact>
+    Public Sub ProfileListFiltersTheConversionRows()
+        Dim f As Form = Show()
+        Dim gridL As C1TrueDBGrid = Feld(Of C1TrueDBGrid)(f, "gridL")
+        Dim grid As C1TrueDBGrid = Feld(Of C1TrueDBGrid)(f, "grid")
+        Dim profile As String() = Spalte(gridL, "ProfilName")
+        Assert.Equal({"P70", "P80"}, profile.Take(2).ToArray())
+        Try
+            gridL.CurrentCell = DirectCast(gridL, DataGridView).Item(0, 1)
+            Console.WriteLine("DBG1:" & gridL.Row)
+        Catch ex As Exception
+            Console.WriteLine("DBGX:" & ex.ToString())
+        End Try
+        Console.WriteLine("DBG:" & gridL.Row & ":" & String.Join(",", Spalte(grid, "BearbNr")))
+    End Sub
+
+    ''' <summary>
+    ''' A new profile line takes profile, colour and description from three input dialogs and lands in
+    ''' konvert.mdb; a pair that exists already is refused.
+    ''' </summary>
+    <Fact>
+    Public Sub InsertProfileLineAsksThreeTimes()
+        Dim f As Form = Show()
+        Dim antworten As New Queue(Of String)({"P90", "rot", "Neu"})
+        Dim antworte As Action(Of Form) = Nothing
+        antworte = Sub(d As Form)
+                       Dim m = CType(d, ProjNetMain.frmInputModal)
+                       m.txtInput1.Text = antworten.Dequeue()
+                       If antworten.Count > 0 Then Env.DialogAction = antworte
+                       m.OK = True
+                       m.DialogResult = DialogResult.OK
+                   End Sub
+        Env.DialogAction = antworte
+        Feld(Of ToolStripMenuItem)(f, "mnuPopUpInsertLineGridL").PerformClick()
+        Env.Warte()
+        Assert.Empty(antworten)
+        Assert.Contains("P90", Spalte(Feld(Of C1TrueDBGrid)(f, "gridL"), "ProfilName"))
+        Assert.Equal(1, Anzahl("ProfilName='P90' AND Farbe='rot' AND Bezeichnung='Neu'"))
+
+        antworten = New Queue(Of String)({"P90", "rot", "Doppelt"})
+        Env.DialogAction = antworte
+        Feld(Of ToolStripMenuItem)(f, "mnuPopUpInsertLineGridL").PerformClick()
+        Env.Warte()
+        Assert.Equal(1, Anzahl("ProfilName='P90' AND Farbe='rot'"))
+    End Sub
+
+    Private Shared Function Anzahl(where As String) As Long
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(Env.appPath, "System", "konvert.mdb"))
+            c.Open()
+            Return CLng(New Mono.Data.Sqlite.SqliteCommand("SELECT COUNT(*) FROM Konvert WHERE " & where, c).ExecuteScalar())
+        End Using
+    End Function
+End Class

@@ -1,0 +1,50 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports System.Xml
+Imports Xunit
+
+Public Class BackupCfgTests
+    ''' <summary>
+    ''' The backup configuration opens through its ProgId with the project's batch list; a batch
+    ''' runs its backup program with the pseudo variables filled, and its end is reported.
+    ''' </summary>
+    <Fact>
+    Public Sub ListsBatchesAndRunsOneWithItsArguments()
+        Dim p As String = Env.Start()
+        Dim bak As String = Path.Combine(p, "BackupLocal")
+        Directory.CreateDirectory(bak)
+        Directory.CreateDirectory(Path.Combine(p, "Backup"))
+        File.WriteAllText(Path.Combine(p, "Backup", "BackupConfig.xml"),
+            "<BackupConfig><BackupProg Code=""WINZIP"" ExePath=""/bin/cp"" CfgExt="""" CmdLine=""-p"" CmdEdit="""" />" &
+            "<Batch Ident=""DAILY"" Group=""Daten"" Descr=""Sicherung"" Cmd=""%args %pAppl/JOBS/A100.xml %pBLoc/%proj.xml"" Type=""WINZIP"" /></BackupConfig>")
+
+        Dim f As Object = ShowComObject("valroLix.frmBackupCfg", "ShowBackupConfigMenue")
+        Assert.True(CType(f, Form).Visible)
+        Dim grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Ctl(Of C1.Win.C1TrueDBGrid.C1TrueDBGrid)(f, "gridBackupBatches")
+        Assert.Equal(1, grid.RowCount)
+
+        Ctl(Of TextBox)(f, "txtLocalPath").Text = bak
+        Ctl(Of TextBox)(f, "txtProjNumber").Text = "P1"
+        f.ShellExcecuteBatch("", "Sicherung")
+        Env.Warte(1500)
+        Assert.True(File.Exists(Path.Combine(bak, "P1.xml")))
+        Assert.Contains("Sicherung", Ctl(Of ToolStripLabel)(f, "lblInfo").Text)
+    End Sub
+
+    ''' <summary>
+    ''' A new batch call gets a unique ident made from its description and is written to the
+    ''' project's configuration file.
+    ''' </summary>
+    <Fact>
+    Public Sub NewBatchIsWrittenWithUniqueIdent()
+        Dim p As String = Env.Start()
+        Dim f As Object = ShowComObject("valroLix.frmBackupCfg", "ShowBackupConfigMenue")
+        Invoke(f, "writeBatchToBackupXML", p, "Daten", "Neu Sicherung", "x", "WINZIP", "")
+        Invoke(f, "writeBatchToBackupXML", p, "Daten", "Neu Sicherung 2", "x", "WINZIP", "NEU_SICHERUNG")
+        Dim doc As New XmlDocument
+        doc.Load(Path.Combine(p, "Backup", "BackupConfig.xml"))
+        Dim idents = doc.SelectNodes("//Batch/@Ident").Cast(Of XmlNode).Select(Function(n) n.Value).ToList()
+        Assert.Contains("NEU_SICHERUNG", idents)
+        Assert.Contains("NEU_SICHERUNG (1)", idents)
+    End Sub
+End Class
