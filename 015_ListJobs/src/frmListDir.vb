@@ -561,19 +561,12 @@ Public Class frmListDir
             Dim cfa As System.Configuration.Configuration
             cfa = System.Configuration.ConfigurationManager.OpenExeConfiguration(System.Configuration.ConfigurationUserLevel.None)
 
-            For Each k As String In New String() {"Height", "Top", "Left"}
-                Dim v As String = ""
-                Select Case k
-                    Case "Height" : v = Me.Height.ToString
-                    Case "Top" : v = Me.Top.ToString
-                    Case "Left" : v = Me.Left.ToString
-                End Select
-                If cfa.AppSettings.Settings(k) Is Nothing Then
-                    cfa.AppSettings.Settings.Add(k, v)
-                Else
-                    cfa.AppSettings.Settings(k).Value = v
-                End If
-            Next
+            cfa.AppSettings.Settings.Remove("Height")
+            cfa.AppSettings.Settings.Add("Height", Me.Height.ToString)
+            cfa.AppSettings.Settings.Remove("Top")
+            cfa.AppSettings.Settings.Add("Top", Me.Top.ToString)
+            cfa.AppSettings.Settings.Remove("Left")
+            cfa.AppSettings.Settings.Add("Left", Me.Left.ToString)
             cfa.Save()
 
         Catch ex As Exception
