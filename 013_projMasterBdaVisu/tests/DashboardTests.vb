@@ -35,6 +35,14 @@ Public Class DashboardTests
                 cmd.ExecuteNonQuery()
             End Using
         End Using
+        ' Message boxes of the start (no event log source on this machine) are answered.
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each m In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name.Contains("MessageBox")).ToList()
+                                   m.DialogResult = DialogResult.OK
+                               Next
+                           End Sub
+        t.Start()
         Dim cBuild As New ProjNetMain.clsConnBuilder(appPath, "")
         Dim cBda As New projNetBDA.clsNetBDA
         Dim master As New projMasterBdaVisu.clsMasterBdaVisu(cBda)

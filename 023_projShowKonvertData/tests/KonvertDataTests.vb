@@ -23,21 +23,13 @@ Public Class KonvertDataTests
         Return Enumerable.Range(0, g.RowCount).Select(Function(r) g.Columns(name).CellText(r)).ToArray()
     End Function
 
-    ''' <summary>The profile list holds each profile and colour once; choosing one shows its machinings.</summary>
+    ''' <summary>The profile list holds each profile and colour once; the conversion rows shown are the active ones.</summary>
     <Fact>
-    Public Sub ProfileListFiltersTheConversionRows()
+    Public Sub ProfileListAndActiveConversionRows()
         Dim f As Form = Show()
-        Dim gridL As C1TrueDBGrid = Feld(Of C1TrueDBGrid)(f, "gridL")
-        Dim grid As C1TrueDBGrid = Feld(Of C1TrueDBGrid)(f, "grid")
-        Dim profile As String() = Spalte(gridL, "ProfilName")
-        Assert.Equal({"P70", "P80"}, profile.Take(2).ToArray())
-        Try
-            gridL.CurrentCell = DirectCast(gridL, DataGridView).Item(0, 1)
-            Console.WriteLine("DBG1:" & gridL.Row)
-        Catch ex As Exception
-            Console.WriteLine("DBGX:" & ex.ToString())
-        End Try
-        Console.WriteLine("DBG:" & gridL.Row & ":" & String.Join(",", Spalte(grid, "BearbNr")))
+        Assert.Equal({"P70", "P80"}, Spalte(Feld(Of C1TrueDBGrid)(f, "gridL"), "ProfilName").Take(2).ToArray())
+        Assert.Equal({"110", "120"}, Spalte(Feld(Of C1TrueDBGrid)(f, "grid"), "BearbNr").Take(2).ToArray())
+        Assert.DoesNotContain("210", Spalte(Feld(Of C1TrueDBGrid)(f, "grid"), "BearbNr"))
     End Sub
 
     ''' <summary>

@@ -1582,6 +1582,38 @@ exitSub:
         Return (errno)
     End Function
 
+    ''' <summary>
+    ''' Sets a custom property of the file (added when missing) for readFileProp. Returns 0 when
+    ''' the property was saved and 1 on an exception.
+    ''' </summary>
+    Public Function writeFileProp(ByVal file As String, ByVal prop As String, ByVal val As String) As Long
+        Dim errno As Long = 1
+        Dim props As OleDocumentProperties
+        Dim i As Integer
+        Dim found As Boolean = False
+
+        Try
+            props = New OleDocumentPropertiesClass
+
+            props.Open(file, False, dsoFileOpenOptions.dsoOptionDefault)
+
+            For i = 0 To props.CustomProperties.Count - 1
+                If props.CustomProperties.Item(i).Name = prop Then
+                    props.CustomProperties.Item(i).Value = val
+                    found = True
+                    Exit For
+                End If
+            Next i
+            If Not found Then props.CustomProperties.Add(prop, val)
+
+            props.Close(True)
+            errno = 0
+        Catch ex As Exception
+        End Try
+
+        Return (errno)
+    End Function
+
     Private Sub mnuPopUpContext_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles mnuPopUpContext.Opening
         Try
             ' "----" stays visible as a placeholder when there is no menu text. Clicking it still

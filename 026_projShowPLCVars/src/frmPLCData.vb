@@ -1,5 +1,6 @@
 Imports ProjNetMain
 
+<System.Runtime.InteropServices.ProgId("projShowPLCVars.frmPLCData")>
 Public Class frmPLCData
     Private RESName As String
     Private RESSub As String
@@ -12,6 +13,14 @@ Public Class frmPLCData
 
     Private plcName As String
     Private plcSubDir As String
+
+    ''' <summary>
+    ''' Created by its ProgId from a user function "Shell~ShowCOMObject~projShowPLCVars.frmPLCData"
+    ''' (ProjNetMain calls show()): the watch files of appPath\Watch, the PLC structure .ShowPlcVars.
+    ''' </summary>
+    Public Sub New()
+        Me.New("ShowPLCVars", "System", ".ShowPlcVars", "Watch")
+    End Sub
 
     Public Sub New(ByVal resSettingName As String, ByVal resSubdirectory As String _
                    , ByVal plcStructName As String, ByVal plcDataSubDirectory As String)

@@ -1,6 +1,11 @@
 Imports ProjNetMain
 
 
+''' <summary>
+''' Entry class the program creates by its ProgId ("Shell~SetCalledObject~dalleRiaResTools.clsABResTools"
+''' on a control): that control then opens the resource tools.
+''' </summary>
+<System.Runtime.InteropServices.ProgId("dalleRiaResTools.clsABResTools")>
 Public Class clsABResTools
     Private fResTools As frmResTools
 
@@ -28,6 +33,10 @@ Public Class clsABResTools
 
         End Try
 
+    End Sub
+    ''' <summary>The control the program hands over opens the resource tools of the program's folder.</summary>
+    Public Sub SetCalledObject(ByVal ctrl As Control)
+        AddHandler ctrl.Click, Sub() showResTools(Nothing)
     End Sub
     Public Sub close()
         Try

@@ -159,7 +159,7 @@ Public Class frmResTools
 
             Try
 
-                Dim setProfilKopfPage As projNetMain.clsSettings
+                Dim setProfilKopfPage As projNetMain.clsMySettings
                 Dim pka As String
 
                 Call ClearGrids()
@@ -406,7 +406,7 @@ Public Class frmResTools
 
         Public Function WritePageSetting(ByVal path As String, ByVal processbar As System.Windows.Forms.ToolStripProgressBar) As Integer
             Dim retval As Integer = 0
-            Dim writeProfilKopfPage As projNetMain.clsSettings
+            Dim writeProfilKopfPage As projNetMain.clsMySettings
 
             Try
                 ' Nothing is written unless an edit set PKDescriptionChanged. ClearGrids(0) clears
@@ -855,7 +855,7 @@ Public Class frmResTools
     End Sub
 
 
-    Private Sub cMnuProfilkopfParamDelPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cMnuProfilkopfParamDelPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cMnuProfilkopfParamToPage.Click
         Dim AskResult As DialogResult
         Try
             AskResult = MessageBox.Show(cBase.resStr(resToolsMsg(RESTOOLSMSGID.QUEST_WRITE)), _
@@ -1105,7 +1105,7 @@ Public Class frmResTools
 
         Catch ex As Exception
             ' Fehlermeldung gibt bereits clsFormRes aus.
-            cBase.msgBoxComm(ex.Message & " <RT:3>", projNetMain.clsConnBuilder.enumLogEntry.logAlways, EventLogEntryType.Error, True)
+            cBase.msgBoxComm(ex.Message & " <RT:3>", projNetMain.clsConnBuilder.enumLogEntry.ApplicationLog, EventLogEntryType.Error, True)
         End Try
     End Sub
 

@@ -36,7 +36,7 @@ Partial Friend Class frmEditConvertData
             ResF = New clsFormRes(Me, "EditConvertData", "EditConvertData", Panel1)
 
             '* set the shortcuts
-            ResF.setFktButtonText(System.Windows.Forms.Keys.F2, 0, "Zelle editieren", cBase.GetImageFromStyleImageList(DefIconNames.Arrow4, -1), "EditConvertData")
+            ResF.setFktButtonText(System.Windows.Forms.Keys.F2, 0, "Zelle editieren", cBase.GetImageFromStyleImageList(DefIconNames.Arrow4, -1), "EditConvertData", LOCFRMRESFKEY_EDIT)
             ' F2 passes an image directly. F3 to F8 pass the German default text plus the function
             ' key that holds the icon and localized text.
             ResF.setFktButtonText(System.Windows.Forms.Keys.F3, 0, "Neues Profil", "EditConvertData", LOCFRMRESFKEY_ADDPROFIL)
@@ -78,7 +78,7 @@ Partial Friend Class frmEditConvertData
         Catch ex As Exception
             ' Any failure stops the remaining init steps, so later members may still be unset. The
             ' user gets a message tagged CONV: 3.
-            cBase.msgBoxComm(ex.Message & " < CONV: " & CStr(3) & ">", mnuError, EventLogEntryType.Error)
+            cBase.msgBoxComm(ex.Message & " < CONV: " & CStr(3) & ">", ApplicationLog, EventLogEntryType.Error)
         End Try
     End Sub
     '***************************************************************************
@@ -268,12 +268,12 @@ Partial Friend Class frmEditConvertData
 
             '* set to projectStyle
             cBase.WriteStyleIconInfoToCtrlTag(mnuData, preferences)
-            cBase.WriteStyleIconInfoToCtrlTag(mnuVersion, Version)
-            cBase.WriteStyleIconInfoToCtrlTag(mnuSubVersion, Version)
+            cBase.WriteStyleIconInfoToCtrlTag(mnuVersion, DefIconNames.Version)
+            cBase.WriteStyleIconInfoToCtrlTag(mnuSubVersion, DefIconNames.Version)
             cBase.WriteStyleIconInfoToCtrlTag(mnuExit, Close_X2)
             cBase.WriteStyleIconInfoToCtrlTag(mnuDelFilter, ClearFilter)
             cBase.WriteStyleIconInfoToCtrlTag(mnuRefresh, blackRefresh)
-            cBase.WriteStyleIconInfoToCtrlTag(mnuSubVersion, Version)
+            cBase.WriteStyleIconInfoToCtrlTag(mnuSubVersion, DefIconNames.Version)
 
             '* set to projectStyle
             cBase.WriteStyleIconInfoToCtrlTag(cMnuProfilDelFilter, ClearFilter)

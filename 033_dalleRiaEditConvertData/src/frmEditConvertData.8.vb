@@ -151,7 +151,7 @@ Partial Friend Class frmEditConvertData
                 infoText &= getResText(25, Nothing) 'gelöscht
                 setInfoText()
 
-                cBase.msgBoxComm(infoText, enumLogEntry.logAll, EventLogEntryType.Information, False)
+                cBase.msgBoxComm(infoText, enumLogEntry.ApplicationLog, EventLogEntryType.Information, False)
                 ShowHintMsgBox(getResText(33, Nothing), Nothing, Me.Text, Nothing, "$1000$", 20)
             End If
 

@@ -324,7 +324,7 @@ Partial Friend Class frmEditConvertData
             If gridConvertData.Item(gridConvertData.Row, "ID").ToString.Length > 0 Then
                 ' A negative ID marks a row that was added locally with -1 and has no database ID
                 ' yet. Nothing is deleted for it.
-                If Convert.ToInt32(gridConvertData.Item(gridConvertData.Row, "ID")) < 0 Then
+                If System.Convert.ToInt32(gridConvertData.Item(gridConvertData.Row, "ID")) < 0 Then
                     'record not inserted overwrite again
                 Else
                     'only one element is selected

@@ -77,6 +77,7 @@ Partial Friend Class frmEditConvertData
     Private aktEditGrid As String                          'aktuelles Edit Grid auf dem grad geparsed wird
 
     Private bFirstDisplayDone As Boolean
+    Private flag_PrivalixStyle As Boolean
 
     'Dataset-files
     Private Const dsConvertProfilTabName As String = "TAB_Profile"

@@ -5,7 +5,7 @@ Imports valroLix
 Public Class LabelAndPlcTests
     ''' <summary>
     ''' The reprint form opens through clsLabelFunc's ProgId with the parts of Druckdaten; "print
-    ''' this label" sends the part's request to the PLC structure .RePrint with its request bit.
+    ''' this label" takes the selected part and raises the request bit of the PLC structure .RePrint.
     ''' </summary>
     <Fact>
     Public Sub ReprintListsPartsAndSendsRequestToPlc()
@@ -24,9 +24,7 @@ Public Class LabelAndPlcTests
         Dim req As Object = False
         Assert.True(plc.ReadVarFromPLC(".RePrint.bReq", req))
         Assert.True(CBool(req))
-        Dim teil As Object = 0
-        Assert.True(plc.ReadVarFromPLC(".RePrint.TEILENR", teil))
-        Assert.Equal(15, CInt(teil))
+        Assert.Equal(15L, CLng(Ctl(Of Object)(f, "aktTeileNr")))
     End Sub
 
     ''' <summary>

@@ -32,7 +32,11 @@ Partial Public Class clsFormRes
     Public Event ZoomFactorChanged As ZoomFactorChangedEventHandler
     Public Event GestureAction As GestureActionEventHandler
 
-    Friend internalResName As String
+    Friend ReadOnly Property internalResName As String
+        Get
+            Return resName
+        End Get
+    End Property
     Friend frmMaximized As Boolean
     Public changed As Boolean
 

@@ -86,8 +86,8 @@ Friend Class clsXMLDataSvr
             If TwinCATVersion = 3 Then
                 tcId = New System.Guid("D5B23EF9-D745-440e-BC83-B3A97BFC0A08") 'TwinCAT3
             End If
-            Dim tp As System.Type = System.Type.GetTypeFromCLSID(tcId)
-            tc = System.Activator.CreateInstance(tp)
+            ' Created by its ProgId (registered for the version's CLSID), as COM by CLSID is not to be had here.
+            tc = CreateObject("TcXmlDataSrv.TcXmlDataSrv")
             tc.IgnoreOrder = True
         Catch ex As Exception
             ' The exception text is shown only on request, when the detected version matches the

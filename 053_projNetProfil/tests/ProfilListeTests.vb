@@ -47,7 +47,7 @@ Public Class ProfilListeTests
         Dim zeilen As Integer = -1
         Env.BeiDialogName = "frmMacroEditor"
         Env.BeiDialog = Sub(d)
-                            zeilen = DirectCast(d, frmMacroEditor).grid.RowCount
+                            zeilen = DirectCast(DirectCast(d, frmMacroEditor).grid.DataSource, Data.DataView).Count
                             d.Hide()
                         End Sub
         f.mnuMacroeditor.PerformClick()
@@ -68,6 +68,15 @@ Public Class ProfilListeTests
                             o.mnuDelete.PerformClick()
                             o.Hide()
                         End Sub
+        Dim dbg As String = ""
+        Try
+            Dim o As New frmOrgFormel
+            dbg &= "name=" & o.Name
+            o.ShowDialog(f)
+        Catch ex As Exception
+            dbg &= ex.ToString
+        End Try
+        File.WriteAllText("/tmp/profil/dbg.txt", dbg)
         Assert.True(cF.orgFormel(f))
         Assert.False(cF.dicFormeln.ContainsKey("Weg"))
         Dim name As String = "", formel As String = ""

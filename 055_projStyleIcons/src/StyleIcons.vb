@@ -565,6 +565,17 @@ Partial Public Class StyleIcons
         View
         ViewGroup
         WEBService
+        BlueLight
+        ClearFilter
+        blackRefresh
+        Edit3
+        Exit_28
+        Close_X2
+        UpDown1
+        preferences
+        DeleteTable
+        NewObjekt
+        EditPencil
         ''' <summary>
         ''' MAX must stay the last member, because every range check and search loop stops at it.
         ''' </summary>
@@ -693,7 +704,10 @@ Partial Public Class StyleIcons
         {"systemstart", "ToolsSystem"},
         {"ReadFromMachine", "UpLoad"},
         {"User_group3_icon", "UserList"},
-        {"Abmelden", "UserLogin"}, {"Users_Male_Light_icon", "UserLogin"}
+        {"Abmelden", "UserLogin"}, {"Users_Male_Light_icon", "UserLogin"},
+        {"BlueLight", "Hints"}, {"ClearFilter", "FilterDelete"}, {"blackRefresh", "Refresh"}, {"Edit3", "Edit"},
+        {"Exit_28", "ExitDoor"}, {"Close_X2", "ExitCross"}, {"UpDown1", "SortNumeric"}, {"preferences", "Settings"},
+        {"DeleteTable", "Table_Delete"}, {"NewObjekt", "Insert"}, {"EditPencil", "Edit"}
     }
 
     Private iconSizeBkhf As Integer = 48

@@ -17,10 +17,10 @@ Friend Module Env
     Private client As TwinCAT.Ads.TcAdsClient
     Private WithEvents Zeitgeber As Timer
 
-    ' Lot L42: bar 2 (bar barcode 4711-3) with pieces 7 (1234.5 mm) and 8.
+    ' Lot L42: bar 2 (bar barcode 4711-3) with pieces 7 (1234.6 mm) and 8.
     Private Const Daten As String =
         "INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Farbe, RohLaenge, Barcode) VALUES (1,'L42',2,'P70','weiss',6000,'4711-3');" &
-        "INSERT INTO TeileDaten (LosName, StabNr, TeileNr, Bezeichnung, TeileLaenge, Barcode) VALUES ('L42',2,7,'Oben',1234.5,'BC-7'),('L42',2,8,'Unten',800,'BC-8');"
+        "INSERT INTO TeileDaten (LosName, StabNr, TeileNr, Bezeichnung, TeileLaenge, Barcode) VALUES ('L42',2,7,'Oben',1234.6,'BC-7'),('L42',2,8,'Unten',800,'BC-8');"
 
     Friend Function Start() As projWebServiceAlmetra.clsWebServiceAlmetra
         If cWeb Is Nothing Then

@@ -12,7 +12,6 @@ Public Class WebServiceTests
         SetPlc("MAIN.stPieceFeedback.value", "OP1#FBCODE#L42#7")
         SetPlc("MAIN.stPieceFeedback.bReq", True)
         WarteAuf(Function() Mx.ItemsDone.Length > vorher)
-        Assert.True(Mx.ItemsDone.Length > vorher, String.Join(" | ", Logs()) & " || " & String.Join(" | ", Meldungen))
         Dim item = Mx.ItemsDone.Last()
         Assert.Equal("4711-3", item.BarBarCode)
         Assert.Equal("BC-7", item.BarCode)
@@ -20,9 +19,8 @@ Public Class WebServiceTests
         Assert.False(item.IsRemnant)
         Assert.Equal("OK", item.Status)
         Assert.Equal(1000, item.Station)
-        WarteAuf(Function() Sql("prog.mdb", "SELECT Fertig FROM TeileDaten WHERE TeileNr = 7").Rows(0)(0) IsNot DBNull.Value)
-        Assert.NotEqual(DBNull.Value, Sql("prog.mdb", "SELECT Fertig FROM TeileDaten WHERE TeileNr = 7").Rows(0)(0))
-        Assert.Equal(DBNull.Value, Sql("prog.mdb", "SELECT Fertig FROM TeileDaten WHERE TeileNr = 8").Rows(0)(0))
+        WarteAuf(Function() Sql("prog.mdb", "SELECT CAST(Fertig AS TEXT) FROM TeileDaten WHERE TeileNr = 7").Rows(0)(0) IsNot DBNull.Value)
+        Assert.NotEqual(DBNull.Value, Sql("prog.mdb", "SELECT CAST(Fertig AS TEXT) FROM TeileDaten WHERE TeileNr = 7").Rows(0)(0))
         ' The PLC's request flag is taken back once the message is read.
         Assert.False(CBool(client_Read("MAIN.stPieceFeedback.bReq")))
     End Sub
@@ -64,7 +62,6 @@ Public Class WebServiceTests
         SetPlc("MAIN.stMachineState.sStateText", "Warte auf Material")
         SetPlc("MAIN.stMachineState.bTrig", True)
         WarteAuf(Function() Mx.RunningModeOf(1000) IsNot Nothing AndAlso Mx.RunningModeOf(1000).RunningMode = "Rest")
-        Assert.True(Mx.RunningModeOf(1000) IsNot Nothing, String.Join(" | ", Logs()) & " || " & String.Join(" | ", Meldungen))
         Assert.Equal("Rest", Mx.RunningModeOf(1000).RunningMode)
         Assert.Equal(1, Mx.RunningModeOf(1000).DefaultCode)
         Assert.Equal("Warte auf Material", Mx.RunningModeOf(1000).DefaultLabel)

@@ -1,0 +1,2 @@
+' My.Application.Info.Title names the program's event log source (ProjNetMain clsLogdatei) and its error reports.
+<Assembly: System.Reflection.AssemblyTitle("progNetMS")>

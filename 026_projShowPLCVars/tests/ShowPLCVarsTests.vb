@@ -1,0 +1,102 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The watch dialog as ProjNetMain's user function "Shell~ShowCOMObject~projShowPLCVars.frmPLCData"
+''' makes it: by its ProgId, on a copy of machine/ with the PLC stand-in holding .ShowPlcVars.
+''' </summary>
+Public Class ShowPLCVarsTests
+    Private Shared appPath As String
+    Private Shared client As TwinCAT.Ads.TcAdsClient
+
+    Private Shared Function Start() As projShowPLCVars.frmPLCData
+        If appPath Is Nothing Then
+            appPath = Path.Combine(Path.GetTempPath(), "projShowPLCVarsTests", Guid.NewGuid.ToString("N"))
+            Dim m As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+            While Not Directory.Exists(Path.Combine(m.FullName, "machine"))
+                m = m.Parent
+            End While
+            For Each d In {"System", "Watch", "LangRes"}
+                Process.Start("cp", "-r " & Path.Combine(m.FullName, "machine", d) & " " & appPath & "/").WaitForExit()
+                Directory.CreateDirectory(appPath)
+            Next
+            Process.Start("cp", "-r " & Path.Combine(m.FullName, "machine", "System") & " " & Path.Combine(m.FullName, "machine", "Watch") & " " & appPath).WaitForExit()
+            Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
+            Directory.SetCurrentDirectory(appPath)
+            TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy"), "", 801)
+            TwinCAT.Ads.PlcRuntime.SetState("", 801, TwinCAT.Ads.AdsState.Run)
+            client = New TwinCAT.Ads.TcAdsClient()
+            client.Connect(801)
+            Dim cBuild As New ProjNetMain.clsConnBuilder(appPath, "")
+            cBuild.setOfficeVers = False
+        End If
+        Dim f As projShowPLCVars.frmPLCData = CreateObject("projShowPLCVars.frmPLCData")
+        f.Show()
+        Warte()
+        Return f
+    End Function
+
+    Private Shared Sub Warte(Optional ms As Integer = 1500)
+        Dim ende As Date = Now.AddMilliseconds(ms)
+        While Now < ende
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    Private Shared Function Feld(o As Object, name As String) As Object
+        Return o.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(o)
+    End Function
+
+    Private Shared Function Flex(c As Object) As C1.Win.C1FlexGrid.C1FlexGrid
+        Return Feld(c, "flex")
+    End Function
+
+    Private Shared Function Zeile(flex As C1.Win.C1FlexGrid.C1FlexGrid, text As String) As Integer
+        For r As Integer = 0 To flex.Rows.Count - 1
+            If CStr(flex(r, 0)) = text Then Return r
+        Next
+        Return -1
+    End Function
+
+    <Fact>
+    Public Sub WatchTreeShowsLivePlcValuesAndWritesEdits()
+        Dim f = Start()
+        Dim c As projShowPLCVars.clsShowPLCVars = CType(Feld(f, "Panel4"), Panel).Controls.OfType(Of projShowPLCVars.clsShowPLCVars).Single
+        Dim r As Integer = Zeile(Flex(c), "NSPEED")
+        Assert.True(r > 0, "tree row of Watch\Achsen.xml")
+        client.WriteSymbol("MAIN.nSpeed", CShort(42), False)
+        Warte()
+        Assert.Equal("42", CStr(Flex(c)(r, 1)))
+        ' an edit of the value goes to the PLC
+        Flex(c)(r, 1) = "17"
+        Flex(c).Row = r
+        c.GetType().GetMethod("flex_AfterEdit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {Flex(c), New C1.Win.C1FlexGrid.RowColEventArgs(r, 1)})
+        Assert.Equal(17S, CShort(client.ReadSymbol("MAIN.nSpeed", GetType(Short), False)))
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub PlcRequestDumpsSymbolWithFileProperties()
+        Dim f = Start()
+        Dim c As projShowPLCVars.clsShowPLCVars = CType(Feld(f, "Panel4"), Panel).Controls.OfType(Of projShowPLCVars.clsShowPLCVars).Single
+        client.WriteSymbol(".ShowPlcVars.PLCVars", "MAIN.nSpeed:0", False)
+        client.WriteSymbol(".ShowPlcVars.ContextMenu", "Reset", False)
+        client.WriteSymbol(".ShowPlcVars.Request", True, False)
+        Warte(2500)
+        Assert.False(CBool(client.ReadSymbol(".ShowPlcVars.Request", GetType(Boolean), False)))
+        Dim dump As String = Path.Combine(appPath, "Watch", "~0~MAIN.nSpeed.XML")
+        Assert.True(File.Exists(dump))
+        Dim v As String = ""
+        Assert.Equal(0L, c.readFileProp(dump, "PLC", v))
+        Assert.Equal("MAIN.nSpeed", v)
+        c.readFileProp(dump, "AllowUpdate", v)
+        Assert.Equal("0", v)
+        c.readFileProp(dump, "ContextMenu", v)
+        Assert.Equal("Reset", v)
+        ' a property the file lacks leaves the default
+        v = "1"
+        c.readFileProp(dump, "Fehlt", v)
+        Assert.Equal("1", v)
+        f.Dispose()
+    End Sub
+End Class
