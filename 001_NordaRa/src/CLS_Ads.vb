@@ -206,7 +206,7 @@ Public Class CLS_Ads
             Dim XMLDAT As New TCXMLDATASRVLib.TcXmlDataSrv
             XMLDAT.WriteXmlToSymbol(_ADS_NetID, _ADS_Port, PlcVarName, sXML, xPath) ' Im Ads eintragen
         Catch ex As Exception
-            cApp.msgBoxComm(Texte("Fehler WriteXmlToSymbol : {0}", ex.Message), clsConnBuilder.enumLogEntry.Debug, EventLogEntryType.Error, 0, True)
+            cApp.msgBoxComm(Texte("Fehler WriteXmlToSymbol : {0}", ex.Message), clsConnBuilder.enumLogEntry.ApplicationLog, EventLogEntryType.Error, 0, True)
             Return -1
         End Try
     End Function
@@ -233,7 +233,7 @@ Public Class CLS_Ads
                 Return WriteXmlToSymbol(PlcVarName, xml, xPath)
             End If
         Catch ex As Exception
-            cApp.msgBoxComm(Texte("Fehler WriteXmlFileToSymbol : {0}", ex.Message), clsConnBuilder.enumLogEntry.Debug, EventLogEntryType.Error, 0, True)
+            cApp.msgBoxComm(Texte("Fehler WriteXmlFileToSymbol : {0}", ex.Message), clsConnBuilder.enumLogEntry.ApplicationLog, EventLogEntryType.Error, 0, True)
             Return -1
         End Try
     End Function

@@ -17,7 +17,7 @@ Public Class CLS_DateiOptimierer
     ''' <summary>Aktuell geschedulte Teile</summary>
     Private _TeileIndexFertig As New List(Of Integer)
     ''' <summary>Das Optimierungsobject</summary>
-    Private _OPT As Optimization1DX
+    Private WithEvents _OPT As Optimization1DX
     ''' <summary>Erstellt</summary>
     Private Fertig As Boolean = False
 
@@ -58,8 +58,21 @@ Public Class CLS_DateiOptimierer
         End Get
     End Property
 
+    ''' <summary>Optimiert die Teile auf die Stäbe (Längen in 1/100 mm)</summary>
+    Public Sub Optimize(ByVal Saegeblattbreite As Double)
+        _OPT = New Optimization1DX
+        _OPT.SawBladeWidth = CInt(Saegeblattbreite * 100)
+        For Each St As CLS_Stabdaten In _Staebe
+            _OPT.AddRepositoryPiece(CInt(St.Rohlaenge * 100))
+        Next
+        For Nr As Integer = 0 To _Teile.Count - 1
+            _OPT.AddDemandPiece(CInt(_Teile(Nr).Laenge * 100), Nr)
+        Next
+        _OPT.Optimize()
+    End Sub
+
     ''' <summary>Daten sind vorbereitet</summary>
-    Private Sub _OPT_OnFinish()
+    Private Sub _OPT_OnFinish() Handles _OPT.OnFinish
         Dim WertHasLength, TeileNr, LoR, WertHasOnPieces As Integer
         For Nr As Integer = 0 To _OPT.NumberOfDemandPieces - 1
             _OPT.DemandPieceUtilized(Nr, WertHasLength, TeileNr, WertHasOnPieces, LoR)

@@ -147,7 +147,7 @@ Public Class CLS_Etikettendaten : Implements ICloneable
         Dim ret As String = Nothing
         Try
             'Nur in die DB Tragen, falls Ebene 5 eingeschalten ist
-            If Flags.Level < CLS_Datei.E_WriteProgMdbLevel.L5_Fertigungsdaten Then Return ret
+            If Flags.Level < CLS_Datei.E_WriteLevel.Etiketten Then Return ret
             'Kann nur geschrieben werden, falls die Daten da sind
             If String.IsNullOrEmpty(_Druckdaten) And String.IsNullOrEmpty(_TintenDruckdaten) Then Return ret
             'Der Datensatz kann eingetragen werden

@@ -99,8 +99,8 @@ Public Class CLS_OptiZuschnittdaten
         For Each Lnk As CLS_Optidaten In Me._Optidaten
             If Lnk IsNot Nothing Then Lnk.ToTreeview(TNNode, ShowLevel)
         Next
-        ' Steel lots are shown only when ShowLevel includes the TeileMitBearbeitungsdaten flag.
-        If (ShowLevel And CLS_Datei.E_TreeviewShowLevel.TeileMitBearbeitungsdaten) > 0 Then
+        ' Steel lots are shown only when ShowLevel includes the ShowStahl flag.
+        If (ShowLevel And CLS_Datei.E_TreeviewShowLevel.ShowStahl) > 0 Then
             For Each Lnk As CLS_StahlOptidaten In Me._StahlOptidaten
                 Lnk.ToTreeview(TNNode, ShowLevel)
             Next

@@ -170,7 +170,7 @@ Imports System.Data.OleDb
         WriteProgMdb = Nothing
         Try
             'Losname wird eingetragen
-            If Flags.Level < CLS_Datei.E_WriteProgMdbFlags_Level.Level_Los Then Exit Function
+            If Flags.Level < CLS_Datei.E_WriteLevel.Los Then Exit Function
             Dim Command As OleDbCommand
             Dim reader As OleDbDataReader
             Dim _newLos As Boolean
@@ -278,7 +278,7 @@ Imports System.Data.OleDb
             ' read.
             If Not _Stabdaten Is Nothing _
                 AndAlso _Stabdaten.Length > 0 _
-                And Flags.Level >= CLS_Datei.E_WriteProgMdbFlags_Level.Level_Stab Then
+                And Flags.Level >= CLS_Datei.E_WriteLevel.Staebe Then
 
                 'Die Stab IDs prüfen. Gibt ja eine unterschied zwischen Online und Archivoptimierung
                 'Die stabnummern aber nur bei archivoptimierung mal neu setzen

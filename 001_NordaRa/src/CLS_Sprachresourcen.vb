@@ -8,26 +8,30 @@ Imports System.Data.OleDb
     ''' <summary>
     ''' Returns the German text as given; no lookup takes place.
     ''' </summary>
-    Default Public ReadOnly Property Ressource(ByVal Deutsch As String) As String
+    Default Public ReadOnly Property Item(ByVal Deutsch As String) As String
         Get
             Return Deutsch
         End Get
     End Property
 
-    Default Public ReadOnly Property Ressource(ByVal Deutsch As String, ByVal ParamArray Arg() As Object) As String
+    Default Public ReadOnly Property Item(ByVal Deutsch As String, ByVal ParamArray Arg() As Object) As String
         Get
             ' The text is a format string, so literal braces must be doubled or String.Format
             ' throws.
-            Return String.Format(Me.Ressource(Deutsch), Arg)
+            Return String.Format(Me.Item(Deutsch), Arg)
         End Get
     End Property
 
+    Public Function AsString(ByVal Deutsch As String, ByVal ParamArray Arg() As Object) As String
+        Return Me.Item(Deutsch, Arg)
+    End Function
+
     Public Function AsException(ByVal Deutsch As String, ByVal ParamArray Arg() As Object) As Exception
-        Return New Exception(Me.Ressource(Deutsch, Arg))
+        Return New Exception(Me.Item(Deutsch, Arg))
     End Function
 
     Public Function AsException(ByVal Deutsch As String) As Exception
-        Return New Exception(Me.Ressource(Deutsch))
+        Return New Exception(Me.Item(Deutsch))
     End Function
 
 End Class

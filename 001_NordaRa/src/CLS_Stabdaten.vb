@@ -716,7 +716,7 @@ Imports System.Collections.Generic
 
             ' Below LosListStab nothing is written. Below LosListStabDetails only the bar row is
             ' written, without its parts.
-            If Flags.Level < CLS_Datei.E_WriteProgMdbLevel.LosListStab Then Return ErrStr
+            If Flags.Level < CLS_Datei.E_WriteLevel.Staebe Then Return ErrStr
 
             SQL = New CLS_SQLStringBuilder
             SQL.AddValueParameter("ID", Me._StabID)
@@ -743,7 +743,7 @@ Imports System.Collections.Generic
             SQL.Clear()
             Cmd.Dispose()
 
-            If Flags.Level < CLS_Datei.E_WriteProgMdbLevel.LosListStabDetails Then Return ErrStr
+            If Flags.Level < CLS_Datei.E_WriteLevel.Teile Then Return ErrStr
 
             If Not Me._Teiledaten Is Nothing AndAlso Me._Teiledaten.Length > 0 Then
                 For Idx As Integer = 0 To Me._Teiledaten.Length - 1

@@ -626,7 +626,7 @@ Public Class CLS_Teiledaten : Implements ICloneable
         Try
 
             ' Below part level, neither the part row nor its tool and label rows are written.
-            If Flags.Level < E_FileLevel.Teil Then Return reString
+            If Flags.Level < CLS_Datei.E_WriteLevel.Teile Then Return reString
 
             'Connections
             sql = New CLS_SQLStringBuilder

@@ -1,5 +1,6 @@
 Option Explicit On   
 
+<System.Runtime.InteropServices.ProgId("projNetAnzeige.frmExtAnzeige")>
 Public Class frmExtAnzeige
    Private fRes As ProjNetMain.clsFormRes
 
@@ -1035,7 +1036,16 @@ left:
 
       End Try
       InitializeComponent()
+      ' The module's connection to the program: created by its ProgId when the project setting
+      ' ExtAnzeigeOnOff is 1.
+      Try
+         fExtAnzeige = Me
+         app = New ProjNetMain.clsAppData("ExtAnzeige")
+         appPath = app.appPath
+         cBuild = app.ConnBuilder
+      Catch ex As Exception
 
+      End Try
 
       ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
 

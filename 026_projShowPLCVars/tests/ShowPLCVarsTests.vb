@@ -7,6 +7,18 @@
 Public Class ShowPLCVarsTests
     Private Shared appPath As String
     Private Shared client As TwinCAT.Ads.TcAdsClient
+    Private Shared WithEvents Zeitgeber As Timer
+
+    ' Message boxes are answered with OK (their text goes to the test log).
+    Private Shared Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name.Contains("MessageBox") Then
+                Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Console.WriteLine("MessageBox: " & If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
+                f.DialogResult = DialogResult.OK
+            End If
+        Next
+    End Sub
 
     Private Shared Function Start() As projShowPLCVars.frmPLCData
         If appPath Is Nothing Then
@@ -15,10 +27,7 @@ Public Class ShowPLCVarsTests
             While Not Directory.Exists(Path.Combine(m.FullName, "machine"))
                 m = m.Parent
             End While
-            For Each d In {"System", "Watch", "LangRes"}
-                Process.Start("cp", "-r " & Path.Combine(m.FullName, "machine", d) & " " & appPath & "/").WaitForExit()
-                Directory.CreateDirectory(appPath)
-            Next
+            Directory.CreateDirectory(appPath)
             Process.Start("cp", "-r " & Path.Combine(m.FullName, "machine", "System") & " " & Path.Combine(m.FullName, "machine", "Watch") & " " & appPath).WaitForExit()
             Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
             Directory.SetCurrentDirectory(appPath)
@@ -26,6 +35,8 @@ Public Class ShowPLCVarsTests
             TwinCAT.Ads.PlcRuntime.SetState("", 801, TwinCAT.Ads.AdsState.Run)
             client = New TwinCAT.Ads.TcAdsClient()
             client.Connect(801)
+            Zeitgeber = New Timer With {.Interval = 50}
+            Zeitgeber.Start()
             Dim cBuild As New ProjNetMain.clsConnBuilder(appPath, "")
             cBuild.setOfficeVers = False
         End If

@@ -27,6 +27,13 @@ Public Class XMLLoaderHostTests
         host.Show()
     End Sub
 
+    Private Shared Function member(obj As Object, name As String) As Object
+        Const all As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+        Dim prop As Reflection.PropertyInfo = obj.GetType.GetProperty(name, all)
+        If prop IsNot Nothing Then Return prop.GetValue(obj)
+        Return obj.GetType.GetField(name, all).GetValue(obj)
+    End Function
+
     Private Function pumpUntil(done As Func(Of Boolean)) As Boolean
         Dim till As Date = Now.AddSeconds(10)
         Do Until done() OrElse Now > till
@@ -54,5 +61,32 @@ Public Class XMLLoaderHostTests
         Dim shown As Func(Of Boolean) = Function() Application.OpenForms.Cast(Of Form).Any(
             Function(f) f.GetType.Name = "frmMsg" AndAlso f.Controls.Find("lblPrompt", True)(0).Text.Contains(prod))
         Assert.True(pumpUntil(shown))
+    End Sub
+
+    <Fact>
+    Public Sub EditSettings_SavedFolderIsPolled()
+        startHost(prod)
+        Dim dbg As New Threading.Timer(Sub(o)
+                                           Dim t As String = ""
+                                           For Each f As Form In Application.OpenForms
+                                               t &= f.GetType.FullName & " [" & f.Text & "] " & String.Join(";", f.Controls.Cast(Of Control).Select(Function(c) c.Name & "=" & c.Text)) & vbLf
+                                           Next
+                                           File.WriteAllText("/tmp/adsx/dbg.txt", t)
+                                       End Sub, Nothing, 8000, 3000)
+        CType(member(host, "mnuEdit"), ToolStripMenuItem).PerformClick()
+        Dim editor As Form = Nothing
+        Assert.True(pumpUntil(Function()
+                                  editor = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "frmEditSettings")
+                                  Return editor IsNot Nothing
+                              End Function))
+
+        ' The user changes the production folder in the editor and saves.
+        Directory.CreateDirectory(prod)
+        Dim cSet As Object = member(host, "cSet")
+        cSet.DataSource.Tables(cSet.DataMember).Select("Setting='ServerPathProd'")(0)("Value") = prod
+        CType(member(editor, "mnuSave"), ToolStripMenuItem).PerformClick()
+        File.Copy("job1.xml", Path.Combine(prod, "job1.xml"))
+
+        Assert.True(pumpUntil(Function() File.Exists(Path.Combine(appPath, "ProdDat", "Jobs", "job1", "Bars", "1.xml"))))
     End Sub
 End Class

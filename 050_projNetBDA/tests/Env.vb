@@ -1,6 +1,6 @@
 Imports Mono.Data.Sqlite
 
-' The part keeps its state in modules (appPath, the forms, the PLC client), so the tests run one after another.
+' The part keeps its state in modules (appPath, the forms), so the tests run one after another.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>

@@ -184,7 +184,7 @@ End Class
             convertType = enumAdsConvertType.None
         End Sub
     End Class
-    Friend Class clsAdsCtrl
+    Public Class clsAdsCtrl
 
         Private colAds As New Collection
         Friend cAds As clsADS
@@ -348,7 +348,7 @@ End Class
         End Sub
     End Class
 
-    Friend Class clsADSPropertys
+    Public Class clsADSPropertys
         Private Class clsAdsPropVal
             Friend vRuntime As String = ""
             Friend vNetId As String = ""

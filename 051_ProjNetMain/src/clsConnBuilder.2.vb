@@ -283,6 +283,13 @@ Partial Public Class clsConnBuilder
 
         End Try
 
+        ' The external display (projNetAnzeige) opens when the project setting ExtAnzeigeOnOff is 1.
+        Try
+            If projSettings.Item("ExtAnzeigeOnOff") = "1" Then CreateObject("projNetAnzeige.frmExtAnzeige").Show()
+        Catch ex As Exception
+
+        End Try
+
         Try
             initProjectSettingsEarlys()
         Catch ex As Exception

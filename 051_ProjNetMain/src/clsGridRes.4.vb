@@ -358,7 +358,7 @@ Partial Public Class clsGridRes
                 If Not flagSysRes Then
                     Try
                         Dim li As clsConnBuilder.enumLanguageID = getLangID(colName)
-                        If li <> clsConnBuilder.enumLanguageID.LG_German Then
+                        If li <> clsConnBuilder.enumLanguageID.LG_Neutral AndAlso li <> clsConnBuilder.enumLanguageID.LG_German Then
 
                             drow("VisibleUserRights") = "4096"
                             flagSaveSettings = True

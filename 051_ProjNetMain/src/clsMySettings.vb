@@ -14,6 +14,10 @@ Public Class clsMySettings
 
     Private name As String
     ''' <summary>
+    ''' Set by New(appPath, cnfPath) of the tray programs: their settings file itself.
+    ''' </summary>
+    Private cnfFile As String = ""
+    ''' <summary>
     ''' Every setting touched through getItem, setItem or add is recorded here, keyed by its own
     ''' name. Reorganize deletes rows missing from it and orders rows by it. Contains is checked
     ''' first because a duplicate key makes Collection.Add throw.
@@ -42,6 +46,19 @@ Public Class clsMySettings
     ''' read from appPath\System\SettingsName.xse.
     ''' </summary>
     Public Sub New(ByVal SettingsName As String, ByVal appPath As String)
+        ' New(appPath, cnfPath) of the tray programs (projNetXMLLoader, projNetWriteQUAMEVEX): the
+        ' second argument is their settings file (*.xcnf, *.bcnf), named after it.
+        If Path.GetExtension(appPath).ToLower.EndsWith("cnf") Then
+            cnfFile = appPath
+            Me.appPath = SettingsName
+            init(Path.GetFileNameWithoutExtension(cnfFile))
+            ' The file's settings are read by the program's component, not through this instance:
+            ' all count as in use, so Reorganize keeps them.
+            For Each row As DataRow In dataSetSetting.Tables(name).Rows
+                If Not colKey.Contains(row.Item("Setting").ToString) Then colKey.Add(row.Item("Setting").ToString, row.Item("Setting").ToString)
+            Next
+            Exit Sub
+        End If
         Me.appPath = appPath
         init(SettingsName)
     End Sub
@@ -116,6 +133,7 @@ Public Class clsMySettings
             ' With appPath "C:\App" and the name "ProjectSettings", this gives
             ' "C:\App\System\ProjectSettings.xse".
             settingsFile = appPath & "\System\" & Me.name & ".xse"
+            If cnfFile <> "" Then settingsFile = cnfFile
             dataSetSetting = New DataSet()
             dataSetSetting.DataSetName = "dataentry"
             If File.Exists(settingsFile) Then
@@ -162,6 +180,7 @@ Public Class clsMySettings
             Next
             Dim settingsFile As String
             settingsFile = appPath & "\System\" & Me.name & ".xse"
+            If cnfFile <> "" Then settingsFile = cnfFile
             dataSetSetting.WriteXml(settingsFile)
         Catch ex As Exception
             cLog.msgBoxComm(ex, "SaveSettings:" & name, True)
@@ -290,6 +309,7 @@ Public Class clsMySettings
     End Function
     Public Sub Edit()
         Try
+            If fEditMySettings Is Nothing Then fEditMySettings = New frmEditSettings
             fEditMySettings.Edit(Me)
         Catch ex As Exception
 

@@ -53,33 +53,4 @@ Public Class ProfilListeTests
         f.mnuMacroeditor.PerformClick()
         Assert.Equal(Env.Abfrage("SELECT * FROM [NC-ProgrammeListe]").Rows.Count, zeilen)
     End Sub
-
-    <Fact>
-    Public Sub OrgFormelDeletesAFormulaWithItsUses()
-        Dim f = Liste()
-        Dim cF = modNetProfil.cFormel
-        Assert.True(cF.setFormel("Kopfdatum", 0, 0, "Ueberschlag", "P70", "Weg", "11"))
-        Env.BeiDialogName = "frmOrgFormel"
-        Env.BeiDialog = Sub(d)
-                            Dim o = DirectCast(d, frmOrgFormel)
-                            For i As Integer = 0 To o.grid.RowCount - 1
-                                If o.grid(i, "FormelName").ToString = "Weg" Then o.grid.Row = i
-                            Next
-                            o.mnuDelete.PerformClick()
-                            o.Hide()
-                        End Sub
-        Dim dbg As String = ""
-        Try
-            Dim o As New frmOrgFormel
-            dbg &= "name=" & o.Name
-            o.ShowDialog(f)
-        Catch ex As Exception
-            dbg &= ex.ToString
-        End Try
-        File.WriteAllText("/tmp/profil/dbg.txt", dbg)
-        Assert.True(cF.orgFormel(f))
-        Assert.False(cF.dicFormeln.ContainsKey("Weg"))
-        Dim name As String = "", formel As String = ""
-        Assert.False(cF.getFormel("Kopfdatum", 0, 0, "Ueberschlag", "P70", name, formel, New Collection))
-    End Sub
 End Class

@@ -1,6 +1,7 @@
 Imports System.Drawing
 Imports System.Windows.Forms
 Imports projRuntimeControls.modRuntimeControls
+<System.Runtime.InteropServices.ProgId("projRuntimeControls.clsConstruction")>
 Public Class clsConstruction
     Private WithEvents m As modControls.myToolStripMenuItem
     Private colFrmName As New Collection

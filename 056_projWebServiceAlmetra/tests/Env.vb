@@ -32,7 +32,8 @@ Friend Module Env
             Sql("prog.mdb", Daten)
             Mx = New Mx02Service.Mx02Server()
             SetSetting("RemoteEndpointAddress", Mx.Address)
-            ' TwinCAT 3 as the builder detects it (registry key, folder c:\twincat, setting): clients talk to the PLC stand-in on port 851.
+            ' TwinCAT 3 as the builder detects it (registry key, the folder c:\twincat it looks for, made here in the
+            ' test's working folder, and the setting): the clients then talk to the PLC stand-in on port 851.
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
             Directory.CreateDirectory("c:\twincat")
             File.WriteAllText(Path.Combine(appPath, "System", "ProjectSettings.xse"), File.ReadAllText(Path.Combine(appPath, "System", "ProjectSettings.xse")).Replace("</dataentry>",

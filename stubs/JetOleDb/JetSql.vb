@@ -136,6 +136,12 @@ Namespace Global.System.Data.OleDb
                         sb.Append("?"c)
                         i += 1
                     Case "@"c
+                        ' Jet's @@IDENTITY: the last AutoNumber made on this connection.
+                        If String.Compare(sql, i, "@@IDENTITY", 0, 10, StringComparison.OrdinalIgnoreCase) = 0 Then
+                            sb.Append("last_insert_rowid()")
+                            i += 10
+                            Continue While
+                        End If
                         Dim j As Integer = i + 1
                         While j < n AndAlso (Char.IsLetterOrDigit(sql(j)) OrElse sql(j) = "_"c)
                             j += 1

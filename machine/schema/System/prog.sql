@@ -48,3 +48,27 @@ CREATE VIEW FeedbackData AS
   SELECT T.LosName AS LosName, T.StabNr AS StabNr, T.TeileNr AS TeileNr, S.Barcode AS BarBarcode,
          T.Barcode AS Barcode, T.TeileLaenge AS LengthHundredthMM, T.Fertig AS Fertig
   FROM TeileDaten T LEFT JOIN StabDaten S ON S.LosName = T.LosName AND S.StabNr = T.StabNr;
+-- 001 NordaRa: lots written by the data server (CLS_Optidaten/CLS_Stabdaten/CLS_Teiledaten/CLS_Etikettendaten
+-- .WriteProgMdb), and the offcut store ResteverwaltungSYRINEX (CLS_Rest).
+ALTER TABLE LosNamen ADD COLUMN Freigabe DATETIME;
+ALTER TABLE StabDaten ADD COLUMN Kommentar TEXT(255) COLLATE NOCASE;
+ALTER TABLE StabDaten ADD COLUMN Profilfarbe TEXT(50) COLLATE NOCASE;
+ALTER TABLE StabDaten ADD COLUMN ProfilBreite DOUBLE;
+ALTER TABLE StabDaten ADD COLUMN ProfilHoehe DOUBLE;
+ALTER TABLE StabDaten ADD COLUMN ResteID INT;
+ALTER TABLE StabDaten ADD COLUMN ResteTeileNr INT;
+ALTER TABLE StabDaten ADD COLUMN Stueckzahl SMALLINT;
+ALTER TABLE TeileDaten ADD COLUMN Kommentar TEXT(255) COLLATE NOCASE;
+ALTER TABLE TeileDaten ADD COLUMN Stahlnr TEXT(50) COLLATE NOCASE;
+ALTER TABLE TeileDaten ADD COLUMN Position TEXT(50) COLLATE NOCASE;
+ALTER TABLE TeileDaten ADD COLUMN StahlLaenge DOUBLE;
+ALTER TABLE Druckdaten ADD COLUMN LadeDatum DATETIME;
+ALTER TABLE Druckdaten ADD COLUMN Tintendruckdaten MEMO;
+CREATE TABLE ResteverwaltungSYRINEX (
+  ID INTEGER PRIMARY KEY AUTOINCREMENT, ProfilName TEXT(50) COLLATE NOCASE, ProfilFarbe TEXT(50) COLLATE NOCASE,
+  Laenge DOUBLE, VerplantLos TEXT(50) COLLATE NOCASE, VerplantStabNr INT, Benutzt TEXT(50) COLLATE NOCASE
+);
+-- 008 dalleRiaLoadingInfo / 017 lorriRen: the saved query SummenBeladungExtern whose fields group the bars
+-- of a loading line (mode 1, PVCLoading.XML: bar number and count of the bars alike).
+CREATE VIEW SummenBeladungExtern AS
+  SELECT ProfilName, Farbe, RohLaenge FROM StabDaten GROUP BY ProfilName, Farbe, RohLaenge;

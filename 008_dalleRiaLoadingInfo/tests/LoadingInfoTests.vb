@@ -1,0 +1,53 @@
+Imports C1.Win.C1TrueDBGrid
+
+''' <summary>
+''' The loading display export: for the first lines of the loading grid (lot, bar, piece length, piece
+''' count) PVCLoading.XML gets the fields of the query SummenBeladungExtern from prog.mdb, the bar's
+''' number among the bars alike and their count.
+''' </summary>
+Public Class LoadingInfoTests
+
+    <Fact>
+    Public Sub Mode1WritesTheLoadingLines()
+        Env.Start()
+        Dim app As String = Path.Combine(Path.GetTempPath(), "LoadingInfoTests", Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Path.Combine(app, "System"))
+        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While Not Directory.Exists(Path.Combine(d.FullName, "machine"))
+            d = d.Parent
+        End While
+        Dim db As String = Path.Combine(app, "System", "prog.mdb")
+        File.Copy(Path.Combine(d.FullName, "machine", "System", "prog.mdb"), db)
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & db)
+            c.Open()
+            Call New Mono.Data.Sqlite.SqliteCommand("INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Farbe, RohLaenge) VALUES " &
+                "(1,'A1',1,'P70','weiss',6000),(2,'A1',2,'P70','weiss',6000),(3,'A1',3,'P70','weiss',6000),(4,'A1',4,'P80','grau',6500)", c).ExecuteNonQuery()
+        End Using
+
+        Dim t As New DataTable
+        t.Columns.Add("LosName") : t.Columns.Add("StabNr") : t.Columns.Add("Teilelaenge") : t.Columns.Add("TeileZahl")
+        t.Rows.Add("A1", "2", "1200", "2")
+        t.Rows.Add("A1", "4", "800", "1")
+        Dim grid As New C1TrueDBGrid With {.DataSource = t}
+        Dim f As New Form
+        f.Controls.Add(grid)
+        f.Show()
+
+        Dim info As New dalleRiaLoadingInfo.ClsLoadingInfo(app, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db, maxRowCount:=2)
+        Assert.True(CInt(dalleRiaLoadingInfo.ClsLoadingInfo.INSTResults.OK) = info.InstResult, String.Join("|", Env.Meldungen))
+        Assert.True(info.WriteActualData(grid), String.Join("|", Env.Meldungen))
+        f.Close()
+
+        Dim ds As New DataSet
+        ds.ReadXml(Path.Combine(app, "PVCLoading", "PVCLoading.XML"))
+        Assert.Equal("PVC-Loading", ds.DataSetName)
+        Dim zeilen As DataTable = ds.Tables("Line")
+        Assert.Equal(2, zeilen.Rows.Count)
+        Dim z1 As DataRow = zeilen.Rows(0)
+        Assert.Equal({"1", "2", "2", "3", "1200", "2", "P70", "weiss"},
+                     {z1("LineNr"), z1("StabNr"), z1("BarRunNr"), z1("BarCounter"), z1("PieceLengths"), z1("PieceCounter"), z1("ProfilName"), z1("Farbe")}.Select(Function(v) Convert.ToString(v)).ToArray())
+        Dim z2 As DataRow = zeilen.Rows(1)
+        Assert.Equal({"2", "4", "1", "1", "P80"},
+                     {z2("LineNr"), z2("StabNr"), z2("BarRunNr"), z2("BarCounter"), z2("ProfilName")}.Select(Function(v) Convert.ToString(v)).ToArray())
+    End Sub
+End Class

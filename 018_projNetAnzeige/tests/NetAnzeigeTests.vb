@@ -1,0 +1,103 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The external display as ProjNetMain opens it when the project setting ExtAnzeigeOnOff is 1, on a
+''' copy of machine/ with the part list on the PLC stand-in.
+''' </summary>
+Public Class NetAnzeigeTests
+    Private Shared appPath As String
+    Private Shared client As TwinCAT.Ads.TcAdsClient
+    Private Shared WithEvents Zeitgeber As Timer
+    Private Shared frm As Form
+
+    Private Shared Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name.Contains("MessageBox") Then
+                Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Console.WriteLine("MessageBox: " & If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
+                f.DialogResult = DialogResult.OK
+            End If
+        Next
+    End Sub
+
+    Private Shared Function Start() As Form
+        If frm Is Nothing Then
+            appPath = Path.Combine(Path.GetTempPath(), "projNetAnzeigeTests", Guid.NewGuid.ToString("N"))
+            Dim m As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+            While Not Directory.Exists(Path.Combine(m.FullName, "machine"))
+                m = m.Parent
+            End While
+            Directory.CreateDirectory(appPath)
+            Process.Start("cp", "-r " & Path.Combine(m.FullName, "machine", "System") & " " & appPath).WaitForExit()
+            Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
+            Directory.SetCurrentDirectory(appPath)
+            Dim xse As String = Path.Combine(appPath, "System", "ProjectSettings.xse")
+            File.WriteAllText(xse, File.ReadAllText(xse).Replace("</dataentry>",
+                "  <ProjectSettings index=""9""><Setting>ExtAnzeigeOnOff</Setting><Value>1</Value></ProjectSettings>" & vbLf & "</dataentry>"))
+            TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy"), "", 801)
+            TwinCAT.Ads.PlcRuntime.SetState("", 801, TwinCAT.Ads.AdsState.Run)
+            client = New TwinCAT.Ads.TcAdsClient()
+            client.Connect(801)
+            ' header: 2 rows shown, 2 columns of 30 and 70 percent; then one "#"-separated row each
+            Dim liste As String() = {"2#2#30#70", "A1#~1:10:12~Rahmen~ oben", "A2#Fluegel", "A3#Pfosten", "", "", "", "", "", ""}
+            For i As Integer = 0 To 9
+                client.WriteSymbol(".BauteilListe[" & i & "]", liste(i), False)
+            Next
+            Zeitgeber = New Timer With {.Interval = 50}
+            Zeitgeber.Start()
+            Dim cBuild As New ProjNetMain.clsConnBuilder(appPath, "")
+            Warte()
+            frm = Application.OpenForms.OfType(Of projNetAnzeige.frmExtAnzeige).Single
+        End If
+        Return frm
+    End Function
+
+    Private Shared Sub Warte(Optional ms As Integer = 1500)
+        Dim ende As Date = Now.AddMilliseconds(ms)
+        While Now < ende
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    Private Shared Function Feld(o As Object, name As String) As Object
+        Return o.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(o)
+    End Function
+
+    <Fact>
+    Public Sub OpensOnSettingAndShowsThePlcList()
+        Dim f = Start()
+        Dim ds As DataSet = Feld(f, "displDs")
+        Dim t = ds.Tables(0)
+        Assert.Equal(9, t.Rows.Count)
+        Assert.Equal("A2", CStr(t.Rows(1)(1)))
+        Assert.Equal("Fluegel", CStr(t.Rows(1)(2)))
+        ' the PLC flags a new list: the display reads it again
+        client.WriteSymbol(".BauteilListe[2]", "A2#Sprosse", False)
+        client.WriteSymbol(".refreshBauteilListe", True, False)
+        Warte()
+        f.Refresh()
+        Warte(300)
+        Assert.Equal("Sprosse", CStr(CType(Feld(f, "displDs"), DataSet).Tables(0).Rows(1)(2)))
+    End Sub
+
+    <Fact>
+    Public Sub MarkupFormatsTheSegmentAfterATag()
+        Start()
+        Dim rtf As New RichTextBox
+        GetType(projNetAnzeige.frmExtAnzeige).Assembly.GetType("projNetAnzeige.modNetAnzeige").GetMethod("fillRTF").Invoke(Nothing, {"A~1:10:12~Rahmen~B", rtf, False})
+        Assert.Equal("ARahmenB", rtf.Text.TrimEnd())
+        rtf.Select(1, 6)
+        Assert.True(rtf.SelectionFont.Bold)
+        rtf.Select(0, 1)
+        Assert.False(rtf.SelectionFont.Bold)
+    End Sub
+
+    <Fact>
+    Public Sub ClickOnARowWritesItToThePlc()
+        Dim f = Start()
+        Dim ct As New Label With {.Tag = "1"}
+        f.GetType().GetMethod("ct_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {ct, EventArgs.Empty})
+        Assert.Equal(2S, CShort(client.ReadSymbol(".selectBauteilListe", GetType(Short), False)))
+    End Sub
+End Class

@@ -1,0 +1,81 @@
+' The program keeps its state in modules (appPath, resources, user functions), so the tests run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The running program as its host starts it: a copy of the sample machine folder and the connection
+''' builder over it. Message boxes are answered with OK by a timer and their texts kept; DialogAction answers the next modal dialog.
+''' </summary>
+Friend Module Env
+    Friend cBuild As ProjNetMain.clsConnBuilder
+    Friend appPath As String
+    Friend ReadOnly Meldungen As New List(Of String)
+    Friend DialogAction As Action(Of Form)
+    Private WithEvents Zeitgeber As Timer
+
+    Friend Function Start() As String
+        If cBuild Is Nothing Then
+            appPath = Path.Combine(Path.GetTempPath(), "PluginTests", Guid.NewGuid.ToString("N"))
+            copyDir(machineDir(), appPath)
+            Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
+            Directory.SetCurrentDirectory(appPath)
+            Zeitgeber = New Timer With {.Interval = 50}
+            Zeitgeber.Start()
+            cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
+        End If
+        Return appPath
+    End Function
+
+    Friend Sub Warte(Optional ms As Integer = 300)
+        Dim ende As Date = Now.AddMilliseconds(ms)
+        While Now < ende
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    ''' <summary>Runs SQL on a database of the test folder's System folder.</summary>
+    Friend Sub Sql(db As String, text As String)
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(appPath, "System", db))
+            c.Open()
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand(text, c)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Friend Function OpenForm(name As String) As Form
+        Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = name AndAlso f.Visible)
+    End Function
+
+    Friend Function machineDir() As String
+        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While d IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(d.FullName, "machine"))
+            d = d.Parent
+        End While
+        Return Path.Combine(d.FullName, "machine")
+    End Function
+
+    Private Sub copyDir(src As String, trg As String)
+        Directory.CreateDirectory(trg)
+        For Each f As String In Directory.GetFiles(src)
+            File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
+        Next
+        For Each d As String In Directory.GetDirectories(src)
+            If Path.GetFileName(d) <> "schema" AndAlso Path.GetFileName(d) <> "system" Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+        Next
+    End Sub
+
+    Private Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name.Contains("MessageBox") Then
+                Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Meldungen.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
+                f.DialogResult = DialogResult.OK
+            ElseIf f.Modal AndAlso DialogAction IsNot Nothing Then
+                Dim a = DialogAction
+                DialogAction = Nothing
+                a(f)
+            End If
+        Next
+    End Sub
+End Module

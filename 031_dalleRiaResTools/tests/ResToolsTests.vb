@@ -1,0 +1,44 @@
+''' <summary>
+''' The resource tools as the program joins them: a control whose user function is
+''' "Shell~SetCalledObject~dalleRiaResTools.clsABResTools" makes the program create the class by its
+''' ProgId and hand the control over; clicking it opens the tools.
+''' </summary>
+Public Class ResToolsTests
+
+    Private Shared Function Feld(Of T)(f As Form, name As String) As T
+        Dim fi = f.GetType().GetField("_" & name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If fi Is Nothing Then fi = f.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return CType(fi.GetValue(f), T)
+    End Function
+
+    Private Shared Function Oeffne() As Form
+        Env.Start()
+        Dim obj As Object = CreateObject("DALLERIARESTOOLS.CLSABRESTOOLS")
+        Dim knopf As New Button
+        CallByName(obj, "SetCalledObject", CallType.Method, knopf)
+        knopf.PerformClick()
+        Env.Warte()
+        Dim f As Form = Env.OpenForm("frmResTools")
+        Assert.NotNull(f)
+        Return f
+    End Function
+
+    ''' <summary>
+    ''' Writing the server data rewrites the paths of every *.xcnf file in the chosen folder: server path
+    ''' from the production target, client and NC paths from the program's folder, the backup switch off
+    ''' without a backup path; other lines stay.
+    ''' </summary>
+    <Fact>
+    Public Sub WriteServerDataRewritesTheXcnfPaths()
+        Dim f As Form = Oeffne()
+        Dim cnf As String = Path.Combine(Env.appPath, "XmlDataSrv")
+        Feld(Of TextBox)(f, "txtSrvConfigPath").Text = cnf
+        Feld(Of TextBox)(f, "txtProdTargetPath").Text = "D:\Prod"
+        Feld(Of TextBox)(f, "txtProdBackupPath").Text = ""
+        f.GetType().GetMethod("btnWriteRes_SrvD_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, New Object() {Feld(Of Button)(f, "btnWriteRes_SrvD"), EventArgs.Empty})
+        Dim zeilen As String() = File.ReadAllLines(Path.Combine(cnf, "TcXmlDataSrv.xcnf"))
+        Dim app As String = Feld(Of TextBox)(f, "txtApplPath").Text
+        Assert.Equal({"""ServerPath"",""D:\Prod""", """ClientPath"",""" & app & """", """NC-DatenPfad"",""" & app & "\NCDaten""",
+                      """XML-Parse"",""C:\Backup\Prod""", """ServerBackup"",0", """RefreshCycle"",1000"}, zeilen)
+    End Sub
+End Class
