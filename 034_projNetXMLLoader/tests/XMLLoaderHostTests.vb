@@ -66,13 +66,13 @@ Public Class XMLLoaderHostTests
     <Fact>
     Public Sub EditSettings_SavedFolderIsPolled()
         startHost(prod)
-        Dim dbg As New Threading.Timer(Sub(o)
-                                           Dim t As String = ""
-                                           For Each f As Form In Application.OpenForms
-                                               t &= f.GetType.FullName & " [" & f.Text & "] " & String.Join(";", f.Controls.Cast(Of Control).Select(Function(c) c.Name & "=" & c.Text)) & vbLf
-                                           Next
-                                           File.WriteAllText("/tmp/adsx/dbg.txt", t)
-                                       End Sub, Nothing, 8000, 3000)
+        ' 051's event log cannot make its source here and says so in a message box: confirm it.
+        Dim confirm As New Timer With {.Interval = 200, .Enabled = True}
+        AddHandler confirm.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
+                                         f.Close()
+                                     Next
+                                 End Sub
         CType(member(host, "mnuEdit"), ToolStripMenuItem).PerformClick()
         Dim editor As Form = Nothing
         Assert.True(pumpUntil(Function()
@@ -88,5 +88,6 @@ Public Class XMLLoaderHostTests
         File.Copy("job1.xml", Path.Combine(prod, "job1.xml"))
 
         Assert.True(pumpUntil(Function() File.Exists(Path.Combine(appPath, "ProdDat", "Jobs", "job1", "Bars", "1.xml"))))
+        confirm.Dispose()
     End Sub
 End Class
