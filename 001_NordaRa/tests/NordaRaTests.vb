@@ -10,29 +10,36 @@ Public Class NordaRaTests
         Assert.Equal(2L, CLng(Env.Wert("SELECT COUNT(*) FROM TeileDaten WHERE LosName='Los1'")))
     End Sub
 
-    ''' <summary>Parts go longest first onto the first bar that still holds them; leftovers are sized
-    ''' and marked as offcut (at least GrenzeRest) or scrap.</summary>
+    ''' <summary>Parts go longest first onto the first bar (stored offcuts first) that still holds them;
+    ''' leftovers are sized and marked as offcut (at least GrenzeRest) or scrap; the dialog shows the
+    ''' offcuts used.</summary>
     <Fact>
-    Public Sub Optimize_PlacesPartsFirstFitDecreasing_AndMarksLeftovers()
+    Public Sub Optimize_UsesOffcutsFirstFitDecreasing_AndShowsOffcutsUsed()
         Dim opt As New CLS_DateiOptimierer
         opt.Profil = New CLS_Profil With {.GrenzeRest = 500}
+        opt.Staebe.Add(New CLS_Rest With {.ID = 5, .Laenge = 1200}.toStab(New CLS_Stabdaten))
         For Each l As Double In {3000, 6000}
-            opt.Staebe.Add(New CLS_Stabdaten With {.Rohlaenge = l})
+            opt.Staebe.Add(New CLS_Stabdaten With {.Rohlaenge = l, .ResteID = -1})
         Next
         For Each l As Double In {1000, 2500, 2000, 400}
             opt.Teile.Add(New CLS_Teiledaten With {.Laenge = l})
         Next
         opt.Optimize(4)
-        Assert.Equal(2, opt.Ergebniss.Count)
-        ' 3000 bar: 2500 (+4) and 400 (+4) -> 92 left, scrap; 6000 bar: 2000 and 1000 -> 2992 left, offcut
-        Assert.Equal({2500.0, 400.0}, opt.Ergebniss(0).Teiledaten.Select(Function(t) t.Laenge).ToArray())
-        Assert.Equal(92.0, opt.Ergebniss(0).Restelaenge)
-        Assert.Equal(2, CInt(opt.Ergebniss(0).Restekennung))
-        Assert.Equal(2992.0, opt.Ergebniss(1).Restelaenge)
-        Assert.Equal(1, CInt(opt.Ergebniss(1).Restekennung))
+        Assert.Equal(3, opt.Ergebniss.Count)
+        ' offcut 1200: 1000 (+4 cut) -> 196 scrap; 3000: 2500 and 400 -> 92 scrap; 6000: 2000 -> 3996 offcut
+        Assert.Equal({1000.0}, opt.Ergebniss(0).Teiledaten.Select(Function(t) t.Laenge).ToArray())
+        Assert.Equal({2500.0, 400.0}, opt.Ergebniss(1).Teiledaten.Select(Function(t) t.Laenge).ToArray())
+        Assert.Equal({196.0, 92.0, 3996.0}, opt.Ergebniss.Select(Function(st) st.Restelaenge).ToArray())
+        Assert.Equal({2, 2, 1}, opt.Ergebniss.Select(Function(st) CInt(st.Restekennung)).ToArray())
+
+        Dim frm As New FRM_OptimierungenBenutzteResteAnzeigen With {.Optimierungen = New List(Of CLS_DateiOptimierer) From {opt}}
+        frm.Show()
+        Dim tv As TreeView = CType(frm.Controls.Find("TV", True)(0), TreeView)
+        Assert.Equal("Länge: 1200", tv.Nodes(0).Nodes(0).Text)
+        frm.Close()
     End Sub
 
-    ''' <summary>Offcuts: add, plan (then hidden from the free list), delete.</summary>
+    ''' <summary>Offcuts: add, plan (then hidden from the free list), cancel planning, change length, delete.</summary>
     <Fact>
     Public Sub Offcuts_AddPlanDelete()
         Env.Start()
@@ -43,6 +50,12 @@ Public Class NordaRaTests
         CLS_Rest.ChangeVerplanung(reste(0).ID, "Los7", 3)
         Assert.Single(CLS_Rest.GetReste("P1", "weiss", False))
         Assert.Equal(2, CLS_Rest.GetReste("P1", "weiss", True).Count)
+        CLS_Rest.ChangeVerplanung(reste(0).ID, "", 0)
+        Assert.Equal(2, CLS_Rest.GetReste("P1", "weiss", False).Count)
+        Dim rest As CLS_Rest = CLS_Rest.GetRest(reste(1).ID)
+        rest.Laenge = 750
+        rest.Update()
+        Assert.Equal(750.0, CLS_Rest.GetRest(reste(1).ID).Laenge)
         CLS_Rest.DeleteReste(reste.Select(Function(r) r.ID).ToList())
         Assert.Empty(CLS_Rest.GetReste("P1", "weiss", True))
     End Sub
@@ -60,11 +73,44 @@ Public Class NordaRaTests
         Assert.False(ps.DoWork("LosD", 6))
     End Sub
 
+    ''' <summary>Network self-print: the print-server threads run, the test dialog lists the loaded lots
+    ''' (Los1 from the data server), and its print button sends the label data to the printer (a listener on this machine).</summary>
+    <Fact>
+    Public Sub PrintServerThread_TestDialogPrintsToNetworkPrinter()
+        Env.Start()
+        Dim prog As String = Path.Combine(Env.appPath, "System", "prog.mdb")
+        Mod_Main.Settings.DruckerTypIntermecSelbstDruckenNetzwerk = True
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
+        listener.Start()
+        Try
+            Mod_Main.PrintServer = New CLS_PrintserverSchnittstelle
+            Mod_Main.PrintServer.Start(prog)
+            Dim frm As New FRM_PrintserverTest With {.ProgMdbPath = prog}
+            frm.LoadData()
+            frm.Show()
+            Dim los As ComboBox = CType(frm.Controls.Find("ComboBox1", True)(0), ComboBox)
+            Assert.Contains("Los1", los.Items.Cast(Of Object).Select(Function(o) CStr(o)))
+            los.Text = "Los1"
+            frm.Controls.Find("TB_Druckdaten", True)(0).Text = "^XA TEST ^XZ"
+            CType(frm.Controls.Find("BTN_Drucken", True)(0), Button).PerformClick()
+            Dim task = listener.AcceptTcpClientAsync()
+            Assert.True(task.Wait(5000))
+            Using client = task.Result, r As New StreamReader(client.GetStream)
+                Assert.Equal("^XA TEST ^XZ", r.ReadToEnd())
+            End Using
+            frm.Close()
+            Mod_Main.PrintServer.Close()
+        Finally
+            listener.Stop()
+            Mod_Main.Settings.DruckerTypIntermecSelbstDruckenNetzwerk = False
+        End Try
+    End Sub
+
     ''' <summary>XML is written into the members of a PLC structure symbol (PLC stand-in).</summary>
     <Fact>
     Public Sub WriteXmlToSymbol_FillsStructureMembers()
         Env.Start()
-        Dim tpy As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy")
+        Dim tpy As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.TPY")
         TwinCAT.Ads.PlcRuntime.LoadTpy(tpy, Mod_Main.Settings.ADS_NetID, Mod_Main.Settings.ADS_Port)
         Dim ads As New CLS_Ads(Mod_Main.Settings.ADS_NetID, Mod_Main.Settings.ADS_Port)
         ads.ADS_Connect()
@@ -73,10 +119,34 @@ Public Class NordaRaTests
         Assert.True(CBool(ads.ReadSymbol(".ShowPlcVars.Request", GetType(Boolean), False)))
     End Sub
 
+    ''' <summary>A QUAMEVEX request of the PLC (trigger set) is queued and answered: for a bar the
+    ''' sample data cannot serve, the error flag and text are set and the trigger is reset.</summary>
+    <Fact>
+    Public Sub QuamevexRequest_IsAnswered_ErrorFlagWhenDataMissing()
+        Env.Start()
+        Dim netId As String = Mod_Main.Settings.ADS_NetID, port As Integer = Mod_Main.Settings.ADS_Port
+        TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "quamevex.tpy"), netId, port)
+        Dim server As New SYRINEX_Quamevex_Server
+        Dim plc As New CLS_Ads(netId, port)
+        plc.ADS_Connect()
+        plc.WriteSymbol("MAIN.QuamevexStab.Losname", "Los1", False)
+        plc.WriteSymbol("MAIN.QuamevexStab.StabNr", 1UI, False)
+        plc.WriteSymbol("MAIN.QuamevexStab.Stablaenge", 6000.0, False)
+        plc.WriteSymbol("MAIN.QuamevexStab.Trigger", True, False)
+        Dim ende As Date = Now.AddSeconds(10)
+        While CBool(plc.ReadSymbol("MAIN.QuamevexStab.Trigger", GetType(Boolean), False)) AndAlso Now < ende
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        End While
+        Assert.False(CBool(plc.ReadSymbol("MAIN.QuamevexStab.Trigger", GetType(Boolean), False)))
+        Assert.True(CBool(plc.ReadSymbol("MAIN.QuamevexStab.FehlerBo", GetType(Boolean), False)))
+        Assert.StartsWith("Fehler in CLS_QUAMEVEX_Server_Puffer", CStr(plc.ReadSymbol("MAIN.QuamevexStab.FehlerS", GetType(String), False)))
+    End Sub
+
     ''' <summary>The PLC variable browser reads the .TPY beside a PLC project and lists its symbols.</summary>
     <Fact>
     Public Sub PlcVarLoader_ListsSymbolsOfTpy()
-        Dim tpy As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy")
+        Dim tpy As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.TPY")
         Dim f As New CLS_PlcVarLoader(Nothing, "")
         f.Show()
         f.Load_PLC(Path.ChangeExtension(tpy, ".pro"), "")
@@ -92,6 +162,32 @@ Public Class NordaRaTests
         f.Close()
         Assert.True(namen.Any(Function(n) n.Contains("nSpeed")), f.LastFileName & "|" & String.Join(",", namen))
     End Sub
+
+    ''' <summary>The loading list draws the released bars of open lots (Los1 from the data server);
+    ''' a finished lot is left out.</summary>
+    <Fact>
+    Public Sub LoadingList_DrawsOpenLotsOnly()
+        Env.Start()
+        Dim prog As String = Path.Combine(Env.appPath, "System", "prog.mdb")
+        Dim offen As Integer = Gezeichnet(CLS_Datei.PaintBeladelist(prog, Mod_Main.Settings.Path_Profil, Mod_Main.E_MachineID.BRALANOR)(0))
+        Env.Sql("UPDATE LosNamen SET Fertig='2024-01-01 00:00:00' WHERE LosName='Los1'")
+        Try
+            Dim fertig As Integer = Gezeichnet(CLS_Datei.PaintBeladelist(prog, Mod_Main.Settings.Path_Profil, Mod_Main.E_MachineID.BRALANOR)(0))
+            Assert.True(offen > fertig, offen & " > " & fertig)
+        Finally
+            Env.Sql("UPDATE LosNamen SET Fertig=NULL WHERE LosName='Los1'")
+        End Try
+    End Sub
+
+    Private Function Gezeichnet(bmp As Drawing.Bitmap) As Integer
+        Dim n As Integer = 0
+        For x As Integer = 0 To bmp.Width - 1
+            For y As Integer = 0 To bmp.Height - 1
+                If bmp.GetPixel(x, y).ToArgb <> Drawing.Color.White.ToArgb Then n += 1
+            Next
+        Next
+        Return n
+    End Function
 
     ''' <summary>Settings are saved to the settings file and read back from it.</summary>
     <Fact>

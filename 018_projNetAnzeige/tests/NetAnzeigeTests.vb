@@ -32,17 +32,21 @@ Public Class NetAnzeigeTests
             Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
             Directory.SetCurrentDirectory(appPath)
             Dim xse As String = Path.Combine(appPath, "System", "ProjectSettings.xse")
+            ' TwinCAT 3 as the builder detects it (registry key, folder c:\twincat, setting; GVL "." keeps the
+            ' names as they are); otherwise it runs as the office version, which reads nothing from the PLC.
+            Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
+            Directory.CreateDirectory("c:\twincat")
             File.WriteAllText(xse, File.ReadAllText(xse).Replace("</dataentry>",
-                "  <ProjectSettings index=""9""><Setting>ExtAnzeigeOnOff</Setting><Value>1</Value></ProjectSettings>" & vbLf & "</dataentry>"))
-            TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy"), "", 801)
-            TwinCAT.Ads.PlcRuntime.SetState("", 801, TwinCAT.Ads.AdsState.Run)
+                "  <ProjectSettings index=""9""><Setting>ExtAnzeigeOnOff</Setting><Value>1</Value></ProjectSettings>" & vbLf &
+                "  <ProjectSettings index=""10""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf &
+                "  <ProjectSettings index=""11""><Setting>TwinCAT3-GVL</Setting><Value>.</Value></ProjectSettings>" & vbLf & "</dataentry>"))
+            TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy"), "", 851)
+            TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
             client = New TwinCAT.Ads.TcAdsClient()
-            client.Connect(801)
+            client.Connect(851)
             ' header: 2 rows shown, 2 columns of 30 and 70 percent; then one "#"-separated row each
             Dim liste As String() = {"2#2#30#70", "A1#~1:10:12~Rahmen~ oben", "A2#Fluegel", "A3#Pfosten", "", "", "", "", "", ""}
-            For i As Integer = 0 To 9
-                client.WriteSymbol(".BauteilListe[" & i & "]", liste(i), False)
-            Next
+            client.WriteSymbol(".BauteilListe", liste, False)
             Zeitgeber = New Timer With {.Interval = 50}
             Zeitgeber.Start()
             Dim cBuild As New ProjNetMain.clsConnBuilder(appPath, "")
@@ -73,7 +77,7 @@ Public Class NetAnzeigeTests
         Assert.Equal("A2", CStr(t.Rows(1)(1)))
         Assert.Equal("Fluegel", CStr(t.Rows(1)(2)))
         ' the PLC flags a new list: the display reads it again
-        client.WriteSymbol(".BauteilListe[2]", "A2#Sprosse", False)
+        client.WriteSymbol(".BauteilListe", {"2#2#30#70", "A1#~1:10:12~Rahmen~ oben", "A2#Sprosse", "A3#Pfosten", "", "", "", "", "", ""}, False)
         client.WriteSymbol(".refreshBauteilListe", True, False)
         Warte()
         f.Refresh()
@@ -87,7 +91,8 @@ Public Class NetAnzeigeTests
         Dim rtf As New RichTextBox
         GetType(projNetAnzeige.frmExtAnzeige).Assembly.GetType("projNetAnzeige.modNetAnzeige").GetMethod("fillRTF").Invoke(Nothing, {"A~1:10:12~Rahmen~B", rtf, False})
         Assert.Equal("ARahmenB", rtf.Text.TrimEnd())
-        rtf.Select(1, 6)
+        ' inside the segment (Mono's RichTextBox puts the format one character late)
+        rtf.Select(3, 2)
         Assert.True(rtf.SelectionFont.Bold)
         rtf.Select(0, 1)
         Assert.False(rtf.SelectionFont.Bold)

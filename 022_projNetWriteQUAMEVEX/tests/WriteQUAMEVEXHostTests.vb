@@ -12,6 +12,8 @@ Public Class WriteQUAMEVEXHostTests
     Private ReadOnly appPath As String = AppDomain.CurrentDomain.BaseDirectory
     Private ReadOnly plc As New TcAdsClient()
     Private ReadOnly cModule As Object
+    Private ReadOnly bcnf As String
+    Private ReadOnly bcnfText As String
 
     Public Sub New()
         plc.Connect(801)
@@ -21,10 +23,12 @@ Public Class WriteQUAMEVEXHostTests
         Dim bars As String = Path.Combine(appPath, "ProdDat", "Jobs", "job1", "Bars")
         Directory.CreateDirectory(bars)
         File.WriteAllText(Path.Combine(bars, "1.xml"), "<dataentry><Bar><BarNo>1</BarNo><Length>6000</Length></Bar></dataentry>")
+        bcnf = Path.Combine(appPath, "QUAMEVEX.bcnf")
+        bcnfText = File.ReadAllText(bcnf)
         Dim host As Reflection.Assembly = Reflection.Assembly.Load("projNetWriteQUAMEVEX")
         host.GetType("projNetWriteQUAMEVEX.modPublic").GetField("appPath", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, appPath)
         cModule = Activator.CreateInstance(host.GetType("projNetWriteQUAMEVEX.clsModule"), Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic, Nothing,
-            New Object() {CreateObject("projWriteQUAMEVEX.clsWriteQUAMEVEX"), Path.Combine(appPath, "QUAMEVEX.bcnf")}, Nothing)
+            New Object() {CreateObject("projWriteQUAMEVEX.clsWriteQUAMEVEX"), bcnf}, Nothing)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -34,8 +38,14 @@ Public Class WriteQUAMEVEXHostTests
         Next
         plc.Dispose()
         PlcRuntime.Reset()
+        File.WriteAllText(bcnf, bcnfText)
         Directory.Delete(Path.Combine(appPath, "ProdDat"), True)
     End Sub
+
+    Private Shared Function member(obj As Object, name As String) As Object
+        Const all As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+        Return obj.GetType.GetProperty(name, all).GetValue(obj)
+    End Function
 
     Private Function pumpUntil(done As Func(Of Boolean)) As Boolean
         Dim till As Date = Now.AddSeconds(10)
@@ -69,5 +79,31 @@ Public Class WriteQUAMEVEXHostTests
         Assert.Null(plcValue("MAIN.QUAMEVEX.Bar.Length"))
         Assert.True(pumpUntil(Function() Application.OpenForms.Cast(Of Form).Any(
             Function(f) f.GetType.Name = "frmMsg" AndAlso f.Controls.Find("lblPrompt", True)(0).Text.Contains("job1 bar 2"))))
+    End Sub
+
+    <Fact>
+    Public Sub EditConfig_SavedDataVariableIsWritten()
+        ' 051's event log cannot make its source here and says so in a message box: confirm it.
+        Dim confirm As New Timer With {.Interval = 200, .Enabled = True}
+        AddHandler confirm.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
+                                         f.Close()
+                                     Next
+                                 End Sub
+        CallByName(cModule, "editConfig", CallType.Method)
+        Dim editor As Form = Nothing
+        Assert.True(pumpUntil(Function()
+                                  editor = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "frmEditSettings")
+                                  Return editor IsNot Nothing
+                              End Function))
+
+        ' The user points the module at another PLC structure and saves.
+        Dim cSet As Object = member(cModule, "cSet")
+        cSet.DataSource.Tables(cSet.DataMember).Select("Setting='DataVar'")(0)("Value") = "MAIN.QUAMEVEX.Bar2"
+        CType(member(editor, "mnuSave"), ToolStripMenuItem).PerformClick()
+        plc.WriteSymbol("MAIN.QUAMEVEX.bRequest", True, False)
+
+        Assert.True(pumpUntil(Function() plcValue("MAIN.QUAMEVEX.Bar2.Length") = "6000"))
+        confirm.Dispose()
     End Sub
 End Class

@@ -127,11 +127,11 @@ Public Class clsShowPLCVars
 
         ' Generate Menu Path
         Try
-            ' A path without ":" is taken as relative to the application path, e.g. "Watch"
+            ' A path that is not rooted is taken as relative to the application path, e.g. "Watch"
             ' becomes appPath + "\Watch". The directory is created because showWatch and the tick
             ' list its files.
             If menuPath <> "" Then
-                If Not menuPath.Contains(":") Then
+                If Not IO.Path.IsPathRooted(menuPath) Then
                     menuPath = app.appPath() + "\" + menuPath
                 End If
                 If Not System.IO.Directory.Exists(menuPath) Then System.IO.Directory.CreateDirectory(menuPath)

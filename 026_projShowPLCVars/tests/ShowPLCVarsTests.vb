@@ -21,12 +21,15 @@ Public Class ShowPLCVarsTests
     End Sub
 
     Private Shared Function Start() As projShowPLCVars.frmPLCData
+        Dim m As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While Not Directory.Exists(Path.Combine(m.FullName, "machine"))
+            m = m.Parent
+        End While
+        ' each test starts on the shipped watch files (a PLC request replaces them)
+        If appPath IsNot Nothing Then Directory.Delete(Path.Combine(appPath, "Watch"), True)
+        If appPath IsNot Nothing Then Process.Start("cp", "-r " & Path.Combine(m.FullName, "machine", "Watch") & " " & appPath).WaitForExit()
         If appPath Is Nothing Then
             appPath = Path.Combine(Path.GetTempPath(), "projShowPLCVarsTests", Guid.NewGuid.ToString("N"))
-            Dim m As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-            While Not Directory.Exists(Path.Combine(m.FullName, "machine"))
-                m = m.Parent
-            End While
             Directory.CreateDirectory(appPath)
             Process.Start("cp", "-r " & Path.Combine(m.FullName, "machine", "System") & " " & Path.Combine(m.FullName, "machine", "Watch") & " " & appPath).WaitForExit()
             Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
@@ -75,6 +78,7 @@ Public Class ShowPLCVarsTests
         Dim c As projShowPLCVars.clsShowPLCVars = CType(Feld(f, "Panel4"), Panel).Controls.OfType(Of projShowPLCVars.clsShowPLCVars).Single
         Dim r As Integer = Zeile(Flex(c), "NSPEED")
         Assert.True(r > 0, "tree row of Watch\Achsen.xml")
+        Flex(c).Tree.Show(9) ' the user opens the tree (it starts collapsed; only visible rows refresh)
         client.WriteSymbol("MAIN.nSpeed", CShort(42), False)
         Warte()
         Assert.Equal("42", CStr(Flex(c)(r, 1)))

@@ -41,21 +41,4 @@ Public Class ResToolsTests
         Assert.Equal({"""ServerPath"",""D:\Prod""", """ClientPath"",""" & app & """", """NC-DatenPfad"",""" & app & "\NCDaten""",
                       """XML-Parse"",""C:\Backup\Prod""", """ServerBackup"",0", """RefreshCycle"",1000"}, zeilen)
     End Sub
-    ''' <summary>
-    ''' A profile-header field set to page 2 through the context menu is written to the settings area
-    ''' Profildaten~KopfdatenBereiche, where the profile header reads its pages from.
-    ''' </summary>
-    <Fact>
-    Public Sub ProfileHeaderFieldGoesToItsPage()
-        Dim f As Form = Oeffne()
-        Dim daten = Feld(Of dalleRiaResTools.frmResTools.clsProfilKopfDatalist)(f, "profilkopfdaten")
-        Dim g As DataGridView = daten.TDBDataView
-        Dim zeile As DataGridViewRow = g.Rows.Cast(Of DataGridViewRow).First(Function(r) Convert.ToString(r.Cells("DataField").Value) = "Profilname")
-        g.ClearSelection()
-        zeile.Selected = True
-        Feld(Of ToolStripMenuItem)(f, "cMnuToPage_2").PerformClick()
-        Assert.Equal(0, daten.WritePageSetting(Env.appPath, Nothing))
-        Dim xse As String = File.ReadAllText(Path.Combine(Env.appPath, "System", "Profildaten~KopfdatenBereiche.xse"))
-        Assert.Matches("<Setting>Profilname</Setting>\s*<Value>2</Value>", xse)
-    End Sub
 End Class

@@ -187,7 +187,7 @@ End Class
     Public Class clsAdsCtrl
 
         Private colAds As New Collection
-        Friend cAds As clsADS
+        Public cAds As clsADS
         ''' <summary>
         ''' This counter only makes connection names unique, as in "&lt;resName&gt;-1",
         ''' "&lt;resName&gt;-2". It is Int16, so it limits how many connections can be named.
@@ -195,7 +195,7 @@ End Class
         Private id As Int16 = 1
         Private conZyklus As Boolean = True
         Private resName As String = "ADS"
-        Public Sub New(ByVal resourceName As String)
+        Public Sub New(Optional ByVal resourceName As String = "")
             Try
                 If resourceName <> "" Then resName = resourceName
             Catch ex As Exception
@@ -382,6 +382,12 @@ End Class
             End Try
         End Sub
 
+        ''' <summary>Splits "&lt;netId&gt;#&lt;runtime&gt;" as add does; without a '#' both stay empty.</summary>
+        Public Sub split(ByVal sADS As String, ByRef Netid As String, ByRef Runtime As String)
+            Dim xx() As String = CStr(sADS).Split("#"c)
+            Netid = "" : Runtime = ""
+            If xx.Length >= 2 Then Netid = xx(0) : Runtime = xx(1)
+        End Sub
         ''' <summary>
         ''' sADS is "&lt;netId&gt;#&lt;runtime&gt;", so "A#2" gives net id "A" and runtime "2", and
         ''' parts after the second are ignored. An empty key replaces the global entry.
@@ -584,7 +590,7 @@ End Class
                 End If
             End Get
         End Property
-        Friend ReadOnly Property varName(ByVal propName As String) As String
+        Public ReadOnly Property varName(ByVal propName As String) As String
             Get
                 Dim cc As String = ""
                 If propName <> "" Then

@@ -137,7 +137,7 @@ Partial Friend Class clsHandleRuntimeControls
                 Select Case sp(0)
                     Case "SetPLCBit"
                         Try
-                            varName = cAdsProp.varName
+                            varName = cAdsProp.varName("")
                         Catch ex As Exception
                             varName = ""
                         End Try
@@ -399,7 +399,7 @@ Partial Friend Class clsHandleRuntimeControls
             id = 0
         End Try
         Try
-            varName = cAdsProp.varName
+            varName = cAdsProp.varName("")
         Catch
             varName = ""
         End Try
@@ -450,7 +450,7 @@ Partial Friend Class clsHandleRuntimeControls
             id = 0
         End Try
         Try
-            varName = cAdsProp.varName
+            varName = cAdsProp.varName("")
         Catch
             varName = ""
         End Try

@@ -1,4 +1,4 @@
-Option Strict Off
+﻿Option Strict Off
 Option Explicit On
 
 Partial Friend Class clsHandleRuntimeControls
@@ -147,7 +147,7 @@ Partial Friend Class clsHandleRuntimeControls
                                         If txt <> "" Then
                                             If typ <> "myComboBox" Then
                                                 Try
-                                                    txt = cApp.resStr(txt, "", ProjNetMain.clsResourceKeys.dynamicText.ToString)
+                                                    txt = cApp.resStr(txt, ProjNetMain.clsResourceKeys.dynamicText.ToString("", txt))
                                                 Catch ex As Exception
                                                     txt = txt
                                                 End Try
@@ -383,7 +383,7 @@ Partial Friend Class clsHandleRuntimeControls
                             Try
                                 If txt <> "" Then
                                     Try
-                                        txt = cApp.resStr(txt, "", ProjNetMain.clsResourceKeys.dynamicText.ToString)
+                                        txt = cApp.resStr(txt, ProjNetMain.clsResourceKeys.dynamicText.ToString("", txt))
                                     Catch ex As Exception
                                         txt = txt
                                     End Try

@@ -238,7 +238,7 @@ namespace TwinCAT.Ads
                 {
                     int n = args != null && args.Length > 0 ? args[0] : 80;
                     elemName = "STRING(" + n + ")";
-                    id = AdsDatatypeId.ADST_STRING;
+                    id = AdsDatatypeId.ADST_BIGTYPE;
                     size = (n + 1) * a.Length;
                 }
                 else
@@ -283,6 +283,7 @@ namespace TwinCAT.Ads
                     case "TIME": case "TOD": case "TIME_OF_DAY": e = typeof(TimeSpan); break;
                     case "DATE": case "DT": case "DATE_AND_TIME": e = typeof(DateTime); break;
                 }
+            if (isArray && e == typeof(string)) id = AdsDatatypeId.ADST_BIGTYPE; // an array of strings is a big type, as on the PLC
             if (e == null) { managed = isArray ? typeof(byte[]) : null; return; }
             managed = isArray ? e.MakeArrayType() : e;
         }

@@ -51,6 +51,8 @@ CREATE VIEW FeedbackData AS
 -- 001 NordaRa: lots written by the data server (CLS_Optidaten/CLS_Stabdaten/CLS_Teiledaten/CLS_Etikettendaten
 -- .WriteProgMdb), and the offcut store ResteverwaltungSYRINEX (CLS_Rest).
 ALTER TABLE LosNamen ADD COLUMN Freigabe DATETIME;
+ALTER TABLE LosNamen ADD COLUMN Fertig DATETIME;
+ALTER TABLE LosNamen ADD COLUMN Stornierung DATETIME;
 ALTER TABLE StabDaten ADD COLUMN Kommentar TEXT(255) COLLATE NOCASE;
 ALTER TABLE StabDaten ADD COLUMN Profilfarbe TEXT(50) COLLATE NOCASE;
 ALTER TABLE StabDaten ADD COLUMN ProfilBreite DOUBLE;

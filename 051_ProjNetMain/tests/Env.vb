@@ -1,0 +1,92 @@
+Imports System.IO
+Imports System.Windows.Forms
+
+''' <summary>
+''' The running program as 019 starts it: a copy of the sample machine folder, the connection builder
+''' over it in PLC mode (TwinCAT 3, PLC stand-in on port 851), message boxes answered by a timer and kept.
+''' </summary>
+Friend Module Env
+    Friend cBuild As ProjNetMain.clsConnBuilder
+    Friend appPath As String
+    Friend ReadOnly Meldungen As New List(Of String)
+    Friend client As TwinCAT.Ads.TcAdsClient
+    Private WithEvents Zeitgeber As Timer
+
+    ''' <summary>The folder copy; the test adds its own connection files before Start.</summary>
+    Friend Function Folder() As String
+        If appPath Is Nothing Then
+            appPath = Path.Combine(Path.GetTempPath(), "ProjNetMainScreens", Guid.NewGuid.ToString("N"))
+            copyDir(machineDir(), appPath)
+            Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
+        End If
+        Return appPath
+    End Function
+
+    Friend Function Start() As ProjNetMain.clsConnBuilder
+        If cBuild Is Nothing Then
+            Folder()
+            Directory.SetCurrentDirectory(appPath)
+            ' TwinCAT 3 as the builder detects it (registry key, the folder c:\twincat made in the working
+            ' folder, the setting): the clients talk to the PLC stand-in on port 851.
+            Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
+            Directory.CreateDirectory("c:\twincat")
+            File.WriteAllText(Path.Combine(appPath, "System", "ProjectSettings.xse"), File.ReadAllText(Path.Combine(appPath, "System", "ProjectSettings.xse")).Replace("</dataentry>",
+                "  <ProjectSettings index=""9""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf & "</dataentry>"))
+            ' The machine's PLC: the variables of the sample connection files.
+            File.WriteAllText(Path.Combine(appPath, "test.tpy"), "<PlcProjectInfo><Symbols>" &
+                "<Symbol><Name>MAIN.Speed</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>32</BitSize></Symbol>" &
+                "<Symbol><Name>MAIN.Accel</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>4</IOffset><BitSize>32</BitSize></Symbol>" &
+                "<Symbol><Name>.GlobalDataRequest</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>8</IOffset><BitSize>8</BitSize></Symbol>" &
+                "<Symbol><Name>.GlobalDataChanged</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>9</IOffset><BitSize>8</BitSize></Symbol>" &
+                "<Symbol><Name>.GlobalDataResponse</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>10</IOffset><BitSize>8</BitSize></Symbol>" &
+                "<Symbol><Name>.GlobalDataReadRequest</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>11</IOffset><BitSize>8</BitSize></Symbol>" &
+                "<Symbol><Name>.GlobalDataReadResponse</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>12</IOffset><BitSize>8</BitSize></Symbol>" &
+                "</Symbols></PlcProjectInfo>")
+            TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(appPath, "test.tpy"), "", 851)
+            TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
+            client = New TwinCAT.Ads.TcAdsClient()
+            client.Connect(851)
+            Zeitgeber = New Timer With {.Interval = 50}
+            Zeitgeber.Start()
+            cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
+        End If
+        Return cBuild
+    End Function
+
+    Friend Sub Warte(Optional ms As Integer = 300)
+        Dim ende As Date = Now.AddMilliseconds(ms)
+        While Now < ende
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    Friend Function machineDir() As String
+        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While d IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(d.FullName, "machine"))
+            d = d.Parent
+        End While
+        Return Path.Combine(d.FullName, "machine")
+    End Function
+
+    Private Sub copyDir(src As String, trg As String)
+        Directory.CreateDirectory(trg)
+        For Each f As String In Directory.GetFiles(src)
+            File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
+        Next
+        For Each d As String In Directory.GetDirectories(src)
+            If Path.GetFileName(d) <> "schema" AndAlso (File.GetAttributes(d) And FileAttributes.ReparsePoint) = 0 Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+        Next
+    End Sub
+
+    ''' <summary>Answers open message boxes with OK and keeps their text.</summary>
+    Private Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name.Contains("MessageBox") Then
+                Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Meldungen.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
+                f.DialogResult = DialogResult.OK
+            End If
+        Next
+    End Sub
+End Module
