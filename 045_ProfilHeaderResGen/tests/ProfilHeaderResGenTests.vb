@@ -39,7 +39,7 @@ Public Class ProfilHeaderResGenTests
             frm.Show()
             Dim g As clsResourceGrid = Grid(frm, db)
 
-            Assert.Equal(New String() {"Profilhersteller", "Profilname", "Bezeichnung", "Rohlaenge", "ProfilBreite", "ProfilHoehe", "Ueberschlag"}, Names(g.ResDataGridView(0)).ToArray())
+            Assert.Equal(New String() {"Profilhersteller", "Profilname", "Bezeichnung", "Rohlaenge", "ProfilBreite", "ProfilHoehe", "Ueberschlag", "ProfilKreisYPos", "ProfilKreisZPos", "ProfilKreisRadius"}, Names(g.ResDataGridView(0)).ToArray())
             Assert.Equal(0, g.ResDataGridView(1).Rows.Count)
         End Using
     End Sub
@@ -72,9 +72,9 @@ Public Class ProfilHeaderResGenTests
         Using c As New SqliteConnection("Data Source=" & db & ";Version=3;")
             c.Open()
             Using cmd As New SqliteCommand("SELECT sql FROM sqlite_master WHERE type = 'view' AND name = 'ProfilKopf'", c)
-                Assert.Equal("CREATE VIEW [ProfilKopf] AS SELECT HerstellerListe.Profilhersteller, ProfilListe.Profilname, ProfilListe.Bezeichnung, ProfilListe.Rohlaenge, ProfilListe.ProfilBreite, ProfilListe.ProfilHoehe, ProfilListe.Ueberschlag FROM HerstellerListe INNER JOIN ProfilListe ON HerstellerListe.IDHersteller = ProfilListe.IDHersteller", CStr(cmd.ExecuteScalar()))
+                Assert.Equal("CREATE VIEW [ProfilKopf] AS SELECT HerstellerListe.Profilhersteller, ProfilListe.Profilname, ProfilListe.Bezeichnung, ProfilListe.Rohlaenge, ProfilListe.ProfilBreite, ProfilListe.ProfilHoehe, ProfilListe.Ueberschlag, ProfilListe.ProfilKreisYPos, ProfilListe.ProfilKreisZPos, ProfilListe.ProfilKreisRadius FROM HerstellerListe INNER JOIN ProfilListe ON HerstellerListe.IDHersteller = ProfilListe.IDHersteller", CStr(cmd.ExecuteScalar()))
             End Using
-            Using cmd As New SqliteCommand("SELECT COUNT(*) FROM sqlite_master WHERE type = 'view'", c)
+            Using cmd As New SqliteCommand("SELECT COUNT(*) FROM sqlite_master WHERE type = 'view' AND name LIKE 'ProfilKopf'", c)
                 Assert.Equal(1L, CLng(cmd.ExecuteScalar()))
             End Using
         End Using

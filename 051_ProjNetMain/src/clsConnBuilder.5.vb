@@ -47,6 +47,8 @@ Partial Public Class clsConnBuilder
         Try
             allFiles = Directory.GetFiles(path)
             For Each akFiles In allFiles
+                ' Mono joins the folder and file name with "/"; the names below are cut at "\".
+                akFiles = path & "\" & System.IO.Path.GetFileName(akFiles)
                 flagTab = True
                 If UCase(System.IO.Path.GetExtension(akFiles)) = ".MDB" Then
                     ' MDB files are loaded only when flagMDBSupportOnOff is above 1. Watch never
@@ -571,7 +573,7 @@ Partial Public Class clsConnBuilder
             allDir = Directory.GetDirectories(path)
             If allDir.Count <> 0 Then
                 For Each akDir In allDir
-                    akPath = akDir
+                    akPath = path & "\" & System.IO.Path.GetFileName(akDir)
                     addConnDir(Region, akPath)
                 Next
             End If
