@@ -36,7 +36,7 @@ Friend Module Env
             File.WriteAllText(Path.Combine(appPath, "test.tpy"), "<PlcProjectInfo><Symbols>" &
                 "<Symbol><Name>MAIN.Speed</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>32</BitSize></Symbol>" &
                 "<Symbol><Name>MAIN.Accel</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>4</IOffset><BitSize>32</BitSize></Symbol>" &
-                "<Symbol><Name>.GlobalDataRequest</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>8</IOffset><BitSize>8</BitSize></Symbol>" &
+                                "<Symbol><Name>.GlobalDataRequest</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>8</IOffset><BitSize>8</BitSize></Symbol>" &
                 "<Symbol><Name>.GlobalDataChanged</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>9</IOffset><BitSize>8</BitSize></Symbol>" &
                 "<Symbol><Name>.GlobalDataResponse</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>10</IOffset><BitSize>8</BitSize></Symbol>" &
                 "<Symbol><Name>.GlobalDataReadRequest</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>11</IOffset><BitSize>8</BitSize></Symbol>" &

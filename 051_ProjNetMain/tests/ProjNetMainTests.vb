@@ -180,27 +180,28 @@ End Class
 Public Class AdsTests
 
     ''' <summary>
-    ''' The ADS wrapper writes controller variables and reads them back (PLC stand-in in memory).
+    ''' The ADS wrapper writes controller variables and reads them back (PLC stand-in in memory, on a
+    ''' port of its own, apart from the running program of the screen tests).
     ''' </summary>
     <Fact>
     Public Sub WriteAndReadPlcVariables()
         Dim p As String = TestEnv.newAppPath()
         Dim tpy As String = Path.Combine(p, "Test.tpy")
         File.WriteAllText(tpy, "<PlcProjectInfo><Symbols>" &
-            "<Symbol><Name>.Count</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>32</BitSize></Symbol>" &
-            "<Symbol><Name>.On</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>4</IOffset><BitSize>8</BitSize></Symbol>" &
+            "<Symbol><Name>MAIN.Count</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>32</BitSize></Symbol>" &
+            "<Symbol><Name>MAIN.On</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>4</IOffset><BitSize>8</BitSize></Symbol>" &
             "</Symbols></PlcProjectInfo>")
-        TwinCAT.Ads.PlcRuntime.LoadTpy(tpy, "", 851)
-        Dim ads As New clsADS("", 851, "Test", False)
+        TwinCAT.Ads.PlcRuntime.LoadTpy(tpy, "", 861)
+        Dim ads As New clsADS("", 861, "Test", False)
         Try
-            Assert.Equal(0L, ads.WriteToPLC(".Count", CInt(42)))
+            Assert.Equal(0L, ads.WriteToPLC("MAIN.Count", CInt(42)))
             Dim i As Integer = 0
-            Assert.Equal(0L, ads.ReadFromPLC(".Count", i))
+            Assert.Equal(0L, ads.ReadFromPLC("MAIN.Count", i))
             Assert.Equal(42, i)
 
-            Assert.Equal(0L, ads.WriteToPLC(".On", True))
+            Assert.Equal(0L, ads.WriteToPLC("MAIN.On", True))
             Dim b As Boolean = False
-            Assert.Equal(0L, ads.ReadFromPLC(".On", b))
+            Assert.Equal(0L, ads.ReadFromPLC("MAIN.On", b))
             Assert.True(b)
 
             ' An unknown variable is refused.

@@ -47,4 +47,18 @@ Public Class ScreenTests
         Assert.Equal(100, Env.client.ReadSymbol("MAIN.Speed", GetType(Integer), False))
         Assert.Equal(5, Env.client.ReadSymbol("MAIN.Accel", GetType(Integer), False))
     End Sub
+
+    ''' <summary>
+    ''' PLC faults: the menu's handler loads the fault area and shows the fault list.
+    ''' </summary>
+    <Fact>
+    Public Sub FaultListOpensFromTheMenu()
+        Dim b = Env.Start()
+        b.showPlcErrList()
+        Env.Warte()
+        Dim f = Application.OpenForms.OfType(Of frmErrorList)().FirstOrDefault()
+        Assert.NotNull(f)
+        Assert.True(f.Visible)
+        Assert.NotNull(modADS.cErrorList)
+    End Sub
 End Class
