@@ -52,5 +52,6 @@ Public Class RuntimeControlsTests
         Assert.IsAssignableFrom(Of Label)(lbl)
         Assert.Equal("Status", lbl.Text)
         c.close()
+        Zeitgeber.Stop()
     End Sub
 End Class
