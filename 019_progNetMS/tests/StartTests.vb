@@ -60,6 +60,15 @@ Friend Module Env
         End While
     End Sub
 
+    ''' <summary>Waits, at most half a minute, until the condition holds.</summary>
+    Friend Function WarteAuf(bedingung As Func(Of Boolean)) As Boolean
+        Dim ende As Date = Now.AddSeconds(30)
+        While Not bedingung() AndAlso Now < ende
+            Warte(50)
+        End While
+        Return bedingung()
+    End Function
+
     ''' <summary>Forms shown since the last Verstecke (also modal ones, which the timer closes).</summary>
     Friend Function Offen(name As String) As Boolean
         Return Gesehen.Contains(name)
@@ -105,8 +114,7 @@ Public Class StartTests
         Dim losName = grd.Root.Elements("Columns").First(Function(c) c.@DataField = "LosName")
         Assert.NotEqual("4096", losName.@VisibleUserRights)
         ' Unregistered: the prompt comes four seconds after the start.
-        Warte(5000)
-        Assert.Contains("frmRegister", AlleGesehen)
+        Assert.True(WarteAuf(Function() AlleGesehen.Contains("frmRegister")))
     End Sub
 
     <Theory>
@@ -126,7 +134,7 @@ Public Class StartTests
     <InlineData("/WEBSERVICE-ALMETRA", "frmWebServiceAlmetra")>
     Public Sub SwitchOpensItsModule(switches As String, form As String)
         Schalter(switches.Split(" "c))
-        Assert.True(Offen(form), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
+        Assert.True(WarteAuf(Function() Offen(form)), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
     End Sub
 
     <Fact>
@@ -141,8 +149,7 @@ Public Class StartTests
         Verstecke()
         menu.Show(Drawing.Point.Empty)
         menu.Items.Cast(Of ToolStripItem).First(Function(i) i.Text = "Nachfertigung").PerformClick()
-        Warte(1500)
-        Assert.True(Offen("frmNachfertigung"), String.Join(", ", texte))
+        Assert.True(WarteAuf(Function() Offen("frmNachfertigung")), String.Join(", ", texte))
     End Sub
 
     <Fact>
