@@ -48,14 +48,42 @@ Friend Module Env
         End Using
     End Function
 
-    Friend Sub Sql(text As String)
-        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(appPath, "System", "prog.mdb"))
+    Friend Sub Sql(text As String, Optional db As String = "System/prog.mdb")
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(appPath, db))
             c.Open()
             Using cmd As New Mono.Data.Sqlite.SqliteCommand(text, c)
                 cmd.ExecuteNonQuery()
             End Using
         End Using
     End Sub
+
+    ''' <summary>Profile SY60 (colour weiss) in the profile database: SYRINEX header values, a colour
+    ''' correction and machining WB07 with parameter R1.</summary>
+    Friend Sub ProfilSY60()
+        If profilDa Then Return
+        profilDa = True
+        For Each text As String In {
+                "INSERT INTO ProfilListe (IDProfilname, IDHersteller, Profilname, Bezeichnung, Rohlaenge, ProfilBreite, ProfilHoehe) VALUES (60, 1, 'SY60', 'Rahmen 60', 6000, 60, 70)",
+                "INSERT INTO ProfilSYRINEX (IDProfilname, Anschnitt, ZwischenSchnitt, Zuschnittoffset, MindestRest, GrenzeRest, ProfilAuflage) VALUES (60, 10, 5, 0, 300, 500, 0)",
+                "INSERT INTO FarbKorrekturListe (IDProfilname, Farbe, Zuschnittoffset, ProfilAuflage) VALUES (60, 'weiss', 2, 1)",
+                "INSERT INTO [NC-ProgrammeListe] (IDBearbeitung, Bezeichnung, Beschreibung) VALUES (60, 'WB07', 'Bohren')",
+                "INSERT INTO Bearbeitungsdaten (IDParameter, IDProfilname, IDBearbeitung, BNr, Wkz, QUAMEVEXLaenge, YPos, ZPos) VALUES (60, 60, 60, 7, 1, 20, 30, 15)",
+                "INSERT INTO [NC-ParameterNamen] (IDParameterName, ParameterName, Beschreibung) VALUES (60, 'R1', 'Tiefe')",
+                "INSERT INTO [NC-ParameterListe] (IDParameter, IDParameterName, Wert) VALUES (60, 60, 12.5)"}
+            Sql(text, "Profil/Profildatenbank.mdb")
+        Next
+    End Sub
+    Private profilDa As Boolean
+
+    ''' <summary>Waits (pumping messages) until the condition holds or 20 s have passed.</summary>
+    Friend Function Warte(bis As Func(Of Boolean)) As Boolean
+        Dim ende As Date = Now.AddSeconds(20)
+        While Not bis() AndAlso Now < ende
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        End While
+        Return bis()
+    End Function
 
     Friend Function machineDir() As String
         Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)

@@ -39,6 +39,99 @@ Public Class NordaRaTests
         frm.Close()
     End Sub
 
+    ''' <summary>A TX lot file with its ET label file, dropped into the data-server folder: bar, part and
+    ''' barcode go into prog.mdb, the part's label text (label 7 of the ET file) into Druckdaten, and
+    ''' both files to the backup folder.</summary>
+    <Fact>
+    Public Sub DataServer_ImportsTxLotWithEtLabels()
+        Env.Start()
+        Dim dir As String = Path.Combine(Env.appPath, "DataServer")
+        File.WriteAllText(Path.Combine(dir, "Los3.ET"), "EDN0007TLABEL-SEVEN" & vbCrLf)
+        File.WriteAllText(Path.Combine(dir, "Los3.tmp"), "KBN001TBP1      L60000" & vbCrLf & "KSN001" & vbCrLf & "KTN0001L15000BIB31;DE000007XXXXX" & vbCrLf)
+        File.Move(Path.Combine(dir, "Los3.tmp"), Path.Combine(dir, "Los3.TX"))
+        Assert.True(Env.Warte(Function() File.Exists(Path.Combine(dir, "Backup", "Los3.ET"))))
+        Assert.True(File.Exists(Path.Combine(dir, "Backup", "Los3.TX")))
+        Assert.Equal("B31", CStr(Env.Wert("SELECT Barcode FROM TeileDaten WHERE LosName='Los3' AND StabNr=1 AND TeileNr=1")))
+        Assert.Equal(1500.0, CDbl(Env.Wert("SELECT TeileLaenge FROM TeileDaten WHERE LosName='Los3'")))
+        Assert.Equal("LABEL-SEVEN", CStr(Env.Wert("SELECT Etikettendaten FROM Druckdaten WHERE LosName='Los3' AND TeileNr=1")))
+    End Sub
+
+    ''' <summary>A lot dropped into the data-server folder (offcut handling on) is optimised with the
+    ''' stored offcut of its profile: the dialog shows the offcut, and after OK the lot stands in
+    ''' prog.mdb with a bar cut from the offcut, which is then planned for the lot.</summary>
+    <Fact>
+    Public Sub DataServer_OptimisesLotWithStoredOffcuts()
+        Los2Importieren()
+        Assert.Equal({"Länge: 1500"}, benutzteReste)
+        Assert.Equal(2L, CLng(Env.Wert("SELECT COUNT(*) FROM StabDaten WHERE LosName='Los2'")))
+        Assert.Equal(1500.0, CDbl(Env.Wert("SELECT RohLaenge FROM StabDaten WHERE LosName='Los2' AND StabNr=1")))
+        Assert.Equal(1200.0, CDbl(Env.Wert("SELECT TeileLaenge FROM TeileDaten WHERE LosName='Los2' AND StabNr=1")))
+        Assert.Empty(CLS_Rest.GetReste("SY60", "weiss", False))
+        Assert.Single(CLS_Rest.GetReste("SY60", "weiss", True))
+    End Sub
+
+    Private Shared benutzteReste As String()
+
+    ''' <summary>Lot Los2 of profile SY60 (parts 3000, 2000, 1200), imported by the data server with the
+    ''' stored offcut 1500; the offcut dialog is answered with OK.</summary>
+    Private Shared Sub Los2Importieren()
+        Env.Start()
+        If benutzteReste IsNot Nothing Then Return
+        Env.ProfilSY60()
+        Mod_Main.Settings.ResteVerwaltenUndOptimieren = True
+        Try
+            CLS_Rest.AddResteToDatabase("SY60", "weiss", New List(Of Double) From {1500})
+            Dim teile As String = ""
+            For Each t In {"1|3000|B21", "2|2000|B22", "3|1200|B23"}
+                Dim f As String() = t.Split("|"c)
+                teile &= "<Teiledaten StabNr=""1"" TeileNr=""" & f(0) & """ Laenge=""" & f(1) & """ AnGehrung=""90"" AbGehrung=""90"" Barcode=""" & f(2) & """>" &
+                    "<Werkzeugdaten TeileNr=""" & f(0) & """><ProfilBearb Wkz=""1"" BNr=""7"" XPos=""100"" YPos=""30"" ZPos=""15""/></Werkzeugdaten></Teiledaten>"
+            Next
+            File.WriteAllText(Path.Combine(Env.appPath, "DataServer", "Los2.tmp"), "<Datei Name=""Los2""><OptiZuschnittdaten><Optidaten Name=""Los2"">" &
+                "<Stabdaten StabNr=""1"" Rohlaenge=""6000"" ProfilName=""SY60"" Farbe=""weiss"">" & teile & "</Stabdaten></Optidaten></OptiZuschnittdaten></Datei>")
+            File.Move(Path.Combine(Env.appPath, "DataServer", "Los2.tmp"), Path.Combine(Env.appPath, "DataServer", "Los2.XML"))
+            Dim dlg As FRM_OptimierungenBenutzteResteAnzeigen = Nothing
+            Assert.True(Env.Warte(Function()
+                                      dlg = Application.OpenForms.OfType(Of FRM_OptimierungenBenutzteResteAnzeigen).FirstOrDefault()
+                                      Return dlg IsNot Nothing
+                                  End Function))
+            dlg.Invoke(Sub()
+                           Dim tv As TreeView = CType(dlg.Controls.Find("TV", True)(0), TreeView)
+                           benutzteReste = tv.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+                           CType(dlg.Controls.Find("BTN_OK", True)(0), Button).PerformClick()
+                       End Sub)
+            Assert.True(Env.Warte(Function() File.Exists(Path.Combine(Env.appPath, "DataServer", "Backup", "Los2.XML"))))
+        Finally
+            Mod_Main.Settings.ResteVerwaltenUndOptimieren = False
+        End Try
+    End Sub
+
+    ''' <summary>The PLC asks for bar 1 of Los2 (trigger set): the answer (bar, profile and machining
+    ''' data) is written into the request structure, the error flag is cleared and the trigger reset.</summary>
+    <Fact>
+    Public Sub QuamevexRequest_WritesBarStructure()
+        Los2Importieren()
+        Dim netId As String = Mod_Main.Settings.ADS_NetID, port As Integer = Mod_Main.Settings.ADS_Port
+        TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "quamevex.tpy"), netId, port)
+        Dim server As New SYRINEX_Quamevex_Server
+        Dim plc As New CLS_Ads(netId, port)
+        plc.ADS_Connect()
+        plc.WriteSymbol("MAIN.QuamevexStab.FehlerBo", True, False)
+        plc.WriteSymbol("MAIN.QuamevexStab.Losname", "Los2", False)
+        plc.WriteSymbol("MAIN.QuamevexStab.StabNr", 1UI, False)
+        plc.WriteSymbol("MAIN.QuamevexStab.Stablaenge", 1500.0, False)
+        plc.WriteSymbol("MAIN.QuamevexStab.Trigger", True, False)
+        Assert.True(Env.Warte(Function() Not CBool(plc.ReadSymbol("MAIN.QuamevexStab.Trigger", GetType(Boolean), False))))
+        Assert.Equal("", CStr(plc.ReadSymbol("MAIN.QuamevexStab.FehlerS", GetType(String), False)))
+        Assert.False(CBool(plc.ReadSymbol("MAIN.QuamevexStab.FehlerBo", GetType(Boolean), False)))
+        Dim x = Xml.Linq.XElement.Parse(New TCXMLDATASRVLib.TcXmlDataSrv().WriteSymbolToXml(netId, port, "MAIN.QuamevexStab", ""))
+        Assert.Equal("1", x.Element("AnzahlTeile").Value)
+        Assert.Equal("SY60", x.Element("P").Element("P_Kopf").Element("P_Name").Value)
+        Assert.Equal("20", x.Element("P").Element("WB").Element("WB_QuamevexLaenge").Value)
+        Assert.Equal("B23", x.Elements("TD")(0).Element("TD_Barcode").Value)
+        Assert.Equal("1200", x.Elements("TD")(0).Element("TD_TeileLaenge").Value)
+    End Sub
+
     ''' <summary>Offcuts: add, plan (then hidden from the free list), cancel planning, change length, delete.</summary>
     <Fact>
     Public Sub Offcuts_AddPlanDelete()

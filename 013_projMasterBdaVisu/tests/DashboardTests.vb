@@ -12,7 +12,7 @@ Public Class DashboardTests
             File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
         Next
         For Each d As String In Directory.GetDirectories(src)
-            If Path.GetFileName(d) <> "schema" AndAlso Path.GetFileName(d) <> "system" Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+            If Path.GetFileName(d) <> "schema" AndAlso (File.GetAttributes(d) And FileAttributes.ReparsePoint) = 0 Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
         Next
     End Sub
 

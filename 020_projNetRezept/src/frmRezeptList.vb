@@ -385,7 +385,7 @@ Class frmRezeptList
         sym1 = sym1.Replace(".", "/")
         sym1 = sym1.Replace("#", ".")
         ' The master is blanked only when the write returns 0.
-        If cRezept.cAds.writeSymbolToFile(sym:=sym, fName:=cF1) = 0 Then
+        If cRezept.cAds.writeSymbolToFile(plc:=sym, file:=cF1) = 0 Then
             If name.ToUpper = "MASTERREZEPT" Then
                 deleteMasterRezepte()
             End If

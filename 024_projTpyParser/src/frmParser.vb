@@ -9,8 +9,9 @@ Class frmParser
     Friend projectChanged As Boolean = False ' tpy file changed
     Private Sub frmParser_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Only closes the user starts set cancel here. Closes made by code or by Windows leave the
-        ' flag as it was.
-        If e.CloseReason = CloseReason.UserClosing Then
+        ' flag as it was; so does the hiding after Scan, which Mono reports as a user close of the
+        ' dialog already hidden.
+        If e.CloseReason = CloseReason.UserClosing And Me.Visible Then
             cancel = True
         End If
     End Sub

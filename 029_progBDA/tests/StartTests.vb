@@ -5,7 +5,7 @@
 ''' </summary>
 Public Class StartTests
 
-    Private Shared Function repoDir() As String
+    Friend Shared Function repoDir() As String
         Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
         While d IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(d.FullName, "machine"))
             d = d.Parent
@@ -13,13 +13,13 @@ Public Class StartTests
         Return d.FullName
     End Function
 
-    Private Shared Sub copyDir(src As String, trg As String)
+    Friend Shared Sub copyDir(src As String, trg As String)
         Directory.CreateDirectory(trg)
         For Each f As String In Directory.GetFiles(src)
             File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
         Next
         For Each d As String In Directory.GetDirectories(src)
-            If Path.GetFileName(d) <> "schema" AndAlso Path.GetFileName(d) <> "system" Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+            If Path.GetFileName(d) <> "schema" AndAlso (File.GetAttributes(d) And FileAttributes.ReparsePoint) = 0 Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
         Next
     End Sub
 

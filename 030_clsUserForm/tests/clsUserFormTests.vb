@@ -1,19 +1,16 @@
 Public Class clsUserFormTests
 
     ''' <summary>
-    ''' The "Shell~ShowCOMObject~clsUserForm.clsUserForm~zeigeDieForm" user function: the program creates
-    ''' the class by its ProgId and calls the method its parameter names; each shows its form.
+    ''' The main screen's keys F6 and Shift+F6 carry "Shell~ShowCOMObject~clsUserForm.clsUserForm~zeigeDieForm"
+    ''' and "...~zeigeDieZweiteForm": the program creates the class by its ProgId and calls the method the
+    ''' parameter names; each shows its form.
     ''' </summary>
     <Fact>
-    Public Sub ShowCOMObjectShowsBothForms()
+    Public Sub MainScreenKeysShowBothForms()
         Env.Start()
-        Dim obj As Object = CreateObject("CLSUSERFORM.CLSUSERFORM")
-        Assert.IsType(Of Global.clsUserForm.clsUserForm)(obj)
-        CallByName(obj, "zeigeDieForm", CallType.Method)
-        Env.Warte()
+        Env.Taste("btnF06")
         Assert.NotNull(Env.OpenForm("frmClsUserForm"))
-        CallByName(obj, "zeigeDieZweiteForm", CallType.Method)
-        Env.Warte()
+        Env.Taste("btnShftF06")
         Assert.NotNull(Env.OpenForm("frmZeigeDieZweiteForm"))
     End Sub
 End Class

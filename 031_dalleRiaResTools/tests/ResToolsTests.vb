@@ -1,7 +1,7 @@
 ''' <summary>
-''' The resource tools as the program joins them: a control whose user function is
-''' "Shell~SetCalledObject~dalleRiaResTools.clsABResTools" makes the program create the class by its
-''' ProgId and hand the control over; clicking it opens the tools.
+''' The resource tools as the program joins them: the main screen's key F7 carries the user function
+''' "Shell~SetCalledObject~dalleRiaResTools.clsABResTools", so loading the screen makes the program create
+''' the class by its ProgId and hand the key over; clicking it opens the tools.
 ''' </summary>
 Public Class ResToolsTests
 
@@ -13,11 +13,7 @@ Public Class ResToolsTests
 
     Private Shared Function Oeffne() As Form
         Env.Start()
-        Dim obj As Object = CreateObject("DALLERIARESTOOLS.CLSABRESTOOLS")
-        Dim knopf As New Button
-        CallByName(obj, "SetCalledObject", CallType.Method, knopf)
-        knopf.PerformClick()
-        Env.Warte()
+        Env.Taste("btnF07")
         Dim f As Form = Env.OpenForm("frmResTools")
         Assert.NotNull(f)
         Return f

@@ -18,11 +18,22 @@ Friend Module Util
         Return owner.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance, Nothing, args.Select(Function(a) a.GetType()).ToArray(), Nothing).Invoke(owner, args)
     End Function
 
-    ''' <summary>The plug-in path of ProjNetMain's user function "Shell~ShowCOMObject~ProgId~Method".</summary>
+    ''' <summary>
+    ''' The user presses the function key of the running program's main screen (051 frmMain, shown by the
+    ''' builder) that the shipped resources (LangRes\Form\System\Default.xfrm) give the user function
+    ''' "Shell~ShowCOMObject~ProgId~Method"; 051 creates the class by its ProgId and calls the method.
+    ''' Returns the open form of the ProgId's class, if it is one.
+    ''' </summary>
     Friend Function ShowComObject(progId As String, method As String) As Object
-        Dim o As Object = CreateObject(progId)
-        CallByName(o, method, CallType.Method)
+        Dim fkt As String = "Shell~ShowCOMObject~" & progId & "~" & method
+        Dim taste As String = Xml.Linq.XDocument.Load(IO.Path.Combine(Env.appPath, "LangRes", "Form", "System", "Default.xfrm")).Root.Elements("Control").First(Function(c) c.Attribute("UserFkt")?.Value = fkt).Attribute("Name").Value
+        Env.cBuild.showMachine()
+        Env.Warte(300)
+        Dim b As Control = Application.OpenForms.Cast(Of Form)().First(Function(f) f.GetType().Name = "frmMain").Controls.Find(taste, True).First()
+        Dim m As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
+        b.GetType().GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(b, {m})
+        b.GetType().GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(b, {m})
         Env.Warte(500)
-        Return o
+        Return Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.GetType().FullName = progId)
     End Function
 End Module

@@ -59,6 +59,23 @@ Public Class BdaTests
     End Sub
 
     <Fact>
+    Public Sub PrintingWithoutAPrinterReportsTheErrorAndKeepsTheGridsData()
+        Dim bda = Start()
+        bda.showBDA()
+        Dim f = fBDA
+        f.dtDate.Value = New Date(2026, 11, 5)
+        WarteAuf(Function() f.gMeld.RowCount = 2)
+        Dim quelle = f.gMeld.DataSource
+        f.mnuPrintMeldungen.PerformClick()
+        Assert.Same(quelle, f.gMeld.DataSource)
+        Assert.Equal(2, f.gMeld.RowCount)
+        Meldungen.Clear()
+        f.mnuPrintFormular.PerformClick()
+        WarteAuf(Function() Meldungen.Any(Function(m) m.Contains("Error print to Printer")))
+        Assert.Contains(Meldungen, Function(m) m.Contains("Error print to Printer"))
+    End Sub
+
+    <Fact>
     Public Sub MdbExportCopiesTheLogIntoANewDatabase()
         Start()
         Dim ziel = Path.Combine(appPath, "Export", "Kopie.mdb")
@@ -77,18 +94,25 @@ Public Class BdaTests
         Assert.Equal(1, Sql("ProductionLog.mdb", "SELECT * FROM ProductionLog WHERE MsgText = 'Export'").Rows.Count)
     End Sub
 
-    <Fact>
-    Public Sub WeekSumsListTheLoggedWeeks()
+    <Theory>
+    <InlineData("mnuWoche", "2026 KW 28", "Woche")>
+    <InlineData("mnuMonat", "2026 November", "Tuer offen,Not-Aus,Luftdruck")>
+    <InlineData("mnuJahr", "2025", "Vorjahr")>
+    Public Sub SumsListTheLoggedPeriodsAndShowTheMessagesOfTheChosenOne(menu As String, wahl As String, texte As String)
         Dim bda = Start()
         bda.showBDA()
         WarteAuf(Function() fBDA.dicDay IsNot Nothing AndAlso fBDA.dicDay.ContainsKey("2026 07 06"))
-        fBDA.mnuWoche.PerformClick()
+        Select Case menu
+            Case "mnuWoche" : fBDA.mnuWoche.PerformClick()
+            Case "mnuMonat" : fBDA.mnuMonat.PerformClick()
+            Case Else : fBDA.mnuJahr.PerformClick()
+        End Select
         Dim f = fBDASum
-        Dim wochen = f.cboWahl.Items.Cast(Of Object)().Select(Function(o) o.ToString()).ToList()
-        Assert.True(wochen.Contains("2026 KW 28"), String.Join(",", wochen))
-        f.cboWahl.SelectedItem = "2026 KW 28"
+        Dim perioden = f.cboWahl.Items.Cast(Of Object)().Select(Function(o) o.ToString()).ToList()
+        Assert.True(perioden.Contains(wahl), String.Join(",", perioden))
+        f.cboWahl.SelectedItem = wahl
         Dim meldungen = CType(f.gMeld.DataSource, DataSet).Tables("Meldungen")
-        Assert.Equal("Woche", meldungen.Rows.Cast(Of DataRow)().Single()("MsgText").ToString())
+        Assert.Equal(texte.Split(","c).OrderBy(Function(x) x), meldungen.Rows.Cast(Of DataRow)().Select(Function(r) r("MsgText").ToString()).OrderBy(Function(x) x))
     End Sub
 
     <Fact>
@@ -133,6 +157,11 @@ Public Class BdaTests
         t.Start()
         fShowWartung.toolAction(fShowWartung.mnuInsTool, Nothing)
         t.Dispose()
+        ' The dialog ends its modal run with Hide, after which Mono leaves the other windows disabled
+        ' (ProjNetMain's message queue then waits); the user's windows are enabled again for the next tests.
+        For Each f As Form In Application.OpenForms
+            f.Enabled = True
+        Next
         Dim r = Sql("ProductionLog.mdb", "SELECT ToolNo, TreatmentNo, MaxTreatmentCounter, Machine FROM ToolReady WHERE ToolDescription = 'Bohrer'")
         Assert.Equal(10001L, CLng(r.Rows(0)("ToolNo")))
         Assert.Equal(-1L, CLng(r.Rows(0)("TreatmentNo")))

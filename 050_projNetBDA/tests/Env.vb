@@ -12,6 +12,7 @@ Friend Module Env
     Friend cBda As projNetBDA.clsNetBDA
     Friend appPath As String
     Friend ReadOnly Meldungen As New List(Of String)
+    Friend plc As TwinCAT.Ads.TcAdsClient
     Private WithEvents Zeitgeber As Timer
 
     Friend Function Start() As projNetBDA.clsNetBDA
@@ -20,11 +21,22 @@ Friend Module Env
             copyDir(machineDir(), appPath)
             Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
             Directory.SetCurrentDirectory(appPath)
+            ' The machine with its PLC, as 051 detects TwinCAT 3 (registry key, the folder c:\twincat in the
+            ' working folder, the setting): BDA's ADS client talks to the PLC stand-in on port 851.
+            Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
+            Directory.CreateDirectory("c:\twincat")
+            File.WriteAllText(Path.Combine(appPath, "System", "ProjectSettings.xse"), File.ReadAllText(Path.Combine(appPath, "System", "ProjectSettings.xse")).Replace("</dataentry>",
+                "  <ProjectSettings index=""9""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf & "</dataentry>"))
+            File.WriteAllText(Path.Combine(appPath, "bda.tpy"), plcSymbole())
+            TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(appPath, "bda.tpy"), "", 851)
+            TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
+            plc = New TwinCAT.Ads.TcAdsClient()
+            plc.Connect(851)
             ' The log of the test days, there before the view first reads its date lists.
             For Each m As String() In {({"2026-11-02", "08:00:00", "5", "Tuer offen"}), ({"2026-11-05", "09:00:00", "6", "Not-Aus"}),
                                        ({"2026-11-05", "10:00:00", "7", "Luftdruck"}), ({"2026-10-12", "08:00:00", "8", "Saege"}),
                                        ({"2026-09-01", "08:00:00", "9", "Kuehlung"}), ({"2026-08-03", "11:00:00", "10", "Export"}),
-                                       ({"2026-07-06", "08:00:00", "11", "Woche"})}
+                                       ({"2026-07-06", "08:00:00", "11", "Woche"}), ({"2025-12-30", "08:00:00", "12", "Vorjahr"})}
                 Sql("ProductionLog.mdb", "INSERT INTO ProductionLog (MsgDate, MsgTime, Machine, Area, UserName, ShiftNo, LogType, MsgType, MsgId, MsgText, Duration) " &
                     "VALUES ('" & m(0) & " 00:00:00', '1899-12-30 " & m(1) & "', 'Machine1', 'A1', 'Operator', 1, 'PLCMsg', '1', " & m(2) & ", '" & m(3) & "', 60)")
             Next
@@ -36,6 +48,34 @@ Friend Module Env
             cBda = New projNetBDA.clsNetBDA
         End If
         Return cBda
+    End Function
+
+    ''' <summary>The variables of the BDA block .productionConfig in the PLC's global list GVL.</summary>
+    Private Function plcSymbole() As String
+        Dim vars As New List(Of String()) From {({"machine", "STRING(80)"}), ({"Area", "STRING(80)"}), ({"xmlpath", "STRING(255)"}),
+            ({"username", "STRING(80)"}), ({"shiftno", "DINT"}), ({"bLogOnOff", "BOOL"}), ({"ApplicationStart", "BOOL"}), ({"Pause", "BOOL"}),
+            ({"PauseStart", "BOOL"}), ({"PauseStop", "BOOL"}), ({"CloseActEntrys", "BOOL"}), ({"ReasonEnd", "BOOL"}), ({"Response", "BOOL"}),
+            ({"ReasonFaultText", "STRING(80)"}), ({"ReasonFaultDuration", "DINT"}), ({"ReasonFaultStartTime", "STRING(80)"})}
+        For Each r As String In {"UserReason", "SystemReason"}
+            vars.AddRange({({r & ".Request", "BOOL"}), ({r & ".Response", "BOOL"}), ({r & ".MsgText", "STRING(80)"}), ({r & ".MsgID", "DINT"}), ({r & ".PauseStart", "BOOL"})})
+        Next
+        For i As Integer = 1 To 15
+            vars.Add({"MsgTexte[" & i & "]", "STRING(80)"})
+        Next
+        Dim sb As New Text.StringBuilder("<PlcProjectInfo><Symbols>")
+        Dim offset As Integer = 0
+        For Each v As String() In vars
+            Dim bytes As Integer = If(v(1) = "BOOL", 1, If(v(1) = "DINT", 4, CInt(v(1).Substring(7).TrimEnd(")"c)) + 1))
+            sb.Append("<Symbol><Name>GVL.productionConfig." & v(0) & "</Name><Type>" & v(1) & "</Type><IGroup>16448</IGroup><IOffset>" & offset &
+                      "</IOffset><BitSize>" & bytes * 8 & "</BitSize></Symbol>")
+            offset += ((bytes + 3) \ 4) * 4
+        Next
+        Return sb.Append("</Symbols></PlcProjectInfo>").ToString()
+    End Function
+
+    ''' <summary>A value of the BDA block in the PLC.</summary>
+    Friend Function PlcWert(name As String, typ As Type) As Object
+        Return plc.ReadSymbol("GVL.productionConfig." & name, typ, False)
     End Function
 
     ''' <summary>Runs SQL on a database of the test folder's System folder.</summary>
@@ -72,7 +112,7 @@ Friend Module Env
             File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
         Next
         For Each d As String In Directory.GetDirectories(src)
-            If Path.GetFileName(d) <> "schema" AndAlso Path.GetFileName(d) <> "system" Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+            If Path.GetFileName(d) <> "schema" AndAlso (File.GetAttributes(d) And FileAttributes.ReparsePoint) = 0 Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
         Next
     End Sub
 
@@ -83,6 +123,13 @@ Friend Module Env
                 Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Meldungen.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
                 f.DialogResult = DialogResult.OK
+            ElseIf f.Name = "frmMsgBox" AndAlso f.Visible Then
+                ' The program's own message window (ProjNetMain's msgBoxComm).
+                Dim m = f.Controls.Find("lblMsg", True)
+                Meldungen.Add(If(m.Length > 0, m(0).Text, f.Text))
+                ' OK, or function key 1 where the message maps OK onto it.
+                Dim ok = f.Controls.Find("btnOK", True).Concat(f.Controls.Find("btnFunc1", True)).FirstOrDefault(Function(b) b.Visible)
+                If ok IsNot Nothing Then DirectCast(ok, Button).PerformClick() Else f.Hide()
             End If
         Next
     End Sub

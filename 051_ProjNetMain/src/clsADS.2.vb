@@ -295,8 +295,10 @@ Partial Public Class clsADS
                         End Try
                     End If
                 End If
-                ' With an empty net id, only the port is given and the client connects through the
-                ' local router.
+                ' The client disposed above cannot connect again (before a first success, or
+                ' without rootForm, it was not replaced): a new one takes its place. With an empty
+                ' net id, only the port is given and the client connects through the local router.
+                If ads.Disposed Then ads = New TwinCAT.Ads.TcAdsClient()
                 If adsNetId <> "" Then
                     ads.Connect(adsNetId, adsPort)
                 Else

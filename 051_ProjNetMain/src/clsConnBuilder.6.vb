@@ -618,8 +618,7 @@ Partial Public Class clsConnBuilder
     ''' </summary>
     Public Sub showLogin()
         Try
-            Dim frmLogin As New frmLogin
-            frmLogin.ShowDialog()
+            cUser.login()
         Catch ex As Exception
 
         End Try

@@ -386,8 +386,10 @@ endOut:
             e.CellStyle.Borders.Top = dist
             e.CellStyle.VerticalAlignment = C1.Win.C1TrueDBGrid.AlignVertEnum.Center
 
-            ' The Funktion cell text is rebuilt on every style fetch. The translated caption comes
-            ' first, and each status is added on a new line as "label: value". Each input value is
+            ' The Funktion cell text is rebuilt on every style fetch and written only when it
+            ' changed: a write repaints the grid, whose paint fetches the style again. The
+            ' translated caption comes first, and each status is added on a new line as
+            ' "label: value". Each input value is
             ' appended to the current line after two spaces, for example "Pump" / "Pressure: 3.2
             ' Setpoint: 4".
             If e.Column.DataColumn.DataField = "Funktion" Then
@@ -428,15 +430,15 @@ endOut:
                         res.resName = "PLCManual"
                         tmpStr = tmpStr & "  " & res.resStr(statusTxt, clsResourceKeys.cellText) & ": " & plcInput2(e.Row)
                     End If
-                    grid1.Item(e.Row, e.Col) = tmpStr
+                    If Convert.ToString(grid1.Item(e.Row, e.Col)) <> tmpStr Then grid1.Item(e.Row, e.Col) = tmpStr
                 Else
                     ' rowID here comes from the primary key, or 0 when the key is empty. Texts are
                     ' written only after setRowStyle has cached them for that ID.
                     If refreshed(rowID) Then
                         tmpStr = fktTxt(rowID)
-                        grid1.Item(e.Row, e.Col) = tmpStr
+                        If Convert.ToString(grid1.Item(e.Row, e.Col)) <> tmpStr Then grid1.Item(e.Row, e.Col) = tmpStr
                         tmpStr = berTxt(rowID)
-                        grid1.Item(e.Row, "Bereich") = tmpStr
+                        If Convert.ToString(grid1.Item(e.Row, "Bereich")) <> tmpStr Then grid1.Item(e.Row, "Bereich") = tmpStr
                     End If
                 End If
             End If

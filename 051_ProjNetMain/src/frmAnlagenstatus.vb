@@ -37,6 +37,8 @@ Friend Class frmAnlagenstatus
                 aktStation = station
                 cStatus.init(CShort(station))
             End If
+            ' The polling of clsAnlagenstatus reads only while run is set.
+            cStatus.run = True
             setCaption(cStatus.prop)
         Catch ex As Exception
 

@@ -87,6 +87,13 @@ Friend Class frmEditFrmRes
                     ctrlMember.Tag = enumObj.Value
                     ctrlMember.Name = enumObj.Value.ToString
                     AddHandler ctrlMember.Click, AddressOf mnu_Click
+                    ' The drop-down lists of the grid's columns follow their grid.
+                    For Each dd As KeyValuePair(Of String, clsGridDropDownRes) In enumObj.Value.dicGridDropDownRes
+                        ctrlMember = mnuGrid.DropDownItems.Add(dd.Value.ToString)
+                        ctrlMember.Tag = dd.Value
+                        ctrlMember.Name = dd.Value.ToString
+                        AddHandler ctrlMember.Click, AddressOf mnu_Click
+                    Next
                 Next
                 If mnuGrid.DropDownItems.Count > 0 Then
                     mnuGrid.Visible = True
@@ -790,6 +797,10 @@ Friend Class frmEditFrmRes
             Dim t As Type = Men.Tag.GetType
             If t.Name = "clsGridRes" Then
                 Dim k As clsGridRes = Men.Tag
+                k.edit()
+            End If
+            If t.Name = "clsGridDropDownRes" Then
+                Dim k As clsGridDropDownRes = Men.Tag
                 k.edit()
             End If
             If t.Name = "clsMySettings" Then

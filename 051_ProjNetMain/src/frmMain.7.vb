@@ -200,8 +200,7 @@ Partial Friend Class frmMain
                     Case "UserList"
                         cBuild.showUserList()
                     Case "Login"
-                        Dim l As New frmLogin
-                        l.ShowDialog()
+                        cUser.login()
                     Case "ChangeLanguage"
                         Dim l As New frmLanguage
                         l.ShowDialog()

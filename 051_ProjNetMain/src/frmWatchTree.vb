@@ -68,7 +68,7 @@ Friend Class frmWatchTree
         init = True
     End Sub
 
-    Private Sub frmWatchTree_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub frmWatchTree_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.Shown
         If Not init Then fillTree()
         tmrRead.Start()
     End Sub

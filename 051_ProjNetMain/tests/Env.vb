@@ -31,7 +31,8 @@ Friend Module Env
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
             Directory.CreateDirectory("c:\twincat")
             File.WriteAllText(Path.Combine(appPath, "System", "ProjectSettings.xse"), File.ReadAllText(Path.Combine(appPath, "System", "ProjectSettings.xse")).Replace("</dataentry>",
-                "  <ProjectSettings index=""9""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf & "</dataentry>"))
+                "  <ProjectSettings index=""9""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf &
+                "  <ProjectSettings index=""10""><Setting>NCI-OnOff</Setting><Value>1</Value></ProjectSettings>" & vbLf & "</dataentry>"))
             ' The machine's PLC: the variables of the sample connection files.
             File.WriteAllText(Path.Combine(appPath, "test.tpy"), "<PlcProjectInfo><Symbols>" &
                 "<Symbol><Name>MAIN.Speed</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>32</BitSize></Symbol>" &

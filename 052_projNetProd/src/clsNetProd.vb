@@ -655,6 +655,19 @@ Public Class clsNetProd
         End Try
     End Function
 
+    ''' <summary>
+    ''' The cut-length optimisation (projNetOpti) of one profile and colour of a lot, on prog.mdb and the
+    ''' profile database, with the "Optimierung" settings (cOpti); rest is the length left on the
+    ''' first bar. The optimiser runs only on a registered installation. Returns "" or its error text.
+    ''' </summary>
+    Public Function optimize(ByVal los As String, ByVal profil As String, ByVal farbe As String, ByVal rest As Integer) As String
+        Dim conf As New projNetOpti.clsNetOpti.struct_config With {.app = app, .regOk = app.ConnBuilder.regCodeAppl,
+            .serverPath = prodFile, .profilPath = profFile, .optiAnschnitt = cOpti.optiAnschnitt, .optiVerschnitt = cOpti.optiVerschnitt,
+            .flagOptiFarbe = cOpti.optiFarbeOnOff, .flagStahl = cOpti.optiStahlOnOff, .flagOptiLaufbahn = cOpti.optiLaufbahnOnOff}
+        Dim prod As New projNetOpti.clsNetOpti.struct_prodDat With {.losName = los, .profilName = profil, .farbe = farbe, .rohLaenge = rest}
+        Return New projNetOpti.clsOpti().doOptimize(conf, prod)
+    End Function
+
     Private Sub setFixProperties()
         Try
             If Not fNachf Is Nothing Then

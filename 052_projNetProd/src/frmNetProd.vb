@@ -129,6 +129,7 @@ Friend Class frmNetProd
             resF.setFktButtonText(Keys.F8, 0, "Delete Job", projStyleIcons.StyleIcons.DefIconNames.Job_JobDelete, FRMRESFKEYS_MAIN, "delJob", False)
             resF.setFktButtonText(Keys.F9, 0, "Delete Termin", projStyleIcons.StyleIcons.DefIconNames.Job_DeleteTermin, FRMRESFKEYS_MAIN, "delTermin", False)
             resF.setFktButtonText(Keys.F10, 0, "Auftrag laden", projStyleIcons.StyleIcons.DefIconNames.ProdFile, FRMRESFKEYS_MAIN, "AuftragLaden", False)
+            resF.setFktButtonText(Keys.F11, 0, "Optimierung", projStyleIcons.StyleIcons.DefIconNames.LengthOpti, FRMRESFKEYS_MAIN, "Optimierung", False)
             resF.setFktButtonText(Keys.F12, 0, "Ende", projStyleIcons.StyleIcons.DefIconNames.Exit, FRMRESFKEYS_MAIN, "Ende", False)
         Catch ex As Exception
             app.msgBoxComm(ex)
@@ -360,6 +361,26 @@ Friend Class frmNetProd
         refreshData()
     End Sub
 
+    ''' <summary>
+    ''' Optimises the bars of the current row of the profile view (lot, profile, colour), starting on a
+    ''' full bar of their raw length; the optimiser reports its own errors.
+    ''' </summary>
+    Friend Sub optimieren()
+        If aktWhere() = "" Then Exit Sub
+        Try
+            If conn.State <> ConnectionState.Open Then conn.Open()
+            Dim row As DataRowView = dsProdView(gridProd.Row)
+            ' the raw length of the row's first bar
+            Dim cmd As New OleDb.OleDbCommand("Select RohLaenge from StabDaten where LosName=? and StabNr=?", conn)
+            cmd.Parameters.AddWithValue("@LosName", row("LosName"))
+            cmd.Parameters.AddWithValue("@StabNr", row("StabNr"))
+            clsP.optimize(row("LosName").ToString, row("ProfilName").ToString, row("Farbe").ToString, CInt(cmd.ExecuteScalar()))
+        Catch ex As Exception
+            app.msgBoxComm(ex)
+        End Try
+        changed()
+    End Sub
+
     Private Sub auftragLaden()
         Try
             clsP.ladeAuftrag()
@@ -406,6 +427,7 @@ Friend Class frmNetProd
             Case "delJob" : deleteJob()
             Case "delTermin" : deleteTermin()
             Case "AuftragLaden" : auftragLaden()
+            Case "Optimierung" : optimieren()
             Case "Ende" : closeMe()
             Case "Show" : clsP.showProddaten()
         End Select

@@ -18,6 +18,8 @@ Friend Module Env
     ''' <summary>Run once on the next shown form of that name (a dialog of the program), then cleared.</summary>
     Friend BeiDialogName As String = Nothing
     Friend BeiDialog As Action(Of Form)
+    ''' <summary>The file that the next open/save file dialog takes, then cleared.</summary>
+    Friend Datei As String = Nothing
     Private WithEvents Zeitgeber As Timer
 
     Friend Function Start() As projNetProfil.clsNetProfil
@@ -71,6 +73,26 @@ Friend Module Env
         Directory.Delete(Path.Combine(trg, "schema"), True)
     End Sub
 
+    Private Function Alle(c As Control) As List(Of Control)
+        Dim l As New List(Of Control)
+        For Each k As Control In c.Controls
+            l.Add(k)
+            l.AddRange(Alle(k))
+        Next
+        Return l
+    End Function
+
+    ''' <summary>A user's click on a cell of a program grid (mouse down and up in its middle).</summary>
+    Friend Sub Klick(g As C1.Win.C1TrueDBGrid.C1TrueDBGrid, row As Integer, col As String)
+        Dim c As Integer = g.Columns.IndexOf(col)
+        g.CurrentCell = g.Rows(row).Cells(c)
+        Dim r = g.GetCellDisplayRectangle(c, row, False)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
+        For Each m In {"OnMouseDown", "OnMouseUp"}
+            GetType(DataGridView).GetMethod(m, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {e})
+        Next
+    End Sub
+
     ''' <summary>Answers open message boxes with OK and fills the program's input boxes with Eingabe.</summary>
     Private Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
@@ -78,10 +100,18 @@ Friend Module Env
                 Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Meldungen.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
                 f.DialogResult = DialogResult.OK
+            ElseIf Datei IsNot Nothing AndAlso f.GetType().Name = "DialogForm" AndAlso f.Visible Then
+                ' Mono's file dialog: the name goes into its editable combo box, then Open/Save.
+                Dim ctl = Alle(f)
+                ctl.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = Datei
+                Datei = Nothing
+                ctl.OfType(Of Button)().First(Function(b) b.Text.Contains("Save") OrElse b.Text.Contains("Open")).PerformClick()
             ElseIf BeiDialogName IsNot Nothing AndAlso f.Name = BeiDialogName AndAlso f.Visible Then
                 Dim a = BeiDialog
                 BeiDialogName = Nothing
-                a(f)
+                ' Run after this tick: the timer does not tick again inside its own handler, so a
+                ' message box that the dialog's action opens would stay unanswered.
+                f.BeginInvoke(New Action(Sub() a(f)))
             ElseIf f.Name = "frmMsgBox" AndAlso f.Visible Then
                 ' The program's own message window (ProjNetMain's msgBoxComm).
                 Dim m = f.Controls.Find("lblMsg", True)

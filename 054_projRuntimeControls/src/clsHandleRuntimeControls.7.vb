@@ -106,9 +106,10 @@ Partial Friend Class clsHandleRuntimeControls
                     g = Graphics.FromImage(d)
                     g.FillRectangle(Brushes.Transparent, 0, 0, width, height)
                     g.Save()
-                    d.Dispose()
                     g.Flush()
+                    ' The Graphics ends the recording and closes the file, so it goes before the metafile.
                     g.Dispose()
+                    d.Dispose()
                     ' The image is loaded back from the file, so it uses the pixel size given to
                     ' the metafile.
                     picAnlage.Image = Image.FromFile(fullPic)

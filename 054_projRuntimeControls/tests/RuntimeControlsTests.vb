@@ -1,57 +1,147 @@
 ''' <summary>
-''' The constructed screens as 051 reaches them: the connection builder over a copy of machine/, then
-''' CreateObject("projRuntimeControls.clsConstruction"), which loads every FormConstruction-*.xcon.
+''' The jobs of the constructed screens, each on its own screen, reached through the menus that the
+''' screens and 051's resource editor (addKonstructionMenus) give an administrator.
 ''' </summary>
 Public Class RuntimeControlsTests
-    Private Shared WithEvents Zeitgeber As Timer
 
-    ' Message boxes are answered with OK (their text goes to the test log).
-    Private Shared Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If f.GetType().Name.Contains("MessageBox") Then
-                Console.WriteLine("MessageBox: " & f.Text)
-                f.DialogResult = DialogResult.OK
-            End If
-        Next
-    End Sub
-
-    Private Shared Sub Warte(Optional ms As Integer = 1500)
-        Dim ende As Date = Now.AddMilliseconds(ms)
-        While Now < ende
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
+    <Fact>
+    Public Sub PlcRequestShowsTheScreenBoundToThePlc()
+        Start()
+        Assert.Contains("Demo", CType(cConstr.formsCollection(), Collection).Cast(Of String)())
+        sps.WriteSymbol(".Status", "Automatik", False)
+        sps.WriteSymbol(".HMIShowForm.Demo.Show", True, False)
+        Dim frm As Form = Nothing
+        Assert.True(WarteAuf(Function()
+                                 frm = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = "Demo" AndAlso f.Visible)
+                                 Return frm IsNot Nothing
+                             End Function))
+        ' unregistered: the demo path names the screen as the demo version
+        Assert.Contains("Demo Version", frm.Text)
+        Dim lbl As Control = Element(frm, "1")
+        Assert.IsAssignableFrom(Of Label)(lbl)
+        Assert.True(WarteAuf(Function() lbl.Text = "Automatik"), lbl.Text)
+        ' the request is answered: Show reset, Visible set
+        Assert.True(WarteAuf(Function() Not SpsBit(".HMIShowForm.Demo.Show") AndAlso SpsBit(".HMIShowForm.Demo.Visible")))
     End Sub
 
     <Fact>
-    Public Sub ShowsFormBuiltFromXcon()
-        Dim m As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While Not Directory.Exists(Path.Combine(m.FullName, "machine"))
-            m = m.Parent
-        End While
-        Dim appPath As String = Path.Combine(Path.GetTempPath(), "projRuntimeControlsTests", Guid.NewGuid.ToString("N"))
-        Directory.CreateDirectory(appPath)
-        Process.Start("cp", "-r " & Path.Combine(m.FullName, "machine", "System") & " " & Path.Combine(m.FullName, "machine", "LangRes") & " " & appPath).WaitForExit()
-        Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
-        Directory.SetCurrentDirectory(appPath)
-        Zeitgeber = New Timer With {.Interval = 50}
-        Zeitgeber.Start()
-        Dim cBuild As New ProjNetMain.clsConnBuilder(appPath, "UnitView")
-        cBuild.setOfficeVers = False
-
-        Dim c As Object = CreateObject("projRuntimeControls.clsConstruction")
-        Dim namen As Collection = c.formsCollection()
-        Assert.Contains("Demo", namen.Cast(Of String)())
-
-        c.showConstrForm("Demo")
-        Warte()
-        Dim frm As Form = Application.OpenForms.Cast(Of Form)().First(Function(f) f.Name = "Demo")
-        ' unregistered: the demo path names the form as the demo version
-        Assert.Contains("Demo Version", frm.Text)
-        Dim lbl As Control = frm.Controls.Find("1", True).Single()
-        Assert.IsAssignableFrom(Of Label)(lbl)
-        Assert.Equal("Status", lbl.Text)
-        c.close()
-        Zeitgeber.Stop()
+    Public Sub InsertsMovesResizesAndDeletesAControl()
+        Dim frm As Form = Zeige("Anlage")
+        Dim pic As Control = Element(frm, "1").Parent
+        Punkt(pic.ContextMenuStrip.Items, "mnuInsLabel").PerformClick()
+        Dim neu As Control = Element(frm, "2")
+        Assert.Equal("Label", Zeile("Anlage", "2").<CtrlTypName>.Value)
+        ' inserting switches the move mode on: drag it by its middle ...
+        Dim links As Integer = neu.Left, oben As Integer = neu.Top
+        Ereignis(neu, "OnMouseMove", Maus(MouseButtons.None, 30, 12))
+        Ereignis(neu, "OnMouseDown", Maus(MouseButtons.Left, 30, 12))
+        Ereignis(neu, "OnMouseMove", Maus(MouseButtons.Left, 60, 22))
+        Ereignis(neu, "OnMouseUp", Maus(MouseButtons.Left, 60, 22))
+        Assert.Equal(links + 30, neu.Left)
+        Assert.Equal(oben + 10, neu.Top)
+        ' ... and by its right edge
+        Ereignis(neu, "OnMouseMove", Maus(MouseButtons.None, neu.Width - 2, 12))
+        Ereignis(neu, "OnMouseDown", Maus(MouseButtons.Left, neu.Width - 2, 12))
+        Ereignis(neu, "OnMouseMove", Maus(MouseButtons.Left, 100, 12))
+        Ereignis(neu, "OnMouseUp", Maus(MouseButtons.Left, 100, 12))
+        Assert.Equal(102, neu.Width)
+        ' saved with the screen when the move mode ends
+        Punkt(pic.ContextMenuStrip.Items, "mnuVerschiebungOnOff").PerformClick()
+        Assert.True(CInt(Zeile("Anlage", "2").<Width>.Value) > 70)
+        ' delete: the confirmation is answered with OK
+        Punkt(pic.ContextMenuStrip.Items, "mnuVerschiebungOnOff").PerformClick()
+        Kontext(neu, "mnuCtrlDelete")
+        Assert.Contains(Meldungen, Function(t) t.StartsWith("Delete Control myLabel 2"))
+        Assert.Equal("-1", Zeile("Anlage", "2").<Visible>.Value)
     End Sub
+
+    <Fact>
+    Public Sub EditsPropertiesAndPlcVariableOfAControl()
+        Dim frm As Form = Zeige("Edit")
+        Dim lbl As Control = Element(frm, "1")
+        sps.WriteSymbol(".Meldung", "Tuer offen", False)
+        Dialoge("frmEditProp") = Sub(d)
+                                     d.Controls.Find("txtName", True)(0).Text = "lblMeldung"
+                                     d.Controls.Find("txtPLCReadText", True)(0).Text = ".Meldung"
+                                     CType(d.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                 End Sub
+        Kontext(lbl, "mnuCtrlSetProp")
+        Assert.True(WarteAuf(Function() lbl.Text = "Tuer offen"), lbl.Text)
+        Assert.Equal(".Meldung", Zeile("Edit", "1").<PLCReadText>.Value)
+        Assert.Equal("lblMeldung", Zeile("Edit", "1").<Name>.Value)
+    End Sub
+
+    <Fact>
+    Public Sub PicksTheDatabaseSourceOfATextBox()
+        IO.File.AppendAllText("/tmp/dbg054.txt", "start" & vbLf)
+        Dim frm As Form = Zeige("Edit")
+        IO.File.AppendAllText("/tmp/dbg054.txt", "shown" & vbLf)
+        Dim txt As Control = Element(frm, "2")
+        IO.File.AppendAllText("/tmp/dbg054.txt", "txt " & txt.Text & vbLf)
+        ' Visu.mdb, table Texte: line ID 1 is "Eins", line 2 "Zwei"
+        Assert.True(WarteAuf(Function() txt.Text = "Eins"), txt.Text)
+        IO.File.AppendAllText("/tmp/dbg054.txt", "eins ok" & vbLf)
+        Dim tabellen As String() = Nothing, zeilen As String() = Nothing
+        Dialoge("frmGetMDBConnect") = Sub(d)
+                                          IO.File.AppendAllText("/tmp/dbg054.txt", "mdb dialog" & vbLf)
+                                          tabellen = CType(d.Controls.Find("cboTable", True)(0), ComboBox).Items.Cast(Of Object)().Select(Function(o) CStr(o)).ToArray()
+                                          Dim cbo = CType(d.Controls.Find("cboLine", True)(0), ComboBox)
+                                          zeilen = cbo.Items.Cast(Of Object)().Select(Function(o) CStr(o)).ToArray()
+                                          cbo.Text = "2"
+                                          CType(d.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                      End Sub
+        Dialoge("frmEditProp") = Sub(d)
+                                     IO.File.AppendAllText("/tmp/dbg054.txt", "edit dialog" & vbLf)
+                                     Ereignis(d.Controls.Find("txtMDBWriteText", True)(0), "OnClick", EventArgs.Empty)
+                                     CType(d.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                 End Sub
+        Kontext(txt, "mnuCtrlSetProp")
+        Assert.Contains("TEXTE", tabellen)
+        Assert.Equal({"1", "2"}, zeilen)
+        Assert.True(WarteAuf(Function() txt.Text = "Zwei"), txt.Text)
+        Assert.EndsWith("#TEXTE#ID#2#Wert", Zeile("Edit", "2").<MDBWriteText>.Value)
+    End Sub
+
+    <Fact>
+    Public Sub FunctionKeyBarRunsTheActionOfItsKey()
+        Dim frm As Form = Zeige("Fkt")
+        Dim pic As Control = Element(frm, "1").Parent
+        Punkt(pic.ContextMenuStrip.Items, "mnuInsFktButton").PerformClick()
+        Assert.Equal("1", Xcon("Fkt").Root.<CtrlSettingBase>.<FktButton>.Value)
+        Dim f12 As Control = Element(frm, "btnF12")
+        Assert.Equal("Ende", f12.Text)
+        ' F12 runs its default action DynForm#Ende: the screen ends
+        Ereignis(frm, "OnKeyDown", New KeyEventArgs(Keys.F12))
+        Assert.True(WarteAuf(Function() Not frm.Visible))
+    End Sub
+
+    <Fact>
+    Public Sub ListsTheControlsOfTheScreen()
+        Dim frm As Form = Zeige("Demo")
+        Dim pic As Control = Element(frm, "1").Parent
+        Dim namen As String() = Nothing
+        Dialoge("frmRuntimeControlsList") = Sub(d)
+                                                Dim grid As Object = d.Controls.Find("grid", True)(0)
+                                                namen = CType(grid.DataSource, DataView).Cast(Of DataRowView)().Select(Function(r) CStr(r("Name"))).ToArray()
+                                                Punkt(d.Controls.OfType(Of MenuStrip)().First().Items, "mnuEnde").PerformClick()
+                                            End Sub
+        Punkt(pic.ContextMenuStrip.Items, "mnuSettingListe").PerformClick()
+        Assert.Equal({"lblStatus"}, namen)
+    End Sub
+
+    <Fact>
+    Public Sub PlcCreatesAnObjectAndCallsItsMethod()
+        Start()
+        Zaehler.Aufrufe = 0
+        sps.WriteSymbol(".HMIShowForm.CreateObject.ObjectName", "projRuntimeControlsTests.Zaehler", False)
+        sps.WriteSymbol(".HMIShowForm.CreateObject.MethodName", "Zaehle", False)
+        sps.WriteSymbol(".HMIShowForm.CreateObject.Create", True, False)
+        Assert.True(WarteAuf(Function() Zaehler.Aufrufe = 1), String.Join(" // ", Meldungen))
+        ' the trigger is reset
+        Assert.False(SpsBit(".HMIShowForm.CreateObject.Create"))
+    End Sub
+
+    Private Shared Function Zeile(screen As String, id As String) As XElement
+        Return Xcon(screen).Root.Elements("CtrlSetting").First(Function(z) z.<ID>.Value = id)
+    End Function
 End Class

@@ -211,7 +211,7 @@ namespace C1.Win.C1TrueDBGrid
         public Style HeadingStyle { get; set; }
         public Style FooterStyle { get; set; }
         public Style EditorStyle { get; set; }
-        public bool Visible { get { return Col.Visible; } set { visible = value; Col.Visible = value; } }
+        public bool Visible { get { return Col.Visible; } set { visible = value; if (Col.Visible != value) Col.Visible = value; } }
         public int Width { get { return Col.Width; } set { width = value; Col.Width = Math.Max(value, Col.MinimumWidth); } }
         public int MinWidth { get { return Col.MinimumWidth; } set { minWidth = Math.Max(2, value); Col.MinimumWidth = minWidth.Value; } }
         public bool Locked { get { return Col.ReadOnly; } set { locked = value; Col.ReadOnly = value; } }

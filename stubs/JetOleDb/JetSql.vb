@@ -223,6 +223,24 @@ Namespace Global.System.Data.OleDb
             End Select
         End Function
 
+        Private Shared ReadOnly rxSingleSource As New Regex("^\s*SELECT\s.*?\sFROM\s+(\[[^\]]+\]|\w+)\s*(?:WHERE\b|ORDER\b|;|$)", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+        Private Shared ReadOnly rxQualified As New Regex("(\[[^\]]+\]|\b[A-Za-z_]\w*)\.(\[[^\]]+\]|[A-Za-z_]\w*)")
+
+        ''' <summary>
+        ''' Jet: the columns of a stored query keep the names of their tables, so a query over the stored
+        ''' query alone may name them Table.Field; a view gives SQLite its columns by their plain names.
+        ''' </summary>
+        Friend Shared Function StoredQueryColumns(conn As SqliteConnection, sql As String) As String
+            Dim m As Match = rxSingleSource.Match(sql)
+            If Not m.Success OrElse Not rxQualified.IsMatch(sql) Then Return sql
+            Dim source As String = m.Groups(1).Value.Trim("["c, "]"c)
+            Using c As New SqliteCommand("SELECT COUNT(*) FROM sqlite_master WHERE type='view' AND name=? COLLATE NOCASE", conn)
+                c.Parameters.Add(New SqliteParameter() With {.Value = source})
+                If CLng(c.ExecuteScalar()) = 0 Then Return sql
+            End Using
+            Return rxQualified.Replace(sql, Function(q) If(String.Equals(q.Groups(1).Value.Trim("["c, "]"c), source, StringComparison.OrdinalIgnoreCase), q.Value, q.Groups(2).Value))
+        End Function
+
         Friend Shared Function ViewBody(createSql As String) As String
             Dim m As Match = Regex.Match(createSql, "^\s*CREATE\s+VIEW\s+(\[[^\]]+\]|""[^""]+""|\S+)\s+AS\s+", RegexOptions.IgnoreCase)
             If m.Success Then Return createSql.Substring(m.Length)
@@ -371,12 +389,19 @@ Namespace Global.System.Data.OleDb
                 values.Add(a.Substring(eq + 1).Trim())
             Next
             If target Is Nothing Then target = Regex.Match(joins, "^[\s(]*(\[[^\]]+\]|[\w\-]+)").Groups(1).Value.Trim("["c, "]"c)
+            ' A table inside a bracketed join is out of reach by rowid in SQLite: the target's place in the
+            ' join (its name, or "table AS target") becomes a subquery that carries the rowid along.
+            Dim t As String = Regex.Escape(target)
+            Dim place As New Regex("(?<![.\w\[\]\-])(?:(\[[^\]]+\]|[\w\-]+)\s+AS\s+)?(?:\[" & t & "\]|" & t & ")(?![.\w\[\]\-])", RegexOptions.IgnoreCase)
+            Dim pm As Match = place.Match(joins)
+            Dim table As String = If(pm.Groups(1).Success, pm.Groups(1).Value.Trim("["c, "]"c), target)
+            joins = place.Replace(joins, "(SELECT rowid AS jet_rowid, * FROM [" & table & "]) AS [" & target & "]")
             Dim sets As New List(Of String)
             For x As Integer = 0 To cols.Count - 1
-                sets.Add(cols(x) & " = (SELECT " & values(x) & " FROM " & joins & " WHERE (" & cond & ") AND [" & target & "].rowid = jet_o.rowid)")
+                sets.Add(cols(x) & " = (SELECT " & values(x) & " FROM " & joins & " WHERE (" & cond & ") AND [" & target & "].jet_rowid = jet_o.rowid)")
             Next
-            Return "UPDATE [" & target & "] AS jet_o SET " & String.Join(", ", sets) &
-                   " WHERE jet_o.rowid IN (SELECT [" & target & "].rowid FROM " & joins & " WHERE " & cond & ")"
+            Return "UPDATE [" & table & "] AS jet_o SET " & String.Join(", ", sets) &
+                   " WHERE jet_o.rowid IN (SELECT [" & target & "].jet_rowid FROM " & joins & " WHERE " & cond & ")"
         End Function
 
         Private Shared Function DateLiteral(text As String) As String

@@ -170,6 +170,7 @@ Namespace Global.System.Data.OleDb
             If cmdType = CommandType.TableDirect OrElse cmdType = CommandType.StoredProcedure Then sql = "SELECT * FROM [" & text.Trim("["c, "]"c) & "]"
             Dim count As Integer
             sql = JetSql.Translate(sql, count)
+            sql = JetSql.StoredQueryColumns(conn.Inner, sql)
             Dim c As New SqliteCommand(sql, conn.Inner)
             c.CommandTimeout = timeout
             For k As Integer = 0 To Math.Min(count, params.Count) - 1

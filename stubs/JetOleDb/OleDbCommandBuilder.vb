@@ -54,7 +54,9 @@ Namespace Global.System.Data.OleDb
             Return DirectCast(MyBase.GetDeleteCommand(useColumnsForParameterNames), OleDbCommand)
         End Function
 
+        ''' <summary>The builder reuses its parameters row by row: a former null test (Int32) takes a column value again untyped.</summary>
         Protected Overrides Sub ApplyParameterInfo(parameter As DbParameter, datarow As DataRow, statementType As StatementType, whereClause As Boolean)
+            parameter.ResetDbType()
         End Sub
 
         Protected Overloads Overrides Function GetParameterName(parameterOrdinal As Integer) As String

@@ -133,7 +133,21 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Public Overrides Function GetOrdinal(name As String) As Integer
-            Return rd.GetOrdinal(name)
+            Dim i As Integer = rd.GetOrdinal(name)
+            If i < 0 AndAlso name.Contains(".") Then i = QualifiedOrdinal(name)
+            Return i
+        End Function
+
+        ''' <summary>Jet names a column that several tables of the query share "Table.Column"; SQLite gives the plain name.</summary>
+        Private Function QualifiedOrdinal(name As String) As Integer
+            Dim dot As Integer = name.LastIndexOf("."c)
+            Dim table As String = name.Substring(0, dot).Trim("["c, "]"c)
+            Dim column As String = name.Substring(dot + 1).Trim("["c, "]"c)
+            For Each r As DataRow In rd.GetSchemaTable().Rows
+                If String.Equals(Convert.ToString(r("BaseTableName")), table, StringComparison.OrdinalIgnoreCase) AndAlso
+                   String.Equals(Convert.ToString(r("ColumnName")), column, StringComparison.OrdinalIgnoreCase) Then Return CInt(r("ColumnOrdinal"))
+            Next
+            Return rd.GetOrdinal(column)
         End Function
 
         Public Overrides Function GetDataTypeName(ordinal As Integer) As String

@@ -124,3 +124,54 @@ INSERT INTO [NC-StdParameter] (IDBearbeitung, IDParameterName, Wert, Zusatzbemer
 INSERT INTO FarbKorrekturListe (IDProfilname, Farbe, Bezeichnung) VALUES (1, 'RAL9016', 'Weiss');
 INSERT INTO Formeln (ID, Formeln) VALUES (1, '<Formeln></Formeln>');
 INSERT INTO Formeleinsatz (ID, Formeleinsatz) VALUES (1, '<Formeleinsatz></Formeleinsatz>');
+-- Saw corrections (053 frmSaegeKorr; 047 reads Korrektur): the profile list offers them while the table
+-- stands, and the lead-cut corrections (frmSaegeAnKorr, on System\konvert.mdb) while AnschnittKorrektur stands.
+CREATE TABLE SaegeKorrektur (
+  ID INTEGER PRIMARY KEY AUTOINCREMENT,
+  Bezeichnung TEXT(255) COLLATE NOCASE,
+  Gehrung DOUBLE,
+  WkzNr INT,
+  BearbNr INT,
+  FolgeGehrung DOUBLE,
+  FolgeWkzNr INT,
+  FolgeBearbNr INT,
+  Korrektur TEXT(255) COLLATE NOCASE
+);
+CREATE TABLE AnschnittKorrektur (
+  ID INTEGER PRIMARY KEY AUTOINCREMENT,
+  Bezeichnung TEXT(255) COLLATE NOCASE
+);
+INSERT INTO SaegeKorrektur (Bezeichnung, Gehrung, WkzNr, BearbNr, FolgeGehrung, FolgeWkzNr, FolgeBearbNr, Korrektur) VALUES ('Gehrung 45', 45, 1, 1, 45, 1, 1, '0.5');
+-- 001 NordaRa (SYRINEX) reads the profile through the queries SYRINEX_ProfilKopf (header; every column not
+-- read by name becomes a profile extension), SYRINEX_FarbKorrektur (cut offset and support per colour) and
+-- SYRINEX_Bearbeitungsdaten (one row per machining and R parameter; names starting with the WB start tag).
+-- The SYRINEX header values of a profile stand in ProfilSYRINEX.
+CREATE TABLE ProfilSYRINEX (
+  ID INTEGER PRIMARY KEY AUTOINCREMENT,
+  IDProfilname INT,
+  Anschnitt DOUBLE,
+  ZwischenSchnitt DOUBLE,
+  Zuschnittoffset DOUBLE,
+  MindestRest DOUBLE,
+  GrenzeRest DOUBLE,
+  ProfilAuflage DOUBLE
+);
+ALTER TABLE FarbKorrekturListe ADD COLUMN Zuschnittoffset DOUBLE DEFAULT 0;
+ALTER TABLE FarbKorrekturListe ADD COLUMN ProfilAuflage DOUBLE DEFAULT 0;
+ALTER TABLE Bearbeitungsdaten ADD COLUMN QUAMEVEXLaenge DOUBLE DEFAULT 0;
+ALTER TABLE Bearbeitungsdaten ADD COLUMN StartPosOffset DOUBLE DEFAULT 0;
+ALTER TABLE Bearbeitungsdaten ADD COLUMN XPos DOUBLE DEFAULT 0;
+CREATE VIEW SYRINEX_ProfilKopf AS SELECT HerstellerListe.ProfilHersteller AS Profilhersteller, ProfilListe.IDProfilname, ProfilListe.IDHersteller,
+  ProfilListe.Profilname, ProfilListe.Bezeichnung, ProfilListe.ProfilBreite AS Profilbreite, ProfilListe.ProfilHoehe AS Profilhoehe, ProfilListe.Rohlaenge,
+  ProfilSYRINEX.Anschnitt, ProfilSYRINEX.ZwischenSchnitt, ProfilSYRINEX.Zuschnittoffset, ProfilSYRINEX.MindestRest, ProfilSYRINEX.GrenzeRest, ProfilSYRINEX.ProfilAuflage
+  FROM (HerstellerListe INNER JOIN ProfilListe ON HerstellerListe.IDHersteller = ProfilListe.IDHersteller)
+  LEFT JOIN ProfilSYRINEX ON ProfilListe.IDProfilname = ProfilSYRINEX.IDProfilname;
+CREATE VIEW SYRINEX_FarbKorrektur AS SELECT ProfilListe.Profilname, FarbKorrekturListe.Farbe, FarbKorrekturListe.Zuschnittoffset, FarbKorrekturListe.ProfilAuflage
+  FROM FarbKorrekturListe INNER JOIN ProfilListe ON FarbKorrekturListe.IDProfilname = ProfilListe.IDProfilname;
+CREATE VIEW SYRINEX_Bearbeitungsdaten AS SELECT ProfilListe.Profilname, [NC-ProgrammeListe].Bezeichnung AS [NC-ProgrammeListe.Bezeichnung], [NC-ProgrammeListe].Beschreibung,
+  Bearbeitungsdaten.BNr, Bearbeitungsdaten.Wkz, Bearbeitungsdaten.QUAMEVEXLaenge, Bearbeitungsdaten.StartPosOffset, Bearbeitungsdaten.XPos, Bearbeitungsdaten.YPos,
+  Bearbeitungsdaten.ZPos, [NC-ParameterNamen].ParameterName, [NC-ParameterNamen].Beschreibung AS [NC-ParameterNamen.Bezeichnung], [NC-ParameterListe].Wert, [NC-ParameterNamen].Dim
+  FROM (((Bearbeitungsdaten INNER JOIN ProfilListe ON Bearbeitungsdaten.IDProfilname = ProfilListe.IDProfilname)
+  INNER JOIN [NC-ProgrammeListe] ON Bearbeitungsdaten.IDBearbeitung = [NC-ProgrammeListe].IDBearbeitung)
+  INNER JOIN [NC-ParameterListe] ON Bearbeitungsdaten.IDParameter = [NC-ParameterListe].IDParameter)
+  INNER JOIN [NC-ParameterNamen] ON [NC-ParameterListe].IDParameterName = [NC-ParameterNamen].IDParameterName;

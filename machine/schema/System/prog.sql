@@ -15,7 +15,7 @@ CREATE TABLE StabDaten (
 CREATE TABLE TeileDaten (
   LosName TEXT(50) COLLATE NOCASE, StabNr INT, TeileNr INT, Bezeichnung TEXT(255) COLLATE NOCASE,
   TeileLaenge DOUBLE, AnGehrung DOUBLE, AbGehrung DOUBLE, Barcode TEXT(50) COLLATE NOCASE,
-  FensterNr INT, WagenTyp SMALLINT, WagenNr INT, FachNr INT, Kommission TEXT(50) COLLATE NOCASE,
+  FensterNr INT, WagenTyp SMALLINT, WagenNr TEXT(50) COLLATE NOCASE, FachNr TEXT(50) COLLATE NOCASE, Kommission TEXT(50) COLLATE NOCASE,
   StahlAnwahl SMALLINT, StahlTeileNr INT, Fertig DATETIME
 );
 CREATE TABLE Werkzeugdaten (
@@ -70,6 +70,14 @@ CREATE TABLE ResteverwaltungSYRINEX (
   ID INTEGER PRIMARY KEY AUTOINCREMENT, ProfilName TEXT(50) COLLATE NOCASE, ProfilFarbe TEXT(50) COLLATE NOCASE,
   Laenge DOUBLE, VerplantLos TEXT(50) COLLATE NOCASE, VerplantStabNr INT, Benutzt TEXT(50) COLLATE NOCASE
 );
+ALTER TABLE Werkzeugdaten ADD COLUMN Laenge DOUBLE;
+ALTER TABLE Werkzeugdaten ADD COLUMN Breite DOUBLE;
+ALTER TABLE Werkzeugdaten ADD COLUMN Radius DOUBLE;
+ALTER TABLE Werkzeugdaten ADD COLUMN Tiefe DOUBLE;
+ALTER TABLE Werkzeugdaten ADD COLUMN Kommentar TEXT(255) COLLATE NOCASE;
+ALTER TABLE Werkzeugdaten ADD COLUMN XOffset DOUBLE;
+ALTER TABLE Werkzeugdaten ADD COLUMN YOffset DOUBLE;
+ALTER TABLE Werkzeugdaten ADD COLUMN ZOffset DOUBLE;
 -- 008 dalleRiaLoadingInfo / 017 lorriRen: the saved query SummenBeladungExtern whose fields group the bars
 -- of a loading line (mode 1, PVCLoading.XML: bar number and count of the bars alike).
 CREATE VIEW SummenBeladungExtern AS

@@ -1,0 +1,52 @@
+Imports System.Collections.ObjectModel
+Imports System.Reflection
+Imports Microsoft.VisualBasic.ApplicationServices
+
+''' <summary>
+''' The pause switches as progBDA's MyApplication takes them (first start and a later start of the
+''' single instance), on a machine with its PLC: TwinCAT 3 as ProjNetMain detects it, the PLC stand-in
+''' on port 851 holding the BDA block GVL.productionConfig.
+''' </summary>
+Public Class PauseTests
+
+    <Fact>
+    Public Sub PauseSwitchesReachThePlc()
+        Dim machine = Path.Combine(Path.GetTempPath(), "progBDATests", Guid.NewGuid.ToString("N"))
+        StartTests.copyDir(Path.Combine(StartTests.repoDir(), "machine"), machine)
+        Process.Start("ln", "-s System " & Path.Combine(machine, "system")).WaitForExit()
+        Directory.SetCurrentDirectory(machine)
+        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
+        Directory.CreateDirectory("c:\twincat")
+        Dim settings = Path.Combine(machine, "System", "ProjectSettings.xse")
+        File.WriteAllText(settings, File.ReadAllText(settings).Replace("</dataentry>",
+            "  <ProjectSettings index=""9""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf & "</dataentry>"))
+        File.WriteAllText(Path.Combine(machine, "bda.tpy"), "<PlcProjectInfo><Symbols>" &
+            "<Symbol><Name>GVL.productionConfig.PauseStart</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>8</BitSize></Symbol>" &
+            "<Symbol><Name>GVL.productionConfig.PauseStop</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>4</IOffset><BitSize>8</BitSize></Symbol>" &
+            "</Symbols></PlcProjectInfo>")
+        TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(machine, "bda.tpy"), "", 851)
+        TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
+        Dim plc As New TwinCAT.Ads.TcAdsClient()
+        plc.Connect(851)
+        ' Message boxes are answered with OK.
+        Dim antworten As New Windows.Forms.Timer With {.Interval = 50}
+        AddHandler antworten.Tick, Sub()
+                                       For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().ToList()
+                                           If f.GetType().Name.Contains("MessageBox") Then f.DialogResult = Windows.Forms.DialogResult.OK
+                                       Next
+                                   End Sub
+        antworten.Start()
+        ' The builder on the machine folder, as the program makes it when started from there.
+        Dim cBuild As New ProjNetMain.clsConnBuilder(machine, "")
+
+        Dim t = GetType(progBDA.frmStart).Assembly.GetType("progBDA.My.MyApplication")
+        Dim app = Activator.CreateInstance(t)
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
+        t.GetMethod("MyApplication_Startup", flags).Invoke(app, {app, New StartupEventArgs(New ReadOnlyCollection(Of String)({"/PauseStart"}))})
+        Assert.True(CBool(plc.ReadSymbol("GVL.productionConfig.PauseStart", GetType(Boolean), False)))
+        Assert.False(CBool(plc.ReadSymbol("GVL.productionConfig.PauseStop", GetType(Boolean), False)))
+        t.GetMethod("MyApplication_StartupNextInstance", flags).Invoke(app, {app, New StartupNextInstanceEventArgs(New ReadOnlyCollection(Of String)({"/PauseStop"}), False)})
+        Assert.False(CBool(plc.ReadSymbol("GVL.productionConfig.PauseStart", GetType(Boolean), False)))
+        Assert.True(CBool(plc.ReadSymbol("GVL.productionConfig.PauseStop", GetType(Boolean), False)))
+    End Sub
+End Class

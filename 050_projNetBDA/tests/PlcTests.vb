@@ -1,0 +1,72 @@
+Imports projNetBDA.modBDA
+
+''' <summary>The jobs BDA does with the machine's PLC (the stand-in on port 851), in PLC mode.</summary>
+Public Class PlcTests
+
+    Private Shared Sub WarteAuf(bedingung As Func(Of Boolean), Optional ms As Integer = 15000)
+        Dim ende As Date = Now.AddMilliseconds(ms)
+        While Not bedingung() AndAlso Now < ende
+            Warte(100)
+        End While
+    End Sub
+
+    <Fact>
+    Public Sub StartWritesTheBdaConfigurationToThePlc()
+        Start()
+        Assert.Equal("Machine1", PlcWert("machine", GetType(String)))
+        Assert.Equal(appPath & "\ProductionLog", PlcWert("xmlpath", GetType(String)))
+        Assert.True(CBool(PlcWert("bLogOnOff", GetType(Boolean))))
+        Assert.True(CBool(PlcWert("ApplicationStart", GetType(Boolean))))
+        Assert.Equal("Stopped Production", PlcWert("MsgTexte[1]", GetType(String)))
+    End Sub
+
+    <Theory>
+    <InlineData("UserReason")>
+    <InlineData("SystemReason")>
+    Public Sub PlcRequestOpensTheReasonDialogAndTheChosenTileIsWrittenBack(block As String)
+        Start()
+        Dim f As Form = If(block = "UserReason", CType(fgetUserReason, Form), fgetSystemReason)
+        Dim grid = If(block = "UserReason", fgetUserReason.grid, fgetSystemReason.grid)
+        f.Hide()
+        plc.WriteSymbol("GVL.productionConfig." & block & ".Response", False, False)
+        plc.WriteSymbol("GVL.productionConfig." & block & ".Request", True, False)
+        WarteAuf(Function() f.Visible)
+        Assert.True(f.Visible)
+        Assert.False(CBool(PlcWert(block & ".Request", GetType(Boolean))))
+        Dim zelle = grid.GetCellDisplayRectangle(0, 0, False)
+        Dim tile = grid(0, 0).ToString()
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid,
+            {New MouseEventArgs(MouseButtons.Left, 1, zelle.X + 5, zelle.Y + 5, 0)})
+        Assert.False(f.Visible)
+        Assert.True(CBool(PlcWert(block & ".Response", GetType(Boolean))))
+        Assert.Equal(tile.Split("#"c)(0) & ": " & tile.Split("#"c)(1), PlcWert(block & ".MsgText", GetType(String)))
+    End Sub
+
+    <Fact>
+    Public Sub MaintenanceRequestedByTheProdStatServerIsShownOnTheNextRefresh()
+        Start()
+        Sql("ProductionLog.mdb", "INSERT INTO ToolReady (Machine, Area, ToolNo, ToolDescription, TreatmentNo, TreatmentDescription, TreatmentCounter, MaxTreatmentCounter, TreatmentTime, MaxTreatmentTime, Visible) " &
+            "VALUES ('Machine1', 'A1', 9000, 'Fraeser', 2, 'Schleifen', 30, 25, 0, 0, -1)")
+        ' The request "<source>-<tool>-<treatment>" that the production statistics server leaves in the registry.
+        Dim key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Beckhoff\TWinCat-Application\ProdStat-Server")
+        key.SetValue("RunOnce", "Server-9000-2")
+        key.Close()
+        Meldungen.Clear()
+        fRefresh.tmrRefresh.Interval = 200
+        WarteAuf(Function() Meldungen.Any(Function(m) m.Contains("9000")))
+        Assert.Contains(Meldungen, Function(m) m.Contains("9000") AndAlso m.Contains("Fraeser"))
+        Assert.Equal("", modRegistry.readOptionRegistry("ProdStat-Server", "RunOnce"))
+    End Sub
+
+    <Fact>
+    Public Sub PauseStartAndStopReachThePlc()
+        Dim bda = Start()
+        bda.PauseStart()
+        Assert.True(CBool(PlcWert("PauseStart", GetType(Boolean))))
+        Assert.False(CBool(PlcWert("PauseStop", GetType(Boolean))))
+        bda.PauseStop()
+        Assert.False(CBool(PlcWert("PauseStart", GetType(Boolean))))
+        Assert.True(CBool(PlcWert("PauseStop", GetType(Boolean))))
+    End Sub
+
+End Class

@@ -1,0 +1,589 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Xunit
+Imports ProjNetMain
+
+''' <summary>
+''' ProjNetMain's administrative screens as a user reaches them in the running program: the builder
+''' shows frmMain, its system menu (right mouse button) opens the screen.
+''' </summary>
+Public Class AdminScreenTests
+
+    ''' <summary>frmMain of the running program, shown as the host shows it.</summary>
+    Private Shared Function Main() As frmMain
+        Env.Start().showMachine()
+        Env.Warte(100)
+        Return Application.OpenForms.OfType(Of frmMain)().First()
+    End Function
+
+    ''' <summary>Logs the sample administrator in (System\UserList.xml of machine/).</summary>
+    Private Shared Sub Admin()
+        modUserList.cUser.login("Admin", "admin")
+    End Sub
+
+    ''' <summary>Opens the form's system menu (its rights are applied then) and clicks the named entry.</summary>
+    Private Shared Sub Menu(f As Form, name As String)
+        Dim cm As ContextMenuStrip = f.ContextMenuStrip
+        cm.Show(f, New Drawing.Point(10, 10))
+        Dim item As ToolStripItem = cm.Items.Find(name, False).Concat(cm.Items.OfType(Of ToolStripMenuItem).SelectMany(Function(i) i.DropDownItems.Find(name, False))).First()
+        cm.Close()
+        Assert.True(item.Enabled, name & " is locked")
+        item.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Runs open, which shows a form of type T (mostly modal), lets act work on it once it is shown and
+    ''' closes it when act left it open. Fails when no such form came up.
+    ''' </summary>
+    Friend Shared Sub Dialog(Of T As Form)(open As Action, act As Action(Of T))
+        DialogNamed(GetType(T).Name, open, Sub(x) act(CType(x, T)))
+    End Sub
+
+    ''' <summary>As Dialog, for a form found by its type name (the file dialogs of Mono).</summary>
+    Friend Shared Sub DialogNamed(typeName As String, open As Action, act As Action(Of Form))
+        Dim seen As Boolean = False
+        Dim err As Exception = Nothing
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick,
+            Sub()
+                Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = typeName)
+                If f Is Nothing Then Return
+                tm.Stop()
+                seen = True
+                Try
+                    act(f)
+                Catch ex As Exception
+                    err = ex
+                End Try
+                If Not f.IsDisposed AndAlso f.Visible Then f.Close()
+            End Sub
+        tm.Start()
+        open()
+        Dim ende As Date = Now.AddSeconds(20)
+        While Not seen AndAlso Now < ende
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+        tm.Dispose()
+        If err IsNot Nothing Then Throw New Exception(typeName & ": " & err.Message, err)
+        Assert.True(seen, typeName & " did not open")
+    End Sub
+
+    ''' <summary>
+    ''' Login from the system menu: the user picked in the login form with his password is logged in
+    ''' with his rights; the user list is then open to him.
+    ''' </summary>
+    <Fact>
+    Public Sub LoginFromTheMenu()
+        Dim f = Main()
+        Dialog(Of frmLogin)(Sub() Menu(f, "Login"),
+            Sub(l)
+                Assert.Contains("Admin", l.cboUser.Items.Cast(Of String))
+                l.cboUser.Text = "Admin"
+                l.txtPassword.Text = "admin"
+                l.btnOK.PerformClick()
+            End Sub)
+        Assert.Equal("Admin", modUserList.cUser.currentUser)
+        Assert.True(modUserList.cUser.isAdmin)
+    End Sub
+
+    ''' <summary>
+    ''' User list: a new user is entered in frmEditUser (rights ticked there) and kept in
+    ''' System\UserList.xml on Save.
+    ''' </summary>
+    <Fact>
+    Public Sub UserListAddsAUser()
+        Dim f = Main()
+        Admin()
+        Dialog(Of frmUserList)(Sub() Menu(f, "User"),
+            Sub(l)
+                Dialog(Of frmEditUser)(Sub() l.mnuNewUser.PerformClick(),
+                    Sub(u)
+                        u.UsernameTextBox.Text = "schulz"
+                        u.PasswordTextBox.Text = "x1"
+                        u.PasswordTextboxReplay.Text = "x1"
+                        u.MemberTextBox.Text = "2"
+                        u.btnOK.PerformClick()
+                    End Sub)
+                l.mnuSave.PerformClick()
+            End Sub)
+        Dim saved As New DataSet
+        saved.ReadXml(Path.Combine(Env.appPath, "System", "UserList.xml"))
+        Dim r = saved.Tables("Users").Select("UserName = 'schulz'").Single()
+        Assert.Equal("x1", r("Password"))
+        Assert.Equal("2", r("Member"))
+    End Sub
+
+    ''' <summary>Language: a flag button of frmLanguage switches the program's language.</summary>
+    <Fact>
+    Public Sub LanguageSwitchesFromTheMenu()
+        Dim f = Main()
+        Try
+            Dialog(Of frmLanguage)(Sub() Menu(f, "Language"),
+                Sub(l)
+                    Dim b As Button = l.Panel1.Controls.OfType(Of Button)().Single(Function(x) x.Text = "English")
+                    b.PerformClick()
+                End Sub)
+            Assert.Equal("English", modLanguage.aktLanguageStr)
+        Finally
+            modLanguage.changeLanguage("German")
+        End Try
+    End Sub
+
+    ''' <summary>The log file screen opens from the menu with its columns (the Windows event log stays empty here).</summary>
+    <Fact>
+    Public Sub LogFileOpensFromTheMenu()
+        Dim f = Main()
+        Dialog(Of frmLogdatei)(Sub() Menu(f, "Logdatei"),
+            Sub(l)
+                Assert.Contains("Logdatei", l.Text)
+                Assert.True(l.gridLogdatei.Columns.Count > 0)
+            End Sub)
+    End Sub
+
+    ''' <summary>About names the user logged in.</summary>
+    <Fact>
+    Public Sub AboutShowsTheUser()
+        Dim f = Main()
+        Dialog(Of frmAbout)(Sub() Menu(f, "About"), Sub(a) Assert.Contains(modUserList.cUser.currentUser, a.lblUser.Text))
+    End Sub
+
+    ''' <summary>
+    ''' Start-up list: frmStartup shows System\Startup.xml (the compress flag of machine/); a program
+    ''' entered in frmStartupParameter is listed and saved with the list switched off.
+    ''' </summary>
+    <Fact>
+    Public Sub StartupListFromTheMenu()
+        Dim f = Main()
+        Admin()
+        Dialog(Of frmStartup)(Sub() Menu(f, "Set StartUp"),
+            Sub(s)
+                Assert.True(s.chkRepairProg.Checked)
+                Dialog(Of frmStartupParameter)(Sub() s.mnuAddStartup.PerformClick(),
+                    Sub(p)
+                        p.txtFile.Text = Path.Combine(Env.appPath, "Tool.exe")
+                        p.txtPara.Text = "-x"
+                        p.btnSave.PerformClick()
+                    End Sub)
+                Assert.Equal(1, s.lstStartup.Items.Count)
+                s.chkActive.Checked = False
+                s.mnuSave.PerformClick()
+            End Sub)
+        Dim xml As String = File.ReadAllText(Path.Combine(Env.appPath, "System", "Startup.xml"))
+        Assert.Contains("Active=""0""", xml)
+        Assert.Contains("File=""#Tool.exe"" Parameter=""-x""", xml)
+    End Sub
+
+    ''' <summary>The form resource editor of frmMain, opened from its system menu.</summary>
+    Private Shared Function FormResources(f As frmMain) As frmEditFrmRes
+        Admin()
+        Menu(f, "Resource")
+        Env.Warte(100)
+        Dim e = Application.OpenForms.OfType(Of frmEditFrmRes)().First(Function(x) x.Visible)
+        Return e
+    End Function
+
+    ''' <summary>A click on the button of a grid cell (the grid's own event path).</summary>
+    Friend Shared Sub CellButton(grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid, row As Integer, col As String)
+        grid.Row = row
+        Dim c As Integer = grid.Columns.IndexOf(col)
+        GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(c, row)})
+    End Sub
+
+    ''' <summary>The grid row whose column col holds val.</summary>
+    Friend Shared Function RowOf(grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid, col As String, val As String) As Integer
+        Return Enumerable.Range(0, grid.Rows.Count).First(Function(r) Convert.ToString(grid(r, col)) = val)
+    End Function
+
+    ''' <summary>
+    ''' Form resources: frmEditFrmRes lists frmMain's controls; a menu text changed in frmEditUserText
+    ''' (the Text column's button) and saved shows on frmMain and is kept in the language texts.
+    ''' </summary>
+    <Fact>
+    Public Sub FormResourceEditorChangesAText()
+        Dim f = Main()
+        Dim e = FormResources(f)
+        Assert.Equal("Form Resource = Default", e.Text)
+        Dialog(Of frmEditUserText)(Sub() CellButton(e.grid, RowOf(e.grid, "Name", "mnuExit"), "Text"),
+            Sub(t)
+                Assert.Equal("Ende", t.txtUserText.Text)
+                t.txtUserText.Text = "Beenden"
+                t.btnOK.PerformClick()
+            End Sub)
+        e.mnuSave.PerformClick()
+        Env.Warte(100)
+        Assert.False(e.Visible)
+        Assert.Equal("Beenden", Sql("SELECT German FROM Resources WHERE ResourceKey LIKE '~mnu.txt.frmMain~mnuExit%'").Single())
+        ' frmMain, activated again (what the window manager does, which Xvfb lacks), loads its texts anew.
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
+        Assert.Equal("Beenden", f.mnuExit.Text)
+    End Sub
+
+    ''' <summary>
+    ''' Languages: from the form resource editor the language texts (frmEditResource) open; a new
+    ''' language made in frmGenNewLanguage becomes a column of System\LanguageStrings.mdb, and
+    ''' frmDeleteLanguage removes it again.
+    ''' </summary>
+    <Fact>
+    Public Sub NewAndDeletedLanguage()
+        Dim f = Main()
+        Dim e = FormResources(f)
+        Try
+            Dialog(Of frmEditResource)(Sub() e.mnuLanguageResource.PerformClick(),
+                Sub(r)
+                    Dialog(Of frmGenNewLanguage)(Sub() r.mnuGenerateNewLanguage.PerformClick(),
+                        Sub(g)
+                            g.ComboBox1.Text = "French"
+                            g.btnGenerate.PerformClick()
+                        End Sub)
+                    Assert.True(modResource.res.langImplemeted("French"))
+                    Assert.Contains("French", LanguageColumns())
+                    Dialog(Of frmDeleteLanguage)(Sub() r.mnuDeleteLanguage.PerformClick(),
+                        Sub(d)
+                            Assert.Contains("French", d.ComboBox1.Items.Cast(Of String))
+                            d.ComboBox1.Text = "French"
+                            d.btnDelete.PerformClick()
+                        End Sub)
+                    Assert.DoesNotContain("French", LanguageColumns())
+                End Sub)
+        Finally
+            e.ende()
+        End Try
+    End Sub
+
+    Private Shared Function LanguageColumns() As List(Of String)
+        Return Sql("SELECT name FROM pragma_table_info('Resources')")
+    End Function
+
+    ''' <summary>The first column of a query on System\LanguageStrings.mdb.</summary>
+    Private Shared Function Sql(query As String) As List(Of String)
+        Dim vals As New List(Of String)
+        Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(Env.appPath, "System", "LanguageStrings.mdb"))
+            conn.Open()
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand(query, conn)
+                Using rd = cmd.ExecuteReader()
+                    While rd.Read()
+                        vals.Add(Convert.ToString(rd.GetValue(0)))
+                    End While
+                End Using
+            End Using
+        End Using
+        Return vals
+    End Function
+
+    ''' <summary>Answers Mono's file dialog (open or save) with a file name.</summary>
+    Friend Shared Sub FileDialog(open As Action, fileName As String)
+        DialogNamed("DialogForm", open,
+            Sub(d)
+                d.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).OrderBy(Function(c) c.Top).First().Text = fileName
+                d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Settings: the Settings menu of the form resource editor opens frmEditSettings on
+    ''' System\ProjectSettings.xse; a changed value is saved to the file.
+    ''' </summary>
+    <Fact>
+    Public Sub SettingsAreEditedAndSaved()
+        Dim f = Main()
+        Dim e = FormResources(f)
+        Try
+            e.mnuSettings.DropDownItems.Find("ProjectSettings", True).First().PerformClick()
+            Env.Warte(100)
+            Dim s = Application.OpenForms.OfType(Of frmEditSettings)().First(Function(x) x.Visible)
+            Dim r As Integer = RowOf(s.grid, "Setting", "EarlyInit3Class")
+            s.grid(r, "Value") = "NordaRa.clsNordaRa2"
+            s.mnuSave.PerformClick()
+            Assert.Contains("<Value>NordaRa.clsNordaRa2</Value>", File.ReadAllText(Path.Combine(Env.appPath, "System", "ProjectSettings.xse")))
+        Finally
+            e.ende()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' User rights: the UserRights button of a row opens frmEditUserRights; the groups ticked there
+    ''' are the control's rights (1 = Supervisor).
+    ''' </summary>
+    <Fact>
+    Public Sub UserRightsOfAControl()
+        Dim f = Main()
+        Dim e = FormResources(f)
+        Try
+            Dim r As Integer = RowOf(e.grid, "Name", "mnuCNC")
+            Dialog(Of frmEditUserRights)(Sub() CellButton(e.grid, r, "UserRights"),
+                Sub(u)
+                    Assert.Equal("Supervisor", u.clbRights.Items(1))
+                    u.clbRights.SetItemChecked(1, True)
+                    u.btnOK.PerformClick()
+                End Sub)
+            Assert.Equal("1", Convert.ToString(e.grid(r, "UserRights")))
+        Finally
+            e.ende()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Grid resources: the form resource editor of the log file screen offers its grid; frmEditGridRes
+    ''' changes a column caption (frmEditUserText), which the log file grid shows after saving.
+    ''' </summary>
+    <Fact>
+    Public Sub GridResourceChangesAColumnCaption()
+        Dim f = Main()
+        Admin()
+        Dialog(Of frmLogdatei)(Sub() Menu(f, "Logdatei"),
+            Sub(l)
+                Menu(l, "Resource")
+                Env.Warte(100)
+                Dim e = Application.OpenForms.OfType(Of frmEditFrmRes)().First(Function(x) x.Visible)
+                Try
+                    Assert.True(e.mnuGrid.Visible)
+                    e.mnuGrid.DropDownItems(0).PerformClick()
+                    Env.Warte(100)
+                    Dim g = Application.OpenForms.OfType(Of frmEditGridRes)().First(Function(x) x.Visible)
+                    Dialog(Of frmEditUserText)(Sub() CellButton(g.grid, RowOf(g.grid, "DataField", "Message"), "Caption"),
+                        Sub(t)
+                            t.txtUserText.Text = "Benutzer"
+                            t.btnOK.PerformClick()
+                        End Sub)
+                    g.mnuSave.PerformClick()
+                    Env.Warte(100)
+                    Assert.Equal("Benutzer", l.gridLogdatei.Columns("Message").Caption)
+                Finally
+                    e.ende()
+                End Try
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Resource export and import: all texts go to an Excel file (frmResourceExport, file dialog);
+    ''' a language database picked in the import (frmResourceImport) fills the English text of its
+    ''' German text.
+    ''' </summary>
+    <Fact>
+    Public Sub ResourceExportAndImport()
+        Dim f = Main()
+        Dim e = FormResources(f)
+        Dim xls As String = Path.Combine(Env.appPath, "Export", "Texte.xls")
+        Dim mdb As String = Path.Combine(Env.appPath, "Export", "Uebersetzung.mdb")
+        Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & mdb)
+            conn.Open()
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand("CREATE TABLE Resources (ID INTEGER PRIMARY KEY, ResourceKey TEXT, German MEMO, English MEMO); INSERT INTO Resources (ResourceKey, German, English) VALUES ('1', 'Logdatei', 'Log file');", conn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Try
+            Dialog(Of frmEditResource)(Sub() e.mnuLanguageResource.PerformClick(),
+                Sub(r)
+                    Dialog(Of frmResourceExport)(Sub() r.mnuAllResourcesToExcelxls.PerformClick(),
+                        Sub(x)
+                            Assert.Contains("English", x.chkl.Items.Cast(Of String))
+                            x.chkl.SetItemChecked(x.chkl.Items.IndexOf("English"), True)
+                            FileDialog(Sub() x.btnExport.PerformClick(), xls)
+                        End Sub)
+                    Assert.True(File.Exists(xls))
+
+                    Dialog(Of frmResourceImport)(Sub() FileDialog(Sub() r.ImportFromMDB.PerformClick(), mdb),
+                        Sub(i)
+                            Assert.Equal({"English"}, i.chkl.Items.Cast(Of String))
+                            i.btnImport.PerformClick()
+                        End Sub)
+                End Sub)
+            Assert.Equal("Log file", Sql("SELECT English FROM Resources WHERE ResourceKey LIKE '~mnu.txt.frmMain~Logdatei%'").Single())
+        Finally
+            e.ende()
+        End Try
+    End Sub
+
+    ''' <summary>Gives a function button of frmMain its user function in the form resource editor (frmEditUserFkt) and saves.</summary>
+    Private Shared Sub SetButtonFunction(f As frmMain, button As String, fkt As String, subFkt As String, path As String)
+        Dim e = FormResources(f)
+        Dialog(Of frmEditUserFkt)(Sub() CellButton(e.grid, RowOf(e.grid, "Name", button), "UserFkt"),
+            Sub(u)
+                u.cboFkt.Text = fkt
+                u.cboSubFkt.Text = subFkt
+                u.txtPath.Text = path
+                u.txtParameter.Text = ""
+                u.btnOK.PerformClick()
+            End Sub)
+        Assert.Equal(fkt & "~" & subFkt & "~" & path, Convert.ToString(e.grid(RowOf(e.grid, "Name", button), "UserFkt")))
+        e.mnuSave.PerformClick()
+        ' frmMain, activated again, builds its buttons anew.
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>A click (press and release of the left mouse button) on a function button.</summary>
+    Private Shared Sub Press(f As Form, button As String)
+        Dim b As Control = f.Controls.Find(button, True).First()
+        Dim a As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(b, {a})
+        GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(b, {a})
+    End Sub
+
+    ''' <summary>
+    ''' Function buttons and user functions: a button given Shell~ShowCOMObject~ProgId runs the
+    ''' object's show method when pressed; the object is made once and kept.
+    ''' </summary>
+    <Fact>
+    Public Sub FunctionButtonShowsACOMObject()
+        Dim f = Main()
+        SetButtonFunction(f, "btnF01", "Shell", "ShowCOMObject", "AdminTests.Probe")
+        Probe.Shown = 0
+        Press(f, "btnF01")
+        Assert.Equal(1, Probe.Shown)
+        Press(f, "btnF01")
+        Assert.Equal(2, Probe.Shown)
+        Assert.Equal(1, Probe.Made)
+    End Sub
+
+    ''' <summary>The Access user function (Shell~EditMDB~file) shows the tables of a database in frmAccessData.</summary>
+    <Fact>
+    Public Sub FunctionButtonOpensADatabase()
+        Dim f = Main()
+        SetButtonFunction(f, "btnF02", "Shell", "EditMDB", "System\Storage.mdb")
+        Press(f, "btnF02")
+        Env.Warte(200)
+        Dim a = Application.OpenForms.OfType(Of frmAccessData)().First(Function(x) x.Visible)
+        Try
+            Assert.True(a.gridList.Rows.Count > 0)
+        Finally
+            a.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Print menu: PrintForm keeps a picture of the screen (Bilder\ScreenCapture, printed by the
+    ''' shell's print verb where there is one); PrintGrid1 shows the print preview of the first grid.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintMenuEntries()
+        Dim f = Main()
+        ' The picture is saved by libgdiplus, which takes the code's backslashes literally (no
+        ' MONO_IOMAP there): one file of that name beside the machine folder.
+        Dim png As String = Env.appPath.Substring(Env.appPath.LastIndexOf("/"c) + 1) & "\Bilder\ScreenCapture\frmMain.Png"
+        Dim pictures = Function() Directory.GetFiles(Path.GetDirectoryName(Env.appPath)).Select(Function(x) x.Substring(x.LastIndexOf("/"c) + 1)).ToList()
+        Assert.DoesNotContain(png, pictures())
+        Menu(f, "PrintForm")
+        Assert.Contains(png, pictures())
+        Dialog(Of frmLogdatei)(Sub() Menu(f, "Logdatei"),
+            Sub(l) Dialog(Of PrintPreviewDialog)(Sub() Menu(l, "PrintGrid1"), Sub(p) Assert.NotNull(p.Document)))
+    End Sub
+
+    ''' <summary>
+    ''' The extern fault list: a function button with Extern~ShowError1~folder shows the fault list
+    ''' and history another station writes to folder\XML (CurrendErrList.xml, CurrendErrListHist.xml).
+    ''' </summary>
+    <Fact>
+    Public Sub ExternFaultListFromAStation()
+        Dim station As String = Path.Combine(Env.Folder(), "Station2")
+        Directory.CreateDirectory(Path.Combine(station, "XML"))
+        File.WriteAllText(Path.Combine(station, "XML", "CurrendErrList.xml"), "<errDataSet><errTable><ID>7</ID><Lfd-Nr>1</Lfd-Nr><Prior>1</Prior><Bereich>Presse</Bereich><Meldetext>Schutztuer offen</Meldetext><Date>2026-12-14 08:00:00</Date></errTable></errDataSet>")
+        File.WriteAllText(Path.Combine(station, "XML", "CurrendErrListHist.xml"), "<errDataSet><errTable><ID>5</ID><Lfd-Nr>1</Lfd-Nr><Meldetext>Luftdruck fehlt</Meldetext><Date>2026-12-14 07:00:00</Date></errTable><errTable><ID>7</ID><Lfd-Nr>2</Lfd-Nr><Meldetext>Schutztuer offen</Meldetext><Date>2026-12-14 08:00:00</Date></errTable></errDataSet>")
+        Dim f = Main()
+        SetButtonFunction(f, "btnF03", "Extern", "ShowError1", station)
+        Press(f, "btnF03")
+        Dim x = Application.OpenForms.OfType(Of frmExternErrorList)().First(Function(l) l.Visible)
+        Try
+            Dim t0 As Date = Now
+            While x.gridHist.Rows.Count < 2 AndAlso Now < t0.AddSeconds(15)
+                Env.Warte(100)
+            End While
+            Assert.Equal("Schutztuer offen", Convert.ToString(x.grid(0, "Meldetext")))
+            Assert.Equal(2, x.gridHist.Rows.Count)
+        Finally
+            x.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' PLC fault history and editor: messages the program logs with history (a login) appear in the
+    ''' history grid of frmErrorList, Delete History empties it; Edit opens frmEditPlcError with the
+    ''' fault tables of frmMain's SPSFehler menu.
+    ''' </summary>
+    <Fact>
+    Public Sub FaultHistoryAndEditor()
+        Dim f = Main()
+        Env.cBuild.showPlcErrList()
+        Dim l = Application.OpenForms.OfType(Of frmErrorList)().First(Function(x) x.Visible)
+        Admin()
+        Dim hist = Function() Enumerable.Range(0, l.gridHist.Rows.Count).Select(Function(r) Convert.ToString(l.gridHist(r, "Meldetext"))).ToList()
+        Dim t0 As Date = Now
+        While Not hist().Any(Function(m) m.StartsWith("Login: Admin")) AndAlso Now < t0.AddSeconds(10)
+            Env.Warte(100)
+        End While
+        Assert.Contains(hist(), Function(m) m.StartsWith("Login: Admin"))
+        l.mnuDeleteHistory.PerformClick()
+        Env.Warte(100)
+        Assert.Empty(hist())
+        Dialog(Of frmEditPlcError)(Sub() l.mnuEdit.PerformClick(),
+            Sub(e) Assert.Equal(f.mnuSPSError.DropDownItems.Count, e.mnuEdit.DropDownItems.Count))
+    End Sub
+
+    ''' <summary>
+    ''' Drop-down resources: a column given a drop-down list (DropDownTable file#table#column) in
+    ''' frmEditGridRes gets it after saving; the form resource editor then offers that list beside its
+    ''' grid and opens frmEditGridDropDownRes on the list's columns.
+    ''' </summary>
+    <Fact>
+    Public Sub DropDownResourceOfAGridColumn()
+        Dim f = Main()
+        Admin()
+        Dialog(Of frmLogdatei)(Sub() Menu(f, "Logdatei"),
+            Sub(l)
+                Menu(l, "Resource")
+                Env.Warte(100)
+                Dim e = Application.OpenForms.OfType(Of frmEditFrmRes)().First(Function(x) x.Visible)
+                e.mnuGrid.DropDownItems(0).PerformClick()
+                Env.Warte(100)
+                Dim g = Application.OpenForms.OfType(Of frmEditGridRes)().First(Function(x) x.Visible)
+                g.grid(RowOf(g.grid, "DataField", "User"), "DropDownTable") = "\System\Storage.mdb#JoData#JobName"
+                g.mnuSave.PerformClick()
+                Env.Warte(100)
+                e.ende()
+                Dim gr As clsGridRes = l.cGridRes
+                Dim dbg As String = "gr " & (gr Is Nothing)
+                Try
+                    dbg &= " dd " & gr.dicGridDropDownRes.Count : gr.refresh() : dbg &= " after refresh " & gr.dicGridDropDownRes.Count & " g.clsR=" & GetType(frmEditGridRes).GetField("clsR", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public).GetValue(g).ToString() & " same=" & (GetType(frmEditGridRes).GetField("clsR", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public).GetValue(g) Is gr)
+                    Dim ds As DataSet = gr.DataSource
+                    dbg &= " " & String.Join(";", ds.Tables(gr.DataMemberColumns).Rows.Cast(Of DataRow).Select(Function(r) r("DataField") & "=" & r("DropDownTable")))
+                Catch ex As Exception
+                    dbg &= ex.ToString
+                End Try
+                File.WriteAllText("/tmp/mr/dd.txt", dbg & vbLf & String.Join(vbLf, modLogdatei.cLog.colMsg.Cast(Of Object).Select(Function(m) CStr(m.msg) & "/" & CStr(m.detail))))
+                Dim t0 As Date = Now
+                Do
+                    Env.Warte(100)
+                    Menu(l, "Resource")
+                    Env.Warte(100)
+                Loop Until e.mnuGrid.DropDownItems.Count = 2 OrElse Now > t0.AddSeconds(10)
+                Try
+                    Assert.Equal(2, e.mnuGrid.DropDownItems.Count)
+                    e.mnuGrid.DropDownItems(1).PerformClick()
+                    Env.Warte(100)
+                    Dim d = Application.OpenForms.OfType(Of frmEditGridDropDownRes)().First(Function(x) x.Visible)
+                    Try
+                        RowOf(d.grid, "DataField", "JobName")
+                    Finally
+                        d.Close()
+                    End Try
+                Finally
+                    e.ende()
+                End Try
+            End Sub)
+    End Sub
+End Class
+
+''' <summary>A COM object of a user function, made by its ProgId.</summary>
+<Runtime.InteropServices.ComVisible(True), Runtime.InteropServices.ProgId("AdminTests.Probe")>
+Public Class Probe
+    Public Shared Shown As Integer
+    Public Shared Made As Integer
+
+    Public Sub New()
+        Made += 1
+    End Sub
+
+    Public Sub show()
+        Shown += 1
+    End Sub
+End Class

@@ -1,0 +1,219 @@
+Imports System.Reflection
+Imports projNetProfil
+
+''' <summary>
+''' The jobs of the profile list as a user runs them: header data, copy, delete, catalogue inserts,
+''' XML export and import, manufacturer, saw corrections and the formula calculation.
+''' </summary>
+Public Class ProfilJobsTests
+
+    ''' <summary>The profile list, shown, with the row of that profile current.</summary>
+    Private Shared Function Liste(profil As String) As frmProfilListe
+        Env.Start().showProfilListe()
+        Env.Warte()
+        Dim f = modNetProfil.fProfListe
+        f.mnuRefresh.PerformClick()
+        For i As Integer = 0 To f.grid.RowCount - 1
+            If f.grid(i, "Profilname").ToString = profil Then f.grid.Row = i : Return f
+        Next
+        Dim l As New List(Of String)
+        For i As Integer = 0 To f.grid.RowCount - 1
+            l.Add(f.grid(i, "Profilname").ToString)
+        Next
+        Throw New Exception("no profile " & profil & " in " & String.Join(",", l) & " vis " & f.Visible & " en " & f.mnuRefresh.Enabled & " fen " & f.Enabled & " ms " & f.mnuRefresh.Owner.Enabled & " av " & f.mnuRefresh.Available & " val " & If(f.grid.Columns("ProfilName").Value Is Nothing, "nothing", f.grid.Columns("ProfilName").Value.ToString) & " row " & f.grid.Row & " " & f.grid.RowCount)
+    End Function
+
+    Private Shared Function Wert(sql As String) As Object
+        Return Env.Abfrage(sql).Rows(0)(0)
+    End Function
+
+    ''' <summary>Test data and changes made behind the program's back.</summary>
+    Private Shared Sub Sql(text As String)
+        Env.Start()
+        Env.Abfrage(text)
+    End Sub
+
+    Private Shared Sub Dialog(name As String, tu As Action(Of Form))
+        Env.BeiDialogName = name
+        Env.BeiDialog = tu
+    End Sub
+
+    <Fact>
+    Public Sub KopfdatenEditWritesTheHeaderValue()
+        Liste("F80").mnuKopfdaten.PerformClick()
+        Env.Warte()
+        Dim g = modNetProfil.fKopfdaten.grid
+        Assert.Equal("F80", g(g.Row, "Profilname").ToString)
+        g.CurrentCell = g.Rows(g.Row).Cells(g.Columns.IndexOf("Bezeichnung"))
+        g.BeginEdit(True)
+        g.EditingControl.Text = "Fluegel 81"
+        g.EndEdit()
+        Assert.Equal("Fluegel 81", Wert("SELECT Bezeichnung FROM ProfilListe WHERE Profilname='F80'"))
+        modNetProfil.fKopfdaten.Hide()
+    End Sub
+
+    <Fact>
+    Public Sub CopyProfilCopiesHeaderAndMachiningsIntoTheChosenProfile()
+        Sql("INSERT INTO ProfilListe (IDHersteller, Profilname) VALUES (2, 'K10')")
+        Dim f = Liste("P70")
+        Dialog("frmExport", Sub(d)
+                                Dim e = DirectCast(d, frmExport)
+                                For i As Integer = 0 To e.grid.RowCount - 1
+                                    If e.grid(i, "Profilname").ToString = "K10" Then e.grid.Row = i
+                                Next
+                                e.btnSave.PerformClick()
+                            End Sub)
+        f.mnuCopyKopfBearb.PerformClick()
+        Env.Warte()
+        Assert.Equal(CDbl(Wert("SELECT Rohlaenge FROM ProfilListe WHERE Profilname='P70'")), CDbl(Wert("SELECT Rohlaenge FROM ProfilListe WHERE Profilname='K10'")))
+        Assert.Equal(CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='P70'")),
+                     CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='K10'")))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteProfilRemovesTheProfile()
+        Sql("INSERT INTO ProfilListe (IDHersteller, Profilname) VALUES (1, 'D10')")
+        Dim f = Liste("D10")
+        Env.Eingabe = "D10"
+        f.mnuLöscheProfil.PerformClick()
+        Env.Warte()
+        Assert.True(0L = CLng(Wert("SELECT COUNT(*) FROM ProfilListe WHERE Profilname='D10'")), String.Join(" | ", Env.Meldungen))
+    End Sub
+
+    <Fact>
+    Public Sub ChooseManufacturerMovesTheProfileToTheChosenOne()
+        Sql("INSERT INTO ProfilListe (IDHersteller, Profilname) VALUES (1, 'H10')")
+        Dim f = Liste("H10")
+        Dialog("frmGetHersteller", Sub(d)
+                                       Dim h = DirectCast(d, frmGetHersteller)
+                                       For i As Integer = 0 To h.grid.RowCount - 1
+                                           If h.grid(i, "ProfilHersteller").ToString = "Beispiel" Then h.grid.Row = i
+                                       Next
+                                       ' Enter on the row takes it.
+                                       GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(h.grid, {New KeyEventArgs(Keys.Return)})
+                                   End Sub)
+        f.mnuRenameHersteller.PerformClick()
+        Env.Warte()
+        Assert.True(2L = CLng(Wert("SELECT IDHersteller FROM ProfilListe WHERE Profilname='H10'")), String.Join(" | ", Env.Meldungen))
+    End Sub
+
+    <Fact>
+    Public Sub InsertFromCatalogueAddsMachiningAndParameter()
+        Sql("INSERT INTO ProfilListe (IDHersteller, Profilname) VALUES (1, 'B10')")
+        Sql("INSERT INTO Bearbeitungsdaten (IDProfilname, IDBearbeitung, Wkz, BNr) SELECT IDProfilname, 1, 1, 5 FROM ProfilListe WHERE Profilname='B10'")
+        Liste("B10").mnuBearbeitungen.PerformClick()
+        Env.Warte()
+        Dim f = modNetProfil.fBearbeitungen
+        f.grid.Row = 0
+        ' The catalogue: the contour Entwaesserung as tool 3, machining 30.
+        Dialog("frmInsBearb", Sub(d)
+                                  Dim k = DirectCast(d, frmInsBearb)
+                                  For i As Integer = 0 To k.grid.RowCount - 1
+                                      If k.grid(i, "Bezeichnung").ToString = "Entwaesserung" Then
+                                          k.grid(i, "Wkz") = 3
+                                          k.grid(i, "BNr") = 30
+                                          Env.Klick(k.grid, i, "Bezeichnung")
+                                      End If
+                                  Next
+                                  k.btnSave.PerformClick()
+                              End Sub)
+        f.mnuNeueBearb.PerformClick()
+        Env.Warte()
+        Assert.Equal(1L, CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='B10' AND Wkz=3 AND BNr=30 AND Bezeichnung='Entwaesserung'")))
+
+        ' The parameter catalogue of the first machining: Vorschub ticked.
+        f.grid.Row = 0
+        Dim idPara = CLng(f.grid(0, "IDParameter"))
+        Dialog("frmInsParam", Sub(d)
+                                  Dim p = DirectCast(d, frmInsParam)
+                                  For i As Integer = 0 To p.grid.RowCount - 1
+                                      If p.grid(i, "ParameterName").ToString = "Vorschub" Then Env.Klick(p.grid, i, p.grid.Columns(CInt(GetType(frmInsParam).GetField("colPara", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(p))).DataField)
+                                  Next
+                                  p.btnOK.PerformClick()
+                              End Sub)
+        f.mnuEditParameter.PerformClick()
+        Env.Warte()
+        Assert.Equal(1L, CLng(Wert("SELECT COUNT(*) FROM [NC-ParameterListe] WHERE IDParameter=" & idPara & " AND IDParameterName=2")))
+        f.Hide()
+    End Sub
+
+    <Fact>
+    Public Sub ExportAndImportXmlRestoreTheProfile()
+        Dim f = Liste("P70")
+        Dim datei = Path.Combine(Env.appPath, "P70.xml")
+        Dialog("frmExport", Sub(d)
+                                Env.Datei = datei
+                                DirectCast(d, frmExport).btnSave.PerformClick()
+                            End Sub)
+        f.mnuExportKopfBearb.PerformClick()
+        Env.Warte()
+        Assert.Contains("P70", File.ReadAllText(datei))
+
+        Sql("UPDATE ProfilListe SET Bezeichnung='anders' WHERE Profilname='P70'")
+        Sql("DELETE FROM Bearbeitungsdaten WHERE IDParameter=1")
+        Env.Datei = datei
+        f.mnuImport.PerformClick()
+        Env.Warte()
+        Assert.Equal("Rahmen 70", Wert("SELECT Bezeichnung FROM ProfilListe WHERE Profilname='P70'"))
+        Assert.Equal(1L, CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='P70' AND Bezeichnung='Entwaesserung' AND Wkz=1 AND BNr=12")))
+    End Sub
+
+    <Fact>
+    Public Sub SaegeKorrekturIsOfferedAndEditsTheCorrection()
+        Dim f = Liste("P70")
+        Dim args As New ProjNetMain.clsFormRes.evUserFktArgs With {.fktName = "Profilliste", .subFktName = "EditSaegeKorrektur", .buttonUp = True}
+        GetType(frmProfilListe).GetMethod("resF_evUserFkt", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {args})
+        Env.Warte()
+        Dim s = modNetProfil.fSaegeKorr
+        Assert.True(s.Visible)
+        Dim g = s.grid
+        Assert.Equal(1, g.RowCount)
+        g.CurrentCell = g.Rows(0).Cells(g.Columns.IndexOf("Korrektur"))
+        g.BeginEdit(True)
+        g.EditingControl.Text = "0.75"
+        g.EndEdit()
+        Assert.Equal("0.75", Wert("SELECT Korrektur FROM SaegeKorrektur WHERE ID=1").ToString)
+        s.Hide()
+    End Sub
+
+    <Fact>
+    Public Sub FormelCalcProfilWritesTheValuesBack()
+        Dim f = Liste("F80")
+        Assert.True(modNetProfil.cFormel.setFormel("Griffbohrung", 2, 20, "YPos", "F80", "YMitte", "40+5"))
+        Assert.True(modNetProfil.cFormel.setFormel("Griffbohrung", 2, 20, "@Drehzahl", "F80", "DrehzahlF", "7000+500"))
+        f.mnuFormelCalcProfil.PerformClick()
+        Env.Warte()
+        Assert.Equal(45.0, CDbl(Wert("SELECT YPos FROM Bearbeitungsdaten WHERE IDParameter=3")))
+        Assert.Equal(7500.0, CDbl(Wert("SELECT Wert FROM [NC-ParameterListe] WHERE IDParameter=3 AND IDParameterName=1")))
+    End Sub
+End Class
+
+Public Class ProfilDxfTests
+    <Fact>
+    Public Sub DxfDrawingOfTheProfileShowsLines()
+        Env.Start()
+        Dim f = modNetProfil.fBearbeitungen
+        f.showBearb("P70")
+        Env.Warte()
+        Dim visu = DirectCast(GetType(frmBearbeitungen).GetField("ctrlProfilDXFVisu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), projProfilDXFVisu.ctrlProfilDXFVisu)
+        Assert.NotNull(visu)
+        Dim pic = DirectCast(visu.Controls.Find("picVisuDxf", True)(0), PictureBox)
+        Dim farben As Integer = 0
+        Dim ende = Now.AddSeconds(10)
+        While farben < 2 AndAlso Now < ende
+            Env.Warte(200)
+            Using b As New Drawing.Bitmap(Math.Max(1, pic.Width), Math.Max(1, pic.Height))
+                pic.DrawToBitmap(b, New Drawing.Rectangle(0, 0, b.Width, b.Height))
+                Dim s As New HashSet(Of Integer)
+                For x As Integer = 0 To b.Width - 1 Step 2
+                    For y As Integer = 0 To b.Height - 1 Step 2
+                        s.Add(b.GetPixel(x, y).ToArgb())
+                    Next
+                Next
+                farben = s.Count
+            End Using
+        End While
+        IO.File.WriteAllText("/tmp/dxf.log", "size " & pic.Size.ToString & " vis " & visu.Visible & " " & pic.Visible & " img " & (pic.Image IsNot Nothing) & " bg " & (pic.BackgroundImage IsNot Nothing) & " farben " & farben)
+        Assert.True(farben >= 2)
+    End Sub
+End Class
