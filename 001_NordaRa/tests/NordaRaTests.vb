@@ -106,16 +106,27 @@ Public Class NordaRaTests
         End Try
     End Sub
 
+    Private Shared quamevexServer As SYRINEX_Quamevex_Server, quamevexAds As TwinCAT.Ads.TcAdsClient
+
+    ''' <summary>The PLC stand-in with the request structures and one QUAMEVEX server for all tests
+    ''' (a second server would answer each request too); returns a client on the PLC side.</summary>
+    Private Shared Function QuamevexPlc() As TwinCAT.Ads.TcAdsClient
+        Env.Start()
+        If quamevexServer Is Nothing Then
+            TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "quamevex.tpy"), Mod_Main.Settings.ADS_NetID, Mod_Main.Settings.ADS_Port)
+            quamevexServer = New SYRINEX_Quamevex_Server
+            quamevexAds = New TwinCAT.Ads.TcAdsClient
+            quamevexAds.Connect(Mod_Main.Settings.ADS_NetID, Mod_Main.Settings.ADS_Port)
+        End If
+        Return quamevexAds
+    End Function
+
     ''' <summary>The PLC asks for bar 1 of Los2 (trigger set): the answer (bar, profile and machining
     ''' data) is written into the request structure, the error flag is cleared and the trigger reset.</summary>
     <Fact>
     Public Sub QuamevexRequest_WritesBarStructure()
         Los2Importieren()
-        Dim netId As String = Mod_Main.Settings.ADS_NetID, port As Integer = Mod_Main.Settings.ADS_Port
-        TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "quamevex.tpy"), netId, port)
-        Dim server As New SYRINEX_Quamevex_Server
-        Dim plc As New CLS_Ads(netId, port)
-        plc.ADS_Connect()
+        Dim plc = QuamevexPlc()
         plc.WriteSymbol("MAIN.QuamevexStab.FehlerBo", True, False)
         plc.WriteSymbol("MAIN.QuamevexStab.Losname", "Los2", False)
         plc.WriteSymbol("MAIN.QuamevexStab.StabNr", 1UI, False)
@@ -124,7 +135,7 @@ Public Class NordaRaTests
         Assert.True(Env.Warte(Function() Not CBool(plc.ReadSymbol("MAIN.QuamevexStab.Trigger", GetType(Boolean), False))))
         Assert.Equal("", CStr(plc.ReadSymbol("MAIN.QuamevexStab.FehlerS", GetType(String), False)))
         Assert.False(CBool(plc.ReadSymbol("MAIN.QuamevexStab.FehlerBo", GetType(Boolean), False)))
-        Dim x = Xml.Linq.XElement.Parse(New TCXMLDATASRVLib.TcXmlDataSrv().WriteSymbolToXml(netId, port, "MAIN.QuamevexStab", ""))
+        Dim x = Xml.Linq.XElement.Parse(New TCXMLDATASRVLib.TcXmlDataSrv().WriteSymbolToXml(Mod_Main.Settings.ADS_NetID, Mod_Main.Settings.ADS_Port, "MAIN.QuamevexStab", ""))
         Assert.Equal("1", x.Element("AnzahlTeile").Value)
         Assert.Equal("SY60", x.Element("P").Element("P_Kopf").Element("P_Name").Value)
         Assert.Equal("20", x.Element("P").Element("WB").Element("WB_QuamevexLaenge").Value)
@@ -217,11 +228,7 @@ Public Class NordaRaTests
     <Fact>
     Public Sub QuamevexRequest_IsAnswered_ErrorFlagWhenDataMissing()
         Env.Start()
-        Dim netId As String = Mod_Main.Settings.ADS_NetID, port As Integer = Mod_Main.Settings.ADS_Port
-        TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "quamevex.tpy"), netId, port)
-        Dim server As New SYRINEX_Quamevex_Server
-        Dim plc As New CLS_Ads(netId, port)
-        plc.ADS_Connect()
+        Dim plc = QuamevexPlc()
         plc.WriteSymbol("MAIN.QuamevexStab.Losname", "Los1", False)
         plc.WriteSymbol("MAIN.QuamevexStab.StabNr", 1UI, False)
         plc.WriteSymbol("MAIN.QuamevexStab.Stablaenge", 6000.0, False)

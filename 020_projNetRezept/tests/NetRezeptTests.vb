@@ -223,19 +223,13 @@ Public Class NetRezeptTests
         Dim live As String = ""
         Assert.Equal(0L, CType(Feld(rezept, "cAds"), ProjNetMain.clsADS).ReadFromPLC(var, live, False))
         Assert.Equal("77", live)
-        ' Min and Max are editable after Edit On/Off; an edit is kept in the settings RezeptMinMax. The
-        ' edit is handed over as C1 hands it to BeforeColUpdate: the new value in the cell, the old one
-        ' in the event (the grid stand-in commits the cell only after the event).
+        ' Min and Max are editable after Edit On/Off; an edit is kept in the settings RezeptMinMax.
         Dim c1 As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Feld(f, "grid1")
         Assert.True(c1.Splits(0).DisplayColumns("Min").Locked)
         Click(f, "mnuEditOnOff")
         Assert.False(c1.Splits(0).DisplayColumns("Min").Locked)
-        Dim anzeige As Object = Feld(f, "cAnzeige")
         For Each m In {({"Min", "10"}), ({"Max", "300"})}
-            g.CurrentCell = g(Spalte(g, m(0)), r)
-            g.CurrentCell.Value = m(1)
-            anzeige.GetType().GetMethod("grid1_BeforeColUpdate", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(anzeige,
-                {c1, New C1.Win.C1TrueDBGrid.BeforeColUpdateEventArgs(Spalte(g, m(0)), c1.Splits(0).DisplayColumns(m(0)), "")})
+            Tippe(g, r, m(0), m(1))
         Next
         Dim mm As ProjNetMain.clsMySettings = Modul("minMaxSettings")
         Assert.Equal("10", mm("rezept.Min.A1.Speed"))

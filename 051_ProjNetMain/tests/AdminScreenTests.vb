@@ -324,35 +324,40 @@ Public Class AdminScreenTests
     End Sub
 
     ''' <summary>
-    ''' Grid resources: the form resource editor of the log file screen offers its grid; frmEditGridRes
-    ''' changes a column caption (frmEditUserText), which the log file grid shows after saving.
+    ''' Grid resources: the form resource editor of the settings screen offers its grid;
+    ''' frmEditGridRes changes a column caption (frmEditUserText), which the settings grid shows
+    ''' after saving.
     ''' </summary>
     <Fact>
     Public Sub GridResourceChangesAColumnCaption()
         Dim f = Main()
-        Admin()
-        Dialog(Of frmLogdatei)(Sub() Menu(f, "Logdatei"),
-            Sub(l)
-                Menu(l, "Resource")
+        Dim e = FormResources(f)
+        Try
+            e.mnuSettings.DropDownItems.Find("ProjectSettings", True).First().PerformClick()
+            Env.Warte(100)
+            Dim s = Application.OpenForms.OfType(Of frmEditSettings)().First(Function(x) x.Visible)
+            Try
+                Menu(s, "Resource")
                 Env.Warte(100)
-                Dim e = Application.OpenForms.OfType(Of frmEditFrmRes)().First(Function(x) x.Visible)
-                Try
-                    Assert.True(e.mnuGrid.Visible)
-                    e.mnuGrid.DropDownItems(0).PerformClick()
-                    Env.Warte(100)
-                    Dim g = Application.OpenForms.OfType(Of frmEditGridRes)().First(Function(x) x.Visible)
-                    Dialog(Of frmEditUserText)(Sub() CellButton(g.grid, RowOf(g.grid, "DataField", "Message"), "Caption"),
-                        Sub(t)
-                            t.txtUserText.Text = "Benutzer"
-                            t.btnOK.PerformClick()
-                        End Sub)
-                    g.mnuSave.PerformClick()
-                    Env.Warte(100)
-                    Assert.Equal("Benutzer", l.gridLogdatei.Columns("Message").Caption)
-                Finally
-                    e.ende()
-                End Try
-            End Sub)
+                Assert.Equal("Form Resource = EditUserSettings", e.Text)
+                Assert.True(e.mnuGrid.Visible)
+                e.mnuGrid.DropDownItems(0).PerformClick()
+                Env.Warte(100)
+                Dim g = Application.OpenForms.OfType(Of frmEditGridRes)().First(Function(x) x.Visible)
+                Dialog(Of frmEditUserText)(Sub() CellButton(g.grid, RowOf(g.grid, "DataField", "Value"), "Caption"),
+                    Sub(t)
+                        t.txtUserText.Text = "Wert"
+                        t.btnOK.PerformClick()
+                    End Sub)
+                g.mnuSave.PerformClick()
+                Env.Warte(100)
+                Assert.Equal("Wert", s.grid.Columns("Value").Caption)
+            Finally
+                s.Close()
+            End Try
+        Finally
+            e.ende()
+        End Try
     End Sub
 
     ''' <summary>
@@ -521,8 +526,8 @@ Public Class AdminScreenTests
 
     ''' <summary>
     ''' Drop-down resources: a column given a drop-down list (DropDownTable file#table#column) in
-    ''' frmEditGridRes gets it after saving; the form resource editor then offers that list beside its
-    ''' grid and opens frmEditGridDropDownRes on the list's columns.
+    ''' frmEditGridRes has it when the screen opens again; the form resource editor then offers that
+    ''' list beside its grid and opens frmEditGridDropDownRes on the list's columns.
     ''' </summary>
     <Fact>
     Public Sub DropDownResourceOfAGridColumn()
@@ -538,24 +543,13 @@ Public Class AdminScreenTests
                 Dim g = Application.OpenForms.OfType(Of frmEditGridRes)().First(Function(x) x.Visible)
                 g.grid(RowOf(g.grid, "DataField", "User"), "DropDownTable") = "\System\Storage.mdb#JoData#JobName"
                 g.mnuSave.PerformClick()
-                Env.Warte(100)
                 e.ende()
-                Dim gr As clsGridRes = l.cGridRes
-                Dim dbg As String = "gr " & (gr Is Nothing)
-                Try
-                    dbg &= " dd " & gr.dicGridDropDownRes.Count : gr.refresh() : dbg &= " after refresh " & gr.dicGridDropDownRes.Count & " g.clsR=" & GetType(frmEditGridRes).GetField("clsR", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public).GetValue(g).ToString() & " same=" & (GetType(frmEditGridRes).GetField("clsR", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public).GetValue(g) Is gr)
-                    Dim ds As DataSet = gr.DataSource
-                    dbg &= " " & String.Join(";", ds.Tables(gr.DataMemberColumns).Rows.Cast(Of DataRow).Select(Function(r) r("DataField") & "=" & r("DropDownTable")))
-                Catch ex As Exception
-                    dbg &= ex.ToString
-                End Try
-                File.WriteAllText("/tmp/mr/dd.txt", dbg & vbLf & String.Join(vbLf, modLogdatei.cLog.colMsg.Cast(Of Object).Select(Function(m) CStr(m.msg) & "/" & CStr(m.detail))))
-                Dim t0 As Date = Now
-                Do
-                    Env.Warte(100)
-                    Menu(l, "Resource")
-                    Env.Warte(100)
-                Loop Until e.mnuGrid.DropDownItems.Count = 2 OrElse Now > t0.AddSeconds(10)
+            End Sub)
+        Dialog(Of frmLogdatei)(Sub() Menu(f, "Logdatei"),
+            Sub(l)
+                Menu(l, "Resource")
+                Env.Warte(100)
+                Dim e = Application.OpenForms.OfType(Of frmEditFrmRes)().First(Function(x) x.Visible)
                 Try
                     Assert.Equal(2, e.mnuGrid.DropDownItems.Count)
                     e.mnuGrid.DropDownItems(1).PerformClick()

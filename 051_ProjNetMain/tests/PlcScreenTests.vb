@@ -35,12 +35,9 @@ Public Class PlcScreenTests
 
     Private Shared handGeladen As Boolean
 
-    ''' <summary>The program with the SPS-Hand file loaded (two functions: Pumpe momentary, Licht latching).</summary>
+    ''' <summary>The program with the manual functions of machine\SPS-Hand\Hand.xml loaded (Pumpe momentary, Licht latching).</summary>
     Private Shared Function HandProgramm() As frmMain
         If Not handGeladen Then
-            Directory.CreateDirectory(Path.Combine(Env.Folder(), "SPS-Hand"))
-            File.WriteAllText(Path.Combine(Env.Folder(), "SPS-Hand", "Hand.xml"),
-                "<dataentry><MAIN><bPumpe DEFTEXT=""Pumpe"" RASTEND=""T"">0</bPumpe><bLicht DEFTEXT=""Licht"" RASTEND=""R"">0</bLicht></MAIN></dataentry>")
             Env.Start()
             Env.client.WriteSymbol("MAIN.bPumpe", False, False)
             Env.client.WriteSymbol("MAIN.bLicht", False, False)
@@ -65,6 +62,7 @@ Public Class PlcScreenTests
     <Fact>
     Public Sub SpsHandSetsClearsAndTogglesBits()
         Dim f = HandProgramm()
+        Console.WriteLine("DBGS " & Application.OpenForms.OfType(Of frmMain)().Count & " " & f.mnuSPSHand.DropDownItems.Count & " " & (f Is modConnBuilder.fMain) & " " & String.Join(",", modConnBuilder.colInstRegion.Cast(Of Object)().Select(Function(x) x.ToString)) & " " & modConnBuilder.flagSPSHandOnOff & " " & If(modConnBuilder.colHand Is Nothing, -1, modConnBuilder.colHand.Count))
         f.mnuSPSHand.DropDownItems.Cast(Of ToolStripItem)().Last().PerformClick()
         Env.Warte()
         Assert.Same(f.TabPageSPSHand, f.TabMain.SelectedTab)
@@ -278,13 +276,11 @@ Public Class PlcScreenTests
 
     ''' <summary>
     ''' Plant status: the Anlagenstatus menu opens frmAnlagenstatus with a row a plant section as the
-    ''' settings (System\Anlagenstatus.xse) name them, showing the state text the controller gives;
+    ''' sample settings (System\Anlagenstatus.xse) name them, showing the state text the controller gives;
     ''' the Auto button sets the start bit of every section.
     ''' </summary>
     <Fact>
     Public Sub AnlagenstatusShowsSectionsAndStartsThem()
-        File.WriteAllText(Path.Combine(Env.Folder(), "System", "Anlagenstatus.xse"),
-            "<dataentry><Anlagenstatus index=""0""><Setting>PLCVarAnlage1</Setting><Value>MAIN.Presse</Value></Anlagenstatus></dataentry>")
         Env.Start()
         Env.client.WriteSymbol("MAIN.Presse.ZustandText", "Automatik", False)
         Env.client.WriteSymbol("MAIN.Presse.startAutom", False, False)

@@ -87,11 +87,15 @@ Friend Class frmMacroEditor
     End Sub
 
     Private Sub mnuExit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuExit.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' Shown as a dialog, closing ends the dialog (which frees its owner) and keeps the form; shown
+    ''' otherwise, a user close only hides it.
+    ''' </summary>
     Private Sub frmMacroEditor_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If e.CloseReason = CloseReason.UserClosing AndAlso Not Me.Modal Then
             e.Cancel = True
             Me.Hide()
         End If

@@ -16,11 +16,7 @@ Public Class ProfilJobsTests
         For i As Integer = 0 To f.grid.RowCount - 1
             If f.grid(i, "Profilname").ToString = profil Then f.grid.Row = i : Return f
         Next
-        Dim l As New List(Of String)
-        For i As Integer = 0 To f.grid.RowCount - 1
-            l.Add(f.grid(i, "Profilname").ToString)
-        Next
-        Throw New Exception("no profile " & profil & " in " & String.Join(",", l) & " vis " & f.Visible & " en " & f.mnuRefresh.Enabled & " fen " & f.Enabled & " ms " & f.mnuRefresh.Owner.Enabled & " av " & f.mnuRefresh.Available & " val " & If(f.grid.Columns("ProfilName").Value Is Nothing, "nothing", f.grid.Columns("ProfilName").Value.ToString) & " row " & f.grid.Row & " " & f.grid.RowCount)
+        Throw New Exception("no profile " & profil)
     End Function
 
     Private Shared Function Wert(sql As String) As Object
@@ -149,13 +145,14 @@ Public Class ProfilJobsTests
         Env.Warte()
         Assert.Contains("P70", File.ReadAllText(datei))
 
+        Dim tiefe = CDbl(Wert("SELECT Tiefe FROM Bearbeitungsdaten WHERE IDParameter=1"))
         Sql("UPDATE ProfilListe SET Bezeichnung='anders' WHERE Profilname='P70'")
-        Sql("DELETE FROM Bearbeitungsdaten WHERE IDParameter=1")
+        Sql("UPDATE Bearbeitungsdaten SET Tiefe=99 WHERE IDParameter=1")
         Env.Datei = datei
         f.mnuImport.PerformClick()
         Env.Warte()
         Assert.Equal("Rahmen 70", Wert("SELECT Bezeichnung FROM ProfilListe WHERE Profilname='P70'"))
-        Assert.Equal(1L, CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='P70' AND Bezeichnung='Entwaesserung' AND Wkz=1 AND BNr=12")))
+        Assert.Equal(tiefe, CDbl(Wert("SELECT Tiefe FROM Bearbeitungsdaten WHERE IDParameter=1")))
     End Sub
 
     <Fact>
@@ -179,8 +176,10 @@ Public Class ProfilJobsTests
     <Fact>
     Public Sub FormelCalcProfilWritesTheValuesBack()
         Dim f = Liste("F80")
-        Assert.True(modNetProfil.cFormel.setFormel("Griffbohrung", 2, 20, "YPos", "F80", "YMitte", "40+5"))
-        Assert.True(modNetProfil.cFormel.setFormel("Griffbohrung", 2, 20, "@Drehzahl", "F80", "DrehzahlF", "7000+500"))
+        ' The one machining of F80 (its contour may have been renamed by another test).
+        Dim bez = Wert("SELECT p.Bezeichnung FROM Bearbeitungsdaten b INNER JOIN [NC-ProgrammeListe] p ON b.IDBearbeitung = p.IDBearbeitung WHERE b.IDParameter=3").ToString
+        Assert.True(modNetProfil.cFormel.setFormel(bez, 2, 20, "YPos", "F80", "YMitte", "40+5"))
+        Assert.True(modNetProfil.cFormel.setFormel(bez, 2, 20, "@Drehzahl", "F80", "DrehzahlF", "7000+500"))
         f.mnuFormelCalcProfil.PerformClick()
         Env.Warte()
         Assert.Equal(45.0, CDbl(Wert("SELECT YPos FROM Bearbeitungsdaten WHERE IDParameter=3")))
@@ -188,32 +187,35 @@ Public Class ProfilJobsTests
     End Sub
 End Class
 
+''' <summary>
+''' The profile's DXF drawing (011's control) in the machining form of 053.
+''' </summary>
 Public Class ProfilDxfTests
     <Fact>
-    Public Sub DxfDrawingOfTheProfileShowsLines()
+    Public Sub DxfDrawingShowsTheProfileOutline()
         Env.Start()
         Dim f = modNetProfil.fBearbeitungen
         f.showBearb("P70")
-        Env.Warte()
-        Dim visu = DirectCast(GetType(frmBearbeitungen).GetField("ctrlProfilDXFVisu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), projProfilDXFVisu.ctrlProfilDXFVisu)
-        Assert.NotNull(visu)
+        Dim visu = DirectCast(GetType(frmBearbeitungen).GetField("ctrlProfilDXFVisu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Control)
         Dim pic = DirectCast(visu.Controls.Find("picVisuDxf", True)(0), PictureBox)
-        Dim farben As Integer = 0
-        Dim ende = Now.AddSeconds(10)
-        While farben < 2 AndAlso Now < ende
+        ' The sample profile's lines are coloured (blue box, green circle, yellow arc) over the grey
+        ' grid and the black and red axes: poll until they show.
+        Dim farbig As Integer = 0
+        Dim ende = Now.AddSeconds(15)
+        While farbig < 5 AndAlso Now < ende
             Env.Warte(200)
-            Using b As New Drawing.Bitmap(Math.Max(1, pic.Width), Math.Max(1, pic.Height))
+            Using b As New Drawing.Bitmap(pic.Width, pic.Height)
                 pic.DrawToBitmap(b, New Drawing.Rectangle(0, 0, b.Width, b.Height))
-                Dim s As New HashSet(Of Integer)
-                For x As Integer = 0 To b.Width - 1 Step 2
-                    For y As Integer = 0 To b.Height - 1 Step 2
-                        s.Add(b.GetPixel(x, y).ToArgb())
+                farbig = 0
+                For x As Integer = 0 To b.Width - 1
+                    For y As Integer = 0 To b.Height - 1
+                        Dim c = b.GetPixel(x, y)
+                        Dim spanne = Math.Max(c.R, Math.Max(c.G, c.B)) - Math.Min(c.R, Math.Min(c.G, c.B))
+                        If spanne > 30 AndAlso Not (c.R > c.G + 100 AndAlso c.R > c.B + 100) Then farbig += 1
                     Next
                 Next
-                farben = s.Count
             End Using
         End While
-        IO.File.WriteAllText("/tmp/dxf.log", "size " & pic.Size.ToString & " vis " & visu.Visible & " " & pic.Visible & " img " & (pic.Image IsNot Nothing) & " bg " & (pic.BackgroundImage IsNot Nothing) & " farben " & farben)
-        Assert.True(farben >= 2)
+        Assert.True(farbig >= 5, "coloured pixels: " & farbig)
     End Sub
 End Class

@@ -48,7 +48,7 @@ Public Class ProfilListeTests
         Env.BeiDialogName = "frmMacroEditor"
         Env.BeiDialog = Sub(d)
                             zeilen = DirectCast(DirectCast(d, frmMacroEditor).grid.DataSource, Data.DataView).Count
-                            d.Hide()
+                            DirectCast(d, frmMacroEditor).mnuExit.PerformClick()
                         End Sub
         f.mnuMacroeditor.PerformClick()
         Assert.Equal(Env.Abfrage("SELECT * FROM [NC-ProgrammeListe]").Rows.Count, zeilen)

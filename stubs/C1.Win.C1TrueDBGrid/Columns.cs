@@ -111,10 +111,15 @@ namespace C1.Win.C1TrueDBGrid
 
         internal int Index => Col?.Index ?? -1;
 
-        /// <summary>Value of this column in the grid's current row.</summary>
+        /// <summary>Value of this column in the grid's current row; while the cell is edited, the value being typed.</summary>
         public object Value
         {
-            get { return Grid != null && Grid.Row >= 0 && Grid.Row < Grid.Rows.Count ? Grid.Rows[Grid.Row].Cells[Col.Index].Value : null; }
+            get
+            {
+                if (Grid == null || Grid.Row < 0 || Grid.Row >= Grid.Rows.Count) return null;
+                if (Grid.IsCurrentCellInEditMode && Grid.CurrentCell.ColumnIndex == Col.Index) return Grid.CurrentCell.EditedFormattedValue;
+                return Grid.Rows[Grid.Row].Cells[Col.Index].Value;
+            }
             set { if (Grid != null && Grid.Row >= 0) Grid.Rows[Grid.Row].Cells[Col.Index].Value = value; }
         }
 
