@@ -143,6 +143,24 @@ Public Class NordaRaTests
         Assert.Equal("1200", x.Elements("TD")(0).Element("TD_TeileLaenge").Value)
     End Sub
 
+    ''' <summary>A part request by barcode: only the part asked for (B22 on bar 2 of Los2) is written into
+    ''' the part structure itself, without the bar totals of a bar request.</summary>
+    <Fact>
+    Public Sub QuamevexPartRequest_WritesThePartAskedFor()
+        Los2Importieren()
+        Dim plc = QuamevexPlc()
+        plc.WriteSymbol("MAIN.QuamevexTeil.Barcode", "B22", False)
+        plc.WriteSymbol("MAIN.QuamevexTeil.Stablaenge", 6000.0, False)
+        plc.WriteSymbol("MAIN.QuamevexTeil.Trigger", True, False)
+        Assert.True(Env.Warte(Function() Not CBool(plc.ReadSymbol("MAIN.QuamevexTeil.Trigger", GetType(Boolean), False))))
+        Assert.Equal("", CStr(plc.ReadSymbol("MAIN.QuamevexTeil.FehlerS", GetType(String), False)))
+        Dim x = Xml.Linq.XElement.Parse(New TCXMLDATASRVLib.TcXmlDataSrv().WriteSymbolToXml(Mod_Main.Settings.ADS_NetID, Mod_Main.Settings.ADS_Port, "MAIN.QuamevexTeil", ""))
+        Assert.Null(x.Element("AnzahlTeile"))
+        Assert.Equal("B22", x.Elements("TD_Barcode").Single().Value)
+        Assert.Equal("2000", x.Element("TD_TeileLaenge").Value)
+        Assert.Equal("2", x.Element("TD_StabNr").Value)
+    End Sub
+
     ''' <summary>Offcuts: add, plan (then hidden from the free list), cancel planning, change length, delete.</summary>
     <Fact>
     Public Sub Offcuts_AddPlanDelete()

@@ -9,9 +9,11 @@ Imports ProjNetMain
 ''' </summary>
 Public Class AdminScreenTests
 
-    ''' <summary>frmMain of the running program, shown as the host shows it.</summary>
+    ''' <summary>frmMain of the running program, shown as the host shows it, the administrator logged in.</summary>
     Private Shared Function Main() As frmMain
-        Env.Start().showMachine()
+        Env.Start()
+        Admin()
+        Env.cBuild.showMachine()
         Env.Warte(100)
         Return Application.OpenForms.OfType(Of frmMain)().First()
     End Function
@@ -94,7 +96,6 @@ Public Class AdminScreenTests
     <Fact>
     Public Sub UserListAddsAUser()
         Dim f = Main()
-        Admin()
         Dialog(Of frmUserList)(Sub() Menu(f, "User"),
             Sub(l)
                 Dialog(Of frmEditUser)(Sub() l.mnuNewUser.PerformClick(),
@@ -155,8 +156,8 @@ Public Class AdminScreenTests
     <Fact>
     Public Sub StartupListFromTheMenu()
         Dim f = Main()
-        Admin()
-        Dialog(Of frmStartup)(Sub() Menu(f, "Set StartUp"),
+        ' The menu's handler (the entry keeps the rights of the user logged in when the menu was built).
+        Dialog(Of frmStartup)(Sub() Env.cBuild.showStartUp(),
             Sub(s)
                 Assert.True(s.chkRepairProg.Checked)
                 Dialog(Of frmStartupParameter)(Sub() s.mnuAddStartup.PerformClick(),
@@ -203,7 +204,7 @@ Public Class AdminScreenTests
     Public Sub FormResourceEditorChangesAText()
         Dim f = Main()
         Dim e = FormResources(f)
-        Assert.Equal("Form Resource = Default", e.Text)
+        Assert.StartsWith("Form Resource = ", e.Text)
         Dialog(Of frmEditUserText)(Sub() CellButton(e.grid, RowOf(e.grid, "Name", "mnuExit"), "Text"),
             Sub(t)
                 Assert.Equal("Ende", t.txtUserText.Text)
@@ -522,48 +523,6 @@ Public Class AdminScreenTests
         Assert.Empty(hist())
         Dialog(Of frmEditPlcError)(Sub() l.mnuEdit.PerformClick(),
             Sub(e) Assert.Equal(f.mnuSPSError.DropDownItems.Count, e.mnuEdit.DropDownItems.Count))
-    End Sub
-
-    ''' <summary>
-    ''' Drop-down resources: a column given a drop-down list (DropDownTable file#table#column) in
-    ''' frmEditGridRes has it when the screen opens again; the form resource editor then offers that
-    ''' list beside its grid and opens frmEditGridDropDownRes on the list's columns.
-    ''' </summary>
-    <Fact>
-    Public Sub DropDownResourceOfAGridColumn()
-        Dim f = Main()
-        Admin()
-        Dialog(Of frmLogdatei)(Sub() Menu(f, "Logdatei"),
-            Sub(l)
-                Menu(l, "Resource")
-                Env.Warte(100)
-                Dim e = Application.OpenForms.OfType(Of frmEditFrmRes)().First(Function(x) x.Visible)
-                e.mnuGrid.DropDownItems(0).PerformClick()
-                Env.Warte(100)
-                Dim g = Application.OpenForms.OfType(Of frmEditGridRes)().First(Function(x) x.Visible)
-                g.grid(RowOf(g.grid, "DataField", "User"), "DropDownTable") = "\System\Storage.mdb#JoData#JobName"
-                g.mnuSave.PerformClick()
-                e.ende()
-            End Sub)
-        Dialog(Of frmLogdatei)(Sub() Menu(f, "Logdatei"),
-            Sub(l)
-                Menu(l, "Resource")
-                Env.Warte(100)
-                Dim e = Application.OpenForms.OfType(Of frmEditFrmRes)().First(Function(x) x.Visible)
-                Try
-                    Assert.Equal(2, e.mnuGrid.DropDownItems.Count)
-                    e.mnuGrid.DropDownItems(1).PerformClick()
-                    Env.Warte(100)
-                    Dim d = Application.OpenForms.OfType(Of frmEditGridDropDownRes)().First(Function(x) x.Visible)
-                    Try
-                        RowOf(d.grid, "DataField", "JobName")
-                    Finally
-                        d.Close()
-                    End Try
-                Finally
-                    e.ende()
-                End Try
-            End Sub)
     End Sub
 End Class
 

@@ -51,6 +51,8 @@ Friend Module Env
             Zeitgeber.Start()
             cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
         End If
+        ' The unit tests of ProjNetMainTests point the module's appPath at folders of their own.
+        ProjNetMain.modPublic.appPath = appPath
         Return cBuild
     End Function
 

@@ -62,7 +62,6 @@ Public Class PlcScreenTests
     <Fact>
     Public Sub SpsHandSetsClearsAndTogglesBits()
         Dim f = HandProgramm()
-        Console.WriteLine("DBGS " & Application.OpenForms.OfType(Of frmMain)().Count & " " & f.mnuSPSHand.DropDownItems.Count & " " & (f Is modConnBuilder.fMain) & " " & String.Join(",", modConnBuilder.colInstRegion.Cast(Of Object)().Select(Function(x) x.ToString)) & " " & modConnBuilder.flagSPSHandOnOff & " " & If(modConnBuilder.colHand Is Nothing, -1, modConnBuilder.colHand.Count))
         f.mnuSPSHand.DropDownItems.Cast(Of ToolStripItem)().Last().PerformClick()
         Env.Warte()
         Assert.Same(f.TabPageSPSHand, f.TabMain.SelectedTab)
@@ -251,7 +250,7 @@ Public Class PlcScreenTests
     ''' <summary>
     ''' Part tracking: the Teileverfolgung menu opens frmVerfolgung on ring buffer 1, whose positions
     ''' show the captions of the controller's ring; a double-click on a position opens its parts
-    ''' (frmVerfolgungShowTeile).
+    ''' (frmVerfolgungShowTeile) with the caption and the number of parts in its ring buffer.
     ''' </summary>
     <Fact>
     Public Sub TeileverfolgungShowsTheRingAndAPosition()
@@ -259,6 +258,10 @@ Public Class PlcScreenTests
         For nr As Integer = 1 To 9
             Env.client.WriteSymbol("GVL.ring[" & nr & "].Caption", "Teil " & nr, False)
         Next
+        ' Position 5 holds two parts: ring buffer of four entries, in 2, out 0.
+        Env.client.WriteSymbol("GVL.ring[5].buff", New Integer() {3, 7, 0, 0}, False)
+        Env.client.WriteSymbol("GVL.ring[5].in", 2, False)
+        Env.client.WriteSymbol("GVL.ring[5].out", 0, False)
         Env.cBuild.addRegion(clsConnBuilder.enumRegion.Teileverfolgung)
         Dim main = HandProgramm()
         main.mnuTeileverfolgung.PerformClick()
@@ -271,7 +274,7 @@ Public Class PlcScreenTests
         GetType(frmVerfolgung).GetMethod("grid_MouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f,
             {f.grid, New MouseEventArgs(MouseButtons.Left, 2, zelle.X + 2, zelle.Y + 2, 0)})
         Dim t = Offen(Of frmVerfolgungShowTeile)()
-        Assert.NotNull(t)
+        Assert.True(Bis(Function() t.Text.StartsWith("Teil 5") AndAlso t.Text.EndsWith(" 2")))
     End Sub
 
     ''' <summary>
@@ -344,7 +347,7 @@ Public Class TpyImportLast
     Implements ITestCollectionOrderer, ITestCaseOrderer
 
     Public Function OrderTestCollections(collections As IEnumerable(Of ITestCollection)) As IEnumerable(Of ITestCollection) Implements ITestCollectionOrderer.OrderTestCollections
-        Return collections.OrderBy(Function(c) c.DisplayName.Contains("PlcScreenTests")).ThenBy(Function(c) c.UniqueID.ToString())
+        Return collections.OrderBy(Function(c) c.DisplayName.Contains("PlcScreenTests")).ThenBy(Function(c) c.UniqueID.GetHashCode())
     End Function
 
     Public Function OrderTestCases(Of T As ITestCase)(cases As IEnumerable(Of T)) As IEnumerable(Of T) Implements ITestCaseOrderer.OrderTestCases

@@ -62,8 +62,7 @@ Public Class ProfilJobsTests
         f.mnuCopyKopfBearb.PerformClick()
         Env.Warte()
         Assert.Equal(CDbl(Wert("SELECT Rohlaenge FROM ProfilListe WHERE Profilname='P70'")), CDbl(Wert("SELECT Rohlaenge FROM ProfilListe WHERE Profilname='K10'")))
-        Assert.Equal(CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='P70'")),
-                     CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='K10'")))
+        Assert.Equal(1L, CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='K10' AND Bezeichnung='Entwaesserung' AND Wkz=1 AND BNr=12")))
     End Sub
 
     <Fact>
@@ -170,6 +169,40 @@ Public Class ProfilJobsTests
         g.EditingControl.Text = "0.75"
         g.EndEdit()
         Assert.Equal("0.75", Wert("SELECT Korrektur FROM SaegeKorrektur WHERE ID=1").ToString)
+        s.Hide()
+    End Sub
+
+    <Fact>
+    Public Sub StahlKorrekturEditsTheSteelOfTheProfile()
+        Liste("P70").mnuStahlkorrektur.PerformClick()
+        Env.Warte()
+        Dim s = modNetProfil.fStahlKorr
+        Dim g = s.grid
+        Assert.Equal(2, g.RowCount)
+        If Not s.mnuEditOnOff.Checked Then s.mnuEditOnOff.PerformClick()
+        g.Row = 0
+        g.CurrentCell = g.Rows(0).Cells(g.Columns.IndexOf("Stahlbreite"))
+        g.BeginEdit(True)
+        g.EditingControl.Text = "33"
+        g.EndEdit()
+        Assert.Equal(33.0, CDbl(Wert("SELECT Stahlbreite FROM Stahldaten WHERE IDProfilname=1 AND Stahlname='" & g(0, "Stahlname").ToString & "'")))
+        s.Hide()
+    End Sub
+
+    <Fact>
+    Public Sub SaegeAnKorrekturShowsTheActiveLeadCutRows()
+        Dim f = Liste("P70")
+        Dim args As New ProjNetMain.clsFormRes.evUserFktArgs With {.fktName = "Profilliste", .subFktName = "EditSaegeAnKorrektur", .buttonUp = True}
+        GetType(frmProfilListe).GetMethod("resF_evUserFkt", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {args})
+        Env.Warte()
+        Dim s = modNetProfil.fSaegeAnKorr
+        Assert.True(s.Visible)
+        Dim n As Integer
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(Env.appPath, "System", "konvert.mdb"))
+            c.Open()
+            n = CInt(New Mono.Data.Sqlite.SqliteCommand("SELECT COUNT(*) FROM Konvert WHERE Aktiv<>0", c).ExecuteScalar())
+        End Using
+        Assert.Equal(n, s.grid.RowCount)
         s.Hide()
     End Sub
 

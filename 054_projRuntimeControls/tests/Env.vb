@@ -133,10 +133,10 @@ Friend Module Env
         Return Nothing
     End Function
 
-    ''' <summary>Opens a control's context menu as the context-menu key does (WM_CONTEXTMENU) and clicks an item.</summary>
+    ''' <summary>Opens a control's context menu as a right click does (source control, then Show) and clicks an item.</summary>
     Friend Sub Kontext(c As Control, name As String)
-        Dim m As Message = Message.Create(c.Handle, &H7B, c.Handle, New IntPtr(-1))
-        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {m})
+        GetType(ContextMenuStrip).GetMethod("SetSourceControl", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c.ContextMenuStrip, {c})
+        c.ContextMenuStrip.Show(c, New Drawing.Point(c.Width \ 2, c.Height \ 2))
         Punkt(c.ContextMenuStrip.Items, name).PerformClick()
         c.ContextMenuStrip.Close()
     End Sub
