@@ -10,6 +10,7 @@ Friend Module Env
     Friend appPath As String
     Friend ReadOnly Meldungen As New List(Of String)
     Friend client As TwinCAT.Ads.TcAdsClient
+    Private startUp As ProjNetMain.clsStartup
     Private WithEvents Zeitgeber As Timer
 
     ''' <summary>The folder copy; the test adds its own connection files before Start.</summary>
@@ -50,9 +51,11 @@ Friend Module Env
             Zeitgeber = New Timer With {.Interval = 50}
             Zeitgeber.Start()
             cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
+            startUp = ProjNetMain.modConnBuilder.cStartUp
         End If
-        ' The unit tests of ProjNetMainTests point the module's appPath at folders of their own.
+        ' The unit tests of ProjNetMainTests point the module's appPath and start-up list at folders of their own.
         ProjNetMain.modPublic.appPath = appPath
+        ProjNetMain.modConnBuilder.cStartUp = startUp
         Return cBuild
     End Function
 

@@ -35,12 +35,14 @@ Public Class PlcScreenTests
 
     Private Shared handGeladen As Boolean
 
-    ''' <summary>The program with the manual functions of machine\SPS-Hand\Hand.xml loaded (Pumpe momentary, Licht latching).</summary>
+    ''' <summary>The program with the manual functions of machine\SPS-Hand\Hand.xml loaded (Pumpe momentary, Licht latching, Dosieren with an input).</summary>
     Private Shared Function HandProgramm() As frmMain
         If Not handGeladen Then
             Env.Start()
             Env.client.WriteSymbol("MAIN.bPumpe", False, False)
             Env.client.WriteSymbol("MAIN.bLicht", False, False)
+            Env.client.WriteSymbol("MAIN.bDosieren", False, False)
+            Env.client.WriteSymbol("MAIN.nMenge", 5, False)
             Env.cBuild.addRegion(clsConnBuilder.enumRegion.SPSHand)
             handGeladen = True
         End If
@@ -57,7 +59,7 @@ Public Class PlcScreenTests
     ''' <summary>
     ''' Manual PLC operation: the SPS-Hand file gives the SPS-Hand menu of frmMain, its entry opens the
     ''' SPS-Hand tab with the functions; F5 (setBit) sets a momentary bit while it is held and toggles
-    ''' a latching one.
+    ''' a latching one; an input is read from the controller and written back.
     ''' </summary>
     <Fact>
     Public Sub SpsHandSetsClearsAndTogglesBits()
@@ -65,7 +67,7 @@ Public Class PlcScreenTests
         f.mnuSPSHand.DropDownItems.Cast(Of ToolStripItem)().Last().PerformClick()
         Env.Warte()
         Assert.Same(f.TabPageSPSHand, f.TabMain.SelectedTab)
-        Assert.Equal({"MAIN.bPumpe", "MAIN.bLicht"}, Enumerable.Range(0, f.grid1.Rows.Count).Select(Function(r) Convert.ToString(f.grid1(r, "PlcVarName"))))
+        Assert.Equal({"MAIN.bPumpe", "MAIN.bLicht", "MAIN.bDosieren"}, Enumerable.Range(0, f.grid1.Rows.Count).Select(Function(r) Convert.ToString(f.grid1(r, "PlcVarName"))))
 
         f.grid1.Row = 0
         Taste(f, Keys.F5, False)
@@ -80,6 +82,26 @@ Public Class PlcScreenTests
         Taste(f, Keys.F5, False)
         Taste(f, Keys.F5, True)
         Assert.False(Bit("MAIN.bLicht"))
+
+        ' A click on the input cell of "Dosieren" shows the input's value in frmInput; the value typed
+        ' there is written.
+        Dim gezeigt As String = Nothing
+        Dim antwort As New Timer With {.Interval = 50}
+        AddHandler antwort.Tick, Sub()
+                                     Dim d = Application.OpenForms.OfType(Of frmInput)().FirstOrDefault(Function(x) x.Visible)
+                                     If d Is Nothing Then Return
+                                     antwort.Stop()
+                                     gezeigt = d.txtInput1.Text
+                                     d.txtInput1.Text = "9"
+                                     d.btnOK.PerformClick()
+                                 End Sub
+        antwort.Start()
+        Dim zelle = f.grid1.GetCellDisplayRectangle(f.grid1.Columns("Input").Index, 2, False)
+        GetType(frmMain).GetMethod("grid1_MouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f,
+            {f.grid1, New MouseEventArgs(MouseButtons.Left, 1, zelle.X + 2, zelle.Y + 2, 0)})
+        antwort.Dispose()
+        Assert.Equal("5", gezeigt)
+        Assert.Equal(9, CInt(Env.client.ReadSymbol("MAIN.nMenge", GetType(Integer), False)))
     End Sub
 
     ''' <summary>
@@ -274,7 +296,7 @@ Public Class PlcScreenTests
         GetType(frmVerfolgung).GetMethod("grid_MouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f,
             {f.grid, New MouseEventArgs(MouseButtons.Left, 2, zelle.X + 2, zelle.Y + 2, 0)})
         Dim t = Offen(Of frmVerfolgungShowTeile)()
-        Assert.True(Bis(Function() t.Text.StartsWith("Teil 5") AndAlso t.Text.EndsWith(" 2")))
+        Assert.True(Bis(Function() t.Text.StartsWith("Teil 5") AndAlso t.Text.EndsWith(":2")), t.Text)
     End Sub
 
     ''' <summary>
