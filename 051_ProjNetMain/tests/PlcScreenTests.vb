@@ -96,7 +96,8 @@ Public Class PlcScreenTests
                                      d.btnOK.PerformClick()
                                  End Sub
         antwort.Start()
-        Dim zelle = f.grid1.GetCellDisplayRectangle(f.grid1.Columns("Input").Index, 2, False)
+        Dim spalte = DirectCast(f.grid1, DataGridView).Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.DataPropertyName = "Input").Index
+        Dim zelle = f.grid1.GetCellDisplayRectangle(spalte, 2, False)
         GetType(frmMain).GetMethod("grid1_MouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f,
             {f.grid1, New MouseEventArgs(MouseButtons.Left, 1, zelle.X + 2, zelle.Y + 2, 0)})
         antwort.Dispose()
@@ -288,8 +289,6 @@ Public Class PlcScreenTests
         Dim main = HandProgramm()
         main.mnuTeileverfolgung.PerformClick()
         Dim f = Offen(Of frmVerfolgung)()
-
-
         Assert.True(Bis(Function() Convert.ToString(f.grid(1, 1)).StartsWith("Teil 5")))
 
         Dim zelle = f.grid.GetCellDisplayRectangle(1, 1, False)
@@ -313,7 +312,6 @@ Public Class PlcScreenTests
         Dim main = HandProgramm()
         main.mnuAnlagenstatus.PerformClick()
         Dim f = Offen(Of frmAnlagenstatus)()
-
         Assert.True(Bis(Function() f.grid.Rows.Count = 1 AndAlso Convert.ToString(f.grid.Rows(0).Cells("Zustand").Value) = "Automatik"))
         Assert.Equal("MAIN.Presse", f.grid.Rows(0).Cells("PLC").Value)
         f.btnAuto.PerformClick()

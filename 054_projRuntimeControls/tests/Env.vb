@@ -77,14 +77,17 @@ Friend Module Env
                 Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Meldungen.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
                 f.DialogResult = DialogResult.OK
-            ElseIf f.Modal Then
-                IO.File.AppendAllText("/tmp/dbg054.txt", "modal " & f.GetType().Name & " " & f.Visible & vbLf)
-            End If
-            If f.GetType().Name.Contains("MessageBox") Then
             ElseIf f.Visible AndAlso f.Modal AndAlso Dialoge.ContainsKey(f.GetType().Name) Then
                 Dim a As Action(Of Form) = Dialoge(f.GetType().Name)
                 Dialoge.Remove(f.GetType().Name)
-                f.BeginInvoke(a, f)
+                f.BeginInvoke(Sub()
+                                  Try
+                                      a(f)
+                                  Catch ex As Exception
+                                      Meldungen.Add(f.GetType().Name & ": " & ex.ToString())
+                                      f.Close()
+                                  End Try
+                              End Sub)
             End If
         Next
     End Sub

@@ -63,7 +63,7 @@ Public Class RuntimeControlsTests
         Dialoge("frmEditProp") = Sub(d)
                                      d.Controls.Find("txtName", True)(0).Text = "lblMeldung"
                                      d.Controls.Find("txtPLCReadText", True)(0).Text = ".Meldung"
-                                     CType(d.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                     Ereignis(d.Controls.Find("btnOK", True)(0), "OnClick", EventArgs.Empty)
                                  End Sub
         Kontext(lbl, "mnuCtrlSetProp")
         Assert.True(WarteAuf(Function() lbl.Text = "Tuer offen"), lbl.Text)
@@ -73,27 +73,21 @@ Public Class RuntimeControlsTests
 
     <Fact>
     Public Sub PicksTheDatabaseSourceOfATextBox()
-        IO.File.AppendAllText("/tmp/dbg054.txt", "start" & vbLf)
         Dim frm As Form = Zeige("Edit")
-        IO.File.AppendAllText("/tmp/dbg054.txt", "shown" & vbLf)
         Dim txt As Control = Element(frm, "2")
-        IO.File.AppendAllText("/tmp/dbg054.txt", "txt " & txt.Text & vbLf)
         ' Visu.mdb, table Texte: line ID 1 is "Eins", line 2 "Zwei"
         Assert.True(WarteAuf(Function() txt.Text = "Eins"), txt.Text)
-        IO.File.AppendAllText("/tmp/dbg054.txt", "eins ok" & vbLf)
         Dim tabellen As String() = Nothing, zeilen As String() = Nothing
         Dialoge("frmGetMDBConnect") = Sub(d)
-                                          IO.File.AppendAllText("/tmp/dbg054.txt", "mdb dialog" & vbLf)
                                           tabellen = CType(d.Controls.Find("cboTable", True)(0), ComboBox).Items.Cast(Of Object)().Select(Function(o) CStr(o)).ToArray()
                                           Dim cbo = CType(d.Controls.Find("cboLine", True)(0), ComboBox)
                                           zeilen = cbo.Items.Cast(Of Object)().Select(Function(o) CStr(o)).ToArray()
                                           cbo.Text = "2"
-                                          CType(d.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                          Ereignis(d.Controls.Find("btnOK", True)(0), "OnClick", EventArgs.Empty)
                                       End Sub
         Dialoge("frmEditProp") = Sub(d)
-                                     IO.File.AppendAllText("/tmp/dbg054.txt", "edit dialog" & vbLf)
                                      Ereignis(d.Controls.Find("txtMDBWriteText", True)(0), "OnClick", EventArgs.Empty)
-                                     CType(d.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                     Ereignis(d.Controls.Find("btnOK", True)(0), "OnClick", EventArgs.Empty)
                                  End Sub
         Kontext(txt, "mnuCtrlSetProp")
         Assert.Contains("TEXTE", tabellen)
