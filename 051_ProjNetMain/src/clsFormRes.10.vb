@@ -75,8 +75,7 @@ Partial Public Class clsFormRes
                 ' Scan TPY---------------------------------------------------------------------------------------------
                 searchName = "Scan TPY"
                 ' Find matches the item Name, not its Text, and with True it also searches nested
-                ' drop-downs. Items get Text = searchName, but several get a different Name below.
-                ' The lookup key and the Name must agree for an existing item to be found.
+                ' drop-downs: each item is named with its search key.
                 searchItem = sysmenu.Items.Find(searchName, True)
                 If searchItem.Count = 0 Then
                     sysitem = sysmenu.Items.Add(searchName)
@@ -85,7 +84,7 @@ Partial Public Class clsFormRes
                     newTag.ImageBaseID = DefIconNames.Scan_Picture_export_Symbol_48
                     newTag.ImageIconSize = 32
                     sysitem.Tag = newTag
-                    sysitem.Name = "ScanTPY"
+                    sysitem.Name = searchName
                     ' An icon that fails to load is ignored, so the item is still added and
                     ' clickable without an image.
                     Try
@@ -137,7 +136,7 @@ Partial Public Class clsFormRes
                         newTag.ImageBaseID = DefIconNames.konstruktion_Worker_Construction_icon2_40
                         newTag.ImageIconSize = 32
                         sysitem.Tag = newTag
-                        sysitem.Name = "Error"
+                        sysitem.Name = searchName
                         Try
                             sysitem.Image = getImageDef(newTag.ImageBaseID, newTag.ImageIconSize)
                         Catch ex As Exception
@@ -157,7 +156,7 @@ Partial Public Class clsFormRes
                         newTag.ImageBaseID = DefIconNames.Step_into_icon
                         newTag.ImageIconSize = 32
                         sysitem.Tag = newTag
-                        sysitem.Name = "StepEinAus"
+                        sysitem.Name = searchName
                         Try
                             sysitem.Image = getImageDef(newTag.ImageBaseID, newTag.ImageIconSize)
                         Catch ex As Exception
@@ -231,7 +230,7 @@ Partial Public Class clsFormRes
                     newTag.ImageBaseID = DefIconNames.searchtoolbar_icon
                     newTag.ImageIconSize = 32
                     sysitem.Tag = newTag
-                    sysitem.Name = "Watch"
+                    sysitem.Name = searchName
                     Try
                         sysitem.Image = getImageDef(newTag.ImageBaseID, newTag.ImageIconSize)
                     Catch ex As Exception
@@ -305,7 +304,7 @@ Partial Public Class clsFormRes
                 newTag.ImageBaseID = DefIconNames.properties_icon
                 newTag.ImageIconSize = 32
                 sysitem.Tag = newTag
-                sysitem.Name = "EditToolTips"
+                sysitem.Name = searchName
                 Try
                     sysitem.Image = getImageDef(newTag.ImageBaseID, newTag.ImageIconSize)
                 Catch ex As Exception
@@ -333,7 +332,7 @@ Partial Public Class clsFormRes
                 newTag.ImageBaseID = DefIconNames.User_group3_icon
                 newTag.ImageIconSize = 32
                 sysitem.Tag = newTag
-                sysitem.Name = "User"
+                sysitem.Name = searchName
                 Try
                     sysitem.Image = getImageDef(newTag.ImageBaseID, newTag.ImageIconSize)
                 Catch ex As Exception
@@ -359,7 +358,7 @@ Partial Public Class clsFormRes
                     newTag = New clsMenuTag
                     newTag.menuId = clsMenuTag.SystemMenuID.MoveColumnOnOff
                     sysitem.Tag = newTag
-                    sysitem.Name = "MoveColumnOnOff"
+                    sysitem.Name = searchName
                     AddHandler sysitem.Click, AddressOf mnu_Click
                 Else    ' Item gefunden 
                     sysitem = searchItem(0)

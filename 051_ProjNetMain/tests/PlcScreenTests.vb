@@ -112,7 +112,7 @@ Public Class PlcScreenTests
     <Fact>
     Public Sub PlcManTreeSetsBitsByF5()
         Dim main = HandProgramm()
-        SystemMenu(main, "StepEinAus").PerformClick()
+        SystemMenu(main, "PLC-Hand").PerformClick()
         Dim f = Offen(Of frmPlcMan)()
         Assert.NotNull(f)
         Env.Warte()
@@ -349,7 +349,7 @@ Public Class PlcScreenTests
                                  End Sub
         antwort.Start()
         Try
-            modTpyImport.ScanTpyByForm()
+            SystemMenu(main, "Scan TPY").PerformClick()
         Finally
             antwort.Dispose()
             Assert.True(modUserList.cUser.autoLogin)
