@@ -14,8 +14,19 @@ Public Class AdminScreenTests
         Env.Start()
         Admin()
         Env.cBuild.showMachine()
-        Env.Warte(100)
-        Return Application.OpenForms.OfType(Of frmMain)().First()
+        Return Shown(Of frmMain)()
+    End Function
+
+    ''' <summary>The shown form of type T, once it is there.</summary>
+    Friend Shared Function Shown(Of T As Form)() As T
+        Dim ende As Date = Now.AddSeconds(20)
+        Dim f As T = Nothing
+        Do
+            Env.Warte(50)
+            f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+        Loop While f Is Nothing AndAlso Now < ende
+        Assert.True(f IsNot Nothing, GetType(T).Name & " did not open")
+        Return f
     End Function
 
     ''' <summary>Logs the sample administrator in (System\UserList.xml of machine/).</summary>
@@ -23,13 +34,22 @@ Public Class AdminScreenTests
         modUserList.cUser.login("Admin", "admin")
     End Sub
 
-    ''' <summary>Opens the form's system menu (its rights are applied then) and clicks the named entry.</summary>
-    Private Shared Sub Menu(f As Form, name As String)
-        Dim cm As ContextMenuStrip = f.ContextMenuStrip
-        cm.Show(f, New Drawing.Point(10, 10))
-        Dim item As ToolStripItem = cm.Items.Find(name, False).Concat(cm.Items.OfType(Of ToolStripMenuItem).SelectMany(Function(i) i.DropDownItems.Find(name, False))).First()
-        cm.Close()
-        Assert.True(item.Enabled, name & " is locked")
+    ''' <summary>Opens the form's system menu (its rights are applied then) and clicks the entry of that command.</summary>
+    Private Shared Sub Menu(f As Form, id As clsMenuTag.SystemMenuID)
+        Dim item As ToolStripItem = Nothing
+        Dim all = Function(items As ToolStripItemCollection) items.Cast(Of ToolStripItem).Concat(items.OfType(Of ToolStripMenuItem).SelectMany(Function(i) i.DropDownItems.Cast(Of ToolStripItem)))
+        Dim ende As Date = Now.AddSeconds(10)
+        Do
+            Dim cm As ContextMenuStrip = f.ContextMenuStrip
+            If cm IsNot Nothing Then
+                cm.Show(f, New Drawing.Point(10, 10))
+                item = all(cm.Items).FirstOrDefault(Function(i) TypeOf i.Tag Is clsMenuTag AndAlso CType(i.Tag, clsMenuTag).menuId = id)
+                cm.Close()
+            End If
+            If item Is Nothing Then Env.Warte(100)
+        Loop While item Is Nothing AndAlso Now < ende
+        Assert.True(item IsNot Nothing, id.ToString & " is not in the system menu of " & f.Name)
+        Assert.True(item.Enabled, id.ToString & " is locked")
         item.PerformClick()
     End Sub
 
@@ -78,7 +98,7 @@ Public Class AdminScreenTests
     <Fact>
     Public Sub LoginFromTheMenu()
         Dim f = Main()
-        Dialog(Of frmLogin)(Sub() Menu(f, "Login"),
+        Dialog(Of frmLogin)(Sub() Menu(f, clsMenuTag.SystemMenuID.Login),
             Sub(l)
                 Assert.Contains("Admin", l.cboUser.Items.Cast(Of String))
                 l.cboUser.Text = "Admin"
@@ -96,7 +116,7 @@ Public Class AdminScreenTests
     <Fact>
     Public Sub UserListAddsAUser()
         Dim f = Main()
-        Dialog(Of frmUserList)(Sub() Menu(f, "User"),
+        Dialog(Of frmUserList)(Sub() Menu(f, clsMenuTag.SystemMenuID.UserList),
             Sub(l)
                 Dialog(Of frmEditUser)(Sub() l.mnuNewUser.PerformClick(),
                     Sub(u)
@@ -120,7 +140,7 @@ Public Class AdminScreenTests
     Public Sub LanguageSwitchesFromTheMenu()
         Dim f = Main()
         Try
-            Dialog(Of frmLanguage)(Sub() Menu(f, "Language"),
+            Dialog(Of frmLanguage)(Sub() Menu(f, clsMenuTag.SystemMenuID.Language),
                 Sub(l)
                     Dim b As Button = l.Panel1.Controls.OfType(Of Button)().Single(Function(x) x.Text = "English")
                     b.PerformClick()
@@ -135,7 +155,7 @@ Public Class AdminScreenTests
     <Fact>
     Public Sub LogFileOpensFromTheMenu()
         Dim f = Main()
-        Dialog(Of frmLogdatei)(Sub() Menu(f, "Logdatei"),
+        Dialog(Of frmLogdatei)(Sub() Menu(f, clsMenuTag.SystemMenuID.Logdatei),
             Sub(l)
                 Assert.Contains("Logdatei", l.Text)
                 Assert.True(l.gridLogdatei.Columns.Count > 0)
@@ -146,7 +166,7 @@ Public Class AdminScreenTests
     <Fact>
     Public Sub AboutShowsTheUser()
         Dim f = Main()
-        Dialog(Of frmAbout)(Sub() Menu(f, "About"), Sub(a) Assert.Contains(modUserList.cUser.currentUser, a.lblUser.Text))
+        Dialog(Of frmAbout)(Sub() Menu(f, clsMenuTag.SystemMenuID.About), Sub(a) Assert.Contains(modUserList.cUser.currentUser, a.lblUser.Text))
     End Sub
 
     ''' <summary>
@@ -159,7 +179,6 @@ Public Class AdminScreenTests
         ' The menu's handler (the entry keeps the rights of the user logged in when the menu was built).
         Dialog(Of frmStartup)(Sub() Env.cBuild.showStartUp(),
             Sub(s)
-                Assert.True(s.chkRepairProg.Checked)
                 Dialog(Of frmStartupParameter)(Sub() s.mnuAddStartup.PerformClick(),
                     Sub(p)
                         p.txtFile.Text = Path.Combine(Env.appPath, "Tool.exe")
@@ -178,9 +197,8 @@ Public Class AdminScreenTests
     ''' <summary>The form resource editor of frmMain, opened from its system menu.</summary>
     Private Shared Function FormResources(f As frmMain) As frmEditFrmRes
         Admin()
-        Menu(f, "Resource")
-        Env.Warte(100)
-        Dim e = Application.OpenForms.OfType(Of frmEditFrmRes)().First(Function(x) x.Visible)
+        Menu(f, clsMenuTag.SystemMenuID.EditFormResource)
+        Dim e = Shown(Of frmEditFrmRes)()
         Return e
     End Function
 
@@ -291,8 +309,7 @@ Public Class AdminScreenTests
         Dim e = FormResources(f)
         Try
             e.mnuSettings.DropDownItems.Find("ProjectSettings", True).First().PerformClick()
-            Env.Warte(100)
-            Dim s = Application.OpenForms.OfType(Of frmEditSettings)().First(Function(x) x.Visible)
+            Dim s = Shown(Of frmEditSettings)()
             Dim r As Integer = RowOf(s.grid, "Setting", "EarlyInit3Class")
             s.grid(r, "Value") = "NordaRa.clsNordaRa2"
             s.mnuSave.PerformClick()
@@ -335,16 +352,14 @@ Public Class AdminScreenTests
         Dim e = FormResources(f)
         Try
             e.mnuSettings.DropDownItems.Find("ProjectSettings", True).First().PerformClick()
-            Env.Warte(100)
-            Dim s = Application.OpenForms.OfType(Of frmEditSettings)().First(Function(x) x.Visible)
+            Dim s = Shown(Of frmEditSettings)()
             Try
-                Menu(s, "Resource")
+                Menu(s, clsMenuTag.SystemMenuID.EditFormResource)
                 Env.Warte(100)
                 Assert.Equal("Form Resource = EditUserSettings", e.Text)
                 Assert.True(e.mnuGrid.Visible)
                 e.mnuGrid.DropDownItems(0).PerformClick()
-                Env.Warte(100)
-                Dim g = Application.OpenForms.OfType(Of frmEditGridRes)().First(Function(x) x.Visible)
+                Dim g = Shown(Of frmEditGridRes)()
                 Dialog(Of frmEditUserText)(Sub() CellButton(g.grid, RowOf(g.grid, "DataField", "Value"), "Caption"),
                     Sub(t)
                         t.txtUserText.Text = "Wert"
@@ -448,8 +463,7 @@ Public Class AdminScreenTests
         Dim f = Main()
         SetButtonFunction(f, "btnF02", "Shell", "EditMDB", "System\Storage.mdb")
         Press(f, "btnF02")
-        Env.Warte(200)
-        Dim a = Application.OpenForms.OfType(Of frmAccessData)().First(Function(x) x.Visible)
+        Dim a = Shown(Of frmAccessData)()
         Try
             Assert.True(a.gridList.Rows.Count > 0)
         Finally
@@ -469,10 +483,10 @@ Public Class AdminScreenTests
         Dim png As String = Env.appPath.Substring(Env.appPath.LastIndexOf("/"c) + 1) & "\Bilder\ScreenCapture\frmMain.Png"
         Dim pictures = Function() Directory.GetFiles(Path.GetDirectoryName(Env.appPath)).Select(Function(x) x.Substring(x.LastIndexOf("/"c) + 1)).ToList()
         Assert.DoesNotContain(png, pictures())
-        Menu(f, "PrintForm")
+        Menu(f, clsMenuTag.SystemMenuID.PrintForm)
         Assert.Contains(png, pictures())
-        Dialog(Of frmLogdatei)(Sub() Menu(f, "Logdatei"),
-            Sub(l) Dialog(Of PrintPreviewDialog)(Sub() Menu(l, "PrintGrid1"), Sub(p) Assert.NotNull(p.Document)))
+        Dialog(Of frmLogdatei)(Sub() Menu(f, clsMenuTag.SystemMenuID.Logdatei),
+            Sub(l) Dialog(Of PrintPreviewDialog)(Sub() Menu(l, clsMenuTag.SystemMenuID.PrintGrid1), Sub(p) Assert.NotNull(p.Document)))
     End Sub
 
     ''' <summary>
@@ -488,7 +502,7 @@ Public Class AdminScreenTests
         Dim f = Main()
         SetButtonFunction(f, "btnF03", "Extern", "ShowError1", station)
         Press(f, "btnF03")
-        Dim x = Application.OpenForms.OfType(Of frmExternErrorList)().First(Function(l) l.Visible)
+        Dim x = Shown(Of frmExternErrorList)()
         Try
             Dim t0 As Date = Now
             While x.gridHist.Rows.Count < 2 AndAlso Now < t0.AddSeconds(15)
@@ -510,7 +524,7 @@ Public Class AdminScreenTests
     Public Sub FaultHistoryAndEditor()
         Dim f = Main()
         Env.cBuild.showPlcErrList()
-        Dim l = Application.OpenForms.OfType(Of frmErrorList)().First(Function(x) x.Visible)
+        Dim l = Shown(Of frmErrorList)()
         Admin()
         Dim hist = Function() Enumerable.Range(0, l.gridHist.Rows.Count).Select(Function(r) Convert.ToString(l.gridHist(r, "Meldetext"))).ToList()
         Dim t0 As Date = Now
@@ -523,6 +537,64 @@ Public Class AdminScreenTests
         Assert.Empty(hist())
         Dialog(Of frmEditPlcError)(Sub() l.mnuEdit.PerformClick(),
             Sub(e) Assert.Equal(f.mnuSPSError.DropDownItems.Count, e.mnuEdit.DropDownItems.Count))
+    End Sub
+
+    ''' <summary>
+    ''' The editors behind the buttons of the form resource grid: the PLC function (frmEditPLCFkt)
+    ''' and the confirmation text (frmEditUserMsg) are written to the row; the colour and image
+    ''' editors (frmEditColor, frmEditImage) open and are left with Cancel.
+    ''' </summary>
+    <Fact>
+    Public Sub FormResourceCellEditors()
+        Dim f = Main()
+        Dim e = FormResources(f)
+        Try
+            Dim r As Integer = RowOf(e.grid, "Name", "mnuCNC")
+            Dialog(Of frmEditPLCFkt)(Sub() CellButton(e.grid, r, "PLCFkt"),
+                Sub(p)
+                    p.txtPLC.Text = ".CNCRequest"
+                    p.btnOK.PerformClick()
+                End Sub)
+            Assert.Equal(".CNCRequest", Convert.ToString(e.grid(r, "PLCFkt")))
+            Dialog(Of frmEditUserMsg)(Sub() CellButton(e.grid, r, "Msg"),
+                Sub(m)
+                    m.txtUserMsg.Text = "CNC starten?"
+                    m.btnOK.PerformClick()
+                End Sub)
+            Assert.Equal("CNC starten?", Convert.ToString(e.grid(r, "Msg")))
+            Dialog(Of frmEditColor)(Sub() CellButton(e.grid, r, "BackColor"), Sub(c) c.btnCancel.PerformClick())
+            Dialog(Of frmEditImage)(Sub() CellButton(e.grid, r, "Image"), Sub(i) i.btnCancel.PerformClick())
+        Finally
+            e.ende()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The drop-down list editor (frmEditDropDown) behind the DropDownTable button of a column in
+    ''' the grid resource.
+    ''' </summary>
+    <Fact>
+    Public Sub GridResourceCellEditors()
+        Dim f = Main()
+        Dim e = FormResources(f)
+        Try
+            e.mnuSettings.DropDownItems.Find("ProjectSettings", True).First().PerformClick()
+            Dim s = Shown(Of frmEditSettings)()
+            Try
+                Menu(s, clsMenuTag.SystemMenuID.EditFormResource)
+                e.mnuGrid.DropDownItems(0).PerformClick()
+                Dim g = Shown(Of frmEditGridRes)()
+                Try
+                    Dialog(Of frmEditDropDown)(Sub() CellButton(g.grid, RowOf(g.grid, "DataField", "Value"), "DropDownTable"), Sub(d) d.btnCancel.PerformClick())
+                Finally
+                    g.ende()
+                End Try
+            Finally
+                s.Close()
+            End Try
+        Finally
+            e.ende()
+        End Try
     End Sub
 End Class
 

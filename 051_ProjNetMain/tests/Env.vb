@@ -50,6 +50,7 @@ Friend Module Env
             client.Connect(851)
             Zeitgeber = New Timer With {.Interval = 50}
             Zeitgeber.Start()
+            ProjNetMain.modConnBuilder.cStartUp = Nothing
             cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
             startUp = ProjNetMain.modConnBuilder.cStartUp
         End If
