@@ -256,7 +256,7 @@ Module modRuntimeControls
                     Dim sPath() As String
                     Dim sPath1 As String
                     sPath1 = appPath
-                    sPath = sPath1.Split("\")
+                    sPath = sPath1.Split("\"c, "/"c)
                     ReDim Preserve sPath(sPath.Count() - 2)
                     menuPath = Join(sPath, "\")
                 Catch ex As Exception

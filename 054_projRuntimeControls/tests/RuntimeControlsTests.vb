@@ -75,8 +75,9 @@ Public Class RuntimeControlsTests
     Public Sub PicksTheDatabaseSourceOfATextBox()
         Dim frm As Form = Zeige("Edit")
         Dim txt As Control = Element(frm, "2")
-        ' Visu.mdb, table Texte: line ID 1 is "Eins", line 2 "Zwei"
+        ' its source: Visu.mdb, table Texte, column Wert of the line with ID 1 ("Eins"; line 2 is "Zwei")
         Assert.True(WarteAuf(Function() txt.Text = "Eins"), txt.Text)
+        ' property dialog, a click into the database field opens the picker: line 2 is chosen
         Dim tabellen As String() = Nothing, zeilen As String() = Nothing
         Dialoge("frmGetMDBConnect") = Sub(d)
                                           tabellen = CType(d.Controls.Find("cboTable", True)(0), ComboBox).Items.Cast(Of Object)().Select(Function(o) CStr(o)).ToArray()
