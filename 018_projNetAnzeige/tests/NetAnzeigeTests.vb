@@ -50,19 +50,21 @@ Public Class NetAnzeigeTests
             Zeitgeber = New Timer With {.Interval = 50}
             Zeitgeber.Start()
             Dim cBuild As New ProjNetMain.clsConnBuilder(appPath, "")
-            Warte()
+            Assert.True(WarteAuf(Function() Application.OpenForms.OfType(Of projNetAnzeige.frmExtAnzeige).Any()))
             frm = Application.OpenForms.OfType(Of projNetAnzeige.frmExtAnzeige).Single
         End If
         Return frm
     End Function
 
-    Private Shared Sub Warte(Optional ms As Integer = 1500)
-        Dim ende As Date = Now.AddMilliseconds(ms)
-        While Now < ende
+    ''' <summary>Waits (pumping messages) until the condition holds or 20 s have passed.</summary>
+    Private Shared Function WarteAuf(bis As Func(Of Boolean)) As Boolean
+        Dim ende As Date = Now.AddSeconds(20)
+        While Not bis() AndAlso Now < ende
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         End While
-    End Sub
+        Return bis()
+    End Function
 
     Private Shared Function Feld(o As Object, name As String) As Object
         Return o.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(o)
@@ -79,10 +81,10 @@ Public Class NetAnzeigeTests
         ' the PLC flags a new list: the display reads it again
         client.WriteSymbol(".BauteilListe", {"2#2#30#70", "A1#~1:10:12~Rahmen~ oben", "A2#Sprosse", "A3#Pfosten", "", "", "", "", "", ""}, False)
         client.WriteSymbol(".refreshBauteilListe", True, False)
-        Warte()
-        f.Refresh()
-        Warte(300)
-        Assert.Equal("Sprosse", CStr(CType(Feld(f, "displDs"), DataSet).Tables(0).Rows(1)(2)))
+        Assert.True(WarteAuf(Function()
+                                 f.Refresh()
+                                 Return CStr(CType(Feld(f, "displDs"), DataSet).Tables(0).Rows(1)(2)) = "Sprosse"
+                             End Function))
     End Sub
 
     <Fact>

@@ -45,17 +45,19 @@ Public Class ShowPLCVarsTests
         End If
         Dim f As projShowPLCVars.frmPLCData = CreateObject("projShowPLCVars.frmPLCData")
         f.Show()
-        Warte()
+        Assert.True(WarteAuf(Function() f.Visible))
         Return f
     End Function
 
-    Private Shared Sub Warte(Optional ms As Integer = 1500)
-        Dim ende As Date = Now.AddMilliseconds(ms)
-        While Now < ende
+    ''' <summary>Waits (pumping messages) until the condition holds or 20 s have passed.</summary>
+    Private Shared Function WarteAuf(bis As Func(Of Boolean)) As Boolean
+        Dim ende As Date = Now.AddSeconds(20)
+        While Not bis() AndAlso Now < ende
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         End While
-    End Sub
+        Return bis()
+    End Function
 
     Private Shared Function Feld(o As Object, name As String) As Object
         Return o.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(o)
@@ -76,12 +78,11 @@ Public Class ShowPLCVarsTests
     Public Sub WatchTreeShowsLivePlcValuesAndWritesEdits()
         Dim f = Start()
         Dim c As projShowPLCVars.clsShowPLCVars = CType(Feld(f, "Panel4"), Panel).Controls.OfType(Of projShowPLCVars.clsShowPLCVars).Single
+        Assert.True(WarteAuf(Function() Zeile(Flex(c), "NSPEED") > 0), "tree row of Watch\Achsen.xml")
         Dim r As Integer = Zeile(Flex(c), "NSPEED")
-        Assert.True(r > 0, "tree row of Watch\Achsen.xml")
         Flex(c).Tree.Show(9) ' the user opens the tree (it starts collapsed; only visible rows refresh)
         client.WriteSymbol("MAIN.nSpeed", CShort(42), False)
-        Warte()
-        Assert.Equal("42", CStr(Flex(c)(r, 1)))
+        Assert.True(WarteAuf(Function() CStr(Flex(c)(r, 1)) = "42"), CStr(Flex(c)(r, 1)))
         ' an edit of the value goes to the PLC
         Flex(c)(r, 1) = "17"
         Flex(c).Row = r
@@ -97,10 +98,8 @@ Public Class ShowPLCVarsTests
         client.WriteSymbol(".ShowPlcVars.PLCVars", "MAIN.nSpeed:0", False)
         client.WriteSymbol(".ShowPlcVars.ContextMenu", "Reset", False)
         client.WriteSymbol(".ShowPlcVars.Request", True, False)
-        Warte(2500)
-        Assert.False(CBool(client.ReadSymbol(".ShowPlcVars.Request", GetType(Boolean), False)))
         Dim dump As String = Path.Combine(appPath, "Watch", "~0~MAIN.nSpeed.XML")
-        Assert.True(File.Exists(dump))
+        Assert.True(WarteAuf(Function() Not CBool(client.ReadSymbol(".ShowPlcVars.Request", GetType(Boolean), False)) AndAlso File.Exists(dump)))
         Dim v As String = ""
         Assert.Equal(0L, c.readFileProp(dump, "PLC", v))
         Assert.Equal("MAIN.nSpeed", v)

@@ -17,7 +17,12 @@ Friend Module Env
     Private WithEvents Zeitgeber As Timer
 
     Friend Sub Start()
-        If cConstr IsNot Nothing Then Return
+        If cConstr IsNot Nothing Then
+            ' A Mono timer ticks on the thread that starts it: re-armed on the thread of this test.
+            Zeitgeber.Stop()
+            Zeitgeber.Start()
+            Return
+        End If
         Dim m As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
         While Not Directory.Exists(Path.Combine(m.FullName, "machine"))
             m = m.Parent
