@@ -518,7 +518,7 @@ Public Class AdminScreenTests
     ''' <summary>
     ''' PLC fault history and editor: messages the program logs with history (a login) appear in the
     ''' history grid of frmErrorList, Delete History empties it; Edit opens frmEditPlcError with the
-    ''' fault tables of frmMain's SPSFehler menu.
+    ''' fault tables of frmMain's SPSFehler menu (SPS-Fehler\Fehler.xml), where a fault text is edited.
     ''' </summary>
     <Fact>
     Public Sub FaultHistoryAndEditor()
@@ -536,7 +536,14 @@ Public Class AdminScreenTests
         Env.Warte(100)
         Assert.Empty(hist())
         Dialog(Of frmEditPlcError)(Sub() l.mnuEdit.PerformClick(),
-            Sub(e) Assert.Equal(f.mnuSPSError.DropDownItems.Count, e.mnuEdit.DropDownItems.Count))
+            Sub(e)
+                Assert.Equal(1, e.mnuEdit.DropDownItems.Count)
+                e.mnuEdit.DropDownItems(0).PerformClick()
+                e.grid(RowOf(e.grid, "MsgId", "1"), "Meldetext") = "Luftdruck zu niedrig"
+                e.grid.UpdateData()
+            End Sub)
+        Dim msg As clsConn = modConnBuilder.colData("~MSG~")
+        Assert.Equal("Luftdruck zu niedrig", msg.DbDataSet.Tables("~MSG~").Rows(1)("Meldetext"))
     End Sub
 
     ''' <summary>
@@ -589,6 +596,110 @@ Public Class AdminScreenTests
                 Finally
                     g.ende()
                 End Try
+            Finally
+                s.Close()
+            End Try
+        Finally
+            e.ende()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The grid style of a grid resource (Grid Style menu of frmEditGridRes): the DataView button
+    ''' opens frmEditDataView, whose choice is saved with the grid resource.
+    ''' </summary>
+    <Fact>
+    Public Sub GridStyleDataView()
+        GridStyle(Sub(g)
+                      Dialog(Of frmEditDataView)(Sub() CellButton(g.grid, 0, "DataView"),
+                          Sub(d)
+                              d.cboDataView.SelectedIndex = 2
+                              d.btnOK.PerformClick()
+                          End Sub)
+                  End Sub)
+        Assert.Equal("2", Convert.ToString(SavedGrid()("DataView")))
+    End Sub
+
+    ''' <summary>The Font button of the grid style opens frmEditGridFont; its sizes are saved with the grid resource.</summary>
+    <Fact>
+    Public Sub GridStyleFont()
+        GridStyle(Sub(g)
+                      Dialog(Of frmEditGridFont)(Sub() CellButton(g.grid, 0, "Font"),
+                          Sub(d)
+                              d.txtFontSize.Text = "14"
+                              d.txtCapFontSize.Text = "16"
+                              d.txtCapFont.Text = "2"
+                              d.btnOK.PerformClick()
+                          End Sub)
+                  End Sub)
+        Assert.Equal("14#16#2", Convert.ToString(SavedGrid()("Font")))
+    End Sub
+
+    ''' <summary>Opens the grid resource of the settings screen in grid style, lets act edit it and saves.</summary>
+    Private Shared Sub GridStyle(act As Action(Of frmEditGridRes))
+        Dim f = Main()
+        Dim e = FormResources(f)
+        Try
+            e.mnuSettings.DropDownItems.Find("ProjectSettings", True).First().PerformClick()
+            Dim s = Shown(Of frmEditSettings)()
+            Try
+                Menu(s, clsMenuTag.SystemMenuID.EditFormResource)
+                e.mnuGrid.DropDownItems(0).PerformClick()
+                Dim g = Shown(Of frmEditGridRes)()
+                g.mnuGridStyle.PerformClick()
+                act(g)
+                g.mnuSave.PerformClick()
+            Finally
+                s.Close()
+            End Try
+        Finally
+            e.ende()
+        End Try
+    End Sub
+
+    ''' <summary>The Grid row of the settings screen's grid resource as saved.</summary>
+    Private Shared Function SavedGrid() As DataRow
+        Dim ds As New DataSet
+        ds.ReadXml(Path.Combine(Env.appPath, "LangRes", "Grid", "SystemRes", "EditSettings.xgrd"))
+        Return ds.Tables("Grid").Rows(0)
+    End Function
+
+    ''' <summary>
+    ''' Drop-down lists: a column given a table in frmEditDropDown (DropDownTable button of the grid
+    ''' resource) gets its drop-down on saving; the Grid menu of the form resource editor lists it
+    ''' and opens frmEditGridDropDownRes, where a changed column caption reaches the drop-down.
+    ''' </summary>
+    <Fact>
+    Public Sub GridDropDownResource()
+        Dim f = Main()
+        Dim e = FormResources(f)
+        Try
+            e.mnuSettings.DropDownItems.Find("ProjectSettings", True).First().PerformClick()
+            Dim s = Shown(Of frmEditSettings)()
+            Try
+                Menu(s, clsMenuTag.SystemMenuID.EditFormResource)
+                e.mnuGrid.DropDownItems(0).PerformClick()
+                Dim g = Shown(Of frmEditGridRes)()
+                Dialog(Of frmEditDropDown)(Sub() CellButton(g.grid, RowOf(g.grid, "DataField", "Value"), "DropDownTable"),
+                    Sub(d)
+                        d.txtDatabase.Text = Path.Combine(Env.appPath, "System", "Storage.mdb")
+                        d.cboTable.Text = "JoData"
+                        d.cboField.Text = "JobName"
+                        d.btnOK.PerformClick()
+                    End Sub)
+                g.mnuSave.PerformClick()
+                Menu(s, clsMenuTag.SystemMenuID.EditFormResource)
+                Dim item As ToolStripItem = e.mnuGrid.DropDownItems.Cast(Of ToolStripItem).FirstOrDefault(Function(i) TypeOf i.Tag Is clsGridDropDownRes)
+                Assert.True(item IsNot Nothing, "no drop-down in the Grid menu")
+                item.PerformClick()
+                Dim dd = Shown(Of frmEditGridDropDownRes)()
+                Dialog(Of frmEditUserText)(Sub() CellButton(dd.grid, RowOf(dd.grid, "DataField", "JobName"), "Caption"),
+                    Sub(t)
+                        t.txtUserText.Text = "Auftrag"
+                        t.btnOK.PerformClick()
+                    End Sub)
+                dd.mnuSave.PerformClick()
+                Assert.Equal("Auftrag", s.grid.Columns("Value").DropDown.Columns("JobName").Caption)
             Finally
                 s.Close()
             End Try
