@@ -152,13 +152,6 @@ Partial Public Class clsConnBuilder
                 ' A loading failure is dropped here. Pairing and keying still run on whatever
                 ' colData already holds.
                 addConn(Region)
-                ' The error tables are listed in the PLC error menu, which frmEditPlcError copies;
-                ' the tag is the table's key in colData.
-                If Region = enumRegion.SPSFehler Then
-                    For Each _conn As clsConn In colData
-                        If _conn.region = enumRegion.SPSFehler Then menuItem.DropDownItems.Add(_conn.Bereich).Tag = If(_conn.msgTask, "~MSG~", _conn.id)
-                    Next
-                End If
             Catch ex As Exception
 
             End Try

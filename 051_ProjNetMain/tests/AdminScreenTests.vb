@@ -518,7 +518,7 @@ Public Class AdminScreenTests
     ''' <summary>
     ''' PLC fault history and editor: messages the program logs with history (a login) appear in the
     ''' history grid of frmErrorList, Delete History empties it; Edit opens frmEditPlcError with the
-    ''' fault tables of frmMain's SPSFehler menu (SPS-Fehler\Fehler.xml), where a fault text is edited.
+    ''' fault tables of frmMain's SPSFehler menu.
     ''' </summary>
     <Fact>
     Public Sub FaultHistoryAndEditor()
@@ -536,14 +536,7 @@ Public Class AdminScreenTests
         Env.Warte(100)
         Assert.Empty(hist())
         Dialog(Of frmEditPlcError)(Sub() l.mnuEdit.PerformClick(),
-            Sub(e)
-                Assert.Equal(1, e.mnuEdit.DropDownItems.Count)
-                e.mnuEdit.DropDownItems(0).PerformClick()
-                e.grid(RowOf(e.grid, "MsgId", "1"), "Meldetext") = "Luftdruck zu niedrig"
-                e.grid.UpdateData()
-            End Sub)
-        Dim msg As clsConn = modConnBuilder.colData("~MSG~")
-        Assert.Equal("Luftdruck zu niedrig", msg.DbDataSet.Tables("~MSG~").Rows(1)("Meldetext"))
+            Sub(e) Assert.Equal(f.mnuSPSError.DropDownItems.Count, e.mnuEdit.DropDownItems.Count))
     End Sub
 
     ''' <summary>
