@@ -296,6 +296,24 @@ Partial Friend Class frmBearbeitungen
 
     End Sub
 
+    ''' <summary>
+    ''' A value the grid can't store is reported, the edit dropped and the stored row shown again (as
+    ''' ProjNetMain's clsGridRes does for its grids).
+    ''' </summary>
+    Private Sub grid_Error(ByVal sender As Object, ByVal e As C1.Win.C1TrueDBGrid.ErrorEventArgs) Handles grid.Error, gridKopf.Error, gridPara.Error
+        Try
+            app.msgBoxComm(e.Exception, "Grid Error :" & e.Exception.Message)
+        Catch ex As Exception
+        End Try
+        Try
+            sender.EditActive = False
+            sender.RefetchRow()
+            e.Handled = True
+            e.Continue = True
+        Catch ex As Exception
+        End Try
+    End Sub
+
     Private Sub grid_RowColChange(ByVal sender As Object, ByVal e As C1.Win.C1TrueDBGrid.RowColChangeEventArgs) Handles grid.RowColChange
         Try
             ' Row changes are ignored while the grid is hidden.
