@@ -34,7 +34,10 @@ Public Class ProfilListeTests
         Liste()
         Dim f = modNetProfil.fFarbKorr
         f.showFarbKorrektur("P70", "Muster")
-        Env.Warte()
+        Dim ende As Date = Now.AddSeconds(10)
+        While f.grid.RowCount = 0 AndAlso Now < ende
+            Env.Warte(50)
+        End While
         Assert.True(f.Visible)
         Assert.Equal(1, f.grid.RowCount)
         Assert.Equal("RAL9016", f.grid(0, "Farbe").ToString)
