@@ -64,6 +64,11 @@ Public Class frmStart
     End Sub
     Private Sub mnuNotify_Click(sender As Object, e As EventArgs)
 
+        Try
+            cBuild.showMachine()
+        Catch ex As Exception
+
+        End Try
     End Sub
     ''' <summary>
     ''' Closing the start form ends the tray application and runs FormClosing, which closes the open
@@ -303,7 +308,7 @@ Public Class frmStart
             flagCtrl = (Control.ModifierKeys And Keys.Control) = Keys.Control
 
             mnuNotify.Items.Clear()
-            ' The header item carries the form icon, and its click handler does nothing.
+            ' The header item carries the form icon and opens the machine main screen.
             mnuIt = mnuNotify.Items.Add("     MachineControlCenter", Me.Icon.ToBitmap, AddressOf mnuNotify_Click)
             mnuIt.BackColor = Color.LightBlue
             'Ctrl halten, damit die Applikation beendet werden kann

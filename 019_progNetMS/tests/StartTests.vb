@@ -152,6 +152,47 @@ Public Class StartTests
         Assert.True(WarteAuf(Function() Offen("frmNachfertigung")), String.Join(", ", texte))
     End Sub
 
+    ''' <summary>
+    ''' The header item opens 051's main screen; its F6 (LangRes\Form\System\Default.xfrm) creates 030's class
+    ''' by its ProgId in this program, which shows its form.
+    ''' </summary>
+    <Fact>
+    Public Sub HeaderItemOpensTheMachineScreenWhoseKeyOpensAPlugIn()
+        Start()
+        Dim f As New progNetMS.frmStart
+        Dim menu = CType(GetType(progNetMS.frmStart).GetField("_mnuNotify", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), ContextMenuStrip)
+        GetType(progNetMS.frmStart).GetMethod("mnuNotify_Opening", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {menu, New ComponentModel.CancelEventArgs})
+        Verstecke()
+        menu.Show(Drawing.Point.Empty)
+        menu.Items(0).PerformClick()
+        Assert.True(WarteAuf(Function() Offen("frmMain")), String.Join(", ", Gesehen))
+        Dim taste = Application.OpenForms.Cast(Of Form).First(Function(o) o.Name = "frmMain").Controls.Find("btnF06", True).OfType(Of Button).First
+        Dim m As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
+        For Each ereignis In {"OnMouseDown", "OnClick", "OnMouseUp"}
+            GetType(Button).GetMethod(ereignis, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(taste, {If(ereignis = "OnClick", EventArgs.Empty, m)})
+        Next
+        Assert.True(WarteAuf(Function() Offen("frmClsUserForm")), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
+    End Sub
+
+    ''' <summary>
+    ''' /Ende from a later launch: the running copy runs the launch's switches and then ends.
+    ''' </summary>
+    <Fact>
+    Public Sub EndeFromALaterLaunchEndsTheRunningProgram()
+        Start()
+        Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "progNetMS.exe")
+        Dim psi As New ProcessStartInfo("mono", """" & exe & """ /BDA") With {.WorkingDirectory = machine, .UseShellExecute = False}
+        Using erste = Process.Start(psi)
+            Dim laeuft = Not erste.WaitForExit(20000)
+            psi.Arguments = """" & exe & """ /Ende"
+            Process.Start(psi).WaitForExit(60000)
+            Dim ended = erste.WaitForExit(60000)
+            If Not ended Then erste.Kill()
+            Assert.True(laeuft)
+            Assert.True(ended)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub StopSwitchEndsTheProgram()
         Start()

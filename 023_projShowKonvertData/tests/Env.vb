@@ -2,25 +2,36 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' The running program as its host starts it: a copy of the sample machine folder and the connection
-''' builder over it. Message boxes are answered with OK by a timer and their texts kept; DialogAction answers the next modal dialog.
+''' The running program as its host starts it: a copy of the sample machine folder (its links made anew) and the
+''' connection builder over it. Message boxes are answered with OK by a timer and their texts kept; DialogAction answers the next modal dialog.
+''' One file for the tests of the hosted parts (linked into their test projects); a project's own setup goes into
+''' Vorbereiten (before the builder) and Gestartet (after it) in a Partial Module Env of its own.
 ''' </summary>
-Friend Module Env
+Partial Friend Module Env
     Friend cBuild As ProjNetMain.clsConnBuilder
     Friend appPath As String
     Friend ReadOnly Meldungen As New List(Of String)
     Friend DialogAction As Action(Of Form)
     Private WithEvents Zeitgeber As Timer
 
+    Partial Private Sub Vorbereiten()
+    End Sub
+
+    Partial Private Sub Gestartet()
+    End Sub
+
     Friend Function Start() As String
         If cBuild Is Nothing Then
-            appPath = Path.Combine(Path.GetTempPath(), "PluginTests", Guid.NewGuid.ToString("N"))
+            appPath = Path.Combine(Path.GetTempPath(), GetType(Env).Assembly.GetName().Name, Guid.NewGuid.ToString("N"))
             copyDir(machineDir(), appPath)
             Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
+            Process.Start("ln", "-s . " & Path.Combine(appPath, "c:")).WaitForExit()
             Directory.SetCurrentDirectory(appPath)
             Zeitgeber = New Timer With {.Interval = 50}
             Zeitgeber.Start()
+            Vorbereiten()
             cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
+            Gestartet()
         End If
         Return appPath
     End Function
@@ -33,18 +44,46 @@ Friend Module Env
         End While
     End Sub
 
-    ''' <summary>Runs SQL on a database of the test folder's System folder.</summary>
-    Friend Sub Sql(db As String, text As String)
+    ''' <summary>Pumps the message loop until the condition holds or the time is up.</summary>
+    Friend Sub WarteAuf(bedingung As Func(Of Boolean), Optional ms As Integer = 10000)
+        Dim ende As Date = Now.AddMilliseconds(ms)
+        While Not bedingung() AndAlso Now < ende
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
+    ''' <summary>Runs SQL on a database of the test folder's System folder; returns what a query reads.</summary>
+    Friend Function Sql(db As String, text As String) As Data.DataTable
+        Dim t As New Data.DataTable
         Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(appPath, "System", db))
             c.Open()
-            Using cmd As New Mono.Data.Sqlite.SqliteCommand(text, c)
-                cmd.ExecuteNonQuery()
+            Using a As New Mono.Data.Sqlite.SqliteDataAdapter(text, c)
+                a.Fill(t)
             End Using
         End Using
-    End Sub
+        Return t
+    End Function
 
     Friend Function OpenForm(name As String) As Form
         Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = name AndAlso f.Visible)
+    End Function
+
+    ''' <summary>
+    ''' Shows the running program's main screen (051 frmMain, through the builder) and presses its function
+    ''' key of the given name as the mouse does; the shipped LangRes\Form\System\Default.xfrm gives the keys
+    ''' their user functions.
+    ''' </summary>
+    Friend Function Taste(name As String) As Button
+        cBuild.showMachine()
+        Warte()
+        Dim b As Button = Application.OpenForms.Cast(Of Form)().First(Function(f) f.GetType().Name = "frmMain").Controls.Find(name, True).OfType(Of Button)().First()
+        Dim m As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
+        b.GetType().GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(b, {m})
+        b.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(b, {EventArgs.Empty})
+        b.GetType().GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(b, {m})
+        Warte()
+        Return b
     End Function
 
     Friend Function machineDir() As String
@@ -61,7 +100,7 @@ Friend Module Env
             File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
         Next
         For Each d As String In Directory.GetDirectories(src)
-            If Path.GetFileName(d) <> "schema" AndAlso Path.GetFileName(d) <> "system" Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
+            If Path.GetFileName(d) <> "schema" AndAlso (File.GetAttributes(d) And FileAttributes.ReparsePoint) = 0 Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
         Next
     End Sub
 

@@ -62,7 +62,7 @@ Public Class frmStart
         End Try
 
         Me.Visible = False
-        If flagStop Then Me.Close()
+        If flagStop OrElse flagEnde Then Me.Close()
 
     End Sub
     Private Sub mnuNotify_Click(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -23,20 +23,26 @@ Public Class StartTests
         Next
     End Sub
 
+    ''' <summary>Starts progBDA.exe with the switches on a fresh copy of the machine folder.</summary>
+    Private Shared Function starte(schalter As String, ByRef machine As String) As Process
+        machine = Path.Combine(Path.GetTempPath(), "progBDATests", Guid.NewGuid.ToString("N"))
+        copyDir(Path.Combine(repoDir(), "machine"), machine)
+        Process.Start("ln", "-s System " & Path.Combine(machine, "system")).WaitForExit()
+        Dim psi As New ProcessStartInfo("xvfb-run", "-a mono " & Path.Combine(repoDir(), "029_progBDA", "src", "bin", "Debug", "net48", "progBDA.exe") & " " & schalter) With {
+            .WorkingDirectory = machine, .UseShellExecute = False}
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        Return Process.Start(psi)
+    End Function
+
     <Theory>
     <InlineData("/showBDA", "frmBDAStart")>
     <InlineData("/showWartung", "frmShowWartungChart")>
     <InlineData("/editUserReason", "frmEditUserReasons")>
     <InlineData("/getUserReason", "frmGetUserReason")>
     Public Sub SwitchOpensItsWindow(schalter As String, form As String)
-        Dim machine = Path.Combine(Path.GetTempPath(), "progBDATests", Guid.NewGuid.ToString("N"))
-        copyDir(Path.Combine(repoDir(), "machine"), machine)
-        Process.Start("ln", "-s System " & Path.Combine(machine, "system")).WaitForExit()
-        Dim psi As New ProcessStartInfo("xvfb-run", "-a mono " & Path.Combine(repoDir(), "029_progBDA", "src", "bin", "Debug", "net48", "progBDA.exe") & " " & schalter) With {
-            .WorkingDirectory = machine, .UseShellExecute = False}
-        psi.EnvironmentVariables("MONO_IOMAP") = "all"
-        Dim layout = Path.Combine(machine, "LangRes", "Form", "BDA", form & ".xfrm")
-        Using p = Process.Start(psi)
+        Dim machine As String = Nothing
+        Using p = starte(schalter, machine)
+            Dim layout = Path.Combine(machine, "LangRes", "Form", "BDA", form & ".xfrm")
             Dim ende As Date = Now.AddSeconds(60)
             While Not File.Exists(layout) AndAlso Not p.HasExited AndAlso Now < ende
                 Threading.Thread.Sleep(200)
@@ -48,6 +54,21 @@ Public Class StartTests
             End If
             Assert.True(File.Exists(layout), layout)
             Assert.True(laeuft)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' /Ende on the first start: the switch before it opens its window, then the start form closes at Load and
+    ''' the program ends.
+    ''' </summary>
+    <Fact>
+    Public Sub EndeRunsTheSwitchesThenEndsTheProgram()
+        Dim machine As String = Nothing
+        Using p = starte("/showBDA /Ende", machine)
+            Dim ended = p.WaitForExit(60000)
+            If Not ended Then Process.Start("pkill", "-P " & p.Id).WaitForExit()
+            Assert.True(ended)
+            Assert.True(File.Exists(Path.Combine(machine, "LangRes", "Form", "BDA", "frmBDAStart.xfrm")))
         End Using
     End Sub
 End Class

@@ -152,6 +152,13 @@ Partial Public Class clsConnBuilder
                 ' A loading failure is dropped here. Pairing and keying still run on whatever
                 ' colData already holds.
                 addConn(Region)
+                ' The fault tables fill the PLC error menu that frmEditPlcError copies; the tag is the
+                ' table's key in colData.
+                If Region = enumRegion.SPSFehler Then
+                    For Each _conn As clsConn In colData
+                        If _conn.region = Region Then menuItem.DropDownItems.Add(_conn.Bereich).Tag = If(_conn.msgTask, MsgTab, _conn.id)
+                    Next
+                End If
             Catch ex As Exception
 
             End Try

@@ -516,13 +516,12 @@ Public Class AdminScreenTests
     End Sub
 
     ''' <summary>
-    ''' PLC fault history and editor: messages the program logs with history (a login) appear in the
-    ''' history grid of frmErrorList, Delete History empties it; Edit opens frmEditPlcError with the
-    ''' fault tables of frmMain's SPSFehler menu.
+    ''' PLC fault history: messages the program logs with history (a login) appear in the history grid
+    ''' of frmErrorList, Delete History empties it.
     ''' </summary>
     <Fact>
-    Public Sub FaultHistoryAndEditor()
-        Dim f = Main()
+    Public Sub FaultHistory()
+        Main()
         Env.cBuild.showPlcErrList()
         Dim l = Shown(Of frmErrorList)()
         Admin()
@@ -535,8 +534,78 @@ Public Class AdminScreenTests
         l.mnuDeleteHistory.PerformClick()
         Env.Warte(100)
         Assert.Empty(hist())
-        Dialog(Of frmEditPlcError)(Sub() l.mnuEdit.PerformClick(),
-            Sub(e) Assert.Equal(f.mnuSPSError.DropDownItems.Count, e.mnuEdit.DropDownItems.Count))
+    End Sub
+
+    ''' <summary>
+    ''' PLC faults: the fault file of machine\SPS-Fehler gives the fault table; a message number the
+    ''' PLC puts in its message array shows in frmErrorList with its text. The fault editor (Edit)
+    ''' lists the fault tables; a text edited there is the one the fault list shows next.
+    ''' </summary>
+    <Fact>
+    Public Sub PlcFaultAndTheFaultEditor()
+        Main()
+        Env.cBuild.showPlcErrList()
+        Dim l = Shown(Of frmErrorList)()
+        Dim faults = Function() Enumerable.Range(0, l.grid.Rows.Count).Select(Function(r) Convert.ToString(l.grid(r, "Meldetext"))).ToList()
+        Dim raise = Sub(id As UInteger) Env.client.WriteSymbol("GVL.collect_msg_current_array", New UInteger() {id, 0, 0, 0, 0, 0, 0, 0, 0, 0}, False)
+        Try
+            raise(2)
+            Assert.True(PlcScreenTests.Bis(Function() faults().SequenceEqual({"Luftdruck fehlt"})))
+            Dialog(Of frmEditPlcError)(Sub() l.mnuEdit.PerformClick(),
+                Sub(e)
+                    Dim table = e.mnuEdit.DropDownItems.Cast(Of ToolStripItem).Single()
+                    Assert.Equal("MAIN", table.Text)
+                    table.PerformClick()
+                    e.grid.CurrentCell = e.grid.Rows(1).Cells("Meldetext")
+                    Assert.Equal("Not-Aus betaetigt", e.grid.CurrentCell.Value)
+                    Assert.True(e.grid.BeginEdit(True))
+                    e.grid.EditingControl.Text = "Not-Aus gedrueckt"
+                    e.grid.EndEdit()
+                End Sub)
+            raise(1)
+            Assert.True(PlcScreenTests.Bis(Function() faults().SequenceEqual({"Not-Aus gedrueckt"})))
+        Finally
+            raise(0)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The Help user function (Help~Show~file under appPath) opens the help file; a missing file is
+    ''' reported. Mono has no program for a .chm: the start fails and the code logs it.
+    ''' </summary>
+    <Fact>
+    Public Sub FunctionButtonOpensHelp()
+        Dim f = Main()
+        Env.cBuild.showPlcErrList()
+        Dim hist = Function() modADS.cErrorList.errTblHist.Rows.Cast(Of DataRow).Select(Function(r) Convert.ToString(r("Meldetext"))).ToList()
+        Dim chm As String = Env.appPath & "\Help\Handbuch.chm"
+        SetButtonFunction(f, "btnF04", "Help", "Show", "Help\Handbuch.chm")
+        Press(f, "btnF04")
+        Assert.True(PlcScreenTests.Bis(Function() hist().Any(Function(m) m.StartsWith("File not found") AndAlso m.EndsWith(chm))))
+        File.WriteAllText(Path.Combine(Env.appPath, "Help", "Handbuch.chm"), "")
+        Press(f, "btnF04")
+        Assert.True(PlcScreenTests.Bis(Function() hist().Contains("Error start Process: " & chm & " Parameter: ")))
+    End Sub
+
+    ''' <summary>
+    ''' Rights after a login: a screen whose system menu was built for the operator (the autostart user,
+    ''' without the administration right) gives the administrator who logs in from it his entries
+    ''' (the user list) enabled.
+    ''' </summary>
+    <Fact>
+    Public Sub AdminLoginFromAnOperatorsScreen()
+        Dim f = Main()
+        modUserList.cUser.autoLogin()
+        Dialog(Of frmLogdatei)(Sub() Menu(f, clsMenuTag.SystemMenuID.Logdatei),
+            Sub(l)
+                Dialog(Of frmLogin)(Sub() Menu(l, clsMenuTag.SystemMenuID.Login),
+                    Sub(x)
+                        x.cboUser.Text = "Admin"
+                        x.txtPassword.Text = "admin"
+                        x.btnOK.PerformClick()
+                    End Sub)
+                Dialog(Of frmUserList)(Sub() Menu(l, clsMenuTag.SystemMenuID.UserList), Sub(u) Assert.True(u.Visible))
+            End Sub)
     End Sub
 
     ''' <summary>

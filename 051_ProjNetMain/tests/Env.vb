@@ -43,6 +43,7 @@ Friend Module Env
                 "<Symbol><Name>.GlobalDataResponse</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>10</IOffset><BitSize>8</BitSize></Symbol>" &
                 "<Symbol><Name>.GlobalDataReadRequest</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>11</IOffset><BitSize>8</BitSize></Symbol>" &
                 "<Symbol><Name>.GlobalDataReadResponse</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>12</IOffset><BitSize>8</BitSize></Symbol>" &
+                "<Symbol><Name>GVL.collect_msg_current_array</Name><Type>ARRAY [0..9] OF UDINT</Type><IGroup>16448</IGroup><IOffset>16</IOffset><BitSize>320</BitSize></Symbol>" &
                 "</Symbols></PlcProjectInfo>")
             TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(appPath, "test.tpy"), "", 851)
             TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)

@@ -128,7 +128,7 @@ Public Class PlcScreenTests
     End Sub
 
     ''' <summary>Waits until the condition holds (the screens read the controller on their timers).</summary>
-    Private Shared Function Bis(bedingung As Func(Of Boolean)) As Boolean
+    Friend Shared Function Bis(bedingung As Func(Of Boolean)) As Boolean
         Dim ende As Date = Now.AddSeconds(10)
         Do
             Try

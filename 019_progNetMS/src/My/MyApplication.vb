@@ -476,6 +476,7 @@ Namespace My
                         End If
 
                     Next
+                    If flagEnde Then stopMe()
                 End If
 
 

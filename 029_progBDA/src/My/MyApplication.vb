@@ -265,6 +265,7 @@ Namespace My
 
 
                     Next
+                    If flagEnde Then stopMe()
                 End If
             Catch ex As Exception
             End Try
