@@ -109,6 +109,16 @@ Public Class XMLEditorTests
         Return Nothing
     End Function
 
+    ''' <summary>Pumps the form's events until the condition holds, at most half a minute.</summary>
+    Private Function WaitFor(condition As Func(Of Boolean)) As Boolean
+        Dim ende As Date = Now.AddSeconds(30)
+        While Not condition() AndAlso Now < ende
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        End While
+        Return condition()
+    End Function
+
     Private Sub SelectNode(text As String)
         Tree.SelectedNode = FindNode(Tree.Nodes, text)
         Application.DoEvents()
@@ -191,9 +201,7 @@ Public Class XMLEditorTests
     Public Sub WriteToPlcAfterTreeViewReportsTheError()
         Open()
         Click("WriteXMLToPLCToolStripMenuItem")
-        Application.DoEvents()
-        Threading.Thread.Sleep(300)
-        Application.DoEvents()
+        WaitFor(Function() messages.Count > 0)
         Assert.Single(messages)
         Assert.Contains("Error:", messages(0))
     End Sub

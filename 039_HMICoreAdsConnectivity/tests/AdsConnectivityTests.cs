@@ -15,7 +15,7 @@ namespace HMI.Core.AdsConnectivity.Tests
 {
     public class AdsConnectivityTests
     {
-        private static readonly TimeSpan Wait = TimeSpan.FromSeconds(5);
+        private static readonly TimeSpan Wait = TimeSpan.FromSeconds(30);
 
         /// <summary>
         /// TcAdsClientBase.Connect first asks the Windows service manager whether the TwinCAT

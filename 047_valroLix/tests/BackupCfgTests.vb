@@ -26,7 +26,7 @@ Public Class BackupCfgTests
         Ctl(Of TextBox)(f, "txtLocalPath").Text = bak
         Ctl(Of TextBox)(f, "txtProjNumber").Text = "P1"
         f.ShellExcecuteBatch("", "Sicherung")
-        Env.Warte(1500)
+        Env.WarteAuf(Function() File.Exists(Path.Combine(bak, "P1.xml")) AndAlso Ctl(Of ToolStripLabel)(f, "lblInfo").Text.Contains("Sicherung"))
         Assert.True(File.Exists(Path.Combine(bak, "P1.xml")))
         Assert.Contains("Sicherung", Ctl(Of ToolStripLabel)(f, "lblInfo").Text)
     End Sub

@@ -60,6 +60,15 @@ Friend Module Env
         End While
     End Sub
 
+    ''' <summary>Waits, at most half a minute, until the condition holds.</summary>
+    Friend Function WarteAuf(bedingung As Func(Of Boolean)) As Boolean
+        Dim ende As Date = Now.AddSeconds(30)
+        While Not bedingung() AndAlso Now < ende
+            Warte(50)
+        End While
+        Return bedingung()
+    End Function
+
     Friend Function OpenForm(name As String) As Form
         Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = name AndAlso f.Visible)
     End Function

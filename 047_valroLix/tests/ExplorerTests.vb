@@ -14,14 +14,14 @@ Public Class ExplorerTests
         Dim trg As String = Path.Combine(p, "PROD")
         Dim ex As New clsProdExplorer
         ex.showProdExplorer(p, "JOBS", "PROD", "*.xml", clsProdExplorer.PRODLOAD_DELFUNC.DEL_NONE)
-        Env.Warte(1500)
+        Env.WarteAuf(Function() Env.OpenForm("frmExplorer") IsNot Nothing AndAlso Ctl(Of C1.Win.C1TrueDBGrid.C1TrueDBGrid)(Env.OpenForm("frmExplorer"), "gridProductionFiles").RowCount >= 2)
         Dim f As Form = Env.OpenForm("frmExplorer")
         Assert.NotNull(f)
         Dim grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Ctl(Of C1.Win.C1TrueDBGrid.C1TrueDBGrid)(f, "gridProductionFiles")
         Assert.True(grid.RowCount >= 2)
 
         Click(f, "mnuCopyAllToProd")
-        Env.Warte(1000)
+        Env.WarteAuf(Function() File.Exists(Path.Combine(trg, "A100.xml")) AndAlso File.Exists(Path.Combine(trg, "B200.xml")))
         Assert.True(File.Exists(Path.Combine(trg, "A100.xml")))
         Assert.True(File.Exists(Path.Combine(trg, "B200.xml")))
         ex.close()

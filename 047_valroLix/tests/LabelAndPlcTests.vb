@@ -10,18 +10,18 @@ Public Class LabelAndPlcTests
     <Fact>
     Public Sub ReprintListsPartsAndSendsRequestToPlc()
         Env.Start()
-        ShowComObject("valroLix.clsLabelFunc", "ShowRePrintLabelMnu")
+        ShowComObject("valroLix.clsLabelFunc", "ShowRePrintLabelMnu", "frmPrinting")
         Dim f As Form = Env.OpenForm("frmPrinting")
         Assert.NotNull(f)
         Dim grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Ctl(Of C1.Win.C1TrueDBGrid.C1TrueDBGrid)(f, "gridPieces")
         Assert.Equal(1, grid.RowCount)
         grid.Row = 0
-        Env.Warte(300)
+        Env.WarteAuf(Function() CLng(Ctl(Of Object)(f, "aktTeileNr")) > 0)
 
         Click(f, "cMnuPrintThisLabel")
-        Env.Warte(300)
         Dim plc As New clsCommWithPLC(Env.appPath)
         Dim req As Object = False
+        Env.WarteAuf(Function() plc.ReadVarFromPLC(".RePrint.bReq", req) AndAlso CBool(req))
         Assert.True(plc.ReadVarFromPLC(".RePrint.bReq", req))
         Assert.True(CBool(req))
         Assert.Equal(15L, CLng(Ctl(Of Object)(f, "aktTeileNr")))
@@ -33,7 +33,7 @@ Public Class LabelAndPlcTests
     <Fact>
     Public Sub LabelFormatOpens()
         Env.Start()
-        ShowComObject("valroLix.clsLabelFunc", "ShowLabelFormatMnu")
+        ShowComObject("valroLix.clsLabelFunc", "ShowLabelFormatMnu", "frmPrintformat")
         Assert.NotNull(Env.OpenForm("frmPrintformat"))
     End Sub
 

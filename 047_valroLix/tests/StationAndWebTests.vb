@@ -14,7 +14,7 @@ Public Class StationAndWebTests
     <Fact>
     Public Sub WebBrowserOpens()
         Env.Start()
-        ShowComObject("valroLix.clsWebBrowser", "ShowWebBrowserMask")
+        ShowComObject("valroLix.clsWebBrowser", "ShowWebBrowserMask", "frmWebbrowser")
         Assert.NotNull(Env.OpenForm("frmWebbrowser"))
     End Sub
 End Class

@@ -59,6 +59,15 @@ Public Class AutostartTests
         Return Process.GetProcessesByName(name).Select(Function(p) p.Id).ToArray()
     End Function
 
+    ''' <summary>Waits, at most half a minute, until the condition holds.</summary>
+    Private Shared Function WarteAuf(bedingung As Func(Of Boolean)) As Boolean
+        Dim ende As Date = Now.AddSeconds(30)
+        While Not bedingung() AndAlso Now < ende
+            Threading.Thread.Sleep(50)
+        End While
+        Return bedingung()
+    End Function
+
     <Fact>
     Public Sub RunRestartAndStopTheStartupList()
         Dim name = "asdemo" & Guid.NewGuid().ToString("N").Substring(0, 8)
@@ -72,18 +81,19 @@ Public Class AutostartTests
         modAutostart.cStartup = New clsStartup(dir)
 
         modAutostart.cStartup.runStartup(False)
-        Threading.Thread.Sleep(500)
+        WarteAuf(Function() Running(name).Length > 0)
         Dim first = Running(name)
         started.AddRange(first)
         Assert.Single(first)
 
-        ' CheckRunning: a second start leaves the running copy alone.
+        ' CheckRunning: a second start leaves the running copy alone (the wait gives a wrong second copy
+        ' time to show; there is nothing to poll for).
         modAutostart.cStartup.runStartup(False)
         Threading.Thread.Sleep(500)
         Assert.Equal(first, Running(name))
 
         Assert.True(modAutostart.cStartup.runRestart(False))
-        Threading.Thread.Sleep(500)
+        WarteAuf(Function() Running(name).Length > 0 AndAlso Not Running(name).Contains(first(0)))
         Dim second = Running(name)
         started.AddRange(second)
         Assert.Single(second)

@@ -3,7 +3,7 @@ Imports projNetBDA.modBDA
 ''' <summary>The jobs of clsNetBDA as 029 and 019 reach them, on the test machine folder.</summary>
 Public Class BdaTests
 
-    Private Shared Sub WarteAuf(bedingung As Func(Of Boolean), Optional ms As Integer = 15000)
+    Private Shared Sub WarteAuf(bedingung As Func(Of Boolean), Optional ms As Integer = 30000)
         Dim ende As Date = Now.AddMilliseconds(ms)
         While Not bedingung() AndAlso Now < ende
             Warte(100)

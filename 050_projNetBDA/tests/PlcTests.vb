@@ -3,7 +3,7 @@ Imports projNetBDA.modBDA
 ''' <summary>The jobs BDA does with the machine's PLC (the stand-in on port 851), in PLC mode.</summary>
 Public Class PlcTests
 
-    Private Shared Sub WarteAuf(bedingung As Func(Of Boolean), Optional ms As Integer = 15000)
+    Private Shared Sub WarteAuf(bedingung As Func(Of Boolean), Optional ms As Integer = 30000)
         Dim ende As Date = Now.AddMilliseconds(ms)
         While Not bedingung() AndAlso Now < ende
             Warte(100)

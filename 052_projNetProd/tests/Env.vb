@@ -86,6 +86,15 @@ Friend Module Env
         End While
     End Sub
 
+    ''' <summary>Waits, at most half a minute, until the condition holds.</summary>
+    Friend Function WarteAuf(bedingung As Func(Of Boolean)) As Boolean
+        Dim ende As Date = Now.AddSeconds(30)
+        While Not bedingung() AndAlso Now < ende
+            Warte(50)
+        End While
+        Return bedingung()
+    End Function
+
     ''' <summary>Makes the grid row holding value in column the current row.</summary>
     Friend Sub Waehle(grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid, column As String, value As String)
         ' 051's clsGridRes hides every column of a grid layout it makes new (VisibleUserRights 4096, the

@@ -98,13 +98,14 @@ Public Class ProdTests
         Dim n = tabelle.Rows.Count
         SetPlc("Value", "AddPieceIfVisible#A1#2")
         SetPlc("bReq", True)
-        Warte(1500)
+        ' The program answers the request by resetting bReq, after its result.
+        WarteAuf(Function() Not CBool(Plc("bReq", GetType(Boolean))))
         Assert.False(CBool(Plc("bReq", GetType(Boolean))))
         Assert.Equal(0, CInt(Plc("errNumber", GetType(Integer))))
         Assert.Equal(n + 1, tabelle.Rows.Count)
         SetPlc("Value", "AddPieceBarcodeIfVisible#BC-XX")
         SetPlc("bReq", True)
-        Warte(1500)
+        WarteAuf(Function() Not CBool(Plc("bReq", GetType(Boolean))))
         Assert.Equal(3, CInt(Plc("errNumber", GetType(Integer))))
         Assert.Equal("No Data found!", CStr(Plc("errText", GetType(String))))
     End Sub

@@ -10,7 +10,7 @@ Public Class BearbeitungenTests
         Env.Start()
         Dim f = modNetProfil.fBearbeitungen
         f.showBearb(profil)
-        Env.Warte()
+        Env.WarteAuf(Function() f.Visible AndAlso f.grid.RowCount > 0)
         Return f
     End Function
 
@@ -53,7 +53,8 @@ Public Class BearbeitungenTests
         Zeile(f, "Griffbohrung")
         Env.Eingabe = "Griff Neu"
         f.mnuAendereKontur.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() Env.Abfrage("SELECT * FROM [NC-ProgrammeListe] WHERE Bezeichnung='Griff Neu' AND IDBearbeitung=2").Rows.Count = 1 AndAlso
+                         Env.Abfrage("SELECT * FROM [NC-ProgrammeListe] WHERE Bezeichnung='Griffbohrung'").Rows.Count = 0)
         Assert.Equal(1, Env.Abfrage("SELECT * FROM [NC-ProgrammeListe] WHERE Bezeichnung='Griff Neu' AND IDBearbeitung=2").Rows.Count)
         Assert.Equal(0, Env.Abfrage("SELECT * FROM [NC-ProgrammeListe] WHERE Bezeichnung='Griffbohrung'").Rows.Count)
         Zeile(f, "Griff Neu")
@@ -66,7 +67,7 @@ Public Class BearbeitungenTests
         f.refreshPara(f.grid.Row)
         Env.Eingabe = "Entwaesserung 2"
         f.mnuDupliziereEinzelbearbeitung.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() Env.Abfrage("SELECT b.IDParameter FROM Bearbeitungsdaten b INNER JOIN [NC-ProgrammeListe] p ON b.IDBearbeitung = p.IDBearbeitung WHERE p.Bezeichnung='Entwaesserung 2' AND b.IDProfilname=1").Rows.Count = 1)
         Dim neu = Env.Abfrage("SELECT b.IDParameter, b.Wkz, b.BNr, p.Upr FROM Bearbeitungsdaten b INNER JOIN [NC-ProgrammeListe] p ON b.IDBearbeitung = p.IDBearbeitung WHERE p.Bezeichnung='Entwaesserung 2' AND b.IDProfilname=1")
         Assert.Equal(1, neu.Rows.Count)
         Assert.Equal("ENTW", neu.Rows(0)("Upr"))
@@ -78,7 +79,7 @@ Public Class BearbeitungenTests
         f.refreshPara(f.grid.Row)
         Env.Eingabe = "Entwaesserung 3"
         f.mnuDupliziereEinzelbearbeitungMitPara.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() Env.Abfrage("SELECT l.IDParameter FROM [NC-ParameterListe] l INNER JOIN Bearbeitungsdaten b ON l.IDParameter = b.IDParameter INNER JOIN [NC-ProgrammeListe] p ON b.IDBearbeitung = p.IDBearbeitung WHERE p.Bezeichnung='Entwaesserung 3'").Rows.Count = 2)
         neu = Env.Abfrage("SELECT b.IDParameter FROM Bearbeitungsdaten b INNER JOIN [NC-ProgrammeListe] p ON b.IDBearbeitung = p.IDBearbeitung WHERE p.Bezeichnung='Entwaesserung 3'")
         Assert.Equal(1, neu.Rows.Count)
         Dim para = Env.Abfrage("SELECT n.ParameterName, l.Wert FROM [NC-ParameterListe] l INNER JOIN [NC-ParameterNamen] n ON l.IDParameterName = n.IDParameterName WHERE l.IDParameter=" & neu.Rows(0)("IDParameter").ToString & " ORDER BY n.ParameterName")
@@ -100,9 +101,8 @@ Public Class BearbeitungenTests
         Zeile(f, "Griffbohrung")
         f.grid.Col = f.grid.Columns.IndexOf("Tiefe")
         f.mnuPopUpFormelEinfuegen.PerformClick()
-        Env.Warte()
-
         Dim name As String = "", formel As String = ""
+        Env.WarteAuf(Function() cF.getFormel("Griffbohrung", 2, 10, "Tiefe", "P70", name, formel, New Collection))
         Assert.True(cF.getFormel("Griffbohrung", 2, 10, "Tiefe", "P70", name, formel, New Collection))
         Assert.Equal("TiefeSieben", name)
         Assert.Equal("7", formel)
@@ -113,7 +113,7 @@ Public Class BearbeitungenTests
         Dim f = Oeffne("P70")
         Assert.True(modNetProfil.cFormel.setFormel("Kopfdatum", 0, 0, "Rohlaenge", "all", "Stangenlaenge", "6100"))
         f.mnuPopUpBearbFormelCalcAllProfile.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() Env.Abfrage("SELECT Rohlaenge FROM ProfilListe").Rows.Cast(Of Data.DataRow).All(Function(r) CDbl(r(0)) = 6100.0))
         For Each r As Data.DataRow In Env.Abfrage("SELECT Rohlaenge FROM ProfilListe").Rows
             Assert.Equal(6100.0, CDbl(r(0)))
         Next
@@ -124,7 +124,7 @@ Public Class BearbeitungenTests
         Dim f = Oeffne("P70")
         Dim alt = Feld(f, "_resGPara").GetValue(f)
         Feld(f, "bRefreshGridPara").SetValue(f, True)
-        Env.Warte(1500)
+        Env.WarteAuf(Function() Not CBool(Feld(f, "bRefreshGridPara").GetValue(f)) AndAlso Feld(f, "_resGPara").GetValue(f) IsNot alt)
         Assert.False(CBool(Feld(f, "bRefreshGridPara").GetValue(f)))
         Assert.NotSame(alt, Feld(f, "_resGPara").GetValue(f))
     End Sub

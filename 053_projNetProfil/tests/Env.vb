@@ -58,6 +58,26 @@ Friend Module Env
         End While
     End Sub
 
+    ''' <summary>
+    ''' Waits, at most half a minute, until the condition holds; a condition that can't be read yet
+    ''' (a row not there yet) doesn't hold.
+    ''' </summary>
+    Friend Function WarteAuf(bedingung As Func(Of Boolean)) As Boolean
+        Dim ende As Date = Now.AddSeconds(30)
+        While Not Gilt(bedingung) AndAlso Now < ende
+            Warte(50)
+        End While
+        Return Gilt(bedingung)
+    End Function
+
+    Private Function Gilt(bedingung As Func(Of Boolean)) As Boolean
+        Try
+            Return bedingung()
+        Catch
+            Return False
+        End Try
+    End Function
+
     Friend Function machineDir() As String
         Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
         While d IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(d.FullName, "machine"))

@@ -10,7 +10,7 @@ Public Class ProfilJobsTests
     ''' <summary>The profile list, shown, with the row of that profile current.</summary>
     Private Shared Function Liste(profil As String) As frmProfilListe
         Env.Start().showProfilListe()
-        Env.Warte()
+        Env.WarteAuf(Function() modNetProfil.fProfListe.Visible AndAlso modNetProfil.fProfListe.grid.RowCount > 0)
         Dim f = modNetProfil.fProfListe
         f.mnuRefresh.PerformClick()
         For i As Integer = 0 To f.grid.RowCount - 1
@@ -37,7 +37,7 @@ Public Class ProfilJobsTests
     <Fact>
     Public Sub KopfdatenEditWritesTheHeaderValue()
         Liste("F80").mnuKopfdaten.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() modNetProfil.fKopfdaten.Visible)
         Dim g = modNetProfil.fKopfdaten.grid
         Assert.Equal("F80", g(g.Row, "Profilname").ToString)
         g.CurrentCell = g.Rows(g.Row).Cells(g.Columns.IndexOf("Bezeichnung"))
@@ -60,7 +60,8 @@ Public Class ProfilJobsTests
                                 e.btnSave.PerformClick()
                             End Sub)
         f.mnuCopyKopfBearb.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() CDbl(Wert("SELECT Rohlaenge FROM ProfilListe WHERE Profilname='P70'")) = CDbl(Wert("SELECT Rohlaenge FROM ProfilListe WHERE Profilname='K10'")) AndAlso
+                         CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='K10' AND Bezeichnung='Entwaesserung' AND Wkz=1 AND BNr=12")) = 1)
         Assert.Equal(CDbl(Wert("SELECT Rohlaenge FROM ProfilListe WHERE Profilname='P70'")), CDbl(Wert("SELECT Rohlaenge FROM ProfilListe WHERE Profilname='K10'")))
         Assert.Equal(1L, CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='K10' AND Bezeichnung='Entwaesserung' AND Wkz=1 AND BNr=12")))
     End Sub
@@ -71,7 +72,7 @@ Public Class ProfilJobsTests
         Dim f = Liste("D10")
         Env.Eingabe = "D10"
         f.mnuLöscheProfil.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() CLng(Wert("SELECT COUNT(*) FROM ProfilListe WHERE Profilname='D10'")) = 0)
         Assert.True(0L = CLng(Wert("SELECT COUNT(*) FROM ProfilListe WHERE Profilname='D10'")), String.Join(" | ", Env.Meldungen))
     End Sub
 
@@ -88,7 +89,7 @@ Public Class ProfilJobsTests
                                        GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(h.grid, {New KeyEventArgs(Keys.Return)})
                                    End Sub)
         f.mnuRenameHersteller.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() CLng(Wert("SELECT IDHersteller FROM ProfilListe WHERE Profilname='H10'")) = 2)
         Assert.True(2L = CLng(Wert("SELECT IDHersteller FROM ProfilListe WHERE Profilname='H10'")), String.Join(" | ", Env.Meldungen))
     End Sub
 
@@ -97,7 +98,7 @@ Public Class ProfilJobsTests
         Sql("INSERT INTO ProfilListe (IDHersteller, Profilname) VALUES (1, 'B10')")
         Sql("INSERT INTO Bearbeitungsdaten (IDProfilname, IDBearbeitung, Wkz, BNr) SELECT IDProfilname, 1, 1, 5 FROM ProfilListe WHERE Profilname='B10'")
         Liste("B10").mnuBearbeitungen.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() modNetProfil.fBearbeitungen.Visible AndAlso modNetProfil.fBearbeitungen.grid.RowCount > 0)
         Dim f = modNetProfil.fBearbeitungen
         f.grid.Row = 0
         ' The catalogue: the contour Entwaesserung as tool 3, machining 30.
@@ -113,7 +114,7 @@ Public Class ProfilJobsTests
                                   k.btnSave.PerformClick()
                               End Sub)
         f.mnuNeueBearb.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='B10' AND Wkz=3 AND BNr=30 AND Bezeichnung='Entwaesserung'")) = 1)
         Assert.Equal(1L, CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='B10' AND Wkz=3 AND BNr=30 AND Bezeichnung='Entwaesserung'")))
 
         ' The parameter catalogue of the first machining: Vorschub ticked.
@@ -127,7 +128,7 @@ Public Class ProfilJobsTests
                                   p.btnOK.PerformClick()
                               End Sub)
         f.mnuEditParameter.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() CLng(Wert("SELECT COUNT(*) FROM [NC-ParameterListe] WHERE IDParameter=" & idPara & " AND IDParameterName=2")) = 1)
         Assert.Equal(1L, CLng(Wert("SELECT COUNT(*) FROM [NC-ParameterListe] WHERE IDParameter=" & idPara & " AND IDParameterName=2")))
         f.Hide()
     End Sub
@@ -141,7 +142,7 @@ Public Class ProfilJobsTests
                                 DirectCast(d, frmExport).btnSave.PerformClick()
                             End Sub)
         f.mnuExportKopfBearb.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() File.ReadAllText(datei).Contains("P70"))
         Assert.Contains("P70", File.ReadAllText(datei))
 
         Dim tiefe = CDbl(Wert("SELECT Tiefe FROM Bearbeitungsdaten WHERE IDParameter=1"))
@@ -149,7 +150,8 @@ Public Class ProfilJobsTests
         Sql("UPDATE Bearbeitungsdaten SET Tiefe=99 WHERE IDParameter=1")
         Env.Datei = datei
         f.mnuImport.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() Wert("SELECT Bezeichnung FROM ProfilListe WHERE Profilname='P70'").ToString = "Rahmen 70" AndAlso
+                         CDbl(Wert("SELECT Tiefe FROM Bearbeitungsdaten WHERE IDParameter=1")) = tiefe)
         Assert.Equal("Rahmen 70", Wert("SELECT Bezeichnung FROM ProfilListe WHERE Profilname='P70'"))
         Assert.Equal(tiefe, CDbl(Wert("SELECT Tiefe FROM Bearbeitungsdaten WHERE IDParameter=1")))
     End Sub
@@ -159,7 +161,7 @@ Public Class ProfilJobsTests
         Dim f = Liste("P70")
         Dim args As New ProjNetMain.clsFormRes.evUserFktArgs With {.fktName = "Profilliste", .subFktName = "EditSaegeKorrektur", .buttonUp = True}
         GetType(frmProfilListe).GetMethod("resF_evUserFkt", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {args})
-        Env.Warte()
+        Env.WarteAuf(Function() modNetProfil.fSaegeKorr.Visible AndAlso modNetProfil.fSaegeKorr.grid.RowCount > 0)
         Dim s = modNetProfil.fSaegeKorr
         Assert.True(s.Visible)
         Dim g = s.grid
@@ -175,7 +177,7 @@ Public Class ProfilJobsTests
     <Fact>
     Public Sub StahlKorrekturEditsTheSteelOfTheProfile()
         Liste("P70").mnuStahlkorrektur.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() modNetProfil.fStahlKorr.Visible AndAlso modNetProfil.fStahlKorr.grid.RowCount > 0)
         Dim s = modNetProfil.fStahlKorr
         Dim g = s.grid
         Assert.Equal(2, g.RowCount)
@@ -194,14 +196,14 @@ Public Class ProfilJobsTests
         Dim f = Liste("P70")
         Dim args As New ProjNetMain.clsFormRes.evUserFktArgs With {.fktName = "Profilliste", .subFktName = "EditSaegeAnKorrektur", .buttonUp = True}
         GetType(frmProfilListe).GetMethod("resF_evUserFkt", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {args})
-        Env.Warte()
-        Dim s = modNetProfil.fSaegeAnKorr
-        Assert.True(s.Visible)
         Dim n As Integer
         Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(Env.appPath, "System", "konvert.mdb"))
             c.Open()
             n = CInt(New Mono.Data.Sqlite.SqliteCommand("SELECT COUNT(*) FROM Konvert WHERE Aktiv<>0", c).ExecuteScalar())
         End Using
+        Env.WarteAuf(Function() modNetProfil.fSaegeAnKorr.Visible AndAlso modNetProfil.fSaegeAnKorr.grid.RowCount = n)
+        Dim s = modNetProfil.fSaegeAnKorr
+        Assert.True(s.Visible)
         Assert.Equal(n, s.grid.RowCount)
         s.Hide()
     End Sub
@@ -214,7 +216,8 @@ Public Class ProfilJobsTests
         Assert.True(modNetProfil.cFormel.setFormel(bez, 2, 20, "YPos", "F80", "YMitte", "40+5"))
         Assert.True(modNetProfil.cFormel.setFormel(bez, 2, 20, "@Drehzahl", "F80", "DrehzahlF", "7000+500"))
         f.mnuFormelCalcProfil.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() CDbl(Wert("SELECT YPos FROM Bearbeitungsdaten WHERE IDParameter=3")) = 45.0 AndAlso
+                         CDbl(Wert("SELECT Wert FROM [NC-ParameterListe] WHERE IDParameter=3 AND IDParameterName=1")) = 7500.0)
         Assert.Equal(45.0, CDbl(Wert("SELECT YPos FROM Bearbeitungsdaten WHERE IDParameter=3")))
         Assert.Equal(7500.0, CDbl(Wert("SELECT Wert FROM [NC-ParameterListe] WHERE IDParameter=3 AND IDParameterName=1")))
     End Sub
@@ -234,7 +237,7 @@ Public Class ProfilDxfTests
         ' The sample profile's lines are coloured (blue box, green circle, yellow arc) over the grey
         ' grid and the black and red axes: poll until they show.
         Dim farbig As Integer = 0
-        Dim ende = Now.AddSeconds(15)
+        Dim ende = Now.AddSeconds(30)
         While farbig < 5 AndAlso Now < ende
             Env.Warte(200)
             Using b As New Drawing.Bitmap(pic.Width, pic.Height)

@@ -6,7 +6,7 @@ Imports projNetProfil
 Public Class ProfilListeTests
     Private Shared Function Liste() As frmProfilListe
         Env.Start().showProfilListe()
-        Env.Warte()
+        Env.WarteAuf(Function() modNetProfil.fProfListe.Visible AndAlso modNetProfil.fProfListe.grid.RowCount > 0)
         Return modNetProfil.fProfListe
     End Function
 
@@ -25,7 +25,7 @@ Public Class ProfilListeTests
         Next
         Env.Eingabe = "S55"
         f.mnuRenameProfil.PerformClick()
-        Env.Warte()
+        Env.WarteAuf(Function() Env.Abfrage("SELECT * FROM ProfilListe WHERE Profilname='S55' AND IDProfilname=3").Rows.Count = 1)
         Assert.Equal(1, Env.Abfrage("SELECT * FROM ProfilListe WHERE Profilname='S55' AND IDProfilname=3").Rows.Count)
     End Sub
 
@@ -34,10 +34,7 @@ Public Class ProfilListeTests
         Liste()
         Dim f = modNetProfil.fFarbKorr
         f.showFarbKorrektur("P70", "Muster")
-        Dim ende As Date = Now.AddSeconds(10)
-        While f.grid.RowCount = 0 AndAlso Now < ende
-            Env.Warte(50)
-        End While
+        Env.WarteAuf(Function() f.grid.RowCount > 0)
         Assert.True(f.Visible)
         Assert.Equal(1, f.grid.RowCount)
         Assert.Equal("RAL9016", f.grid(0, "Farbe").ToString)
