@@ -49,7 +49,7 @@ Public Class NordaRaTests
         File.WriteAllText(Path.Combine(dir, "Los3.ET"), "EDN0007TLABEL-SEVEN" & vbCrLf)
         File.WriteAllText(Path.Combine(dir, "Los3.tmp"), "KBN001TBP1      L60000" & vbCrLf & "KSN001" & vbCrLf & "KTN0001L15000BIB31;DE000007XXXXX" & vbCrLf)
         File.Move(Path.Combine(dir, "Los3.tmp"), Path.Combine(dir, "Los3.TX"))
-        Assert.True(Env.Warte(Function() File.Exists(Path.Combine(dir, "Backup", "Los3.ET"))))
+        Assert.True(Env.WarteAuf(Function() File.Exists(Path.Combine(dir, "Backup", "Los3.ET"))))
         Assert.True(File.Exists(Path.Combine(dir, "Backup", "Los3.TX")))
         Assert.Equal("B31", CStr(Env.Wert("SELECT Barcode FROM TeileDaten WHERE LosName='Los3' AND StabNr=1 AND TeileNr=1")))
         Assert.Equal(1500.0, CDbl(Env.Wert("SELECT TeileLaenge FROM TeileDaten WHERE LosName='Los3'")))
@@ -91,7 +91,7 @@ Public Class NordaRaTests
                 "<Stabdaten StabNr=""1"" Rohlaenge=""6000"" ProfilName=""SY60"" Farbe=""weiss"">" & teile & "</Stabdaten></Optidaten></OptiZuschnittdaten></Datei>")
             File.Move(Path.Combine(Env.appPath, "DataServer", "Los2.tmp"), Path.Combine(Env.appPath, "DataServer", "Los2.XML"))
             Dim dlg As FRM_OptimierungenBenutzteResteAnzeigen = Nothing
-            Assert.True(Env.Warte(Function()
+            Assert.True(Env.WarteAuf(Function()
                                       dlg = Application.OpenForms.OfType(Of FRM_OptimierungenBenutzteResteAnzeigen).FirstOrDefault()
                                       Return dlg IsNot Nothing
                                   End Function))
@@ -100,7 +100,7 @@ Public Class NordaRaTests
                            benutzteReste = tv.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
                            CType(dlg.Controls.Find("BTN_OK", True)(0), Button).PerformClick()
                        End Sub)
-            Assert.True(Env.Warte(Function() File.Exists(Path.Combine(Env.appPath, "DataServer", "Backup", "Los2.XML"))))
+            Assert.True(Env.WarteAuf(Function() File.Exists(Path.Combine(Env.appPath, "DataServer", "Backup", "Los2.XML"))))
         Finally
             Mod_Main.Settings.ResteVerwaltenUndOptimieren = False
         End Try
@@ -132,7 +132,7 @@ Public Class NordaRaTests
         plc.WriteSymbol("MAIN.QuamevexStab.StabNr", 1UI, False)
         plc.WriteSymbol("MAIN.QuamevexStab.Stablaenge", 1500.0, False)
         plc.WriteSymbol("MAIN.QuamevexStab.Trigger", True, False)
-        Assert.True(Env.Warte(Function() Not CBool(plc.ReadSymbol("MAIN.QuamevexStab.Trigger", GetType(Boolean), False))))
+        Assert.True(Env.WarteAuf(Function() Not CBool(plc.ReadSymbol("MAIN.QuamevexStab.Trigger", GetType(Boolean), False))))
         Assert.Equal("", CStr(plc.ReadSymbol("MAIN.QuamevexStab.FehlerS", GetType(String), False)))
         Assert.False(CBool(plc.ReadSymbol("MAIN.QuamevexStab.FehlerBo", GetType(Boolean), False)))
         Dim x = Xml.Linq.XElement.Parse(New TCXMLDATASRVLib.TcXmlDataSrv().WriteSymbolToXml(Mod_Main.Settings.ADS_NetID, Mod_Main.Settings.ADS_Port, "MAIN.QuamevexStab", ""))
@@ -152,7 +152,7 @@ Public Class NordaRaTests
         plc.WriteSymbol("MAIN.QuamevexTeil.Barcode", "B22", False)
         plc.WriteSymbol("MAIN.QuamevexTeil.Stablaenge", 6000.0, False)
         plc.WriteSymbol("MAIN.QuamevexTeil.Trigger", True, False)
-        Assert.True(Env.Warte(Function() Not CBool(plc.ReadSymbol("MAIN.QuamevexTeil.Trigger", GetType(Boolean), False))))
+        Assert.True(Env.WarteAuf(Function() Not CBool(plc.ReadSymbol("MAIN.QuamevexTeil.Trigger", GetType(Boolean), False))))
         Assert.Equal("", CStr(plc.ReadSymbol("MAIN.QuamevexTeil.FehlerS", GetType(String), False)))
         Dim x = Xml.Linq.XElement.Parse(New TCXMLDATASRVLib.TcXmlDataSrv().WriteSymbolToXml(Mod_Main.Settings.ADS_NetID, Mod_Main.Settings.ADS_Port, "MAIN.QuamevexTeil", ""))
         Assert.Null(x.Element("AnzahlTeile"))
@@ -187,7 +187,7 @@ Public Class NordaRaTests
     <Fact>
     Public Sub PrintServer_PrintsLabelOfPart()
         Env.Start()
-        Env.Sql("INSERT INTO Druckdaten (LosName, StabNr, TeileNr, Etikettendaten) VALUES ('LosD', 1, 5, 'LABEL-5')")
+        Env.Sql("prog.mdb", "INSERT INTO Druckdaten (LosName, StabNr, TeileNr, Etikettendaten) VALUES ('LosD', 1, 5, 'LABEL-5')")
         Dim ps As New CLS_PrintserverSchnittstelle
         ps.PrintServer.progMdbPath = Path.Combine(Env.appPath, "System", "prog.mdb")
         Assert.True(ps.DoWork("LosD", 5))
@@ -288,12 +288,12 @@ Public Class NordaRaTests
         Env.Start()
         Dim prog As String = Path.Combine(Env.appPath, "System", "prog.mdb")
         Dim offen As Integer = Gezeichnet(CLS_Datei.PaintBeladelist(prog, Mod_Main.Settings.Path_Profil, Mod_Main.E_MachineID.BRALANOR)(0))
-        Env.Sql("UPDATE LosNamen SET Fertig='2024-01-01 00:00:00' WHERE LosName='Los1'")
+        Env.Sql("prog.mdb", "UPDATE LosNamen SET Fertig='2024-01-01 00:00:00' WHERE LosName='Los1'")
         Try
             Dim fertig As Integer = Gezeichnet(CLS_Datei.PaintBeladelist(prog, Mod_Main.Settings.Path_Profil, Mod_Main.E_MachineID.BRALANOR)(0))
             Assert.True(offen > fertig, offen & " > " & fertig)
         Finally
-            Env.Sql("UPDATE LosNamen SET Fertig=NULL WHERE LosName='Los1'")
+            Env.Sql("prog.mdb", "UPDATE LosNamen SET Fertig=NULL WHERE LosName='Los1'")
         End Try
     End Sub
 

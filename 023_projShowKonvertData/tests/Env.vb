@@ -6,6 +6,8 @@
 ''' connection builder over it. Message boxes are answered with OK by a timer and their texts kept; DialogAction answers the next modal dialog.
 ''' One file for the tests of the hosted parts (linked into their test projects); a project's own setup goes into
 ''' Vorbereiten (before the builder) and Gestartet (after it) in a Partial Module Env of its own.
+''' A test project with a Start of its own (compiled with EIGENER_START) takes from here only the common helpers:
+''' the folder copy, the waits, Sql and the timer, which hands the forms it does not answer to its Formular.
 ''' </summary>
 Partial Friend Module Env
     Friend cBuild As ProjNetMain.clsConnBuilder
@@ -14,6 +16,10 @@ Partial Friend Module Env
     Friend DialogAction As Action(Of Form)
     Private WithEvents Zeitgeber As Timer
 
+    Partial Private Sub Formular(f As Form)
+    End Sub
+
+#If Not EIGENER_START Then
     Partial Private Sub Vorbereiten()
     End Sub
 
@@ -22,47 +28,12 @@ Partial Friend Module Env
 
     Friend Function Start() As String
         If cBuild Is Nothing Then
-            appPath = Path.Combine(Path.GetTempPath(), GetType(Env).Assembly.GetName().Name, Guid.NewGuid.ToString("N"))
-            copyDir(machineDir(), appPath)
-            Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
-            Process.Start("ln", "-s . " & Path.Combine(appPath, "c:")).WaitForExit()
-            Directory.SetCurrentDirectory(appPath)
-            Zeitgeber = New Timer With {.Interval = 50}
-            Zeitgeber.Start()
+            Kopie()
             Vorbereiten()
             cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
             Gestartet()
         End If
         Return appPath
-    End Function
-
-    Friend Sub Warte(Optional ms As Integer = 300)
-        Dim ende As Date = Now.AddMilliseconds(ms)
-        While Now < ende
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-    End Sub
-
-    ''' <summary>Pumps the message loop until the condition holds or the time is up.</summary>
-    Friend Sub WarteAuf(bedingung As Func(Of Boolean), Optional ms As Integer = 10000)
-        Dim ende As Date = Now.AddMilliseconds(ms)
-        While Not bedingung() AndAlso Now < ende
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-    End Sub
-
-    ''' <summary>Runs SQL on a database of the test folder's System folder; returns what a query reads.</summary>
-    Friend Function Sql(db As String, text As String) As Data.DataTable
-        Dim t As New Data.DataTable
-        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(appPath, "System", db))
-            c.Open()
-            Using a As New Mono.Data.Sqlite.SqliteDataAdapter(text, c)
-                a.Fill(t)
-            End Using
-        End Using
-        Return t
     End Function
 
     Friend Function OpenForm(name As String) As Form
@@ -85,6 +56,63 @@ Partial Friend Module Env
         Warte()
         Return b
     End Function
+#End If
+
+    ''' <summary>
+    ''' A new copy of the sample machine folder in the temp folder (its links system and c: made anew), made the
+    ''' working folder, with the message box timer running. The folder's name holds no dot: programs take the
+    ''' first dot of a path for the one of its extension.
+    ''' </summary>
+    Friend Function Kopie() As String
+        appPath = Path.Combine(Path.GetTempPath(), GetType(Env).Assembly.GetName().Name.Replace(".", ""), Guid.NewGuid.ToString("N"))
+        copyDir(machineDir(), appPath)
+        Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
+        Process.Start("ln", "-s . " & Path.Combine(appPath, "c:")).WaitForExit()
+        Directory.SetCurrentDirectory(appPath)
+        Zeitgeber = New Timer With {.Interval = 50}
+        Zeitgeber.Start()
+        Return appPath
+    End Function
+
+    Friend Sub Warte(Optional ms As Integer = 300)
+        Dim ende As Date = Now.AddMilliseconds(ms)
+        While Now < ende
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    ''' <summary>
+    ''' Pumps the message loop until the condition holds or the time is up; a condition that can't be read yet
+    ''' (a row not there yet) doesn't hold.
+    ''' </summary>
+    Friend Function WarteAuf(bedingung As Func(Of Boolean), Optional ms As Integer = 30000) As Boolean
+        Dim ende As Date = Now.AddMilliseconds(ms)
+        While Not Gilt(bedingung) AndAlso Now < ende
+            Warte(20)
+        End While
+        Return Gilt(bedingung)
+    End Function
+
+    Private Function Gilt(bedingung As Func(Of Boolean)) As Boolean
+        Try
+            Return bedingung()
+        Catch
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>Runs SQL on a database of the test folder's System folder (or on the one a full path names); returns what a query reads.</summary>
+    Friend Function Sql(db As String, text As String) As Data.DataTable
+        Dim t As New Data.DataTable
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(appPath, "System", db))
+            c.Open()
+            Using a As New Mono.Data.Sqlite.SqliteDataAdapter(text, c)
+                a.Fill(t)
+            End Using
+        End Using
+        Return t
+    End Function
 
     Friend Function machineDir() As String
         Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
@@ -100,6 +128,7 @@ Partial Friend Module Env
             File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
         Next
         For Each d As String In Directory.GetDirectories(src)
+            ' Linked folders (system, c:) are names of other folders; schema holds no run-time data.
             If Path.GetFileName(d) <> "schema" AndAlso (File.GetAttributes(d) And FileAttributes.ReparsePoint) = 0 Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
         Next
     End Sub
@@ -114,6 +143,8 @@ Partial Friend Module Env
                 Dim a = DialogAction
                 DialogAction = Nothing
                 a(f)
+            Else
+                Formular(f)
             End If
         Next
     End Sub

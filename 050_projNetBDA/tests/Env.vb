@@ -1,26 +1,14 @@
-Imports Mono.Data.Sqlite
-
-' The part keeps its state in modules (appPath, the forms), so the tests run one after another.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' BDA as 029 starts it: a copy of the sample machine folder, the connection builder over it and
-''' clsNetBDA. Message boxes are answered (and kept) by a timer.
+''' clsNetBDA. Message boxes are answered (and kept) by the timer of the shared Env (023's, without its Start).
 ''' </summary>
-Friend Module Env
-    Friend cBuild As ProjNetMain.clsConnBuilder
+Partial Friend Module Env
     Friend cBda As projNetBDA.clsNetBDA
-    Friend appPath As String
-    Friend ReadOnly Meldungen As New List(Of String)
     Friend plc As TwinCAT.Ads.TcAdsClient
-    Private WithEvents Zeitgeber As Timer
 
     Friend Function Start() As projNetBDA.clsNetBDA
         If cBda Is Nothing Then
-            appPath = Path.Combine(Path.GetTempPath(), "projNetBDATests", Guid.NewGuid.ToString("N"))
-            copyDir(machineDir(), appPath)
-            Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
-            Directory.SetCurrentDirectory(appPath)
+            Kopie()
             ' The machine with its PLC, as 051 detects TwinCAT 3 (registry key, the folder c:\twincat in the
             ' working folder, the setting): BDA's ADS client talks to the PLC stand-in on port 851.
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
@@ -42,8 +30,6 @@ Friend Module Env
             Next
             Sql("ProductionLog.mdb", "INSERT INTO ToolReady (Machine, Area, ToolNo, ToolDescription, TreatmentNo, TreatmentDescription, TreatmentCounter, MaxTreatmentCounter, TreatmentTime, MaxTreatmentTime, Visible) " &
                 "VALUES ('Machine1', 'A1', 10000, 'Saegeblatt', -1, 'Wechsel', 20, 10, 0, 0, -1)")
-            Zeitgeber = New Timer With {.Interval = 50}
-            Zeitgeber.Start()
             cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
             cBda = New projNetBDA.clsNetBDA
         End If
@@ -78,59 +64,14 @@ Friend Module Env
         Return plc.ReadSymbol("GVL.productionConfig." & name, typ, False)
     End Function
 
-    ''' <summary>Runs SQL on a database of the test folder's System folder.</summary>
-    Friend Function Sql(db As String, text As String) As DataTable
-        Dim t As New DataTable
-        Using c As New SqliteConnection("Data Source=" & Path.Combine(appPath, "System", db))
-            c.Open()
-            Using a As New SqliteDataAdapter(text, c)
-                a.Fill(t)
-            End Using
-        End Using
-        Return t
-    End Function
-
-    Friend Sub Warte(Optional ms As Integer = 300)
-        Dim ende As Date = Now.AddMilliseconds(ms)
-        While Now < ende
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-    End Sub
-
-    Friend Function machineDir() As String
-        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While d IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(d.FullName, "machine"))
-            d = d.Parent
-        End While
-        Return Path.Combine(d.FullName, "machine")
-    End Function
-
-    Private Sub copyDir(src As String, trg As String)
-        Directory.CreateDirectory(trg)
-        For Each f As String In Directory.GetFiles(src)
-            File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
-        Next
-        For Each d As String In Directory.GetDirectories(src)
-            If Path.GetFileName(d) <> "schema" AndAlso (File.GetAttributes(d) And FileAttributes.ReparsePoint) = 0 Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
-        Next
-    End Sub
-
-    ''' <summary>Answers open message boxes with OK and keeps their text.</summary>
-    Private Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If f.GetType().Name.Contains("MessageBox") Then
-                Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                Meldungen.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
-                f.DialogResult = DialogResult.OK
-            ElseIf f.Name = "frmMsgBox" AndAlso f.Visible Then
-                ' The program's own message window (ProjNetMain's msgBoxComm).
-                Dim m = f.Controls.Find("lblMsg", True)
-                Meldungen.Add(If(m.Length > 0, m(0).Text, f.Text))
-                ' OK, or function key 1 where the message maps OK onto it.
-                Dim ok = f.Controls.Find("btnOK", True).Concat(f.Controls.Find("btnFunc1", True)).FirstOrDefault(Function(b) b.Visible)
-                If ok IsNot Nothing Then DirectCast(ok, Button).PerformClick() Else f.Hide()
-            End If
-        Next
+    ''' <summary>Answers the program's own message window (ProjNetMain's msgBoxComm) and keeps its text.</summary>
+    Private Sub Formular(f As Form)
+        If f.Name = "frmMsgBox" AndAlso f.Visible Then
+            Dim m = f.Controls.Find("lblMsg", True)
+            Meldungen.Add(If(m.Length > 0, m(0).Text, f.Text))
+            ' OK, or function key 1 where the message maps OK onto it.
+            Dim ok = f.Controls.Find("btnOK", True).Concat(f.Controls.Find("btnFunc1", True)).FirstOrDefault(Function(b) b.Visible)
+            If ok IsNot Nothing Then DirectCast(ok, Button).PerformClick() Else f.Hide()
+        End If
     End Sub
 End Module

@@ -1,25 +1,15 @@
-Imports System.IO
-Imports System.Windows.Forms
-
 ''' <summary>
 ''' The running program as 019 starts it: a copy of the sample machine folder, the connection builder
-''' over it in PLC mode (TwinCAT 3, PLC stand-in on port 851), message boxes answered by a timer and kept.
+''' over it in PLC mode (TwinCAT 3, PLC stand-in on port 851), message boxes answered and kept by the timer
+''' of the shared Env (023's, without its Start).
 ''' </summary>
-Friend Module Env
-    Friend cBuild As ProjNetMain.clsConnBuilder
-    Friend appPath As String
-    Friend ReadOnly Meldungen As New List(Of String)
+Partial Friend Module Env
     Friend client As TwinCAT.Ads.TcAdsClient
     Private startUp As ProjNetMain.clsStartup
-    Private WithEvents Zeitgeber As Timer
 
     ''' <summary>The folder copy; the test adds its own connection files before Start.</summary>
     Friend Function Folder() As String
-        If appPath Is Nothing Then
-            appPath = Path.Combine(Path.GetTempPath(), "ProjNetMainScreens", Guid.NewGuid.ToString("N"))
-            copyDir(machineDir(), appPath)
-            Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
-        End If
+        If appPath Is Nothing Then Kopie()
         Return appPath
     End Function
 
@@ -49,8 +39,6 @@ Friend Module Env
             TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
             client = New TwinCAT.Ads.TcAdsClient()
             client.Connect(851)
-            Zeitgeber = New Timer With {.Interval = 50}
-            Zeitgeber.Start()
             ProjNetMain.modConnBuilder.cStartUp = Nothing
             cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
             startUp = ProjNetMain.modConnBuilder.cStartUp
@@ -60,41 +48,4 @@ Friend Module Env
         ProjNetMain.modConnBuilder.cStartUp = startUp
         Return cBuild
     End Function
-
-    Friend Sub Warte(Optional ms As Integer = 300)
-        Dim ende As Date = Now.AddMilliseconds(ms)
-        While Now < ende
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-    End Sub
-
-    Friend Function machineDir() As String
-        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While d IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(d.FullName, "machine"))
-            d = d.Parent
-        End While
-        Return Path.Combine(d.FullName, "machine")
-    End Function
-
-    Private Sub copyDir(src As String, trg As String)
-        Directory.CreateDirectory(trg)
-        For Each f As String In Directory.GetFiles(src)
-            File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
-        Next
-        For Each d As String In Directory.GetDirectories(src)
-            If Path.GetFileName(d) <> "schema" AndAlso (File.GetAttributes(d) And FileAttributes.ReparsePoint) = 0 Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
-        Next
-    End Sub
-
-    ''' <summary>Answers open message boxes with OK and keeps their text.</summary>
-    Private Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If f.GetType().Name.Contains("MessageBox") Then
-                Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                Meldungen.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
-                f.DialogResult = DialogResult.OK
-            End If
-        Next
-    End Sub
 End Module

@@ -4,9 +4,6 @@ Imports Xunit
 Imports ProjNetMain
 Imports ProjNetMain.clsConnBuilder
 
-' The part keeps its state in modules (appPath, log, resources, users), so the tests run one after another.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' A fresh machine folder (appPath with its System folder), as clsConnBuilder sets it up first. The
 ''' log (cLog) is left out: the test host has no application title, and the log's event source

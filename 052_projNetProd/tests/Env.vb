@@ -1,19 +1,12 @@
-' The part keeps its state in modules (appPath, the forms, the PLC client), so the tests run one after another.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' Production as 019 starts it: a copy of the sample machine folder with a few lots in prog.mdb, the
 ''' re-cut structure on the PLC stand-in, the connection builder over the folder and clsNetProd.
-''' Message boxes are answered (and kept) by a timer; DialogAction answers the next modal dialog.
+''' Message boxes are answered (and kept) by the timer of the shared Env (023's, without its Start); DialogAction
+''' answers the next modal dialog.
 ''' </summary>
-Friend Module Env
-    Friend cBuild As ProjNetMain.clsConnBuilder
+Partial Friend Module Env
     Friend cProd As projNetProd.clsNetProd
-    Friend appPath As String
-    Friend ReadOnly Meldungen As New List(Of String)
-    Friend DialogAction As Action(Of Form)
     Private client As TwinCAT.Ads.TcAdsClient
-    Private WithEvents Zeitgeber As Timer
 
     ' Lots: A1 not released (bar 1 P70 weiss with pieces 1, 2; bar 2 P80 without colour, piece 3),
     ' B2 released, C3 finished on 2026-02-01, D4 and E5 not released, F6 not released (for the re-order).
@@ -33,10 +26,7 @@ Friend Module Env
 
     Friend Function Start() As projNetProd.clsNetProd
         If cProd Is Nothing Then
-            appPath = Path.Combine(Path.GetTempPath(), "projNetProdTests", Guid.NewGuid.ToString("N"))
-            copyDir(machineDir(), appPath)
-            Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
-            Directory.SetCurrentDirectory(appPath)
+            Kopie()
             Sql("prog.mdb", Daten)
             ' The re-cut requests come from MAIN.stReCut of the PLC.
             Dim xse As String = Path.Combine(appPath, "System", "Nachfertigung.xse")
@@ -47,8 +37,6 @@ Friend Module Env
             TwinCAT.Ads.PlcRuntime.SetState("", 801, TwinCAT.Ads.AdsState.Run)
             client = New TwinCAT.Ads.TcAdsClient()
             client.Connect(801)
-            Zeitgeber = New Timer With {.Interval = 50}
-            Zeitgeber.Start()
             cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
             ' Without TwinCAT found the builder takes the office version (no PLC); 051 finds it only by
             ' creating COM objects, which Mono cannot. The machine is switched to PLC mode instead.
@@ -66,35 +54,6 @@ Friend Module Env
         client.WriteSymbol("MAIN.stReCut." & name, value, False)
     End Sub
 
-    ''' <summary>Runs SQL on a database of the test folder's System folder.</summary>
-    Friend Function Sql(db As String, text As String) As DataTable
-        Dim t As New DataTable
-        Using c As New SqliteConnection("Data Source=" & Path.Combine(appPath, "System", db))
-            c.Open()
-            Using a As New SqliteDataAdapter(text, c)
-                a.Fill(t)
-            End Using
-        End Using
-        Return t
-    End Function
-
-    Friend Sub Warte(Optional ms As Integer = 300)
-        Dim ende As Date = Now.AddMilliseconds(ms)
-        While Now < ende
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-    End Sub
-
-    ''' <summary>Waits, at most half a minute, until the condition holds.</summary>
-    Friend Function WarteAuf(bedingung As Func(Of Boolean)) As Boolean
-        Dim ende As Date = Now.AddSeconds(30)
-        While Not bedingung() AndAlso Now < ende
-            Warte(50)
-        End While
-        Return bedingung()
-    End Function
-
     ''' <summary>Makes the grid row holding value in column the current row.</summary>
     Friend Sub Waehle(grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid, column As String, value As String)
         ' 051's clsGridRes hides every column of a grid layout it makes new (VisibleUserRights 4096, the
@@ -109,40 +68,5 @@ Friend Module Env
             End If
         Next
         Throw New Exception(value & " not in " & column)
-    End Sub
-
-    Friend Function machineDir() As String
-        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While d IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(d.FullName, "machine"))
-            d = d.Parent
-        End While
-        Return Path.Combine(d.FullName, "machine")
-    End Function
-
-    Private Sub copyDir(src As String, trg As String)
-        Directory.CreateDirectory(trg)
-        For Each f As String In Directory.GetFiles(src)
-            File.Copy(f, Path.Combine(trg, Path.GetFileName(f)), True)
-        Next
-        For Each d As String In Directory.GetDirectories(src)
-            ' Linked folders (system, c:) are names of other folders; schema holds no run-time data.
-            If Path.GetFileName(d) <> "schema" AndAlso (File.GetAttributes(d) And FileAttributes.ReparsePoint) = 0 Then copyDir(d, Path.Combine(trg, Path.GetFileName(d)))
-        Next
-    End Sub
-
-    ''' <summary>Answers open message boxes with OK and keeps their text; hands a modal dialog to DialogAction.</summary>
-    Private Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If f.GetType().Name.Contains("MessageBox") Then
-                Dim t = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                Meldungen.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
-                File.AppendAllText("/tmp/prod_msgs.log", Meldungen.Last & vbLf)
-                f.DialogResult = DialogResult.OK
-            ElseIf f.Modal AndAlso DialogAction IsNot Nothing Then
-                Dim a = DialogAction
-                DialogAction = Nothing
-                a(f)
-            End If
-        Next
     End Sub
 End Module
