@@ -174,18 +174,21 @@ Public Class StartTests
         Assert.True(WarteAuf(Function() Offen("frmClsUserForm")), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
     End Sub
 
+    ''' <summary>progNetMS.exe started as a process of its own with the switch, on the machine copy.</summary>
+    Private Shared Function Programm(schalter As String) As Process
+        Start()
+        Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "progNetMS.exe")
+        Return Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & schalter) With {.WorkingDirectory = machine, .UseShellExecute = False})
+    End Function
+
     ''' <summary>
     ''' /Ende from a later launch: the running copy runs the launch's switches and then ends.
     ''' </summary>
     <Fact>
     Public Sub EndeFromALaterLaunchEndsTheRunningProgram()
-        Start()
-        Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "progNetMS.exe")
-        Dim psi As New ProcessStartInfo("mono", """" & exe & """ /BDA") With {.WorkingDirectory = machine, .UseShellExecute = False}
-        Using erste = Process.Start(psi)
+        Using erste = Programm("/BDA")
             Dim laeuft = Not erste.WaitForExit(20000)
-            psi.Arguments = """" & exe & """ /Ende"
-            Process.Start(psi).WaitForExit(60000)
+            Programm("/Ende").WaitForExit(60000)
             Dim ended = erste.WaitForExit(60000)
             If Not ended Then erste.Kill()
             Assert.True(laeuft)
@@ -195,10 +198,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub StopSwitchEndsTheProgram()
-        Start()
-        Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "progNetMS.exe")
-        Dim psi As New ProcessStartInfo("mono", """" & exe & """ /Stop") With {.WorkingDirectory = machine, .UseShellExecute = False}
-        Using p = Process.Start(psi)
+        Using p = Programm("/Stop")
             Dim ended = p.WaitForExit(60000)
             If Not ended Then p.Kill()
             Assert.True(ended)

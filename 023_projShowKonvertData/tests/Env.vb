@@ -6,8 +6,8 @@
 ''' connection builder over it. Message boxes are answered with OK by a timer and their texts kept; DialogAction answers the next modal dialog.
 ''' One file for the tests of the hosted parts (linked into their test projects); a project's own setup goes into
 ''' Vorbereiten (before the builder) and Gestartet (after it) in a Partial Module Env of its own.
-''' A test project with a Start of its own (compiled with EIGENER_START) takes from here only the common helpers:
-''' the folder copy, the waits, Sql and the timer, which hands the forms it does not answer to its Formular.
+''' The plug-in start (Start, OpenForm, Taste) stands in EnvStart.vb; a test project with a Start of its own links
+''' only this file: the folder copy, the waits, Sql and the timer, which hands the forms it does not answer to its Formular.
 ''' </summary>
 Partial Friend Module Env
     Friend cBuild As ProjNetMain.clsConnBuilder
@@ -18,45 +18,6 @@ Partial Friend Module Env
 
     Partial Private Sub Formular(f As Form)
     End Sub
-
-#If Not EIGENER_START Then
-    Partial Private Sub Vorbereiten()
-    End Sub
-
-    Partial Private Sub Gestartet()
-    End Sub
-
-    Friend Function Start() As String
-        If cBuild Is Nothing Then
-            Kopie()
-            Vorbereiten()
-            cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
-            Gestartet()
-        End If
-        Return appPath
-    End Function
-
-    Friend Function OpenForm(name As String) As Form
-        Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = name AndAlso f.Visible)
-    End Function
-
-    ''' <summary>
-    ''' Shows the running program's main screen (051 frmMain, through the builder) and presses its function
-    ''' key of the given name as the mouse does; the shipped LangRes\Form\System\Default.xfrm gives the keys
-    ''' their user functions.
-    ''' </summary>
-    Friend Function Taste(name As String) As Button
-        cBuild.showMachine()
-        Warte()
-        Dim b As Button = Application.OpenForms.Cast(Of Form)().First(Function(f) f.GetType().Name = "frmMain").Controls.Find(name, True).OfType(Of Button)().First()
-        Dim m As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
-        b.GetType().GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(b, {m})
-        b.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(b, {EventArgs.Empty})
-        b.GetType().GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(b, {m})
-        Warte()
-        Return b
-    End Function
-#End If
 
     ''' <summary>
     ''' A new copy of the sample machine folder in the temp folder (its links system and c: made anew), made the
