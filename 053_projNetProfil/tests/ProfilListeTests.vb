@@ -31,9 +31,12 @@ Public Class ProfilListeTests
 
     <Fact>
     Public Sub FarbKorrekturShowsTheColoursOfTheProfile()
-        Liste()
+        Dim l = Liste()
+        For i As Integer = 0 To l.grid.RowCount - 1
+            If l.grid(i, "Profilname").ToString = "P70" Then l.grid.Row = i
+        Next
+        l.mnuEditFarben.PerformClick()
         Dim f = modNetProfil.fFarbKorr
-        f.showFarbKorrektur("P70", "Muster")
         Env.WarteAuf(Function() f.grid.RowCount > 0)
         Assert.True(f.Visible)
         Assert.Equal(1, f.grid.RowCount)
