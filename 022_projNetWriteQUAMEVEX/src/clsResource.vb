@@ -1,128 +1,28 @@
+Imports ProjNetMain.clsConnBuilder
+
 ''' <summary>
 ''' Resource Klasse für Mehrsprachigkeit im Programm<br></br>
+''' The texts of every screen, grid, message and function button by language, from the table
+''' Resources of System\LanguageStrings.mdb (ResourceKey, Area, LastAccess, German and one column a
+''' language). A text not found is recorded with its German text for later translation. It also keeps
+''' the register of open screens (addFrmRes) and of user functions (addUserFkt).
 '''  <revisionHistory>
 ''' <revision date="06.07.07">Created</revision>
 '''  </revisionHistory>
 ''' </summary>
-Friend Class clsResource
-
-    Public Class clsResourceKeys
-        <AttributeUsage(AttributeTargets.Assembly, Inherited:=False)>
-        <Runtime.InteropServices.ComVisible(True)>
-        Public NotInheritable Class AssemblyProductAttribute
-            Inherits Attribute
-
-        End Class
-        Private mKey As String
-        Private mKeyU As String
-        Private mType As enumKeyTypen
-        ''' <summary>
-        ''' <b>applText</b> 
-        ''' "~appl.txt"
-        ''' </summary>
-        ''' <remarks></remarks>
-        Public Shared ReadOnly applText As New clsResourceKeys("~appl.txt", enumKeyTypen.PrefixResValue)
-        ''' <summary>
-        ''' The product name and a "~" are appended: for a product named Prog, "~appl.txt" becomes
-        ''' "~appl.txt.Prog~". If the product name cannot be read, the key is used unchanged.
-        ''' </summary>
-        Friend Sub New(ByVal key As String, ByVal typ As enumKeyTypen)
-            Try
-                Static sapn As String = Application.ProductName
-                mKey = key & "." & sapn & "~"
-                mKeyU = mKey.ToUpper
-                mType = typ
-            Catch ex As Exception
-                mKey = key
-                mKeyU = mKey.ToUpper
-                mType = typ
-            End Try
-        End Sub
-        ''' <summary>
-        ''' Definition status for Resoucekey
-        ''' </summary>
-        ''' <remarks>
-        ''' </remarks>
-        Public Enum enumKeyTypen
-            ''' <summary>
-            ''' Prefix ressourcekey + Ressource value
-            ''' </summary>
-            PrefixResValue
-            ''' <summary>
-            ''' Prefix ressourcekey + Ressourcename + "~" + Ressource value
-            ''' </summary>
-            PrefixResNameResValue
-        End Enum
-        Public ReadOnly Property Key() As String
-            Get
-                Return mKey
-            End Get
-        End Property
-        Public ReadOnly Property Type() As enumKeyTypen
-            Get
-                Return mType
-            End Get
-        End Property
-        Public ReadOnly Property UpperKey() As String
-            Get
-                Return mKeyU
-            End Get
-        End Property
-        Public Overloads Function ToString() As String
-            Return mKey
-        End Function
-        Public Overloads Function ToString(ByVal resValue As String) As String
-            ' A PrefixResValue key ignores any name: applText.ToString("", "Start") gives
-            ' "~appl.txt.Prog~Start" for a product named Prog.
-            If mType = enumKeyTypen.PrefixResValue Then Return mKey & resValue
-            Try
-                msgboxComm("Error while building ResourceKey: Resourcename missing! Value:" & resValue, True)
-            Catch ex As Exception
-
-            End Try
-            ' After the message a usable key is still returned, with the name left empty.
-            Return mKey & "~" & resValue
-        End Function
-        Public Overloads Function ToString(ByVal resName As String, ByVal resValue As String) As String
-
-            If mType = enumKeyTypen.PrefixResValue Then Return mKey & resValue
-            If resName = "" Then
-                Try
-                    msgboxComm("Error while building ResourceKey: Resourcename missing! Value:" & resValue, True)
-                Catch ex As Exception
-
-                End Try
-            End If
-            Return mKey & resName & "~" & resValue
-
-        End Function
-    End Class
+Public Class clsResource
 
 #Region "Variables"
-#Region "Global"
     ''' <summary>
-    ''' Both values are used as column names of the Resources table.
+    ''' Language used when the current language (modLanguage.aktLanguageStr) has no text.
     ''' </summary>
-    Friend aktLanguageStr As String = "German" ' Gerätesprache
-    Friend prefLanguageStr As String = "German"   ' bevorzugte Sprache erst Deutsch melden sonst wenn mögliche Englisch
-    Friend resDataSet As DataSet
-    Friend colLangStr As New Collection
-    Friend connRes As OleDb.OleDbConnection
-    Friend adapRes As OleDb.OleDbDataAdapter
-    Friend colUserFktName As Collection
-    Friend lastActiveForm As Form
-    Friend prevActiveForm As Form
-    Friend delWindowsId As String = ""
-    Friend hideSplitter As Boolean = False 'Gesamten Splitter verstecken
+    Friend prefLanguageStr As String = "German"
     ''' <summary>
-    ''' These paths are appended to appPath directly, so appPath must not end with a backslash.
+    ''' Resource name (screen or area) of the next lookups; written to the Area column of new texts and
+    ''' used in keys of the name types of clsResourceKeys.
     ''' </summary>
-    Friend Const ConstDefLangDB As String = "\System\LanguageStrings.mdb"
-    Friend Const ConstDefLangLDB As String = "\System\LanguageStrings.ldb"
-    Friend Const ConstDefLangDBN As String = "\System\LanguageStrings"
-#End Region
+    Public Property resName As String = ""
 #Region "Private"
-    Private Const preRes As String = ""
     Private resErr As Boolean
     Private saveRes As Boolean
     ''' <summary>
@@ -131,64 +31,40 @@ Friend Class clsResource
     ''' changes made through the cache are what Save writes.
     ''' </summary>
     Private dicRes As Dictionary(Of String, Dictionary(Of String, DataRow))
-    Private appPath As String = ""
-    Private Shared appKey As String
+    Private resPath As String = ""
+    ''' <summary>
+    ''' Registered user functions (userFktData), keyed "function~subfunction".
+    ''' </summary>
+    Private mColFktList As New Collection
 #End Region
 #End Region
 
 #Region "Constructor"
     ''' <summary>
-    ''' Maps the current culture to the column used for lookups and a fallback column. A culture not
-    ''' listed, such as German (Austria), falls back to English with German behind it.
+    ''' Maps the current culture to the fallback column (English, or German for English cultures).
+    ''' The current language starts as German until a user or the language menu sets it.
+    ''' applicationPath empty means the program's appPath.
     ''' </summary>
     Public Sub New(ByVal applicationPath As String)
         Try
             Select Case System.Globalization.CultureInfo.CurrentCulture.LCID
-                Case &H409 'English (United States)
-                    aktLanguageStr = "English"
+                Case &H409, &H809, &H407 'English (United States, United Kingdom), German
                     prefLanguageStr = "German"
-                Case &H809 'English (United Kingdom)
-                    aktLanguageStr = "English"
-                    prefLanguageStr = "German"
-                Case &H407 'German
-                    aktLanguageStr = "German"
-                    prefLanguageStr = "German"
-                Case &H40C 'French
-                    aktLanguageStr = "French"
-                    prefLanguageStr = "English"
-                Case &H408 'Greek
-                    aktLanguageStr = "Greek"
-                    prefLanguageStr = "English"
-                Case &H410 'Italian
-                    aktLanguageStr = "Italian"
-                    prefLanguageStr = "English"
-                Case &H415 'Polish
-                    aktLanguageStr = "Polish"
-                    prefLanguageStr = "English"
-                Case &H419 'Russian
-                    aktLanguageStr = "Russian"
-                    prefLanguageStr = "English"
-                Case &HC0A 'Spanish(International Sort)
-                    aktLanguageStr = "Spanish"
-                    prefLanguageStr = "English"
-                    'Rest on English
                 Case Else
-                    aktLanguageStr = "English"
-                    prefLanguageStr = "German"
+                    prefLanguageStr = "English"
             End Select
+            If aktLanguageStr = "" Then aktLanguageStr = "German"
         Catch ex As Exception
 
         End Try
         Try
             clearDicRes()
             dicRes = New Dictionary(Of String, Dictionary(Of String, DataRow))
-            ' An empty applicationPath means the executable's folder.
             If applicationPath = "" Then
-                If appPath = "" Then appPath = Application.StartupPath
+                resPath = ProjNetMain.appPath
             Else
-                If appPath = "" Then appPath = applicationPath Else appPath = applicationPath
+                resPath = applicationPath
             End If
-
         Catch ex As Exception
         End Try
 
@@ -243,9 +119,17 @@ Friend Class clsResource
 
 #Region "Methoden"
     ''' <summary>
+    ''' The language name of a language id, as modLanguage.getLangStr gives it, for programs that ask
+    ''' their resource object (projAutostart).
+    ''' </summary>
+    Public Function getLangStr(ByRef langId As clsConnBuilder.enumLanguageID, Optional ByVal msg As Boolean = False) As String
+        Return modLanguage.getLangStr(langId, msg)
+    End Function
+
+    ''' <summary>
     ''' Writes only when something set saveRes; a failure is shown, not thrown.
     ''' </summary>
-    Friend Sub Save()
+    Public Sub Save()
         Try
             If saveRes Then saveResourceDB() 'Missing Resource in language speichern
         Catch ex As Exception
@@ -280,7 +164,7 @@ Friend Class clsResource
     ''' because the database file was missing. With testflagSave nothing is written unless saveRes
     ''' is set. saveRes is cleared only on success.
     ''' </summary>
-    Private Function saveResourceDB(Optional ByVal testflagSave As Boolean = False) As Long
+    Public Function saveResourceDB(Optional ByVal testflagSave As Boolean = False) As Long
         saveResourceDB = 1
         Try
             'Aenderungen in ResourceDB zurückschreiben
@@ -294,7 +178,7 @@ Friend Class clsResource
             saveRes = False
         Catch exb As Exception
             Try
-                msgboxComm(exb, "!*** Error update LanguageResources!")
+                cLog.msgBoxComm(exb, "!*** Error update LanguageResources!")
                 ' Only a DBConcurrencyException gets past the cast below. Any other exception
                 ' skips the row report and the delete and goes straight to the retry with
                 ' ContinueUpdateOnError.
@@ -312,7 +196,7 @@ Friend Class clsResource
                     idfields &= dt.Columns(i).ColumnName & "=" & ex.Row.Item(i).ToString & "  "
                 Next i
                 allDetails &= vbCrLf & idfields
-                msgboxComm("Delete Line:" & idfields, True)
+                cLog.msgBoxComm("Delete Line:" & idfields, True)
                 Try 'delete problem from LanguageStrings.mdb the name starting with number
                     If id > 0 Then 'vorhanden werte lieber anhand von id löschen.
                         If connRes Is Nothing = False Then
@@ -342,7 +226,7 @@ Friend Class clsResource
             Catch eb As Exception
                 'Error error at update ???
                 Try
-                    msgboxComm(eb, "Error update LanguageResources (1)!")
+                    cLog.msgBoxComm(eb, "Error update LanguageResources (1)!")
                 Catch ex As Exception
 
                 End Try
@@ -352,16 +236,15 @@ Friend Class clsResource
     ''' <summary>
     ''' Normalises the key in place through ByRef. A key longer than 250 characters is cut to 249,
     ''' and "~" is appended if missing, so a 260-character key becomes 250 characters. The cache is
-    ''' bucketed by the first 9 characters of the upper-case key, and every key built from applText
-    ''' starts with "~APPL.TXT", so all of those keys share one bucket. A key shorter than 9
-    ''' characters after normalising makes Substring throw, and the function then returns Nothing.
+    ''' bucketed by the first 9 characters of the upper-case key (the whole key when shorter), so
+    ''' all keys of one clsResourceKeys prefix share one bucket.
     ''' </summary>
     Private Function getResDic(ByRef orgKey As String, ByRef Key As String) As Dictionary(Of String, DataRow)
         Try
             If orgKey.Length > 250 Then orgKey = orgKey.Substring(0, 249)
             If orgKey.EndsWith("~") = False Then orgKey &= "~"
             Key = orgKey.ToUpper
-            Dim subKey As String = Key.Substring(0, 9)
+            Dim subKey As String = Key.Substring(0, Math.Min(9, Key.Length))
             If dicRes.ContainsKey(subKey) Then
                 getResDic = dicRes(subKey)
             Else
@@ -408,7 +291,7 @@ Friend Class clsResource
         End Try
         Try
             'Get a new dataset and fill it with data from the table
-            DBFilePath = appPath & ConstDefLangDB
+            DBFilePath = resPath & ConstDefLangDB
             ' Without the database file an in-memory table is used. No adapter exists, so Save
             ' writes nothing, colLangStr stays empty, and recorded texts are kept only in memory.
             If Not System.IO.File.Exists(DBFilePath) Then
@@ -425,22 +308,22 @@ Friend Class clsResource
             Catch ex As Exception
             End Try
             connRes = New OleDb.OleDbConnection(getConnString(DBFilePath))
-            Dim appl As String = clsResourceKeys.applText.Key
-            ' Only rows whose ResourceKey begins with this application's key prefix are loaded.
-            ' The parameter is positional, and % is the wildcard for Jet through OLE DB.
-            adapRes = New OleDb.OleDbDataAdapter("Select * from Resources Where ResourceKey Like ?", connRes)
-            adapRes.SelectCommand.Parameters.AddWithValue("@ResourceKey", appl & "%")
+            adapRes = New OleDb.OleDbDataAdapter("Select * from Resources", connRes)
             Try
-                ' FillSchema before Fill takes the primary key from the table, which Rows.Find in
-                ' addResourceVal and the generated update and delete commands depend on.
+                ' FillSchema before Fill takes the keys from the table, which the generated update
+                ' and delete commands depend on. Rows.Find in addResourceVal searches ResourceKey,
+                ' the primary key Modmdb gives the table, also where the file keys the table by ID.
                 adapRes.FillSchema(resDataSet, SchemaType.Source, "Resources")
+                With resDataSet.Tables("Resources")
+                    .PrimaryKey = New DataColumn() {.Columns("ResourceKey")}
+                End With
             Catch exa As Exception
-                Call msgboxComm(exa, "")
+                Call cLog.msgBoxComm(exa, "")
             End Try
             Try
                 adapRes.Fill(resDataSet, "Resources")
             Catch exa As Exception
-                Call msgboxComm(exa, "")
+                Call cLog.msgBoxComm(exa, "")
             End Try
             Try
                 ' The command builder derives the insert, update and delete statements from the
@@ -450,7 +333,7 @@ Friend Class clsResource
                 If adapRes.InsertCommand Is Nothing Then adapRes.InsertCommand = cmdBuilder.GetInsertCommand
                 If adapRes.DeleteCommand Is Nothing Then adapRes.DeleteCommand = cmdBuilder.GetDeleteCommand
             Catch exa As Exception
-                Call msgboxComm(exa, "")
+                Call cLog.msgBoxComm(exa, "")
             End Try
             Dim sKey As String
             Try
@@ -462,7 +345,7 @@ Friend Class clsResource
                     sKey = dTab.Columns("ResourceKey").ColumnName
                 Catch exd As Exception
                     resErr = True
-                    msgboxComm("Column ResourceKey could Not be created !", True)
+                    cLog.msgBoxComm("Column ResourceKey could Not be created !", True)
                     Exit Function
                 End Try
             End Try
@@ -517,7 +400,7 @@ Friend Class clsResource
                             If dic.ContainsKey(sresKey) = False Then
                                 dic.Add(sresKey, row)
                             Else
-                                msgboxComm("Double Resource Key: " & keyStr & "  Resource:" & sresKey & "   LastAccess:" & sKey & vbNewLine & row.ToString, True)
+                                cLog.msgBoxComm("Double Resource Key: " & keyStr & "  Resource:" & sresKey & "   LastAccess:" & sKey & vbNewLine & row.ToString, True)
 
                             End If
                         Catch ex As Exception
@@ -539,7 +422,7 @@ Friend Class clsResource
             Next
 
         Catch ex As Exception
-            Call msgboxComm(ex, "")
+            Call cLog.msgBoxComm(ex, "")
         End Try
     End Function
     ''' <summary>
@@ -603,12 +486,12 @@ Friend Class clsResource
                 Try
                     addResourceVal(getLanguageResStr, key)
                 Catch ex As Exception
-                    Call msgboxComm(ex, "")
+                    Call cLog.msgBoxComm(ex, "")
                 End Try
 
             End If
         Catch ex As Exception
-            Call msgboxComm(ex, "GetLanguageResStr: ")
+            Call cLog.msgBoxComm(ex, "GetLanguageResStr: ")
         End Try
     End Function
     ''' <summary>
@@ -639,17 +522,17 @@ Friend Class clsResource
                         End If
                     Catch ex As Exception
                         Try
-                            msgboxComm("SetLanguageStr LanguageName not found: " & languageName & "  Key:" & key, True)
+                            cLog.msgBoxComm("SetLanguageStr LanguageName not found: " & languageName & "  Key:" & key, True)
                         Catch exc As Exception
 
                         End Try
                     End Try
                 End If
             Else
-                msgboxComm("SetLanguageStr Key not found: " & setLanguageResStr & "  Key:" & key, True)
+                cLog.msgBoxComm("SetLanguageStr Key not found: " & setLanguageResStr & "  Key:" & key, True)
             End If
         Catch ex As Exception
-            Call msgboxComm(ex, "SetLanguageResStr: ")
+            Call cLog.msgBoxComm(ex, "SetLanguageResStr: ")
         End Try
         Exit Function
     End Function
@@ -658,10 +541,11 @@ Friend Class clsResource
     ''' </summary>
     ''' <param name="orgVal">Ist ein String im Programmtext der mit mehrsprachigen Sätzen ersetzt werden soll.</param>
     ''' <returns>Tragen Sie dann entsprechende Sätze für die Sprache in die Resourcedatenbank ein.</returns>
+    ''' <remarks>Plain program texts are message texts (clsResourceKeys.msgText).</remarks>
     Public Overridable Function resStr(ByVal orgVal As String) As String
         Dim k As String = orgVal
         Try
-            k = resStr(orgVal, clsResourceKeys.applText)
+            k = resStr(orgVal, clsResourceKeys.msgText)
         Catch ex As Exception
 
         End Try
@@ -671,7 +555,20 @@ Friend Class clsResource
     Public Overridable Function resStr(ByVal orgVal As String, ByVal typ As clsResourceKeys) As String
         Dim k As String = orgVal
         Try
-            k = resStr(orgVal, typ.ToString("", orgVal))
+            k = resStr(orgVal, typ.ToString(resName, orgVal))
+        Catch ex As Exception
+
+        End Try
+        Return k
+    End Function
+    ''' <summary>
+    ''' The text stored under a fixed name, e.g. msgText with "VerfolgungFrageInitPos" gives the key
+    ''' "~msg.txt~VerfolgungFrageInitPos"; orgVal is its German text.
+    ''' </summary>
+    Public Overridable Function resStr(ByVal orgVal As String, ByVal typ As clsResourceKeys, ByVal keyName As String) As String
+        Dim k As String = orgVal
+        Try
+            k = resStr(orgVal, typ.ToString(resName, keyName))
         Catch ex As Exception
 
         End Try
@@ -680,7 +577,7 @@ Friend Class clsResource
     Public Overridable Function resStr(ByVal orgVal As String, ByVal typ As clsResourceKeys, ByVal setGermanToOrgVal As Boolean) As String
         Dim k As String = orgVal
         Try
-            k = resStr(orgVal, typ.ToString("", orgVal), setGermanToOrgVal)
+            k = resStr(orgVal, typ.ToString(resName, orgVal), setGermanToOrgVal)
         Catch ex As Exception
 
         End Try
@@ -729,12 +626,12 @@ Friend Class clsResource
                     addResourceVal(orgVal, key)
                     resStr = orgVal
                 Catch ex As Exception
-                    Call msgboxComm(ex, "")
+                    Call cLog.msgBoxComm(ex, "")
                 End Try
 
             End If
         Catch ex As Exception
-            Call msgboxComm(ex, "Get ResStr: ")
+            Call cLog.msgBoxComm(ex, "Get ResStr: ")
         End Try
         Exit Function
     End Function
@@ -796,29 +693,22 @@ Friend Class clsResource
                     'Schreiben in die DB, Übersetzer müssen dies normalerweise übersetzen
                     addResourceVal(orgVal, key)
                 Catch ex As Exception
-                    Call msgboxComm(ex, "")
+                    Call cLog.msgBoxComm(ex, "")
                 End Try
 
             End If
         Catch ex As Exception
-            Call msgboxComm(ex, "Get ResStr: ")
+            Call cLog.msgBoxComm(ex, "Get ResStr: ")
         End Try
         Exit Function
     End Function
     ''' <summary>
-    ''' A key type that needs a resource name is reported, then both keys are built without one.
+    ''' Replaces the text oldVal by newVal under keys of the given type (built with resName).
     ''' </summary>
     Public Overridable Function resStr(ByVal oldVal As String, ByVal newVal As String, ByVal typ As clsResourceKeys) As String
         resStr = newVal
         Try
-            If typ.Type Then
-                Try
-                    msgboxComm("Error while building ResourceKey: Resourcename missing! Value:" & oldVal, True)
-                Catch ex As Exception
-
-                End Try
-            End If
-            resStr = resStr(oldVal, typ.ToString("", oldVal), newVal, typ.ToString("", newVal))
+            resStr = resStr(oldVal, typ.ToString(resName, oldVal), newVal, typ.ToString(resName, newVal))
         Catch ex As Exception
 
         End Try
@@ -885,12 +775,12 @@ Friend Class clsResource
                     'Schreiben in die DB, Übersetzer müssen dies normalerweise übersetzen
                     addResourceVal(newVal, newKey)
                 Catch ex As Exception
-                    Call msgboxComm(ex, "")
+                    Call cLog.msgBoxComm(ex, "")
                 End Try
 
             End If
         Catch ex As Exception
-            Call msgboxComm(ex, "Get ResStr: ")
+            Call cLog.msgBoxComm(ex, "Get ResStr: ")
         End Try
         Exit Function
     End Function
@@ -935,7 +825,7 @@ Friend Class clsResource
                     Catch ex As Exception
                     End Try
                 Else
-                    msgboxComm("Rowsset not found " & key, True)
+                    cLog.msgBoxComm("Rowsset not found " & key, True)
                 End If
             Else
 
@@ -951,6 +841,10 @@ Friend Class clsResource
                     row = resDataSet.Tables("Resources").NewRow
                     row.Item("German") = val
                     row.Item("ResourceKey") = If(key Is Nothing, "", key)
+                    Try
+                        row.Item("Area") = resName
+                    Catch ex As Exception
+                    End Try
                     resDataSet.Tables("Resources").Rows.Add(row)
                     If resDic.ContainsKey(rKeyStr) Then resDic.Remove(rKeyStr)
                     resDic.Add(rKeyStr, row)
@@ -973,152 +867,13 @@ Friend Class clsResource
                 saveRes = True
             End If
         Catch ex As Exception
-            msgboxComm(ex, "addResourceVal: " & val.ToString & " Key: " & key)
+            cLog.msgBoxComm(ex, "addResourceVal: " & val.ToString & " Key: " & key)
         End Try
     End Function
-    ''' <summary>
-    ''' Adds the LastAccess column to an older database through its own connection. A restart is
-    ''' needed because the loaded adapter and its generated commands were built without that column.
-    ''' If the column already exists the ALTER fails and the error is shown.
-    ''' </summary>
-    Public Sub addLastAccess()
-        Try
-
-            Dim connLang As New OleDb.OleDbConnection(getConnString(appPath & ConstDefLangDB))
-            connLang.Open()
-            Dim cmdRes As OleDb.OleDbCommand
-            Dim sqlAlc As String
-            sqlAlc = "ALTER TABLE Resources ADD LastAccess date"
-            cmdRes = New OleDb.OleDbCommand(sqlAlc, connLang)
-            cmdRes.ExecuteNonQuery()
-            connLang.Close()
-            msgboxComm("Please restart Application !", True)
-        Catch ex As Exception
-            msgboxComm(ex, "")
-        End Try
-    End Sub
 #End Region
     ''' <summary>
-    ''' getLangID matches column names against these names without their "LG_" prefix.
-    ''' </summary>
-    Public Enum enumLanguageID
-        LG_NONE = -1%
-        LG_Neutral = 0
-        LG_ChineseSimple = 3
-        LG_Chinese = 4
-        LG_Czech = 5
-        LG_Danish = 6
-        LG_German = 7
-        LG_Greek = 8
-        LG_English = 9
-        LG_Spanish = 10
-        LG_Finnish = 11
-        LG_French = 12
-        LG_Hungarian = 14
-        LG_Icelandic = 15
-        LG_Italian = 16
-        LG_Japanese = 17
-        LG_Korean = 18
-        LG_Dutch = 19
-        LG_Norwegian = 20
-        LG_Polish = 21
-        LG_Portuguese = 22
-        LG_Russian = 25
-        LG_Serbo_Croatian = 26
-        LG_Slovak = 27
-        LG_Swedish = 29
-        LG_Turkish = 31
-        LG_Romanian = 32
-        LG_Slovenian = 33
-        LG_Albanian = 34
-        LG_Estonian = 35
-        LG_Lithuanian = 36
-        LG_Latvian = 37
-        LG_Bulgarian = 38
-        LG_Ukrainian = 39
-        LG_Arabic = 40
-        LG_Brasilian = 41
-        LG_Hebrew = 48
-        LG_Thai = 49
-        LG_Special = 255
-    End Enum
-    ''' <summary>
-    ''' Values are single bits and can be combined, e.g. Service Or MachineStaff is 10.
-    ''' </summary>
-    <Flags>
-    Public Enum enumUserRights
-        noRights = 0
-        Supervisor = 1
-        Service = 2
-        ChiefStaff = 4
-        MachineStaff = 8
-    End Enum
-    Public Enum enumLogEntry
-        None = 0
-        UserLog = 1
-        SystemLog = 2
-        ApplicationLog = 3
-        ADSLog = 4
-        NCLog = 5
-        PLCLog = 6
-        ResourceLog = 7
-        ExternLog = 8
-    End Enum
-#Region "system support methods"
-    ''' <summary>
-    ''' Returns the first language whose enum name without "LG_" occurs in the upper-case text, e.g.
-    ''' "English" gives LG_English. The German spelling "ENGLISCH" also maps to English; anything
-    ''' else gives LG_Neutral.
-    ''' </summary>
-    Friend Function getLangID(ByVal lStr As String) As enumLanguageID
-        Try
-            getLangID = enumLanguageID.LG_Neutral
-            lStr = lStr.ToUpper
-            For Each nlstr As String In System.Enum.GetNames(GetType(enumLanguageID))
-                If lStr.Contains(nlstr.ToUpper.Substring(3)) Then
-                    Try
-                        getLangID = CType(System.Enum.Parse(GetType(enumLanguageID), nlstr), enumLanguageID)
-                        Return getLangID
-                    Catch ex As Exception
-
-                    End Try
-                End If
-            Next
-            If lStr.Contains("ENGLISCH") Then
-                Return enumLanguageID.LG_English
-            End If
-        Catch ex As Exception
-
-        End Try
-    End Function
-    ''' <summary>
-    ''' LG_Neutral and LG_German both give "German" and reset langId to LG_Neutral. Any other value
-    ''' gives its enum name without "LG_", e.g. LG_French gives "French". On failure the result is
-    ''' "German" and langId becomes LG_Neutral.
-    ''' </summary>
-    Friend Function getLangStr(ByRef langId As enumLanguageID, Optional ByVal msg As Boolean = False) As String
-        Dim langIDVal As enumLanguageID
-        Try
-            langIDVal = langId
-            If langIDVal = enumLanguageID.LG_Neutral Or langIDVal = enumLanguageID.LG_German Then
-                getLangStr = enumLanguageID.LG_German.ToString.Substring(3)
-                langId = enumLanguageID.LG_Neutral
-                Exit Function
-            Else
-                langIDVal = CType(System.Enum.Parse(GetType(enumLanguageID), CStr(langIDVal)), enumLanguageID)
-                getLangStr = langIDVal.ToString.Substring(3)
-            End If
-        Catch ex As Exception
-            If msg Then msgboxComm(ex, "Aktual languageId:" & langId & " not implemeted !")
-            langIDVal = enumLanguageID.LG_Neutral
-            getLangStr = "German"
-        End Try
-        langId = langIDVal
-    End Function
-    ''' <summary>
     ''' Schema used when the database file is missing. ResourceKey is the primary key so Rows.Find
-    ''' works, and the language columns match the names the constructor can set. ID and LastAccess
-    ''' have no type given and so hold strings.
+    ''' works. ID and LastAccess have no type given and so hold strings.
     ''' </summary>
     Friend Function createLangDataset() As DataSet
         Dim dtResources As DataTable
@@ -1130,6 +885,8 @@ Friend Class clsResource
             dc = New DataColumn("ID")
             dtResources.Columns.Add(dc)
             dc = New DataColumn("LastAccess")
+            dtResources.Columns.Add(dc)
+            dc = New DataColumn("Area", System.Type.GetType("System.String"))
             dtResources.Columns.Add(dc)
             dc = New DataColumn("ResourceKey", System.Type.GetType("System.String"))
             dtResources.Columns.Add(dc)
@@ -1153,16 +910,282 @@ Friend Class clsResource
             dtResources.PrimaryKey = pKey
             createLangDataset.Tables.Add(dtResources)
         Catch ex As Exception
-            msgboxComm(ex, "")
+            cLog.msgBoxComm(ex, "")
         End Try
     End Function
+
+#Region "Screens"
     ''' <summary>
-    ''' The path is quoted so it may contain spaces. The Jet 4.0 provider is available only to
-    ''' 32-bit processes.
+    ''' The registered screen resources of a form; Nothing when the form has none.
     ''' </summary>
-    Friend Function getConnString(ByVal path As String) As String
-        getConnString = ""
-        getConnString = "Data Source=" & Chr(34) & path & Chr(34) & ";Provider=" & Chr(34) & "Microsoft.Jet.OLEDB.4.0" & Chr(34)
+    Default Friend ReadOnly Property Item(ByVal frm As Form) As clsFormRes
+        Get
+            If dicFrmRes IsNot Nothing Then
+                For Each cFrmRes As clsFormRes In dicFrmRes.Values
+                    If cFrmRes.getForm Is frm Then Return cFrmRes
+                Next
+            End If
+            Return Nothing
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Registers an open screen under its resource name; a second screen of the same name replaces it.
+    ''' </summary>
+    Friend Sub addFrmRes(ByVal cFrmRes As clsFormRes, ByVal name As String)
+        If dicFrmRes Is Nothing Then dicFrmRes = New Dictionary(Of String, clsFormRes)
+        dicFrmRes(name) = cFrmRes
+    End Sub
+
+    Friend Sub delFrmRes(ByVal cFrmRes As clsFormRes)
+        If dicFrmRes Is Nothing Then Exit Sub
+        For Each itm As KeyValuePair(Of String, clsFormRes) In dicFrmRes.ToList
+            If itm.Value Is cFrmRes Then dicFrmRes.Remove(itm.Key)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The resource row (Text, Msg, KeyMsg, UserRights, UserFkt, Image ...) of a control of the screen
+    ''' registered under frmResName; Nothing when the screen or the control is unknown.
+    ''' </summary>
+    Friend Function DataRowForm(ByVal frmResName As String, ByVal ctrlName As String) As DataRow
+        DataRowForm = Nothing
+        Try
+            If dicFrmRes IsNot Nothing AndAlso dicFrmRes.ContainsKey(frmResName) Then
+                DataRowForm = dicFrmRes(frmResName).DataRow(ctrlName)
+            End If
+        Catch ex As Exception
+
+        End Try
     End Function
+
+    ''' <summary>
+    ''' Loads the texts of every open screen again, e.g. after a language change; the progress bar
+    ''' (if any) steps once a screen.
+    ''' </summary>
+    Public Sub refreshAllScreens(Optional ByRef progressBar As ProgressBar = Nothing)
+        If dicFrmRes Is Nothing Then Exit Sub
+        For Each cFrmRes As clsFormRes In dicFrmRes.Values.ToList
+            Try
+                cFrmRes.refresh()
+                If progressBar IsNot Nothing Then showLoadingInfo(progressBar)
+            Catch ex As Exception
+
+            End Try
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' True while one of the resource edit forms is shown.
+    ''' </summary>
+    Public ReadOnly Property isEditMode As Boolean
+        Get
+            For Each f As Form In New Form() {fEditFrmRes, fEditGridRes, fEditGridDropDownRes, fEditMySettings}
+                If f IsNot Nothing AndAlso Not f.IsDisposed AndAlso f.Visible Then Return True
+            Next
+            Return False
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Closes the resource edit forms that are shown (their FormClosing saves and hides them).
+    ''' </summary>
+    Public Sub closeEditForms()
+        For Each f As Form In New Form() {fEditFrmRes, fEditGridRes, fEditGridDropDownRes, fEditMySettings}
+            Try
+                If f IsNot Nothing AndAlso Not f.IsDisposed AndAlso f.Visible Then f.Close()
+            Catch ex As Exception
+
+            End Try
+        Next
+    End Sub
+#End Region
+
+#Region "User functions"
+    ''' <summary>
+    ''' All registered user functions (userFktData).
+    ''' </summary>
+    Public ReadOnly Property colFktList As Collection
+        Get
+            Return mColFktList
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Registers a user function for the function editor and the buttons; the first registration of
+    ''' a function~subfunction pair stays. DefIcon is the default icon of its buttons.
+    ''' </summary>
+    Public Sub addUserFkt(ByVal fktName As String, ByVal subFktName As String, Optional ByVal stddImageId As projStyleIcons.StyleIcons.DefIconNames = 0)
+        Try
+            Dim key As String = fktName & "~" & subFktName
+            If mColFktList.Contains(key) Then Exit Sub
+            Dim uf As New userFktData
+            uf.FuncName = fktName
+            uf.SubFuncName = subFktName
+            uf.FuncStr = fktName & " " & subFktName
+            uf.Path = ""
+            uf.Param = ""
+            uf.DefIcon = stddImageId
+            mColFktList.Add(uf, key)
+        Catch ex As Exception
+            cLog.msgBoxComm(ex, "addUserFkt " & fktName & "~" & subFktName)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The user function of a function text "function~subfunction[~path~parameter]". Not registered:
+    ''' an empty entry (FuncStr Nothing) with the icon NULL.
+    ''' </summary>
+    Friend Function getUserFkt(ByVal fkt As String) As userFktData
+        Try
+            Dim parts() As String = fkt.Split("~"c)
+            Dim key As String = parts(0) & "~" & If(parts.Length > 1, parts(1), "")
+            If mColFktList.Contains(key) Then Return CType(mColFktList(key), userFktData)
+        Catch ex As Exception
+
+        End Try
+        Dim none As New userFktData
+        none.DefIcon = projStyleIcons.StyleIcons.DefIconNames.NULL
+        Return none
+    End Function
+
+    ''' <summary>
+    ''' A function button or function command: the screen it belongs to gets it first, then (if not
+    ''' handled) the program through clsConnBuilder.evUserFkt.
+    ''' </summary>
+    Friend Sub fireFktButtonEvent(ByRef e As clsFormRes.evUserFktArgs)
+        Try
+            If e.cFormRes IsNot Nothing Then e.cFormRes.fireFktButtonEvent(e)
+        Catch ex As Exception
+
+        End Try
+        Try
+            If Not e.handled AndAlso cBuild IsNot Nothing Then cBuild.fireFktButtonEvent(e)
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' An error line goes to every open screen and to the program.
+    ''' </summary>
+    Friend Sub fireErrLineEvent(ByVal e As clsFormRes.evErrLineArgs)
+        Try
+            If dicFrmRes IsNot Nothing Then
+                For Each cFrmRes As clsFormRes In dicFrmRes.Values.ToList
+                    cFrmRes.fireErrLineEvent(e)
+                Next
+            End If
+        Catch ex As Exception
+
+        End Try
+        Try
+            If cBuild IsNot Nothing Then cBuild.fireErrLineEvent(e)
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A released key goes to the function buttons of every open screen (back to the plain layer).
+    ''' </summary>
+    Friend Sub fktKeyUp(ByVal e As KeyEventArgs)
+        If dicFrmRes Is Nothing Then Exit Sub
+        For Each cFrmRes As clsFormRes In dicFrmRes.Values.ToList
+            Try
+                cFrmRes.fktKeyUp(e)
+            Catch ex As Exception
+
+            End Try
+        Next
+    End Sub
+#End Region
+
+#Region "Database"
+    Private Function execLangDB(ByVal sql As String) As Boolean
+        execLangDB = False
+        Try
+            saveResourceDB(True)
+            Using conn As New OleDb.OleDbConnection(getConnString(resPath & ConstDefLangDB))
+                conn.Open()
+                Using cmd As New OleDb.OleDbCommand(sql, conn)
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Using
+            execLangDB = True
+        Catch ex As Exception
+            cLog.msgBoxComm(ex, sql, True)
+        End Try
+        loadResourceDB()
+    End Function
+
+    ''' <summary>
+    ''' Adds the column of a language to LanguageStrings.mdb (made when missing) and loads it.
+    ''' </summary>
+    Public Sub addLangColumn(ByVal lang As String)
+        Try
+            saveResourceDB(True)
+            generateLanguageDatabase(resPath & ConstDefLangDB, lang)
+        Catch ex As Exception
+            cLog.msgBoxComm(ex, "addLangColumn " & lang, True)
+        End Try
+        loadResourceDB()
+    End Sub
+
+    ''' <summary>
+    ''' Removes the column of a language with all its texts. German, the key columns and unknown
+    ''' names are refused.
+    ''' </summary>
+    Public Sub deleteLangColumn(ByVal lang As String)
+        If Not langImplemeted(lang) OrElse lang = "German" Then
+            cLog.msgBoxComm("Language " & lang & " can't be deleted!", True)
+            Exit Sub
+        End If
+        execLangDB("ALTER TABLE Resources DROP COLUMN [" & lang & "]")
+    End Sub
+
+    ''' <summary>
+    ''' Deletes every text, then makes the table anew; the screens record their texts again as they
+    ''' are shown.
+    ''' </summary>
+    Public Sub genNewResourceDB()
+        Try
+            saveResourceDB(True)
+            Using conn As New OleDb.OleDbConnection(getConnString(resPath & ConstDefLangDB))
+                conn.Open()
+                Using cmd As New OleDb.OleDbCommand("DELETE FROM Resources", conn)
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Using
+        Catch ex As Exception
+            cLog.msgBoxComm(ex, "genNewResourceDB", True)
+        End Try
+        Try
+            generateLanguageDatabase(resPath & ConstDefLangDB, "")
+        Catch ex As Exception
+
+        End Try
+        loadResourceDB()
+        refreshAllScreens()
+    End Sub
+
+    ''' <summary>
+    ''' Deletes the texts not read for the given number of years (LastAccess older, or empty).
+    ''' </summary>
+    Public Sub deleteUnusedResources(ByVal years As Integer)
+        Try
+            saveResourceDB(True)
+            Using conn As New OleDb.OleDbConnection(getConnString(resPath & ConstDefLangDB))
+                conn.Open()
+                Using cmd As New OleDb.OleDbCommand("DELETE FROM Resources WHERE LastAccess IS NULL OR LastAccess < ?", conn)
+                    cmd.Parameters.AddWithValue("@LastAccess", Now.AddYears(-years))
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Using
+        Catch ex As Exception
+            cLog.msgBoxComm(ex, "deleteUnusedResources", True)
+        End Try
+        loadResourceDB()
+    End Sub
 #End Region
 End Class

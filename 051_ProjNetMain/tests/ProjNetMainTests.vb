@@ -19,6 +19,14 @@ Friend Module TestEnv
 End Module
 
 Public Class ResourceTests
+    Implements IDisposable
+    Private ReadOnly sprache As String = modLanguage.aktLanguageStr
+
+    ''' <summary>The texts' dataset and connection are module globals: the running program of the screen tests loads its own again.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        modLanguage.aktLanguageStr = sprache
+        If Env.cBuild IsNot Nothing Then modResource.res.loadResourceDB()
+    End Sub
 
     ''' <summary>
     ''' Texts come in the current language, fall back to German where the language has none, and an
