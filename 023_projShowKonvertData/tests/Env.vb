@@ -35,6 +35,14 @@ Partial Friend Module Env
         Return appPath
     End Function
 
+    ''' <summary>A Mono timer ticks only on the thread that started it: a test that runs on another thread arms it anew.</summary>
+    Friend Sub ZeitgeberHier()
+        If Zeitgeber IsNot Nothing Then
+            Zeitgeber.Stop()
+            Zeitgeber.Start()
+        End If
+    End Sub
+
     Friend Sub Warte(Optional ms As Integer = 300)
         Dim ende As Date = Now.AddMilliseconds(ms)
         While Now < ende

@@ -10,6 +10,7 @@ Partial Friend Module Env
     End Sub
 
     Friend Function Start() As String
+        ZeitgeberHier()
         If cBuild Is Nothing Then
             Kopie()
             Vorbereiten()

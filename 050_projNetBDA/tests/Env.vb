@@ -7,6 +7,7 @@ Partial Friend Module Env
     Friend plc As TwinCAT.Ads.TcAdsClient
 
     Friend Function Start() As projNetBDA.clsNetBDA
+        ZeitgeberHier()
         If cBda Is Nothing Then
             Kopie()
             ' The machine with its PLC, as 051 detects TwinCAT 3 (registry key, the folder c:\twincat in the

@@ -14,6 +14,7 @@ Partial Friend Module Env
     End Function
 
     Friend Function Start() As ProjNetMain.clsConnBuilder
+        ZeitgeberHier()
         If cBuild Is Nothing Then
             Folder()
             Directory.SetCurrentDirectory(appPath)

@@ -25,6 +25,7 @@ Partial Friend Module Env
         "INSERT INTO Druckdaten (LosName, StabNr, TeileNr, Etikettendaten) VALUES ('D4',1,1,'Etikett D4');"
 
     Friend Function Start() As projNetProd.clsNetProd
+        ZeitgeberHier()
         If cProd Is Nothing Then
             Kopie()
             Sql("prog.mdb", Daten)

@@ -13,6 +13,7 @@ Partial Friend Module Env
     Friend Datei As String = Nothing
 
     Friend Function Start() As projNetProfil.clsNetProfil
+        ZeitgeberHier()
         If cProf Is Nothing Then
             Kopie()
             ' The editor's menus are for supervisors: the automatic login of the test folder gets that right.
