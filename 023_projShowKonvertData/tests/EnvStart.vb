@@ -31,7 +31,7 @@ Partial Friend Module Env
     ''' </summary>
     Friend Function Taste(name As String) As Button
         cBuild.showMachine()
-        Warte()
+        WarteAuf(Function() OpenForm("frmMain") IsNot Nothing)
         Dim b As Button = Application.OpenForms.Cast(Of Form)().First(Function(f) f.GetType().Name = "frmMain").Controls.Find(name, True).OfType(Of Button)().First()
         Dim m As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
         b.GetType().GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(b, {m})

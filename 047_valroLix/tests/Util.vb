@@ -28,12 +28,7 @@ Friend Module Util
     Friend Function ShowComObject(progId As String, method As String, Optional form As String = Nothing) As Object
         Dim fkt As String = "Shell~ShowCOMObject~" & progId & "~" & method
         Dim taste As String = Xml.Linq.XDocument.Load(IO.Path.Combine(Env.appPath, "LangRes", "Form", "System", "Default.xfrm")).Root.Elements("Control").First(Function(c) c.Attribute("UserFkt")?.Value = fkt).Attribute("Name").Value
-        Env.cBuild.showMachine()
-        Env.WarteAuf(Function() Env.OpenForm("frmMain") IsNot Nothing)
-        Dim b As Control = Application.OpenForms.Cast(Of Form)().First(Function(f) f.GetType().Name = "frmMain").Controls.Find(taste, True).First()
-        Dim m As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
-        b.GetType().GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(b, {m})
-        b.GetType().GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(b, {m})
+        Env.Taste(taste)
         If form Is Nothing Then form = progId.Substring(progId.LastIndexOf("."c) + 1)
         Env.WarteAuf(Function() Env.OpenForm(form) IsNot Nothing)
         Return Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.GetType().FullName = progId)
