@@ -28,7 +28,7 @@ Public Class StartTests
         machine = Path.Combine(Path.GetTempPath(), "progBDATests", Guid.NewGuid.ToString("N"))
         copyDir(Path.Combine(repoDir(), "machine"), machine)
         Process.Start("ln", "-s System " & Path.Combine(machine, "system")).WaitForExit()
-        Dim psi As New ProcessStartInfo("xvfb-run", "-a mono " & Path.Combine(repoDir(), "029_progBDA", "src", "bin", "Debug", "net48", "progBDA.exe") & " " & schalter) With {
+        Dim psi As New ProcessStartInfo("xvfb-run", "-a -s ""-screen 0 1280x1024x24 -noreset"" mono " & Path.Combine(repoDir(), "029_progBDA", "src", "bin", "Debug", "net48", "progBDA.exe") & " " & schalter) With {
             .WorkingDirectory = machine, .UseShellExecute = False}
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         Return Process.Start(psi)
