@@ -95,6 +95,12 @@ Public Class RuntimeControlsTests
         Assert.Equal({"1", "2"}, zeilen)
         Assert.True(WarteAuf(Function() txt.Text = "Zwei"), txt.Text)
         Assert.EndsWith("#TEXTE#ID#2#Wert", Zeile("Edit", "2").<MDBWriteText>.Value)
+        ' what is typed into the box goes to that line, although the box's own read of it is still open
+        txt.Text = "Drei"
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(appPath, "System", "Visu.mdb"))
+            c.Open()
+            Assert.Equal("Drei", CStr(New Mono.Data.Sqlite.SqliteCommand("SELECT Wert FROM Texte WHERE ID = 2", c).ExecuteScalar()))
+        End Using
     End Sub
 
     <Fact>

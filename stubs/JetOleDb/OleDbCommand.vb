@@ -227,7 +227,7 @@ Namespace Global.System.Data.OleDb
             Dim c As SqliteCommand = Build()
             Try
                 Dim rd As SqliteDataReader = c.ExecuteReader(behavior And Not CommandBehavior.CloseConnection)
-                Return New OleDbDataReader(rd, c, If((behavior And CommandBehavior.CloseConnection) <> 0, conn, Nothing))
+                Return New OleDbDataReader(rd, c, behavior And Not CommandBehavior.CloseConnection, If((behavior And CommandBehavior.CloseConnection) <> 0, conn, Nothing))
             Catch ex As SqliteException
                 c.Dispose()
                 Throw OleDbException.From(ex)

@@ -10,18 +10,56 @@ Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
 
+    ''' <summary>
+    ''' The rows are read in full when the command runs and the SQLite statement is let go at once: a Jet
+    ''' reader holds no lock, so a reader left open must not keep another connection from writing (SQLite
+    ''' would make that write wait for its busy timeout and then fail).
+    ''' </summary>
     Public NotInheritable Class OleDbDataReader
         Inherits DbDataReader
 
-        Private ReadOnly rd As SqliteDataReader
         Private ReadOnly cmd As SqliteCommand
+        Private ReadOnly behavior As CommandBehavior
         Private ReadOnly closeConn As OleDbConnection
         Private closed As Boolean
+        Private ReadOnly names As String()
+        Private ReadOnly typeNames As String()
+        ''' <summary>The field types before the first row, as SQLite declares them.</summary>
+        Private ReadOnly types As Type()
+        ''' <summary>Each row's values as ValueOf reads them (an error of a value stands in its place) and field types.</summary>
+        Private ReadOnly rows As New List(Of Object())
+        Private ReadOnly rowTypes As New List(Of Type())
+        Private ReadOnly affected As Integer
+        Private pos As Integer = -1
+        Private schema As DataTable
 
-        Friend Sub New(reader As SqliteDataReader, command As SqliteCommand, closeConnection As OleDbConnection)
-            rd = reader
+        Friend Sub New(reader As SqliteDataReader, command As SqliteCommand, commandBehavior As CommandBehavior, closeConnection As OleDbConnection)
             cmd = command
+            behavior = commandBehavior
             closeConn = closeConnection
+            Using reader
+                Dim n As Integer = reader.FieldCount
+                ReDim names(n - 1), typeNames(n - 1), types(n - 1)
+                For i As Integer = 0 To n - 1
+                    names(i) = reader.GetName(i)
+                    typeNames(i) = reader.GetDataTypeName(i)
+                    types(i) = reader.GetFieldType(i)
+                Next
+                While reader.Read()
+                    Dim values(n - 1) As Object, rowType(n - 1) As Type
+                    For i As Integer = 0 To n - 1
+                        Try
+                            values(i) = ValueOf(reader, i)
+                            rowType(i) = reader.GetFieldType(i)
+                        Catch ex As Exception
+                            values(i) = ex
+                        End Try
+                    Next
+                    rows.Add(values)
+                    rowTypes.Add(rowType)
+                End While
+                affected = reader.RecordsAffected
+            End Using
         End Sub
 
         ''' <summary>A column value; text that SQLite cannot read as the declared date type is parsed as Jet would.</summary>
@@ -39,8 +77,16 @@ Namespace Global.System.Data.OleDb
             End Try
         End Function
 
+        ''' <summary>The value of the current row as it was read.</summary>
+        Private Function Raw(ordinal As Integer) As Object
+            If pos < 0 OrElse pos >= rows.Count Then Throw New InvalidOperationException("No data exists for the row/column.")
+            Return rows(pos)(ordinal)
+        End Function
+
         Public Overrides Function GetValue(ordinal As Integer) As Object
-            Return JetSql.FromSqliteValue(ValueOf(rd, ordinal))
+            Dim v As Object = Raw(ordinal)
+            If TypeOf v Is Exception Then Throw DirectCast(v, Exception)
+            Return JetSql.FromSqliteValue(v)
         End Function
 
         Public Overrides Function GetValues(values As Object()) As Integer
@@ -71,13 +117,13 @@ Namespace Global.System.Data.OleDb
 
         Public Overrides ReadOnly Property FieldCount As Integer
             Get
-                Return rd.FieldCount
+                Return names.Length
             End Get
         End Property
 
         Public Overrides ReadOnly Property HasRows As Boolean
             Get
-                Return rd.HasRows
+                Return rows.Count > 0
             End Get
         End Property
 
@@ -89,26 +135,22 @@ Namespace Global.System.Data.OleDb
 
         Public Overrides ReadOnly Property RecordsAffected As Integer
             Get
-                Return rd.RecordsAffected
+                Return affected
             End Get
         End Property
 
         Public Overrides Function Read() As Boolean
-            Try
-                Return rd.Read()
-            Catch ex As SqliteException
-                Throw OleDbException.From(ex)
-            End Try
+            If pos < rows.Count Then pos += 1
+            Return pos < rows.Count
         End Function
 
         Public Overrides Function NextResult() As Boolean
-            Return rd.NextResult()
+            Return False
         End Function
 
         Public Overrides Sub Close()
             If closed Then Return
             closed = True
-            rd.Close()
             cmd.Dispose()
             If closeConn IsNot Nothing Then closeConn.Close()
         End Sub
@@ -119,21 +161,26 @@ Namespace Global.System.Data.OleDb
         End Sub
 
         Public Overrides Function GetSchemaTable() As DataTable
-            Dim t As DataTable = rd.GetSchemaTable()
-            If t IsNot Nothing AndAlso t.Columns.Contains("DataType") Then
-                For Each r As DataRow In t.Rows
-                    If TypeOf r("DataType") Is Type Then r("DataType") = JetSql.FromSqliteType(DirectCast(r("DataType"), Type))
-                Next
+            If schema Is Nothing Then
+                ' The statement is prepared once more, without its rows, for the columns' metadata.
+                Using rd As SqliteDataReader = cmd.ExecuteReader(behavior Or CommandBehavior.SchemaOnly)
+                    schema = rd.GetSchemaTable()
+                End Using
+                If schema IsNot Nothing AndAlso schema.Columns.Contains("DataType") Then
+                    For Each r As DataRow In schema.Rows
+                        If TypeOf r("DataType") Is Type Then r("DataType") = JetSql.FromSqliteType(DirectCast(r("DataType"), Type))
+                    Next
+                End If
             End If
-            Return t
+            Return If(schema Is Nothing, Nothing, schema.Copy())
         End Function
 
         Public Overrides Function GetName(ordinal As Integer) As String
-            Return rd.GetName(ordinal)
+            Return names(ordinal)
         End Function
 
         Public Overrides Function GetOrdinal(name As String) As Integer
-            Dim i As Integer = rd.GetOrdinal(name)
+            Dim i As Integer = PlainOrdinal(name)
             If i < 0 AndAlso name.Contains(".") Then i = QualifiedOrdinal(name)
             Return i
         End Function
@@ -143,23 +190,29 @@ Namespace Global.System.Data.OleDb
             Dim dot As Integer = name.LastIndexOf("."c)
             Dim table As String = name.Substring(0, dot).Trim("["c, "]"c)
             Dim column As String = name.Substring(dot + 1).Trim("["c, "]"c)
-            For Each r As DataRow In rd.GetSchemaTable().Rows
+            For Each r As DataRow In GetSchemaTable().Rows
                 If String.Equals(Convert.ToString(r("BaseTableName")), table, StringComparison.OrdinalIgnoreCase) AndAlso
                    String.Equals(Convert.ToString(r("ColumnName")), column, StringComparison.OrdinalIgnoreCase) Then Return CInt(r("ColumnOrdinal"))
             Next
-            Return rd.GetOrdinal(column)
+            Return PlainOrdinal(column)
+        End Function
+
+        Private Function PlainOrdinal(name As String) As Integer
+            Return Array.FindIndex(names, Function(n) String.Equals(n, name, StringComparison.OrdinalIgnoreCase))
         End Function
 
         Public Overrides Function GetDataTypeName(ordinal As Integer) As String
-            Return rd.GetDataTypeName(ordinal)
+            Return typeNames(ordinal)
         End Function
 
         Public Overrides Function GetFieldType(ordinal As Integer) As Type
-            Return JetSql.FromSqliteType(rd.GetFieldType(ordinal))
+            Dim t As Type = types(ordinal)
+            If pos >= 0 AndAlso pos < rows.Count AndAlso rowTypes(pos)(ordinal) IsNot Nothing Then t = rowTypes(pos)(ordinal)
+            Return JetSql.FromSqliteType(t)
         End Function
 
         Public Overrides Function IsDBNull(ordinal As Integer) As Boolean
-            Return rd.IsDBNull(ordinal)
+            Return TypeOf Raw(ordinal) Is DBNull
         End Function
 
         Public Overrides Function GetBoolean(ordinal As Integer) As Boolean
@@ -171,7 +224,11 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Public Overrides Function GetBytes(ordinal As Integer, dataOffset As Long, buffer As Byte(), bufferOffset As Integer, length As Integer) As Long
-            Return rd.GetBytes(ordinal, dataOffset, buffer, bufferOffset, length)
+            Dim b As Byte() = DirectCast(GetValue(ordinal), Byte())
+            If buffer Is Nothing Then Return b.Length
+            Dim n As Integer = CInt(Math.Max(0, Math.Min(length, b.Length - dataOffset)))
+            Array.Copy(b, dataOffset, buffer, bufferOffset, n)
+            Return n
         End Function
 
         Public Overrides Function GetChar(ordinal As Integer) As Char
@@ -179,7 +236,11 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Public Overrides Function GetChars(ordinal As Integer, dataOffset As Long, buffer As Char(), bufferOffset As Integer, length As Integer) As Long
-            Return rd.GetChars(ordinal, dataOffset, buffer, bufferOffset, length)
+            Dim c As Char() = Convert.ToString(GetValue(ordinal)).ToCharArray()
+            If buffer Is Nothing Then Return c.Length
+            Dim n As Integer = CInt(Math.Max(0, Math.Min(length, c.Length - dataOffset)))
+            Array.Copy(c, dataOffset, buffer, bufferOffset, n)
+            Return n
         End Function
 
         Public Overrides Function GetDateTime(ordinal As Integer) As DateTime
