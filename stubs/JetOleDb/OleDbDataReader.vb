@@ -224,10 +224,14 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Public Overrides Function GetBytes(ordinal As Integer, dataOffset As Long, buffer As Byte(), bufferOffset As Integer, length As Integer) As Long
-            Dim b As Byte() = DirectCast(GetValue(ordinal), Byte())
-            If buffer Is Nothing Then Return b.Length
-            Dim n As Integer = CInt(Math.Max(0, Math.Min(length, b.Length - dataOffset)))
-            Array.Copy(b, dataOffset, buffer, bufferOffset, n)
+            Return CopyOut(DirectCast(GetValue(ordinal), Byte()), dataOffset, buffer, bufferOffset, length)
+        End Function
+
+        ''' <summary>Copies part of a value into the caller's buffer, as GetBytes and GetChars do; with no buffer, the value's length.</summary>
+        Private Shared Function CopyOut(Of T)(value As T(), dataOffset As Long, buffer As T(), bufferOffset As Integer, length As Integer) As Long
+            If buffer Is Nothing Then Return value.Length
+            Dim n As Integer = CInt(Math.Max(0, Math.Min(length, value.Length - dataOffset)))
+            Array.Copy(value, dataOffset, buffer, bufferOffset, n)
             Return n
         End Function
 
@@ -236,11 +240,7 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Public Overrides Function GetChars(ordinal As Integer, dataOffset As Long, buffer As Char(), bufferOffset As Integer, length As Integer) As Long
-            Dim c As Char() = Convert.ToString(GetValue(ordinal)).ToCharArray()
-            If buffer Is Nothing Then Return c.Length
-            Dim n As Integer = CInt(Math.Max(0, Math.Min(length, c.Length - dataOffset)))
-            Array.Copy(c, dataOffset, buffer, bufferOffset, n)
-            Return n
+            Return CopyOut(Convert.ToString(GetValue(ordinal)).ToCharArray(), dataOffset, buffer, bufferOffset, length)
         End Function
 
         Public Overrides Function GetDateTime(ordinal As Integer) As DateTime
