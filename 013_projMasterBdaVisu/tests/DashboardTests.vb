@@ -33,6 +33,11 @@ Public Class DashboardTests
                                            "VALUES (@d, '1899-12-30 08:00:00', 'Machine1', 'ProductionStatusMsg', 2, 'Start', 3600, 1200, 0, 10)", c)
                 cmd.Parameters.AddWithValue("@d", heute)
                 cmd.ExecuteNonQuery()
+                ' The last automatic entry of the day, and a door message of three and a half minutes.
+                cmd.CommandText = "INSERT INTO ProductionLog (MsgDate, MsgTime, Machine, LogType, MsgId, MsgText) VALUES (@d, '1899-12-30 09:30:00', 'Machine1', 'ProductionStatusMsg', 2, 'Start')"
+                cmd.ExecuteNonQuery()
+                cmd.CommandText = "INSERT INTO ProductionLog (MsgDate, MsgTime, Machine, Area, LogType, MsgId, MsgText, Duration) VALUES (@d, '1899-12-30 09:00:00', 'Machine1', 'A1', 'PLCMsg', 5, 'Tuer offen', 210)"
+                cmd.ExecuteNonQuery()
             End Using
         End Using
         ' Message boxes of the start (no event log source on this machine) are answered.
@@ -53,6 +58,18 @@ Public Class DashboardTests
         Dim punkte = f.CtrlMasterBdaVisu1.chartAutomatik.Series(0).Points
         Assert.Equal(60.0, punkte(0).YValues(0))
         Assert.Equal(20.0, punkte(2).YValues(0))
+        ' Each refresh reads the next of four groups of figures: the messages come with the automatic
+        ' times, the day's times in the fourth group.
+        Dim meldungen = f.CtrlMasterBdaVisu1.lvUserData.Items
+        Dim zeiten = f.CtrlMasterBdaVisu1.lvTiming.Items
+        Dim dauer As String = Nothing, ende As String = Nothing
+        For i As Integer = 1 To 8
+            f.mnuRefresh.PerformClick()
+            If meldungen.ContainsKey("A1-Tuer offen") Then dauer = meldungen("A1-Tuer offen").SubItems(2).Text
+            If zeiten(zeiten.IndexOfKey("TXT_AUTOMATICLAST")).SubItems(1).Text <> "" Then ende = zeiten(zeiten.IndexOfKey("TXT_AUTOMATICLAST")).SubItems(1).Text
+        Next
+        Assert.Equal("00:03:30", dauer)
+        Assert.Equal("09:30", ende)
         f.CtrlMasterBdaVisu1.btnCallBdaTables.PerformClick()
         Assert.Contains(Application.OpenForms.Cast(Of Form)(), Function(x) x.Name = "frmBDAStart" AndAlso x.Visible)
     End Sub

@@ -77,13 +77,23 @@ Public Class BdaTests
 
     <Fact>
     Public Sub MdbExportCopiesTheLogIntoANewDatabase()
-        Start()
+        Dim bda = Start()
+        bda.showBDA()
+        WarteAuf(Function() aktmPath <> "")
         Dim ziel = Path.Combine(appPath, "Export", "Kopie.mdb")
-        fExport.setSource(appPath & "\System\ProductionLog.mdb")
-        fExport.Show()
-        fExport.txtDest.Text = ziel
-        fExport.btnStart.PerformClick()
-        fExport.btnClose.PerformClick()
+        ' The view's menu Export > MDB shows the export form and waits until it is hidden.
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               If fExport.Visible Then
+                                   t.Stop()
+                                   fExport.txtDest.Text = ziel
+                                   fExport.btnStart.PerformClick()
+                                   fExport.btnClose.PerformClick()
+                               End If
+                           End Sub
+        t.Start()
+        fBDA.mnuExportToMDB.PerformClick()
+        t.Dispose()
         Assert.False(fExport.Visible)
         Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & ziel)
             c.Open()
@@ -122,7 +132,8 @@ Public Class BdaTests
         Dim f = fShowWartungChart
         Assert.True(f.Visible)
         Dim row = f.dtTools.Rows.Cast(Of DataRow)().First(Function(r) CInt(r("ToolNo")) = 10000)
-        Assert.Equal(200.0, Val(row("Percent").ToString()))
+        Dim zaehler = CLng(Sql("ProductionLog.mdb", "SELECT TreatmentCounter FROM ToolReady WHERE ToolNo = 10000").Rows(0)(0))
+        Assert.Equal(Math.Round(zaehler * 100 / 10.0), Val(row("Percent").ToString()))
         fShowWartung.maintenanceDone(10000, -1)
         Dim t = Sql("ProductionLog.mdb", "SELECT TreatmentCounter, DeleteDate FROM ToolReady WHERE ToolNo = 10000")
         Assert.Equal(0L, CLng(t.Rows(0)(0)))

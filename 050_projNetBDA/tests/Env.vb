@@ -30,7 +30,7 @@ Partial Friend Module Env
                     "VALUES ('" & m(0) & " 00:00:00', '1899-12-30 " & m(1) & "', 'Machine1', 'A1', 'Operator', 1, 'PLCMsg', '1', " & m(2) & ", '" & m(3) & "', 60)")
             Next
             Sql("ProductionLog.mdb", "INSERT INTO ToolReady (Machine, Area, ToolNo, ToolDescription, TreatmentNo, TreatmentDescription, TreatmentCounter, MaxTreatmentCounter, TreatmentTime, MaxTreatmentTime, Visible) " &
-                "VALUES ('Machine1', 'A1', 10000, 'Saegeblatt', -1, 'Wechsel', 20, 10, 0, 0, -1)")
+                "VALUES ('Machine1', 'A1', 10000, 'Saegeblatt', -1, 'Wechsel', 15, 10, 0, 0, -1)")
             cBuild = New ProjNetMain.clsConnBuilder(appPath, "")
             cBda = New projNetBDA.clsNetBDA
         End If

@@ -104,9 +104,9 @@ Partial Public Class clsConnBuilder
 
             Try
                 ' A non-empty StartupPath overrides the path chosen above, including one
-                ' passed in.
+                ' passed in; a relative one (".") names a folder from the working folder.
                 Dim sp As String = StartupPath
-                If sp <> "" Then ProjNetMain.appPath = sp
+                If sp <> "" Then ProjNetMain.appPath = IO.Path.GetFullPath(sp)
             Catch ex As Exception
 
             End Try

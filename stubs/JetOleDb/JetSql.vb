@@ -49,7 +49,7 @@ Namespace Global.System.Data.OleDb
             For Each t As Type In New Type() {GetType(JetNow), GetType(JetDate), GetType(JetUCase), GetType(JetLCase), GetType(JetLen),
                                              GetType(JetVal), GetType(JetMid2), GetType(JetMid3), GetType(JetNz1), GetType(JetNz2),
                                              GetType(JetCStr), GetType(JetCInt), GetType(JetCLng), GetType(JetCDbl), GetType(JetInstr2), GetType(JetFormat), GetType(JetLeft), GetType(JetRight), GetType(JetDateDiff),
-                                             GetType(JetYear), GetType(JetMonth), GetType(JetDay), GetType(JetFirst)}
+                                             GetType(JetYear), GetType(JetMonth), GetType(JetDay), GetType(JetFirst), GetType(JetLast)}
                 SqliteFunction.RegisterFunction(t)
             Next
         End Sub
@@ -81,7 +81,7 @@ Namespace Global.System.Data.OleDb
 
         ''' <summary>
         ''' Jet SQL to SQLite: #date# literals, "text" literals, ? and @name parameters (both positional in
-        ''' Jet), True/False, &amp; concatenation, a!b member access, DELETE * FROM, SELECT TOP n,
+        ''' Jet), True/False, &amp; concatenation, a!b member access, / as a real division, DELETE * FROM, SELECT TOP n,
         ''' CREATE PROC[EDURE] (a stored query), COUNTER/AUTOINCREMENT columns and column-less CREATE TABLE.
         ''' </summary>
         Friend Shared Function Translate(sql As String, ByRef parameterCount As Integer) As String
@@ -154,6 +154,10 @@ Namespace Global.System.Data.OleDb
                         i += 1
                     Case "!"c
                         sb.Append("."c)
+                        i += 1
+                    Case "/"c
+                        ' Jet divides as floating point; SQLite divides two integers as integers.
+                        sb.Append("*1.0/")
                         i += 1
                     Case Else
                         If Char.IsLetter(c) OrElse c = "_"c Then
@@ -596,6 +600,19 @@ Namespace Global.System.Data.OleDb
     Friend Class JetFirst : Inherits SqliteFunction
         Public Overrides Sub [Step](args() As Object, stepNumber As Integer, ByRef contextData As Object)
             If contextData Is Nothing Then contextData = New Object() {args(0)}
+        End Sub
+
+        Public Overrides Function Final(contextData As Object) As Object
+            If contextData Is Nothing Then Return DBNull.Value
+            Return CType(contextData, Object())(0)
+        End Function
+    End Class
+
+    ' Last(x): the value of the last row of a group.
+    <SqliteFunction(Name:="LAST", Arguments:=1, FuncType:=FunctionType.Aggregate)>
+    Friend Class JetLast : Inherits SqliteFunction
+        Public Overrides Sub [Step](args() As Object, stepNumber As Integer, ByRef contextData As Object)
+            contextData = New Object() {args(0)}
         End Sub
 
         Public Overrides Function Final(contextData As Object) As Object
