@@ -532,7 +532,7 @@ Module modCompress
                                     End If
 
                                 End If
-                                Runtime.InteropServices.Marshal.ReleaseComObject(jet)
+                                If Marshal.IsComObject(jet) Then Marshal.ReleaseComObject(jet)
                                 jet = Nothing
                             End If
 
@@ -2083,7 +2083,7 @@ nextDB:
                                         msgboxComm("!*** Error compressing MDB! (0)", True)
                                     End If
                                 End If
-                                Runtime.InteropServices.Marshal.ReleaseComObject(jet)
+                                If Marshal.IsComObject(jet) Then Marshal.ReleaseComObject(jet)
                                 jet = Nothing
                             End If
 

@@ -174,6 +174,29 @@ Public Class AutostartTests
         Assert.False(File.Exists(db & ".mdb.mdb"))
     End Sub
 
+    ''' <summary>The start-up list's database upkeep on the sample prog.mdb: compacted, found sound, kept as the good copy.</summary>
+    <Fact>
+    Public Sub UpkeepCompactsTheSampleProgMdbAndFindsItSound()
+        Dim prog = Path.Combine(sys, "prog.mdb")
+        Dim repo As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While Not Directory.Exists(Path.Combine(repo.FullName, "machine"))
+            repo = repo.Parent
+        End While
+        File.Copy(Path.Combine(repo.FullName, "machine", "System", "prog.mdb"), prog)
+        Sql(prog, "INSERT INTO LosNamen (LosName) VALUES ('A1')").Close()
+        File.WriteAllText(Path.Combine(sys, "Startup.xml"),
+            "<StartUpFunctions Active=""1""><StartUp Typ=""compressProgMdb"" File="""" Parameter="""" CheckRunning="""" RestartOff="""" /></StartUpFunctions>")
+        modAutostart.copyMdbData = ""
+        modAutostart.cStartup = New clsStartup(dir)
+
+        modAutostart.cStartup.runStartup(False)
+
+        ' No damaged copy was put aside and prog.mdb was not put back from a copy.
+        Assert.Equal("", modAutostart.copyMdbData)
+        Assert.True(File.Exists(prog & ".ok"))
+        Assert.Equal("A1", Scalar(prog, "SELECT LosName FROM LosNamen"))
+    End Sub
+
     <Fact>
     Public Sub ADamagedDatabaseIsRestoredFromTheGoodCopy()
         Dim prog = Path.Combine(sys, "Storage.mdb")

@@ -82,3 +82,20 @@ ALTER TABLE Werkzeugdaten ADD COLUMN ZOffset DOUBLE;
 -- of a loading line (mode 1, PVCLoading.XML: bar number and count of the bars alike).
 CREATE VIEW SummenBeladungExtern AS
   SELECT ProfilName, Farbe, RohLaenge FROM StabDaten GROUP BY ProfilName, Farbe, RohLaenge;
+-- 047 valroLix (clsCommWithPLC, clsBarData) / 008 dalleRiaLoadingInfo: a bar's acknowledgement at the loading
+-- station, its standard length and the pieces' order on it; the saved query BeladeProdMenge lists the released,
+-- unfinished bars in loading order (008's loading state, 047's acknowledged count).
+ALTER TABLE StabDaten ADD COLUMN BarInput TEXT(50) COLLATE NOCASE;
+ALTER TABLE StabDaten ADD COLUMN Normlaenge DOUBLE;
+ALTER TABLE TeileDaten ADD COLUMN TeilePos INT;
+CREATE VIEW BeladeProdMenge AS
+  SELECT ID, LosName, StabNr, ProfilName, Farbe, RohLaenge, BarInput FROM StabDaten
+  WHERE Freigabe IS NOT NULL AND Fertig IS NULL AND Stornierung IS NULL ORDER BY ID, StabNr;
+-- 049 projAutostart (testProgMdb): the primary keys of lots, bars and pieces, and the indexes of their relations
+-- (named "<table>|<index>", as the DAO stand-in reads Jet's index names).
+CREATE UNIQUE INDEX [LosNamen|PrimaryKey] ON LosNamen (LosName);
+CREATE UNIQUE INDEX [StabDaten|PrimaryKey] ON StabDaten (LosName, StabNr);
+CREATE INDEX [StabDaten|LosNamenStabDaten] ON StabDaten (LosName);
+CREATE UNIQUE INDEX [TeileDaten|PrimaryKey] ON TeileDaten (LosName, StabNr, TeileNr);
+CREATE INDEX [TeileDaten|StabDatenTeileDaten] ON TeileDaten (LosName, StabNr);
+CREATE INDEX [Werkzeugdaten|TeileDatenWerkzeugdaten] ON Werkzeugdaten (LosName, StabNr, TeileNr);
