@@ -50,4 +50,46 @@ Public Class LoadingInfoTests
         Assert.Equal({"2", "4", "1", "1", "P80"},
                      {z2("LineNr"), z2("StabNr"), z2("BarRunNr"), z2("BarCounter"), z2("ProfilName")}.Select(Function(v) Convert.ToString(v)).ToArray())
     End Sub
+
+    ''' <summary>
+    ''' The loading state (mode 101): BAZLoadingState.XML lists the bars of the query BeladeProdMenge, an
+    ''' acknowledged bar (StabDaten.BarInput) with its time.
+    ''' </summary>
+    <Fact>
+    Public Sub LoadingStateListsTheBarsToLoadWithTheirAcknowledgement()
+        Env.Start()
+        Dim app As String = Path.Combine(Path.GetTempPath(), "LoadingInfoTests", Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Path.Combine(app, "System"))
+        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While Not Directory.Exists(Path.Combine(d.FullName, "machine"))
+            d = d.Parent
+        End While
+        Dim db As String = Path.Combine(app, "System", "prog.mdb")
+        File.Copy(Path.Combine(d.FullName, "machine", "System", "prog.mdb"), db)
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & db)
+            c.Open()
+            Call New Mono.Data.Sqlite.SqliteCommand("INSERT INTO LosNamen (LosName) VALUES ('A1'); INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Freigabe, BarInput) VALUES " &
+                "(1,'A1',1,'P70','2026-03-01 08:00:00','08:15'),(2,'A1',2,'P70','2026-03-01 08:00:00',NULL)", c).ExecuteNonQuery()
+        End Using
+        Dim t As New DataTable
+        t.Columns.Add("LosName") : t.Columns.Add("StabNr")
+        t.Rows.Add("A1", "1")
+        Dim grid As New C1TrueDBGrid With {.DataSource = t}
+        Dim f As New Form
+        f.Controls.Add(grid)
+        f.Show()
+
+        Dim info As New dalleRiaLoadingInfo.ClsLoadingInfo(app, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db, displMode:=dalleRiaLoadingInfo.ClsLoadingInfo.INFOModes.STATELoading)
+        Assert.True(CInt(dalleRiaLoadingInfo.ClsLoadingInfo.INSTResults.OK) = info.InstResult, String.Join("|", Env.Meldungen))
+        Assert.True(info.WriteActualData(grid, True), String.Join("|", Env.Meldungen))
+        f.Close()
+
+        Dim ds As New DataSet
+        ds.ReadXml(Path.Combine(app, "PVCLoading", "BAZLoadingState.XML"))
+        Dim zeilen As DataTable = ds.Tables("Line")
+        Assert.Equal(2, zeilen.Rows.Count)
+        Assert.Equal({"A1", "1", "08:15", "1"}, {zeilen.Rows(0)("JobName"), zeilen.Rows(0)("BarNo"), zeilen.Rows(0)("AcknowledgedTime"), zeilen.Rows(0)("Acknowledged")}.Select(Function(v) Convert.ToString(v)).ToArray())
+        Assert.Equal("2", Convert.ToString(zeilen.Rows(1)("BarNo")))
+        Assert.True(IsDBNull(zeilen.Rows(1)("AcknowledgedTime")))
+    End Sub
 End Class

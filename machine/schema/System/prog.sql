@@ -84,13 +84,17 @@ CREATE VIEW SummenBeladungExtern AS
   SELECT ProfilName, Farbe, RohLaenge FROM StabDaten GROUP BY ProfilName, Farbe, RohLaenge;
 -- 047 valroLix (clsCommWithPLC, clsBarData) / 008 dalleRiaLoadingInfo: a bar's acknowledgement at the loading
 -- station, its standard length and the pieces' order on it; the saved query BeladeProdMenge lists the released,
--- unfinished bars in loading order (008's loading state, 047's acknowledged count).
+-- unfinished bars in loading order, its join's two IDs named with their tables as Jet names them (008's
+-- loading state, 047's bar acknowledgement).
 ALTER TABLE StabDaten ADD COLUMN BarInput TEXT(50) COLLATE NOCASE;
 ALTER TABLE StabDaten ADD COLUMN Normlaenge DOUBLE;
 ALTER TABLE TeileDaten ADD COLUMN TeilePos INT;
 CREATE VIEW BeladeProdMenge AS
-  SELECT ID, LosName, StabNr, ProfilName, Farbe, RohLaenge, BarInput FROM StabDaten
-  WHERE Freigabe IS NOT NULL AND Fertig IS NULL AND Stornierung IS NULL ORDER BY ID, StabNr;
+  SELECT LosNamen.ID AS [LosNamen.ID], StabDaten.ID AS [StabDaten.ID], StabDaten.LosName AS LosName, StabDaten.StabNr AS StabNr,
+         StabDaten.ProfilName AS ProfilName, StabDaten.Farbe AS Farbe, StabDaten.RohLaenge AS RohLaenge, StabDaten.BarInput AS BarInput
+  FROM LosNamen INNER JOIN StabDaten ON LosNamen.LosName = StabDaten.LosName
+  WHERE StabDaten.Freigabe IS NOT NULL AND StabDaten.Fertig IS NULL AND StabDaten.Stornierung IS NULL
+  ORDER BY StabDaten.ID, StabDaten.StabNr;
 -- 049 projAutostart (testProgMdb): the primary keys of lots, bars and pieces, and the indexes of their relations
 -- (named "<table>|<index>", as the DAO stand-in reads Jet's index names).
 CREATE UNIQUE INDEX [LosNamen|PrimaryKey] ON LosNamen (LosName);
