@@ -204,6 +204,8 @@ Namespace Global.ADODB
             Catch ex As SqliteException
                 Throw New COMException(ex.Message, &H80040E14)
             End Try
+            ' A statement that returns no rows (UPDATE, INSERT, DELETE) runs and leaves the recordset closed.
+            If rs.Table.Columns.Count = 0 Then rs = Nothing
         End Sub
 
         Private ReadOnly Property Current As JetRecordset
