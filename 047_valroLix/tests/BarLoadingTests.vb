@@ -26,4 +26,22 @@ Public Class BarLoadingTests
         Assert.True(IsDBNull(bars.Rows(1)("BarInput")))
         Assert.Equal(bars.Rows(0)("BarInput").ToString(), ds.Tables(0).Rows(0)("BarInput").ToString())
     End Sub
+
+    ''' <summary>
+    ''' The cut lengths of a bar: its pieces in their order on the bar (TeileDaten.TeilePos), measured
+    ''' against the bar's standard length (StabDaten.Normlaenge) where that is longer than the raw length.
+    ''' </summary>
+    <Fact>
+    Public Sub CutLengthsFollowThePiecePositionsUpToTheStandardLength()
+        Env.Start()
+        Env.Sql("prog.mdb", "INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, RohLaenge, Normlaenge) VALUES (1,'N1',1,'P70',6000,6500);" &
+                "INSERT INTO TeileDaten (LosName, StabNr, TeileNr, TeileLaenge, TeilePos) VALUES ('N1',1,1,3000,2),('N1',1,2,3200,1)")
+        Dim bar As New clsBarData(Env.appPath, Path.Combine(Env.appPath, "System", "prog.mdb"), "P70", "", "N1", {1L}, 0, 0)
+
+        Assert.True(bar.SetBarCutLengths())
+
+        Dim liste = bar.TextMinBarList
+        Assert.True(liste.IndexOf(Format(3200.0, "0.0")) < liste.IndexOf(Format(3000.0, "0.0")), liste)
+        Assert.DoesNotContain("!!", liste)
+    End Sub
 End Class
