@@ -120,7 +120,7 @@ namespace C1.Win.C1TrueDBGrid
                 if (Grid.IsCurrentCellInEditMode && Grid.CurrentCell.ColumnIndex == Col.Index) return Grid.CurrentCell.EditedFormattedValue;
                 return Grid.Rows[Grid.Row].Cells[Col.Index].Value;
             }
-            set { if (Grid != null && Grid.Row >= 0) Grid.Rows[Grid.Row].Cells[Col.Index].Value = value; }
+            set { if (Grid != null && Grid.Row >= 0 && Grid.Row < Grid.Rows.Count) Grid.Rows[Grid.Row].Cells[Col.Index].Value = value; }
         }
 
         public string Text
@@ -129,7 +129,7 @@ namespace C1.Win.C1TrueDBGrid
             set { Value = value; }
         }
 
-        public object CellValue(int row) => Grid.Rows[row].Cells[Col.Index].Value;
+        public object CellValue(int row) => Grid.ValueAt(Col.Index, row);
 
         public string CellText(int row)
         {
