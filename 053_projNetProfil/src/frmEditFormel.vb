@@ -191,6 +191,9 @@ Friend Class frmEditFormel
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
+        ' The "all profiles" tick as the user left it: committing the formula below shows the stored
+        ' assignments again (initFound), which unticks it for a formula not assigned yet.
+        Dim allProfile As Boolean = chkAllProfile.Checked
         Try
             ' Commits a formula still being edited first, so dicFormeln holds the typed text
             ' before the assignment is stored.
@@ -211,7 +214,7 @@ Friend Class frmEditFormel
                 Else
                     ' Removes this profile's own assignment, then stores the formula under "all".
                     ' insAll tells the caller the result applies to all profiles.
-                    If chkAllProfile.Checked Then
+                    If allProfile Then
                         insAll = True
                         Call cFormel.deleteFormel(bez, wkz, bnr, spalte, profil, "", clsProfilFormeln.enumFormelDelStatus.delFormelDirect)
                         Call cFormel.setFormel(bez, wkz, bnr, spalte, "all", cboFormelname.Text, txtFormel.Text, False, False)

@@ -133,6 +133,32 @@ Public Class ProfilJobsTests
         f.Hide()
     End Sub
 
+    ''' <summary>A new profile, without machinings yet, gets its first one from the catalogue ("Neue Bearbeitung").</summary>
+    <Fact>
+    Public Sub NewProfileGetsItsFirstMachiningFromTheCatalogue()
+        Sql("INSERT INTO ProfilListe (IDHersteller, Profilname) VALUES (1, 'N10')")
+        Liste("N10").mnuBearbeitungen.PerformClick()
+        Env.WarteAuf(Function() modNetProfil.fBearbeitungen.Visible AndAlso modNetProfil.fBearbeitungen.gridKopf.RowCount > 0)
+        Dim f = modNetProfil.fBearbeitungen
+        Assert.Equal(0, f.grid.RowCount)
+        Dialog("frmInsBearb", Sub(d)
+                                  Dim k = DirectCast(d, frmInsBearb)
+                                  For i As Integer = 0 To k.grid.RowCount - 1
+                                      If k.grid(i, "Bezeichnung").ToString = "Entwaesserung" Then
+                                          k.grid(i, "Wkz") = 4
+                                          k.grid(i, "BNr") = 40
+                                          Env.Klick(k.grid, i, "Bezeichnung")
+                                      End If
+                                  Next
+                                  k.btnSave.PerformClick()
+                              End Sub)
+        f.mnuNeueBearb.PerformClick()
+        Env.WarteAuf(Function() f.grid.RowCount = 1)
+        Assert.True(1L = CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='N10' AND Wkz=4 AND BNr=40 AND Bezeichnung='Entwaesserung'")), String.Join(" | ", Env.Meldungen))
+        Assert.Equal("Entwaesserung", f.grid(0, "Bezeichnung").ToString)
+        f.Hide()
+    End Sub
+
     <Fact>
     Public Sub ExportAndImportXmlRestoreTheProfile()
         Dim f = Liste("P70")
@@ -220,6 +246,37 @@ Public Class ProfilJobsTests
                          CDbl(Wert("SELECT Wert FROM [NC-ParameterListe] WHERE IDParameter=3 AND IDParameterName=1")) = 7500.0)
         Assert.Equal(45.0, CDbl(Wert("SELECT YPos FROM Bearbeitungsdaten WHERE IDParameter=3")))
         Assert.Equal(7500.0, CDbl(Wert("SELECT Wert FROM [NC-ParameterListe] WHERE IDParameter=3 AND IDParameterName=1")))
+    End Sub
+
+    ''' <summary>
+    ''' A header formula saved in the formula editor with "all profiles" ticked is kept (Profil\Formeln.xml, the
+    ''' formula tables) and "calculate all profiles" writes its value into every profile.
+    ''' </summary>
+    <Fact>
+    Public Sub HeaderFormulaForAllProfilesIsKeptAndCalculatedForEveryProfile()
+        Dim f = Liste("P70")
+        f.mnuKopfdaten.PerformClick()
+        Env.WarteAuf(Function() modNetProfil.fKopfdaten.Visible)
+        Dim k = modNetProfil.fKopfdaten
+        k.grid.Col = k.grid.Columns.IndexOf("ProfilKreisRadius")
+        Dialog("frmEditFormel", Sub(d)
+                                    Dim e = DirectCast(d, frmEditFormel)
+                                    Env.Eingabe = "RadiusAlle"
+                                    e.mnuNeueFormel.PerformClick()
+                                    e.txtFormel.Text = "20+5"
+                                    e.chkAllProfile.Checked = True
+                                    e.btnOK.PerformClick()
+                                End Sub)
+        k.mnuFormelEdit.PerformClick()
+        k.Hide()
+        modNetProfil.cFormel.save(True)
+        Assert.Contains("20+5", File.ReadAllText(Path.Combine(Env.appPath, "Profil", "Formeln.xml")))
+        Assert.Contains("Name=""all"" FormelName=""RadiusAlle""", Wert("SELECT Formeleinsatz FROM Formeleinsatz WHERE ID=1").ToString)
+        f.mnuFormelCalcAlleProfile.PerformClick()
+        Env.WarteAuf(Function() Env.Abfrage("SELECT ProfilKreisRadius FROM ProfilListe").Rows.Cast(Of Data.DataRow).All(Function(r) r(0).ToString = "25"))
+        For Each r As Data.DataRow In Env.Abfrage("SELECT ProfilKreisRadius FROM ProfilListe").Rows
+            Assert.Equal("25", r(0).ToString)
+        Next
     End Sub
 End Class
 
