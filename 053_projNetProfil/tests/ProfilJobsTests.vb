@@ -268,8 +268,8 @@ Public Class ProfilJobsTests
                                     e.btnOK.PerformClick()
                                 End Sub)
         k.mnuFormelEdit.PerformClick()
+        ' Hiding the header form saves the formulas.
         k.Hide()
-        modNetProfil.cFormel.save(True)
         Assert.Contains("20+5", File.ReadAllText(Path.Combine(Env.appPath, "Profil", "Formeln.xml")))
         Assert.Contains("Name=""all"" FormelName=""RadiusAlle""", Wert("SELECT Formeleinsatz FROM Formeleinsatz WHERE ID=1").ToString)
         f.mnuFormelCalcAlleProfile.PerformClick()
