@@ -241,8 +241,14 @@ namespace C1.Win.C1TrueDBGrid
         public bool FilterButton { get; set; }
         public int DisplayIndex { get { return Col.DisplayIndex; } set { Col.DisplayIndex = value; } }
 
-        /// <summary>Fits the column width to its heading and cells.</summary>
-        public void AutoSize() => Col.Width = Col.GetPreferredWidth(DataGridViewAutoSizeColumnMode.AllCells, true);
+        /// <summary>Fits the column width to its heading and cells (Mono's grid measures no cells: the texts are measured here).</summary>
+        public void AutoSize()
+        {
+            var g = Col.DataGridView;
+            int w = TextRenderer.MeasureText(Col.HeaderText ?? "", g.ColumnHeadersDefaultCellStyle.Font ?? g.Font).Width;
+            foreach (DataGridViewRow r in g.Rows) w = Math.Max(w, TextRenderer.MeasureText(Convert.ToString(r.Cells[Col.Index].FormattedValue), g.Font).Width);
+            Col.Width = Math.Max(Col.MinimumWidth, w + 12);
+        }
     }
 
     public class C1DisplayColumnCollection : IEnumerable
