@@ -120,7 +120,7 @@ namespace C1.Win.C1TrueDBGrid
                 if (Grid.IsCurrentCellInEditMode && Grid.CurrentCell.ColumnIndex == Col.Index) return Grid.CurrentCell.EditedFormattedValue;
                 return Grid.Rows[Grid.Row].Cells[Col.Index].Value;
             }
-            set { if (Grid != null && Grid.Row >= 0) Grid.Rows[Grid.Row].Cells[Col.Index].Value = value; }
+            set { if (Grid != null && Grid.Row >= 0 && Grid.Row < Grid.Rows.Count) Grid.Rows[Grid.Row].Cells[Col.Index].Value = value; }
         }
 
         public string Text
@@ -129,7 +129,7 @@ namespace C1.Win.C1TrueDBGrid
             set { Value = value; }
         }
 
-        public object CellValue(int row) => Grid.Rows[row].Cells[Col.Index].Value;
+        public object CellValue(int row) => Grid.ValueAt(Col.Index, row);
 
         public string CellText(int row)
         {
@@ -241,8 +241,14 @@ namespace C1.Win.C1TrueDBGrid
         public bool FilterButton { get; set; }
         public int DisplayIndex { get { return Col.DisplayIndex; } set { Col.DisplayIndex = value; } }
 
-        /// <summary>Fits the column width to its heading and cells.</summary>
-        public void AutoSize() => Col.Width = Col.GetPreferredWidth(DataGridViewAutoSizeColumnMode.AllCells, true);
+        /// <summary>Fits the column width to its heading and cells (Mono's grid measures no cells: the texts are measured here).</summary>
+        public void AutoSize()
+        {
+            var g = Col.DataGridView;
+            int w = TextRenderer.MeasureText(Col.HeaderText ?? "", g.ColumnHeadersDefaultCellStyle.Font ?? g.Font).Width;
+            foreach (DataGridViewRow r in g.Rows) w = Math.Max(w, TextRenderer.MeasureText(Convert.ToString(r.Cells[Col.Index].FormattedValue), g.Font).Width);
+            Col.Width = Math.Max(Col.MinimumWidth, w + 12);
+        }
     }
 
     public class C1DisplayColumnCollection : IEnumerable
