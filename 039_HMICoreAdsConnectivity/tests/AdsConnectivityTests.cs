@@ -17,17 +17,10 @@ namespace HMI.Core.AdsConnectivity.Tests
     {
         private static readonly TimeSpan Wait = TimeSpan.FromSeconds(30);
 
-        /// <summary>
-        /// TcAdsClientBase.Connect first asks the Windows service manager whether the TwinCAT
-        /// service runs (ServiceController.GetServices), which Mono does not implement
-        /// (NotImplementedException). The tests start behind that check: they set the connect flag
-        /// and run the client's own ConnectAdsClient.
-        /// </summary>
+        /// <summary>Connect asks the service manager (stubs/System.ServiceProcess) whether TwinCAT's service runs.</summary>
         private static T Connected<T>(T client) where T : TcAdsClientBase
         {
-            const BindingFlags flags = BindingFlags.NonPublic | BindingFlags.Instance;
-            typeof(TcAdsClientBase).GetField("connect", flags).SetValue(client, true);
-            Assert.True((bool)typeof(TcAdsClientBase).GetMethod("ConnectAdsClient", flags).Invoke(client, null));
+            Assert.True(client.Connect());
             return client;
         }
 
@@ -90,6 +83,25 @@ namespace HMI.Core.AdsConnectivity.Tests
                 Assert.Equal(AdsState.Run, Next(states));
                 // the state handler goes on after raising Run; let it end before disposing
                 Thread.Sleep(200);
+            }
+        }
+
+        [Fact]
+        public void PlcClientConnectsToThePortOfTheRunningService()
+        {
+            using (var plc = new TcAdsPlcClient(801))
+            {
+                PlcRuntime.SetRouterState(AmsRouterState.Stop);
+                try
+                {
+                    Assert.False(plc.Connect(true));
+                }
+                finally
+                {
+                    PlcRuntime.SetRouterState(AmsRouterState.Start);
+                }
+                Assert.True(plc.Connect(true));
+                Assert.Equal(851, plc.ClientPortNo);
             }
         }
 
@@ -194,11 +206,6 @@ namespace HMI.Core.AdsConnectivity.Tests
             }
         }
 
-        /// <summary>
-        /// TcAxis connects its NC client (port 501) in its constructor, which under Mono stops at the
-        /// Windows service check; the axis is made without its constructor and given a client
-        /// connected behind the check, then joined through its own AxisNo setter.
-        /// </summary>
         [Fact]
         public void AxisReadsParametersFollowsPositionAndJogs()
         {
@@ -211,9 +218,7 @@ namespace HMI.Core.AdsConnectivity.Tests
                 nc.WriteAny(0x4003, 0x0009, 200.0);
                 nc.WriteAny(0x4103, 0x10002, 12.5);
 
-                var axis = (TcAxis)FormatterServices.GetUninitializedObject(typeof(TcAxis));
-                typeof(TcAxis).GetField("tcNcClient", BindingFlags.NonPublic | BindingFlags.Instance)
-                    .SetValue(axis, Connected(new TcAdsNcClient(501)));
+                var axis = new TcAxis();
                 var positions = new BlockingCollection<AxisValuesChangedEventArgs>();
                 axis.AxisValuesChanged += (s, e) => positions.Add(e);
 
