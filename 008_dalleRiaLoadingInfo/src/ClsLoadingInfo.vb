@@ -443,7 +443,7 @@ Public Class ClsLoadingInfo
 
                 dataSet.Tables(xmlRowName).Clear()
                 While j < maxRows
-                    If gridLoading.RowCount > 0 Then
+                    If gridLoading.RowCount > j Then
                         dbCmd.CommandText = stabQuery
                         dbCmd.Parameters.Clear()
                         dbCmd.Parameters.AddWithValue("@LosName", gridLoading.Columns("LosName").CellText(j))

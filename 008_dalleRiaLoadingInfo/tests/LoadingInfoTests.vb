@@ -1,8 +1,8 @@
 Imports C1.Win.C1TrueDBGrid
 
 ''' <summary>
-''' The loading display export: for the first lines of the loading grid (lot, bar, piece length, piece
-''' count) PVCLoading.XML gets the fields of the query SummenBeladungExtern from prog.mdb, the bar's
+''' The loading display export: for each line of the loading grid, up to the default of 10 (lot, bar, piece length,
+''' piece count), PVCLoading.XML gets the fields of the query SummenBeladungExtern from prog.mdb, the bar's
 ''' number among the bars alike and their count.
 ''' </summary>
 Public Class LoadingInfoTests
@@ -33,7 +33,7 @@ Public Class LoadingInfoTests
         f.Controls.Add(grid)
         f.Show()
 
-        Dim info As New dalleRiaLoadingInfo.ClsLoadingInfo(app, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db, maxRowCount:=2)
+        Dim info As New dalleRiaLoadingInfo.ClsLoadingInfo(app, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db)
         Assert.True(CInt(dalleRiaLoadingInfo.ClsLoadingInfo.INSTResults.OK) = info.InstResult, String.Join("|", Env.Meldungen))
         Assert.True(info.WriteActualData(grid), String.Join("|", Env.Meldungen))
         f.Close()
