@@ -339,16 +339,16 @@ Friend Class frmHandEingabe
                                         End If
                                     End If
                                 End If
-                                ' Only lines with at least 32 fields become rows. Lines with 11 to
-                                ' 31 fields are ignored.
-                                If spS.GetUpperBound(0) > 30 Then
+                                ' A line becomes a row when it holds the running number and a
+                                ' field for each column, as writeLastSaved writes it.
+                                If spS.GetUpperBound(0) >= tbl.Columns.Count Then
                                     dr = tbl.NewRow
-                                    For Each s In spS
+                                    For Each s In spS.Skip(1)
                                         Try
                                             ' Quotes and slashes are removed from every field.
                                             ' Fields map to columns by position starting with
-                                            ' field 0, and fields beyond the column count are
-                                            ' dropped.
+                                            ' field 1 (field 0 is the running number), and fields
+                                            ' beyond the column count are dropped.
                                             s = s.Trim.Replace("""", "").Replace("/", "")
                                             If col < tbl.Columns.Count Then
                                                 dr(col) = s
@@ -467,11 +467,11 @@ Friend Class frmHandEingabe
                     For col = 0 To tbl.Columns.Count
                         Try
                             If col = 0 Then
-                                ' Field 0 is a 1-based running row number. The later fields are
-                                ' the quoted values taken from column 1 onwards.
+                                ' Field 0 is a 1-based running row number. Field n is the quoted
+                                ' value of column n - 1, whose name is numbered n (" 01 Zarge").
                                 strB.Append(CStr(row))
                             Else
-                                strB.Append(";" & """" & r(col) & """")
+                                strB.Append(";" & """" & r(col - 1) & """")
                             End If
                         Catch ex As Exception
 

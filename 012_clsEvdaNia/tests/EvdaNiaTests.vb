@@ -29,25 +29,41 @@ Public Class EvdaNiaTests
     End Sub
 
     ''' <summary>
-    ''' The manual entry shows the columns of HandEingabe.def and the rows last saved; a line needs more
-    ''' than 30 fields to become a row, and the header line names the grid.
+    ''' Presses a function key on the form; its function opens the file dialog, which gets the file name (the key's
+    ''' release goes to that dialog).
+    ''' </summary>
+    Private Shared Sub Taste(f As Form, k As Keys, datei As String)
+        Env.DialogAction = Sub(d)
+                               Dim fl = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                               Dim fd As Object = d.GetType().GetField("owner", fl).GetValue(d)
+                               CType(GetType(FileDialog).GetField("fileNameComboBox", fl).GetValue(fd), ComboBox).Text = datei
+                               CType(GetType(FileDialog).GetField("openSaveButton", fl).GetValue(fd), Button).PerformClick()
+                           End Sub
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {New KeyEventArgs(k)})
+    End Sub
+
+    ''' <summary>
+    ''' The manual entry in the columns of HandEingabe.def (seeded with Zarge and Farbe): the rows saved with
+    ''' F1 come back with F3, and the file's name names the grid.
     ''' </summary>
     <Fact>
-    Public Sub HandEingabeLoadsTheLastSavedEntries()
-        Env.Start()
-        Dim dir As String = Path.Combine(Env.appPath, "prod", "HandEingabe")
-        Directory.CreateDirectory(dir)
-        File.WriteAllText(Path.Combine(dir, "HandEingabe.def"), "Zarge" & vbCrLf & "Farbe" & vbCrLf)
-        Dim zeile As String = "Z70;""weiss""" & String.Concat(Enumerable.Repeat(";""""", 30))
-        File.WriteAllText(Path.Combine(dir, "lastSaved.dat"), "<Auftrag7.txt>" & vbCrLf & zeile & vbCrLf & "Z80;""kurz""" & vbCrLf)
+    Public Sub HandEingabeLoadsWhatF1Saved()
         Fire("DRE~showHandEingabe")
         Dim g As C1TrueDBGrid = Grid(Of C1TrueDBGrid)("frmHandEingabe")
-        Assert.Equal("Auftrag7.txt", g.Caption)
         Dim t As DataTable = CType(g.DataSource, DataSet).Tables("dataentry")
         Assert.Equal({" 01 Zarge", " 02 Farbe"}, t.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray())
-        Assert.Equal(1, t.Rows.Count)
-        Assert.Equal("Z70", t.Rows(0)(0))
-        Assert.Equal("weiss", t.Rows(0)(1))
+        t.Rows.Clear()
+        t.Rows.Add("Z70", "weiss")
+        t.Rows.Add("Z80", "grau")
+        Dim datei As String = Path.Combine(Env.appPath, "prod", "HandEingabe", "Auftrag7.txt")
+        Taste(g.FindForm(), Keys.F1, datei)
+        Assert.True(Env.WarteAuf(Function() File.Exists(datei)), "F1 saves the entry")
+        t.Rows.Clear()
+        g.Caption = ""
+        Taste(g.FindForm(), Keys.F3, datei)
+        Assert.True(Env.WarteAuf(Function() t.Rows.Count = 2), String.Join("|", Env.Meldungen))
+        Assert.Equal("Auftrag7.txt", g.Caption)
+        Assert.Equal({"Z70", "weiss", "Z80", "grau"}, t.Rows.Cast(Of DataRow).SelectMany(Function(r) r.ItemArray).Select(Function(v) CStr(v)).ToArray())
     End Sub
 
     ''' <summary>The production data list shows the bars and pieces of prog.mdb, with the lot filter applied.</summary>
