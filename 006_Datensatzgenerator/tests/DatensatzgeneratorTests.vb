@@ -100,6 +100,28 @@ Public Class DatensatzgeneratorTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Parts added one after the other ("Teil hinzufügen") all reach the XML ("XML erzeugen"): the XML holds the
+    ''' selected bars (the bar added last and the one chosen with it), here both, the first with two parts.
+    ''' </summary>
+    <Fact>
+    Public Sub Datensatz_TeileNacheinanderImXml()
+        Using u As New Umgebung()
+            Dim f = u.Hauptfenster()
+            Variablen._CopyValid = True
+            StabMitTeil(f, "P70", "1000")
+            f.txtteilelaenge.Text = "800"
+            f.cmdteilhinzufuegen.PerformClick()
+            StabMitTeil(f, "P70", "1200")
+            f.dgvStabdaten.Rows(0).Selected = True
+            f.txtDateiname.Text = "Teile"
+            f.cmdGenXML.PerformClick()
+
+            Dim Datei = XDocument.Load(Path.Combine(u.Ordner, "Projekte/Teile.xml"))
+            Assert.Equal({"1000", "1200", "800"}, Datei.Descendants("Teiledaten").Select(Function(t) t.Attribute("Laenge").Value).OrderBy(Function(l) l).ToArray())
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Datensatz_UnregistrierteKopieErzeugtNichts()
         Using u As New Umgebung()
