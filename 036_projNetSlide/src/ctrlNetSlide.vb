@@ -620,7 +620,7 @@ Public Class ctrlNetSlide
                         img = Image.FromFile(fileName)
                     Catch ex As Exception
                         Try
-                            Dim BasicFileName = System.IO.Path.GetDirectoryName(fileName) + "\" + System.IO.Path.GetFileNameWithoutExtension(fileName)
+                            Dim BasicFileName = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(fileName), System.IO.Path.GetFileNameWithoutExtension(fileName))
                             img = Nothing
 
                             Dim flagConvert As Boolean = True

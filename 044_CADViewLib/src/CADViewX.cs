@@ -49,7 +49,7 @@ namespace CADViewLib
             {
                 using (Graphics g = Graphics.FromImage(bmp))
                 {
-                    drawing.Draw(g, new Rectangle(0, 0, Width, height), Color.White, Color.Black);
+                    Draw(g, new Rectangle(0, 0, Width, height), Color.White, Color.Black);
                 }
                 bmp.Save(JPEGFileName, ImageFormat.Jpeg);
             }

@@ -149,7 +149,7 @@ Partial Public Class clsConnBuilder
                     Try
                         ' A file that Image cannot load is taken as a CAD drawing. Its JPEG copy
                         ' sits beside it as "<name>~.jpg", which acts as a cache for later calls.
-                        Dim dest As String = IO.Path.GetDirectoryName(fileName) & "\" & IO.Path.GetFileNameWithoutExtension(fileName)
+                        Dim dest As String = IO.Path.Combine(IO.Path.GetDirectoryName(fileName), IO.Path.GetFileNameWithoutExtension(fileName))
                         img = Nothing
                         If System.IO.File.Exists(dest & "~.jpg") Then
                             img = Drawing.Image.FromFile(dest & "~.jpg")

@@ -61,4 +61,33 @@ Public Class ScreenTests
         Assert.True(f.Visible)
         Assert.NotNull(modADS.cErrorList)
     End Sub
+
+    ''' <summary>
+    ''' A DXF background: the builder draws the drawing's JPEG, which the CAD viewer writes beside it as "&lt;name&gt;~.jpg";
+    ''' the picture is the drawing's dark lines on white.
+    ''' </summary>
+    <Fact>
+    Public Sub DxfBackgroundShowsTheDrawing()
+        Dim b = Env.Start()
+        Dim dxf As String = Path.Combine(Env.appPath, "Bilder", "Profile", "P70.dxf")
+        Using bild As New Drawing.Bitmap(400, 300), g As Drawing.Graphics = Drawing.Graphics.FromImage(bild)
+            b.paintImage(dxf, 0, g, New Drawing.Rectangle(0, 0, 400, 300), Drawing.Color.White)
+            Assert.True(Hell(bild) > 0.9, "the background stays light")
+        End Using
+        Using jpg As New Drawing.Bitmap(Path.Combine(Env.appPath, "Bilder", "Profile", "P70~.jpg"))
+            Dim anteil As Double = Hell(jpg)
+            Assert.True(anteil > 0.9 AndAlso anteil < 1, "light with the lines dark: " & anteil)
+        End Using
+    End Sub
+
+    ''' <summary>The share of light pixels of a picture.</summary>
+    Private Shared Function Hell(bild As Drawing.Bitmap) As Double
+        Dim n As Integer = 0
+        For x As Integer = 0 To bild.Width - 1
+            For y As Integer = 0 To bild.Height - 1
+                If bild.GetPixel(x, y).GetBrightness() > 0.5 Then n += 1
+            Next
+        Next
+        Return n / (bild.Width * bild.Height)
+    End Function
 End Class
