@@ -6,8 +6,9 @@
 Partial Friend Module Env
     Private Sub Vorbereiten()
         Directory.CreateDirectory(Path.Combine(appPath, "DataServer"))
-        ' The sample lot is imported without the offcut dialog (ResteVerwaltenUndOptimieren off).
-        File.WriteAllText(Path.Combine(appPath, "System", "NordaRa.Settings.xml"), "<Settings><Setting Name=""ResteVerwaltenUndOptimieren"">False</Setting></Settings>")
+        ' The sample settings, but the sample lot is imported without the offcut dialog (ResteVerwaltenUndOptimieren off).
+        Dim einstellungen As String = Path.Combine(appPath, "System", "NordaRa.Settings.xml")
+        File.WriteAllText(einstellungen, File.ReadAllText(einstellungen).Replace("""ResteVerwaltenUndOptimieren"">True", """ResteVerwaltenUndOptimieren"">False"))
         File.WriteAllText(Path.Combine(appPath, "DataServer", "Los1.XML"),
             "<Datei Name=""Los1""><OptiZuschnittdaten><Optidaten Name=""Los1"">" &
             "<Stabdaten StabNr=""1"" Rohlaenge=""6000"" ProfilName=""P1"" Farbe=""weiss"">" &

@@ -182,50 +182,95 @@ Public Class NordaRaTests
         Assert.Empty(CLS_Rest.GetReste("P1", "weiss", True))
     End Sub
 
-    ''' <summary>The print server prints a part's label data from table Druckdaten; a part without
-    ''' label data is not printed.</summary>
+    ''' <summary>The print server prints a part's label data from table Druckdaten (to a file when no network
+    ''' printer is set); a part without label data is not printed.</summary>
     <Fact>
     Public Sub PrintServer_PrintsLabelOfPart()
         Env.Start()
         Env.Sql("prog.mdb", "INSERT INTO Druckdaten (LosName, StabNr, TeileNr, Etikettendaten) VALUES ('LosD', 1, 5, 'LABEL-5')")
         Dim ps As New CLS_PrintserverSchnittstelle
         ps.PrintServer.progMdbPath = Path.Combine(Env.appPath, "System", "prog.mdb")
-        Assert.True(ps.DoWork("LosD", 5))
-        Assert.Equal("LABEL-5", File.ReadAllText(Path.Combine(Mod_Main.Settings.PC_Printserver_Pfad, "LosD_5.prn")))
-        Assert.False(ps.DoWork("LosD", 6))
+        Mod_Main.Settings.DruckerTypIntermecSelbstDruckenNetzwerk = False
+        Try
+            Assert.True(ps.DoWork("LosD", 5))
+            Assert.Equal("LABEL-5", File.ReadAllText(Path.Combine(Mod_Main.Settings.PC_Printserver_Pfad, "LosD_5.prn")))
+            Assert.False(ps.DoWork("LosD", 6))
+        Finally
+            Mod_Main.Settings.DruckerTypIntermecSelbstDruckenNetzwerk = True
+        End Try
     End Sub
 
-    ''' <summary>Network self-print: the print-server threads run, the test dialog lists the loaded lots
-    ''' (Los1 from the data server), and its print button sends the label data to the printer (a listener on this machine).</summary>
+    ''' <summary>Labels from the main screen (Shift+F2, Shell~ShowCOMObject~NordaRa.clsNordaRa~ShowPrintserver): the
+    ''' print server the program started lists a lot read with its label file, and its label is printed and printed
+    ''' again on the network printer the sample settings name (the label-printer stand-in on this machine).</summary>
     <Fact>
-    Public Sub PrintServerThread_TestDialogPrintsToNetworkPrinter()
+    Public Sub PrintServer_PrintsAndReprintsLotLabelOnNetworkPrinter()
         Env.Start()
-        Dim prog As String = Path.Combine(Env.appPath, "System", "prog.mdb")
-        Mod_Main.Settings.DruckerTypIntermecSelbstDruckenNetzwerk = True
-        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
-        listener.Start()
+        Dim dir As String = Path.Combine(Env.appPath, "DataServer")
+        File.WriteAllText(Path.Combine(dir, "Los6.ET"), "EDN0007TLABEL-LOS6" & vbCrLf)
+        File.WriteAllText(Path.Combine(dir, "Los6.tmp"), "KBN001TBP1      L60000" & vbCrLf & "KSN001" & vbCrLf & "KTN0001L15000BIB61;DE000007XXXXX" & vbCrLf)
+        File.Move(Path.Combine(dir, "Los6.tmp"), Path.Combine(dir, "Los6.TX"))
+        Assert.True(Env.WarteAuf(Function() File.Exists(Path.Combine(dir, "Backup", "Los6.TX"))))
+        Using drucker As New LabelPrinter.Etikettendrucker()
+            Env.DialogAction = Sub(f)
+                                   CType(f.Controls.Find("ComboBox1", True)(0), ComboBox).SelectedItem = "Los6"
+                                   Dim drucken As Button = CType(f.Controls.Find("BTN_Drucken", True)(0), Button)
+                                   drucken.PerformClick()
+                                   drucken.PerformClick()
+                                   f.Close()
+                               End Sub
+            Env.Taste("btnShftF02")
+            Assert.True(Env.WarteAuf(Function() drucker.Auftraege.Length = 2))
+            Assert.Equal({"LABEL-LOS6", "LABEL-LOS6"}, drucker.Auftraege)
+        End Using
+    End Sub
+
+    ''' <summary>Offcuts from the main screen (Shift+F1, Shell~ShowCOMObject~NordaRa.clsNordaRa~ShowResteverwaltung):
+    ''' an offcut added in the control's dialog is listed; a lot of its profile and colour dropped into the data-server
+    ''' folder is then optimised with it (the offcut dialog shows it, a bar of the lot is cut from it) and the list
+    ''' shows it planned for the lot.</summary>
+    <Fact>
+    Public Sub Offcuts_AddedInControl_ListedAndUsedForLot()
+        Env.Start()
+        Env.ProfilSY60()
+        Env.Taste("btnShftF01")
+        Dim rv As Control = Application.OpenForms.Cast(Of Form)().SelectMany(Function(f) f.Controls.OfType(Of CLS_Resteverwaltung)()).First()
+        Dim leiste As ToolStrip = CType(rv.Controls.Find("ToolStrip1", True)(0), ToolStrip)
+        CType(leiste.Items("TSC_Profil"), ToolStripComboBox).SelectedItem = "SY60"
+        leiste.Items("TSC_Farbe").Text = "grau"
+        Env.DialogAction = Sub(f)
+                               CType(f, FRM_RestAdd).Value = New List(Of Double) From {1800}
+                               CType(f.Controls.Find("BTN_OK", True)(0), Button).PerformClick()
+                           End Sub
+        leiste.Items("TSB_Add").PerformClick()
+        Dim dgv As DataGridView = CType(rv.Controls.Find("DGV", True)(0), DataGridView)
+        Dim zeile As Func(Of DataGridViewRow) = Function() dgv.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CDbl(r.Cells("Laenge").Value) = 1800)
+        Assert.Equal("grau", CStr(zeile().Cells("ProfilFarbe").Value))
+
+        Dim benutzt As String() = Nothing
+        Mod_Main.Settings.ResteVerwaltenUndOptimieren = True
         Try
-            Mod_Main.PrintServer = New CLS_PrintserverSchnittstelle
-            Mod_Main.PrintServer.Start(prog)
-            Dim frm As New FRM_PrintserverTest With {.ProgMdbPath = prog}
-            frm.LoadData()
-            frm.Show()
-            Dim los As ComboBox = CType(frm.Controls.Find("ComboBox1", True)(0), ComboBox)
-            Assert.Contains("Los1", los.Items.Cast(Of Object).Select(Function(o) CStr(o)))
-            los.Text = "Los1"
-            frm.Controls.Find("TB_Druckdaten", True)(0).Text = "^XA TEST ^XZ"
-            CType(frm.Controls.Find("BTN_Drucken", True)(0), Button).PerformClick()
-            Dim task = listener.AcceptTcpClientAsync()
-            Assert.True(task.Wait(5000))
-            Using client = task.Result, r As New StreamReader(client.GetStream)
-                Assert.Equal("^XA TEST ^XZ", r.ReadToEnd())
-            End Using
-            frm.Close()
-            Mod_Main.PrintServer.Close()
+            File.WriteAllText(Path.Combine(Env.appPath, "DataServer", "Los4.tmp"), "<Datei Name=""Los4""><OptiZuschnittdaten><Optidaten Name=""Los4"">" &
+                "<Stabdaten StabNr=""1"" Rohlaenge=""6000"" ProfilName=""SY60"" Farbe=""grau"">" &
+                "<Teiledaten StabNr=""1"" TeileNr=""1"" Laenge=""2500"" AnGehrung=""90"" AbGehrung=""90"" Barcode=""B41""/>" &
+                "<Teiledaten StabNr=""1"" TeileNr=""2"" Laenge=""1500"" AnGehrung=""90"" AbGehrung=""90"" Barcode=""B42""/>" &
+                "</Stabdaten></Optidaten></OptiZuschnittdaten></Datei>")
+            File.Move(Path.Combine(Env.appPath, "DataServer", "Los4.tmp"), Path.Combine(Env.appPath, "DataServer", "Los4.XML"))
+            Dim dlg As FRM_OptimierungenBenutzteResteAnzeigen = Nothing
+            Assert.True(Env.WarteAuf(Function()
+                                      dlg = Application.OpenForms.OfType(Of FRM_OptimierungenBenutzteResteAnzeigen).FirstOrDefault()
+                                      Return dlg IsNot Nothing
+                                  End Function))
+            dlg.Invoke(Sub()
+                           benutzt = CType(dlg.Controls.Find("TV", True)(0), TreeView).Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+                           CType(dlg.Controls.Find("BTN_OK", True)(0), Button).PerformClick()
+                       End Sub)
+            Assert.True(Env.WarteAuf(Function() CStr(zeile().Cells("VerplantLos").Value) = "Los4"))
         Finally
-            listener.Stop()
-            Mod_Main.Settings.DruckerTypIntermecSelbstDruckenNetzwerk = False
+            Mod_Main.Settings.ResteVerwaltenUndOptimieren = False
         End Try
+        Assert.Equal({"Länge: 1800"}, benutzt)
+        Assert.Equal(1500.0, CDbl(Env.Wert("SELECT TeileLaenge FROM TeileDaten WHERE LosName='Los4' AND StabNr IN (SELECT StabNr FROM StabDaten WHERE LosName='Los4' AND RohLaenge=1800)")))
     End Sub
 
     ''' <summary>XML is written into the members of a PLC structure symbol (PLC stand-in).</summary>
