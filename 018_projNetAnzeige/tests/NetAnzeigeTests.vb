@@ -32,13 +32,12 @@ Public Class NetAnzeigeTests
             Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
             Directory.SetCurrentDirectory(appPath)
             Dim xse As String = Path.Combine(appPath, "System", "ProjectSettings.xse")
-            ' TwinCAT 3 as the builder detects it (registry key, folder c:\twincat, setting; GVL "." keeps the
+            ' TwinCAT 3 as the builder detects it (registry key, folder c:\twincat, the shipped setting; GVL "." keeps the
             ' names as they are); otherwise it runs as the office version, which reads nothing from the PLC.
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
             Directory.CreateDirectory("c:\twincat")
             File.WriteAllText(xse, File.ReadAllText(xse).Replace("</dataentry>",
                 "  <ProjectSettings index=""9""><Setting>ExtAnzeigeOnOff</Setting><Value>1</Value></ProjectSettings>" & vbLf &
-                "  <ProjectSettings index=""10""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf &
                 "  <ProjectSettings index=""11""><Setting>TwinCAT3-GVL</Setting><Value>.</Value></ProjectSettings>" & vbLf & "</dataentry>"))
             TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy"), "", 851)
             TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)

@@ -25,6 +25,8 @@ Friend Module Env
         ' cp -a keeps the folder's links as links.
         Process.Start("cp", "-a """ & machineDir() & """ """ & machine & """").WaitForExit()
         Directory.SetCurrentDirectory(machine)
+        ' The README's step to TwinCAT mode (machine/ ships the setting and the folder c:\twincat).
+        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
         Zeitgeber = New Timer With {.Interval = 100}
         Zeitgeber.Start()
         app = New progNetMS.My.MyApplication
@@ -117,6 +119,23 @@ Public Class StartTests
         Assert.True(WarteAuf(Function() AlleGesehen.Contains("frmRegister")))
     End Sub
 
+    ''' <summary>
+    ''' With the TwinCAT 3 key, the start on the machine folder as shipped runs with the PLC (TwinCAT 3 found, not
+    ''' the office version), and the PLC stand-in knows the variables of the .tpy that PLC-TpyFile names.
+    ''' </summary>
+    <Fact>
+    Public Sub StartRunsWithThePlcOfTheProjectTpy()
+        Start()
+        Assert.False(progNetMS.modNetMS.cBuild.isOffice())
+        Assert.Equal(3, progNetMS.modNetMS.cBuild.TwinCATVersNo)
+        Dim gefunden = GetType(ProjNetMain.clsConnBuilder).Assembly.GetType("ProjNetMain.modConnBuilder").GetField("isTwinCATVersion", BindingFlags.NonPublic Or BindingFlags.Static)
+        Assert.Equal(3, CInt(gefunden.GetValue(Nothing)))
+        Dim plc As New TwinCAT.Ads.TcAdsClient()
+        plc.Connect(851)
+        Assert.Equal("ARRAY [0..9] OF STRING(80)", plc.ReadSymbolInfo("GVL.BauteilListe").Type)
+        plc.Dispose()
+    End Sub
+
     <Theory>
     <InlineData("/BDA", "frmBDAStart")>
     <InlineData("/BDA/MASTER", "frmMasterBdaVisu")>
@@ -178,7 +197,11 @@ Public Class StartTests
     Private Shared Function Programm(schalter As String) As Process
         Start()
         Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "progNetMS.exe")
-        Return Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & schalter) With {.WorkingDirectory = machine, .UseShellExecute = False})
+        Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & schalter) With {.WorkingDirectory = machine, .UseShellExecute = False}
+        ' A HOME without Mono's registry, so without the TwinCAT key: the office version, as in TwinCAT mode the start
+        ' first warns that the number group separator is no space, in a box that no timer answers in that process.
+        psi.EnvironmentVariables("HOME") = machine
+        Return Process.Start(psi)
     End Function
 
     ''' <summary>

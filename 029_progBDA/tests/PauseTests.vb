@@ -17,9 +17,6 @@ Public Class PauseTests
         Directory.SetCurrentDirectory(machine)
         Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
         Directory.CreateDirectory("c:\twincat")
-        Dim settings = Path.Combine(machine, "System", "ProjectSettings.xse")
-        File.WriteAllText(settings, File.ReadAllText(settings).Replace("</dataentry>",
-            "  <ProjectSettings index=""9""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf & "</dataentry>"))
         File.WriteAllText(Path.Combine(machine, "bda.tpy"), "<PlcProjectInfo><Symbols>" &
             "<Symbol><Name>GVL.productionConfig.PauseStart</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>8</BitSize></Symbol>" &
             "<Symbol><Name>GVL.productionConfig.PauseStop</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>4</IOffset><BitSize>8</BitSize></Symbol>" &

@@ -6,11 +6,9 @@ Partial Friend Module Env
     Friend cApp As ProjNetMain.clsAppData
 
     Private Sub Vorbereiten()
-        ' TwinCAT 3 as the builder detects it (registry key, folder c:\twincat, setting): clients talk to the PLC stand-in on port 851.
+        ' TwinCAT 3 as the builder detects it (registry key, folder c:\twincat, the shipped setting): clients talk to the PLC stand-in on port 851.
         Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
         Directory.CreateDirectory("c:\twincat")
-        File.WriteAllText(Path.Combine(appPath, "System", "ProjectSettings.xse"), File.ReadAllText(Path.Combine(appPath, "System", "ProjectSettings.xse")).Replace("</dataentry>",
-            "  <ProjectSettings index=""1""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf & "</dataentry>"))
         For Each port As Integer In {801, 851}
             TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy"), "", port)
             TwinCAT.Ads.PlcRuntime.SetState("", port, TwinCAT.Ads.AdsState.Run)

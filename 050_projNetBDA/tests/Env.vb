@@ -11,11 +11,9 @@ Partial Friend Module Env
         If cBda Is Nothing Then
             Kopie()
             ' The machine with its PLC, as 051 detects TwinCAT 3 (registry key, the folder c:\twincat in the
-            ' working folder, the setting): BDA's ADS client talks to the PLC stand-in on port 851.
+            ' working folder, the shipped setting): BDA's ADS client talks to the PLC stand-in on port 851.
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
             Directory.CreateDirectory("c:\twincat")
-            File.WriteAllText(Path.Combine(appPath, "System", "ProjectSettings.xse"), File.ReadAllText(Path.Combine(appPath, "System", "ProjectSettings.xse")).Replace("</dataentry>",
-                "  <ProjectSettings index=""9""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf & "</dataentry>"))
             File.WriteAllText(Path.Combine(appPath, "bda.tpy"), plcSymbole())
             TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(appPath, "bda.tpy"), "", 851)
             TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)

@@ -139,6 +139,19 @@ Module modNoStrict
     '   System
     '
     '==============================================================================
+    ''' <summary>
+    ''' Registry.GetValue as the checks below read it: Nothing when the key is missing (Mono's GetValue gives
+    ''' the default value then, so every key would count as present).
+    ''' </summary>
+    Private Function regGetValue(ByVal keyName As String, ByVal valueName As String, ByVal defaultValue As Object) As Object
+        Dim hive As String = keyName.Substring(0, keyName.IndexOf("\"))
+        Dim root As Microsoft.Win32.RegistryKey = If(hive = "HKEY_CURRENT_USER", My.Computer.Registry.CurrentUser, My.Computer.Registry.LocalMachine)
+        Using key As Microsoft.Win32.RegistryKey = root.OpenSubKey(keyName.Substring(hive.Length + 1))
+            If key Is Nothing Then Return Nothing
+        End Using
+        Return My.Computer.Registry.GetValue(keyName, valueName, defaultValue)
+    End Function
+
     Friend Function getSystemType(ByRef twincat As Short, ByRef xmlDataSvr As Short, Optional ByVal disabledTC3 As Boolean = False) As Boolean
         'Objret
         Dim ret As Boolean = False
@@ -193,7 +206,7 @@ Module modNoStrict
         'TwinCAT System
         Try
             'Key=2.x
-            Dim key As String = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Beckhoff\TwinCAT\2.11.000", "", "-1")
+            Dim key As String = regGetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Beckhoff\TwinCAT\2.11.000", "", "-1")
 
             ' GetValue returns Nothing only when the key is missing. The default "-1" appears when
             ' just the value is missing, so this test means the key exists.
@@ -211,7 +224,7 @@ Module modNoStrict
         'TC3 disabled ?
         Try
             'secure switch  TwinCAT3 Disabled
-            keys = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\Beckhoff\TwinCAT3Disabled", "", "-1")
+            keys = regGetValue("HKEY_LOCAL_MACHINE\Software\Beckhoff\TwinCAT3Disabled", "", "-1")
 
             ' The disable switch skips the TwinCAT3 check, leaving any 2.x result in place.
             If keys <> Nothing Then
@@ -225,7 +238,7 @@ Module modNoStrict
         'TC3 !!
         Try
             'Key=3.x
-            keys = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Beckhoff\TwinCAT3", "", "-1")
+            keys = regGetValue("HKEY_CURRENT_USER\Software\Beckhoff\TwinCAT3", "", "-1")
 
             ' Checked after 2.x, so TwinCAT3 overrides 2 when both are present.
             If keys <> Nothing Then

@@ -19,11 +19,10 @@ Partial Friend Module Env
             Folder()
             Directory.SetCurrentDirectory(appPath)
             ' TwinCAT 3 as the builder detects it (registry key, the folder c:\twincat made in the working
-            ' folder, the setting): the clients talk to the PLC stand-in on port 851.
+            ' folder, the shipped setting): the clients talk to the PLC stand-in on port 851.
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
             Directory.CreateDirectory("c:\twincat")
             File.WriteAllText(Path.Combine(appPath, "System", "ProjectSettings.xse"), File.ReadAllText(Path.Combine(appPath, "System", "ProjectSettings.xse")).Replace("</dataentry>",
-                "  <ProjectSettings index=""9""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf &
                 "  <ProjectSettings index=""10""><Setting>NCI-OnOff</Setting><Value>1</Value></ProjectSettings>" & vbLf & "</dataentry>"))
             ' The machine's PLC: the variables of the sample connection files.
             File.WriteAllText(Path.Combine(appPath, "test.tpy"), "<PlcProjectInfo><Symbols>" &

@@ -50,13 +50,12 @@ Friend Module Env
                 cmd.ExecuteNonQuery()
             End Using
         End Using
-        ' TwinCAT 3 as the builder detects it (registry key, folder c:\twincat, setting; GVL "." keeps the
+        ' TwinCAT 3 as the builder detects it (registry key, folder c:\twincat, the shipped setting; GVL "." keeps the
         ' names as they are); otherwise it runs as the office version, which reads nothing from the PLC.
         Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
         Directory.CreateDirectory("c:\twincat")
         Dim xse As String = Path.Combine(appPath, "System", "ProjectSettings.xse")
         File.WriteAllText(xse, File.ReadAllText(xse).Replace("</dataentry>",
-            "  <ProjectSettings index=""90""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf &
             "  <ProjectSettings index=""91""><Setting>TwinCAT3-GVL</Setting><Value>.</Value></ProjectSettings>" & vbLf & "</dataentry>"))
         TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy"), "", 851)
         TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)

@@ -19,11 +19,9 @@ Partial Friend Module Env
         Mx = New Mx02Service.Mx02Server()
         SetSetting("RemoteEndpointAddress", Mx.Address)
         ' TwinCAT 3 as the builder detects it (registry key, the folder c:\twincat it looks for, made here in the
-        ' test's working folder, and the setting): the clients then talk to the PLC stand-in on port 851.
+        ' test's working folder, and the shipped setting): the clients then talk to the PLC stand-in on port 851.
         Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
         Directory.CreateDirectory("c:\twincat")
-        File.WriteAllText(Path.Combine(appPath, "System", "ProjectSettings.xse"), File.ReadAllText(Path.Combine(appPath, "System", "ProjectSettings.xse")).Replace("</dataentry>",
-            "  <ProjectSettings index=""1""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" & vbLf & "</dataentry>"))
         TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy"), "", 851)
         TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
         client = New TwinCAT.Ads.TcAdsClient()

@@ -1,7 +1,8 @@
 // Stand-in for the TwinCAT.Ads library: the PLC and ADS router themselves, kept in memory in this
 // process. Each ADS device (net id + port) has its own memory (bytes per index group), its symbols
-// (made by the first write of a name, or read from a .tpy file), variable handles, its state and
-// the change notifications clients registered on it. All clients in the process share it.
+// (made by the first write of a name, or read from a .tpy file: at start the one that the working
+// folder's setting PLC-TpyFile names), variable handles, its state and the change notifications
+// clients registered on it. All clients in the process share it.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -239,6 +240,7 @@ namespace TwinCAT.Ads
         private static readonly Dictionary<string, PlcDevice> devices = new Dictionary<string, PlcDevice>();
         private static readonly List<TcAdsClient> clients = new List<TcAdsClient>();
         private static int lastHandle;
+        private static bool booted;
         private static AmsRouterState routerState = AmsRouterState.Start;
 
         public static string LocalNetId { get { return AmsNetId.Local.ToString(); } }
@@ -259,6 +261,7 @@ namespace TwinCAT.Ads
 
         internal static PlcDevice Device(string netId, int port)
         {
+            Boot();
             string key = NetKey(netId) + ":" + port;
             lock (sync)
             {
@@ -269,6 +272,33 @@ namespace TwinCAT.Ads
                     devices[key] = d;
                 }
                 return d;
+            }
+        }
+
+        /// <summary>
+        /// The PLC's program as the runtime starts with it, once per process: the symbols of the .tpy that the
+        /// project setting PLC-TpyFile of the working folder (System\ProjectSettings.xse) names, on the port
+        /// of its RoutingInfo (851 when it names none). Without the setting or the file the PLC starts empty.
+        /// </summary>
+        private static void Boot()
+        {
+            lock (sync)
+            {
+                if (booted) return;
+                booted = true;
+            }
+            try
+            {
+                XmlDocument settings = new XmlDocument();
+                settings.Load(System.IO.Path.Combine("System", "ProjectSettings.xse"));
+                string tpy = Text(settings.DocumentElement, "ProjectSettings[Setting='PLC-TpyFile']/Value").Replace('\\', '/');
+                XmlDocument doc = new XmlDocument();
+                doc.Load(tpy);
+                long port = Number(Text(doc.DocumentElement, "RoutingInfo/AdsInfo/Port"));
+                LoadTpy(tpy, "", port > 0 ? (int)port : 851);
+            }
+            catch (Exception)
+            {
             }
         }
 
