@@ -31,6 +31,8 @@ Public Class StartTests
         Dim psi As New ProcessStartInfo("xvfb-run", "-a -s ""-screen 0 1280x1024x24 -noreset"" mono " & Path.Combine(repoDir(), "029_progBDA", "src", "bin", "Debug", "net48", "progBDA.exe") & " " & schalter) With {
             .WorkingDirectory = machine, .UseShellExecute = False}
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        ' The event log the program writes (the builder's start and its errors), as files in the machine copy.
+        psi.EnvironmentVariables("MONO_EVENTLOG_TYPE") = "local:" & Path.Combine(machine, "EventLog")
         Return Process.Start(psi)
     End Function
 
@@ -54,6 +56,10 @@ Public Class StartTests
             End If
             Assert.True(File.Exists(layout), layout)
             Assert.True(laeuft)
+            ' The builder created the plug-ins that the shared settings start early (EarlyInit1..3Class) by their ProgIds.
+            Dim log = String.Join(vbLf, Directory.GetFiles(Path.Combine(machine, "EventLog"), "*.log", SearchOption.AllDirectories).Select(Function(f) File.ReadAllText(f)))
+            Assert.Contains("ConBuilder startet", log)
+            Assert.DoesNotContain("Error Create Object", log)
         End Using
     End Sub
 
