@@ -13,6 +13,7 @@ Imports Microsoft.VisualBasic.ApplicationServices
 Friend Module Env
     Friend app As progNetMS.My.MyApplication
     Friend machine As String
+    Friend Mx As Mx02Service.Mx02Server
     Friend ReadOnly Gesehen As New HashSet(Of String)
     Friend ReadOnly Meldungen As New List(Of String)
     Friend ReadOnly AlleGesehen As New HashSet(Of String)
@@ -27,6 +28,10 @@ Friend Module Env
         Directory.SetCurrentDirectory(machine)
         ' The README's step to TwinCAT mode (machine/ ships the setting and the folder c:\twincat).
         Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
+        ' The MX02 service stand-in on a free loopback port, where the web-service feedback's setting points.
+        Mx = New Mx02Service.Mx02Server()
+        Dim xse = Path.Combine(machine, "System", "WebFeedbackConfig.xse")
+        File.WriteAllText(xse, File.ReadAllText(xse).Replace("http://127.0.0.1:8733/Mx02/", Mx.Address))
         Zeitgeber = New Timer With {.Interval = 100}
         Zeitgeber.Start()
         app = New progNetMS.My.MyApplication
@@ -154,6 +159,30 @@ Public Class StartTests
     Public Sub SwitchOpensItsModule(switches As String, form As String)
         Schalter(switches.Split(" "c))
         Assert.True(WarteAuf(Function() Offen(form)), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
+    End Sub
+
+    ''' <summary>
+    ''' /WEBSERVICE-ALMETRA with the MX02 service stand-in running: a piece that the PLC feeds back reaches the
+    ''' service through the client endpoint of the program's own configuration (these tests run with its App.config).
+    ''' </summary>
+    <Fact>
+    Public Sub WebServiceSwitchReportsAPieceFedBackByThePlc()
+        Schalter("/WEBSERVICE-ALMETRA")
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(machine, "System", "prog.mdb"))
+            c.Open()
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand("INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Farbe, RohLaenge, Barcode) VALUES (1,'L42',2,'P70','weiss',6000,'4711-3');" &
+                    "INSERT INTO TeileDaten (LosName, StabNr, TeileNr, Bezeichnung, TeileLaenge, Barcode) VALUES ('L42',2,7,'Oben',1234.6,'BC-7')", c)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim plc As New TwinCAT.Ads.TcAdsClient()
+        plc.Connect(851)
+        plc.WriteSymbol("MAIN.stPieceFeedback.value", "OP1#FBCODE#L42#7", False)
+        plc.WriteSymbol("MAIN.stPieceFeedback.bReq", True, False)
+        Dim log = Application.OpenForms.OfType(Of projWebServiceAlmetra.frmWebServiceAlmetra).First.Controls.Find("lsvLogs", True).OfType(Of ListView).First
+        Assert.True(WarteAuf(Function() Mx.ItemsDone.Any(Function(i) i.BarCode = "BC-7" AndAlso i.BarBarCode = "4711-3")),
+                    String.Join(" // ", log.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(3).Text)))
+        plc.Dispose()
     End Sub
 
     <Fact>
