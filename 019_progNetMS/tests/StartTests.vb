@@ -32,6 +32,9 @@ Friend Module Env
         Mx = New Mx02Service.Mx02Server()
         Dim xse = Path.Combine(machine, "System", "WebFeedbackConfig.xse")
         File.WriteAllText(xse, File.ReadAllText(xse).Replace("http://127.0.0.1:8733/Mx02/", Mx.Address))
+        ' The external parts display (018) opens at the start.
+        xse = Path.Combine(machine, "System", "ProjectSettings.xse")
+        File.WriteAllText(xse, File.ReadAllText(xse).Replace("</dataentry>", "  <ProjectSettings index=""90""><Setting>ExtAnzeigeOnOff</Setting><Value>1</Value></ProjectSettings>" & vbLf & "</dataentry>"))
         Zeitgeber = New Timer With {.Interval = 100}
         Zeitgeber.Start()
         app = New progNetMS.My.MyApplication
@@ -96,7 +99,7 @@ Friend Module Env
         Return {c.Text}.Concat(c.Controls.Cast(Of Control).SelectMany(Function(k) alleTexte(k))).Where(Function(t) t <> "")
     End Function
 
-    Private Function machineDir() As String
+    Friend Function machineDir() As String
         Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
         While Not Directory.Exists(Path.Combine(d.FullName, "machine"))
             d = d.Parent
@@ -185,6 +188,56 @@ Public Class StartTests
         plc.Dispose()
     End Sub
 
+    ''' <summary>
+    ''' The external parts display that the start opens (ExtAnzeigeOnOff 1) shows the part list that the PLC gives
+    ''' it (a header "rows#columns#widths", then one "#"-separated row each) when the PLC flags it as new.
+    ''' </summary>
+    <Fact>
+    Public Sub ExternalDisplayShowsThePartListOfThePlc()
+        Start()
+        Dim f = Application.OpenForms.OfType(Of projNetAnzeige.frmExtAnzeige).Single
+        f.Show() ' shown again (the tests hide the windows; the display reads the list when it paints)
+        Dim plc As New TwinCAT.Ads.TcAdsClient()
+        plc.Connect(851)
+        plc.WriteSymbol("GVL.BauteilListe", {"2#2#30#70", "A1#Rahmen", "A2#Fluegel", "", "", "", "", "", "", ""}, False)
+        plc.WriteSymbol("GVL.refreshBauteilListe", True, False)
+        Dim zellen = Function() f.Controls.Find("Panel1", True).First.Controls.OfType(Of RichTextBox).Select(Function(c) c.Text.Trim).ToList
+        Assert.True(WarteAuf(Function()
+                                 f.Refresh()
+                                 Return zellen().Contains("Fluegel")
+                             End Function), f.Text & " / " & String.Join(", ", zellen()))
+        Assert.StartsWith("Externe Anzeige Aktuelle Zeile", f.Text)
+        plc.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' F8 of the machine screen opens 026's watch dialog over the shipped watch file (Watch\Achsen.xml); the opened
+    ''' tree shows a value written to the PLC.
+    ''' </summary>
+    <Fact>
+    Public Sub WatchDialogShowsLivePlcValues()
+        Start()
+        Verstecke()
+        progNetMS.modNetMS.cBuild.showMachine()
+        Assert.True(WarteAuf(Function() Offen("frmMain")))
+        Dim taste = Application.OpenForms.Cast(Of Form).First(Function(o) o.Name = "frmMain").Controls.Find("btnF08", True).OfType(Of Button).First
+        Dim m As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
+        For Each ereignis In {"OnMouseDown", "OnClick", "OnMouseUp"}
+            GetType(Button).GetMethod(ereignis, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(taste, {If(ereignis = "OnClick", EventArgs.Empty, m)})
+        Next
+        Assert.True(WarteAuf(Function() Offen("frmPLCData")), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
+        Dim baum = Application.OpenForms.OfType(Of projShowPLCVars.frmPLCData).First.Controls.Find("Panel4", True).First.Controls.OfType(Of projShowPLCVars.clsShowPLCVars).Single
+        Dim flex = CType(baum.Controls.Find("flex", True).First, C1.Win.C1FlexGrid.C1FlexGrid)
+        Dim zeile = Function() Enumerable.Range(0, flex.Rows.Count).FirstOrDefault(Function(r) CStr(flex(r, 0)) = "NSPEED")
+        Assert.True(WarteAuf(Function() zeile() > 0))
+        flex.Tree.Show(9)
+        Dim plc As New TwinCAT.Ads.TcAdsClient()
+        plc.Connect(851)
+        plc.WriteSymbol("MAIN.nSpeed", CShort(42), False)
+        Assert.True(WarteAuf(Function() CStr(flex(zeile(), 1)) = "42"), CStr(flex(zeile(), 1)) & " / " & String.Join(" // ", Meldungen))
+        plc.Dispose()
+    End Sub
+
     <Fact>
     Public Sub TrayMenuListsTheModulesOfTheStartAndOpensThem()
         Start()
@@ -224,12 +277,14 @@ Public Class StartTests
 
     ''' <summary>progNetMS.exe started as a process of its own with the switch, on the machine copy.</summary>
     Private Shared Function Programm(schalter As String) As Process
-        Start()
+        ' A copy of the machine folder as shipped (the in-process start's copy opens the external display).
+        Static ordner As String = Path.Combine(Path.GetTempPath(), "progNetMSTests", Guid.NewGuid.ToString("N"))
+        If Not Directory.Exists(ordner) Then Process.Start("cp", "-a """ & machineDir() & """ """ & ordner & """").WaitForExit()
         Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "progNetMS.exe")
-        Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & schalter) With {.WorkingDirectory = machine, .UseShellExecute = False}
+        Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & schalter) With {.WorkingDirectory = ordner, .UseShellExecute = False}
         ' A HOME without Mono's registry, so without the TwinCAT key: the office version, as in TwinCAT mode the start
         ' first warns that the number group separator is no space, in a box that no timer answers in that process.
-        psi.EnvironmentVariables("HOME") = machine
+        psi.EnvironmentVariables("HOME") = ordner
         Return Process.Start(psi)
     End Function
 
