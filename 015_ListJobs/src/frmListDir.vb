@@ -219,7 +219,9 @@ Public Class frmListDir
     Private Sub freigabe(ByVal sFilename As String, Optional ByVal bWriteOpti As Boolean = False, Optional ByVal bWriteRelease As Boolean = False, Optional ByVal bWriteConverter As Boolean = False)
         Dim dName As String = ""
         Try
-            dName = System.IO.Path.GetFileName(sFilename)
+            ' The destination file in dDir, joined with the platform's separator: on Linux a relative dDir
+            ' (/D=PROD) joined with "\" is written by WriteXml but not found by File.Exists and File.Move.
+            dName = System.IO.Path.Combine(dDir, System.IO.Path.GetFileName(sFilename))
         Catch ex As Exception
 
         End Try
@@ -285,18 +287,18 @@ Public Class frmListDir
             Next
             ' Writes to a .tmp file first. An existing destination file is deleted and replaced
             ' only after this write has succeeded.
-            ds.WriteXml(dDir + "\" + dName + ".tmp")
+            ds.WriteXml(dName + ".tmp")
             ds.Dispose()
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
         Try
-            If System.IO.File.Exists(dDir + "\" + dName) Then
-                System.IO.File.Delete(dDir + "\" + dName)
+            If System.IO.File.Exists(dName) Then
+                System.IO.File.Delete(dName)
             End If
             ' If the .tmp write failed, this Move throws and the catch below runs, so the source
             ' file is kept.
-            System.IO.File.Move(dDir + "\" + dName + ".tmp", dDir + "\" + dName)
+            System.IO.File.Move(dName + ".tmp", dName)
             ' The config is read again on every file. The source is deleted only when DeleteJob
             ' converts to True: "1" gives True, while a non-numeric value other than True or False
             ' falls into the catch and gives False.

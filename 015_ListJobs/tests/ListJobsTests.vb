@@ -94,6 +94,42 @@ Public Class ListJobsTests
         Assert.DoesNotContain("Release", File.ReadAllText(Path.Combine(dst, "A100.xml")))
     End Sub
 
+    ''' <summary>
+    ''' As the README starts the program: folders relative to the working folder (/S=JOBS /D=PROD) go through
+    ''' MyApplication's start; F1 copies a job into PROD, F2 releases another there, and no error box comes up.
+    ''' </summary>
+    <Fact>
+    Public Sub FromTheStartWithRelativeFoldersCopyAndReleaseReachProd()
+        frm.Close()
+        Directory.Move(src, Path.Combine(root, "JOBS"))
+        Directory.Move(dst, Path.Combine(root, "PROD"))
+        Directory.SetCurrentDirectory(root)
+        Dim app As Object = Activator.CreateInstance(GetType(frmListDir).Assembly.GetType("ListJobs.My.MyApplication"), True)
+        app.GetType().GetMethod("MyApplication_Startup", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(app,
+            {app, New ApplicationServices.StartupEventArgs(New ObjectModel.ReadOnlyCollection(Of String)({"/S=JOBS", "/D=PROD"}))})
+        Dim boxes As New List(Of String)
+        Using t As New Timer With {.Interval = 50, .Enabled = True}
+            AddHandler t.Tick, Sub()
+                                   For Each b As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name.Contains("MessageBox")).ToList()
+                                       boxes.Add(b.Text)
+                                       b.DialogResult = DialogResult.OK
+                                   Next
+                               End Sub
+            frm = New frmListDir
+            frm.Show()
+            Application.DoEvents()
+            Assert.Equal(3, frm.grid.Rows.Count)
+            SelectJob("B200")
+            frm.btnCopy.PerformClick()
+            SelectJob("A101")
+            frm.btnFreigabe.PerformClick()
+        End Using
+        Assert.Empty(boxes)
+        Assert.DoesNotContain("Release", File.ReadAllText(Path.Combine(root, "PROD", "B200.xml")))
+        Assert.Equal("1", Xml.Linq.XDocument.Load(Path.Combine(root, "PROD", "A101.xml")).Root.Element("OptiData").Attribute("Release").Value)
+        Assert.Empty(Directory.GetFiles(Path.Combine(root, "PROD"), "*.tmp"))
+    End Sub
+
     <Fact>
     Public Sub TheWindowComesBackWhereItWasClosed()
         frm.StartPosition = FormStartPosition.Manual
