@@ -20,7 +20,7 @@ Partial Friend Module Env
     End Sub
 
     ''' <summary>
-    ''' A new copy of the sample machine folder in the temp folder (its links system and c: made anew), made the
+    ''' A new copy of the sample machine folder in the temp folder (its links system, SYSTEM and c: made anew), made the
     ''' working folder, with the message box timer running. The folder's name holds no dot: programs take the
     ''' first dot of a path for the one of its extension.
     ''' </summary>
@@ -28,6 +28,7 @@ Partial Friend Module Env
         appPath = Path.Combine(Path.GetTempPath(), GetType(Env).Assembly.GetName().Name.Replace(".", ""), Guid.NewGuid.ToString("N"))
         copyDir(machineDir(), appPath)
         Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
+        Process.Start("ln", "-s System " & Path.Combine(appPath, "SYSTEM")).WaitForExit()
         Process.Start("ln", "-s . " & Path.Combine(appPath, "c:")).WaitForExit()
         Directory.SetCurrentDirectory(appPath)
         Zeitgeber = New Timer With {.Interval = 50}

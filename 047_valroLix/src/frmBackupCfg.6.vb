@@ -454,7 +454,7 @@ Partial Class frmBackupCfg
                                 path = tslActProjName.Text & "\" & txtBatchPath.Text
                             End If
 
-                            Dim ts As New Microsoft.Win32.TaskScheduler.TaskService
+                            Dim ts As Microsoft.Win32.TaskScheduler.TaskService = newTaskService()
                             Dim tt As Microsoft.Win32.TaskScheduler.TaskDefinition
                             Dim dtt As New Microsoft.Win32.TaskScheduler.TimeTrigger
                             Dim aktPrivalixTaskIndex As Integer = 0
@@ -595,7 +595,7 @@ Partial Class frmBackupCfg
                     Dim answer As DialogResult = questionAndAnswer(cBase, question, Nothing, getResText(7, Nothing), Nothing, Nothing)
                     If answer = Windows.Forms.DialogResult.Yes Then
                         Dim aktRow As Integer = 0
-                        Dim ts As New Microsoft.Win32.TaskScheduler.TaskService
+                        Dim ts As Microsoft.Win32.TaskScheduler.TaskService = newTaskService()
                         Dim aktPrivalixTaskIndex As Integer
 
                         If aktTaskSchedulerVersion = 2 Then

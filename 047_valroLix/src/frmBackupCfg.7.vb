@@ -22,7 +22,7 @@ Partial Class frmBackupCfg
     Private Sub startTasks()
         With gridTimerTasks
             Dim iRowIndex As Integer
-            Dim service As New TaskService
+            Dim service As TaskService = newTaskService()
             Dim resultList() As String = Nothing
             Dim iOutTaskIndex As Integer
             Dim bResult As Boolean = True
@@ -88,7 +88,7 @@ Partial Class frmBackupCfg
 #Region "Windows-Taskmanaer aufrufen"
     Private Sub callWindowsTaskmanager()
         Try
-            Dim ts As New TaskService
+            Dim ts As TaskService = newTaskService()
 
             ' Failures are shown as a hint, not rethrown.
             ts.StartSystemTaskSchedulerManager()
@@ -116,7 +116,7 @@ Partial Class frmBackupCfg
         Try
             Dim i As Integer = 0
             Dim flgOrdnerPrivalix As Boolean = False
-            Dim service As New TaskService
+            Dim service As TaskService = newTaskService()
             'vorhandene Unterordner durchsuchen
             Do While i < service.RootFolder.SubFolders.Count
                 If service.RootFolder.SubFolders(i).Name = "Privalix-Project" Then
@@ -148,7 +148,7 @@ Partial Class frmBackupCfg
 #Region "Welche Taskscheduler-Version liegt im System vor?"
     Private Function getTaskSchedulerVesion() As Integer
         Try
-            Dim service As New TaskService
+            Dim service As TaskService = newTaskService()
 
             ' HighestSupportedVersion is 1.x; a minor part below 2 gives version 1, for which
             ' startTasks looks only in the root folder.
@@ -160,6 +160,16 @@ Partial Class frmBackupCfg
         Catch
             getTaskSchedulerVesion = 1                          'Windows XP etc.
         End Try
+    End Function
+
+    ''' <summary>
+    ''' The connection to the Windows Task Scheduler. Where there is none (not Windows) the callers get
+    ''' the exception of an absent scheduler without touching TaskService: its type initializer fails
+    ''' there and the instance it left half made ends the program in its finalizer.
+    ''' </summary>
+    Private Function newTaskService() As TaskService
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Throw New PlatformNotSupportedException("No Windows Task Scheduler on this machine")
+        Return New TaskService
     End Function
 #End Region
 

@@ -419,7 +419,7 @@ Partial Class frmBackupCfg
     Private Sub getTasksFromScheduler(ByVal filter As String)
         Try
             dtTasksList.Rows.Clear()
-            Using ts As New TaskService
+            Using ts As TaskService = newTaskService()
                 Dim folder As TaskFolder = ts.RootFolder
                 If aktTaskSchedulerVersion = 2 Then folder = ts.RootFolder.SubFolders(getTaskPrivalixFolderIndex())
                 For Each tsk As Task In folder.Tasks

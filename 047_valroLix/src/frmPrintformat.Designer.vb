@@ -399,6 +399,7 @@ Partial Class frmPrintformat
         Me.txtFormatIdent.Font = New System.Drawing.Font("Tahoma", 8.25!)
         Me.txtFormatIdent.Name = "txtFormatIdent"
         Me.txtFormatIdent.Size = New System.Drawing.Size(100, 25)
+        Me.txtFormatIdent.TextBox.MinimumSize = New System.Drawing.Size(100, 0)
         '
         'ToolStripSeparator5
         '

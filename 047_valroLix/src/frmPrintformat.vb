@@ -697,10 +697,10 @@ Friend Class frmPrintformat
             Dim iIdx As Integer
 
             dtFileList.Clear()
-            ' Lists only files that start with the prefix, for example "#FMT_*.XML" with the
+            ' Lists only files that start with the prefix, for example "#FMT_*.xml" with the
             ' default. A missing folder throws after the table was cleared, leaving the list
             ' empty.
-            files = dirInfo.GetFiles(sFormatfilePREcode + "*.XML")
+            files = dirInfo.GetFiles(sFormatfilePREcode + "*.xml")
             If files.Count > 0 Then
                 For iIdx = 0 To files.Count - 1
                     grid_AddRowToFileListTable(files(iIdx))

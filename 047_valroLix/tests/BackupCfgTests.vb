@@ -47,4 +47,21 @@ Public Class BackupCfgTests
         Assert.Contains("NEU_SICHERUNG", idents)
         Assert.Contains("NEU_SICHERUNG (1)", idents)
     End Sub
+
+    ''' <summary>
+    ''' F4 on a machine without the Windows Task Scheduler: the TimeManagement tab takes the code's path for a
+    ''' scheduler it can't reach (its hint) and the program goes on, with nothing left that ends it in a finalizer.
+    ''' </summary>
+    <Fact>
+    Public Sub WithoutTaskSchedulerTheTimeTabHintsAndTheProgramGoesOn()
+        Env.Start()
+        Dim f As Object = ShowComObject("valroLix.frmBackupCfg", "ShowBackupConfigMenue")
+        Ctl(Of TabControl)(f, "tabBackup").SelectedIndex = 3
+        Env.WarteAuf(Function() Env.OpenForm("MyQuestionBox") IsNot Nothing)
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Env.Warte()
+        Assert.Contains("Task Scheduler", Env.OpenForm("MyQuestionBox").Controls.Find("lb1", True)(0).Text)
+        Assert.True(CType(f, Form).Visible)
+    End Sub
 End Class

@@ -1,4 +1,6 @@
+Imports System.IO
 Imports System.Windows.Forms
+Imports System.Xml.Linq
 Imports Xunit
 Imports valroLix
 
@@ -28,13 +30,38 @@ Public Class LabelAndPlcTests
     End Sub
 
     ''' <summary>
-    ''' The label format editor opens through the same ProgId.
+    ''' F2 opens the label format editor on the shipped format (System\LABELFORMAT, which the code spells
+    ''' SYSTEM) and loads it; the Ident field of its tool strip is drawn; a new format saved with F11 under
+    ''' the name the save dialog is given holds the ident and text entered and joins the list.
     ''' </summary>
     <Fact>
-    Public Sub LabelFormatOpens()
-        Env.Start()
+    Public Sub LabelFormatIsSavedWithF11AndListed()
+        Dim p As String = Env.Start()
         ShowComObject("valroLix.clsLabelFunc", "ShowLabelFormatMnu", "frmPrintformat")
-        Assert.NotNull(Env.OpenForm("frmPrintformat"))
+        Dim f As Form = Env.OpenForm("frmPrintformat")
+        Dim grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Ctl(Of C1.Win.C1TrueDBGrid.C1TrueDBGrid)(f, "gridFormatFiles")
+        Assert.Equal(1, grid.RowCount)
+
+        Dim ident As ToolStripTextBox = Ctl(Of ToolStripTextBox)(f, "txtFormatIdent")
+        Env.WarteAuf(Function() ident.Text = "1")
+        Assert.Equal("1", ident.Text)
+        Assert.True(ident.TextBox.Width > 0)
+
+        Click(f, "mnuNew")
+        ident.Text = "5"
+        Ctl(Of TextBox)(f, "txtFormat").Text = "^XA^FDNeu^FS^XZ"
+        Env.DialogAction = Sub(d)
+                               Dim ff = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                               Dim dlg As Object = d.GetType().GetField("owner", ff).GetValue(d)
+                               CType(GetType(FileDialog).GetField("fileNameComboBox", ff).GetValue(dlg), ComboBox).Text = "#FMT_Neu.xml"
+                               CType(GetType(FileDialog).GetField("openSaveButton", ff).GetValue(dlg), Button).PerformClick()
+                           End Sub
+        FormTaste(f, "btnF11")
+        Env.WarteAuf(Function() grid.RowCount = 2)
+        Assert.Equal(2, grid.RowCount)
+        Dim doc As XDocument = XDocument.Load(Path.Combine(p, "System", "LABELFORMAT", "#FMT_Neu.xml"))
+        Assert.Equal("5", doc.Root.Element("LabelFormat").Element("Ident").Value)
+        Assert.Equal("^XA^FDNeu^FS^XZ", doc.Root.Element("LabelFormat").Element("DisplayText").Value)
     End Sub
 
     ''' <summary>

@@ -18,6 +18,15 @@ Friend Module Util
         Return owner.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance, Nothing, args.Select(Function(a) a.GetType()).ToArray(), Nothing).Invoke(owner, args)
     End Function
 
+    ''' <summary>The user presses a function key of a form's own key bar (clsFormRes) as the mouse does.</summary>
+    Friend Sub FormTaste(f As Form, name As String)
+        Dim b As Button = f.Controls.Find(name, True).OfType(Of Button)().First()
+        Dim m As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
+        For Each ev As String In {"OnMouseDown", "OnClick", "OnMouseUp"}
+            b.GetType().GetMethod(ev, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(b, {If(ev = "OnClick", EventArgs.Empty, m)})
+        Next
+    End Sub
+
     ''' <summary>
     ''' The user presses the function key of the running program's main screen (051 frmMain, shown by the
     ''' builder) that the shipped resources (LangRes\Form\System\Default.xfrm) give the user function
