@@ -234,9 +234,10 @@ Partial Class frmExplorer
 
         If pathToDispl.Length > 0 Then
             If My.Computer.FileSystem.DirectoryExists(pathToDispl) Then
-                ' A second character ":" or "\" marks a drive or UNC path; anything else is taken
-                ' relative to the program folder, e.g. "Data" -> StartupPath\Data.
-                If pathToDispl.Substring(1, 1) = ":" OrElse pathToDispl.Substring(1, 1) = "\" Then
+                ' A second character ":" or "\" marks a drive or UNC path, a leading "/" a rooted
+                ' path (Linux); anything else is taken relative to the program folder, e.g. "Data"
+                ' -> StartupPath\Data.
+                If pathToDispl.Substring(1, 1) = ":" OrElse pathToDispl.Substring(1, 1) = "\" OrElse pathToDispl.StartsWith("/") Then
                     aktOrdner = pathToDispl
                 Else
                     aktOrdner = Application.StartupPath + "\" + pathToDispl
@@ -495,10 +496,11 @@ Partial Class frmExplorer
     End Function
 
     Private Function getFullPath(ByVal applPath As String, ByVal pathStr As String) As String
-        ' A colon means an absolute drive path and a leading \\ a UNC path; anything else is
+        ' A colon means an absolute drive path, a leading / a rooted path (Linux; the settings give
+        ' "SourcePath" so, already with appPath) and a leading \\ a UNC path; anything else is
         ' appended to applPath, e.g. "D:\App" + "Data" -> "D:\App\Data", and an empty pathStr
         ' gives "D:\App\".
-        If InStr(pathStr, ":") <> 0 Then : Return pathStr
+        If InStr(pathStr, ":") <> 0 OrElse pathStr.StartsWith("/") Then : Return pathStr
         Else
             If pathStr.Length > 1 AndAlso pathStr.Substring(0, 2) = "\\" Then : Return pathStr
             Else

@@ -399,6 +399,7 @@ Partial Class frmPrintformat
         Me.txtFormatIdent.Font = New System.Drawing.Font("Tahoma", 8.25!)
         Me.txtFormatIdent.Name = "txtFormatIdent"
         Me.txtFormatIdent.Size = New System.Drawing.Size(100, 25)
+        ' Mono's tool strip gives the hosted TextBox no width of its own (0, not drawn): its minimum keeps the 100.
         Me.txtFormatIdent.TextBox.MinimumSize = New System.Drawing.Size(100, 0)
         '
         'ToolStripSeparator5

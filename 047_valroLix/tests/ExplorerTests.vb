@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Xml.Linq
 Imports System.Windows.Forms
 Imports Xunit
 Imports valroLix
@@ -24,6 +25,45 @@ Public Class ExplorerTests
         Env.WarteAuf(Function() File.Exists(Path.Combine(trg, "A100.xml")) AndAlso File.Exists(Path.Combine(trg, "B200.xml")))
         Assert.True(File.Exists(Path.Combine(trg, "A100.xml")))
         Assert.True(File.Exists(Path.Combine(trg, "B200.xml")))
+        ex.close()
+    End Sub
+
+    ''' <summary>
+    ''' 019's /PRODEXPLORER (showProdExplorer(True)) opens on the shipped setting's sample production folder
+    ''' JOBS (a relative SourcePath, taken once with appPath); copy, release and optimise put the selected
+    ''' job into PROD with the attributes of each, and delete removes the selected job after its question.
+    ''' </summary>
+    <Fact>
+    Public Sub FromTheSettingBrowsesCopiesReleasesOptimisesAndDeletes()
+        Dim p As String = Env.Start()
+        Dim ex As New clsProdExplorer
+        ex.showProdExplorer(True)
+        Env.WarteAuf(Function() Ctl(Of C1.Win.C1TrueDBGrid.C1TrueDBGrid)(Env.OpenForm("frmExplorer"), "gridProductionFiles").RowCount = 2)
+        Dim f As Form = Env.OpenForm("frmExplorer")
+        Dim grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Ctl(Of C1.Win.C1TrueDBGrid.C1TrueDBGrid)(f, "gridProductionFiles")
+        Assert.Equal(2, grid.RowCount)
+        Dim job As Func(Of Integer, String) = Function(r) grid.Columns(0).CellText(r)
+        Dim opti As Func(Of String, XElement) = Function(j) XDocument.Load(Path.Combine(p, "PROD", j)).Root.Element("OptiData")
+
+        grid.Row = 0
+        Click(f, "mnuCopyToProd")
+        Assert.Null(opti(job(0)).Attribute("Release"))
+        grid.Row = 1
+        Click(f, "mnuRelaeaseToProd")
+        Assert.Equal("1", opti(job(1)).Attribute("Release").Value)
+        Assert.Null(opti(job(1)).Attribute("Optimize"))
+        grid.Row = 0
+        Click(f, "mnuOptiToProd")
+        Assert.Equal("1", opti(job(0)).Attribute("Optimize").Value)
+
+        Dim gone As String = job(1)
+        grid.SelectedRows.Clear()
+        grid.SelectedRows.Add(1)
+        Env.DialogAction = Sub(d) CType(d.Controls.Find("Yes_Button", True)(0), Button).PerformClick()
+        Click(f, "mnuDelete")
+        Env.WarteAuf(Function() Not File.Exists(Path.Combine(p, "JOBS", gone)))
+        Assert.False(File.Exists(Path.Combine(p, "JOBS", gone)))
+        Assert.Equal(1, Directory.GetFiles(Path.Combine(p, "JOBS")).Length)
         ex.close()
     End Sub
 End Class
