@@ -57,11 +57,12 @@ Public Class BackupCfgTests
         Env.Start()
         Dim f As Object = ShowComObject("valroLix.frmBackupCfg", "ShowBackupConfigMenue")
         Ctl(Of TabControl)(f, "tabBackup").SelectedIndex = 3
-        Env.WarteAuf(Function() Env.OpenForm("MyQuestionBox") IsNot Nothing)
+        Dim hinweis As Func(Of Boolean) = Function() Application.OpenForms.Cast(Of Form)().Any(Function(q) q.Name = "MyQuestionBox" AndAlso q.Visible AndAlso q.Controls.Find("lb1", True).Any(Function(l) l.Text.Contains("Task Scheduler")))
+        Env.WarteAuf(hinweis)
         GC.Collect()
         GC.WaitForPendingFinalizers()
         Env.Warte()
-        Assert.Contains("Task Scheduler", Env.OpenForm("MyQuestionBox").Controls.Find("lb1", True)(0).Text)
+        Assert.True(hinweis())
         Assert.True(CType(f, Form).Visible)
     End Sub
 End Class
