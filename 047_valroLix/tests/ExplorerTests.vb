@@ -30,8 +30,9 @@ Public Class ExplorerTests
 
     ''' <summary>
     ''' 019's /PRODEXPLORER (showProdExplorer(True)) opens on the shipped setting's sample production folder
-    ''' JOBS (a relative SourcePath, taken once with appPath); copy, release and optimise put the selected
-    ''' job into PROD with the attributes of each, and delete removes the selected job after its question.
+    ''' JOBS (a relative SourcePath, taken once with appPath), its names in a column fitted to them; copy,
+    ''' release and optimise put the selected job into PROD with the attributes of each, and delete removes
+    ''' the selected job after its question.
     ''' </summary>
     <Fact>
     Public Sub FromTheSettingBrowsesCopiesReleasesOptimisesAndDeletes()
@@ -42,6 +43,7 @@ Public Class ExplorerTests
         Dim f As Form = Env.OpenForm("frmExplorer")
         Dim grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Ctl(Of C1.Win.C1TrueDBGrid.C1TrueDBGrid)(f, "gridProductionFiles")
         Assert.Equal(2, grid.RowCount)
+        Assert.True(grid.Splits(0).DisplayColumns(0).Width > 20)
         Dim job As Func(Of Integer, String) = Function(r) grid.Columns(0).CellText(r)
         Dim opti As Func(Of String, XElement) = Function(j) XDocument.Load(Path.Combine(p, "PROD", j)).Root.Element("OptiData")
 

@@ -241,8 +241,8 @@ namespace C1.Win.C1TrueDBGrid
         public bool FilterButton { get; set; }
         public int DisplayIndex { get { return Col.DisplayIndex; } set { Col.DisplayIndex = value; } }
 
-        /// <summary>Fits the column width to its heading and cells.</summary>
-        public void AutoSize() => Col.Width = Col.GetPreferredWidth(DataGridViewAutoSizeColumnMode.AllCells, true);
+        /// <summary>Fits the column width to its heading and cells (through the grid: Mono's GetPreferredWidth gives only the minimum width).</summary>
+        public void AutoSize() => Col.DataGridView.AutoResizeColumn(Col.Index, DataGridViewAutoSizeColumnMode.AllCells);
     }
 
     public class C1DisplayColumnCollection : IEnumerable
