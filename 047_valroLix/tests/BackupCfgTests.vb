@@ -47,4 +47,22 @@ Public Class BackupCfgTests
         Assert.Contains("NEU_SICHERUNG", idents)
         Assert.Contains("NEU_SICHERUNG (1)", idents)
     End Sub
+
+    ''' <summary>
+    ''' F4 on a machine without the Windows Task Scheduler: the TimeManagement tab takes the code's path for a
+    ''' scheduler it can't reach (its hint) and the program goes on, with nothing left that ends it in a finalizer.
+    ''' </summary>
+    <Fact>
+    Public Sub WithoutTaskSchedulerTheTimeTabHintsAndTheProgramGoesOn()
+        Env.Start()
+        Dim f As Object = ShowComObject("valroLix.frmBackupCfg", "ShowBackupConfigMenue")
+        Ctl(Of TabControl)(f, "tabBackup").SelectedIndex = 3
+        Dim hinweis As Func(Of Boolean) = Function() Application.OpenForms.Cast(Of Form)().Any(Function(q) q.Name = "MyQuestionBox" AndAlso q.Visible AndAlso q.Controls.Find("lb1", True).Any(Function(l) l.Text.Contains("Task Scheduler")))
+        Env.WarteAuf(hinweis)
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Env.Warte()
+        Assert.True(hinweis())
+        Assert.True(CType(f, Form).Visible)
+    End Sub
 End Class
