@@ -13,7 +13,7 @@ Public Class CLS_Printserver
 
     Public progMdbPath As String = Settings.Path_Prog
     Public NaechstesEttiketMitRahmen As Boolean
-    Public BackgroundPrintingThread As New Threading.Thread(AddressOf BackgroundPrinting)
+    Public BackgroundPrintingThread As New Threading.Thread(AddressOf BackgroundPrinting) With {.IsBackground = True}
     Public Property LTS As Boolean
     Public Property LTS_Working1 As Boolean
     Public Property LTS_Working2 As Boolean

@@ -11,7 +11,7 @@ Public Class CLS_PrintserverSchnittstelle
   End Property
   Public Sub Start(ByVal progMdbPath As String)
     PrintServer.progMdbPath = progMdbPath
-    _ExecThread = New System.Threading.Thread(AddressOf ThreadSub)
+    _ExecThread = New System.Threading.Thread(AddressOf ThreadSub) With {.IsBackground = True}
     _ExecThread.Start()
     ' The background printing thread runs only in network self-print mode.
     If Settings.DruckerTypIntermecSelbstDruckenNetzwerk Then PrintServer.BackgroundPrintingThread.Start()

@@ -33,6 +33,9 @@ Public Class StartTests
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         ' The event log the program writes (the builder's start and its errors), as files in the machine copy.
         psi.EnvironmentVariables("MONO_EVENTLOG_TYPE") = "local:" & Path.Combine(machine, "EventLog")
+        ' A HOME without Mono's registry, so without the TwinCAT key that other tests make: the office version, as in
+        ' TwinCAT mode the start first warns that the number group separator is no space, in a box nothing answers here.
+        psi.EnvironmentVariables("HOME") = machine
         Return Process.Start(psi)
     End Function
 
