@@ -158,6 +158,16 @@ Public Class StartTests
     ''' </summary>
     <Fact>
     Public Sub HeaderItemOpensTheMachineScreenWhoseKeyOpensAPlugIn()
+        Dim taste = Maschine().Controls.Find("btnF06", True).OfType(Of Button).First
+        Dim m As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
+        For Each ereignis In {"OnMouseDown", "OnClick", "OnMouseUp"}
+            GetType(Button).GetMethod(ereignis, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(taste, {If(ereignis = "OnClick", EventArgs.Empty, m)})
+        Next
+        Assert.True(WarteAuf(Function() Offen("frmClsUserForm")), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
+    End Sub
+
+    ''' <summary>The machine screen (frmMain) as the tray menu's header item opens it.</summary>
+    Friend Shared Function Maschine() As ProjNetMain.frmMain
         Start()
         Dim f As New progNetMS.frmStart
         Dim menu = CType(GetType(progNetMS.frmStart).GetField("_mnuNotify", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), ContextMenuStrip)
@@ -166,12 +176,33 @@ Public Class StartTests
         menu.Show(Drawing.Point.Empty)
         menu.Items(0).PerformClick()
         Assert.True(WarteAuf(Function() Offen("frmMain")), String.Join(", ", Gesehen))
-        Dim taste = Application.OpenForms.Cast(Of Form).First(Function(o) o.Name = "frmMain").Controls.Find("btnF06", True).OfType(Of Button).First
-        Dim m As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
-        For Each ereignis In {"OnMouseDown", "OnClick", "OnMouseUp"}
-            GetType(Button).GetMethod(ereignis, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(taste, {If(ereignis = "OnClick", EventArgs.Empty, m)})
+        Return Application.OpenForms.OfType(Of ProjNetMain.frmMain).First
+    End Function
+
+    ''' <summary>
+    ''' The start adds the machine's areas (initMachine): the machine screen's tree holds the area of the
+    ''' shipped machine-data list with its constants, a click shows the list's values, and the menus of the
+    ''' areas show.
+    ''' </summary>
+    <Fact>
+    Public Sub StartAddsTheAreasOfTheMachineScreen()
+        Dim f = Maschine()
+        Assert.True(f.mnuMaschdat.Visible)
+        Assert.True(f.mnuSPSHand.Visible)
+        f.flex.Row = Enumerable.Range(0, f.flex.Rows.Count).First(Function(r) Convert.ToString(f.flex(r, f.flex.Cols.Count - 1)) = "\MAIN")
+        GetType(ProjNetMain.frmMain).GetMethod("flex_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f.flex, EventArgs.Empty})
+        Assert.True(WarteAuf(Function() f.grid1.Rows.Count = 2 AndAlso Convert.ToString(f.grid1(0, "Wert")) = "100"))
+        Assert.Contains(f.TabPageMaschkonst, f.TabMain.TabPages.Cast(Of TabPage))
+    End Sub
+
+    ''' <summary>The machine screen's key F7 does what its button does: it opens 031's resource tools.</summary>
+    <Fact>
+    Public Sub KeyF7OpensTheResourceToolsAsItsButtonDoes()
+        Dim f = Maschine()
+        For Each ereignis In {"OnKeyDown", "OnKeyUp"}
+            GetType(Control).GetMethod(ereignis, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New KeyEventArgs(Keys.F7)})
         Next
-        Assert.True(WarteAuf(Function() Offen("frmClsUserForm")), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
+        Assert.True(WarteAuf(Function() Offen("frmResTools")), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
     End Sub
 
     ''' <summary>progNetMS.exe started as a process of its own with the switch, on the machine copy.</summary>

@@ -125,6 +125,10 @@ Namespace My
                 ' cMS is created before any feature object. A failure here is ignored and startup
                 ' continues.
                 cMS = New clsNetMS()
+                ' The machine's areas; each area's own OnOff setting decides whether it shows.
+                For Each r As ProjNetMain.clsConnBuilder.enumRegion In [Enum].GetValues(GetType(ProjNetMain.clsConnBuilder.enumRegion))
+                    If r <> ProjNetMain.clsConnBuilder.enumRegion.None Then cMS.initMachine(r)
+                Next
             Catch ex As Exception
 
             End Try
