@@ -171,6 +171,11 @@ Module modResource
                         End Try
                         e.handled = True
                     End If
+                    ' SetCalledObject hooked the button's Click; a key press clicks its button.
+                    If e.subFktName = "SetCalledObject" AndAlso Not e.mouseClick AndAlso e.ctrl IsNot Nothing Then
+                        CType(e.ctrl, Button).PerformClick()
+                        e.handled = True
+                    End If
                     If e.subFktName = "CallFile" Then
 
                         Dim pathCmd As String = e.path
