@@ -13,6 +13,9 @@ Imports Microsoft.VisualBasic.ApplicationServices
 Friend Module Env
     Friend app As progNetMS.My.MyApplication
     Friend machine As String
+    Friend plc As TwinCAT.Ads.TcAdsClient
+    ''' <summary>A modal form this answers itself (True) is left open by the timer.</summary>
+    Friend Antwort As Func(Of Form, Boolean)
     Friend ReadOnly Gesehen As New HashSet(Of String)
     Friend ReadOnly Meldungen As New List(Of String)
     Friend ReadOnly AlleGesehen As New HashSet(Of String)
@@ -20,16 +23,39 @@ Friend Module Env
 
     Friend Sub Start()
         If app IsNot Nothing Then Return
-        machine = Path.Combine(Path.GetTempPath(), "progNetMSTests", Guid.NewGuid.ToString("N"))
-        Directory.CreateDirectory(Path.GetDirectoryName(machine))
-        ' cp -a keeps the folder's links as links.
-        Process.Start("cp", "-a """ & machineDir() & """ """ & machine & """").WaitForExit()
+        machine = Kopie()
         Directory.SetCurrentDirectory(machine)
+        ' The machine with its PLC: TwinCAT 3 as 051 detects it (registry key, the folder c:\twincat in the working
+        ' folder, the setting), the PLC stand-in on port 851 with the variables of the machine's lists.
+        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
+        Directory.CreateDirectory("c:\twincat")
+        Dim settings = Path.Combine(machine, "System", "ProjectSettings.xse")
+        File.WriteAllText(settings, File.ReadAllText(settings).Replace("</dataentry>",
+            "<ProjectSettings index=""9""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" &
+            "<ProjectSettings index=""10""><Setting>NCI-OnOff</Setting><Value>1</Value></ProjectSettings></dataentry>"))
+        File.WriteAllText(Path.Combine(machine, "plc.tpy"), "<PlcProjectInfo><Symbols>" & String.Concat(
+            From v In {"MAIN.Speed:DINT:0:32", "MAIN.Accel:DINT:4:32", "MAIN.MaxSpeed:DINT:8:32", "GVL.collect_msg_current_array:ARRAY [0..9] OF UDINT:16:320"}
+            Let t = v.Split(":"c)
+            Select "<Symbol><Name>" & t(0) & "</Name><Type>" & t(1) & "</Type><IGroup>16448</IGroup><IOffset>" & t(2) & "</IOffset><BitSize>" & t(3) & "</BitSize></Symbol>") &
+            "</Symbols></PlcProjectInfo>")
+        TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(machine, "plc.tpy"), "", 851)
+        TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
+        plc = New TwinCAT.Ads.TcAdsClient()
+        plc.Connect(851)
         Zeitgeber = New Timer With {.Interval = 100}
         Zeitgeber.Start()
         app = New progNetMS.My.MyApplication
         rufe("MyApplication_Startup", New StartupEventArgs(New ReadOnlyCollection(Of String)(New List(Of String))))
     End Sub
+
+    ''' <summary>A copy of machine/ as it ships.</summary>
+    Friend Function Kopie() As String
+        Dim ziel = Path.Combine(Path.GetTempPath(), "progNetMSTests", Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Path.GetDirectoryName(ziel))
+        ' cp -a keeps the folder's links as links.
+        Process.Start("cp", "-a """ & machineDir() & """ """ & ziel & """").WaitForExit()
+        Return ziel
+    End Function
 
     ''' <summary>Hands the switches to the running program as a second launch does.</summary>
     Friend Sub Schalter(ParamArray args As String())
@@ -77,7 +103,7 @@ Friend Module Env
     Private Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.Visible Then Gesehen.Add(f.GetType.Name) : AlleGesehen.Add(f.GetType.Name)
-            If f.Modal Then
+            If f.Modal AndAlso Not (Antwort IsNot Nothing AndAlso Antwort(f)) Then
                 Dim text = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Meldungen.Add(f.GetType.Name & ": " & String.Join(" | ", alleTexte(f)) & If(text Is Nothing, "", " " & CStr(text.GetValue(f))))
                 f.Close()
@@ -205,11 +231,54 @@ Public Class StartTests
         Assert.True(WarteAuf(Function() Offen("frmResTools")), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
     End Sub
 
-    ''' <summary>progNetMS.exe started as a process of its own with the switch, on the machine copy.</summary>
+    ''' <summary>An entry of the machine screen's system menu as the menu shows it when it opens.</summary>
+    Private Shared Function SystemMenu(f As Form, name As String) As ToolStripItem
+        f.ContextMenuStrip.Show(f, New Drawing.Point(10, 10))
+        Dim item = f.ContextMenuStrip.Items.Find(name, True).First
+        f.ContextMenuStrip.Close()
+        Return item
+    End Function
+
+    ''' <summary>
+    ''' After a login as Admin from the machine screen's system menu, that menu's StartUp entry (built for the
+    ''' operator) is open to him and opens the start-up list.
+    ''' </summary>
+    <Fact>
+    Public Sub LoginHandsItsRightsToTheOpenMachineScreen()
+        Dim f = Maschine()
+        Antwort = Function(d)
+                      Dim l = TryCast(d, ProjNetMain.frmLogin)
+                      If l Is Nothing Then Return False
+                      Antwort = Nothing
+                      l.cboUser.Text = "Admin"
+                      l.txtPassword.Text = "admin"
+                      l.btnOK.PerformClick()
+                      Return True
+                  End Function
+        Try
+            Assert.False(SystemMenu(f, "Set StartUp").Enabled)
+            SystemMenu(f, "Login").PerformClick()
+            Assert.Equal("Admin", ProjNetMain.modUserList.cUser.currentUser)
+            Dim startUp = SystemMenu(f, "Set StartUp")
+            Assert.True(startUp.Enabled)
+            startUp.PerformClick()
+            Assert.True(WarteAuf(Function() Offen("frmStartup")), String.Join(", ", Gesehen))
+        Finally
+            Antwort = Nothing
+            ProjNetMain.modUserList.cUser.autoLogin()
+        End Try
+    End Sub
+
+    Private Shared eigene As String
+
+    ''' <summary>
+    ''' progNetMS.exe started as a process of its own with the switch, on a copy of machine/ as it ships (the
+    ''' PLC stand-in of the other tests is in this process only).
+    ''' </summary>
     Private Shared Function Programm(schalter As String) As Process
-        Start()
+        If eigene Is Nothing Then eigene = Kopie()
         Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "progNetMS.exe")
-        Return Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & schalter) With {.WorkingDirectory = machine, .UseShellExecute = False})
+        Return Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & schalter) With {.WorkingDirectory = eigene, .UseShellExecute = False})
     End Function
 
     ''' <summary>

@@ -521,8 +521,8 @@ Partial Public Class clsFormRes
         End Try
     End Function
     ''' <summary>
-    ''' Sets Visible from bit 0 of currentMember for Scan TPY, Resource, UserList, Move Column and
-    ''' Edit Tooltips. Set StartUp and Favorites are not touched here, and Enabled is never changed.
+    ''' Sets Visible and Enabled from bit 0 of currentMember for Scan TPY, Set StartUp, Resource,
+    ''' Favorites, UserList, Move Column and Edit Tooltips.
     ''' The parameter hides the sysmenu field.
     ''' </summary>
     Private Function lockSysMenu(ByVal sysmenu As ContextMenuStrip) As Integer
@@ -602,6 +602,14 @@ Partial Public Class clsFormRes
                 End If
             End If
             ' Ende----------------------------------------------------------------------------------------
+            ' addSysMenu hid and disabled these entries for a user without the right; the rights of a
+            ' later login reach them here.
+            For Each searchName In {"Scan TPY", "Set StartUp", "Resource", "Favorites", "Edit Tooltips On/Off", "UserList", "Move Column On/Off"}
+                For Each sysitem In sysmenu.Items.Find(searchName, True)
+                    sysitem.Visible = (cUser.currentMember And 1) > 0
+                    sysitem.Enabled = (cUser.currentMember And 1) > 0
+                Next
+            Next
         Catch ex As Exception
             cLog.msgBoxComm(ex, True)
         End Try

@@ -176,7 +176,7 @@ Public Class AdminScreenTests
     <Fact>
     Public Sub StartupListFromTheMenu()
         Dim f = Main()
-        ' The menu's handler (the entry keeps the rights of the user logged in when the menu was built).
+        ' The menu's handler.
         Dialog(Of frmStartup)(Sub() Env.cBuild.showStartUp(),
             Sub(s)
                 Dialog(Of frmStartupParameter)(Sub() s.mnuAddStartup.PerformClick(),
