@@ -269,6 +269,49 @@ Public Class StartTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Start-up list: two programs added one after the other in frmStartup (system menu → StartUp, as Admin) are
+    ''' both saved in System\Startup.xml.
+    ''' </summary>
+    <Fact>
+    Public Sub StartupListSavesTwoEntriesAddedOneAfterTheOther()
+        Dim f = Maschine()
+        ProjNetMain.modUserList.cUser.login("Admin", "admin")
+        Dim dateien As New Queue(Of String)({"Eins.exe", "Zwei.bat"})
+        Dim offen As Boolean
+        Antwort = Function(d)
+                      Dim p = TryCast(d, ProjNetMain.frmStartupParameter)
+                      If p IsNot Nothing AndAlso dateien.Count > 0 Then
+                          p.txtFile.Text = Path.Combine(machine, dateien.Dequeue)
+                          p.btnSave.PerformClick()
+                          Return True
+                      End If
+                      Dim s = TryCast(d, ProjNetMain.frmStartup)
+                      If s Is Nothing OrElse offen Then Return offen
+                      offen = True
+                      ' The user's clicks, on a timer of their own (the dialogs they open are answered by the Env's).
+                      Dim klicks As New Timer With {.Interval = 10}
+                      AddHandler klicks.Tick, Sub()
+                                                  klicks.Dispose()
+                                                  s.mnuAddStartup.PerformClick()
+                                                  s.mnuAddStartup.PerformClick()
+                                                  s.mnuSave.PerformClick()
+                                                  s.Close()
+                                              End Sub
+                      klicks.Start()
+                      Return True
+                  End Function
+        Try
+            SystemMenu(f, "Set StartUp").PerformClick()
+            Dim xml = File.ReadAllText(Path.Combine(machine, "System", "Startup.xml"))
+            Assert.Contains("File=""#Eins.exe""", xml)
+            Assert.Contains("File=""#Zwei.bat""", xml)
+        Finally
+            Antwort = Nothing
+            ProjNetMain.modUserList.cUser.autoLogin()
+        End Try
+    End Sub
+
     Private Shared eigene As String
 
     ''' <summary>
