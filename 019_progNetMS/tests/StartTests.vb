@@ -34,7 +34,8 @@ Friend Module Env
             "<ProjectSettings index=""9""><Setting>TwinCAT-Version</Setting><Value>3</Value></ProjectSettings>" &
             "<ProjectSettings index=""10""><Setting>NCI-OnOff</Setting><Value>1</Value></ProjectSettings></dataentry>"))
         File.WriteAllText(Path.Combine(machine, "plc.tpy"), "<PlcProjectInfo><Symbols>" & String.Concat(
-            From v In {"MAIN.Speed:DINT:0:32", "MAIN.Accel:DINT:4:32", "MAIN.MaxSpeed:DINT:8:32", "GVL.collect_msg_current_array:ARRAY [0..9] OF UDINT:16:320"}
+            From v In {"MAIN.Speed:DINT:0:32", "MAIN.Accel:DINT:4:32", "MAIN.MaxSpeed:DINT:8:32", "MAIN.nMenge:DINT:12:32",
+                    "MAIN.bPumpe:BOOL:96:8", "MAIN.bLicht:BOOL:97:8", "MAIN.bDosieren:BOOL:98:8", "GVL.collect_msg_current_array:ARRAY [0..9] OF UDINT:16:320"}
             Let t = v.Split(":"c)
             Select "<Symbol><Name>" & t(0) & "</Name><Type>" & t(1) & "</Type><IGroup>16448</IGroup><IOffset>" & t(2) & "</IOffset><BitSize>" & t(3) & "</BitSize></Symbol>") &
             "</Symbols></PlcProjectInfo>")
@@ -232,7 +233,7 @@ Public Class StartTests
     End Sub
 
     ''' <summary>An entry of the machine screen's system menu as the menu shows it when it opens.</summary>
-    Private Shared Function SystemMenu(f As Form, name As String) As ToolStripItem
+    Friend Shared Function SystemMenu(f As Form, name As String) As ToolStripItem
         f.ContextMenuStrip.Show(f, New Drawing.Point(10, 10))
         Dim item = f.ContextMenuStrip.Items.Find(name, True).First
         f.ContextMenuStrip.Close()
