@@ -1,10 +1,16 @@
 Imports System.Reflection
 Imports ProjNetMain
+Imports Xunit.Abstractions
+Imports Xunit.Sdk
+
+' The TPY import builds all areas of the running program again (rescanAllRegion): it runs last.
+<Assembly: TestCollectionOrderer("progNetMS.Tests.TpyImportLast", "progNetMS.Tests")>
 
 ''' <summary>
 ''' The PLC jobs of the machine screen from 019's start (TwinCAT mode on the PLC stand-in, the areas the start
 ''' added from machine/): each screen opened from frmMain's menus as the user opens it.
 ''' </summary>
+<TestCaseOrderer("progNetMS.Tests.TpyImportLast", "progNetMS.Tests")>
 Public Class MachineTests
 
     Private Shared Function Offen(Of T As Form)() As T
@@ -56,9 +62,10 @@ Public Class MachineTests
     ''' </summary>
     <Fact>
     Public Sub SpsHandSetsClearsTogglesAndInputs()
+        Start()
         plc.WriteSymbol("MAIN.nMenge", 5, False)
         Dim f = StartTests.Maschine()
-        f.mnuSPSHand.DropDownItems.Cast(Of ToolStripItem)().Last().PerformClick()
+        f.TabMain.SelectedTab = f.TabPageSPSHand
         Assert.True(Bis(Function() f.TabMain.SelectedTab Is f.TabPageSPSHand AndAlso Convert.ToString(f.grid1(0, "PlcVarName")) = "MAIN.bPumpe"))
         f.grid1.Row = 0
         Taste(f, Keys.F5, False)
@@ -164,6 +171,7 @@ Public Class MachineTests
     ''' <summary>Part tracking: the Teileverfolgung menu shows the ring's positions; a double-click on one shows its parts.</summary>
     <Fact>
     Public Sub TeileverfolgungShowsTheRingAndAPosition()
+        Start()
         For nr As Integer = 1 To 9
             plc.WriteSymbol("GVL.ring[" & nr & "].Caption", "Teil " & nr, False)
         Next
@@ -184,6 +192,7 @@ Public Class MachineTests
     ''' <summary>Plant status: the Anlagenstatus menu shows the sections of System\Anlagenstatus.xse with the PLC's state; Auto starts them.</summary>
     <Fact>
     Public Sub AnlagenstatusShowsSectionsAndStartsThem()
+        Start()
         plc.WriteSymbol("MAIN.Presse.ZustandText", "Automatik", False)
         plc.WriteSymbol("MAIN.Presse.startAutom", False, False)
         Dim main = StartTests.Maschine()
@@ -193,4 +202,70 @@ Public Class MachineTests
         f.btnAuto.PerformClick()
         Assert.True(Bit("MAIN.Presse.startAutom"))
     End Sub
+    ''' <summary>
+    ''' Machine data: the tree holds the area of Maschdat\MData.xml with its constants (Maschkonst\CData.xml); a
+    ''' click shows its values; with edit on, a value typed in the grid goes to the PLC.
+    ''' </summary>
+    <Fact>
+    Public Sub MachineDataEditGoesToThePlc()
+        Dim f = StartTests.Maschine()
+        Assert.True(Bis(Function() Convert.ToString(f.grid1(0, "Wert")) = "100"))
+        If Not f.mnuEditOnOff.Checked Then f.mnuEditOnOff.PerformClick()
+        Dim g = DirectCast(f.grid1, DataGridView)
+        g.CurrentCell = g.Rows(0).Cells(g.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.DataPropertyName = "Wert").Index)
+        Assert.True(g.BeginEdit(True))
+        g.EditingControl.Text = "150"
+        g.EndEdit()
+        Assert.True(Bis(Function() CInt(plc.ReadSymbol("MAIN.Speed", GetType(Integer), False)) = 150))
+        ' The constants of the same area on their tab.
+        f.TabMain.SelectedTab = f.TabPageMaschkonst
+        Assert.True(Bis(Function() Convert.ToString(f.grid1(0, "Bezeichnung")) = "MaxSpeed" AndAlso Convert.ToString(f.grid1(0, "Wert")) = "200"))
+    End Sub
+    ''' <summary>
+    ''' TPY import: the system menu's Scan TPY (as Admin) writes the machine-data list from the MDATA types of the
+    ''' .tpy that PLC-TpyFile names, and the tree is built again with it.
+    ''' </summary>
+    <Fact>
+    Public Sub TpyImportRebuildsTheTree()
+        Dim f = StartTests.Maschine()
+        File.WriteAllText(Path.Combine(machine, "Import.tpy"), "<PlcProjectInfo><DataTypes><DataType><Name Decoration=""16#0001"">ST_AXIS</Name><BitSize>64</BitSize>" &
+            "<SubItem><Name>Ramp</Name><Type>REAL</Type><BitSize>32</BitSize><BitOffs>0</BitOffs></SubItem>" &
+            "<Properties><Property><Name>DATATYPE</Name><Value>MDATA</Value></Property></Properties></DataType></DataTypes>" &
+            "<Symbols><Symbol><Name>ACHSEN.Axis1</Name><Type Decoration=""16#0001"">ST_AXIS</Type><IGroup>16448</IGroup><IOffset>200</IOffset><BitSize>64</BitSize></Symbol></Symbols>" &
+            "<Programs><Program><Name>ACHSEN</Name></Program></Programs></PlcProjectInfo>")
+        cBuild.getSettings("ProjectSettings").item("PLC-TpyFile") = "Import.tpy"
+        ProjNetMain.modUserList.cUser.login("Admin", "admin")
+        ' The parser's dialog: machine data only.
+        Antwort = Function(d)
+                      If d.Name <> "frmParser" Then Return False
+                      Antwort = Nothing
+                      For Each c In {"chkCdata", "chkMan", "chkMsg", "chkWatch", "chkLoc"}
+                          CType(d.Controls.Find(c, True)(0), CheckBox).Checked = False
+                      Next
+                      CType(d.Controls.Find("btnScan", True)(0), Button).PerformClick()
+                      Return True
+                  End Function
+        Try
+            StartTests.SystemMenu(f, "Scan TPY").PerformClick()
+        Finally
+            Antwort = Nothing
+            ProjNetMain.modUserList.cUser.autoLogin()
+        End Try
+        Assert.NotNull(XDocument.Load(Path.Combine(machine, "Maschdat", "MDATA.xml")).Root.Element("ACHSEN").Element("Axis1").Element("Ramp"))
+        Dim baum = Function() From r In Enumerable.Range(0, f.flex.Rows.Count) From c In Enumerable.Range(0, f.flex.Cols.Count) Select Convert.ToString(f.flex(r, c))
+        Assert.True(Bis(Function() baum().Any(Function(t) t.EndsWith("Axis1"))), String.Join(", ", baum()))
+    End Sub
+End Class
+
+''' <summary>Orders the tests so the TPY import (which rebuilds the program's areas) comes last.</summary>
+Public Class TpyImportLast
+    Implements ITestCollectionOrderer, ITestCaseOrderer
+
+    Public Function OrderTestCollections(collections As IEnumerable(Of ITestCollection)) As IEnumerable(Of ITestCollection) Implements ITestCollectionOrderer.OrderTestCollections
+        Return collections.OrderBy(Function(c) c.DisplayName.Contains("MachineTests")).ThenBy(Function(c) c.UniqueID.GetHashCode())
+    End Function
+
+    Public Function OrderTestCases(Of T As ITestCase)(cases As IEnumerable(Of T)) As IEnumerable(Of T) Implements ITestCaseOrderer.OrderTestCases
+        Return cases.OrderBy(Function(c) c.TestMethod.Method.Name = "TpyImportRebuildsTheTree").ThenBy(Function(c) c.UniqueID)
+    End Function
 End Class

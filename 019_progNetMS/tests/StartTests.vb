@@ -203,7 +203,11 @@ Public Class StartTests
         menu.Show(Drawing.Point.Empty)
         menu.Items(0).PerformClick()
         Assert.True(WarteAuf(Function() Offen("frmMain")), String.Join(", ", Gesehen))
-        Return Application.OpenForms.OfType(Of ProjNetMain.frmMain).First
+        ' The area of the machine-data list, chosen in the tree.
+        Dim m = Application.OpenForms.OfType(Of ProjNetMain.frmMain).First
+        m.flex.Row = Enumerable.Range(0, m.flex.Rows.Count).First(Function(r) Convert.ToString(m.flex(r, m.flex.Cols.Count - 1)) = "\MAIN")
+        GetType(ProjNetMain.frmMain).GetMethod("flex_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m, {m.flex, EventArgs.Empty})
+        Return m
     End Function
 
     ''' <summary>
@@ -216,9 +220,7 @@ Public Class StartTests
         Dim f = Maschine()
         Assert.True(f.mnuMaschdat.Visible)
         Assert.True(f.mnuSPSHand.Visible)
-        f.flex.Row = Enumerable.Range(0, f.flex.Rows.Count).First(Function(r) Convert.ToString(f.flex(r, f.flex.Cols.Count - 1)) = "\MAIN")
-        GetType(ProjNetMain.frmMain).GetMethod("flex_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f.flex, EventArgs.Empty})
-        Assert.True(WarteAuf(Function() f.grid1.Rows.Count = 2 AndAlso Convert.ToString(f.grid1(0, "Wert")) = "100"))
+        Assert.True(WarteAuf(Function() f.grid1.Rows.Count = 2 AndAlso Convert.ToString(f.grid1(0, "Bezeichnung")) = "Speed"))
         Assert.Contains(f.TabPageMaschkonst, f.TabMain.TabPages.Cast(Of TabPage))
     End Sub
 
