@@ -3,7 +3,7 @@ Imports ProjNetMain
 Imports Xunit.Abstractions
 Imports Xunit.Sdk
 
-' The TPY import builds all areas of the running program again (rescanAllRegion): it runs last.
+' The imports build all areas of the running program again (rescanAllRegion): they run last.
 <Assembly: TestCollectionOrderer("progNetMS.Tests.TpyImportLast", "progNetMS.Tests")>
 
 ''' <summary>
@@ -255,9 +255,36 @@ Public Class MachineTests
         Dim baum = Function() From r In Enumerable.Range(0, f.flex.Rows.Count) From c In Enumerable.Range(0, f.flex.Cols.Count) Select Convert.ToString(f.flex(r, c))
         Assert.True(Bis(Function() baum().Any(Function(t) t.EndsWith("Axis1"))), String.Join(", ", baum()))
     End Sub
+    ''' <summary>
+    ''' Import from media: the tree's context entry merges the values of a chosen list into the machine-data
+    ''' list, and the areas are built again with them.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportFromMediaMergesIntoTheMachineData()
+        Dim f = StartTests.Maschine()
+        Dim datei = Path.Combine(machine, "Export", "Werte.xml")
+        Directory.CreateDirectory(Path.GetDirectoryName(datei))
+        File.WriteAllText(datei, "<dataentry><MAIN><Accel>9</Accel></MAIN></dataentry>")
+        ' Mono's file dialog, answered with the file.
+        Antwort = Function(d)
+                      If d.GetType.Name <> "DialogForm" Then Return False
+                      Antwort = Nothing
+                      d.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).OrderBy(Function(c) c.Top).First().Text = datei
+                      d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                      Return True
+                  End Function
+        Try
+            f.mnuContextImportDataFromMedia.PerformClick()
+        Finally
+            Antwort = Nothing
+        End Try
+        Assert.True(XDocument.Load(Path.Combine(machine, "Maschdat", "MData.xml")).Root.Element("MAIN").Element("Accel").Value = "9", String.Join(" // ", Meldungen) & " / " & String.Join(", ", Gesehen))
+        f = StartTests.Maschine()
+        Assert.True(Bis(Function() Convert.ToString(f.grid1(1, "Wert")) = "9"), String.Join(" // ", Meldungen))
+    End Sub
 End Class
 
-''' <summary>Orders the tests so the TPY import (which rebuilds the program's areas) comes last.</summary>
+''' <summary>Orders the tests so the imports (which rebuild the program's areas) come last.</summary>
 Public Class TpyImportLast
     Implements ITestCollectionOrderer, ITestCaseOrderer
 
@@ -266,6 +293,6 @@ Public Class TpyImportLast
     End Function
 
     Public Function OrderTestCases(Of T As ITestCase)(cases As IEnumerable(Of T)) As IEnumerable(Of T) Implements ITestCaseOrderer.OrderTestCases
-        Return cases.OrderBy(Function(c) c.TestMethod.Method.Name = "TpyImportRebuildsTheTree").ThenBy(Function(c) c.UniqueID)
+        Return cases.OrderBy(Function(c) {"ImportFromMediaMergesIntoTheMachineData", "TpyImportRebuildsTheTree"}.ToList.IndexOf(c.TestMethod.Method.Name)).ThenBy(Function(c) c.UniqueID)
     End Function
 End Class

@@ -203,10 +203,11 @@ Public Class StartTests
         menu.Show(Drawing.Point.Empty)
         menu.Items(0).PerformClick()
         Assert.True(WarteAuf(Function() Offen("frmMain")), String.Join(", ", Gesehen))
-        ' The area of the machine-data list, chosen in the tree.
+        ' The area of the machine-data list, chosen in the tree, on its machine-data tab.
         Dim m = Application.OpenForms.OfType(Of ProjNetMain.frmMain).First
         m.flex.Row = Enumerable.Range(0, m.flex.Rows.Count).First(Function(r) Convert.ToString(m.flex(r, m.flex.Cols.Count - 1)) = "\MAIN")
         GetType(ProjNetMain.frmMain).GetMethod("flex_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m, {m.flex, EventArgs.Empty})
+        m.TabMain.SelectedTab = m.TabPageMaschdat
         Return m
     End Function
 

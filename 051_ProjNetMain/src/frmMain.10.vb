@@ -254,13 +254,13 @@ nextNode:
                 End Try
 
                 If IO.File.Exists(OpenFileDialog1.FileName) Then
-                    ' The selected file is merged into mdata.xml for machine data and into
-                    ' cdata.xml for constant data, both under appPath\Maschdat.
+                    ' The selected file is merged into the machine-data list or the constants' list, the
+                    ' files clsWriteMaschdat reads back into.
                     Select Case (modConnBuilder.aktClsConn.region)
                         Case clsConnBuilder.enumRegion.Maschdat
-                            cTpy.mergeTpyFiles(modPublic.appPath + "\Maschdat\mdata.xml", OpenFileDialog1.FileName)
+                            cTpy.mergeTpyFiles(modPublic.appPath + "\Maschdat\MData.xml", OpenFileDialog1.FileName)
                         Case clsConnBuilder.enumRegion.Maschkonst
-                            cTpy.mergeTpyFiles(modPublic.appPath + "\Maschdat\cdata.xml", OpenFileDialog1.FileName)
+                            cTpy.mergeTpyFiles(modPublic.appPath + "\MaschKonst\CData.xml", OpenFileDialog1.FileName)
 
                     End Select
                 End If
