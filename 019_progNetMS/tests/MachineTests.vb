@@ -187,6 +187,10 @@ Public Class MachineTests
             {f.grid, New MouseEventArgs(MouseButtons.Left, 2, zelle.X + 2, zelle.Y + 2, 0)})
         Dim t = Offen(Of frmVerfolgungShowTeile)()
         Assert.True(Bis(Function() t.Text.StartsWith("Teil 5") AndAlso t.Text.EndsWith(":2")), t.Text)
+        ' Its production data: 052's production tree, through ProdFlexData~Show...
+        Verstecke()
+        t.mnuProduktionsdatenanzeige.PerformClick()
+        Assert.True(WarteAuf(Function() Env.Offen("frmFlexProdanzeige")), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
     End Sub
 
     ''' <summary>Plant status: the Anlagenstatus menu shows the sections of System\Anlagenstatus.xse with the PLC's state; Auto starts them.</summary>

@@ -1051,7 +1051,8 @@ Public Class clsResource
 
     ''' <summary>
     ''' A function button or function command: the screen it belongs to gets it first, then (if not
-    ''' handled) the program through clsConnBuilder.evUserFkt.
+    ''' handled) the program through clsConnBuilder.evUserFkt; a command from code, of no screen, then
+    ''' every screen.
     ''' </summary>
     Friend Sub fireFktButtonEvent(ByRef e As clsFormRes.evUserFktArgs)
         Try
@@ -1061,6 +1062,17 @@ Public Class clsResource
         End Try
         Try
             If Not e.handled AndAlso cBuild IsNot Nothing Then cBuild.fireFktButtonEvent(e)
+        Catch ex As Exception
+
+        End Try
+        Try
+            ' A call from code (cBuild.handleFkt) names no screen: it goes to every screen, where the
+            ' one that registered the function (addUserFkt) handles it.
+            If e.cFormRes Is Nothing AndAlso Not e.handled AndAlso dicFrmRes IsNot Nothing Then
+                For Each cFrmRes As clsFormRes In dicFrmRes.Values.ToList
+                    cFrmRes.fireFktButtonEvent(e)
+                Next
+            End If
         Catch ex As Exception
 
         End Try
