@@ -14,6 +14,9 @@ Friend Module Env
     Friend app As progNetMS.My.MyApplication
     Friend machine As String
     Friend Mx As Mx02Service.Mx02Server
+    Friend plc As TwinCAT.Ads.TcAdsClient
+    ''' <summary>A modal form this answers itself (True) is left open by the timer.</summary>
+    Friend Antwort As Func(Of Form, Boolean)
     Friend ReadOnly Gesehen As New HashSet(Of String)
     Friend ReadOnly Meldungen As New List(Of String)
     Friend ReadOnly AlleGesehen As New HashSet(Of String)
@@ -21,10 +24,7 @@ Friend Module Env
 
     Friend Sub Start()
         If app IsNot Nothing Then Return
-        machine = Path.Combine(Path.GetTempPath(), "progNetMSTests", Guid.NewGuid.ToString("N"))
-        Directory.CreateDirectory(Path.GetDirectoryName(machine))
-        ' cp -a keeps the folder's links as links.
-        Process.Start("cp", "-a """ & machineDir() & """ """ & machine & """").WaitForExit()
+        machine = Kopie()
         Directory.SetCurrentDirectory(machine)
         ' The README's step to TwinCAT mode (machine/ ships the setting and the folder c:\twincat).
         Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
@@ -35,11 +35,33 @@ Friend Module Env
         ' The external parts display (018) opens at the start.
         xse = Path.Combine(machine, "System", "ProjectSettings.xse")
         File.WriteAllText(xse, File.ReadAllText(xse).Replace("</dataentry>", "  <ProjectSettings index=""90""><Setting>ExtAnzeigeOnOff</Setting><Value>1</Value></ProjectSettings>" & vbLf & "</dataentry>"))
+        ' The NC channel, and the PLC stand-in on port 851 with the variables of the machine's lists.
+        File.WriteAllText(xse, File.ReadAllText(xse).Replace("</dataentry>",
+            "<ProjectSettings index=""10""><Setting>NCI-OnOff</Setting><Value>1</Value></ProjectSettings></dataentry>"))
+        File.WriteAllText(Path.Combine(machine, "plc.tpy"), "<PlcProjectInfo><Symbols>" & String.Concat(
+            From v In {"MAIN.Speed:DINT:0:32", "MAIN.Accel:DINT:4:32", "MAIN.MaxSpeed:DINT:8:32", "MAIN.nMenge:DINT:12:32",
+                    "MAIN.bPumpe:BOOL:96:8", "MAIN.bLicht:BOOL:97:8", "MAIN.bDosieren:BOOL:98:8", "GVL.collect_msg_current_array:ARRAY [0..9] OF UDINT:16:320"}
+            Let t = v.Split(":"c)
+            Select "<Symbol><Name>" & t(0) & "</Name><Type>" & t(1) & "</Type><IGroup>16448</IGroup><IOffset>" & t(2) & "</IOffset><BitSize>" & t(3) & "</BitSize></Symbol>") &
+            "</Symbols></PlcProjectInfo>")
+        TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(machine, "plc.tpy"), "", 851)
+        TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
+        plc = New TwinCAT.Ads.TcAdsClient()
+        plc.Connect(851)
         Zeitgeber = New Timer With {.Interval = 100}
         Zeitgeber.Start()
         app = New progNetMS.My.MyApplication
         rufe("MyApplication_Startup", New StartupEventArgs(New ReadOnlyCollection(Of String)(New List(Of String))))
     End Sub
+
+    ''' <summary>A copy of machine/ as it ships.</summary>
+    Friend Function Kopie() As String
+        Dim ziel = Path.Combine(Path.GetTempPath(), "progNetMSTests", Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Path.GetDirectoryName(ziel))
+        ' cp -a keeps the folder's links as links.
+        Process.Start("cp", "-a """ & machineDir() & """ """ & ziel & """").WaitForExit()
+        Return ziel
+    End Function
 
     ''' <summary>Hands the switches to the running program as a second launch does.</summary>
     Friend Sub Schalter(ParamArray args As String())
@@ -87,7 +109,7 @@ Friend Module Env
     Private Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.Visible Then Gesehen.Add(f.GetType.Name) : AlleGesehen.Add(f.GetType.Name)
-            If f.Modal Then
+            If f.Modal AndAlso Not (Antwort IsNot Nothing AndAlso Antwort(f)) Then
                 Dim text = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Meldungen.Add(f.GetType.Name & ": " & String.Join(" | ", alleTexte(f)) & If(text Is Nothing, "", " " & CStr(text.GetValue(f))))
                 f.Close()
@@ -259,6 +281,16 @@ Public Class StartTests
     ''' </summary>
     <Fact>
     Public Sub HeaderItemOpensTheMachineScreenWhoseKeyOpensAPlugIn()
+        Dim taste = Maschine().Controls.Find("btnF06", True).OfType(Of Button).First
+        Dim m As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
+        For Each ereignis In {"OnMouseDown", "OnClick", "OnMouseUp"}
+            GetType(Button).GetMethod(ereignis, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(taste, {If(ereignis = "OnClick", EventArgs.Empty, m)})
+        Next
+        Assert.True(WarteAuf(Function() Offen("frmClsUserForm")), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
+    End Sub
+
+    ''' <summary>The machine screen (frmMain) as the tray menu's header item opens it.</summary>
+    Friend Shared Function Maschine() As ProjNetMain.frmMain
         Start()
         Dim f As New progNetMS.frmStart
         Dim menu = CType(GetType(progNetMS.frmStart).GetField("_mnuNotify", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), ContextMenuStrip)
@@ -267,15 +299,123 @@ Public Class StartTests
         menu.Show(Drawing.Point.Empty)
         menu.Items(0).PerformClick()
         Assert.True(WarteAuf(Function() Offen("frmMain")), String.Join(", ", Gesehen))
-        Dim taste = Application.OpenForms.Cast(Of Form).First(Function(o) o.Name = "frmMain").Controls.Find("btnF06", True).OfType(Of Button).First
-        Dim m As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
-        For Each ereignis In {"OnMouseDown", "OnClick", "OnMouseUp"}
-            GetType(Button).GetMethod(ereignis, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(taste, {If(ereignis = "OnClick", EventArgs.Empty, m)})
-        Next
-        Assert.True(WarteAuf(Function() Offen("frmClsUserForm")), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
+        ' The area of the machine-data list, chosen in the tree, on its machine-data tab.
+        Dim m = Application.OpenForms.OfType(Of ProjNetMain.frmMain).First
+        m.flex.Row = Enumerable.Range(0, m.flex.Rows.Count).First(Function(r) Convert.ToString(m.flex(r, m.flex.Cols.Count - 1)) = "\MAIN")
+        GetType(ProjNetMain.frmMain).GetMethod("flex_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m, {m.flex, EventArgs.Empty})
+        m.TabMain.SelectedTab = m.TabPageMaschdat
+        Return m
+    End Function
+
+    ''' <summary>
+    ''' The start adds the machine's areas (initMachine): the machine screen's tree holds the area of the
+    ''' shipped machine-data list with its constants, a click shows the list's values, and the menus of the
+    ''' areas show.
+    ''' </summary>
+    <Fact>
+    Public Sub StartAddsTheAreasOfTheMachineScreen()
+        Dim f = Maschine()
+        Assert.True(f.mnuMaschdat.Visible)
+        Assert.True(f.mnuSPSHand.Visible)
+        Assert.True(WarteAuf(Function() f.grid1.Rows.Count = 2 AndAlso Convert.ToString(f.grid1(0, "Bezeichnung")) = "Speed"))
+        Assert.Contains(f.TabPageMaschkonst, f.TabMain.TabPages.Cast(Of TabPage))
     End Sub
 
-    ''' <summary>progNetMS.exe started as a process of its own with the switch, on the machine copy.</summary>
+    ''' <summary>The machine screen's key F7 does what its button does: it opens 031's resource tools.</summary>
+    <Fact>
+    Public Sub KeyF7OpensTheResourceToolsAsItsButtonDoes()
+        Dim f = Maschine()
+        For Each ereignis In {"OnKeyDown", "OnKeyUp"}
+            GetType(Control).GetMethod(ereignis, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New KeyEventArgs(Keys.F7)})
+        Next
+        Assert.True(WarteAuf(Function() Offen("frmResTools")), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
+    End Sub
+
+    ''' <summary>An entry of the machine screen's system menu as the menu shows it when it opens.</summary>
+    Friend Shared Function SystemMenu(f As Form, name As String) As ToolStripItem
+        f.ContextMenuStrip.Show(f, New Drawing.Point(10, 10))
+        Dim item = f.ContextMenuStrip.Items.Find(name, True).First
+        f.ContextMenuStrip.Close()
+        Return item
+    End Function
+
+    ''' <summary>
+    ''' After a login as Admin from the machine screen's system menu, that menu's StartUp entry (built for the
+    ''' operator) is open to him and opens the start-up list.
+    ''' </summary>
+    <Fact>
+    Public Sub LoginHandsItsRightsToTheOpenMachineScreen()
+        Dim f = Maschine()
+        Antwort = Function(d)
+                      Dim l = TryCast(d, ProjNetMain.frmLogin)
+                      If l Is Nothing Then Return False
+                      Antwort = Nothing
+                      l.cboUser.Text = "Admin"
+                      l.txtPassword.Text = "admin"
+                      l.btnOK.PerformClick()
+                      Return True
+                  End Function
+        Try
+            Assert.False(SystemMenu(f, "Set StartUp").Enabled)
+            SystemMenu(f, "Login").PerformClick()
+            Assert.Equal("Admin", ProjNetMain.modUserList.cUser.currentUser)
+            Dim startUp = SystemMenu(f, "Set StartUp")
+            Assert.True(startUp.Enabled)
+            startUp.PerformClick()
+            Assert.True(WarteAuf(Function() Offen("frmStartup")), String.Join(", ", Gesehen))
+        Finally
+            Antwort = Nothing
+            ProjNetMain.modUserList.cUser.autoLogin()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Start-up list: two programs added one after the other in frmStartup (system menu → StartUp, as Admin) are
+    ''' both saved in System\Startup.xml.
+    ''' </summary>
+    <Fact>
+    Public Sub StartupListSavesTwoEntriesAddedOneAfterTheOther()
+        Dim f = Maschine()
+        ProjNetMain.modUserList.cUser.login("Admin", "admin")
+        Dim dateien As New Queue(Of String)({"Eins.exe", "Zwei.bat"})
+        Dim offen As Boolean
+        Antwort = Function(d)
+                      Dim p = TryCast(d, ProjNetMain.frmStartupParameter)
+                      If p IsNot Nothing AndAlso dateien.Count > 0 Then
+                          p.txtFile.Text = Path.Combine(machine, dateien.Dequeue)
+                          p.btnSave.PerformClick()
+                          Return True
+                      End If
+                      Dim s = TryCast(d, ProjNetMain.frmStartup)
+                      If s Is Nothing OrElse offen Then Return offen
+                      offen = True
+                      ' The user's clicks, on a timer of their own (the dialogs they open are answered by the Env's).
+                      Dim klicks As New Timer With {.Interval = 10}
+                      AddHandler klicks.Tick, Sub()
+                                                  klicks.Dispose()
+                                                  s.mnuAddStartup.PerformClick()
+                                                  s.mnuAddStartup.PerformClick()
+                                                  s.mnuSave.PerformClick()
+                                                  s.Close()
+                                              End Sub
+                      klicks.Start()
+                      Return True
+                  End Function
+        Try
+            SystemMenu(f, "Set StartUp").PerformClick()
+            Dim xml = File.ReadAllText(Path.Combine(machine, "System", "Startup.xml"))
+            Assert.Contains("File=""#Eins.exe""", xml)
+            Assert.Contains("File=""#Zwei.bat""", xml)
+        Finally
+            Antwort = Nothing
+            ProjNetMain.modUserList.cUser.autoLogin()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' progNetMS.exe started as a process of its own with the switch, on a copy of machine/ as it ships (the
+    ''' PLC stand-in of the other tests is in this process only).
+    ''' </summary>
     Private Shared Function Programm(schalter As String) As Process
         ' A copy of the machine folder as shipped (the in-process start's copy opens the external display).
         Static ordner As String = Path.Combine(Path.GetTempPath(), "progNetMSTests", Guid.NewGuid.ToString("N"))
