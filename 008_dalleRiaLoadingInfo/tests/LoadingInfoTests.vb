@@ -7,22 +7,28 @@ Imports C1.Win.C1TrueDBGrid
 ''' </summary>
 Public Class LoadingInfoTests
 
-    <Fact>
-    Public Sub Mode1WritesTheLoadingLines()
+    ''' <summary>An app folder with a copy of the sample prog.mdb holding the given rows.</summary>
+    Private Shared Sub Programm(ByRef app As String, ByRef db As String, sql As String)
         Env.Start()
-        Dim app As String = Path.Combine(Path.GetTempPath(), "LoadingInfoTests", Guid.NewGuid.ToString("N"))
+        app = Path.Combine(Path.GetTempPath(), "LoadingInfoTests", Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(Path.Combine(app, "System"))
         Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
         While Not Directory.Exists(Path.Combine(d.FullName, "machine"))
             d = d.Parent
         End While
-        Dim db As String = Path.Combine(app, "System", "prog.mdb")
+        db = Path.Combine(app, "System", "prog.mdb")
         File.Copy(Path.Combine(d.FullName, "machine", "System", "prog.mdb"), db)
         Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & db)
             c.Open()
-            Call New Mono.Data.Sqlite.SqliteCommand("INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Farbe, RohLaenge) VALUES " &
-                "(1,'A1',1,'P70','weiss',6000),(2,'A1',2,'P70','weiss',6000),(3,'A1',3,'P70','weiss',6000),(4,'A1',4,'P80','grau',6500)", c).ExecuteNonQuery()
+            Call New Mono.Data.Sqlite.SqliteCommand(sql, c).ExecuteNonQuery()
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub Mode1WritesTheLoadingLines()
+        Dim app As String = Nothing, db As String = Nothing
+        Programm(app, db, "INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Farbe, RohLaenge) VALUES " &
+                "(1,'A1',1,'P70','weiss',6000),(2,'A1',2,'P70','weiss',6000),(3,'A1',3,'P70','weiss',6000),(4,'A1',4,'P80','grau',6500)")
 
         Dim t As New DataTable
         t.Columns.Add("LosName") : t.Columns.Add("StabNr") : t.Columns.Add("Teilelaenge") : t.Columns.Add("TeileZahl")
@@ -57,20 +63,9 @@ Public Class LoadingInfoTests
     ''' </summary>
     <Fact>
     Public Sub LoadingStateListsTheBarsToLoadWithTheirAcknowledgement()
-        Env.Start()
-        Dim app As String = Path.Combine(Path.GetTempPath(), "LoadingInfoTests", Guid.NewGuid.ToString("N"))
-        Directory.CreateDirectory(Path.Combine(app, "System"))
-        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While Not Directory.Exists(Path.Combine(d.FullName, "machine"))
-            d = d.Parent
-        End While
-        Dim db As String = Path.Combine(app, "System", "prog.mdb")
-        File.Copy(Path.Combine(d.FullName, "machine", "System", "prog.mdb"), db)
-        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & db)
-            c.Open()
-            Call New Mono.Data.Sqlite.SqliteCommand("INSERT INTO LosNamen (LosName) VALUES ('A1'); INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Freigabe, BarInput) VALUES " &
-                "(1,'A1',1,'P70','2026-03-01 08:00:00','08:15'),(2,'A1',2,'P70','2026-03-01 08:00:00',NULL)", c).ExecuteNonQuery()
-        End Using
+        Dim app As String = Nothing, db As String = Nothing
+        Programm(app, db, "INSERT INTO LosNamen (LosName) VALUES ('A1'); INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Freigabe, BarInput) VALUES " &
+                "(1,'A1',1,'P70','2026-03-01 08:00:00','08:15'),(2,'A1',2,'P70','2026-03-01 08:00:00',NULL)")
         Dim t As New DataTable
         t.Columns.Add("LosName") : t.Columns.Add("StabNr")
         t.Rows.Add("A1", "1")
