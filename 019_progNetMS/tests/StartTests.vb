@@ -16,6 +16,7 @@ Friend Module Env
     Friend ReadOnly Gesehen As New HashSet(Of String)
     Friend ReadOnly Meldungen As New List(Of String)
     Friend ReadOnly AlleGesehen As New HashSet(Of String)
+    Friend Eingabe As String
     Private WithEvents Zeitgeber As Timer
 
     Friend Sub Start()
@@ -25,6 +26,7 @@ Friend Module Env
         ' cp -a keeps the folder's links as links.
         Process.Start("cp", "-a """ & machineDir() & """ """ & machine & """").WaitForExit()
         Directory.SetCurrentDirectory(machine)
+        Tc3.Einrichten()
         Zeitgeber = New Timer With {.Interval = 100}
         Zeitgeber.Start()
         app = New progNetMS.My.MyApplication
@@ -77,7 +79,16 @@ Friend Module Env
     Private Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.Visible Then Gesehen.Add(f.GetType.Name) : AlleGesehen.Add(f.GetType.Name)
-            If f.Modal Then
+            If f.Modal AndAlso Eingabe IsNot Nothing AndAlso f.Controls.OfType(Of TextBox).Any() Then
+                ' An input box gets the text of Eingabe.
+                f.Controls.OfType(Of TextBox).First().Text = Eingabe
+                Eingabe = Nothing
+                f.DialogResult = DialogResult.OK
+            ElseIf f.Name = "frmMsgBox" AndAlso f.Visible AndAlso f.Controls.Find("btnOK", True).Any(Function(b) b.Visible) Then
+                ' The program's own message window (051's msgBoxComm), which waits for its OK.
+                Meldungen.Add(String.Join(" | ", f.Controls.Find("lblMsg", True).Select(Function(c) c.Text)))
+                CType(f.Controls.Find("btnOK", True).First(Function(b) b.Visible), Button).PerformClick()
+            ElseIf f.Modal Then
                 Dim text = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Meldungen.Add(f.GetType.Name & ": " & String.Join(" | ", alleTexte(f)) & If(text Is Nothing, "", " " & CStr(text.GetValue(f))))
                 f.Close()

@@ -77,14 +77,17 @@ Public Class clsNetRezept
     ''' <summary>
     ''' A recipe file holds plcRezept in its place below dataentry, as clsADS.writeSymbolToFile
     ''' writes it: ".Rezept" at /dataentry/Global./Rezept, "MAIN.stRezept" at /dataentry/MAIN/stRezept.
-    ''' That element is written into sym.
+    ''' That element alone is written into sym (in TwinCAT 3 051's XML data server wrapper renames the file's
+    ''' "Global." to the GVL, which a path through it would no longer find).
     ''' </summary>
     Private Sub writeRezept(ByVal sym As String, ByVal name As String)
         Try
             Dim xPath As String = plcRezept
             If xPath.StartsWith(".") Then xPath = "Global#" & xPath
             xPath = ("/dataentry." & xPath).Replace(".", "/").Replace("#", ".")
-            cAds.writeXmlToSymbol(sym, File.ReadAllText(name), xPath)
+            Dim doc As New Xml.XmlDocument
+            doc.Load(name)
+            cAds.writeXmlToSymbol(sym, doc.SelectSingleNode(xPath).OuterXml, "")
         Catch ex As Exception
             app.msgBoxComm(ex)
         End Try
