@@ -235,7 +235,7 @@ Public Class MachineTests
         File.WriteAllText(Path.Combine(machine, "Import.tpy"), "<PlcProjectInfo><DataTypes><DataType><Name Decoration=""16#0001"">ST_AXIS</Name><BitSize>64</BitSize>" &
             "<SubItem><Name>Ramp</Name><Type>REAL</Type><BitSize>32</BitSize><BitOffs>0</BitOffs></SubItem>" &
             "<Properties><Property><Name>DATATYPE</Name><Value>MDATA</Value></Property></Properties></DataType></DataTypes>" &
-            "<Symbols><Symbol><Name>ACHSEN.Axis1</Name><Type Decoration=""16#0001"">ST_AXIS</Type><IGroup>16448</IGroup><IOffset>200</IOffset><BitSize>64</BitSize></Symbol></Symbols>" &
+            "<Symbols><Symbol><Name>ACHSEN.Axis1</Name><Type Decoration=""16#0001"">ST_AXIS</Type><IGroup>16448</IGroup><IOffset>8200</IOffset><BitSize>64</BitSize></Symbol></Symbols>" &
             "<Programs><Program><Name>ACHSEN</Name></Program></Programs></PlcProjectInfo>")
         cBuild.getSettings("ProjectSettings").item("PLC-TpyFile") = "Import.tpy"
         ProjNetMain.modUserList.cUser.login("Admin", "admin")

@@ -20,6 +20,7 @@ Friend Module Env
     Friend ReadOnly Gesehen As New HashSet(Of String)
     Friend ReadOnly Meldungen As New List(Of String)
     Friend ReadOnly AlleGesehen As New HashSet(Of String)
+    Friend Eingabe As String
     Private WithEvents Zeitgeber As Timer
 
     Friend Sub Start()
@@ -39,8 +40,8 @@ Friend Module Env
         File.WriteAllText(xse, File.ReadAllText(xse).Replace("</dataentry>",
             "<ProjectSettings index=""10""><Setting>NCI-OnOff</Setting><Value>1</Value></ProjectSettings></dataentry>"))
         File.WriteAllText(Path.Combine(machine, "plc.tpy"), "<PlcProjectInfo><Symbols>" & String.Concat(
-            From v In {"MAIN.Speed:DINT:0:32", "MAIN.Accel:DINT:4:32", "MAIN.MaxSpeed:DINT:8:32", "MAIN.nMenge:DINT:12:32",
-                    "MAIN.bPumpe:BOOL:96:8", "MAIN.bLicht:BOOL:97:8", "MAIN.bDosieren:BOOL:98:8", "GVL.collect_msg_current_array:ARRAY [0..9] OF UDINT:16:320"}
+            From v In {"MAIN.Speed:DINT:8000:32", "MAIN.Accel:DINT:8004:32", "MAIN.MaxSpeed:DINT:8008:32", "MAIN.nMenge:DINT:8012:32",
+                    "MAIN.bPumpe:BOOL:8096:8", "MAIN.bLicht:BOOL:8097:8", "MAIN.bDosieren:BOOL:8098:8", "GVL.collect_msg_current_array:ARRAY [0..9] OF UDINT:8016:320"}
             Let t = v.Split(":"c)
             Select "<Symbol><Name>" & t(0) & "</Name><Type>" & t(1) & "</Type><IGroup>16448</IGroup><IOffset>" & t(2) & "</IOffset><BitSize>" & t(3) & "</BitSize></Symbol>") &
             "</Symbols></PlcProjectInfo>")
@@ -48,6 +49,7 @@ Friend Module Env
         TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
         plc = New TwinCAT.Ads.TcAdsClient()
         plc.Connect(851)
+        Tc3.Einrichten()
         Zeitgeber = New Timer With {.Interval = 100}
         Zeitgeber.Start()
         app = New progNetMS.My.MyApplication
@@ -109,7 +111,17 @@ Friend Module Env
     Private Sub Zeitgeber_Tick(sender As Object, e As EventArgs) Handles Zeitgeber.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.Visible Then Gesehen.Add(f.GetType.Name) : AlleGesehen.Add(f.GetType.Name)
-            If f.Modal AndAlso Not (Antwort IsNot Nothing AndAlso Antwort(f)) Then
+            If f.Modal AndAlso Antwort IsNot Nothing AndAlso Antwort(f) Then
+            ElseIf f.Modal AndAlso Eingabe IsNot Nothing AndAlso f.Controls.OfType(Of TextBox).Any() Then
+                ' An input box gets the text of Eingabe.
+                f.Controls.OfType(Of TextBox).First().Text = Eingabe
+                Eingabe = Nothing
+                f.DialogResult = DialogResult.OK
+            ElseIf f.Name = "frmMsgBox" AndAlso f.Visible AndAlso f.Controls.Find("btnOK", True).Any(Function(b) b.Visible) Then
+                ' The program's own message window (051's msgBoxComm), which waits for its OK.
+                Meldungen.Add(String.Join(" | ", f.Controls.Find("lblMsg", True).Select(Function(c) c.Text)))
+                CType(f.Controls.Find("btnOK", True).First(Function(b) b.Visible), Button).PerformClick()
+            ElseIf f.Modal Then
                 Dim text = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Meldungen.Add(f.GetType.Name & ": " & String.Join(" | ", alleTexte(f)) & If(text Is Nothing, "", " " & CStr(text.GetValue(f))))
                 f.Close()
