@@ -100,7 +100,7 @@ Friend Module Env
         Return {c.Text}.Concat(c.Controls.Cast(Of Control).SelectMany(Function(k) alleTexte(k))).Where(Function(t) t <> "")
     End Function
 
-    Private Function machineDir() As String
+    Friend Function machineDir() As String
         Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
         While Not Directory.Exists(Path.Combine(d.FullName, "machine"))
             d = d.Parent
@@ -189,7 +189,10 @@ Public Class StartTests
     Private Shared Function Programm(schalter As String) As Process
         Start()
         Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "progNetMS.exe")
-        Return Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & schalter) With {.WorkingDirectory = machine, .UseShellExecute = False})
+        ' A copy of machine/ of its own, as shipped (the tests' copy is in TwinCAT mode against this process's PLC).
+        Dim ordner = machine & "-eigen"
+        If Not Directory.Exists(ordner) Then Process.Start("cp", "-a """ & machineDir() & """ """ & ordner & """").WaitForExit()
+        Return Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & schalter) With {.WorkingDirectory = ordner, .UseShellExecute = False})
     End Function
 
     ''' <summary>

@@ -32,10 +32,9 @@ Friend Module Env
         Process.Start("cp", "-r " & Path.Combine(m.FullName, "machine", "System") & " " & Path.Combine(m.FullName, "machine", "LangRes") & " " & appPath).WaitForExit()
         Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
         Directory.SetCurrentDirectory(appPath)
-        ' One screen a test: Demo ships in machine/ (its label bound to .Status here), the others are written here.
+        ' One screen a test: Demo ships in machine/ (its label bound to .Status), the others are written here.
         Dim dir As String = Path.Combine(appPath, "LangRes", "Form", "FormConstruction")
         Dim demo As String = Path.Combine(dir, "FormConstruction-Demo.xcon")
-        File.WriteAllText(demo, File.ReadAllText(demo).Replace("<Text>Status</Text>", "<Text>Status</Text><PLCReadText>.Status</PLCReadText>"))
         For Each f As String In {"Anlage", "Edit", "Fkt"}
             File.Copy(demo, Path.Combine(dir, "FormConstruction-" & f & ".xcon"))
         Next
