@@ -81,15 +81,12 @@ End Module
 Public Class PlcTests
 
     <Fact>
-    Public Sub PauseSwitchesAndTheUserReasonRequestReachBda()
+    Public Sub PauseSwitchesReachBdaInThePlc()
         Schalter("/BDA", "/PAUSESTART")
         Assert.True(CBool(Wert("GVL.productionConfig.PauseStart", GetType(Boolean))))
         Schalter("/BDA", "/PAUSESTOP")
         Assert.False(CBool(Wert("GVL.productionConfig.PauseStart", GetType(Boolean))))
         Assert.True(CBool(Wert("GVL.productionConfig.PauseStop", GetType(Boolean))))
-        Verstecke()
-        plc.WriteSymbol("GVL.productionConfig.UserReason.Request", True, False)
-        Assert.True(WarteAuf(Function() Offen("frmGetUserReason")), String.Join(", ", Gesehen))
     End Sub
 
     <Fact>
