@@ -76,6 +76,9 @@ Public Class PlcTests
         Schalter("/BDA", "/PAUSESTOP")
         Assert.False(CBool(Wert("GVL.productionConfig.PauseStart", GetType(Boolean))))
         Assert.True(CBool(Wert("GVL.productionConfig.PauseStop", GetType(Boolean))))
+        Verstecke()
+        plc.WriteSymbol("GVL.productionConfig.UserReason.Request", True, False)
+        Assert.True(WarteAuf(Function() Offen("frmGetUserReason")), String.Join(", ", Gesehen))
     End Sub
 
     <Fact>

@@ -24,6 +24,8 @@ Friend Module Env
     Private WithEvents Zeitgeber As Timer
 
     Friend Sub Start()
+        ' The program's UI thread has the Forms context (xunit's own would hide it): the PLC's notifications come back on it.
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         If app IsNot Nothing Then Return
         machine = Kopie()
         Directory.SetCurrentDirectory(machine)
