@@ -259,6 +259,36 @@ Public Class MachineTests
         Dim baum = Function() From r In Enumerable.Range(0, f.flex.Rows.Count) From c In Enumerable.Range(0, f.flex.Cols.Count) Select Convert.ToString(f.flex(r, c))
         Assert.True(Bis(Function() baum().Any(Function(t) t.EndsWith("Axis1"))), String.Join(", ", baum()))
     End Sub
+    ''' <summary>Export selected data: the tree's context entry writes the area's values so that the import from media reads them back.</summary>
+    <Fact>
+    Public Sub ExportedSelectionImportsAgain()
+        Dim f = StartTests.Maschine()
+        Assert.True(Bis(Function() Convert.ToString(f.grid1(1, "Wert")) = "5"))
+        Dim datei = Path.Combine(machine, "Export", "Auswahl.xml")
+        Directory.CreateDirectory(Path.GetDirectoryName(datei))
+        For Each knopf In {"Save", "Open"}
+            Dim k = knopf
+            Antwort = Function(d)
+                          If d.GetType.Name <> "DialogForm" Then Return False
+                          Antwort = Nothing
+                          d.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).OrderBy(Function(c) c.Top).First().Text = datei
+                          d.Controls.OfType(Of Button)().First(Function(b) b.Text = k).PerformClick()
+                          Return True
+                      End Function
+            Try
+                If k = "Save" Then
+                    f.mnuContextExportSelection.PerformClick()
+                    Dim liste = Path.Combine(machine, "Maschdat", "MData.xml")
+                    File.WriteAllText(liste, File.ReadAllText(liste).Replace("<Accel>5</Accel>", "<Accel>7</Accel>"))
+                Else
+                    f.mnuContextImportDataFromMedia.PerformClick()
+                End If
+            Finally
+                Antwort = Nothing
+            End Try
+        Next
+        Assert.Equal("5", XDocument.Load(Path.Combine(machine, "Maschdat", "MData.xml")).Root.Element("MAIN").Element("Accel").Value)
+    End Sub
     ''' <summary>
     ''' Import from media: the tree's context entry merges the values of a chosen list into the machine-data
     ''' list, and the areas are built again with them.
@@ -297,6 +327,6 @@ Public Class TpyImportLast
     End Function
 
     Public Function OrderTestCases(Of T As ITestCase)(cases As IEnumerable(Of T)) As IEnumerable(Of T) Implements ITestCaseOrderer.OrderTestCases
-        Return cases.OrderBy(Function(c) {"ImportFromMediaMergesIntoTheMachineData", "TpyImportRebuildsTheTree"}.ToList.IndexOf(c.TestMethod.Method.Name)).ThenBy(Function(c) c.UniqueID)
+        Return cases.OrderBy(Function(c) {"ExportedSelectionImportsAgain", "ImportFromMediaMergesIntoTheMachineData", "TpyImportRebuildsTheTree"}.ToList.IndexOf(c.TestMethod.Method.Name)).ThenBy(Function(c) c.UniqueID)
     End Function
 End Class

@@ -164,17 +164,23 @@ nextNode:
                             rowNode = grid1(intI, "Node")
                             If rowNode.ParentNode.ChildNodes.Count = 1 Then
                                 pNode = rowNode.ParentNode
-                                ' The first matching parent becomes the export root, and later
-                                ' parents are nested inside it. The file name joins their names,
-                                ' e.g. parents A, B and C give "A#B#C".
+                                ' The matching parents go under copies of their ancestors (without
+                                ' other children) up to the root, as in the list the import merges
+                                ' into. The file name joins their names, e.g. A, B and C give "A#B#C".
                                 If retNode Is Nothing Then
-                                    retNode = pNode.Clone
+                                    retNode = pNode.ParentNode.CloneNode(False)
+                                    Dim aNode As XmlNode = pNode.ParentNode
+                                    Dim cNode As XmlNode = retNode
+                                    Do While aNode.ParentNode.NodeType = XmlNodeType.Element
+                                        aNode = aNode.ParentNode
+                                        cNode = aNode.CloneNode(False).AppendChild(cNode).ParentNode
+                                    Loop
                                     fName = pNode.Name
                                 Else
-                                    retNode.AppendChild(pNode.CloneNode(True))
                                     fName &= "#" & pNode.Name
 
                                 End If
+                                retNode.AppendChild(pNode.CloneNode(True))
                             End If
                         Next
                     Case clsConn.enumUpdateType.Value
@@ -196,6 +202,9 @@ nextNode:
                         Next
                 End Select
                 If retNode IsNot Nothing Then
+                    Do While retNode.ParentNode IsNot Nothing
+                        retNode = retNode.ParentNode
+                    Loop
                     Try
                         Dim SaveFileDialog1 As New SaveFileDialog()
                         SaveFileDialog1.FileName = fName
@@ -215,7 +224,7 @@ nextNode:
                                 Case clsConnBuilder.enumRegion.Maschdat
                                     Dim pDoc As New XmlDocument
                                     ' Loading OuterXml gives the clone a document of its own, so
-                                    ' the file has retNode as its root element.
+                                    ' the file has the copied root as its root element.
                                     pDoc.LoadXml(retNode.OuterXml)
                                     pDoc.Save(SaveFileDialog1.FileName)
                                 Case clsConnBuilder.enumRegion.Maschkonst
