@@ -226,6 +226,37 @@ Public Class MachineTests
         Assert.True(Bis(Function() Convert.ToString(f.grid1(0, "Bezeichnung")) = "MaxSpeed" AndAlso Convert.ToString(f.grid1(0, "Wert")) = "200"))
     End Sub
     ''' <summary>
+    ''' Edit on/off locks and frees the grid's value column; visible on/off (Admin only) keeps editing on while it is
+    ''' checked, and edit off locks the values again once it is off.
+    ''' </summary>
+    <Fact>
+    Public Sub EditAndVisibleOnOffSwitchTheValueColumn()
+        Dim f = StartTests.Maschine()
+        Assert.True(Bis(Function() Convert.ToString(f.grid1(1, "Wert")) = "5"))
+        Dim gesperrt = Function() f.grid1.Splits(0).DisplayColumns("Wert").Locked
+        If f.mnuEditOnOff.Checked Then f.mnuEditOnOff.PerformClick()
+        Assert.True(gesperrt())
+        f.mnuEditOnOff.PerformClick()
+        Assert.False(gesperrt())
+        Assert.False(f.mnuVisibleOnOff.Visible)
+        ProjNetMain.modUserList.cUser.login("Admin", "admin")
+        Try
+            f.mnuEditOnOff.PerformClick()
+            Assert.True(f.mnuVisibleOnOff.Visible)
+            f.mnuVisibleOnOff.PerformClick()
+            Assert.True(Bis(Function() f.mnuVisibleOnOff.Checked AndAlso Convert.ToString(f.grid1(1, "Wert")) = "5"))
+            f.mnuEditOnOff.PerformClick()
+            Assert.True(f.mnuEditOnOff.Checked)
+            Assert.False(gesperrt())
+            f.mnuVisibleOnOff.PerformClick()
+            Assert.True(Bis(Function() Not f.mnuVisibleOnOff.Checked AndAlso Convert.ToString(f.grid1(1, "Wert")) = "5"))
+            If f.mnuEditOnOff.Checked Then f.mnuEditOnOff.PerformClick()
+            Assert.True(gesperrt())
+        Finally
+            ProjNetMain.modUserList.cUser.autoLogin()
+        End Try
+    End Sub
+    ''' <summary>
     ''' TPY import: the system menu's Scan TPY (as Admin) writes the machine-data list from the MDATA types of the
     ''' .tpy that PLC-TpyFile names, and the tree is built again with it.
     ''' </summary>
