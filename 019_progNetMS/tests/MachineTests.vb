@@ -347,6 +347,16 @@ Public Class MachineTests
         f = StartTests.Maschine()
         Assert.True(Bis(Function() Convert.ToString(f.grid1(1, "Wert")) = "9"), String.Join(" // ", Meldungen))
     End Sub
+    ''' <summary>The PLC's read request: the values of the PLC are taken into the machine-data list, and the PLC gets its answer.</summary>
+    <Fact>
+    Public Sub ReadRequestTakesThePlcValuesIntoTheList()
+        StartTests.Maschine()
+        plc.WriteSymbol("GVL.GlobalDataRequest", True, False)
+        plc.WriteSymbol("MAIN.Accel", 42, False)
+        plc.WriteSymbol("GVL.GlobalDataReadRequest", True, False)
+        Assert.True(Bis(Function() Bit("GVL.GlobalDataReadResponse") AndAlso Not Bit("GVL.GlobalDataReadRequest")))
+        Assert.Equal("42", XDocument.Load(Path.Combine(machine, "Maschdat", "MData.xml")).Root.Element("MAIN").Element("Accel").Value)
+    End Sub
 End Class
 
 ''' <summary>Orders the tests so the imports (which rebuild the program's areas) come last.</summary>
@@ -358,6 +368,6 @@ Public Class TpyImportLast
     End Function
 
     Public Function OrderTestCases(Of T As ITestCase)(cases As IEnumerable(Of T)) As IEnumerable(Of T) Implements ITestCaseOrderer.OrderTestCases
-        Return cases.OrderBy(Function(c) {"ExportedSelectionImportsAgain", "ImportFromMediaMergesIntoTheMachineData", "TpyImportRebuildsTheTree"}.ToList.IndexOf(c.TestMethod.Method.Name)).ThenBy(Function(c) c.UniqueID)
+        Return cases.OrderBy(Function(c) {"ExportedSelectionImportsAgain", "ImportFromMediaMergesIntoTheMachineData", "ReadRequestTakesThePlcValuesIntoTheList", "TpyImportRebuildsTheTree"}.ToList.IndexOf(c.TestMethod.Method.Name)).ThenBy(Function(c) c.UniqueID)
     End Function
 End Class

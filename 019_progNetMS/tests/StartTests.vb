@@ -41,7 +41,8 @@ Friend Module Env
             "<ProjectSettings index=""10""><Setting>NCI-OnOff</Setting><Value>1</Value></ProjectSettings></dataentry>"))
         File.WriteAllText(Path.Combine(machine, "plc.tpy"), "<PlcProjectInfo><Symbols>" & String.Concat(
             From v In {"MAIN.Speed:DINT:8000:32", "MAIN.Accel:DINT:8004:32", "MAIN.MaxSpeed:DINT:8008:32", "MAIN.nMenge:DINT:8012:32",
-                    "MAIN.bPumpe:BOOL:8096:8", "MAIN.bLicht:BOOL:8097:8", "MAIN.bDosieren:BOOL:8098:8", "GVL.collect_msg_current_array:ARRAY [0..9] OF UDINT:8016:320"}
+                    "MAIN.bPumpe:BOOL:8096:8", "MAIN.bLicht:BOOL:8097:8", "MAIN.bDosieren:BOOL:8098:8", "GVL.GlobalDataRequest:BOOL:8100:8", "GVL.GlobalDataReadRequest:BOOL:8101:8", "GVL.GlobalDataReadResponse:BOOL:8102:8",
+                    "GVL.collect_msg_current_array:ARRAY [0..9] OF UDINT:8016:320"}
             Let t = v.Split(":"c)
             Select "<Symbol><Name>" & t(0) & "</Name><Type>" & t(1) & "</Type><IGroup>16448</IGroup><IOffset>" & t(2) & "</IOffset><BitSize>" & t(3) & "</BitSize></Symbol>") &
             "</Symbols></PlcProjectInfo>")
