@@ -226,6 +226,37 @@ Public Class MachineTests
         Assert.True(Bis(Function() Convert.ToString(f.grid1(0, "Bezeichnung")) = "MaxSpeed" AndAlso Convert.ToString(f.grid1(0, "Wert")) = "200"))
     End Sub
     ''' <summary>
+    ''' Edit on/off locks and frees the grid's value column; visible on/off (Admin only) keeps editing on while it is
+    ''' checked, and edit off locks the values again once it is off.
+    ''' </summary>
+    <Fact>
+    Public Sub EditAndVisibleOnOffSwitchTheValueColumn()
+        Dim f = StartTests.Maschine()
+        Assert.True(Bis(Function() Convert.ToString(f.grid1(1, "Wert")) = "5"))
+        Dim gesperrt = Function() f.grid1.Splits(0).DisplayColumns("Wert").Locked
+        If f.mnuEditOnOff.Checked Then f.mnuEditOnOff.PerformClick()
+        Assert.True(gesperrt())
+        f.mnuEditOnOff.PerformClick()
+        Assert.False(gesperrt())
+        Assert.False(f.mnuVisibleOnOff.Visible)
+        ProjNetMain.modUserList.cUser.login("Admin", "admin")
+        Try
+            f.mnuEditOnOff.PerformClick()
+            Assert.True(f.mnuVisibleOnOff.Visible)
+            f.mnuVisibleOnOff.PerformClick()
+            Assert.True(Bis(Function() f.mnuVisibleOnOff.Checked AndAlso Convert.ToString(f.grid1(1, "Wert")) = "5"))
+            f.mnuEditOnOff.PerformClick()
+            Assert.True(f.mnuEditOnOff.Checked)
+            Assert.False(gesperrt())
+            f.mnuVisibleOnOff.PerformClick()
+            Assert.True(Bis(Function() Not f.mnuVisibleOnOff.Checked AndAlso Convert.ToString(f.grid1(1, "Wert")) = "5"))
+            If f.mnuEditOnOff.Checked Then f.mnuEditOnOff.PerformClick()
+            Assert.True(gesperrt())
+        Finally
+            ProjNetMain.modUserList.cUser.autoLogin()
+        End Try
+    End Sub
+    ''' <summary>
     ''' TPY import: the system menu's Scan TPY (as Admin) writes the machine-data list from the MDATA types of the
     ''' .tpy that PLC-TpyFile names, and the tree is built again with it.
     ''' </summary>
@@ -259,6 +290,36 @@ Public Class MachineTests
         Dim baum = Function() From r In Enumerable.Range(0, f.flex.Rows.Count) From c In Enumerable.Range(0, f.flex.Cols.Count) Select Convert.ToString(f.flex(r, c))
         Assert.True(Bis(Function() baum().Any(Function(t) t.EndsWith("Axis1"))), String.Join(", ", baum()))
     End Sub
+    ''' <summary>Export selected data: the tree's context entry writes the area's values so that the import from media reads them back.</summary>
+    <Fact>
+    Public Sub ExportedSelectionImportsAgain()
+        Dim f = StartTests.Maschine()
+        Assert.True(Bis(Function() Convert.ToString(f.grid1(1, "Wert")) = "5"))
+        Dim datei = Path.Combine(machine, "Export", "Auswahl.xml")
+        Directory.CreateDirectory(Path.GetDirectoryName(datei))
+        For Each knopf In {"Save", "Open"}
+            Dim k = knopf
+            Antwort = Function(d)
+                          If d.GetType.Name <> "DialogForm" Then Return False
+                          Antwort = Nothing
+                          d.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).OrderBy(Function(c) c.Top).First().Text = datei
+                          d.Controls.OfType(Of Button)().First(Function(b) b.Text = k).PerformClick()
+                          Return True
+                      End Function
+            Try
+                If k = "Save" Then
+                    f.mnuContextExportSelection.PerformClick()
+                    Dim liste = Path.Combine(machine, "Maschdat", "MData.xml")
+                    File.WriteAllText(liste, File.ReadAllText(liste).Replace("<Accel>5</Accel>", "<Accel>7</Accel>"))
+                Else
+                    f.mnuContextImportDataFromMedia.PerformClick()
+                End If
+            Finally
+                Antwort = Nothing
+            End Try
+        Next
+        Assert.Equal("5", XDocument.Load(Path.Combine(machine, "Maschdat", "MData.xml")).Root.Element("MAIN").Element("Accel").Value)
+    End Sub
     ''' <summary>
     ''' Import from media: the tree's context entry merges the values of a chosen list into the machine-data
     ''' list, and the areas are built again with them.
@@ -286,6 +347,16 @@ Public Class MachineTests
         f = StartTests.Maschine()
         Assert.True(Bis(Function() Convert.ToString(f.grid1(1, "Wert")) = "9"), String.Join(" // ", Meldungen))
     End Sub
+    ''' <summary>The PLC's read request: the values of the PLC are taken into the machine-data list, and the PLC gets its answer.</summary>
+    <Fact>
+    Public Sub ReadRequestTakesThePlcValuesIntoTheList()
+        StartTests.Maschine()
+        plc.WriteSymbol("GVL.GlobalDataRequest", True, False)
+        plc.WriteSymbol("MAIN.Accel", 42, False)
+        plc.WriteSymbol("GVL.GlobalDataReadRequest", True, False)
+        Assert.True(Bis(Function() Bit("GVL.GlobalDataReadResponse") AndAlso Not Bit("GVL.GlobalDataReadRequest")))
+        Assert.Equal("42", XDocument.Load(Path.Combine(machine, "Maschdat", "MData.xml")).Root.Element("MAIN").Element("Accel").Value)
+    End Sub
 End Class
 
 ''' <summary>Orders the tests so the imports (which rebuild the program's areas) come last.</summary>
@@ -297,6 +368,6 @@ Public Class TpyImportLast
     End Function
 
     Public Function OrderTestCases(Of T As ITestCase)(cases As IEnumerable(Of T)) As IEnumerable(Of T) Implements ITestCaseOrderer.OrderTestCases
-        Return cases.OrderBy(Function(c) {"ImportFromMediaMergesIntoTheMachineData", "TpyImportRebuildsTheTree"}.ToList.IndexOf(c.TestMethod.Method.Name)).ThenBy(Function(c) c.UniqueID)
+        Return cases.OrderBy(Function(c) {"ExportedSelectionImportsAgain", "ImportFromMediaMergesIntoTheMachineData", "ReadRequestTakesThePlcValuesIntoTheList", "TpyImportRebuildsTheTree"}.ToList.IndexOf(c.TestMethod.Method.Name)).ThenBy(Function(c) c.UniqueID)
     End Function
 End Class
