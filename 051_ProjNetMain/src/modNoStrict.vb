@@ -148,8 +148,8 @@ Module modNoStrict
         Dim root As Microsoft.Win32.RegistryKey = If(hive = "HKEY_CURRENT_USER", My.Computer.Registry.CurrentUser, My.Computer.Registry.LocalMachine)
         Using key As Microsoft.Win32.RegistryKey = root.OpenSubKey(keyName.Substring(hive.Length + 1))
             If key Is Nothing Then Return Nothing
+            Return key.GetValue(valueName, defaultValue)
         End Using
-        Return My.Computer.Registry.GetValue(keyName, valueName, defaultValue)
     End Function
 
     Friend Function getSystemType(ByRef twincat As Short, ByRef xmlDataSvr As Short, Optional ByVal disabledTC3 As Boolean = False) As Boolean
