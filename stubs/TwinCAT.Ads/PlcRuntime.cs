@@ -240,7 +240,7 @@ namespace TwinCAT.Ads
         private static readonly Dictionary<string, PlcDevice> devices = new Dictionary<string, PlcDevice>();
         private static readonly List<TcAdsClient> clients = new List<TcAdsClient>();
         private static int lastHandle;
-        private static bool booted;
+        private static volatile bool booted;
         private static AmsRouterState routerState = AmsRouterState.Start;
 
         public static string LocalNetId { get { return AmsNetId.Local.ToString(); } }
@@ -282,6 +282,7 @@ namespace TwinCAT.Ads
         /// </summary>
         private static void Boot()
         {
+            if (booted) return;
             lock (sync)
             {
                 if (booted) return;
