@@ -37,7 +37,6 @@ Friend Module Tc3
     ''' <summary>The tray menu's header item opens 051's main screen.</summary>
     Friend Function Hauptbild() As Form
         Start()
-        Console.WriteLine("thread " & Threading.Thread.CurrentThread.ManagedThreadId & " forms " & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(o) o.Name & If(o.Visible, "+", "-") & If(o.Modal, "M", ""))) & " // " & String.Join(" // ", Meldungen))
         Dim f As New progNetMS.frmStart
         Dim menu = CType(GetType(progNetMS.frmStart).GetField("_mnuNotify", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), ContextMenuStrip)
         GetType(progNetMS.frmStart).GetMethod("mnuNotify_Opening", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {menu, New ComponentModel.CancelEventArgs})
@@ -105,9 +104,8 @@ Public Class PlcTests
     End Sub
 
     ''' <summary>
-    ''' F3 shows the active stations of SYSTEM\MachineStationConfig.xml; its poll reads a station's state from the PLC.
-    ''' The poll runs once here, the form's timer stopped: under Mono the grid with the state's new columns paints
-    ''' without end, and a test pumping messages would not come back.
+    ''' F3 shows the active stations of SYSTEM\MachineStationConfig.xml; the form's timer polls a station's state from
+    ''' the PLC of Maschine.tpy into new columns and tells the station that the panel has control of it.
     ''' </summary>
     <Fact>
     Public Sub StationStatusKeyShowsTheStationsWithTheirPlcState()
@@ -115,14 +113,13 @@ Public Class PlcTests
         plc.WriteSymbol("GVL.P_ABL_Saege.StatusVarFromPLC.Zustand", "Automatik", False)
         Taste("btnF03")
         Dim f = Application.OpenForms.Cast(Of Form).First(Function(o) o.Name = "frmBAZStatus")
-        Feld(Of Timer)(f, "tmrRefresh").Stop()
         Dim g = Feld(Of DataGridView)(f, "gridStationen")
-        Dim bez = g.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.DataPropertyName.ToUpper = "BEZEICHNUNG").Index
-        Assert.Equal({"Saege"}, g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(bez).Value)))
-        f.GetType().GetMethod("tmrRefresh_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
+        Dim spalte = Function(n As String) g.Columns.Cast(Of DataGridViewColumn).FirstOrDefault(Function(c) c.DataPropertyName.ToUpper = n)
+        Assert.True(WarteAuf(Function() spalte("ZUSTAND") IsNot Nothing AndAlso CStr(g.Rows(0).Cells(spalte("ZUSTAND").Index).Value) = "Automatik"))
+        Assert.Equal({"Saege"}, g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(spalte("BEZEICHNUNG").Index).Value)))
+        Assert.Equal(1, g.Columns.Cast(Of DataGridViewColumn).Count(Function(c) c.HeaderText = "#LNo."))
+        Assert.True(CBool(Wert("GVL.P_ABL_Saege.StatusVarToPLC.DBStatusVB0", GetType(Boolean))))
         f.Hide()
-        Dim ds = CType(f.GetType().GetField("dsStationen", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), DataSet)
-        Assert.Equal("Automatik", CStr(ds.Tables(0).Select("BEZEICHNUNG='Saege'")(0)("Zustand")))
     End Sub
 
     ''' <summary>

@@ -161,8 +161,10 @@ namespace C1.Win.C1TrueDBGrid
             return i;
         }
 
+        /// <summary>A column stands in the grid once: inserting one that is there moves it.</summary>
         public void Insert(int index, C1DataColumn col)
         {
+            if (col.Col != null && col.Col.DataGridView == grid) Base.Remove(col.Col);
             var c = new DataGridViewTextBoxColumn();
             Base.Insert(index, c);
             grid.Bind(c, col);

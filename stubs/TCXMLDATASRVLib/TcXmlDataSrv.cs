@@ -51,7 +51,7 @@ namespace TCXMLDATASRVLib
             }
         }
 
-        /// <summary>The symbol sSymName as XML, placed at sXPath (default: the document element "dataentry").</summary>
+        /// <summary>The symbol sSymName as XML, placed at sXPath (default: the document element "dataentry"); a symbol the PLC lacks is an ADS error.</summary>
         public string WriteSymbolToXml(string adsNetId, int adsPort, string sSymName, string sXPath)
         {
             XmlDocument doc = new XmlDocument();
@@ -178,9 +178,11 @@ namespace TCXMLDATASRVLib
             using (TcAdsClient client = Connect(netId, port))
             {
                 List<ITcAdsSymbol> all = AllSymbols(client);
+                string prefix = symName ?? "";
+                if (prefix != "" && !all.Any(s => RelativePath(prefix, s.Name) != null))
+                    throw new AdsErrorException(AdsErrorCode.DeviceSymbolNotFound, "Symbol not found: " + symName);
                 XmlElement target = Target(doc, xPath, symName, addMissing);
                 if (target == null) return;
-                string prefix = symName ?? "";
                 foreach (ITcAdsSymbol s in all)
                 {
                     List<string> path = RelativePath(prefix, s.Name);
