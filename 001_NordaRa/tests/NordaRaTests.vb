@@ -45,10 +45,7 @@ Public Class NordaRaTests
     <Fact>
     Public Sub DataServer_ImportsTxLotWithEtLabels()
         Env.Start()
-        Dim dir As String = Path.Combine(Env.appPath, "DataServer")
-        File.WriteAllText(Path.Combine(dir, "Los3.ET"), "EDN0007TLABEL-SEVEN" & vbCrLf)
-        File.WriteAllText(Path.Combine(dir, "Los3.tmp"), "KBN001TBP1      L60000" & vbCrLf & "KSN001" & vbCrLf & "KTN0001L15000BIB31;DE000007XXXXX" & vbCrLf)
-        File.Move(Path.Combine(dir, "Los3.tmp"), Path.Combine(dir, "Los3.TX"))
+        Dim dir As String = TxLos("Los3", "LABEL-SEVEN", "B31")
         Assert.True(Env.WarteAuf(Function() File.Exists(Path.Combine(dir, "Backup", "Los3.ET"))))
         Assert.True(File.Exists(Path.Combine(dir, "Backup", "Los3.TX")))
         Assert.Equal("B31", CStr(Env.Wert("SELECT Barcode FROM TeileDaten WHERE LosName='Los3' AND StabNr=1 AND TeileNr=1")))
@@ -87,24 +84,41 @@ Public Class NordaRaTests
                 teile &= "<Teiledaten StabNr=""1"" TeileNr=""" & f(0) & """ Laenge=""" & f(1) & """ AnGehrung=""90"" AbGehrung=""90"" Barcode=""" & f(2) & """>" &
                     "<Werkzeugdaten TeileNr=""" & f(0) & """><ProfilBearb Wkz=""1"" BNr=""7"" XPos=""100"" YPos=""30"" ZPos=""15""/></Werkzeugdaten></Teiledaten>"
             Next
-            File.WriteAllText(Path.Combine(Env.appPath, "DataServer", "Los2.tmp"), "<Datei Name=""Los2""><OptiZuschnittdaten><Optidaten Name=""Los2"">" &
-                "<Stabdaten StabNr=""1"" Rohlaenge=""6000"" ProfilName=""SY60"" Farbe=""weiss"">" & teile & "</Stabdaten></Optidaten></OptiZuschnittdaten></Datei>")
-            File.Move(Path.Combine(Env.appPath, "DataServer", "Los2.tmp"), Path.Combine(Env.appPath, "DataServer", "Los2.XML"))
-            Dim dlg As FRM_OptimierungenBenutzteResteAnzeigen = Nothing
-            Assert.True(Env.WarteAuf(Function()
-                                      dlg = Application.OpenForms.OfType(Of FRM_OptimierungenBenutzteResteAnzeigen).FirstOrDefault()
-                                      Return dlg IsNot Nothing
-                                  End Function))
-            dlg.Invoke(Sub()
-                           Dim tv As TreeView = CType(dlg.Controls.Find("TV", True)(0), TreeView)
-                           benutzteReste = tv.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
-                           CType(dlg.Controls.Find("BTN_OK", True)(0), Button).PerformClick()
-                       End Sub)
+            benutzteReste = XmlLosMitResten("Los2", "weiss", teile)
             Assert.True(Env.WarteAuf(Function() File.Exists(Path.Combine(Env.appPath, "DataServer", "Backup", "Los2.XML"))))
         Finally
             Mod_Main.Settings.ResteVerwaltenUndOptimieren = False
         End Try
     End Sub
+
+    ''' <summary>Drops lot <paramref name="los"/> (one 6000 bar of SY60 in <paramref name="farbe"/> with the parts given) into
+    ''' the data-server folder and answers the offcut dialog with OK; returns the offcuts the dialog showed.</summary>
+    Private Shared Function XmlLosMitResten(los As String, farbe As String, teile As String) As String()
+        Dim benutzt As String() = Nothing
+        File.WriteAllText(Path.Combine(Env.appPath, "DataServer", los & ".tmp"), "<Datei Name=""" & los & """><OptiZuschnittdaten><Optidaten Name=""" & los & """>" &
+            "<Stabdaten StabNr=""1"" Rohlaenge=""6000"" ProfilName=""SY60"" Farbe=""" & farbe & """>" & teile & "</Stabdaten></Optidaten></OptiZuschnittdaten></Datei>")
+        File.Move(Path.Combine(Env.appPath, "DataServer", los & ".tmp"), Path.Combine(Env.appPath, "DataServer", los & ".XML"))
+        Dim dlg As FRM_OptimierungenBenutzteResteAnzeigen = Nothing
+        Assert.True(Env.WarteAuf(Function()
+                                  dlg = Application.OpenForms.OfType(Of FRM_OptimierungenBenutzteResteAnzeigen).FirstOrDefault()
+                                  Return dlg IsNot Nothing
+                              End Function))
+        dlg.Invoke(Sub()
+                       benutzt = CType(dlg.Controls.Find("TV", True)(0), TreeView).Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+                       CType(dlg.Controls.Find("BTN_OK", True)(0), Button).PerformClick()
+                   End Sub)
+        Return benutzt
+    End Function
+
+    ''' <summary>Drops TX lot <paramref name="los"/> (one bar, one 1500 part with the barcode given) and its ET file
+    ''' (label 7 <paramref name="etikett"/>) into the data-server folder; returns the folder.</summary>
+    Private Shared Function TxLos(los As String, etikett As String, barcode As String) As String
+        Dim dir As String = Path.Combine(Env.appPath, "DataServer")
+        File.WriteAllText(Path.Combine(dir, los & ".ET"), "EDN0007T" & etikett & vbCrLf)
+        File.WriteAllText(Path.Combine(dir, los & ".tmp"), "KBN001TBP1      L60000" & vbCrLf & "KSN001" & vbCrLf & "KTN0001L15000BI" & barcode & ";DE000007XXXXX" & vbCrLf)
+        File.Move(Path.Combine(dir, los & ".tmp"), Path.Combine(dir, los & ".TX"))
+        Return dir
+    End Function
 
     Private Shared quamevexServer As SYRINEX_Quamevex_Server, quamevexAds As TwinCAT.Ads.TcAdsClient
 
@@ -206,10 +220,7 @@ Public Class NordaRaTests
     <Fact>
     Public Sub PrintServer_PrintsAndReprintsLotLabelOnNetworkPrinter()
         Env.Start()
-        Dim dir As String = Path.Combine(Env.appPath, "DataServer")
-        File.WriteAllText(Path.Combine(dir, "Los6.ET"), "EDN0007TLABEL-LOS6" & vbCrLf)
-        File.WriteAllText(Path.Combine(dir, "Los6.tmp"), "KBN001TBP1      L60000" & vbCrLf & "KSN001" & vbCrLf & "KTN0001L15000BIB61;DE000007XXXXX" & vbCrLf)
-        File.Move(Path.Combine(dir, "Los6.tmp"), Path.Combine(dir, "Los6.TX"))
+        Dim dir As String = TxLos("Los6", "LABEL-LOS6", "B61")
         Assert.True(Env.WarteAuf(Function() File.Exists(Path.Combine(dir, "Backup", "Los6.TX"))))
         Using drucker As New LabelPrinter.Etikettendrucker()
             Env.DialogAction = Sub(f)
@@ -250,21 +261,9 @@ Public Class NordaRaTests
         Dim benutzt As String() = Nothing
         Mod_Main.Settings.ResteVerwaltenUndOptimieren = True
         Try
-            File.WriteAllText(Path.Combine(Env.appPath, "DataServer", "Los4.tmp"), "<Datei Name=""Los4""><OptiZuschnittdaten><Optidaten Name=""Los4"">" &
-                "<Stabdaten StabNr=""1"" Rohlaenge=""6000"" ProfilName=""SY60"" Farbe=""grau"">" &
+            benutzt = XmlLosMitResten("Los4", "grau",
                 "<Teiledaten StabNr=""1"" TeileNr=""1"" Laenge=""2500"" AnGehrung=""90"" AbGehrung=""90"" Barcode=""B41""/>" &
-                "<Teiledaten StabNr=""1"" TeileNr=""2"" Laenge=""1500"" AnGehrung=""90"" AbGehrung=""90"" Barcode=""B42""/>" &
-                "</Stabdaten></Optidaten></OptiZuschnittdaten></Datei>")
-            File.Move(Path.Combine(Env.appPath, "DataServer", "Los4.tmp"), Path.Combine(Env.appPath, "DataServer", "Los4.XML"))
-            Dim dlg As FRM_OptimierungenBenutzteResteAnzeigen = Nothing
-            Assert.True(Env.WarteAuf(Function()
-                                      dlg = Application.OpenForms.OfType(Of FRM_OptimierungenBenutzteResteAnzeigen).FirstOrDefault()
-                                      Return dlg IsNot Nothing
-                                  End Function))
-            dlg.Invoke(Sub()
-                           benutzt = CType(dlg.Controls.Find("TV", True)(0), TreeView).Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
-                           CType(dlg.Controls.Find("BTN_OK", True)(0), Button).PerformClick()
-                       End Sub)
+                "<Teiledaten StabNr=""1"" TeileNr=""2"" Laenge=""1500"" AnGehrung=""90"" AbGehrung=""90"" Barcode=""B42""/>")
             Assert.True(Env.WarteAuf(Function() CStr(zeile().Cells("VerplantLos").Value) = "Los4"))
         Finally
             Mod_Main.Settings.ResteVerwaltenUndOptimieren = False

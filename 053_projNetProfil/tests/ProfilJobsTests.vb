@@ -93,6 +93,21 @@ Public Class ProfilJobsTests
         Assert.True(2L = CLng(Wert("SELECT IDHersteller FROM ProfilListe WHERE Profilname='H10'")), String.Join(" | ", Env.Meldungen))
     End Sub
 
+    ''' <summary>Answers the next machining catalogue (frmInsBearb): the contour Entwaesserung as tool wkz, machining bnr.</summary>
+    Private Shared Sub EntwaesserungAusKatalog(wkz As Integer, bnr As Integer)
+        Dialog("frmInsBearb", Sub(d)
+                                  Dim k = DirectCast(d, frmInsBearb)
+                                  For i As Integer = 0 To k.grid.RowCount - 1
+                                      If k.grid(i, "Bezeichnung").ToString = "Entwaesserung" Then
+                                          k.grid(i, "Wkz") = wkz
+                                          k.grid(i, "BNr") = bnr
+                                          Env.Klick(k.grid, i, "Bezeichnung")
+                                      End If
+                                  Next
+                                  k.btnSave.PerformClick()
+                              End Sub)
+    End Sub
+
     <Fact>
     Public Sub InsertFromCatalogueAddsMachiningAndParameter()
         Sql("INSERT INTO ProfilListe (IDHersteller, Profilname) VALUES (1, 'B10')")
@@ -101,18 +116,7 @@ Public Class ProfilJobsTests
         Env.WarteAuf(Function() modNetProfil.fBearbeitungen.Visible AndAlso modNetProfil.fBearbeitungen.grid.RowCount > 0)
         Dim f = modNetProfil.fBearbeitungen
         f.grid.Row = 0
-        ' The catalogue: the contour Entwaesserung as tool 3, machining 30.
-        Dialog("frmInsBearb", Sub(d)
-                                  Dim k = DirectCast(d, frmInsBearb)
-                                  For i As Integer = 0 To k.grid.RowCount - 1
-                                      If k.grid(i, "Bezeichnung").ToString = "Entwaesserung" Then
-                                          k.grid(i, "Wkz") = 3
-                                          k.grid(i, "BNr") = 30
-                                          Env.Klick(k.grid, i, "Bezeichnung")
-                                      End If
-                                  Next
-                                  k.btnSave.PerformClick()
-                              End Sub)
+        EntwaesserungAusKatalog(3, 30)
         f.mnuNeueBearb.PerformClick()
         Env.WarteAuf(Function() CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='B10' AND Wkz=3 AND BNr=30 AND Bezeichnung='Entwaesserung'")) = 1)
         Assert.Equal(1L, CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='B10' AND Wkz=3 AND BNr=30 AND Bezeichnung='Entwaesserung'")))
@@ -141,17 +145,7 @@ Public Class ProfilJobsTests
         Env.WarteAuf(Function() modNetProfil.fBearbeitungen.Visible AndAlso modNetProfil.fBearbeitungen.gridKopf.RowCount > 0)
         Dim f = modNetProfil.fBearbeitungen
         Assert.Equal(0, f.grid.RowCount)
-        Dialog("frmInsBearb", Sub(d)
-                                  Dim k = DirectCast(d, frmInsBearb)
-                                  For i As Integer = 0 To k.grid.RowCount - 1
-                                      If k.grid(i, "Bezeichnung").ToString = "Entwaesserung" Then
-                                          k.grid(i, "Wkz") = 4
-                                          k.grid(i, "BNr") = 40
-                                          Env.Klick(k.grid, i, "Bezeichnung")
-                                      End If
-                                  Next
-                                  k.btnSave.PerformClick()
-                              End Sub)
+        EntwaesserungAusKatalog(4, 40)
         f.mnuNeueBearb.PerformClick()
         Env.WarteAuf(Function() f.grid.RowCount = 1)
         Assert.True(1L = CLng(Wert("SELECT COUNT(*) FROM ProfilBearbeitungsdaten WHERE Profilname='N10' AND Wkz=4 AND BNr=40 AND Bezeichnung='Entwaesserung'")), String.Join(" | ", Env.Meldungen))
