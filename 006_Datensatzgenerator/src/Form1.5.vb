@@ -468,7 +468,7 @@ Partial Public Class Form1
         Me.GrafikElementeDataSet.Profil.Clear()
         ' This runs on TextChanged, so every change to the name reloads the drawing file from the
         ' Bilder\Profile folder under Variablen.ATName.
-        reader.ReadDxf(Variablen.ATName & "Bilder\Profile/" & txtInfoProfilname.Text & ".dxf", Me.GrafikElementeDataSet, "Profil")
+        reader.ReadDxf(Variablen.ATName & "Bilder/Profile/" & txtInfoProfilname.Text & ".dxf", Me.GrafikElementeDataSet, "Profil")
         panDraw.Invalidate()
         Variablen._ZeichnenProfil = True
     End Sub

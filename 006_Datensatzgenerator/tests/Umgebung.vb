@@ -11,6 +11,7 @@ Public Class Umgebung
     Public Antwort As DialogResult = DialogResult.Yes
     ''' <summary>File name entered into the next file dialog.</summary>
     Public Dateiname As String
+    Private ReadOnly Arbeitsordner As String
     Private WithEvents Zeitgeber As New Timer With {.Interval = 50}
 
     Public Sub New(Optional ByVal Einstellungen As Dictionary(Of String, String) = Nothing)
@@ -34,8 +35,7 @@ Public Class Umgebung
         ' The sample settings, with the paths pointing into this folder.
         Dim Werte As New Dictionary(Of String, String) From {
             {"PfadDatenbank", Path.Combine(Ordner, "Profil")}, {"PfadDatensatz", Path.Combine(Ordner, "Projekte")},
-            {"Pfad_Dataset", Path.Combine(Ordner, "Projekte/keins.xml")}, {"Pfad_AT", Ordner & "/"},
-            {"PfadProd", Path.Combine(Ordner, "Projekte")}}
+            {"Pfad_Dataset", Path.Combine(Ordner, "Projekte/keins.xml")}, {"PfadProd", Path.Combine(Ordner, "Projekte")}}
         If Einstellungen IsNot Nothing Then
             For Each e In Einstellungen
                 Werte(e.Key) = e.Value
@@ -48,6 +48,9 @@ Public Class Umgebung
         Next
         File.WriteAllLines(Path.Combine(Ordner, "Data/Settings.safe"), Zeilen)
 
+        ' started from the machine folder, as the README does (cd machine), where the relative paths point
+        Arbeitsordner = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Ordner
         Variablen.AppPath = Ordner
         Variablen._CopyValid = False
         Zeitgeber.Start()
@@ -84,6 +87,7 @@ Public Class Umgebung
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Zeitgeber.Stop()
+        Environment.CurrentDirectory = Arbeitsordner
         Global.Datensatzgenerator.My.MyProject.Forms.FormToDo = Nothing
         Global.Datensatzgenerator.My.MyProject.Forms.Form1 = Nothing
         Try
