@@ -69,6 +69,22 @@ Public Class NordaRaTests
 
     Private Shared benutzteReste As String()
 
+    ''' <summary>A lot of the sample profile P70 (machinings Entwaesserung and Griffbohrung) dropped into the data-server
+    ''' folder with offcut handling on, as the sample settings ship it: the profile's machinings are read, the offcut
+    ''' dialog shows and after OK the lot stands in prog.mdb.</summary>
+    <Fact>
+    Public Sub DataServer_OptimisesLotOfSampleProfile()
+        Env.Start()
+        Mod_Main.Settings.ResteVerwaltenUndOptimieren = True
+        Try
+            XmlLosMitResten("Los5", "P70", "weiss", "<Teiledaten StabNr=""1"" TeileNr=""1"" Laenge=""1000"" AnGehrung=""90"" AbGehrung=""90"" Barcode=""B51""/>")
+            Assert.True(Env.WarteAuf(Function() File.Exists(Path.Combine(Env.appPath, "DataServer", "Backup", "Los5.XML"))))
+        Finally
+            Mod_Main.Settings.ResteVerwaltenUndOptimieren = False
+        End Try
+        Assert.Equal(1000.0, CDbl(Env.Wert("SELECT TeileLaenge FROM TeileDaten WHERE LosName='Los5'")))
+    End Sub
+
     ''' <summary>Lot Los2 of profile SY60 (parts 3000, 2000, 1200), imported by the data server with the
     ''' stored offcut 1500; the offcut dialog is answered with OK.</summary>
     Private Shared Sub Los2Importieren()
@@ -84,19 +100,19 @@ Public Class NordaRaTests
                 teile &= "<Teiledaten StabNr=""1"" TeileNr=""" & f(0) & """ Laenge=""" & f(1) & """ AnGehrung=""90"" AbGehrung=""90"" Barcode=""" & f(2) & """>" &
                     "<Werkzeugdaten TeileNr=""" & f(0) & """><ProfilBearb Wkz=""1"" BNr=""7"" XPos=""100"" YPos=""30"" ZPos=""15""/></Werkzeugdaten></Teiledaten>"
             Next
-            benutzteReste = XmlLosMitResten("Los2", "weiss", teile)
+            benutzteReste = XmlLosMitResten("Los2", "SY60", "weiss", teile)
             Assert.True(Env.WarteAuf(Function() File.Exists(Path.Combine(Env.appPath, "DataServer", "Backup", "Los2.XML"))))
         Finally
             Mod_Main.Settings.ResteVerwaltenUndOptimieren = False
         End Try
     End Sub
 
-    ''' <summary>Drops lot <paramref name="los"/> (one 6000 bar of SY60 in <paramref name="farbe"/> with the parts given) into
+    ''' <summary>Drops lot <paramref name="los"/> (one 6000 bar of <paramref name="profil"/> in <paramref name="farbe"/> with the parts given) into
     ''' the data-server folder and answers the offcut dialog with OK; returns the offcuts the dialog showed.</summary>
-    Private Shared Function XmlLosMitResten(los As String, farbe As String, teile As String) As String()
+    Private Shared Function XmlLosMitResten(los As String, profil As String, farbe As String, teile As String) As String()
         Dim benutzt As String() = Nothing
         File.WriteAllText(Path.Combine(Env.appPath, "DataServer", los & ".tmp"), "<Datei Name=""" & los & """><OptiZuschnittdaten><Optidaten Name=""" & los & """>" &
-            "<Stabdaten StabNr=""1"" Rohlaenge=""6000"" ProfilName=""SY60"" Farbe=""" & farbe & """>" & teile & "</Stabdaten></Optidaten></OptiZuschnittdaten></Datei>")
+            "<Stabdaten StabNr=""1"" Rohlaenge=""6000"" ProfilName=""" & profil & """ Farbe=""" & farbe & """>" & teile & "</Stabdaten></Optidaten></OptiZuschnittdaten></Datei>")
         File.Move(Path.Combine(Env.appPath, "DataServer", los & ".tmp"), Path.Combine(Env.appPath, "DataServer", los & ".XML"))
         Dim dlg As FRM_OptimierungenBenutzteResteAnzeigen = Nothing
         Assert.True(Env.WarteAuf(Function()
@@ -261,7 +277,7 @@ Public Class NordaRaTests
         Dim benutzt As String() = Nothing
         Mod_Main.Settings.ResteVerwaltenUndOptimieren = True
         Try
-            benutzt = XmlLosMitResten("Los4", "grau",
+            benutzt = XmlLosMitResten("Los4", "SY60", "grau",
                 "<Teiledaten StabNr=""1"" TeileNr=""1"" Laenge=""2500"" AnGehrung=""90"" AbGehrung=""90"" Barcode=""B41""/>" &
                 "<Teiledaten StabNr=""1"" TeileNr=""2"" Laenge=""1500"" AnGehrung=""90"" AbGehrung=""90"" Barcode=""B42""/>")
             Assert.True(Env.WarteAuf(Function() CStr(zeile().Cells("VerplantLos").Value) = "Los4"))

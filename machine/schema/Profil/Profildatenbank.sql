@@ -144,7 +144,8 @@ CREATE TABLE AnschnittKorrektur (
 INSERT INTO SaegeKorrektur (Bezeichnung, Gehrung, WkzNr, BearbNr, FolgeGehrung, FolgeWkzNr, FolgeBearbNr, Korrektur) VALUES ('Gehrung 45', 45, 1, 1, 45, 1, 1, '0.5');
 -- 001 NordaRa (SYRINEX) reads the profile through the queries SYRINEX_ProfilKopf (header; every column not
 -- read by name becomes a profile extension), SYRINEX_FarbKorrektur (cut offset and support per colour) and
--- SYRINEX_Bearbeitungsdaten (one row per machining and R parameter; names starting with the WB start tag).
+-- SYRINEX_Bearbeitungsdaten (one row per machining and R parameter; names starting with the WB start tag: the
+-- machine knows a machining by its WB number, here WB and the machining number BNr).
 -- The SYRINEX header values of a profile stand in ProfilSYRINEX.
 CREATE TABLE ProfilSYRINEX (
   ID INTEGER PRIMARY KEY AUTOINCREMENT,
@@ -168,7 +169,7 @@ CREATE VIEW SYRINEX_ProfilKopf AS SELECT HerstellerListe.ProfilHersteller AS Pro
   LEFT JOIN ProfilSYRINEX ON ProfilListe.IDProfilname = ProfilSYRINEX.IDProfilname;
 CREATE VIEW SYRINEX_FarbKorrektur AS SELECT ProfilListe.Profilname, FarbKorrekturListe.Farbe, FarbKorrekturListe.Zuschnittoffset, FarbKorrekturListe.ProfilAuflage
   FROM FarbKorrekturListe INNER JOIN ProfilListe ON FarbKorrekturListe.IDProfilname = ProfilListe.IDProfilname;
-CREATE VIEW SYRINEX_Bearbeitungsdaten AS SELECT ProfilListe.Profilname, [NC-ProgrammeListe].Bezeichnung AS [NC-ProgrammeListe.Bezeichnung], [NC-ProgrammeListe].Beschreibung,
+CREATE VIEW SYRINEX_Bearbeitungsdaten AS SELECT ProfilListe.Profilname, 'WB' || Bearbeitungsdaten.BNr AS [NC-ProgrammeListe.Bezeichnung], [NC-ProgrammeListe].Beschreibung,
   Bearbeitungsdaten.BNr, Bearbeitungsdaten.Wkz, Bearbeitungsdaten.QUAMEVEXLaenge, Bearbeitungsdaten.StartPosOffset, Bearbeitungsdaten.XPos, Bearbeitungsdaten.YPos,
   Bearbeitungsdaten.ZPos, [NC-ParameterNamen].ParameterName, [NC-ParameterNamen].Beschreibung AS [NC-ParameterNamen.Bezeichnung], [NC-ParameterListe].Wert, [NC-ParameterNamen].Dim
   FROM (((Bearbeitungsdaten INNER JOIN ProfilListe ON Bearbeitungsdaten.IDProfilname = ProfilListe.IDProfilname)
