@@ -321,13 +321,12 @@ Public Class NordaRaTests
         Assert.StartsWith("Fehler in CLS_QUAMEVEX_Server_Puffer", CStr(plc.ReadSymbol("MAIN.QuamevexStab.FehlerS", GetType(String), False)))
     End Sub
 
-    ''' <summary>The PLC variable browser reads the .TPY beside a PLC project and lists its symbols.</summary>
+    ''' <summary>The PLC variable browser reads the .TPY beside a PLC project (the sample machine's Maschine.pro) and lists its symbols.</summary>
     <Fact>
     Public Sub PlcVarLoader_ListsSymbolsOfTpy()
-        Dim tpy As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.TPY")
         Dim f As New CLS_PlcVarLoader(Nothing, "")
         f.Show()
-        f.Load_PLC(Path.ChangeExtension(tpy, ".pro"), "")
+        f.Load_PLC(Path.Combine(Env.Start(), "Maschine.pro"), "")
         Dim tv As TreeView = CType(f.Controls.Find("TreeView1", True)(0), TreeView)
         Dim namen As New List(Of String)
         Dim sammle As Action(Of TreeNodeCollection) = Sub(nodes)
