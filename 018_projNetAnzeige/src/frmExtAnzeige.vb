@@ -1014,6 +1014,11 @@ left:
       End Try
    End Sub
 
+   ' .NET Framework's RaisePaintEvent calls the form's Paint handler whatever the key; Mono looks one up under the key (Me) and calls none.
+   Private Shadows Sub RaisePaintEvent(ByVal key As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+      frmExtAnzeige_Paint(key, e)
+   End Sub
+
    ''' <summary>
    ''' Settings may switch the picture type or variable names, so they are reread before relayout.
    ''' </summary>
