@@ -221,7 +221,10 @@ Friend Class frmInsToolNo
         dbs.Close()
 
         Err().Clear()
+        ' Mono's ShowDialog disables the other forms and enables them again only when the dialog closes, not when it hides (ende).
+        Dim frms() As Form = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Enabled).ToArray
         Me.ShowDialog()
+        For Each f As Form In frms : f.Enabled = True : Next
     End Sub
 
     Private Sub fRes_refreshFormAfterEdit() Handles fRes.refreshFormAfterEdit
