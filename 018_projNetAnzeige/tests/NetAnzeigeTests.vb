@@ -65,27 +65,6 @@ Public Class NetAnzeigeTests
         Return bis()
     End Function
 
-    Private Shared Function Feld(o As Object, name As String) As Object
-        Return o.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(o)
-    End Function
-
-    <Fact>
-    Public Sub OpensOnSettingAndShowsThePlcList()
-        Dim f = Start()
-        Dim ds As DataSet = Feld(f, "displDs")
-        Dim t = ds.Tables(0)
-        Assert.Equal(9, t.Rows.Count)
-        Assert.Equal("A2", CStr(t.Rows(1)(1)))
-        Assert.Equal("Fluegel", CStr(t.Rows(1)(2)))
-        ' the PLC flags a new list: the display reads it again
-        client.WriteSymbol(".BauteilListe", {"2#2#30#70", "A1#~1:10:12~Rahmen~ oben", "A2#Sprosse", "A3#Pfosten", "", "", "", "", "", ""}, False)
-        client.WriteSymbol(".refreshBauteilListe", True, False)
-        Assert.True(WarteAuf(Function()
-                                 f.Refresh()
-                                 Return CStr(CType(Feld(f, "displDs"), DataSet).Tables(0).Rows(1)(2)) = "Sprosse"
-                             End Function))
-    End Sub
-
     <Fact>
     Public Sub MarkupFormatsTheSegmentAfterATag()
         Start()

@@ -168,11 +168,6 @@ Public Class BdaTests
         t.Start()
         fShowWartung.toolAction(fShowWartung.mnuInsTool, Nothing)
         t.Dispose()
-        ' The dialog ends its modal run with Hide, after which Mono leaves the other windows disabled
-        ' (ProjNetMain's message queue then waits); the user's windows are enabled again for the next tests.
-        For Each f As Form In Application.OpenForms
-            f.Enabled = True
-        Next
         Dim r = Sql("ProductionLog.mdb", "SELECT ToolNo, TreatmentNo, MaxTreatmentCounter, Machine FROM ToolReady WHERE ToolDescription = 'Bohrer'")
         Assert.Equal(10001L, CLng(r.Rows(0)("ToolNo")))
         Assert.Equal(-1L, CLng(r.Rows(0)("TreatmentNo")))
