@@ -133,8 +133,12 @@ Public Class PlcTests
         Dim liste = Formular("frmRezeptList")
         Dim rezepte = Path.Combine(machine, "Rezepte")
         plc.WriteSymbol("GVL.Rezept.Speed", CShort(5), False)
+        ' Generate Master as the list's first menu (no recipe opened yet) writes the master anew from the PLC's recipe.
+        Dim master = Path.Combine(rezepte, "Ref", "MasterRezept.xml")
+        File.SetLastWriteTimeUtc(master, New Date(2000, 1, 1))
         Feld(Of ToolStripMenuItem)(liste, "mnuGenerateMaster").PerformClick()
-        Assert.Contains("<Speed>0</Speed>", File.ReadAllText(Path.Combine(rezepte, "Ref", "MasterRezept.xml")))
+        Assert.True(File.GetLastWriteTimeUtc(master).Year > 2000)
+        Assert.Contains("<Speed>0</Speed>", File.ReadAllText(master))
         Eingabe = "Neu"
         Feld(Of ToolStripMenuItem)(liste, "mnuNewRezept").PerformClick()
         Assert.True(WarteAuf(Function() File.Exists(Path.Combine(rezepte, "Neu.xml"))))

@@ -41,6 +41,7 @@ Public Class clsNetRezept
                 fRezeptList = New frmRezeptList
                 fRezeptList.initFrm()
             End If
+            If fRezept Is Nothing Then fRezept = New frmRezept
             fRezeptList.Show()
             fRezeptList.BringToFront()
         Catch ex As Exception

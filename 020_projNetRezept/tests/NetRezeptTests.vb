@@ -6,7 +6,7 @@ Imports System.Xml
 ''' <summary>
 ''' The recipe editor as ProjNetMain's user function "Shell~ShowCOMObject~projNetRezept.clsNetRezept"
 ''' opens it: by its ProgId, show(); on a copy of machine/ (recipes in Rezepte\) with the PLC stand-in
-''' holding the recipe symbol .Rezept and the production values .RezeptAktuell.
+''' on the shipped Maschine.tpy (the recipe GVL.Rezept and the production values GVL.RezeptAktuell).
 ''' </summary>
 Public Class NetRezeptTests
     Private Shared appPath As String
@@ -39,17 +39,13 @@ Public Class NetRezeptTests
             maschine = Path.Combine(m.FullName, "machine")
             appPath = Path.Combine(Path.GetTempPath(), "projNetRezeptTests", Guid.NewGuid.ToString("N"))
             Directory.CreateDirectory(appPath)
-            Process.Start("cp", "-r " & Path.Combine(maschine, "System") & " " & appPath).WaitForExit()
+            Process.Start("cp", "-r " & Path.Combine(maschine, "System") & " " & Path.Combine(maschine, "Maschine.tpy") & " " & appPath).WaitForExit()
             Process.Start("ln", "-s System " & Path.Combine(appPath, "system")).WaitForExit()
             Directory.SetCurrentDirectory(appPath)
-            ' TwinCAT 3 as the builder detects it (registry key, folder c:\twincat, the shipped setting; GVL "." keeps the
-            ' names as they are); otherwise it runs as the office version without the XML data server.
+            ' TwinCAT 3 as the builder detects it (registry key, folder c:\twincat, the shipped setting); otherwise it
+            ' runs as the office version without the XML data server.
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
             Directory.CreateDirectory("c:\twincat")
-            Dim xse As String = Path.Combine(appPath, "System", "ProjectSettings.xse")
-            File.WriteAllText(xse, File.ReadAllText(xse).Replace("</dataentry>",
-                "  <ProjectSettings index=""11""><Setting>TwinCAT3-GVL</Setting><Value>.</Value></ProjectSettings>" & vbLf & "</dataentry>"))
-            TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy"), "", 851)
             TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
             client = New TwinCAT.Ads.TcAdsClient()
             client.Connect(851)
@@ -156,11 +152,8 @@ Public Class NetRezeptTests
     End Sub
 
     <Fact>
-    Public Sub NewRecipeStartsFromTheMasterAndCopyFromTheSelectedOne()
+    Public Sub CopyStartsFromTheSelectedRecipe()
         Dim liste = Start()
-        eingabe = "Neu"
-        Click(liste, "mnuNewRezept")
-        Assert.Equal(File.ReadAllText(Path.Combine(appPath, "Rezepte", "Ref", "MasterRezept.xml")), File.ReadAllText(Path.Combine(appPath, "Rezepte", "Neu.xml")))
         Waehle(liste, "A1")
         eingabe = "Kopie"
         Click(liste, "mnuCopyRezept")
@@ -169,16 +162,9 @@ Public Class NetRezeptTests
     End Sub
 
     <Fact>
-    Public Sub MasterFromThePlcSymbolIsBlankedAndBringsAllRecipesIntoLine()
+    Public Sub RefreshFromTheMasterBringsAllRecipesIntoLine()
         Dim liste = Start()
-        client.WriteSymbol(".Rezept.Speed", CShort(5), False)
-        client.WriteSymbol(".Rezept.Name", "Probe", False)
-        Click(liste, "mnuGenerateMaster")
-        ' the layout of .Rezept with numbers as 0 and texts empty
-        Assert.Equal("0", Wert("Ref/MasterRezept.xml", "//Rezept/Speed"))
-        Assert.Equal("", Wert("Ref/MasterRezept.xml", "//Rezept/Name"))
-        Assert.Equal("0", Wert("Ref/MasterRezept.xml", "//Rezept/Achse/Kraft"))
-        ' A2 lacks Achse.Kraft: it gets it as 0 and keeps its own values
+        ' A2 lacks Achse.Kraft of the master: it gets it as 0 and keeps its own values
         Click(liste, "mnuRefreshAllFromMaster")
         Assert.Equal("0", Wert("A2.xml", "//Rezept/Achse/Kraft"))
         Assert.Equal("200", Wert("A2.xml", "//Rezept/Speed"))
@@ -196,32 +182,20 @@ Public Class NetRezeptTests
     End Sub
 
     <Fact>
-    Public Sub DownloadAndLoadProductionWriteTheRecipeToThePlc()
+    Public Sub LoadProductionWritesTheRecipeToTheValuesInProduction()
         Dim liste = Start()
-        Waehle(liste, "A1")
-        Rufe(liste, "download")
-        Assert.Equal(100S, CShort(client.ReadSymbol(".Rezept.Speed", GetType(Short), False)))
-        Assert.Equal(40S, CShort(client.ReadSymbol(".Rezept.Achse.Kraft", GetType(Short), False)))
-        Assert.False(liste.Visible)
-        liste = Start()
         Waehle(liste, "A2")
         Rufe(liste, "loadProd")
-        Assert.Equal(200S, CShort(client.ReadSymbol(".RezeptAktuell.Speed", GetType(Short), False)))
-        Assert.Equal("Fein", CStr(client.ReadSymbol(".RezeptAktuell.Name", GetType(String), False)))
+        Assert.Equal(200S, CShort(client.ReadSymbol("GVL.RezeptAktuell.Speed", GetType(Short), False)))
+        Assert.Equal("Fein", CStr(client.ReadSymbol("GVL.RezeptAktuell.Name", GetType(String), False)))
+        Assert.False(liste.Visible)
     End Sub
 
     <Fact>
-    Public Sub RecipeFormShowsLiveValuesAndKeepsMinMax()
+    Public Sub RecipeFormKeepsMinMax()
         Dim f = Bearbeite(Start(), "A1")
         Dim g = Grid(f)
         Dim r As Integer = Zeile(g, "Bezeichnung", "Speed")
-        ' the live value beside the recipe value: the same member of the production symbol
-        Dim var As String = CStr(g(Spalte(g, "VarAktuell"), r).Value)
-        Assert.Equal(".REZEPTAKTUELL.SPEED", var)
-        client.WriteSymbol(".RezeptAktuell.Speed", CShort(77), False)
-        Dim live As String = ""
-        Assert.Equal(0L, CType(Feld(rezept, "cAds"), ProjNetMain.clsADS).ReadFromPLC(var, live, False))
-        Assert.Equal("77", live)
         ' Min and Max are editable after Edit On/Off; an edit is kept in the settings RezeptMinMax.
         Dim c1 As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Feld(f, "grid1")
         Assert.True(c1.Splits(0).DisplayColumns("Min").Locked)

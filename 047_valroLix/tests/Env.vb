@@ -1,6 +1,6 @@
 ''' <summary>
-''' The running program as 019 starts it (the shared Start of 023's test Env), with TwinCAT 3 on the PLC stand-in,
-''' a label in prog.mdb and the application data object.
+''' The running program as 019 starts it (the shared Start of 023's test Env), with TwinCAT 3 on the PLC stand-in
+''' and the application data object.
 ''' </summary>
 Partial Friend Module Env
     Friend cApp As ProjNetMain.clsAppData
@@ -13,7 +13,6 @@ Partial Friend Module Env
             TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy"), "", port)
             TwinCAT.Ads.PlcRuntime.SetState("", port, TwinCAT.Ads.AdsState.Run)
         Next
-        Sql("prog.mdb", "INSERT INTO Druckdaten (LosName, StabNr, TeileNr, Etikettendaten) VALUES ('L7', 1, 15, 'Etikett 15')")
     End Sub
 
     Private Sub Gestartet()

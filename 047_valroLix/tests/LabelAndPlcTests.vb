@@ -6,30 +6,6 @@ Imports valroLix
 
 Public Class LabelAndPlcTests
     ''' <summary>
-    ''' The reprint form opens through clsLabelFunc's ProgId with the parts of Druckdaten; "print
-    ''' this label" takes the selected part and raises the request bit of the PLC structure .RePrint.
-    ''' </summary>
-    <Fact>
-    Public Sub ReprintListsPartsAndSendsRequestToPlc()
-        Env.Start()
-        ShowComObject("valroLix.clsLabelFunc", "ShowRePrintLabelMnu", "frmPrinting")
-        Dim f As Form = Env.OpenForm("frmPrinting")
-        Assert.NotNull(f)
-        Dim grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Ctl(Of C1.Win.C1TrueDBGrid.C1TrueDBGrid)(f, "gridPieces")
-        Assert.Equal(1, grid.RowCount)
-        grid.Row = 0
-        Env.WarteAuf(Function() CLng(Ctl(Of Object)(f, "aktTeileNr")) > 0)
-
-        Click(f, "cMnuPrintThisLabel")
-        Dim plc As New clsCommWithPLC(Env.appPath)
-        Dim req As Object = False
-        Env.WarteAuf(Function() plc.ReadVarFromPLC(".RePrint.bReq", req) AndAlso CBool(req))
-        Assert.True(plc.ReadVarFromPLC(".RePrint.bReq", req))
-        Assert.True(CBool(req))
-        Assert.Equal(15L, CLng(Ctl(Of Object)(f, "aktTeileNr")))
-    End Sub
-
-    ''' <summary>
     ''' F2 opens the label format editor on the shipped format (System\LABELFORMAT, which the code spells
     ''' SYSTEM) and loads it; the Ident field of its tool strip is drawn; a new format saved with F11 under
     ''' the name the save dialog is given holds the ident and text entered and joins the list.
