@@ -168,29 +168,36 @@ Public Class MachineTests
         Assert.True(Bis(Function() CDbl(f.gridRPara1(5, "Wert")) = 3.5))
     End Sub
 
-    ''' <summary>Part tracking: the Teileverfolgung menu shows the ring's positions; a double-click on one shows its parts.</summary>
+    ''' <summary>Part tracking on Maschine.tpy: the Teileverfolgung menu shows the ring's positions; a double-click on one shows its parts, whose production view is filtered to the part.</summary>
     <Fact>
     Public Sub TeileverfolgungShowsTheRingAndAPosition()
         Start()
         For nr As Integer = 1 To 9
             plc.WriteSymbol("GVL.ring[" & nr & "].Caption", "Teil " & nr, False)
         Next
-        plc.WriteSymbol("GVL.ring[5].buff", New Integer() {3, 7, 0, 0}, False)
+        plc.WriteSymbol("GVL.ring[5].buff", New Integer() {3, 7}, False)
         plc.WriteSymbol("GVL.ring[5].in", 2, False)
         plc.WriteSymbol("GVL.ring[5].out", 0, False)
+        plc.WriteSymbol("GVL.teiledaten[3].proddat.LosName", "A1", False)
+        plc.WriteSymbol("GVL.teiledaten[3].proddat.TeileNr", 2, False)
         Dim main = StartTests.Maschine()
         main.mnuTeileverfolgung.PerformClick()
         Dim f = Offen(Of frmVerfolgung)()
-        Assert.True(Bis(Function() Convert.ToString(f.grid(1, 1)).StartsWith("Teil 5")))
+        ' Each of the nine positions shows its caption from the PLC.
+        Assert.True(Bis(Function() Enumerable.Range(1, 9).All(Function(nr) Convert.ToString(f.grid((nr - 1) \ 3, (nr - 1) Mod 3)).StartsWith("Teil "))))
         Dim zelle = f.grid.GetCellDisplayRectangle(1, 1, False)
         GetType(frmVerfolgung).GetMethod("grid_MouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f,
             {f.grid, New MouseEventArgs(MouseButtons.Left, 2, zelle.X + 2, zelle.Y + 2, 0)})
         Dim t = Offen(Of frmVerfolgungShowTeile)()
         Assert.True(Bis(Function() t.Text.StartsWith("Teil 5") AndAlso t.Text.EndsWith(":2")), t.Text)
-        ' Its production data: 052's production tree, through ProdFlexData~Show...
+        ' The first part's data from the PLC; with its row current, the production view shows that piece alone.
+        Assert.True(Bis(Function() Convert.ToString(t.flex(3, 0)) = "LosName" AndAlso Convert.ToString(t.flex(3, 1)) = "A1"))
+        t.flex.Row = 3
         Verstecke()
         t.mnuProduktionsdatenanzeige.PerformClick()
         Assert.True(WarteAuf(Function() Env.Offen("frmFlexProdanzeige")), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
+        Dim p = Application.OpenForms.Cast(Of Form).First(Function(o) o.Name = "frmFlexProdanzeige")
+        Assert.Equal("LosName='A1' and TeileNr=2", CStr(p.GetType().GetField("whereClause", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(p)))
     End Sub
 
     ''' <summary>Plant status: the Anlagenstatus menu shows the sections of System\Anlagenstatus.xse with the PLC's state; Auto starts them.</summary>

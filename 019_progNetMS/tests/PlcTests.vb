@@ -2,13 +2,10 @@ Imports System.Reflection
 
 ''' <summary>
 ''' The machine with its PLC in TwinCAT mode (Env.Start; GVL the default global list): the PLC stand-in on port
-''' 851 holds the symbols of plc.tpy too; the re-cut requests come from MAIN.stReCut (setting PLCStructureNameReCut).
+''' 851 holds the symbols of plc.tpy too; the re-cut requests come from MAIN.stReCut (machine/'s setting PLCStructureNameReCut).
 ''' </summary>
 Friend Module Tc3
     Friend Sub Einrichten()
-        Dim xse = Path.Combine(machine, "System", "Nachfertigung.xse")
-        File.WriteAllText(xse, File.ReadAllText(xse).Replace("<Setting>PLCStructureNameReCut</Setting>" & vbLf & "    <Value />",
-                                                             "<Setting>PLCStructureNameReCut</Setting>" & vbLf & "    <Value>MAIN.stReCut</Value>"))
         ' A lot with one bar and its two pieces.
         Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(machine, "System", "prog.mdb"))
             c.Open()
@@ -100,7 +97,10 @@ Public Class PlcTests
         Assert.True(WarteAuf(Function() Formular("Demo") IsNot Nothing))
         Dim lbl = Formular("Demo").Controls.Find("1", True).Single()
         Assert.True(WarteAuf(Function() lbl.Text = "Automatik"), lbl.Text)
-        Assert.True(WarteAuf(Function() CBool(Wert("GVL.HMIShowForm.Demo.Visible", GetType(Boolean)))))
+        Assert.Contains("Demo Version", Formular("Demo").Text)
+        Assert.Equal("Demo", CStr(Wert("GVL.ActiveDynForm", GetType(String))))
+        ' The request is answered: Show reset, Visible set.
+        Assert.True(WarteAuf(Function() Not CBool(Wert("GVL.HMIShowForm.Demo.Show", GetType(Boolean))) AndAlso CBool(Wert("GVL.HMIShowForm.Demo.Visible", GetType(Boolean)))))
     End Sub
 
     ''' <summary>

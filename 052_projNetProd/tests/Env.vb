@@ -29,11 +29,8 @@ Partial Friend Module Env
         If cProd Is Nothing Then
             Kopie()
             Sql("prog.mdb", Daten)
-            ' The re-cut requests come from MAIN.stReCut of the PLC.
-            Dim xse As String = Path.Combine(appPath, "System", "Nachfertigung.xse")
-            File.WriteAllText(xse, File.ReadAllText(xse).Replace("<Setting>PLCStructureNameReCut</Setting>" & vbLf & "    <Value />",
-                                                                 "<Setting>PLCStructureNameReCut</Setting>" & vbLf & "    <Value>MAIN.stReCut</Value>"))
-            ' The PLC stand-in runs the symbols on 801, the port of a machine without TwinCAT 3.
+            ' The re-cut requests come from MAIN.stReCut of the PLC (machine/'s setting PLCStructureNameReCut); the PLC
+            ' stand-in runs the symbols on 801, the port of a machine without TwinCAT 3.
             TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "recut.tpy"), "", 801)
             TwinCAT.Ads.PlcRuntime.SetState("", 801, TwinCAT.Ads.AdsState.Run)
             client = New TwinCAT.Ads.TcAdsClient()

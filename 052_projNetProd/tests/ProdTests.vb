@@ -90,22 +90,12 @@ Public Class ProdTests
     End Sub
 
     <Fact>
-    Public Sub PlcReCutRequestAddsThePieceToTheOpenReCutList()
-        Dim p = Start()
-        p.showNachf()
-        Dim f = projNetProd.modNetProd.fNachf
-        Dim tabelle = projNetProd.modNetProd.dsProdNachf.Tables("ProdNachf")
-        Dim n = tabelle.Rows.Count
-        SetPlc("Value", "AddPieceIfVisible#A1#2")
-        SetPlc("bReq", True)
-        ' The program answers the request by resetting bReq, after its result.
-        WarteAuf(Function() Not CBool(Plc("bReq", GetType(Boolean))))
-        Assert.False(CBool(Plc("bReq", GetType(Boolean))))
-        Assert.Equal(0, CInt(Plc("errNumber", GetType(Integer))))
-        Assert.Equal(n + 1, tabelle.Rows.Count)
+    Public Sub PlcReCutRequestOfAnUnknownBarcodeAnswersNoDataFound()
+        Start().showNachf()
         SetPlc("Value", "AddPieceBarcodeIfVisible#BC-XX")
         SetPlc("bReq", True)
-        WarteAuf(Function() Not CBool(Plc("bReq", GetType(Boolean))))
+        ' The program answers the request by resetting bReq, after its result.
+        Assert.True(WarteAuf(Function() Not CBool(Plc("bReq", GetType(Boolean)))))
         Assert.Equal(3, CInt(Plc("errNumber", GetType(Integer))))
         Assert.Equal("No Data found!", CStr(Plc("errText", GetType(String))))
     End Sub

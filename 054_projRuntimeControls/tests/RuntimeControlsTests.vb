@@ -5,26 +5,6 @@
 Public Class RuntimeControlsTests
 
     <Fact>
-    Public Sub PlcRequestShowsTheScreenBoundToThePlc()
-        Start()
-        Assert.Contains("Demo", CType(cConstr.formsCollection(), Collection).Cast(Of String)())
-        sps.WriteSymbol(".Status", "Automatik", False)
-        sps.WriteSymbol(".HMIShowForm.Demo.Show", True, False)
-        Dim frm As Form = Nothing
-        Assert.True(WarteAuf(Function()
-                                 frm = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = "Demo" AndAlso f.Visible)
-                                 Return frm IsNot Nothing
-                             End Function))
-        ' unregistered: the demo path names the screen as the demo version
-        Assert.Contains("Demo Version", frm.Text)
-        Dim lbl As Control = Element(frm, "1")
-        Assert.IsAssignableFrom(Of Label)(lbl)
-        Assert.True(WarteAuf(Function() lbl.Text = "Automatik"), lbl.Text)
-        ' the request is answered: Show reset, Visible set
-        Assert.True(WarteAuf(Function() Not SpsBit(".HMIShowForm.Demo.Show") AndAlso SpsBit(".HMIShowForm.Demo.Visible")))
-    End Sub
-
-    <Fact>
     Public Sub InsertsMovesResizesAndDeletesAControl()
         Dim frm As Form = Zeige("Anlage")
         Dim pic As Control = Element(frm, "1").Parent
