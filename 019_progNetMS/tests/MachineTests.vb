@@ -198,6 +198,10 @@ Public Class MachineTests
         Assert.True(WarteAuf(Function() Env.Offen("frmFlexProdanzeige")), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
         Dim p = Application.OpenForms.Cast(Of Form).First(Function(o) o.Name = "frmFlexProdanzeige")
         Assert.Equal("LosName='A1' and TeileNr=2", CStr(p.GetType().GetField("whereClause", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(p)))
+        ' The part's row goes on showing the PLC's value.
+        t.Show()
+        Warte(500)
+        Assert.Equal("A1", Convert.ToString(t.flex(3, 1)))
     End Sub
 
     ''' <summary>Plant status: the Anlagenstatus menu shows the sections of System\Anlagenstatus.xse with the PLC's state; Auto starts them.</summary>

@@ -400,7 +400,7 @@ Friend Class clsVerfolgungRefreshTeil
             nodeData = grid.GetUserData(row, col)
             If Not nodeData Is Nothing Then
                 txt = getVarName(nodeData.node, "")
-                nodeData.plc = txt
+                nodeData.plc = "." & txt
                 txt = txt.Replace(cVerf.plcTeiledatenName & "[", "")
                 val = getValue(txt)
                 ' Returns -1 unless a part index above 0 was found.
@@ -456,7 +456,7 @@ Friend Class clsVerfolgungRefreshTeil
 
             If Not nodeData Is Nothing Then
                 txt = getVarName(nodeData.node, "")
-                nodeData.plc = txt
+                nodeData.plc = "." & txt
                 txt = txt.Replace(cVerf.plcTeiledatenName & "[", "")
                 val2 = getValue(txt)
 
