@@ -408,6 +408,7 @@ Partial Public Class clsConnBuilder
         Try
             ' Resources are saved before the login event. A failed save does not stop the event.
             res.saveResourceDB(True)
+            res.refreshAllScreens()
         Catch ex As Exception
 
         End Try
