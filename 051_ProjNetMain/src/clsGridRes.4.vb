@@ -264,12 +264,12 @@ Partial Public Class clsGridRes
                     If strlist(0) <> "" And strlist(1) <> "" And strlist(2) <> "" Then
                         Dim tabName As String
                         tabName = strlist(0)
-                        ' Drops the first character and the last four, then turns backslashes into
-                        ' '#'. For example "\Sub\Tab.xml" (length 12) gives Substring(1, 7) =
+                        ' Drops the first character and the last four, then turns backslashes and
+                        ' slashes into '#'. For example "\Sub\Tab.xml" (length 12) gives Substring(1, 7) =
                         ' "Sub\Tab", then "Sub#Tab#" & strlist(1). Fewer than five characters
                         ' throws, and the catch leaves the column without a drop-down.
                         tabName = tabName.Substring(1, tabName.Length - 5)
-                        tabName = tabName.Replace("\", "#")
+                        tabName = tabName.Replace("\", "#").Replace("/", "#")
                         tabName = tabName & "#" & strlist(1)
                         clsdg = Nothing
                         clsdg = New clsGridDropDownRes(Me, Me.frmMain, gridMain, tabName,

@@ -762,6 +762,8 @@ Public Class AdminScreenTests
                     End Sub)
                 dd.mnuSave.PerformClick()
                 Assert.Equal("Auftrag", s.grid.Columns("Value").DropDown.Columns("JobName").Caption)
+                ' Saved as the drop-down's own resource (the picked path's folders become part of its name).
+                Assert.Single(Directory.GetFiles(Path.Combine(Env.appPath, "LangRes", "Grid"), "System#Storage#JoData.xgrd", SearchOption.AllDirectories))
             Finally
                 s.Close()
             End Try
