@@ -408,7 +408,9 @@ Partial Public Class clsConnBuilder
         Try
             ' Resources are saved before the login event. A failed save does not stop the event.
             res.saveResourceDB(True)
-            res.refreshAllScreens()
+            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                If res(f) IsNot Nothing Then res(f).reload()
+            Next
         Catch ex As Exception
 
         End Try
