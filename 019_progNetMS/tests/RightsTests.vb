@@ -24,7 +24,7 @@ Public Class RightsTests
                         Dim e = Application.OpenForms.OfType(Of ProjNetMain.frmEditFrmRes).First(Function(x) x.Visible)
                         Dim r = Enumerable.Range(0, e.grid.Rows.Count).First(Function(i) Convert.ToString(e.grid(i, "Name")) = "btnF05")
                         e.grid.Row = r
-                        GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(e.grid, {New DataGridViewCellEventArgs(e.grid.Columns.IndexOf("UserRights"), r)})
+                        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(e.grid, {New DataGridViewCellEventArgs(e.grid.Columns.IndexOf("UserRights"), r)})
                         e.Close()
                         Antwort = Nothing
                     End Sub

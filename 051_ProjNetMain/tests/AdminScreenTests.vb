@@ -206,7 +206,7 @@ Public Class AdminScreenTests
     Friend Shared Sub CellButton(grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid, row As Integer, col As String)
         grid.Row = row
         Dim c As Integer = grid.Columns.IndexOf(col)
-        GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(c, row)})
+        GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(c, row)})
     End Sub
 
     ''' <summary>The grid row whose column col holds val.</summary>
