@@ -517,7 +517,7 @@ Partial Friend Class frmBearbeitungen
         End Try
     End Sub
     Private Sub mnuRefresh_Click(sender As Object, e As EventArgs) Handles mnuRefresh.Click
-        rebind()
+        updateBearb(0, 0, False)
     End Sub
 
     ''' <summary>

@@ -128,4 +128,14 @@ Public Class BearbeitungenTests
         Assert.False(CBool(Feld(f, "bRefreshGridPara").GetValue(f)))
         Assert.NotSame(alt, Feld(f, "_resGPara").GetValue(f))
     End Sub
+
+    <Fact>
+    Public Sub RefreshShowsTheDatabaseValuesOfTheMachinings()
+        Dim f = Oeffne("F80")
+        ' Another user changes the depth of the profile's machining (IDParameter 3) in the database.
+        Env.Abfrage("UPDATE Bearbeitungsdaten SET Tiefe=7.5 WHERE IDParameter=3")
+        f.mnuRefresh.PerformClick()
+        Dim row = Enumerable.Range(0, f.grid.RowCount).First(Function(i) CInt(f.grid(i, "IDParameter")) = 3)
+        Assert.Equal(7.5, CDbl(f.grid(row, "Tiefe")))
+    End Sub
 End Class
