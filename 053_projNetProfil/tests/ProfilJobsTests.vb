@@ -8,7 +8,7 @@ Imports projNetProfil
 Public Class ProfilJobsTests
 
     ''' <summary>The profile list, shown, with the row of that profile current.</summary>
-    Private Shared Function Liste(profil As String) As frmProfilListe
+    Friend Shared Function Liste(profil As String) As frmProfilListe
         Env.Start().showProfilListe()
         Env.WarteAuf(Function() modNetProfil.fProfListe.Visible AndAlso modNetProfil.fProfListe.grid.RowCount > 0)
         Dim f = modNetProfil.fProfListe
@@ -275,21 +275,22 @@ Public Class ProfilJobsTests
 End Class
 
 ''' <summary>
-''' The profile's DXF drawing (011's control) in the machining form of 053.
+''' The profile's DXF drawing (011's control) in the machining form of 053, opened from the profile list.
 ''' </summary>
 Public Class ProfilDxfTests
     <Fact>
     Public Sub DxfDrawingShowsTheProfileOutline()
-        Env.Start()
+        ' F80: the row the list opens on at the program's start.
+        ProfilJobsTests.Liste("F80").mnuBearbeitungen.PerformClick()
         Dim f = modNetProfil.fBearbeitungen
-        f.showBearb("P70")
         Dim visu = DirectCast(GetType(frmBearbeitungen).GetField("ctrlProfilDXFVisu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Control)
         Dim pic = DirectCast(visu.Controls.Find("picVisuDxf", True)(0), PictureBox)
-        ' The sample profile's lines are coloured (blue box, green circle, yellow arc) over the grey
-        ' grid and the black and red axes: poll until they show.
+        Dim geladen = visu.GetType().GetField("actVisual", BindingFlags.NonPublic Or BindingFlags.Instance)
+        ' The sample profile's lines are coloured (blue box, green circle, yellow arc) over the grey grid and the
+        ' black and red axes: poll until the control holds F80's drawing and they show.
         Dim farbig As Integer = 0
         Dim ende = Now.AddSeconds(30)
-        While farbig < 5 AndAlso Now < ende
+        While (farbig < 5 OrElse CStr(CallByName(geladen.GetValue(visu), "PrfName", CallType.Get)) <> "F80") AndAlso Now < ende
             Env.Warte(200)
             Using b As New Drawing.Bitmap(pic.Width, pic.Height)
                 pic.DrawToBitmap(b, New Drawing.Rectangle(0, 0, b.Width, b.Height))
@@ -303,6 +304,7 @@ Public Class ProfilDxfTests
                 Next
             End Using
         End While
+        Assert.Equal("F80", CStr(CallByName(geladen.GetValue(visu), "PrfName", CallType.Get)))
         Assert.True(farbig >= 5, "coloured pixels: " & farbig)
     End Sub
 End Class
