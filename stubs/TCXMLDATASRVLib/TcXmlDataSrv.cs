@@ -1,6 +1,6 @@
 // Stand-in for the TwinCAT XML data server (COM class TCXMLDATASRVLib.TcXmlDataSrv): writes the
 // values of an XML document into PLC symbols and writes PLC symbols out as XML, on the in-memory
-// PLC of the TwinCAT.Ads stand-in.
+// PLC of the TwinCAT.Ads stand-in. A symbol the PLC lacks is ADS's symbol-not-found, both ways.
 //
 // Mapping: the element the XPath selects stands for the symbol; its child elements are the
 // symbol's members ("Sym.Member"), repeated elements are array items ("Sym.Arr[0]", "[1]" ...)
@@ -122,11 +122,7 @@ namespace TCXMLDATASRVLib
 
         private static void WriteValue(TcAdsClient client, string name, ITcAdsSymbol symbol, string text)
         {
-            if (symbol == null)
-            {
-                client.WriteSymbol(name, Infer(text), false);
-                return;
-            }
+            if (symbol == null) throw new AdsErrorException(AdsErrorCode.DeviceSymbolNotFound, "Symbol not found: " + name);
             Type type = ((ITcAdsSymbol5)symbol).DataType.ManagedType;
             if (type != null && type.IsArray)
             {
@@ -159,17 +155,6 @@ namespace TCXMLDATASRVLib
             return Convert.ChangeType(double.Parse(text, NumberStyles.Float, CultureInfo.InvariantCulture), type, CultureInfo.InvariantCulture);
         }
 
-        /// <summary>The value a text gives a member the PLC does not know yet.</summary>
-        private static object Infer(string text)
-        {
-            text = text.Trim();
-            int i; double d;
-            if (text.Equals("true", StringComparison.OrdinalIgnoreCase) || text.Equals("false", StringComparison.OrdinalIgnoreCase))
-                return text.Equals("true", StringComparison.OrdinalIgnoreCase);
-            if (int.TryParse(text, NumberStyles.Integer, CultureInfo.InvariantCulture, out i)) return i;
-            if (double.TryParse(text, NumberStyles.Float, CultureInfo.InvariantCulture, out d)) return d;
-            return text;
-        }
         #endregion
 
         #region PLC -> XML

@@ -190,69 +190,6 @@ namespace TwinCAT.Ads
             return null;
         }
 
-        private static readonly object[,] Names =
-        {
-            { typeof(bool), "BOOL", AdsDatatypeId.ADST_BIT },
-            { typeof(byte), "BYTE", AdsDatatypeId.ADST_UINT8 },
-            { typeof(sbyte), "SINT", AdsDatatypeId.ADST_INT8 },
-            { typeof(short), "INT", AdsDatatypeId.ADST_INT16 },
-            { typeof(ushort), "UINT", AdsDatatypeId.ADST_UINT16 },
-            { typeof(int), "DINT", AdsDatatypeId.ADST_INT32 },
-            { typeof(uint), "UDINT", AdsDatatypeId.ADST_UINT32 },
-            { typeof(long), "LINT", AdsDatatypeId.ADST_INT64 },
-            { typeof(ulong), "ULINT", AdsDatatypeId.ADST_UINT64 },
-            { typeof(float), "REAL", AdsDatatypeId.ADST_REAL32 },
-            { typeof(double), "LREAL", AdsDatatypeId.ADST_REAL64 },
-            { typeof(TimeSpan), "TIME", AdsDatatypeId.ADST_BIGTYPE },
-            { typeof(DateTime), "DT", AdsDatatypeId.ADST_BIGTYPE },
-        };
-
-        private static bool Scalar(Type t, out string name, out AdsDatatypeId id)
-        {
-            for (int i = 0; i < Names.GetLength(0); i++)
-                if ((Type)Names[i, 0] == t) { name = (string)Names[i, 1]; id = (AdsDatatypeId)Names[i, 2]; return true; }
-            name = t.Name;
-            id = AdsDatatypeId.ADST_BIGTYPE;
-            return false;
-        }
-
-        /// <summary>The PLC declaration a first written value gives its new symbol.</summary>
-        internal static void Describe(object value, int[] args, out string typeName, out AdsDatatypeId id, out int size, out Type managed)
-        {
-            Type t = value.GetType();
-            managed = t;
-            if (t == typeof(string))
-            {
-                int n = args != null && args.Length > 0 ? args[0] : Math.Max(80, PlcText.Ansi.GetByteCount((string)value));
-                typeName = "STRING(" + n + ")";
-                id = AdsDatatypeId.ADST_STRING;
-                size = n + 1;
-                return;
-            }
-            if (t.IsArray)
-            {
-                Array a = (Array)value;
-                Type e = t.GetElementType();
-                string elemName;
-                if (e == typeof(string))
-                {
-                    int n = args != null && args.Length > 0 ? args[0] : 80;
-                    elemName = "STRING(" + n + ")";
-                    id = AdsDatatypeId.ADST_BIGTYPE;
-                    size = (n + 1) * a.Length;
-                }
-                else
-                {
-                    Scalar(e, out elemName, out id);
-                    size = ElementSize(e) * a.Length;
-                }
-                typeName = "ARRAY [0.." + (a.Length - 1) + "] OF " + elemName;
-                return;
-            }
-            Scalar(t, out typeName, out id);
-            size = ElementSize(t);
-        }
-
         /// <summary>The .NET type and ADS type id of a PLC type name (as a .tpy file spells it).</summary>
         internal static void FromPlcType(string typeName, int size, out AdsDatatypeId id, out Type managed)
         {

@@ -1,7 +1,7 @@
 // Stand-in for the TwinCAT.Ads library: the PLC and ADS router themselves, kept in memory in this
 // process. Each ADS device (net id + port) has its own memory (bytes per index group), its symbols
-// (made by the first write of a name, or read from a .tpy file: at start the one that the working
-// folder's setting PLC-TpyFile names), variable handles, its state and the change notifications
+// (read from a .tpy file: at start the one that the working folder's setting PLC-TpyFile names;
+// a name it lacks is symbol-not-found on read and write), variable handles, its state and the change notifications
 // clients registered on it. All clients in the process share it.
 using System;
 using System.Collections.Generic;
@@ -48,7 +48,7 @@ namespace TwinCAT.Ads
     /// </summary>
     internal sealed class PlcDevice
     {
-        /// <summary>Index group of the PLC's variable memory, where symbols made by a first write are placed.</summary>
+        /// <summary>Index group of the PLC's variable memory, where symbols declared without a place are put.</summary>
         internal const long SymbolArea = 0x4040;
         private const long FirstOffset = 0x100;
 
@@ -101,16 +101,6 @@ namespace TwinCAT.Ads
                 symbols[s.Name] = s;
                 return s;
             }
-        }
-
-        /// <summary>The symbol a first write makes; a later write keeps the declaration.</summary>
-        internal PlcSymbol DeclareFor(string name, object value, int[] args)
-        {
-            PlcSymbol s = Find(name);
-            if (s != null) return s;
-            string typeName; AdsDatatypeId id; int size; Type managed;
-            PlcMarshal.Describe(value, args, out typeName, out id, out size, out managed);
-            return Declare(name, typeName, id, size, managed);
         }
 
         internal int CreateHandle(string name)

@@ -1,6 +1,6 @@
 // Stand-in for the TwinCAT.Ads library: TcAdsClient, the ADS client of the parts, here talking to
-// the in-memory PLC of this process (PlcRuntime). Reads return what was written; a first write of a
-// name declares the symbol; change notifications arrive (asynchronously, on the creating thread's
+// the in-memory PLC of this process (PlcRuntime). Reads return what was written; a read or write of a
+// name the PLC lacks fails with ADS's symbol-not-found, as on a PLC; change notifications arrive (asynchronously, on the creating thread's
 // synchronization context where there is one) when the watched bytes change.
 using System;
 using System.Collections.Generic;
@@ -187,7 +187,7 @@ namespace TwinCAT.Ads
 
         internal PlcDevice Device { get { return Target(); } }
 
-        /// <summary>A handle of a name; the name becomes a symbol when the first value is written through it.</summary>
+        /// <summary>A handle of a name; a read or write through it fails while the PLC lacks the symbol.</summary>
         public int CreateVariableHandle(string name)
         {
             if (string.IsNullOrWhiteSpace(name)) throw new AdsErrorException(AdsErrorCode.DeviceSymbolNotFound, "Symbol not found: " + name);
@@ -330,9 +330,7 @@ namespace TwinCAT.Ads
 
         public void WriteAny(int variableHandle, object value, int[] args)
         {
-            PlcDevice d = Target();
-            PlcSymbol s = d.DeclareFor(d.HandleName(variableHandle), value, args);
-            WriteValue(s, value, args);
+            WriteValue(HandleSymbol(variableHandle), value, args);
         }
 
         public void Write(long indexGroup, long indexOffset, AdsStream dataStream)
@@ -352,11 +350,10 @@ namespace TwinCAT.Ads
             Write(s.IndexGroup, s.IndexOffset, dataStream);
         }
 
-        /// <summary>Writes a value to a symbol; the first write of an unknown name declares it.</summary>
+        /// <summary>Writes a value to a symbol; a name the PLC lacks is symbol-not-found.</summary>
         public void WriteSymbol(string name, object value, bool reloadSymbolInfo)
         {
-            if (string.IsNullOrWhiteSpace(name)) throw new AdsErrorException(AdsErrorCode.DeviceSymbolNotFound, "Symbol not found: " + name);
-            WriteValue(Target().DeclareFor(name, value, null), value, null);
+            WriteValue(Symbol(name), value, null);
         }
 
         public void WriteSymbol(ITcAdsSymbol symbol, object value)
