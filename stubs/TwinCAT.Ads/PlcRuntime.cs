@@ -1,8 +1,9 @@
 // Stand-in for the TwinCAT.Ads library: the PLC and ADS router themselves, kept in memory in this
 // process. Each ADS device (net id + port) has its own memory (bytes per index group), its symbols
 // (read from a .tpy file: at start the one that the working folder's setting PLC-TpyFile names;
-// a name it lacks is symbol-not-found on read and write), variable handles, its state and the change notifications
-// clients registered on it. All clients in the process share it.
+// a name it lacks is symbol-not-found on read and write; "Name[i]" is an item of an array symbol),
+// variable handles, its state and the change notifications clients registered on it. All clients in
+// the process share it.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -74,7 +75,27 @@ namespace TwinCAT.Ads
         internal PlcSymbol Find(string name)
         {
             PlcSymbol s;
-            lock (Sync) return name != null && symbols.TryGetValue(name.Trim(), out s) ? s : null;
+            lock (Sync) return name != null && symbols.TryGetValue(name.Trim(), out s) ? s : Element(name);
+        }
+
+        /// <summary>An item "Name[i]" of a one-dimensional array symbol, as the PLC resolves it; null when there is none.</summary>
+        private PlcSymbol Element(string name)
+        {
+            if (name == null || !name.Trim().EndsWith("]")) return null;
+            name = name.Trim();
+            int open = name.LastIndexOf('[');
+            PlcSymbol a;
+            int i;
+            if (open <= 0 || !symbols.TryGetValue(name.Substring(0, open), out a) || !int.TryParse(name.Substring(open + 1, name.Length - open - 2), out i)) return null;
+            System.Text.RegularExpressions.Match m = System.Text.RegularExpressions.Regex.Match(a.TypeName, @"^\s*ARRAY\s*\[\s*(-?\d+)\s*\.\.\s*(-?\d+)\s*\]\s*OF\s+(.+)$", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+            if (!m.Success) return null;
+            int lo = int.Parse(m.Groups[1].Value), hi = int.Parse(m.Groups[2].Value);
+            if (i < lo || i > hi) return null;
+            int size = a.Size / (hi - lo + 1);
+            string type = m.Groups[3].Value.Trim();
+            AdsDatatypeId id; Type managed;
+            PlcMarshal.FromPlcType(type, size, out id, out managed);
+            return new PlcSymbol { Name = name, TypeName = type, DataTypeId = id, Size = size, ManagedType = managed, IndexGroup = a.IndexGroup, IndexOffset = a.IndexOffset + (long)(i - lo) * size, Comment = a.Comment };
         }
 
         internal List<PlcSymbol> AllSymbols()
