@@ -2,7 +2,7 @@ Imports System.Reflection
 
 ''' <summary>
 ''' The machine with its PLC in TwinCAT mode (Env.Start; GVL the default global list): the PLC stand-in on port
-''' 851 holds the symbols of plc.tpy too; the re-cut requests come from MAIN.stReCut (setting PLCStructureNameReCut).
+''' 851 holds the symbols of the shipped Maschine.tpy; the re-cut requests come from MAIN.stReCut (setting PLCStructureNameReCut).
 ''' </summary>
 Friend Module Tc3
     Friend Sub Einrichten()
@@ -19,7 +19,6 @@ Friend Module Tc3
                 cmd.ExecuteNonQuery()
             End Using
         End Using
-        TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy"), "", 851)
     End Sub
 
     Friend Function Wert(name As String, t As Type) As Object

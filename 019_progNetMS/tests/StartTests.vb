@@ -38,17 +38,9 @@ Friend Module Env
         ' The external parts display (018) opens at the start.
         xse = Path.Combine(machine, "System", "ProjectSettings.xse")
         File.WriteAllText(xse, File.ReadAllText(xse).Replace("</dataentry>", "  <ProjectSettings index=""90""><Setting>ExtAnzeigeOnOff</Setting><Value>1</Value></ProjectSettings>" & vbLf & "</dataentry>"))
-        ' The NC channel, and the PLC stand-in on port 851 with the variables of the machine's lists.
+        ' The NC channel; the PLC stand-in on port 851 boots with the shipped Maschine.tpy (setting PLC-TpyFile).
         File.WriteAllText(xse, File.ReadAllText(xse).Replace("</dataentry>",
             "<ProjectSettings index=""10""><Setting>NCI-OnOff</Setting><Value>1</Value></ProjectSettings></dataentry>"))
-        File.WriteAllText(Path.Combine(machine, "plc.tpy"), "<PlcProjectInfo><Symbols>" & String.Concat(
-            From v In {"MAIN.Speed:DINT:8000:32", "MAIN.Accel:DINT:8004:32", "MAIN.MaxSpeed:DINT:8008:32", "MAIN.nMenge:DINT:8012:32",
-                    "MAIN.bPumpe:BOOL:8096:8", "MAIN.bLicht:BOOL:8097:8", "MAIN.bDosieren:BOOL:8098:8", "GVL.GlobalDataRequest:BOOL:8100:8", "GVL.GlobalDataReadRequest:BOOL:8101:8", "GVL.GlobalDataReadResponse:BOOL:8102:8",
-                    "GVL.collect_msg_current_array:ARRAY [0..9] OF UDINT:8016:320"}
-            Let t = v.Split(":"c)
-            Select "<Symbol><Name>" & t(0) & "</Name><Type>" & t(1) & "</Type><IGroup>16448</IGroup><IOffset>" & t(2) & "</IOffset><BitSize>" & t(3) & "</BitSize></Symbol>") &
-            "</Symbols></PlcProjectInfo>")
-        TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(machine, "plc.tpy"), "", 851)
         TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
         plc = New TwinCAT.Ads.TcAdsClient()
         plc.Connect(851)

@@ -5,7 +5,7 @@ Imports Microsoft.VisualBasic.ApplicationServices
 ''' <summary>
 ''' The pause switches as progBDA's MyApplication takes them (first start and a later start of the
 ''' single instance), on a machine with its PLC: TwinCAT 3 as ProjNetMain detects it, the PLC stand-in
-''' on port 851 holding the BDA block GVL.productionConfig.
+''' on port 851 booted with the shipped Maschine.tpy, which holds the BDA block GVL.productionConfig.
 ''' </summary>
 Public Class PauseTests
 
@@ -17,11 +17,6 @@ Public Class PauseTests
         Directory.SetCurrentDirectory(machine)
         Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
         Directory.CreateDirectory("c:\twincat")
-        File.WriteAllText(Path.Combine(machine, "bda.tpy"), "<PlcProjectInfo><Symbols>" &
-            "<Symbol><Name>GVL.productionConfig.PauseStart</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>8</BitSize></Symbol>" &
-            "<Symbol><Name>GVL.productionConfig.PauseStop</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>4</IOffset><BitSize>8</BitSize></Symbol>" &
-            "</Symbols></PlcProjectInfo>")
-        TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(machine, "bda.tpy"), "", 851)
         TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
         Dim plc As New TwinCAT.Ads.TcAdsClient()
         plc.Connect(851)

@@ -11,11 +11,10 @@ Partial Friend Module Env
         If cBda Is Nothing Then
             Kopie()
             ' The machine with its PLC, as 051 detects TwinCAT 3 (registry key, the folder c:\twincat in the
-            ' working folder, the shipped setting): BDA's ADS client talks to the PLC stand-in on port 851.
+            ' working folder, the shipped setting): BDA's ADS client talks to the PLC stand-in on port 851, booted with
+            ' the shipped Maschine.tpy (setting PLC-TpyFile), which holds the BDA block GVL.productionConfig.
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Beckhoff\TwinCAT3").Close()
             Directory.CreateDirectory("c:\twincat")
-            File.WriteAllText(Path.Combine(appPath, "bda.tpy"), plcSymbole())
-            TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(appPath, "bda.tpy"), "", 851)
             TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
             plc = New TwinCAT.Ads.TcAdsClient()
             plc.Connect(851)
@@ -33,29 +32,6 @@ Partial Friend Module Env
             cBda = New projNetBDA.clsNetBDA
         End If
         Return cBda
-    End Function
-
-    ''' <summary>The variables of the BDA block .productionConfig in the PLC's global list GVL.</summary>
-    Private Function plcSymbole() As String
-        Dim vars As New List(Of String()) From {({"machine", "STRING(80)"}), ({"Area", "STRING(80)"}), ({"xmlpath", "STRING(255)"}),
-            ({"username", "STRING(80)"}), ({"shiftno", "DINT"}), ({"bLogOnOff", "BOOL"}), ({"ApplicationStart", "BOOL"}), ({"Pause", "BOOL"}),
-            ({"PauseStart", "BOOL"}), ({"PauseStop", "BOOL"}), ({"CloseActEntrys", "BOOL"}), ({"ReasonEnd", "BOOL"}), ({"Response", "BOOL"}),
-            ({"ReasonFaultText", "STRING(80)"}), ({"ReasonFaultDuration", "DINT"}), ({"ReasonFaultStartTime", "STRING(80)"})}
-        For Each r As String In {"UserReason", "SystemReason"}
-            vars.AddRange({({r & ".Request", "BOOL"}), ({r & ".Response", "BOOL"}), ({r & ".MsgText", "STRING(80)"}), ({r & ".MsgID", "DINT"}), ({r & ".PauseStart", "BOOL"})})
-        Next
-        For i As Integer = 1 To 15
-            vars.Add({"MsgTexte[" & i & "]", "STRING(80)"})
-        Next
-        Dim sb As New Text.StringBuilder("<PlcProjectInfo><Symbols>")
-        Dim offset As Integer = 0
-        For Each v As String() In vars
-            Dim bytes As Integer = If(v(1) = "BOOL", 1, If(v(1) = "DINT", 4, CInt(v(1).Substring(7).TrimEnd(")"c)) + 1))
-            sb.Append("<Symbol><Name>GVL.productionConfig." & v(0) & "</Name><Type>" & v(1) & "</Type><IGroup>16448</IGroup><IOffset>" & offset &
-                      "</IOffset><BitSize>" & bytes * 8 & "</BitSize></Symbol>")
-            offset += ((bytes + 3) \ 4) * 4
-        Next
-        Return sb.Append("</Symbols></PlcProjectInfo>").ToString()
     End Function
 
     ''' <summary>A value of the BDA block in the PLC.</summary>
