@@ -3,10 +3,11 @@
 // PLC of the TwinCAT.Ads stand-in. A symbol the PLC lacks is ADS's symbol-not-found, both ways.
 //
 // Mapping: the element the XPath selects stands for the symbol; its child elements are the
-// symbol's members ("Sym.Member"), repeated elements are array items ("Sym.Arr[0]", "[1]" ...)
-// or the items of an array symbol. Without a symbol name the path below the document element names
-// the symbols: "Global." stands for a global variable (".Var"), any other first element for a
-// program ("MAIN.Var"), as in "/dataentry/Global./Daten/Struct" = ".Daten.Struct".
+// symbol's members ("Sym.Member"), repeated elements (or one element of an array symbol) are array
+// items ("Sym.Arr[0]", "[1]" ...) or the items of an array symbol. Without a symbol name the path
+// below the document element names the symbols: "Global." stands for a global variable (".Var"),
+// any other first element for a program ("MAIN.Var"), as in "/dataentry/Global./Daten/Struct" =
+// ".Daten.Struct".
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -110,7 +111,7 @@ namespace TCXMLDATASRVLib
                     WriteArray(client, memberSymbol, items.Select(i => i.InnerText).ToList());
                     continue;
                 }
-                if (items.Count == 1)
+                if (items.Count == 1 && (memberSymbol == null || !memberSymbol.Type.StartsWith("ARRAY", StringComparison.OrdinalIgnoreCase)))
                 {
                     WriteElement(client, member, items[0]);
                     continue;

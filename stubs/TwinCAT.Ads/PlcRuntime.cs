@@ -362,7 +362,8 @@ namespace TwinCAT.Ads
         /// <summary>
         /// Declares the symbols of a TwinCAT 2 symbol file (.tpy) on the PLC at net id and port,
         /// with their index group, offset, size and type as the file gives them; members of
-        /// structures declared in the file's data types become symbols "Name.Member" too.
+        /// structures declared in the file's data types become symbols "Name.Member" too, the items
+        /// of an array of such structures "Name[i]" with their members.
         /// Returns the number of symbols declared.
         /// </summary>
         public static int LoadTpy(string tpyFile, string netId, int port)
@@ -404,6 +405,14 @@ namespace TwinCAT.Ads
                     int subSize = Math.Max(1, (int)Number(Text(sub, "BitSize")) / 8);
                     count += DeclareTpy(device, types, name + "." + Text(sub, "Name"), Text(sub, "Type"), Text(sub, "Comment"), ig, io + offs, subSize, depth + 1);
                 }
+            // the items of an array of structures are symbols "Name[i]" with their members
+            System.Text.RegularExpressions.Match m = System.Text.RegularExpressions.Regex.Match(type, @"^\s*ARRAY\s*\[\s*(-?\d+)\s*\.\.\s*(-?\d+)\s*\]\s*OF\s+(.+)$", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+            if (depth < 8 && m.Success && types.ContainsKey(m.Groups[3].Value.Trim()))
+            {
+                int lo = int.Parse(m.Groups[1].Value), n = int.Parse(m.Groups[2].Value) - lo + 1;
+                for (int i = 0; i < n; i++)
+                    count += DeclareTpy(device, types, name + "[" + (lo + i) + "]", m.Groups[3].Value.Trim(), comment, ig, io + (long)i * (size / n), size / n, depth + 1);
+            }
             return count;
         }
 
