@@ -3,8 +3,8 @@ Imports TwinCAT.Ads
 ''' <summary>
 ''' A module of the tray host as its form starts one for each *.bcnf: the QUAMEVEX.bcnf shipped in
 ''' machine/ (copied beside the tests), its writer created by ProgId, watching the PLC trigger
-''' (stand-in PLC at port 801). The test host is not the program, so appPath is set to the tests'
-''' folder.
+''' (stand-in PLC at port 851 with the request structure of plc.tpy). The test host is not the
+''' program, so appPath is set to the tests' folder.
 ''' </summary>
 Public Class WriteQUAMEVEXHostTests
     Implements IDisposable
@@ -16,7 +16,8 @@ Public Class WriteQUAMEVEXHostTests
     Private ReadOnly bcnfText As String
 
     Public Sub New()
-        plc.Connect(801)
+        PlcRuntime.LoadTpy(Path.Combine(appPath, "plc.tpy"), "", 851)
+        plc.Connect(851)
         plc.WriteSymbol("MAIN.QUAMEVEX.bRequest", False, False)
         plc.WriteSymbol("MAIN.QUAMEVEX.sJob", "job1", False)
         plc.WriteSymbol("MAIN.QUAMEVEX.nBar", 1, False)
@@ -76,7 +77,7 @@ Public Class WriteQUAMEVEXHostTests
         plc.WriteSymbol("MAIN.QUAMEVEX.bRequest", True, False)
 
         Assert.True(pumpUntil(Function() plcValue("MAIN.QUAMEVEX.bRequest") = "False"))
-        Assert.Null(plcValue("MAIN.QUAMEVEX.Bar.Length"))
+        Assert.Equal("0", plcValue("MAIN.QUAMEVEX.Bar.Length"))
         Assert.True(pumpUntil(Function() Application.OpenForms.Cast(Of Form).Any(
             Function(f) f.GetType.Name = "frmMsg" AndAlso f.Controls.Find("lblPrompt", True)(0).Text.Contains("job1 bar 2"))))
     End Sub

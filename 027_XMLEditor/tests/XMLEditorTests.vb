@@ -161,6 +161,11 @@ Public Class XMLEditorTests
     ' tables, so the DataSet holds just the file's data and goes to the PLC as it is.
     <Fact>
     Public Sub WriteToPlcAndReadBackRestoresTheValues()
+        ' The PLC (port 801) holds the program Achse that the file's first element names.
+        System.IO.File.WriteAllText(Path.Combine(dir, "achse.tpy"), "<PlcProjectInfo><Symbols>" &
+            "<Symbol><Name>Achse.index</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>1000</IOffset><BitSize>32</BitSize></Symbol>" &
+            "<Symbol><Name>Achse.Speed</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>1004</IOffset><BitSize>32</BitSize></Symbol></Symbols></PlcProjectInfo>")
+        TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(dir, "achse.tpy"), "", 801)
         System.IO.File.WriteAllText(file,
             "<?xml version=""1.0""?><dataentry><Achse><index>0</index><Speed>100</Speed></Achse></dataentry>")
         Open()

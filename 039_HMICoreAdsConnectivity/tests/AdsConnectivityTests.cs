@@ -17,6 +17,13 @@ namespace HMI.Core.AdsConnectivity.Tests
     {
         private static readonly TimeSpan Wait = TimeSpan.FromSeconds(30);
 
+        /// <summary>The PLC's variables, as its .tpy declares them, on both ports.</summary>
+        static AdsConnectivityTests()
+        {
+            foreach (int port in new[] { 801, 851 })
+                PlcRuntime.LoadTpy(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plc.tpy"), "", port);
+        }
+
         /// <summary>Connect asks the service manager (stubs/System.ServiceProcess) whether TwinCAT's service runs.</summary>
         private static T Connected<T>(T client) where T : TcAdsClientBase
         {

@@ -4,6 +4,10 @@ Imports TwinCAT.Ads
 Public Class AdsConnectionTests
     <Fact>
     Public Sub WriteToPLC_ThenReadFromPLC_RoundTrips()
+        ' The PLC's variable, as its .tpy declares it.
+        Dim tpy = IO.Path.Combine(IO.Path.GetTempPath(), "projADS.Tests.tpy")
+        IO.File.WriteAllText(tpy, "<PlcProjectInfo><Symbols><Symbol><Name>MAIN.nBar</Name><Type>INT</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>16</BitSize></Symbol></Symbols></PlcProjectInfo>")
+        PlcRuntime.LoadTpy(tpy, "", 851)
         Dim plc As New TcAdsClient()
         plc.Connect(851)
         plc.WriteSymbol("MAIN.nBar", 7S, False)

@@ -34,6 +34,12 @@ Partial Friend Module Env
                 "<Symbol><Name>.GlobalDataReadRequest</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>11</IOffset><BitSize>8</BitSize></Symbol>" &
                 "<Symbol><Name>.GlobalDataReadResponse</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>12</IOffset><BitSize>8</BitSize></Symbol>" &
                 "<Symbol><Name>GVL.collect_msg_current_array</Name><Type>ARRAY [0..9] OF UDINT</Type><IGroup>16448</IGroup><IOffset>16</IOffset><BitSize>320</BitSize></Symbol>" &
+                "<Symbol><Name>MAIN.bPumpe</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>56</IOffset><BitSize>8</BitSize></Symbol>" &
+                "<Symbol><Name>MAIN.bLicht</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>57</IOffset><BitSize>8</BitSize></Symbol>" &
+                "<Symbol><Name>MAIN.bDosieren</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>58</IOffset><BitSize>8</BitSize></Symbol>" &
+                "<Symbol><Name>MAIN.bFreigabe</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>59</IOffset><BitSize>8</BitSize></Symbol>" &
+                "<Symbol><Name>MAIN.nMenge</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>60</IOffset><BitSize>32</BitSize></Symbol>" &
+                "<Symbol><Name>MAIN.nSpeed</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>64</IOffset><BitSize>32</BitSize></Symbol>" &
                 "</Symbols></PlcProjectInfo>")
             TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(appPath, "test.tpy"), "", 851)
             TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
