@@ -24,24 +24,8 @@ Partial Friend Module Env
             Directory.CreateDirectory("c:\twincat")
             File.WriteAllText(Path.Combine(appPath, "System", "ProjectSettings.xse"), File.ReadAllText(Path.Combine(appPath, "System", "ProjectSettings.xse")).Replace("</dataentry>",
                 "  <ProjectSettings index=""10""><Setting>NCI-OnOff</Setting><Value>1</Value></ProjectSettings>" & vbLf & "</dataentry>"))
-            ' The machine's PLC: the variables of the sample connection files.
-            File.WriteAllText(Path.Combine(appPath, "test.tpy"), "<PlcProjectInfo><Symbols>" &
-                "<Symbol><Name>MAIN.Speed</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>32</BitSize></Symbol>" &
-                "<Symbol><Name>MAIN.Accel</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>4</IOffset><BitSize>32</BitSize></Symbol>" &
-                                "<Symbol><Name>.GlobalDataRequest</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>8</IOffset><BitSize>8</BitSize></Symbol>" &
-                "<Symbol><Name>.GlobalDataChanged</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>9</IOffset><BitSize>8</BitSize></Symbol>" &
-                "<Symbol><Name>.GlobalDataResponse</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>10</IOffset><BitSize>8</BitSize></Symbol>" &
-                "<Symbol><Name>.GlobalDataReadRequest</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>11</IOffset><BitSize>8</BitSize></Symbol>" &
-                "<Symbol><Name>.GlobalDataReadResponse</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>12</IOffset><BitSize>8</BitSize></Symbol>" &
-                "<Symbol><Name>GVL.collect_msg_current_array</Name><Type>ARRAY [0..9] OF UDINT</Type><IGroup>16448</IGroup><IOffset>16</IOffset><BitSize>320</BitSize></Symbol>" &
-                "<Symbol><Name>MAIN.bPumpe</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>56</IOffset><BitSize>8</BitSize></Symbol>" &
-                "<Symbol><Name>MAIN.bLicht</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>57</IOffset><BitSize>8</BitSize></Symbol>" &
-                "<Symbol><Name>MAIN.bDosieren</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>58</IOffset><BitSize>8</BitSize></Symbol>" &
-                "<Symbol><Name>MAIN.bFreigabe</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>59</IOffset><BitSize>8</BitSize></Symbol>" &
-                "<Symbol><Name>MAIN.nMenge</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>60</IOffset><BitSize>32</BitSize></Symbol>" &
-                "<Symbol><Name>MAIN.nSpeed</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>64</IOffset><BitSize>32</BitSize></Symbol>" &
-                "</Symbols></PlcProjectInfo>")
-            TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(appPath, "test.tpy"), "", 851)
+            ' The machine's PLC as the stand-in boots it from the working folder (another test may have booted it first).
+            TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(appPath, "Maschine.tpy"), "", 851)
             TwinCAT.Ads.PlcRuntime.SetState("", 851, TwinCAT.Ads.AdsState.Run)
             client = New TwinCAT.Ads.TcAdsClient()
             client.Connect(851)
