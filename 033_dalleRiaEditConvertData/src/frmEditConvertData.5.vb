@@ -517,7 +517,7 @@ Partial Friend Class frmEditConvertData
                 Try
                     ' For example, profile Std loads aktAppPath\Bilder\Profile\Std.bmp, scaled to
                     ' 200 x 200. A missing or unreadable file leaves no image.
-                    Dim newBmp As New Drawing.Bitmap(aktAppPath & "\Bilder\Profile\" & profilName & ".bmp")
+                    Dim newBmp As New Drawing.Bitmap(IO.Path.Combine(aktAppPath, "Bilder", "Profile", profilName & ".bmp"))
                     gridConvertData.BackgroundImage = cBase.ConnBuilder.StyleIcons.ImageScalToSize(newBmp, 200, 200)
                 Catch
                     gridConvertData.BackgroundImage = Nothing

@@ -3,14 +3,46 @@ Imports C1.Win.C1TrueDBGrid
 ''' <summary>The editor as 019 drives it: New, ShowDataMenu, close.</summary>
 Public Class EditConvertDataTests
 
+    Private Shared Function Feld(f As Form, name As String) As Object
+        Return f.GetType().GetField("_" & name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+    End Function
+
     Private Shared Function Spalte(f As Form, grid As String, name As String) As String()
-        Dim g = CType(f.GetType().GetField("_" & grid, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), C1TrueDBGrid)
+        Dim g = CType(Feld(f, grid), C1TrueDBGrid)
         Return Enumerable.Range(0, g.RowCount).Select(Function(r) g.Columns(name).CellText(r)).ToArray()
     End Function
 
+    ''' <summary>The editor as 019 opens it, its edit mode switched on from the menu.</summary>
+    Private Shared Function Bearbeiten(c As dalleRiaEditConvertData.clsABEditConvertData) As Form
+        c.ShowDataMenu(True)
+        Env.Warte()
+        Dim f As Form = Env.OpenForm("frmEditConvertData")
+        Klick(f, "mnuEditOnOff")
+        Return f
+    End Function
+
+    Private Shared Sub Klick(f As Form, menu As String)
+        CType(Feld(f, menu), ToolStripMenuItem).PerformClick()
+        Env.Warte()
+    End Sub
+
+    ''' <summary>The next input box is answered with these values in its fields and OK.</summary>
+    Private Shared Sub Eingabe(ParamArray werte() As String)
+        Env.DialogAction = Sub(d)
+                               For i = 0 To werte.Length - 1
+                                   d.Controls.Find("cmbLabel" & i, True)(0).Text = werte(i)
+                               Next
+                               d.DialogResult = DialogResult.OK
+                           End Sub
+    End Sub
+
+    Private Shared Function Zeile(sql As String) As String
+        Return String.Join("|", Env.Sql("konvert.mdb", sql).Rows(0).ItemArray)
+    End Function
+
     ''' <summary>
-    ''' ShowDataMenu opens konvert.mdb with its profiles and the AV machinings of the current one; close
-    ''' closes the editor.
+    ''' ShowDataMenu opens konvert.mdb with its profiles and the AV machinings of the current one, the profile's
+    ''' picture (Bilder\Profile\P70.bmp) behind its machine machinings; close closes the editor.
     ''' </summary>
     <Fact>
     Public Sub ShowDataMenuListsProfilesAndCloseHides()
@@ -22,6 +54,7 @@ Public Class EditConvertDataTests
         Assert.NotNull(f)
         Assert.Equal({"P70", "P80"}, Spalte(f, "gridProfile", "ProfilName").Take(2).ToArray())
         Assert.Contains("10", Spalte(f, "gridAVBearb", "AVBearbNr"))
+        Assert.NotNull(CType(Feld(f, "gridConvertData"), C1TrueDBGrid).BackgroundImage)
         c.close()
         Env.Warte()
         Assert.Null(Env.OpenForm("frmEditConvertData"))
@@ -41,7 +74,7 @@ Public Class EditConvertDataTests
         Dim f As Form = Env.OpenForm("frmEditConvertData")
         ' The program shows its queued message boxes one after another: their time is given.
         Assert.False(Env.WarteAuf(Function() Meldungen.Any(Function(m) m.Contains("CONV")), 3000), String.Join(" | ", Meldungen))
-        Dim menu = Function(name As String) CType(f.GetType().GetField("_" & name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ToolStripMenuItem)
+        Dim menu = Function(name As String) CType(Feld(f, name), ToolStripMenuItem)
         menu("mnuEditOnOff").PerformClick()
         Env.DialogAction = Sub(d)
                                CType(d, valroLix.MyDataInputBox).cmbLabel0.Text = "P99"
@@ -53,5 +86,48 @@ Public Class EditConvertDataTests
         Assert.True(Env.WarteAuf(Function() Spalte(f, "gridProfile", "ProfilName").Contains("P99")), String.Join(",", Spalte(f, "gridProfile", "ProfilName")))
         c.close()
         Env.Warte()
+    End Sub
+
+    ''' <summary>
+    ''' An AV machining copied (P70/weiss AV 10 to 78) and a profile copied (P70/weiss to P90/rot) keep each value in
+    ''' its column.
+    ''' </summary>
+    <Fact>
+    Public Sub CopiesKeepTheirColumns()
+        Env.Start()
+        Dim c As New dalleRiaEditConvertData.clsABEditConvertData
+        Dim f = Bearbeiten(c)
+        Try
+            Eingabe("78")
+            Klick(f, "cMnuAVBearbCopy")
+            Assert.Equal("P70|weiss|110|Entwaesserung", Zeile("SELECT ProfilName, Farbe, BearbNr, Bezeichnung FROM Konvert WHERE AVBearbNr=78"))
+            Eingabe("P90", "rot")
+            Klick(f, "cMnuProfileCopy")
+            Assert.Equal("P90|rot|110|Entwaesserung", Zeile("SELECT ProfilName, Farbe, BearbNr, Bezeichnung FROM Konvert WHERE ProfilName='P90' AND AVBearbNr=10"))
+        Finally
+            c.close()
+            Env.Warte()
+        End Try
+    End Sub
+
+    ''' <summary>A new macro name (with its AV machining) and a renamed formula are written to konvert.mdb.</summary>
+    <Fact>
+    Public Sub MacroAddedAndFormulaRenamed()
+        Env.Start()
+        Dim c As New dalleRiaEditConvertData.clsABEditConvertData
+        Dim f = Bearbeiten(c)
+        Try
+            Klick(f, "mnuMacroNameTab")
+            Eingabe("BOHR", "20")
+            Klick(f, "cMnuAdditionalAddMacro")
+            Assert.Equal("20", Zeile("SELECT AVBearbNr FROM MacroKonverter WHERE Macro='BOHR'"))
+            Klick(f, "mnuFormelTab")
+            Eingabe("Mitte2", "L/2+1")
+            Klick(f, "cMnuAdditionalRenFormel")
+            Assert.Equal("L/2+1", Zeile("SELECT Formel FROM Formeln WHERE Formelname='Mitte2'"))
+        Finally
+            c.close()
+            Env.Warte()
+        End Try
     End Sub
 End Class
