@@ -19,12 +19,7 @@ Public Class LabelTests
     <Fact>
     Public Sub ReprintSendsTheSelectedPieceToThePlc()
         Start()
-        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(machine, "System", "prog.mdb"))
-            c.Open()
-            Using cmd As New Mono.Data.Sqlite.SqliteCommand("INSERT INTO Druckdaten (LosName, StabNr, TeileNr, Etikettendaten) VALUES ('L7', 1, 15, 'Etikett 15')", c)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        Sql("prog.mdb", "INSERT INTO Druckdaten (LosName, StabNr, TeileNr, Etikettendaten) VALUES ('L7', 1, 15, 'Etikett 15')")
         Taste("btnF01")
         Assert.True(WarteAuf(Function() Formular("frmPrinting") IsNot Nothing))
         Dim f = Formular("frmPrinting")

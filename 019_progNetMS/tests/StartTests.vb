@@ -60,6 +60,16 @@ Friend Module Env
         Return ziel
     End Function
 
+    ''' <summary>Runs a statement on a database in System of the machine copy, as another program of the plant does.</summary>
+    Friend Sub Sql(datei As String, befehl As String)
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(machine, "System", datei))
+            c.Open()
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand(befehl, c)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
     ''' <summary>Hands the switches to the running program as a second launch does.</summary>
     Friend Sub Schalter(ParamArray args As String())
         Start()

@@ -7,12 +7,7 @@ Public Class WartungTests
     Public Sub NewToolRefusesZeroAndAStoredNumber()
         Schalter("/SHOWWARTUNG")
         Assert.True(WarteAuf(Function() Offen("frmShowWartungChart")), String.Join(" // ", Meldungen))
-        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(machine, "System", "ProductionLog.mdb"))
-            c.Open()
-            Using cmd As New Mono.Data.Sqlite.SqliteCommand("INSERT INTO ToolReady (Machine, Area, ToolNo, ToolDescription, TreatmentNo, Visible) VALUES ('Machine1', 'A1', 10050, 'Fraeser', -1, 1)", c)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        Sql("ProductionLog.mdb", "INSERT INTO ToolReady (Machine, Area, ToolNo, ToolDescription, TreatmentNo, Visible) VALUES ('Machine1', 'A1', 10050, 'Fraeser', -1, 1)")
         Dim nummern As New Queue(Of String)({"0", "10050"})
         Antwort = Function(d)
                       If d.GetType.Name <> "frmInsToolNo" Then Return False
