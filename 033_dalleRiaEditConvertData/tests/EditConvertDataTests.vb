@@ -130,4 +130,32 @@ Public Class EditConvertDataTests
             Env.Warte()
         End Try
     End Sub
+
+    ''' <summary>Edit mode on, a profile clicked, a value typed in the conversion grid: it is stored.</summary>
+    <Fact>
+    Public Sub EditAfterProfileClickIsStored()
+        Env.Start()
+        Meldungen.Clear()
+        Dim c As New dalleRiaEditConvertData.clsABEditConvertData
+        Dim f = Bearbeiten(c)
+        Try
+            Dim p = CType(Feld(f, "gridProfile"), C1TrueDBGrid)
+            Dim r = p.GetCellDisplayRectangle(CType(p, DataGridView).Columns("ProfilName").Index, 0, False)
+            For Each n In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
+                p.GetType().GetMethod(n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(MouseEventArgs)}, Nothing).Invoke(p, {New MouseEventArgs(MouseButtons.Left, 1, r.X + 5, r.Y + 5, 0)})
+            Next
+            Env.Warte()
+            Dim g = CType(Feld(f, "gridConvertData"), C1TrueDBGrid)
+            g.CurrentCell = CType(g, DataGridView)(CType(g, DataGridView).Columns("WerkzNr").Index, 0)
+            g.BeginEdit(True)
+            g.EditingControl.Text = "77"
+            g.EndEdit()
+            Env.Warte()
+            Assert.False(Meldungen.Any(Function(m) m.Contains("CONV")), String.Join(" | ", Meldungen))
+            Assert.Equal("77", Zeile("SELECT WerkzNr FROM Konvert WHERE ProfilName='P70' AND AVBearbNr=10"))
+        Finally
+            c.close()
+            Env.Warte()
+        End Try
+    End Sub
 End Class
