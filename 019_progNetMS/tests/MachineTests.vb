@@ -362,7 +362,8 @@ Public Class MachineTests
     <Fact>
     Public Sub ReadRequestTakesThePlcValuesIntoTheList()
         StartTests.Maschine()
-        plc.WriteSymbol("GVL.GlobalDataRequest", True, False)
+        plc.WriteSymbol("GVL.GlobalDataRequest", False, False)
+        Assert.True(Bis(Function() Bit("GVL.GlobalDataRequest")))
         plc.WriteSymbol("MAIN.Accel", 42, False)
         plc.WriteSymbol("GVL.GlobalDataReadRequest", True, False)
         Assert.True(Bis(Function() Bit("GVL.GlobalDataReadResponse") AndAlso Not Bit("GVL.GlobalDataReadRequest")))
