@@ -7,6 +7,7 @@ Public Class PlcDataRequestTests
     <Fact>
     Public Sub PlcDataRequestGetsTheOperatorAndTheMachineData()
         StartTests.Maschine()
+        Assert.True(WarteAuf(Function() CBool(Wert("GVL.GlobalDataRequest", GetType(Boolean)))))
         plc.WriteSymbol("GVL.GlobalHMIUser", "-", False)
         plc.WriteSymbol("MAIN.Accel", -1, False)
         plc.WriteSymbol("GVL.GlobalDataRequest", False, False)
