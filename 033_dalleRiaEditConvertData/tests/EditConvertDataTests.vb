@@ -12,14 +12,21 @@ Public Class EditConvertDataTests
         Return Enumerable.Range(0, g.RowCount).Select(Function(r) g.Columns(name).CellText(r)).ToArray()
     End Function
 
-    ''' <summary>The editor as 019 opens it, its edit mode switched on from the menu.</summary>
-    Private Shared Function Bearbeiten(c As dalleRiaEditConvertData.clsABEditConvertData) As Form
+    ''' <summary>Runs a job in the editor as 019 opens it, its edit mode switched on from the menu, and closes it.</summary>
+    Private Shared Sub Bearbeiten(job As Action(Of Form))
+        Env.Start()
+        Dim c As New dalleRiaEditConvertData.clsABEditConvertData
         c.ShowDataMenu(True)
         Env.Warte()
         Dim f As Form = Env.OpenForm("frmEditConvertData")
         Klick(f, "mnuEditOnOff")
-        Return f
-    End Function
+        Try
+            job(f)
+        Finally
+            c.close()
+            Env.Warte()
+        End Try
+    End Sub
 
     Private Shared Sub Klick(f As Form, menu As String)
         CType(Feld(f, menu), ToolStripMenuItem).PerformClick()
@@ -94,41 +101,31 @@ Public Class EditConvertDataTests
     ''' </summary>
     <Fact>
     Public Sub CopiesKeepTheirColumns()
-        Env.Start()
-        Dim c As New dalleRiaEditConvertData.clsABEditConvertData
-        Dim f = Bearbeiten(c)
-        Try
-            Eingabe("78")
-            Klick(f, "cMnuAVBearbCopy")
-            Assert.Equal("P70|weiss|110|Entwaesserung", Zeile("SELECT ProfilName, Farbe, BearbNr, Bezeichnung FROM Konvert WHERE AVBearbNr=78"))
-            Eingabe("P90", "rot")
-            Klick(f, "cMnuProfileCopy")
-            Assert.Equal("P90|rot|110|Entwaesserung", Zeile("SELECT ProfilName, Farbe, BearbNr, Bezeichnung FROM Konvert WHERE ProfilName='P90' AND AVBearbNr=10"))
-        Finally
-            c.close()
-            Env.Warte()
-        End Try
+        Bearbeiten(
+            Sub(f)
+                Eingabe("78")
+                Klick(f, "cMnuAVBearbCopy")
+                Assert.Equal("P70|weiss|110|Entwaesserung", Zeile("SELECT ProfilName, Farbe, BearbNr, Bezeichnung FROM Konvert WHERE AVBearbNr=78"))
+                Eingabe("P90", "rot")
+                Klick(f, "cMnuProfileCopy")
+                Assert.Equal("P90|rot|110|Entwaesserung", Zeile("SELECT ProfilName, Farbe, BearbNr, Bezeichnung FROM Konvert WHERE ProfilName='P90' AND AVBearbNr=10"))
+            End Sub)
     End Sub
 
     ''' <summary>A new macro name (with its AV machining) and a renamed formula are written to konvert.mdb.</summary>
     <Fact>
     Public Sub MacroAddedAndFormulaRenamed()
-        Env.Start()
-        Dim c As New dalleRiaEditConvertData.clsABEditConvertData
-        Dim f = Bearbeiten(c)
-        Try
-            Klick(f, "mnuMacroNameTab")
-            Eingabe("BOHR", "20")
-            Klick(f, "cMnuAdditionalAddMacro")
-            Assert.Equal("20", Zeile("SELECT AVBearbNr FROM MacroKonverter WHERE Macro='BOHR'"))
-            Klick(f, "mnuFormelTab")
-            Eingabe("Mitte2", "L/2+1")
-            Klick(f, "cMnuAdditionalRenFormel")
-            Assert.Equal("L/2+1", Zeile("SELECT Formel FROM Formeln WHERE Formelname='Mitte2'"))
-        Finally
-            c.close()
-            Env.Warte()
-        End Try
+        Bearbeiten(
+            Sub(f)
+                Klick(f, "mnuMacroNameTab")
+                Eingabe("BOHR", "20")
+                Klick(f, "cMnuAdditionalAddMacro")
+                Assert.Equal("20", Zeile("SELECT AVBearbNr FROM MacroKonverter WHERE Macro='BOHR'"))
+                Klick(f, "mnuFormelTab")
+                Eingabe("Mitte2", "L/2+1")
+                Klick(f, "cMnuAdditionalRenFormel")
+                Assert.Equal("L/2+1", Zeile("SELECT Formel FROM Formeln WHERE Formelname='Mitte2'"))
+            End Sub)
     End Sub
 
     ''' <summary>Edit mode on, a profile clicked, a value typed in the conversion grid: it is stored.</summary>
@@ -136,26 +133,22 @@ Public Class EditConvertDataTests
     Public Sub EditAfterProfileClickIsStored()
         Env.Start()
         Meldungen.Clear()
-        Dim c As New dalleRiaEditConvertData.clsABEditConvertData
-        Dim f = Bearbeiten(c)
-        Try
-            Dim p = CType(Feld(f, "gridProfile"), C1TrueDBGrid)
-            Dim r = p.GetCellDisplayRectangle(CType(p, DataGridView).Columns("ProfilName").Index, 0, False)
-            For Each n In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
-                p.GetType().GetMethod(n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(MouseEventArgs)}, Nothing).Invoke(p, {New MouseEventArgs(MouseButtons.Left, 1, r.X + 5, r.Y + 5, 0)})
-            Next
-            Env.Warte()
-            Dim g = CType(Feld(f, "gridConvertData"), C1TrueDBGrid)
-            g.CurrentCell = CType(g, DataGridView)(CType(g, DataGridView).Columns("WerkzNr").Index, 0)
-            g.BeginEdit(True)
-            g.EditingControl.Text = "77"
-            g.EndEdit()
-            Env.Warte()
-            Assert.False(Meldungen.Any(Function(m) m.Contains("CONV")), String.Join(" | ", Meldungen))
-            Assert.Equal("77", Zeile("SELECT WerkzNr FROM Konvert WHERE ProfilName='P70' AND AVBearbNr=10"))
-        Finally
-            c.close()
-            Env.Warte()
-        End Try
+        Bearbeiten(
+            Sub(f)
+                Dim p = CType(Feld(f, "gridProfile"), C1TrueDBGrid)
+                Dim r = p.GetCellDisplayRectangle(CType(p, DataGridView).Columns("ProfilName").Index, 0, False)
+                For Each n In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
+                    p.GetType().GetMethod(n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(MouseEventArgs)}, Nothing).Invoke(p, {New MouseEventArgs(MouseButtons.Left, 1, r.X + 5, r.Y + 5, 0)})
+                Next
+                Env.Warte()
+                Dim g = CType(Feld(f, "gridConvertData"), C1TrueDBGrid)
+                g.CurrentCell = CType(g, DataGridView)(CType(g, DataGridView).Columns("WerkzNr").Index, 0)
+                g.BeginEdit(True)
+                g.EditingControl.Text = "77"
+                g.EndEdit()
+                Env.Warte()
+                Assert.False(Meldungen.Any(Function(m) m.Contains("CONV")), String.Join(" | ", Meldungen))
+                Assert.Equal("77", Zeile("SELECT WerkzNr FROM Konvert WHERE ProfilName='P70' AND AVBearbNr=10"))
+            End Sub)
     End Sub
 End Class
