@@ -49,9 +49,8 @@ namespace TwinCAT.Ads
     /// </summary>
     internal sealed class PlcDevice
     {
-        /// <summary>Index group of the PLC's variable memory, where symbols declared without a place are put.</summary>
+        /// <summary>Index group of the PLC's variable memory.</summary>
         internal const long SymbolArea = 0x4040;
-        private const long FirstOffset = 0x100;
 
         internal readonly object Sync = new object();
         internal readonly string Key;
@@ -62,7 +61,6 @@ namespace TwinCAT.Ads
         private readonly Dictionary<string, PlcSymbol> symbols = new Dictionary<string, PlcSymbol>(StringComparer.OrdinalIgnoreCase);
         private readonly Dictionary<int, string> handles = new Dictionary<int, string>();
         private readonly List<PlcNotification> notifications = new List<PlcNotification>();
-        private long nextOffset = FirstOffset;
         internal AdsState State = AdsState.Run;
         internal short DeviceState;
 
@@ -87,7 +85,7 @@ namespace TwinCAT.Ads
             PlcSymbol a;
             int i;
             if (open <= 0 || !symbols.TryGetValue(name.Substring(0, open), out a) || !int.TryParse(name.Substring(open + 1, name.Length - open - 2), out i)) return null;
-            System.Text.RegularExpressions.Match m = System.Text.RegularExpressions.Regex.Match(a.TypeName, @"^\s*ARRAY\s*\[\s*(-?\d+)\s*\.\.\s*(-?\d+)\s*\]\s*OF\s+(.+)$", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+            System.Text.RegularExpressions.Match m = PlcRuntime.ArrayType.Match(a.TypeName);
             if (!m.Success) return null;
             int lo = int.Parse(m.Groups[1].Value), hi = int.Parse(m.Groups[2].Value);
             if (i < lo || i > hi) return null;
@@ -103,20 +101,12 @@ namespace TwinCAT.Ads
             lock (Sync) return symbols.Values.OrderBy(s => s.IndexGroup).ThenBy(s => s.IndexOffset).ToList();
         }
 
-        internal PlcSymbol Declare(string name, string typeName, AdsDatatypeId id, int size, Type managed, long ig = -1, long io = -1, string comment = "")
+        internal PlcSymbol Declare(string name, string typeName, AdsDatatypeId id, int size, Type managed, long ig, long io, string comment)
         {
             lock (Sync)
             {
                 PlcSymbol s = Find(name);
                 if (s != null) return s;
-                if (ig < 0)
-                {
-                    ig = SymbolArea;
-                    io = nextOffset;
-                    nextOffset += (size + 7) / 8 * 8;
-                }
-                else if (ig == SymbolArea && io + size > nextOffset)
-                    nextOffset = (io + size + 7) / 8 * 8;
                 byteGroups.Add(ig);
                 s = new PlcSymbol { Name = name.Trim(), TypeName = typeName, DataTypeId = id, Size = size, ManagedType = managed, IndexGroup = ig, IndexOffset = io, Comment = comment };
                 symbols[s.Name] = s;
@@ -359,6 +349,9 @@ namespace TwinCAT.Ads
             routerState = AmsRouterState.Start;
         }
 
+        /// <summary>A PLC array type "ARRAY [lo..hi] OF element".</summary>
+        internal static readonly System.Text.RegularExpressions.Regex ArrayType = new System.Text.RegularExpressions.Regex(@"^\s*ARRAY\s*\[\s*(-?\d+)\s*\.\.\s*(-?\d+)\s*\]\s*OF\s+(.+)$", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+
         /// <summary>
         /// Declares the symbols of a TwinCAT 2 symbol file (.tpy) on the PLC at net id and port,
         /// with their index group, offset, size and type as the file gives them; members of
@@ -406,7 +399,7 @@ namespace TwinCAT.Ads
                     count += DeclareTpy(device, types, name + "." + Text(sub, "Name"), Text(sub, "Type"), Text(sub, "Comment"), ig, io + offs, subSize, depth + 1);
                 }
             // the items of an array of structures are symbols "Name[i]" with their members
-            System.Text.RegularExpressions.Match m = System.Text.RegularExpressions.Regex.Match(type, @"^\s*ARRAY\s*\[\s*(-?\d+)\s*\.\.\s*(-?\d+)\s*\]\s*OF\s+(.+)$", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+            System.Text.RegularExpressions.Match m = ArrayType.Match(type);
             if (depth < 8 && m.Success && types.ContainsKey(m.Groups[3].Value.Trim()))
             {
                 int lo = int.Parse(m.Groups[1].Value), n = int.Parse(m.Groups[2].Value) - lo + 1;
