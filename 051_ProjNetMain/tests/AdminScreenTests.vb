@@ -69,7 +69,9 @@ Public Class AdminScreenTests
         AddHandler tm.Tick,
             Sub()
                 Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = typeName)
-                If f Is Nothing Then Return
+                ' A message box over the dialog (Mono's "No printers are installed." from a print preview's first paint)
+                ' is answered by Env's timer first: a dialog closed under it keeps its modal loop running.
+                If f Is Nothing OrElse Application.OpenForms.Cast(Of Form)().Any(Function(x) x.GetType().Name.Contains("MessageBox")) Then Return
                 tm.Stop()
                 seen = True
                 Try
