@@ -36,8 +36,13 @@ Partial Friend Module Env
         Return appPath
     End Function
 
-    ''' <summary>A Mono timer ticks only on the thread that started it: a test that runs on another thread arms it anew.</summary>
+    ''' <summary>
+    ''' A Mono timer ticks only on the thread that started it: a test that runs on another thread arms it anew. The
+    ''' test's thread gets the Forms context that the program's thread has (xunit's own hides it), so a background
+    ''' worker's completion and the PLC's notifications come back on it instead of on a pool thread.
+    ''' </summary>
     Friend Sub ZeitgeberHier()
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         If Zeitgeber IsNot Nothing Then
             Zeitgeber.Stop()
             Zeitgeber.Start()
