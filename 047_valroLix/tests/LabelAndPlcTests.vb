@@ -8,7 +8,7 @@ Public Class LabelAndPlcTests
     ''' <summary>
     ''' F2 opens the label format editor on the shipped format (System\LABELFORMAT, which the code spells
     ''' SYSTEM) and loads it; the Ident field of its tool strip is drawn; a new format saved with F11 under
-    ''' the name the save dialog is given holds the ident and text entered and joins the list.
+    ''' the name the save dialog is given holds the ident and text entered and joins the list as its current row.
     ''' </summary>
     <Fact>
     Public Sub LabelFormatIsSavedWithF11AndListed()
@@ -35,6 +35,7 @@ Public Class LabelAndPlcTests
         FormTaste(f, "btnF11")
         Env.WarteAuf(Function() grid.RowCount = 2)
         Assert.Equal(2, grid.RowCount)
+        Assert.Equal("#FMT_Neu.xml", grid.Columns("Datei").CellText(grid.Row))
         Dim doc As XDocument = XDocument.Load(Path.Combine(p, "System", "LABELFORMAT", "#FMT_Neu.xml"))
         Assert.Equal("5", doc.Root.Element("LabelFormat").Element("Ident").Value)
         Assert.Equal("^XA^FDNeu^FS^XZ", doc.Root.Element("LabelFormat").Element("DisplayText").Value)
