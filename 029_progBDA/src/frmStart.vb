@@ -34,6 +34,12 @@ Public Class frmStart
     Private Sub frmStart_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Each close has its own Try, so a failure in cBda still lets cBuild close.
         Try
+            ' The icon leaves the tray here, while the message loop still runs: under Mono the form's
+            ' components do not dispose it, and an icon left in the tray keeps the ended program from exiting.
+            NotifyIcon1.Visible = False
+        Catch ex As Exception
+        End Try
+        Try
             If cBda IsNot Nothing Then
                 cBda.close()
                 ' Cleared so that a later menu action would create a fresh instance instead of
