@@ -23,13 +23,20 @@ Public Class StartTests
         Next
     End Sub
 
-    ''' <summary>Starts progBDA.exe with the switches on a fresh copy of the machine folder.</summary>
-    Private Shared Function starte(schalter As String, ByRef machine As String) As Process
-        machine = Path.Combine(Path.GetTempPath(), "progBDATests", Guid.NewGuid.ToString("N"))
-        copyDir(Path.Combine(repoDir(), "machine"), machine)
-        Process.Start("ln", "-s System " & Path.Combine(machine, "system")).WaitForExit()
-        Dim psi As New ProcessStartInfo("xvfb-run", "-a -s ""-screen 0 1280x1024x24 -noreset"" mono " & Path.Combine(repoDir(), "029_progBDA", "src", "bin", "Debug", "net48", "progBDA.exe") & " " & schalter) With {
+    ''' <summary>
+    ''' Starts progBDA.exe with the switches on a fresh copy of the machine folder (machine Nothing) or on the given one,
+    ''' under an X server of its own or on the given display.
+    ''' </summary>
+    Private Shared Function starte(schalter As String, ByRef machine As String, Optional display As String = Nothing) As Process
+        If machine Is Nothing Then
+            machine = Path.Combine(Path.GetTempPath(), "progBDATests", Guid.NewGuid.ToString("N"))
+            copyDir(Path.Combine(repoDir(), "machine"), machine)
+            Process.Start("ln", "-s System " & Path.Combine(machine, "system")).WaitForExit()
+        End If
+        Dim exe = Path.Combine(repoDir(), "029_progBDA", "src", "bin", "Debug", "net48", "progBDA.exe") & " " & schalter
+        Dim psi As New ProcessStartInfo(If(display Is Nothing, "xvfb-run", "mono"), If(display Is Nothing, "-a -s ""-screen 0 1280x1024x24 -noreset"" mono " & exe, exe)) With {
             .WorkingDirectory = machine, .UseShellExecute = False}
+        If display IsNot Nothing Then psi.EnvironmentVariables("DISPLAY") = display
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         ' The event log the program writes (the builder's start and its errors), as files in the machine copy.
         psi.EnvironmentVariables("MONO_EVENTLOG_TYPE") = "local:" & Path.Combine(machine, "EventLog")
@@ -78,6 +85,33 @@ Public Class StartTests
             If Not ended Then Process.Start("pkill", "-P " & p.Id).WaitForExit()
             Assert.True(ended)
             Assert.True(File.Exists(Path.Combine(machine, "LangRes", "Form", "BDA", "frmBDAStart.xfrm")))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' /Stop from a later start ends the running copy with its BDA windows open, on a desktop whose tray shows the
+    ''' program's icon (Tray): the first start and each later start open their window, then /Stop closes the start form.
+    ''' </summary>
+    <Fact>
+    Public Sub StopEndsTheProgramWithItsWindowsOpen()
+        Dim machine As String = Nothing
+        Dim fenster As New Dictionary(Of String, String) From {
+            {"/showBDA", "frmBDAStart"}, {"/showWartung", "frmShowWartungChart"}, {"/getUserReason", "frmGetUserReason"}, {"/editUserReason", "frmEditUserReasons"}}
+        Using tray As New Tray(), p = starte("/showBDA", machine, tray.Display)
+            For Each s In fenster.Keys
+                If s <> "/showBDA" Then starte(s, machine, tray.Display).WaitForExit(60000)
+                Dim bis As Date = Now.AddSeconds(60)
+                While Not File.Exists(Path.Combine(machine, "LangRes", "Form", "BDA", fenster(s) & ".xfrm")) AndAlso Not p.HasExited AndAlso Now < bis
+                    Threading.Thread.Sleep(200)
+                End While
+            Next
+            Dim offen = fenster.Values.All(Function(f) File.Exists(Path.Combine(machine, "LangRes", "Form", "BDA", f & ".xfrm")))
+            starte("/Stop", machine, tray.Display).WaitForExit(60000)
+            Dim ended = p.WaitForExit(30000)
+            If Not ended Then p.Kill()
+            Assert.True(offen)
+            Assert.True(ended)
+            Assert.Equal(0, p.ExitCode)
         End Using
     End Sub
 End Class
