@@ -12,9 +12,13 @@ Public Class EditConvertDataTests
         Return Enumerable.Range(0, g.RowCount).Select(Function(r) g.Columns(name).CellText(r)).ToArray()
     End Function
 
-    ''' <summary>Runs a job in the editor as 019 opens it, its edit mode switched on from the menu, and closes it.</summary>
+    ''' <summary>
+    ''' Runs a job in the editor as 019 opens it, its edit mode switched on from the menu, and closes it; neither the
+    ''' editor nor its grids have shown an error box by then.
+    ''' </summary>
     Private Shared Sub Bearbeiten(job As Action(Of Form))
         Env.Start()
+        Meldungen.Clear()
         Dim c As New dalleRiaEditConvertData.clsABEditConvertData
         c.ShowDataMenu(True)
         Env.Warte()
@@ -22,6 +26,8 @@ Public Class EditConvertDataTests
         Klick(f, "mnuEditOnOff")
         Try
             job(f)
+            ' The program shows its queued message boxes one after another, a grid's fault at its next paint: their time is given.
+            Assert.False(Env.WarteAuf(Function() Meldungen.Any(Function(m) m.Contains("CONV") OrElse m.Contains("Unhandled exception")), 3000), String.Join(" | ", Meldungen))
         Finally
             c.close()
             Env.Warte()
@@ -68,31 +74,23 @@ Public Class EditConvertDataTests
     End Sub
 
     ''' <summary>
-    ''' The editor opens without error boxes; a profile added from its menu (edit mode on) is listed in the profile
-    ''' grid, as konvert.mdb holds it.
+    ''' A profile added from the editor's menu (edit mode on, its editor open in the conversion grid) is listed in the
+    ''' profile grid with its AV machining, as konvert.mdb holds it; renamed after that, it is listed by its new name.
     ''' </summary>
     <Fact>
     Public Sub AddedProfileIsListed()
-        Env.Start()
-        Meldungen.Clear()
-        Dim c As New dalleRiaEditConvertData.clsABEditConvertData
-        c.ShowDataMenu(True)
-        Env.Warte()
-        Dim f As Form = Env.OpenForm("frmEditConvertData")
-        ' The program shows its queued message boxes one after another: their time is given.
-        Assert.False(Env.WarteAuf(Function() Meldungen.Any(Function(m) m.Contains("CONV")), 3000), String.Join(" | ", Meldungen))
-        Dim menu = Function(name As String) CType(Feld(f, name), ToolStripMenuItem)
-        menu("mnuEditOnOff").PerformClick()
-        Env.DialogAction = Sub(d)
-                               CType(d, valroLix.MyDataInputBox).cmbLabel0.Text = "P99"
-                               CType(d, valroLix.MyDataInputBox).cmbLabel2.Text = "10"
-                               d.DialogResult = DialogResult.OK
-                           End Sub
-        menu("cMnuProfilAddNew").PerformClick()
-        Assert.Equal(1, Env.Sql("konvert.mdb", "SELECT COUNT(*) FROM Konvert WHERE ProfilName='P99'").Rows(0)(0))
-        Assert.True(Env.WarteAuf(Function() Spalte(f, "gridProfile", "ProfilName").Contains("P99")), String.Join(",", Spalte(f, "gridProfile", "ProfilName")))
-        c.close()
-        Env.Warte()
+        Bearbeiten(
+            Sub(f)
+                Eingabe("P95", "gruen", "30")
+                Klick(f, "cMnuProfilAddNew")
+                Assert.Equal("P95|gruen", Zeile("SELECT ProfilName, Farbe FROM Konvert WHERE AVBearbNr=30"))
+                Assert.Contains("P95", Spalte(f, "gridProfile", "ProfilName"))
+                Assert.Equal({"30"}, Spalte(f, "gridAVBearb", "AVBearbNr"))
+                Eingabe("P96", "gruen")
+                Klick(f, "cMnuProfilRename")
+                Assert.Equal("P96|gruen", Zeile("SELECT ProfilName, Farbe FROM Konvert WHERE AVBearbNr=30"))
+                Assert.Contains("P96", Spalte(f, "gridProfile", "ProfilName"))
+            End Sub)
     End Sub
 
     ''' <summary>
@@ -106,9 +104,11 @@ Public Class EditConvertDataTests
                 Eingabe("78")
                 Klick(f, "cMnuAVBearbCopy")
                 Assert.Equal("P70|weiss|110|Entwaesserung", Zeile("SELECT ProfilName, Farbe, BearbNr, Bezeichnung FROM Konvert WHERE AVBearbNr=78"))
+                Assert.Contains("78", Spalte(f, "gridAVBearb", "AVBearbNr"))
                 Eingabe("P90", "rot")
                 Klick(f, "cMnuProfileCopy")
                 Assert.Equal("P90|rot|110|Entwaesserung", Zeile("SELECT ProfilName, Farbe, BearbNr, Bezeichnung FROM Konvert WHERE ProfilName='P90' AND AVBearbNr=10"))
+                Assert.Contains("P90", Spalte(f, "gridProfile", "ProfilName"))
             End Sub)
     End Sub
 
@@ -131,8 +131,6 @@ Public Class EditConvertDataTests
     ''' <summary>Edit mode on, a profile clicked, a value typed in the conversion grid: it is stored.</summary>
     <Fact>
     Public Sub EditAfterProfileClickIsStored()
-        Env.Start()
-        Meldungen.Clear()
         Bearbeiten(
             Sub(f)
                 Dim p = CType(Feld(f, "gridProfile"), C1TrueDBGrid)
@@ -147,7 +145,6 @@ Public Class EditConvertDataTests
                 g.EditingControl.Text = "77"
                 g.EndEdit()
                 Env.Warte()
-                Assert.False(Meldungen.Any(Function(m) m.Contains("CONV")), String.Join(" | ", Meldungen))
                 Assert.Equal("77", Zeile("SELECT WerkzNr FROM Konvert WHERE ProfilName='P70' AND AVBearbNr=10"))
             End Sub)
     End Sub
