@@ -21,6 +21,12 @@ Public Class frmStart
     ''' </summary>
     Private Sub frmStart_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
+            ' The icon leaves the tray here, while the message loop still runs: under Mono the form's
+            ' components do not dispose it, and an icon left in the tray keeps the ended program from exiting.
+            NotifyIcon1.Visible = False
+        Catch ex As Exception
+        End Try
+        Try
             If cBda IsNot Nothing Then
                 cBda.close()
                 cBda = Nothing

@@ -433,7 +433,7 @@ Public Class StartTests
     ''' progNetMS.exe started as a process of its own with the switch, on a copy of machine/ as it ships (the
     ''' PLC stand-in of the other tests is in this process only).
     ''' </summary>
-    Private Shared Function Programm(schalter As String) As Process
+    Private Shared Function Programm(schalter As String, Optional display As String = Nothing) As Process
         ' A copy of the machine folder as shipped (the in-process start's copy opens the external display).
         Static ordner As String = Path.Combine(Path.GetTempPath(), "progNetMSTests", Guid.NewGuid.ToString("N"))
         If Not Directory.Exists(ordner) Then Process.Start("cp", "-a """ & machineDir() & """ """ & ordner & """").WaitForExit()
@@ -442,21 +442,24 @@ Public Class StartTests
         ' A HOME without Mono's registry, so without the TwinCAT key: the office version, as in TwinCAT mode the start
         ' first warns that the number group separator is no space, in a box that no timer answers in that process.
         psi.EnvironmentVariables("HOME") = ordner
+        If display IsNot Nothing Then psi.EnvironmentVariables("DISPLAY") = display
         Return Process.Start(psi)
     End Function
 
     ''' <summary>
-    ''' /Ende from a later launch: the running copy runs the launch's switches and then ends.
+    ''' /Ende from a later launch: the running copy runs the launch's switches and then ends, also on a desktop whose
+    ''' tray shows the program's icon (029's Tray).
     ''' </summary>
     <Fact>
     Public Sub EndeFromALaterLaunchEndsTheRunningProgram()
-        Using erste = Programm("/BDA")
+        Using tray As New Tray(), erste = Programm("/BDA", tray.Display)
             Dim laeuft = Not erste.WaitForExit(20000)
-            Programm("/Ende").WaitForExit(60000)
+            Programm("/Ende", tray.Display).WaitForExit(60000)
             Dim ended = erste.WaitForExit(60000)
             If Not ended Then erste.Kill()
             Assert.True(laeuft)
             Assert.True(ended)
+            Assert.Equal(0, erste.ExitCode)
         End Using
     End Sub
 

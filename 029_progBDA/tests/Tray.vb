@@ -1,6 +1,3 @@
-Imports System.Runtime.InteropServices
-Imports System.Threading
-
 ''' <summary>
 ''' A desktop with a system tray: an X server of its own (Xvfb has no tray) and on it a tray that owns the tray selection
 ''' and, as a tray does, takes each icon that asks to dock into its own window and shows it there. Its Xlib calls all run
@@ -24,15 +21,15 @@ Friend Class Tray
     ''' <summary>The X server's display name, for the programs started on this desktop.</summary>
     Public ReadOnly Display As String
     Private ReadOnly xvfb As Process
-    Private ReadOnly bereit As New ManualResetEventSlim()
+    Private ReadOnly bereit As New Threading.ManualResetEventSlim()
     Private ende As Boolean
-    Private ReadOnly t As Thread
+    Private ReadOnly t As Threading.Thread
 
     Public Sub New()
         ' -displayfd: the server takes the first free display and writes its number to standard output.
         xvfb = Process.Start(New ProcessStartInfo("Xvfb", "-displayfd 1 -screen 0 1280x1024x24 -noreset") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Display = ":" & xvfb.StandardOutput.ReadLine()
-        t = New Thread(AddressOf laufe) With {.IsBackground = True}
+        t = New Threading.Thread(AddressOf laufe) With {.IsBackground = True}
         t.Start()
         bereit.Wait(10000)
     End Sub
@@ -45,20 +42,20 @@ Friend Class Tray
         Dim opcode = XInternAtom(dpy, "_NET_SYSTEM_TRAY_OPCODE", False)
         XFlush(dpy)
         bereit.Set()
-        Dim ev = Marshal.AllocHGlobal(192)
+        Dim ev = Runtime.InteropServices.Marshal.AllocHGlobal(192)
         While Not ende
             While XPending(dpy) > 0
                 XNextEvent(dpy, ev)
                 ' A ClientMessage (33) of the tray opcode whose data.l[1] is 0 (dock) names the icon's window in data.l[2].
-                If Marshal.ReadInt32(ev) = 33 AndAlso Marshal.ReadIntPtr(ev, 40) = opcode AndAlso Marshal.ReadInt64(ev, 64) = 0 Then
-                    XReparentWindow(dpy, Marshal.ReadIntPtr(ev, 72), fenster, 0, 0)
-                    XMapWindow(dpy, Marshal.ReadIntPtr(ev, 72))
+                If Runtime.InteropServices.Marshal.ReadInt32(ev) = 33 AndAlso Runtime.InteropServices.Marshal.ReadIntPtr(ev, 40) = opcode AndAlso Runtime.InteropServices.Marshal.ReadInt64(ev, 64) = 0 Then
+                    XReparentWindow(dpy, Runtime.InteropServices.Marshal.ReadIntPtr(ev, 72), fenster, 0, 0)
+                    XMapWindow(dpy, Runtime.InteropServices.Marshal.ReadIntPtr(ev, 72))
                     XFlush(dpy)
                 End If
             End While
-            Thread.Sleep(50)
+            Threading.Thread.Sleep(50)
         End While
-        Marshal.FreeHGlobal(ev)
+        Runtime.InteropServices.Marshal.FreeHGlobal(ev)
         XCloseDisplay(dpy)
     End Sub
 
