@@ -198,10 +198,31 @@ Public Class MachineTests
         Assert.True(WarteAuf(Function() Env.Offen("frmFlexProdanzeige")), String.Join(", ", Gesehen) & " / " & String.Join(" // ", Meldungen))
         Dim p = Application.OpenForms.Cast(Of Form).First(Function(o) o.Name = "frmFlexProdanzeige")
         Assert.Equal("LosName='A1' and TeileNr=2", CStr(p.GetType().GetField("whereClause", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(p)))
-        ' The part's row goes on showing the PLC's value.
+        ' Back from the production view, the part's row goes on showing the PLC's value.
+        p.Close()
         t.Show()
         Warte(500)
         Assert.Equal("A1", Convert.ToString(t.flex(3, 1)))
+        ' A right-click on the part's row opens the grid's pop-up menu; the pointer leaves the grid for "Lösche Teil", whose question OK answers.
+        Dim teil = t.flex.GetCellRect(3, 1)
+        Cursor.Position = t.flex.PointToScreen(New Drawing.Point(teil.X + 5, teil.Y + 5))
+        Warte(300)
+        t.mnuPopUpVerf.Show(Cursor.Position)
+        Cursor.Position = t.mnuPopUpVerf.PointToScreen(New Drawing.Point(t.mnuLoescheTeil.Bounds.X + 5, t.mnuLoescheTeil.Bounds.Y + 5))
+        Warte(300)
+        Dim frage As String = Nothing
+        Antwort = Function(d)
+                      If Not d.GetType.Name.Contains("MessageBox") Then Return False
+                      frage = CStr(d.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d))
+                      d.DialogResult = DialogResult.OK
+                      Return True
+                  End Function
+        t.mnuLoescheTeil.PerformClick()
+        Antwort = Nothing
+        Assert.True(frage IsNot Nothing AndAlso frage.Contains(" 3 ") AndAlso frage.EndsWith("Position:5"), frage & " / " & String.Join(" // ", Meldungen))
+        Assert.Equal(3, CInt(plc.ReadSymbol("ringservice.aktTeileIndex", GetType(Integer), False)))
+        Assert.Equal(5, CInt(plc.ReadSymbol("ringservice.aktTeilePosition", GetType(Integer), False)))
+        Assert.True(Bit("ringservice.deleteteil"))
     End Sub
 
     ''' <summary>Plant status: the Anlagenstatus menu shows the sections of System\Anlagenstatus.xse with the PLC's state; Auto starts them.</summary>
