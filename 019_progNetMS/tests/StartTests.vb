@@ -436,6 +436,7 @@ Public Class StartTests
     Private Shared Function Programm(schalter As String, Optional display As String = Nothing) As Process
         ' A copy of the machine folder as shipped (the in-process start's copy opens the external display).
         Static ordner As String = Path.Combine(Path.GetTempPath(), "progNetMSTests", Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Path.GetDirectoryName(ordner))
         If Not Directory.Exists(ordner) Then Process.Start("cp", "-a """ & machineDir() & """ """ & ordner & """").WaitForExit()
         Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "progNetMS.exe")
         Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & schalter) With {.WorkingDirectory = ordner, .UseShellExecute = False}
