@@ -21,8 +21,7 @@ Public Class frmStart
     ''' </summary>
     Private Sub frmStart_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
-            ' The icon leaves the tray here, while the message loop still runs: under Mono the form's
-            ' components do not dispose it, and an icon left in the tray keeps the ended program from exiting.
+            ' Under Mono the components do not take the icon out of the tray, which kept the ended program running.
             NotifyIcon1.Visible = False
         Catch ex As Exception
         End Try
