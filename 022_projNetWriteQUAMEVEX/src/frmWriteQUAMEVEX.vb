@@ -219,6 +219,11 @@ Friend Class frmWriteQUAMEVEX
     ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         Try
+            ' Under Mono the components do not take the icon out of the tray, which kept the ended program running.
+            NotifyIcon1.Visible = False
+        Catch ex As Exception
+        End Try
+        Try
             closeIt()
         Catch ex As Exception
         End Try

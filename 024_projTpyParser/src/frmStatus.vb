@@ -46,6 +46,11 @@ Public Class frmStatus
 
     Private Sub frmStatus_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Try
+            ' Under Mono the components do not take the icon out of the tray, which kept the ended program running.
+            NotifyIcon1.Visible = False
+        Catch ex As Exception
+        End Try
+        Try
             modTpyParser.stopParsing = True
         Catch ex As Exception
 

@@ -193,6 +193,11 @@ Friend Class frmXMLLOader
     Private Sub frmDllManager_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' Each release has its own Try so that one failure does not skip the others.
         Try
+            ' Under Mono the components do not take the icon out of the tray, which kept the ended program running.
+            NotifyIcon1.Visible = False
+        Catch ex As Exception
+        End Try
+        Try
             xmlLoader.CloseIt()
             xmlLoader = Nothing
         Catch ex As Exception
