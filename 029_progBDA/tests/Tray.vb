@@ -17,9 +17,13 @@ Friend Class Tray
     Private Declare Function XNextEvent Lib "libX11.so.6" (dpy As IntPtr, ev As IntPtr) As Integer
     Private Declare Function XFlush Lib "libX11.so.6" (dpy As IntPtr) As Integer
     Private Declare Function XCloseDisplay Lib "libX11.so.6" (dpy As IntPtr) As Integer
+    Private Declare Function XTestFakeMotionEvent Lib "libXtst.so.6" (dpy As IntPtr, screen As Integer, x As Integer, y As Integer, delay As IntPtr) As Integer
+    Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (dpy As IntPtr, button As Integer, press As Boolean, delay As IntPtr) As Integer
 
     ''' <summary>The X server's display name, for the programs started on this desktop.</summary>
     Public ReadOnly Display As String
+    ''' <summary>Set once an icon has docked; the tray shows it at the top left of the screen.</summary>
+    Public ReadOnly Angedockt As New Threading.ManualResetEventSlim()
     Private ReadOnly xvfb As Process
     Private ReadOnly bereit As New Threading.ManualResetEventSlim()
     Private ende As Boolean
@@ -51,6 +55,7 @@ Friend Class Tray
                     XReparentWindow(dpy, Runtime.InteropServices.Marshal.ReadIntPtr(ev, 72), fenster, 0, 0)
                     XMapWindow(dpy, Runtime.InteropServices.Marshal.ReadIntPtr(ev, 72))
                     XFlush(dpy)
+                    Angedockt.Set()
                 End If
             End While
             Threading.Thread.Sleep(50)
@@ -58,6 +63,37 @@ Friend Class Tray
         Runtime.InteropServices.Marshal.FreeHGlobal(ev)
         XCloseDisplay(dpy)
     End Sub
+
+    ''' <summary>The user's click with the pointer at x, y of the screen (button 1 left, 3 right).</summary>
+    Public Sub Klicke(x As Integer, y As Integer, taste As Integer)
+        Dim dpy = XOpenDisplay(Display)
+        XTestFakeMotionEvent(dpy, -1, x, y, IntPtr.Zero)
+        XFlush(dpy)
+        Threading.Thread.Sleep(300)
+        XTestFakeButtonEvent(dpy, taste, True, IntPtr.Zero)
+        XFlush(dpy)
+        Threading.Thread.Sleep(200)
+        XTestFakeButtonEvent(dpy, taste, False, IntPtr.Zero)
+        XCloseDisplay(dpy)
+    End Sub
+
+    ''' <summary>
+    ''' Starts the program (an exe beside the tests) with the switches on this desktop, as the user starts it from machine/
+    ''' (a copy of it, which is also its HOME: Mono's registry there holds no TwinCAT key).
+    ''' </summary>
+    Public Function Starte(exe As String, Optional schalter As String = "") As Process
+        Dim d As New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While Not IO.Directory.Exists(IO.Path.Combine(d.FullName, "machine"))
+            d = d.Parent
+        End While
+        Dim ordner = IO.Path.Combine(IO.Path.GetTempPath(), "TrayTests", Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(ordner))
+        Process.Start("cp", "-a """ & IO.Path.Combine(d.FullName, "machine") & """ """ & ordner & """").WaitForExit()
+        Dim psi As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exe) & """ " & schalter) With {.WorkingDirectory = ordner, .UseShellExecute = False}
+        psi.EnvironmentVariables("DISPLAY") = Display
+        psi.EnvironmentVariables("HOME") = ordner
+        Return Process.Start(psi)
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         ende = True
