@@ -464,6 +464,55 @@ Public Class StartTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' /Ende after the machine screen's Scan TPY in TwinCAT mode, on a desktop with a tray, where the scan's status
+    ''' window showed its icon. The user's clicks on the 1280x1024 screen: OK on the start's boxes, the tray menu's
+    ''' header item, the system menu's Login as Admin (OK on its box), then its Scan TPY and the parser's SCAN.
+    ''' </summary>
+    <Fact>
+    Public Sub EndeAfterAScanTpyEndsTheProgram()
+        Dim ordner As String = Nothing
+        Using tray As New Tray(), p = tray.Starte("progNetMS.exe", "", ordner, True)
+            Dim klicke = Sub(x As Integer, y As Integer, taste As Integer, warte As Integer)
+                             tray.Klicke(x, y, taste)
+                             Threading.Thread.Sleep(warte)
+                         End Sub
+            ' OK on the message boxes the start and the login show, one after another; where none is left, the click lands beside the forms.
+            Dim ok = Sub()
+                         For i = 1 To 3
+                             klicke(700, 722, 1, 3000)
+                         Next
+                     End Sub
+            ' The icon docks once the culture box is answered.
+            For i = 1 To 12
+                klicke(594, 522, 1, 0)
+                If tray.Angedockt.Wait(10000) Then Exit For
+            Next
+            ok()
+            klicke(8, 8, 3, 2000)
+            klicke(50, 20, 1, 25000)
+            ok()
+            klicke(600, 521, 3, 2000)
+            klicke(661, 650, 1, 3000)
+            klicke(774, 462, 1, 1500)
+            klicke(620, 482, 1, 1000)
+            klicke(680, 494, 1, 500)
+            tray.Tippe("admin")
+            klicke(634, 534, 1, 4000)
+            ok()
+            klicke(600, 521, 3, 2000)
+            klicke(675, 410, 1, 5000)
+            klicke(728, 444, 1, 20000)
+            Dim gescannt = File.Exists(Path.Combine(ordner, "Maschine.tpe"))
+            tray.Starte("progNetMS.exe", "/Ende", ordner).WaitForExit(60000)
+            Dim ended = p.WaitForExit(30000)
+            If Not ended Then p.Kill()
+            Assert.True(gescannt)
+            Assert.True(ended)
+            Assert.Equal(0, p.ExitCode)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub StopSwitchEndsTheProgram()
         Using p = Programm("/Stop")

@@ -18,6 +18,9 @@ Friend Class Tray
     Private Declare Function XFlush Lib "libX11.so.6" (dpy As IntPtr) As Integer
     Private Declare Function XCloseDisplay Lib "libX11.so.6" (dpy As IntPtr) As Integer
     Private Declare Function XTestFakeMotionEvent Lib "libXtst.so.6" (dpy As IntPtr, screen As Integer, x As Integer, y As Integer, delay As IntPtr) As Integer
+    Private Declare Function XTestFakeKeyEvent Lib "libXtst.so.6" (dpy As IntPtr, keycode As Integer, press As Boolean, delay As IntPtr) As Integer
+    Private Declare Function XStringToKeysym Lib "libX11.so.6" (name As String) As IntPtr
+    Private Declare Function XKeysymToKeycode Lib "libX11.so.6" (dpy As IntPtr, keysym As IntPtr) As Byte
     Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (dpy As IntPtr, button As Integer, press As Boolean, delay As IntPtr) As Integer
 
     ''' <summary>The X server's display name, for the programs started on this desktop.</summary>
@@ -78,21 +81,54 @@ Friend Class Tray
     End Sub
 
     ''' <summary>
-    ''' Starts the program (an exe beside the tests) with the switches on this desktop, as the user starts it from machine/
-    ''' (a copy of it, which is also its HOME: Mono's registry there holds no TwinCAT key).
+    ''' Starts the program (an exe beside the tests) with the switches on this desktop, as the user starts it from machine/:
+    ''' a fresh copy of it (ordner Nothing) or the given one, which is also its HOME and TMPDIR. Mono's registry there holds
+    ''' the TwinCAT key only where twinCAT is set (the README's step to TwinCAT mode).
     ''' </summary>
-    Public Function Starte(exe As String, Optional schalter As String = "") As Process
-        Dim d As New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While Not IO.Directory.Exists(IO.Path.Combine(d.FullName, "machine"))
-            d = d.Parent
-        End While
-        Dim ordner = IO.Path.Combine(IO.Path.GetTempPath(), "TrayTests", Guid.NewGuid.ToString("N"))
-        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(ordner))
-        Process.Start("cp", "-a """ & IO.Path.Combine(d.FullName, "machine") & """ """ & ordner & """").WaitForExit()
+    Public Function Starte(exe As String, Optional schalter As String = "", Optional ByRef ordner As String = Nothing, Optional twinCAT As Boolean = False) As Process
+        If ordner Is Nothing Then
+            Dim d As New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+            While Not IO.Directory.Exists(IO.Path.Combine(d.FullName, "machine"))
+                d = d.Parent
+            End While
+            ordner = IO.Path.Combine(IO.Path.GetTempPath(), "TrayTests", Guid.NewGuid.ToString("N"))
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(ordner))
+            Process.Start("cp", "-a """ & IO.Path.Combine(d.FullName, "machine") & """ """ & ordner & """").WaitForExit()
+            If twinCAT Then IO.Directory.CreateDirectory(IO.Path.Combine(ordner, ".mono", "registry", "CurrentUser", "software", "beckhoff", "twincat3"))
+        End If
         Dim psi As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exe) & """ " & schalter) With {.WorkingDirectory = ordner, .UseShellExecute = False}
         psi.EnvironmentVariables("DISPLAY") = Display
         psi.EnvironmentVariables("HOME") = ordner
+        psi.EnvironmentVariables("TMPDIR") = ordner
         Return Process.Start(psi)
+    End Function
+
+    ''' <summary>The user types the text (small letters) on the keyboard.</summary>
+    Public Sub Tippe(text As String)
+        Dim dpy = XOpenDisplay(Display)
+        For Each c In text
+            Dim taste = XKeysymToKeycode(dpy, XStringToKeysym(c))
+            XTestFakeKeyEvent(dpy, taste, True, IntPtr.Zero)
+            XTestFakeKeyEvent(dpy, taste, False, IntPtr.Zero)
+            XFlush(dpy)
+            Threading.Thread.Sleep(100)
+        Next
+        XCloseDisplay(dpy)
+    End Sub
+
+    ''' <summary>
+    ''' The user picks the first item of the program's tray menu: a right click on its docked icon opens the menu at the
+    ''' pointer. The program's exit code, or Nothing where it still runs 30 s later (it is then ended).
+    ''' </summary>
+    Public Function WaehleErstenMenuepunkt(p As Process) As Integer?
+        Angedockt.Wait(60000)
+        Threading.Thread.Sleep(3000)
+        Klicke(8, 8, 3)
+        Threading.Thread.Sleep(2000)
+        Klicke(40, 22, 1)
+        If p.WaitForExit(30000) Then Return p.ExitCode
+        p.Kill()
+        Return Nothing
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
