@@ -433,7 +433,7 @@ Public Class StartTests
     ''' progNetMS.exe started as a process of its own with the switch, on a copy of machine/ as it ships (the
     ''' PLC stand-in of the other tests is in this process only).
     ''' </summary>
-    Private Shared Function Programm(schalter As String, Optional display As String = Nothing) As Process
+    Private Shared Function Programm(schalter As String) As Process
         ' A copy of the machine folder as shipped (the in-process start's copy opens the external display).
         Static ordner As String = Path.Combine(Path.GetTempPath(), "progNetMSTests", Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(Path.GetDirectoryName(ordner))
@@ -443,7 +443,6 @@ Public Class StartTests
         ' A HOME without Mono's registry, so without the TwinCAT key: the office version, as in TwinCAT mode the start
         ' first warns that the number group separator is no space, in a box that no timer answers in that process.
         psi.EnvironmentVariables("HOME") = ordner
-        If display IsNot Nothing Then psi.EnvironmentVariables("DISPLAY") = display
         Return Process.Start(psi)
     End Function
 
@@ -453,9 +452,10 @@ Public Class StartTests
     ''' </summary>
     <Fact>
     Public Sub EndeFromALaterLaunchEndsTheRunningProgram()
-        Using tray As New Tray(), erste = Programm("/BDA", tray.Display)
+        Dim ordner As String = Nothing
+        Using tray As New Tray(), erste = tray.Starte("progNetMS.exe", "/BDA", ordner)
             Dim laeuft = Not erste.WaitForExit(20000)
-            Programm("/Ende", tray.Display).WaitForExit(60000)
+            tray.Starte("progNetMS.exe", "/Ende", ordner).WaitForExit(60000)
             Dim ended = erste.WaitForExit(60000)
             If Not ended Then erste.Kill()
             Assert.True(laeuft)
@@ -505,11 +505,9 @@ Public Class StartTests
             klicke(728, 444, 1, 20000)
             Dim gescannt = File.Exists(Path.Combine(ordner, "Maschine.tpe"))
             tray.Starte("progNetMS.exe", "/Ende", ordner).WaitForExit(60000)
-            Dim ended = p.WaitForExit(30000)
-            If Not ended Then p.Kill()
+            Dim code = tray.EndeCode(p)
             Assert.True(gescannt)
-            Assert.True(ended)
-            Assert.Equal(0, p.ExitCode)
+            Assert.Equal(0, code)
         End Using
     End Sub
 

@@ -107,11 +107,9 @@ Public Class StartTests
             Next
             Dim offen = fenster.Values.All(Function(f) File.Exists(Path.Combine(machine, "LangRes", "Form", "BDA", f & ".xfrm")))
             starte("/Stop", machine, tray.Display).WaitForExit(60000)
-            Dim ended = p.WaitForExit(30000)
-            If Not ended Then p.Kill()
+            Dim code = tray.EndeCode(p)
             Assert.True(offen)
-            Assert.True(ended)
-            Assert.Equal(0, p.ExitCode)
+            Assert.Equal(0, code)
         End Using
     End Sub
 End Class

@@ -118,7 +118,7 @@ Friend Class Tray
 
     ''' <summary>
     ''' The user picks the first item of the program's tray menu: a right click on its docked icon opens the menu at the
-    ''' pointer. The program's exit code, or Nothing where it still runs 30 s later (it is then ended).
+    ''' pointer. Its result is EndeCode's.
     ''' </summary>
     Public Function WaehleErstenMenuepunkt(p As Process) As Integer?
         Angedockt.Wait(60000)
@@ -126,6 +126,11 @@ Friend Class Tray
         Klicke(8, 8, 3)
         Threading.Thread.Sleep(2000)
         Klicke(40, 22, 1)
+        Return EndeCode(p)
+    End Function
+
+    ''' <summary>The program's exit code once it has ended, or Nothing where it still runs 30 s later (it is then ended).</summary>
+    Public Function EndeCode(p As Process) As Integer?
         If p.WaitForExit(30000) Then Return p.ExitCode
         p.Kill()
         Return Nothing
