@@ -405,8 +405,8 @@ namespace C1.Win.C1Gauge.Design
 		}
 
 		/// <summary>
-		/// Returns false only when the change service throws InvalidOperationException, after
-		/// showing it; other exceptions propagate to the caller.
+		/// Returns false only when the change service throws InvalidOperationException or
+		/// CheckoutException, after showing it; other exceptions propagate to the caller.
 		/// </summary>
 		private bool RaiseComponentChanging(IComponentChangeService service) {
 			bool status = false;
@@ -414,6 +414,8 @@ namespace C1.Win.C1Gauge.Design
 				service.OnComponentChanging(_gauge, null);
 				status = true;
 			} catch (InvalidOperationException ex) {
+				ShowError(ex);
+			} catch (CheckoutException ex) {
 				ShowError(ex);
 			}
 			return status;
