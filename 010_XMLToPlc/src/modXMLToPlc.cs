@@ -240,6 +240,10 @@ namespace XMLToPlc
 					addTblData(@object, dataSet, "ProfileTool");
 					cleanFromJob(@object, "ProfileSteelHeader");
 					addTblData(@object, dataSet, "ProfileSteelHeader");
+					if (!isJobName(aktJob))
+					{
+						throw new ArgumentException("Invalid job name: " + aktJob);
+					}
 					destJobPath = destPath + "\\" + aktJob;
 					if (Directory.Exists(destJobPath))
 					{
@@ -767,7 +771,7 @@ namespace XMLToPlc
 					return false;
 				}
 				string basePath = Path.GetFullPath(destPath).TrimEnd('\\');
-				string fullPath = Path.GetFullPath(destPath + "\\" + job).TrimEnd('\\');
+				string fullPath = Path.GetFullPath(destPath + "\\" + job).TrimEnd('\\', '/');
 				return string.Equals(Path.GetDirectoryName(fullPath), basePath, StringComparison.OrdinalIgnoreCase);
 			}
 			catch (Exception ex)

@@ -55,6 +55,26 @@ public class XMLLoaderTests : IDisposable
 	}
 
 	[Fact]
+	public void doScan_JobOfOnlyDotsKeepsTheOtherJobs()
+	{
+		Directory.CreateDirectory(prod);
+		string other = Path.Combine(app, "ProdDat", "Jobs", "job1");
+		Directory.CreateDirectory(other);
+		File.WriteAllText(Path.Combine(prod, "dots.xml"), File.ReadAllText("job1.xml").Replace("<Job>job1</Job>", "<Job>.</Job>"));
+		clsXMLLoader loader = startLoader(prod);
+		using (System.Windows.Forms.Timer t = new System.Windows.Forms.Timer { Interval = 50 })
+		{
+			// Closes the error box the failed conversion shows.
+			t.Tick += (s, e) => { foreach (System.Windows.Forms.Form f in System.Windows.Forms.Application.OpenForms) { f.Close(); break; } };
+			t.Start();
+			loader.doScan("dots.xml");
+		}
+
+		Assert.True(Directory.Exists(other));
+		Assert.Contains("Invalid job name", loader.Error);
+	}
+
+	[Fact]
 	public void initIt_ReportsMissingServerPathOnce()
 	{
 		clsXMLLoader loader = startLoader(prod);
