@@ -570,7 +570,7 @@ Public Class ClsLoadingInfo
 
 
                         Catch exSub As Exception
-
+                            If dbReader IsNot Nothing AndAlso Not dbReader.IsClosed Then dbReader.Close()
                         End Try
 
                         j += 1

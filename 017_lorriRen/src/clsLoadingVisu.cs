@@ -578,7 +578,7 @@ namespace lorriRen
                             }
                             catch (Exception ee)
                             {
-
+                                if (dbReader != null && !dbReader.IsClosed) dbReader.Close();
                             }
                         }
                         else
