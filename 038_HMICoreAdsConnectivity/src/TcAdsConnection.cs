@@ -16,6 +16,7 @@ namespace HMI.Core.AdsConnectivity
         private TcAdsSystem adsSystemClient;
         protected TcAdsClient adsClient;
         private bool disposed;
+        private bool clientsDisposed;
         private bool connect;
         public event EventHandler<ErrorEventArgs> Error;
 
@@ -273,12 +274,19 @@ namespace HMI.Core.AdsConnectivity
             NetId = netId;
             Port = adsPortNo;
 
+            if (clientsDisposed)
+            {
+                // The new system client keeps the synchronizing object given to the old one.
+                ISynchronizeInvoke synchronizingObject = adsSystemClient.SynchronizingObject;
+                CreateObject();
+                adsSystemClient.SynchronizingObject = synchronizingObject;
+                clientsDisposed = false;
+            }
+
             // This flag gates ConnectAdsClient; Stop and Shutdown of the runtime clear it, so
             // later reconnect attempts do nothing until Connect runs again.
             connect = true;
-            ConnectAdsClient();
-
-            return true;
+            return ConnectAdsClient();
         }
 
         private bool ConnectAdsClient()
@@ -329,6 +337,7 @@ namespace HMI.Core.AdsConnectivity
             connect = false;
             adsSystemClient.Dispose();
             adsClient.Dispose();
+            clientsDisposed = true;
             // Reset so that the next system state event differing from Stop fires
             // OnAdsSystemStateChanged again.
             AdsSystemState = AdsState.Stop;
