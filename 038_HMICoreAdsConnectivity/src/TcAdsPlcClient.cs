@@ -204,6 +204,7 @@ namespace HMI.Core.AdsConnectivity
 				TcPlcValueChangedEventHandler handler = (TcPlcValueChangedEventHandler)e.UserData;
 				if (handler != null) {
 					this.notificationHandle = e.NotificationHandle;
+					this.binReadPlcConnect.BaseStream.Position = e.Offset;
 
 					TcAdsNotificationItem plcVar = this.plcNotificationList.Find(this.FindPlcNotification);
 					if (plcVar != null) {
@@ -377,7 +378,9 @@ namespace HMI.Core.AdsConnectivity
 		}
 
 		public object ReadStruct(string plcVariableName, Type type) {
-			return ReadStruct(GetAdsSymbol(plcVariableName), type);
+			ITcAdsSymbol symbol = GetAdsSymbol(plcVariableName);
+			if (symbol == null) return null;
+			return ReadStruct(symbol, type);
 		}
 
 		public object ReadStruct(ITcAdsSymbol symbol, Type type)
@@ -607,7 +610,7 @@ namespace HMI.Core.AdsConnectivity
 
 			Read(symbol.Name, ref dataStream);
 
-			return ReadData(binReader, GetBaseType(T), symInfo);
+			return ReadData(binReader, T != null ? GetBaseType(T) : typeof(object), symInfo);
 		}
 
 		private object ReadData(ITcAdsSymbol symbol, AdsBinaryReader binReader) {
@@ -831,7 +834,28 @@ namespace HMI.Core.AdsConnectivity
 						case AdsDatatypeId.ADST_STRING:
 							data[i].VariableValue = (new String(myBinaryReader.ReadChars(data[i].VariableSize))).Trim(new[] {'\0', ' '});
 							break;
+						case AdsDatatypeId.ADST_INT8:
+							data[i].VariableValue = myBinaryReader.ReadSByte();
+							break;
+						case AdsDatatypeId.ADST_UINT8:
+							data[i].VariableValue = myBinaryReader.ReadByte();
+							break;
+						case AdsDatatypeId.ADST_UINT16:
+							data[i].VariableValue = myBinaryReader.ReadUInt16();
+							break;
+						case AdsDatatypeId.ADST_UINT32:
+							data[i].VariableValue = myBinaryReader.ReadUInt32();
+							break;
+						case AdsDatatypeId.ADST_INT64:
+							data[i].VariableValue = myBinaryReader.ReadInt64();
+							break;
+						case AdsDatatypeId.ADST_UINT64:
+							data[i].VariableValue = myBinaryReader.ReadUInt64();
+							break;
 					}
+				}
+				for (int i = 0; i < pVar.Length; i++) {
+					if (pVar[i].indexOffset != 0) adsClient.DeleteVariableHandle((int)pVar[i].indexOffset);
 				}
 			} catch (AdsErrorException adsEx) {
 				throw new AdsErrorException(adsEx.Message, adsEx.ErrorCode);
@@ -1074,7 +1098,9 @@ namespace HMI.Core.AdsConnectivity
 		public bool WriteSymbol(string plcVariableName, string value) {
 			if (string.IsNullOrWhiteSpace(plcVariableName) || !CheckPlcRunning()) return false;
 			try {
-				WritePlcSymbol(GetAdsSymbol(plcVariableName), value);
+				ITcAdsSymbol symbol = GetAdsSymbol(plcVariableName);
+				if (symbol == null || string.IsNullOrEmpty(value)) return false;
+				WritePlcSymbol(symbol, value);
 				return true;
 			} catch (Exception e) {
 		        Log("Method:WriteSymbol", HMI.Core.Interfaces.LogLevel.Error, e);
@@ -1084,6 +1110,9 @@ namespace HMI.Core.AdsConnectivity
 		}
 
 		public bool WriteSymbol(string plcVariableName, object value) {
+			if (value is float || value is double) {
+				return WriteSymbol(plcVariableName, ((IFormattable)value).ToString(null, System.Globalization.CultureInfo.InvariantCulture));
+			}
 			return WriteSymbol(plcVariableName, value.ToString());
 		}
 
