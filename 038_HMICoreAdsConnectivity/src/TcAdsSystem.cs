@@ -48,7 +48,7 @@ namespace HMI.Core.AdsConnectivity
         public int ClientPortNo { get; set; }
         public AdsState AdsSystemState { get { return adsState; } }
         public bool SystemIsRunning { get; private set; }
-        public int SystemPortNo { get { return 10600; } }
+        public int SystemPortNo { get { return 10000; } }
         public TcAdsClient TcAdsSystemClient { get { return adsSystemClient; } }
         public string SystemVersionString { get; private set; }
         public ISynchronizeInvoke SynchronizingObject { get; set; }      
@@ -70,6 +70,8 @@ namespace HMI.Core.AdsConnectivity
         {
             get 
             {
+                if (adsSystemClient == null)
+                    return false;
                 if (adsSystemClient.IsLocal)
                     return adsSystemClient.IsConnected;
                 else
@@ -159,7 +161,16 @@ namespace HMI.Core.AdsConnectivity
                     adsSystemClient = new TcAdsClient();
                     systemNetId = ClientNetId;
                     // The timeout is set after Connect, so it applies to every later read.
-                    adsSystemClient.Connect(systemNetId, SystemPortNo);
+                    try
+                    {
+                        adsSystemClient.Connect(systemNetId, SystemPortNo);
+                    }
+                    catch
+                    {
+                        adsSystemClient.Dispose();
+                        adsSystemClient = null;
+                        throw;
+                    }
                     adsSystemClient.Timeout = 500;
                     // Removing first keeps exactly one subscription even if this runs twice on the
                     // same client.
