@@ -437,7 +437,7 @@ namespace HMI.Core.AdsConnectivity
                                     item.DataType = symbol.DataType.ManagedType;
 
                                     if (symbol.DataType.ManagedType == typeof(string))
-                                        item.Args = new int[symbol.Size];
+                                        item.Args = new int[] { symbol.Size };
                                 }
                                 else
                                 {
@@ -680,9 +680,8 @@ namespace HMI.Core.AdsConnectivity
         /// <returns>Returns <c>true</c> if the connection could be established, otherwise <c>false</c>.</returns>
         public bool Connect(AmsNetId netId, int adsPortNo)
         {
-            // A false result means only that neither the TwinCAT 2 nor the TwinCAT 3 system
-            // service is running. Once this check passes the method returns true, even if
-            // ConnectAdsClient fails; such failures are reported through Error.
+            // False when neither the TwinCAT 2 nor the TwinCAT 3 system service is running, or
+            // when ConnectAdsClient fails; such failures are also reported through Error.
             if (!CheckServiceRun(Tc2Service) && !CheckServiceRun(Tc3Service)) return false;
 
             this.ClientNetId = netId;
@@ -691,8 +690,7 @@ namespace HMI.Core.AdsConnectivity
             // ConnectAdsClient checks this flag, and system Stop or Shutdown clears it.
             this.connect = true;
 
-            ConnectAdsClient();
-            return true;
+            return ConnectAdsClient();
         }
 
         private bool ConnectAdsClient()
@@ -718,6 +716,7 @@ namespace HMI.Core.AdsConnectivity
                     adsClient.Timeout = 500;
 
                     this.OnConnect();
+                    this.ConnectNotifications();
                     return true;
                 }
 

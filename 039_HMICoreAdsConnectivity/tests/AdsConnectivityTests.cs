@@ -214,6 +214,26 @@ namespace HMI.Core.AdsConnectivity.Tests
         }
 
         [Fact]
+        public void NotificationsComeAgainAfterDisconnectAndConnect()
+        {
+            var values = new BlockingCollection<object>();
+            using (var writer = new TcAdsClient())
+            using (var plc = Connected(new TcAdsPlcClient(851)))
+            {
+                writer.Connect(851);
+                writer.WriteSymbol("GVL.nDint", 1, false);
+                Assert.True(plc.AddAdsNotification("GVL.nDint", (s, item) => values.Add(item.NotificationEventArgs.Value), 10, AdsTransMode.OnChange, null));
+                Assert.Equal(1, Next(values));
+
+                Assert.True(plc.Disconnect());
+                Connected(plc);
+                Assert.Equal(1, Next(values));
+                writer.WriteSymbol("GVL.nDint", 2, false);
+                Assert.Equal(2, Next(values));
+            }
+        }
+
+        [Fact]
         public void AxisReadsParametersFollowsPositionAndJogs()
         {
             using (var nc = new TcAdsClient())
