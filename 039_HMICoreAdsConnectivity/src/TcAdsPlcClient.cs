@@ -326,12 +326,20 @@ namespace HMI.Core.AdsConnectivity
 
         /// <summary>
         /// The stored counter is updated after the check. The first callback only records the
-        /// value. A stored value of 0 skips renewal. Renewal happens only on port 851.
+        /// value. A stored value of 0 skips renewal. Symbols are then looked up anew on any port;
+        /// subscriptions are renewed only on port 851.
         /// </summary>
         void OnOnlineChangeCount(Object sender, TcAdsNotificationItem item)
         {
             if (onlineChangeCounter > 0)
             {
+                lock (readerLock)
+                {
+                    SymbolCacheClear();
+                    symbolLoader = null;
+                    symbolLoaderTc2 = null;
+                }
+
                 if (ClientPortNo == 851)
                 {
                     // Disconnect comes before connect, so the old notifications are dropped and
@@ -645,10 +653,9 @@ namespace HMI.Core.AdsConnectivity
                     {
                         for (int j = 0; j < symbols.Count; j++)
                         {
-                            // Results are matched case-insensitively on the last name segment. For
-                            // example, "MAIN.Speed" matches an instance named "speed".
-                            string searchVar = data[i].VariableName.Substring(data[i].VariableName.LastIndexOf('.') + 1).ToLower();
-                            if (searchVar == symbols[j].InstanceName.ToLower())
+                            // Results are matched case-insensitively on the full instance path. For
+                            // example, "MAIN.Speed" matches an instance with path "main.speed".
+                            if (string.Equals(data[i].VariableName, symbols[j].InstancePath, StringComparison.OrdinalIgnoreCase))
                             {
                                 data[i].VariableValue = results[j];
                                 break;
@@ -694,7 +701,19 @@ namespace HMI.Core.AdsConnectivity
 
                 // The reply starts with one Int32 error code per entry, then the values in request
                 // order. The error codes must be consumed before any value is decoded.
-                var rd = new BinaryReader(BlockRead(readVariables), Encoding.UTF8);
+                AdsStream blockStream;
+                try
+                {
+                    blockStream = BlockRead(readVariables);
+                }
+                finally
+                {
+                    for (int i = 0; i < readVariables.Length; i++)
+                    {
+                        if (readVariables[i].indexGroup != 0) adsClient.DeleteVariableHandle(readVariables[i].indexOffset);
+                    }
+                }
+                var rd = new BinaryReader(blockStream, Encoding.UTF8);
                 for (int i = 0; i < readVariables.Length; i++)
                 {
                     int error = rd.ReadInt32();
@@ -714,6 +733,7 @@ namespace HMI.Core.AdsConnectivity
                         case AdsDatatypeId.ADST_REAL64: data[i].VariableValue = rd.ReadDouble(); break;
                         // Reads VariableSize characters and trims NUL and space from both ends.
                         case AdsDatatypeId.ADST_STRING: data[i].VariableValue = (new string(rd.ReadChars(data[i].VariableSize))).Trim(new char[] { '\0', ' ' }); break;
+                        default: rd.ReadBytes(readVariables[i].length); break;
                     }
                 }
             }
@@ -891,7 +911,7 @@ namespace HMI.Core.AdsConnectivity
 
         /// <summary>
         /// True means no exception was thrown. An unknown symbol or an empty value writes nothing
-        /// and still returns true.
+        /// and returns false.
         /// </summary>
         public bool WriteSymbol(string plcVariableName, string value)
         {
@@ -900,7 +920,9 @@ namespace HMI.Core.AdsConnectivity
 
             try
             {
-                WritePlcSymbol(GetAdsSymbol(plcVariableName), value);
+                ITcAdsSymbol5 symbol = GetAdsSymbol(plcVariableName);
+                if (symbol == null || string.IsNullOrEmpty(value)) return false;
+                WritePlcSymbol(symbol, value);
                 return true;
             }
             catch (Exception e)
@@ -916,6 +938,10 @@ namespace HMI.Core.AdsConnectivity
         /// </summary>
         public bool WriteSymbol(string plcVariableName, object value)
         {
+            if (value is float || value is double)
+            {
+                return WriteSymbol(plcVariableName, ((IFormattable)value).ToString(null, CultureInfo.InvariantCulture));
+            }
             return WriteSymbol(plcVariableName, value.ToString());
         }
 

@@ -213,6 +213,26 @@ namespace HMI.Core.AdsConnectivity.Tests
             }
         }
 
+        [Theory]
+        [InlineData(801)]
+        [InlineData(851)]
+        public void SumReadGivesEachVariableItsOwnValue(int port)
+        {
+            using (var writer = new TcAdsClient())
+            using (var plc = Connected(new TcAdsPlcClient(port)))
+            {
+                writer.Connect(port);
+                writer.WriteSymbol("GVL.nByte", (byte)9, false);
+                writer.WriteSymbol("GVL.nInt", (short)1, false);
+                writer.WriteSymbol("MAIN.nInt", (short)2, false);
+                // A byte before the others (801), two names ending alike (851).
+                var data = new[] { new PlcVarData { VariableName = "GVL.nByte" }, new PlcVarData { VariableName = "GVL.nInt" }, new PlcVarData { VariableName = "MAIN.nInt" } };
+                plc.ReadPlcSumCommando(ref data);
+                Assert.Equal((short)1, data[1].VariableValue);
+                Assert.Equal((short)2, data[2].VariableValue);
+            }
+        }
+
         [Fact]
         public void NotificationsComeAgainAfterDisconnectAndConnect()
         {
@@ -230,6 +250,25 @@ namespace HMI.Core.AdsConnectivity.Tests
                 Assert.Equal(1, Next(values));
                 writer.WriteSymbol("GVL.nDint", 2, false);
                 Assert.Equal(2, Next(values));
+            }
+        }
+
+        [Fact]
+        public void FloatWrittenAsObjectKeepsItsValueInACommaCulture()
+        {
+            var culture = Thread.CurrentThread.CurrentCulture;
+            using (var plc = Connected(new TcAdsPlcClient(851)))
+            {
+                try
+                {
+                    Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+                    Assert.True(plc.WriteSymbol("MAIN.fSpeed", (object)3.5f));
+                    Assert.Equal(3.5f, plc.ReadSymbol("MAIN.fSpeed"));
+                }
+                finally
+                {
+                    Thread.CurrentThread.CurrentCulture = culture;
+                }
             }
         }
 
