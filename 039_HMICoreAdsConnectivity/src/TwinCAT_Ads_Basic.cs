@@ -47,6 +47,8 @@ namespace HMI.Core.AdsConnectivity {
         }
         public bool IsConnected {
             get {
+                if(this.adsSystemClient == null)
+                    return false;
                 if(this.adsSystemClient.IsLocal) {
                     return this.adsSystemClient.IsConnected;
                 } else {
@@ -616,6 +618,8 @@ namespace HMI.Core.AdsConnectivity.Achsen {
             get { return axisNo; }
             set {
                 if(value > 0 && value < 255) {
+                    if(axisNo > 0)
+                        this.tcNcClient.DeleteAdsNotification(0x4100 + this.axisNo, 0x10002, new TcAdsValueChangedEventHandler(AxisPositionChanged));
                     axisNo = value;
                     AddNotification();
                     ReadParameter();
