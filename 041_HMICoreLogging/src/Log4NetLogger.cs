@@ -10,8 +10,7 @@ namespace HMI.Core.Logging
 	public class Log4NetLogger : ILogger
 	{
 		/// <summary>
-		/// Static, so all instances share it, and every write replaces it with the logger chosen
-		/// for that call.
+		/// Static, so all instances share it; each write picks its own logger for that call.
 		/// </summary>
 		private static volatile ILog logger;
 
@@ -48,6 +47,7 @@ namespace HMI.Core.Logging
 
 		private void WriteLog(string message, LogLevel logLevel, Exception ex, string loggerName) {
 			// A null, empty or whitespace name falls back to the logger named after this class.
+			ILog logger;
 			if (string.IsNullOrWhiteSpace(loggerName))
 				logger = LogManager.GetLogger(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType);
 			else
