@@ -249,7 +249,7 @@ namespace CADViewLib
 		/// variable.
 		/// </summary>
 		[MethodImpl(MethodImplOptions.InternalCall), DispId(208)]
-		public virtual extern void GetLayerNames([In, MarshalAs(UnmanagedType.BStr)] ref string S, [In] bool DoClear, [In] bool IncludeUnused);
+		public virtual extern void GetLayerNames([In, Out, MarshalAs(UnmanagedType.BStr)] ref string S, [In] bool DoClear, [In] bool IncludeUnused);
 
 		[SpecialName, MethodImpl(MethodImplOptions.InternalCall), DispId(203)]
 		[return: MarshalAs(UnmanagedType.Interface)]
