@@ -138,9 +138,9 @@ namespace DrabeVex
 				"\t\t\t\t\t\t\t\t\t\t\t</WorksheetInfos>\r\n" +
 				"\t\t\t\t\t\t\t\t\t\t</PlcGivenDataInfo>";
 			XmlDocument tpeDocument = new XmlDocument();
-			// Every "tpy" in the path is replaced, including ones in folder names, and a ".TPY"
-			// extension is not matched because the replacement is case sensitive.
-			string tpeFilename = tpyFilename.Replace("tpy", "tpe");
+			// Only the extension is changed to ".tpe", whatever its case, and a name without an
+			// extension gets ".tpe" appended.
+			string tpeFilename = Path.ChangeExtension(tpyFilename, ".tpe");
 			tpeDocument.LoadXml(tpeDocumentString);
 			// The generated code goes into the empty ST element of the COLLECT_MSG POU, so the
 			// template must keep exactly that one ST element.

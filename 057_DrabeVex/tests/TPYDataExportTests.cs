@@ -97,4 +97,16 @@ public class TPYDataExportTests : IDisposable
             Assert.NotNull(tree.Nodes[0].Nodes["MAIN"]);
         }
     }
+
+    [Fact]
+    public void GenerateMessageTask_KeepsAnUpperCaseTpy()
+    {
+        string tpy = Path.Combine(_dir, "PLC.TPY");
+        File.Move(_tpy, tpy);
+        TPYDataExport expo = new TPYDataExport();
+        expo.LoadTPYData(tpy);
+        expo.GenerateMessageTask(tpy, Path.Combine(_dir, "xml"), 10);
+        Assert.True(File.Exists(Path.Combine(_dir, "PLC.tpe")));
+        Assert.Equal(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sample.tpy")), File.ReadAllText(tpy));
+    }
 }
