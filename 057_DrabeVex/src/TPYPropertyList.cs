@@ -42,7 +42,7 @@ namespace DrabeVex
             for (int i = 0; i < properties.Count; i++)
             {
                 currentProperty = properties[i];
-                if (this[0].MatchesPropertyNode(currentProperty))
+                if (this.Count > 0 && this[0].MatchesPropertyNode(currentProperty))
                 {
                     matched = true;
                     for (int j = 1; j < this.Count; j++)
