@@ -128,12 +128,20 @@ namespace DrabeVex
 		/// <summary>
 		/// Inserts treeNode at the path formed by the names from index on, creating simple
 		/// placeholder nodes for missing intermediate segments.
+		/// A node already at that path, such as a placeholder, is replaced by treeNode, and its
+		/// children are inserted below treeNode the same way.
 		/// </summary>
 		internal void AddSubSymbols (string[] subSymbolNameList, int index, TPYSymbolTreeNode treeNode)
 		{
 			TPYSymbolTreeNode subTreeNode = null;
 			subTreeNode = GetSubSymbol (subSymbolNameList [index]);
-			if (subTreeNode != null) {
+			if (subTreeNode != null && subSymbolNameList.Length == index + 1) {
+				foreach (TPYSymbolTreeNode childNode  in subTreeNode._subSymbolList) {
+					treeNode.AddSubSymbols (new string[] { childNode.Name }, 0, childNode);
+				}
+				_subSymbolList [_subSymbolList.IndexOf (subTreeNode)] = treeNode;
+			}
+			else if (subTreeNode != null) {
 				subTreeNode.AddSubSymbols (subSymbolNameList, index + 1, treeNode);
 			}
 			else {
