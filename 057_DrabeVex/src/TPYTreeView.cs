@@ -10,6 +10,7 @@ namespace DrabeVex
     public class TPYTreeView : TreeView
     {
         private TPYSymbolTree _symbolTree = null;
+        private List<TPYSymbolTree> _symbolTrees = new List<TPYSymbolTree>();
 
         private TreeNode _mouseOverNode = null;
         private ArrayList _fileNameList;
@@ -118,7 +119,13 @@ namespace DrabeVex
 
         public TPYSymbolTreeNode GetTPYNode(string symbolName)
         {
-            return _symbolTree.GetSymbol(symbolName);
+            foreach (TPYSymbolTree tree in _symbolTrees)
+            {
+                TPYSymbolTreeNode found = tree.GetSymbol(symbolName);
+                if (found != null)
+                    return found;
+            }
+            return null;
         }
 
         /// <summary>
@@ -143,9 +150,11 @@ namespace DrabeVex
             string projectName = fileName.Substring(lastSlash + 1, lastDot - (lastSlash + 1));
             TreeNode rootNode = Nodes.Add(fileName, projectName, 1, 1);
 
-            // Replaced for every file read, so GetTPYNode looks only in the file read last.
+            // Replaced for every file read; each tree is kept so GetTPYNode looks in all files,
+            // the file read last first.
             _symbolTree = new TPYSymbolTree();
             _symbolTree.LoadTPYFile(fileName);
+            _symbolTrees.Insert(0, _symbolTree);
 
             TreeNode newNode = null;
 
@@ -171,6 +180,7 @@ namespace DrabeVex
         public void ReloadTPYFiles()
         {
             Nodes.Clear();
+            _symbolTrees.Clear();
 
             foreach (string filename in _fileNameList)
             {
@@ -179,22 +189,27 @@ namespace DrabeVex
 
         }
         /// <summary>
-        /// Takes the file out of the list used by the next reload; its entry stays in
+        /// Takes the file out of the list used by the next reload and its entry out of
         /// _treeViewEntries.
         /// </summary>
         public void RemoveTPYFile(string filename)
         {
             _fileNameList.Remove(filename);
+            _treeViewEntries.Remove(filename);
         }
         private void TPYTreeView_BeforeExpand(object sender, TreeViewCancelEventArgs e)
         {
             TreeNode node = e.Node;
             // Loads children only while the single placeholder is still there, so each node is
-            // filled once. This uses the entry of the last clicked file, and it is null if no node
-            // was clicked before expanding.
+            // filled once. This uses the entry of the file the expanded node belongs to.
             if ((node.Nodes.Count == 1) && (node.Nodes[0].Text.Equals("dummy")))
             {
-                _selectedEntry.AddSubSymbols(node);
+                TreeNode root = node;
+                while (root.Parent != null)
+                    root = root.Parent;
+                TPYTreeViewEntry entry = _treeViewEntries[root.Name] as TPYTreeViewEntry;
+                if (entry != null)
+                    entry.AddSubSymbols(node);
             }
         }
         private void TPYTreeView_NodeMouseClick(object sender, TreeNodeMouseClickEventArgs e)
