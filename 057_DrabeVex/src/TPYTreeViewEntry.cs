@@ -100,6 +100,7 @@ namespace DrabeVex
 					returnString = si.CSStatement;
 				}
 				catch (TPYDragDropNotSupportedException) {
+					returnString = null;
 					serializable = false;
 				}
 				codeString += returnString;
