@@ -161,12 +161,12 @@ namespace DrabeVex
                                     index = indexCopy;
                                     arrayElement.Attributes.Append(indexAttribute);
                                     vartype = xmlDocument.CreateAttribute("VARTYPE");
-                                    // Unlike the one-dimensional case there is no fallback to
-                                    // SubTypeName here, so SubType must resolve to a DataType node
-                                    // or this throws.
-                                    vartype.Value = this.SubType.Name;
+                                    // As in the one-dimensional case, a subtype without a
+                                    // Decoration falls back to SubTypeName and the PLC size
+                                    // table.
+                                    vartype.Value = this.SubType != null ? this.SubType.Name : this.SubTypeName;
                                     varlength = xmlDocument.CreateAttribute("VARLENGTH");
-                                    varlength.Value = this.SubType.TypeSize.ToString();
+                                    varlength.Value = this.SubType != null ? this.SubType.TypeSize.ToString() : TPYTools.getPLCTypeSize(this.SubTypeName).ToString();
                                     arrayElement.Attributes.Append(vartype);
                                     arrayElement.Attributes.Append(varlength);
                                     
@@ -222,9 +222,9 @@ namespace DrabeVex
                                             index = indexCopy2;
                                             arrayElement.Attributes.Append(indexAttribute);
                                             vartype = xmlDocument.CreateAttribute("VARTYPE");
-                                            vartype.Value = this.SubType.Name;
+                                            vartype.Value = this.SubType != null ? this.SubType.Name : this.SubTypeName;
                                             varlength = xmlDocument.CreateAttribute("VARLENGTH");
-                                            varlength.Value = this.SubType.TypeSize.ToString();
+                                            varlength.Value = this.SubType != null ? this.SubType.TypeSize.ToString() : TPYTools.getPLCTypeSize(this.SubTypeName).ToString();
                                             arrayElement.Attributes.Append(vartype);
                                             arrayElement.Attributes.Append(varlength);
                                             

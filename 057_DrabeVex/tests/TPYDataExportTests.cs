@@ -109,4 +109,18 @@ public class TPYDataExportTests : IDisposable
         Assert.True(File.Exists(Path.Combine(_dir, "PLC.tpe")));
         Assert.Equal(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sample.tpy")), File.ReadAllText(tpy));
     }
+
+    [Fact]
+    public void WriteXmlData_ExpandsATwoDimensionalArrayOfASimpleType()
+    {
+        File.WriteAllText(_tpy, "<PlcProjectInfo><DataTypes><DataType><Name Decoration=\"2#1\">ARRAY [0..1,0..2] OF INT</Name><BitSize>96</BitSize><Type>INT</Type>" +
+            "<ArrayInfo><LBound>0</LBound><Elements>2</Elements></ArrayInfo><ArrayInfo><LBound>0</LBound><Elements>3</Elements></ArrayInfo></DataType></DataTypes>" +
+            "<Symbols><Symbol><Name>MAIN.aGrid</Name><Type Decoration=\"2#1\">ARRAY [0..1,0..2] OF INT</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>96</BitSize>" +
+            "<Properties><Property><Name>DATATYPE</Name><Value>MDATA</Value></Property></Properties></Symbol></Symbols></PlcProjectInfo>");
+        string basePath = Path.Combine(_dir, "xml");
+        Load().WriteXmlData("MDATA", basePath, true, true);
+        XmlDocument mdata = new XmlDocument();
+        mdata.Load(basePath + @"\MDATA\MDATA.xml");
+        Assert.Equal(6, mdata.SelectNodes("//aGrid[@VARTYPE='INT'][@VARLENGTH='2']").Count);
+    }
 }
