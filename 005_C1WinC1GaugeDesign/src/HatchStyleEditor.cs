@@ -148,7 +148,7 @@ namespace C1.Win.C1Gauge.Design
 		public override void PaintValue(PaintValueEventArgs e)
 		{
 			Brush brush = new HatchBrush((HatchStyle)(C1GaugeHatchStyle)e.Value, SystemColors.WindowText, SystemColors.Window);
-			e.Graphics.FillRectangle((Brush)brush, e.Bounds);
+			e.Graphics.FillRectangle(brush, e.Bounds);
 			brush.Dispose();
 		}
 
