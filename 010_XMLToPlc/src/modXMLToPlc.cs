@@ -72,8 +72,7 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				sErr = ex2.ToString();
+				sErr = ex.ToString();
 				ProjectData.ClearProjectError();
 			}
 			destPath = appPath + "\\ProdDat\\Jobs";
@@ -87,8 +86,7 @@ namespace XMLToPlc
 			catch (Exception ex3)
 			{
 				ProjectData.SetProjectError(ex3);
-				Exception ex4 = ex3;
-				sErr = ex4.ToString();
+				sErr = ex3.ToString();
 				ProjectData.ClearProjectError();
 			}
 			try
@@ -109,8 +107,7 @@ namespace XMLToPlc
 				catch (Exception ex5)
 				{
 					ProjectData.SetProjectError(ex5);
-					Exception ex6 = ex5;
-					sErr = ex6.ToString();
+					sErr = ex5.ToString();
 					ProjectData.ClearProjectError();
 				}
 				try
@@ -120,8 +117,7 @@ namespace XMLToPlc
 				catch (Exception ex7)
 				{
 					ProjectData.SetProjectError(ex7);
-					Exception ex8 = ex7;
-					sErr = ex8.ToString();
+					sErr = ex7.ToString();
 					ProjectData.ClearProjectError();
 				}
 				try
@@ -131,8 +127,7 @@ namespace XMLToPlc
 				catch (Exception ex9)
 				{
 					ProjectData.SetProjectError(ex9);
-					Exception ex10 = ex9;
-					sErr = ex10.ToString();
+					sErr = ex9.ToString();
 					ProjectData.ClearProjectError();
 				}
 				try
@@ -143,8 +138,7 @@ namespace XMLToPlc
 				catch (Exception ex11)
 				{
 					ProjectData.SetProjectError(ex11);
-					Exception ex12 = ex11;
-					sErr = ex12.ToString();
+					sErr = ex11.ToString();
 					ProjectData.ClearProjectError();
 				}
 				try
@@ -159,8 +153,7 @@ namespace XMLToPlc
 				catch (Exception ex13)
 				{
 					ProjectData.SetProjectError(ex13);
-					Exception ex14 = ex13;
-					sErr = ex14.ToString();
+					sErr = ex13.ToString();
 					ProjectData.ClearProjectError();
 				}
 				try
@@ -176,8 +169,7 @@ namespace XMLToPlc
 				catch (Exception ex15)
 				{
 					ProjectData.SetProjectError(ex15);
-					Exception ex16 = ex15;
-					sErr = ex16.ToString();
+					sErr = ex15.ToString();
 					ProjectData.ClearProjectError();
 				}
 				try
@@ -193,8 +185,7 @@ namespace XMLToPlc
 				catch (Exception ex17)
 				{
 					ProjectData.SetProjectError(ex17);
-					Exception ex18 = ex17;
-					sErr = ex18.ToString();
+					sErr = ex17.ToString();
 					ProjectData.ClearProjectError();
 				}
 				try
@@ -204,8 +195,7 @@ namespace XMLToPlc
 				catch (Exception ex19)
 				{
 					ProjectData.SetProjectError(ex19);
-					Exception ex20 = ex19;
-					sErr = ex20.ToString();
+					sErr = ex19.ToString();
 					ProjectData.ClearProjectError();
 				}
 				System.Collections.IEnumerator tableEnumerator = null;
@@ -254,8 +244,7 @@ namespace XMLToPlc
 						catch (Exception ex21)
 						{
 							ProjectData.SetProjectError(ex21);
-							Exception ex22 = ex21;
-							sErr = "Error delete Path " + destJobPath + "   " + ex22.ToString();
+							sErr = "Error delete Path " + destJobPath + "   " + ex21.ToString();
 							ProjectData.ClearProjectError();
 						}
 						try
@@ -275,7 +264,6 @@ namespace XMLToPlc
 						catch (Exception ex23)
 						{
 							ProjectData.SetProjectError(ex23);
-							Exception ex24 = ex23;
 							ProjectData.ClearProjectError();
 						}
 					}
@@ -286,8 +274,7 @@ namespace XMLToPlc
 					catch (Exception ex25)
 					{
 						ProjectData.SetProjectError(ex25);
-						Exception ex26 = ex25;
-						sErr = ex26.ToString();
+						sErr = ex25.ToString();
 						ProjectData.ClearProjectError();
 					}
 					dataSet.WriteXml(destJobPath + "\\" + aktJob + ".xml");
@@ -295,8 +282,7 @@ namespace XMLToPlc
 				catch (Exception ex27)
 				{
 					ProjectData.SetProjectError(ex27);
-					Exception ex28 = ex27;
-					sErr = ex28.Message;
+					sErr = ex27.Message;
 					ProjectData.ClearProjectError();
 				}
 				try
@@ -321,8 +307,7 @@ namespace XMLToPlc
 							catch (Exception ex29)
 							{
 								ProjectData.SetProjectError(ex29);
-								Exception ex30 = ex29;
-								sErr = "No Job or BarNo found! " + ex30.ToString();
+								sErr = "No Job or BarNo found! " + ex29.ToString();
 								ProjectData.ClearProjectError();
 							}
 						}
@@ -346,8 +331,7 @@ namespace XMLToPlc
 							catch (Exception ex31)
 							{
 								ProjectData.SetProjectError(ex31);
-								Exception ex32 = ex31;
-								sErr = "No Job or PieceNo found! " + ex32.ToString();
+								sErr = "No Job or PieceNo found! " + ex31.ToString();
 								ProjectData.ClearProjectError();
 							}
 						}
@@ -356,16 +340,14 @@ namespace XMLToPlc
 				catch (Exception ex33)
 				{
 					ProjectData.SetProjectError(ex33);
-					Exception ex34 = ex33;
-					sErr = ex34.ToString();
+					sErr = ex33.ToString();
 					ProjectData.ClearProjectError();
 				}
 			}
 			catch (Exception ex35)
 			{
 				ProjectData.SetProjectError(ex35);
-				Exception ex36 = ex35;
-				sErr = "Error load xml !" + ex36.ToString();
+				sErr = "Error load xml !" + ex35.ToString();
 				ProjectData.ClearProjectError();
 			}
 			if (Strings.StrComp(sErr, "", CompareMethod.Text) != 0)
@@ -384,8 +366,7 @@ namespace XMLToPlc
 				catch (Exception ex37)
 				{
 					ProjectData.SetProjectError(ex37);
-					Exception ex38 = ex37;
-					sErr = ex38.ToString();
+					sErr = ex37.ToString();
 					ProjectData.ClearProjectError();
 				}
 				string text3 = sErr;
@@ -461,8 +442,7 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				sErr = ex2.ToString();
+				sErr = ex.ToString();
 				ProjectData.ClearProjectError();
 			}
 			try
@@ -486,7 +466,6 @@ namespace XMLToPlc
 				catch (Exception ex3)
 				{
 					ProjectData.SetProjectError(ex3);
-					Exception ex4 = ex3;
 					num2 = 0.0;
 					ProjectData.ClearProjectError();
 				}
@@ -555,8 +534,7 @@ namespace XMLToPlc
 			catch (Exception ex5)
 			{
 				ProjectData.SetProjectError(ex5);
-				Exception ex6 = ex5;
-				sErr = ex6.ToString();
+				sErr = ex5.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -601,8 +579,7 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				sErr = ex2.ToString();
+				sErr = ex.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -638,8 +615,7 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				sErr = ex2.ToString();
+				sErr = ex.ToString();
 				ProjectData.ClearProjectError();
 			}
 			try
@@ -658,8 +634,7 @@ namespace XMLToPlc
 			catch (Exception ex3)
 			{
 				ProjectData.SetProjectError(ex3);
-				Exception ex4 = ex3;
-				sErr = ex4.ToString();
+				sErr = ex3.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -691,8 +666,7 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				sErr = ex2.ToString();
+				sErr = ex.ToString();
 				ProjectData.ClearProjectError();
 			}
 			try
@@ -756,8 +730,7 @@ namespace XMLToPlc
 			catch (Exception ex3)
 			{
 				ProjectData.SetProjectError(ex3);
-				Exception ex4 = ex3;
-				sErr = ex4.ToString();
+				sErr = ex3.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -795,8 +768,7 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				sErr = ex2.ToString();
+				sErr = ex.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -825,8 +797,7 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				sErr = ex2.ToString();
+				sErr = ex.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -878,7 +849,6 @@ namespace XMLToPlc
 									catch (Exception ex)
 									{
 										ProjectData.SetProjectError(ex);
-										Exception ex2 = ex;
 										ProjectData.ClearProjectError();
 									}
 								}
@@ -894,8 +864,7 @@ namespace XMLToPlc
 			catch (Exception ex3)
 			{
 				ProjectData.SetProjectError(ex3);
-				Exception ex4 = ex3;
-				sErr = ex4.ToString();
+				sErr = ex3.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -920,7 +889,6 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
 				string text = "";
 				try
 				{
@@ -936,7 +904,6 @@ namespace XMLToPlc
 				catch (Exception ex3)
 				{
 					ProjectData.SetProjectError(ex3);
-					Exception ex4 = ex3;
 					ProjectData.ClearProjectError();
 				}
 				sErr = string.Concat(new string[]
@@ -949,7 +916,7 @@ namespace XMLToPlc
 					"=",
 					row[cap].ToString(),
 					"   ",
-					ex2.ToString()
+					ex.ToString()
 				});
 				ProjectData.ClearProjectError();
 			}
@@ -986,7 +953,6 @@ namespace XMLToPlc
 								catch (Exception ex)
 								{
 									ProjectData.SetProjectError(ex);
-									Exception ex2 = ex;
 									ProjectData.ClearProjectError();
 								}
 							}
@@ -999,8 +965,7 @@ namespace XMLToPlc
 					catch (Exception ex3)
 					{
 						ProjectData.SetProjectError(ex3);
-						Exception ex4 = ex3;
-						sErr = ex4.ToString();
+						sErr = ex3.ToString();
 						ProjectData.ClearProjectError();
 					}
 				}
@@ -1008,8 +973,7 @@ namespace XMLToPlc
 			catch (Exception ex5)
 			{
 				ProjectData.SetProjectError(ex5);
-				Exception ex6 = ex5;
-				sErr = ex6.ToString();
+				sErr = ex5.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -1102,8 +1066,7 @@ namespace XMLToPlc
 								catch (Exception ex)
 								{
 									ProjectData.SetProjectError(ex);
-									Exception ex2 = ex;
-									sErr = ex2.ToString();
+									sErr = ex.ToString();
 									ProjectData.ClearProjectError();
 								}
 								break;
@@ -1175,7 +1138,6 @@ namespace XMLToPlc
 								catch (Exception ex3)
 								{
 									ProjectData.SetProjectError(ex3);
-									Exception ex4 = ex3;
 									ProjectData.ClearProjectError();
 								}
 								break;
@@ -1264,8 +1226,7 @@ namespace XMLToPlc
 					catch (Exception ex5)
 					{
 						ProjectData.SetProjectError(ex5);
-						Exception ex6 = ex5;
-						sErr = ex6.ToString();
+						sErr = ex5.ToString();
 						ProjectData.ClearProjectError();
 					}
 					try
@@ -1283,8 +1244,7 @@ namespace XMLToPlc
 					catch (Exception ex7)
 					{
 						ProjectData.SetProjectError(ex7);
-						Exception ex8 = ex7;
-						sErr = ex8.ToString();
+						sErr = ex7.ToString();
 						ProjectData.ClearProjectError();
 					}
 					try
@@ -1303,7 +1263,6 @@ namespace XMLToPlc
 							catch (Exception ex9)
 							{
 								ProjectData.SetProjectError(ex9);
-								Exception ex10 = ex9;
 								ProjectData.ClearProjectError();
 							}
 						}
@@ -1311,8 +1270,7 @@ namespace XMLToPlc
 					catch (Exception ex11)
 					{
 						ProjectData.SetProjectError(ex11);
-						Exception ex12 = ex11;
-						sErr = ex12.ToString();
+						sErr = ex11.ToString();
 						ProjectData.ClearProjectError();
 					}
 				}
@@ -1320,8 +1278,7 @@ namespace XMLToPlc
 			catch (Exception ex13)
 			{
 				ProjectData.SetProjectError(ex13);
-				Exception ex14 = ex13;
-				sErr = ex14.ToString();
+				sErr = ex13.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -1341,8 +1298,7 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				sErr = ex2.ToString();
+				sErr = ex.ToString();
 				ProjectData.ClearProjectError();
 			}
 			try
@@ -1357,8 +1313,7 @@ namespace XMLToPlc
 			catch (Exception ex3)
 			{
 				ProjectData.SetProjectError(ex3);
-				Exception ex4 = ex3;
-				sErr = ex4.ToString();
+				sErr = ex3.ToString();
 				ProjectData.ClearProjectError();
 			}
 			try
@@ -1368,8 +1323,7 @@ namespace XMLToPlc
 			catch (Exception ex5)
 			{
 				ProjectData.SetProjectError(ex5);
-				Exception ex6 = ex5;
-				sErr = ex6.ToString();
+				sErr = ex5.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -1420,8 +1374,7 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				sErr = ex2.ToString();
+				sErr = ex.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -1448,8 +1401,7 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				sErr = ex2.ToString();
+				sErr = ex.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -1476,7 +1428,6 @@ namespace XMLToPlc
 						catch (Exception ex)
 						{
 							ProjectData.SetProjectError(ex);
-							Exception ex2 = ex;
 							ProjectData.ClearProjectError();
 						}
 						DataRow[] childRows = row.GetChildRows(dataRelation.RelationName);
@@ -1490,8 +1441,7 @@ namespace XMLToPlc
 							catch (Exception ex3)
 							{
 								ProjectData.SetProjectError(ex3);
-								Exception ex4 = ex3;
-								sErr = ex4.ToString();
+								sErr = ex3.ToString();
 								ProjectData.ClearProjectError();
 							}
 							try
@@ -1504,8 +1454,7 @@ namespace XMLToPlc
 							catch (Exception ex5)
 							{
 								ProjectData.SetProjectError(ex5);
-								Exception ex6 = ex5;
-								sErr = ex6.ToString();
+								sErr = ex5.ToString();
 								ProjectData.ClearProjectError();
 							}
 						}
@@ -1513,8 +1462,7 @@ namespace XMLToPlc
 					catch (Exception ex7)
 					{
 						ProjectData.SetProjectError(ex7);
-						Exception ex8 = ex7;
-						sErr = ex8.ToString();
+						sErr = ex7.ToString();
 						ProjectData.ClearProjectError();
 					}
 				}
@@ -1522,8 +1470,7 @@ namespace XMLToPlc
 			catch (Exception ex9)
 			{
 				ProjectData.SetProjectError(ex9);
-				Exception ex10 = ex9;
-				sErr = ex10.ToString();
+				sErr = ex9.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -1549,8 +1496,7 @@ namespace XMLToPlc
 					catch (Exception ex)
 					{
 						ProjectData.SetProjectError(ex);
-						Exception ex2 = ex;
-						sErr = ex2.ToString();
+						sErr = ex.ToString();
 						ProjectData.ClearProjectError();
 					}
 					System.Collections.IEnumerator enumerator = null;
@@ -1583,7 +1529,6 @@ namespace XMLToPlc
 											catch (Exception ex3)
 											{
 												ProjectData.SetProjectError(ex3);
-												Exception ex4 = ex3;
 												ProjectData.ClearProjectError();
 											}
 										}
@@ -1593,8 +1538,7 @@ namespace XMLToPlc
 							catch (Exception ex5)
 							{
 								ProjectData.SetProjectError(ex5);
-								Exception ex6 = ex5;
-								sErr = ex6.ToString();
+								sErr = ex5.ToString();
 								ProjectData.ClearProjectError();
 							}
 						}
@@ -1608,8 +1552,7 @@ namespace XMLToPlc
 			catch (Exception ex7)
 			{
 				ProjectData.SetProjectError(ex7);
-				Exception ex8 = ex7;
-				sErr = ex8.ToString();
+				sErr = ex7.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -1639,7 +1582,6 @@ namespace XMLToPlc
 							catch (Exception ex)
 							{
 								ProjectData.SetProjectError(ex);
-								Exception ex2 = ex;
 								ProjectData.ClearProjectError();
 							}
 						}
@@ -1653,8 +1595,7 @@ namespace XMLToPlc
 			catch (Exception ex3)
 			{
 				ProjectData.SetProjectError(ex3);
-				Exception ex4 = ex3;
-				sErr = ex4.ToString();
+				sErr = ex3.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -1677,8 +1618,7 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				sErr = ex2.ToString();
+				sErr = ex.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -1741,7 +1681,6 @@ namespace XMLToPlc
 						catch (Exception ex)
 						{
 							ProjectData.SetProjectError(ex);
-							Exception ex2 = ex;
 							ProjectData.ClearProjectError();
 						}
 						num2 = checked(num2 - 1);
@@ -1751,8 +1690,7 @@ namespace XMLToPlc
 			catch (Exception ex3)
 			{
 				ProjectData.SetProjectError(ex3);
-				Exception ex4 = ex3;
-				sErr = ex4.ToString();
+				sErr = ex3.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -1792,8 +1730,7 @@ namespace XMLToPlc
 				catch (Exception ex)
 				{
 					ProjectData.SetProjectError(ex);
-					Exception ex2 = ex;
-					sErr = ex2.ToString();
+					sErr = ex.ToString();
 					ProjectData.ClearProjectError();
 				}
 				if (!dataTable.Columns.Contains("Macro"))
@@ -1829,7 +1766,6 @@ namespace XMLToPlc
 							catch (Exception ex3)
 							{
 								ProjectData.SetProjectError(ex3);
-								Exception ex4 = ex3;
 								ProjectData.ClearProjectError();
 							}
 						}
@@ -1841,8 +1777,7 @@ namespace XMLToPlc
 					catch (Exception ex5)
 					{
 						ProjectData.SetProjectError(ex5);
-						Exception ex6 = ex5;
-						sErr = ex6.ToString();
+						sErr = ex5.ToString();
 						ProjectData.ClearProjectError();
 					}
 				}
@@ -1858,8 +1793,7 @@ namespace XMLToPlc
 				catch (Exception ex7)
 				{
 					ProjectData.SetProjectError(ex7);
-					Exception ex8 = ex7;
-					sErr = ex8.ToString();
+					sErr = ex7.ToString();
 					ProjectData.ClearProjectError();
 				}
 				try
@@ -1869,16 +1803,14 @@ namespace XMLToPlc
 				catch (Exception ex9)
 				{
 					ProjectData.SetProjectError(ex9);
-					Exception ex10 = ex9;
-					sErr = ex10.ToString();
+					sErr = ex9.ToString();
 					ProjectData.ClearProjectError();
 				}
 			}
 			catch (Exception ex11)
 			{
 				ProjectData.SetProjectError(ex11);
-				Exception ex12 = ex11;
-				sErr = ex12.ToString();
+				sErr = ex11.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -1898,7 +1830,6 @@ namespace XMLToPlc
 						catch (Exception ex)
 						{
 							ProjectData.SetProjectError(ex);
-							Exception ex2 = ex;
 							ProjectData.ClearProjectError();
 						}
 						try
@@ -1908,7 +1839,6 @@ namespace XMLToPlc
 						catch (Exception ex3)
 						{
 							ProjectData.SetProjectError(ex3);
-							Exception ex4 = ex3;
 							ProjectData.ClearProjectError();
 						}
 						try
@@ -1918,7 +1848,6 @@ namespace XMLToPlc
 						catch (Exception ex5)
 						{
 							ProjectData.SetProjectError(ex5);
-							Exception ex6 = ex5;
 							ProjectData.ClearProjectError();
 						}
 						try
@@ -1928,7 +1857,6 @@ namespace XMLToPlc
 						catch (Exception ex7)
 						{
 							ProjectData.SetProjectError(ex7);
-							Exception ex8 = ex7;
 							ProjectData.ClearProjectError();
 						}
 						try
@@ -1938,7 +1866,6 @@ namespace XMLToPlc
 						catch (Exception ex9)
 						{
 							ProjectData.SetProjectError(ex9);
-							Exception ex10 = ex9;
 							ProjectData.ClearProjectError();
 						}
 						try
@@ -1948,7 +1875,6 @@ namespace XMLToPlc
 						catch (Exception ex11)
 						{
 							ProjectData.SetProjectError(ex11);
-							Exception ex12 = ex11;
 							ProjectData.ClearProjectError();
 						}
 					}
@@ -1957,7 +1883,6 @@ namespace XMLToPlc
 			catch (Exception ex13)
 			{
 				ProjectData.SetProjectError(ex13);
-				Exception ex14 = ex13;
 				ProjectData.ClearProjectError();
 			}
 			try
@@ -1967,7 +1892,6 @@ namespace XMLToPlc
 			catch (Exception ex15)
 			{
 				ProjectData.SetProjectError(ex15);
-				Exception ex16 = ex15;
 				ProjectData.ClearProjectError();
 			}
 			try
@@ -1977,7 +1901,6 @@ namespace XMLToPlc
 			catch (Exception ex17)
 			{
 				ProjectData.SetProjectError(ex17);
-				Exception ex18 = ex17;
 				ProjectData.ClearProjectError();
 			}
 			try
@@ -1987,7 +1910,6 @@ namespace XMLToPlc
 			catch (Exception ex19)
 			{
 				ProjectData.SetProjectError(ex19);
-				Exception ex20 = ex19;
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -2008,8 +1930,7 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				sErr = ex2.ToString();
+				sErr = ex.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -2028,8 +1949,7 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				sErr = ex2.ToString();
+				sErr = ex.ToString();
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -2077,7 +1997,6 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
 				ProjectData.ClearProjectError();
 			}
 			try
@@ -2099,7 +2018,6 @@ namespace XMLToPlc
 			catch (Exception ex3)
 			{
 				ProjectData.SetProjectError(ex3);
-				Exception ex4 = ex3;
 				ProjectData.ClearProjectError();
 			}
 			try
@@ -2144,7 +2062,6 @@ namespace XMLToPlc
 		    catch (Exception ex5)
 			{
 				ProjectData.SetProjectError(ex5);
-				Exception ex6 = ex5;
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -2162,7 +2079,6 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
 				ProjectData.ClearProjectError();
 			}
 			try
@@ -2199,7 +2115,6 @@ namespace XMLToPlc
 			catch (Exception ex3)
 			{
 				ProjectData.SetProjectError(ex3);
-				Exception ex4 = ex3;
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -2227,7 +2142,6 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -2242,7 +2156,6 @@ namespace XMLToPlc
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
 				ProjectData.ClearProjectError();
 			}
 			try
@@ -2253,7 +2166,6 @@ namespace XMLToPlc
 			catch (Exception ex3)
 			{
 				ProjectData.SetProjectError(ex3);
-				Exception ex4 = ex3;
 				ProjectData.ClearProjectError();
 			}
 			try
@@ -2301,7 +2213,6 @@ namespace XMLToPlc
 							catch (Exception ex5)
 							{
 								ProjectData.SetProjectError(ex5);
-								Exception ex6 = ex5;
 								ProjectData.ClearProjectError();
 							}
 						}
@@ -2355,7 +2266,6 @@ namespace XMLToPlc
 							catch (Exception ex7)
 							{
 								ProjectData.SetProjectError(ex7);
-								Exception ex8 = ex7;
 								ProjectData.ClearProjectError();
 							}
 						}
@@ -2369,7 +2279,6 @@ namespace XMLToPlc
 				catch (Exception ex11)
 				{
 					ProjectData.SetProjectError(ex11);
-					Exception ex12 = ex11;
 					ProjectData.ClearProjectError();
 				}
 				xmlDocument.Save(text);
@@ -2378,7 +2287,6 @@ namespace XMLToPlc
 			catch (Exception ex9)
 			{
 				ProjectData.SetProjectError(ex9);
-				Exception ex10 = ex9;
 				ProjectData.ClearProjectError();
 			}
 		}
