@@ -48,9 +48,9 @@ namespace XMLToPlc
 		public static int XMLToPlc(short vOption, string fName, string applicationPath)
 		{
 			int result;
-			DataSet @object = null;
+			DataSet xmlData = null;
 			DataSet dataSet = new DataSet("dataentry");
-			bool value = false;
+			bool first = false;
 			int num = 0;
 			string text = "";
 			destJobPath = "";
@@ -91,18 +91,18 @@ namespace XMLToPlc
 			}
 			try
 			{
-				@object = new DataSet();
+				xmlData = new DataSet();
 				XmlReaderSettings readerSettings = new XmlReaderSettings();
 				readerSettings.DtdProcessing = DtdProcessing.Ignore;
 				readerSettings.XmlResolver = null;
 				using (XmlReader xmlReader = XmlReader.Create(fName, readerSettings))
 				{
-					@object.ReadXml(xmlReader);
+					xmlData.ReadXml(xmlReader);
 				}
 				text = Path.GetFileNameWithoutExtension(fName);
 				try
 				{
-					renameColumns(@object);
+					renameColumns(xmlData);
 				}
 				catch (Exception ex5)
 				{
@@ -112,7 +112,7 @@ namespace XMLToPlc
 				}
 				try
 				{
-					checkColumVars(@object);
+					checkColumVars(xmlData);
 				}
 				catch (Exception ex7)
 				{
@@ -122,7 +122,7 @@ namespace XMLToPlc
 				}
 				try
 				{
-					renameTables(ref @object);
+					renameTables(ref xmlData);
 				}
 				catch (Exception ex9)
 				{
@@ -133,7 +133,7 @@ namespace XMLToPlc
 				try
 				{
 					aktJob = text;
-					insertJobName(@object, text);
+					insertJobName(xmlData, text);
 				}
 				catch (Exception ex11)
 				{
@@ -143,12 +143,12 @@ namespace XMLToPlc
 				}
 				try
 				{
-					addRelVal(@object, "Bar", "BarNo", false);
-					addRelVal(@object, "Piece", "PieceNo", true);
-					addRelVal(@object, "Tools", "PieceNo", true);
-					addRelVal(@object, "SteelBar", "BarNo", false);
-					addRelVal(@object, "SteelPiece", "PieceNo", true);
-					addRelVal(@object, "SteelTools", "PieceNo", true);
+					addRelVal(xmlData, "Bar", "BarNo", false);
+					addRelVal(xmlData, "Piece", "PieceNo", true);
+					addRelVal(xmlData, "Tools", "PieceNo", true);
+					addRelVal(xmlData, "SteelBar", "BarNo", false);
+					addRelVal(xmlData, "SteelPiece", "PieceNo", true);
+					addRelVal(xmlData, "SteelTools", "PieceNo", true);
 				}
 				catch (Exception ex13)
 				{
@@ -158,13 +158,13 @@ namespace XMLToPlc
 				}
 				try
 				{
-					addToolUpr(@object, "Tools", "");
-					addToolUpr(@object, "Treatment", "");
-					if (!@object.Tables.Contains("Tool") & @object.Tables.Contains("Treatment"))
+					addToolUpr(xmlData, "Tools", "");
+					addToolUpr(xmlData, "Treatment", "");
+					if (!xmlData.Tables.Contains("Tool") & xmlData.Tables.Contains("Treatment"))
 					{
-						@object.Tables["Treatment"].TableName = "Tool";
+						xmlData.Tables["Treatment"].TableName = "Tool";
 					}
-					addToolUpr(@object, "Tools", "Tool");
+					addToolUpr(xmlData, "Tools", "Tool");
 				}
 				catch (Exception ex15)
 				{
@@ -174,13 +174,13 @@ namespace XMLToPlc
 				}
 				try
 				{
-					addToolUpr(@object, "SteelTools", "");
-					addToolUpr(@object, "SteelTreatment", "");
-					if (!@object.Tables.Contains("SteelTool") & @object.Tables.Contains("SteelTreatment"))
+					addToolUpr(xmlData, "SteelTools", "");
+					addToolUpr(xmlData, "SteelTreatment", "");
+					if (!xmlData.Tables.Contains("SteelTool") & xmlData.Tables.Contains("SteelTreatment"))
 					{
-						@object.Tables["SteelTreatment"].TableName = "SteelTool";
+						xmlData.Tables["SteelTreatment"].TableName = "SteelTool";
 					}
-					addToolUpr(@object, "SteelTools", "SteelTool");
+					addToolUpr(xmlData, "SteelTools", "SteelTool");
 				}
 				catch (Exception ex17)
 				{
@@ -190,7 +190,7 @@ namespace XMLToPlc
 				}
 				try
 				{
-					addToolUpr(@object, "ProfileData", "ProfileTool");
+					addToolUpr(xmlData, "ProfileData", "ProfileTool");
 				}
 				catch (Exception ex19)
 				{
@@ -201,7 +201,7 @@ namespace XMLToPlc
 				System.Collections.IEnumerator tableEnumerator = null;
 				try
 				{
-					tableEnumerator = @object.Tables.GetEnumerator();
+					tableEnumerator = xmlData.Tables.GetEnumerator();
 					while (tableEnumerator.MoveNext())
 					{
 						DataTable dataTable = (DataTable)tableEnumerator.Current;
@@ -214,22 +214,22 @@ namespace XMLToPlc
 				}
 				try
 				{
-					addTblData(@object, dataSet, "Bar");
-					addTblData(@object, dataSet, "Piece");
-					addTblData(@object, dataSet, "Tool");
-					addTblData(@object, dataSet, "Treatment");
-					addTblData(@object, dataSet, "LabelPrintData");
-					addTblData(@object, dataSet, "Contour");
-					addTblData(@object, dataSet, "SteelBar");
-					addTblData(@object, dataSet, "SteelPiece");
-					addTblData(@object, dataSet, "SteelTool");
-					addTblData(@object, dataSet, "SteelTreatment");
-					cleanFromJob(@object, "ProfileHeader");
-					addTblData(@object, dataSet, "ProfileHeader");
-					cleanFromJob(@object, "ProfileTool");
-					addTblData(@object, dataSet, "ProfileTool");
-					cleanFromJob(@object, "ProfileSteelHeader");
-					addTblData(@object, dataSet, "ProfileSteelHeader");
+					addTblData(xmlData, dataSet, "Bar");
+					addTblData(xmlData, dataSet, "Piece");
+					addTblData(xmlData, dataSet, "Tool");
+					addTblData(xmlData, dataSet, "Treatment");
+					addTblData(xmlData, dataSet, "LabelPrintData");
+					addTblData(xmlData, dataSet, "Contour");
+					addTblData(xmlData, dataSet, "SteelBar");
+					addTblData(xmlData, dataSet, "SteelPiece");
+					addTblData(xmlData, dataSet, "SteelTool");
+					addTblData(xmlData, dataSet, "SteelTreatment");
+					cleanFromJob(xmlData, "ProfileHeader");
+					addTblData(xmlData, dataSet, "ProfileHeader");
+					cleanFromJob(xmlData, "ProfileTool");
+					addTblData(xmlData, dataSet, "ProfileTool");
+					cleanFromJob(xmlData, "ProfileSteelHeader");
+					addTblData(xmlData, dataSet, "ProfileSteelHeader");
 					if (!isJobName(aktJob))
 					{
 						throw new ArgumentException("Invalid job name: " + aktJob);
@@ -287,8 +287,8 @@ namespace XMLToPlc
 				}
 				try
 				{
-					value = true;
-					value = true;
+					first = true;
+					first = true;
 					if (dataSet.Tables.Contains("Bar"))
 					{
 						System.Collections.IEnumerator enumerator = dataSet.Tables["Bar"].Rows.GetEnumerator();
@@ -301,7 +301,7 @@ namespace XMLToPlc
 								num = Conversions.ToInteger(dataRow["BarNo"]);
 								if (Strings.StrComp(text, "", CompareMethod.Text) != 0 & num != 0)
                                 {
-                                    writeBarsXML(ref value, text, dataSet, num);
+                                    writeBarsXML(ref first, text, dataSet, num);
                                 }
                             }
 							catch (Exception ex29)
@@ -312,7 +312,7 @@ namespace XMLToPlc
 							}
 						}
 					}
-					value = true;
+					first = true;
 					if (dataSet.Tables.Contains("LabelPrintData"))
 					{
 						System.Collections.IEnumerator enumerator2 = dataSet.Tables["LabelPrintData"].Rows.GetEnumerator();
@@ -325,7 +325,7 @@ namespace XMLToPlc
 								int num2 = Conversions.ToInteger(dataRow2["PieceNo"]);
 								if (Strings.StrComp(text2, "", CompareMethod.Text) != 0 & num2 != 0)
                                 {
-                                    writePrintXML(ref value, text2, dataSet, num2);
+                                    writePrintXML(ref first, text2, dataSet, num2);
                                 }
                             }
 							catch (Exception ex31)
