@@ -10,11 +10,6 @@ namespace HMI.Core.Logging
 	public class Log4NetLogger : ILogger
 	{
 		/// <summary>
-		/// Static, so all instances share it; each write picks its own logger for that call.
-		/// </summary>
-		private static volatile ILog logger;
-
-		/// <summary>
 		/// Relative path, resolved against the process's current directory rather than the assembly
 		/// location.
 		/// </summary>
