@@ -1105,8 +1105,7 @@ namespace HMI.Core.AdsConnectivity
                     }
                     return dataUI64;
                 case AdsDatatypeId.ADST_STRING:
-                    string lol2 = new string(binReader.ReadChars(255));
-                    return lol2;
+                    return new string(binReader.ReadChars(255));
                 case AdsDatatypeId.ADST_BIT:
                     var dataB = new bool[symbol.Size];
                     for (uint i = 0; i < symbol.Size; i++)
