@@ -698,7 +698,7 @@ Friend Class frmInsBearb
 
             End If
             Dim iWidth As Integer = 2
-            e.CellStyle.Borders.Color = Color.FromArgb(CType(CType(239, Byte), Integer), CType(CType(239, Byte), Integer), CType(CType(239, Byte), Integer))
+            e.CellStyle.Borders.Color = Color.FromArgb(239, 239, 239)
             e.CellStyle.Borders.Left = iWidth
             e.CellStyle.Borders.Right = iWidth
             e.CellStyle.Borders.Bottom = iWidth
