@@ -424,8 +424,8 @@ Partial Public Class ctrlProfilDXFVisu
     End Sub
 
     Private Function copyAllDxfsToLokal(Optional ByVal cpyExtension As String = "DXF", _
-                                        Optional ByVal cnvPicWidth As Integer = 500, _
-                                        Optional ByVal cnvPicHeight As Integer = 500) As Integer
+                                        Optional ByVal cnvPicWidth As Integer = CNV_PICWIDTH, _
+                                        Optional ByVal cnvPicHeight As Integer = CNV_PICHEIGHT) As Integer
 
         ' Result codes: 1 converted; 0 if the conversion returned False or the target folder is
         ' missing; 1010 no configuration selected; 1002 a path or the name list is empty; 1003 a

@@ -511,7 +511,7 @@ Partial Public Class ctrlProfilDXFVisu
     '*
     '****************************************************************************
 
-    Public Function CopyAndConvert(ByVal cpySrcPath As String, ByVal cpyTrgPath As String, Optional ByVal cpyExtension As String = "DXF", Optional ByVal cnvPicWidth As Integer = 500, Optional ByVal cnvPicHeight As Integer = 500) As Integer
+    Public Function CopyAndConvert(ByVal cpySrcPath As String, ByVal cpyTrgPath As String, Optional ByVal cpyExtension As String = "DXF", Optional ByVal cnvPicWidth As Integer = CNV_PICWIDTH, Optional ByVal cnvPicHeight As Integer = CNV_PICHEIGHT) As Integer
         Dim iErr As Integer = 0
         Dim i As Integer = 0
         Dim dxfNames(0) As String

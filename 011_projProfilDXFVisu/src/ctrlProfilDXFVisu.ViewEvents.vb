@@ -20,8 +20,8 @@ Partial Public Class ctrlProfilDXFVisu
     ''' <param name="profile">Profilname[n], zu welchen die DXF Data konvertiert werden sollen</param>
     ''' <returns>0=fehlerhaft ausgeführt, 1=erfolgreich ausgeführt, 1002=Fehler mit Profilen, 1010=Visuquelle nicht initialisiert</returns>
     Public Function CopyAndConvert(ByVal cpySrcPath As String, ByVal cpyTrgPath As String, ByVal profile As String(), _
-                                   Optional ByVal cpyExtension As String = "DXF", Optional ByVal cnvPicWidth As Integer = 500, _
-                                   Optional ByVal cnvPicHeight As Integer = 500) As Integer
+                                   Optional ByVal cpyExtension As String = "DXF", Optional ByVal cnvPicWidth As Integer = CNV_PICWIDTH, _
+                                   Optional ByVal cnvPicHeight As Integer = CNV_PICHEIGHT) As Integer
         ' Stays 0 when the target folder does not exist or ConvertDxfProfil returns False. 1003
         ' means a conversion is already running, and any exception gives 1000.
         Dim running As Integer = 0                                  'interner Rückgabewert der Funktion, zunächst alles als fehlerhaft ausgeführt angenommen
@@ -95,8 +95,8 @@ Partial Public Class ctrlProfilDXFVisu
     ''' </summary>
     ''' <param name="cpyExtension">Dateityp, in welchen die Daten konvertiert werden sollen(DXF, SVG)</param>
     ''' <returns>0=fehlerhaft ausgeführt, 1=erfolgreich ausgeführt, 1002=Fehler mit Profilen, 1010=Visuquelle nicht initialisiert</returns>
-    Public Function CopyAndConvert(Optional ByVal cpyExtension As String = "DXF", Optional ByVal cnvPicWidth As Integer = 500, _
-                                   Optional ByVal cnvPicHeight As Integer = 500) As Integer
+    Public Function CopyAndConvert(Optional ByVal cpyExtension As String = "DXF", Optional ByVal cnvPicWidth As Integer = CNV_PICWIDTH, _
+                                   Optional ByVal cnvPicHeight As Integer = CNV_PICHEIGHT) As Integer
 
         Dim running As Integer = 0                                  'interner Rückgabewert der Funktion, zunächst alles als fehlerhaft ausgeführt angenommen
 
@@ -176,8 +176,8 @@ Partial Public Class ctrlProfilDXFVisu
     ''' <param name="profile">Profilname[n], zu welchen die DXF Data konvertiert werden sollen</param>
     ''' <returns>0=fehlerhaft ausgeführt, 1=erfolgreich ausgeführt, 1002=Fehler mit Profilen, 1010=Visuquelle nicht initialisiert</returns>
     Public Function CopyAndConvert(ByVal profile As String(), Optional ByVal cpyExtension As String = "DXF", _
-                                                          Optional ByVal cnvPicWidth As Integer = 500, _
-                                                          Optional ByVal cnvPicHeight As Integer = 500) As Integer
+                                                          Optional ByVal cnvPicWidth As Integer = CNV_PICWIDTH, _
+                                                          Optional ByVal cnvPicHeight As Integer = CNV_PICHEIGHT) As Integer
         Dim running As Integer = 0                                  'interner Rückgabewert der Funktion, zunächst alles als fehlerhaft ausgeführt angenommen
 
         Try
