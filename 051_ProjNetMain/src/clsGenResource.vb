@@ -29,7 +29,7 @@ Friend Class clsGenResource
     Private Sub work_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles work.DoWork
         Try
             Dim currentWorker As BackgroundWorker = CType(sender, BackgroundWorker)
-            e.Result = ComputeFibonacci(e.Argument, currentWorker, e)
+            e.Result = scanMdbResources(e.Argument, currentWorker, e)
         Catch ex As Exception
         End Try
     End Sub
@@ -50,10 +50,10 @@ Friend Class clsGenResource
         End Try
     End Sub
     ' Specifies the computational work to be done asynchronously
-    Public Function ComputeFibonacci(ByVal Arg As Object, ByVal worker As BackgroundWorker, ByVal e As System.ComponentModel.DoWorkEventArgs) As Long
+    Public Function scanMdbResources(ByVal Arg As Object, ByVal worker As BackgroundWorker, ByVal e As System.ComponentModel.DoWorkEventArgs) As Long
         ' Always returns 0. Only the immediate subfolders of the given path are scanned, not the
         ' path itself or deeper levels.
-        ComputeFibonacci = 0
+        scanMdbResources = 0
         Try
             Dim n As String
             n = e.Argument.ToString

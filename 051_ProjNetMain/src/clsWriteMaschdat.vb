@@ -154,7 +154,7 @@ Friend Class clsWriteMaschdat
         Try
             Dim worker As BackgroundWorker = CType(sender, BackgroundWorker)
 
-            e.Result = ComputeFibonacci(e.Argument, _
+            e.Result = writeQueuedMaschdat(e.Argument, _
                 worker, e)
         Catch ex As Exception
         End Try
@@ -184,12 +184,12 @@ Friend Class clsWriteMaschdat
     ''' Drains the queue on the worker thread and sets GlobalDataResponse only if at least one row
     ''' was handled. The return value is always 0.
     ''' </summary>
-    Function ComputeFibonacci(ByVal Arg As Object, ByVal worker As BackgroundWorker, ByVal e As DoWorkEventArgs) As Long
+    Function writeQueuedMaschdat(ByVal Arg As Object, ByVal worker As BackgroundWorker, ByVal e As DoWorkEventArgs) As Long
         Dim first As Long
         Dim isWriteDone = False
         first = 0
 
-        ComputeFibonacci = 0
+        writeQueuedMaschdat = 0
 
         Try
             If (worker.CancellationPending) Then
@@ -217,7 +217,7 @@ Friend Class clsWriteMaschdat
             End If
         Catch ex As Exception
         End Try
-        ComputeFibonacci = first
+        writeQueuedMaschdat = first
     End Function
 
     ''' <summary>

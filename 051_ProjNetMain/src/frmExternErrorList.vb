@@ -822,7 +822,7 @@ formExit:
             ' to the Result property of the DoWorkEventArgs
             ' object. This will be available to the 
             ' RunWorkerCompleted eventhandler.
-            e.Result = ComputeFibonacci(e.Argument, worker, e)
+            e.Result = readErrorList(e.Argument, worker, e)
         Catch ex As Exception
 
         End Try
@@ -864,7 +864,7 @@ formExit:
     ''' <summary>
     ''' result is never changed, so 0 is always returned; RunWorkerCompleted does not use it.
     ''' </summary>
-    Function ComputeFibonacci(ByVal Arg As Object, ByVal worker As BackgroundWorker, ByVal e As DoWorkEventArgs) As Long
+    Function readErrorList(ByVal Arg As Object, ByVal worker As BackgroundWorker, ByVal e As DoWorkEventArgs) As Long
         Dim result As Long = 0
         Dim refreshingRun As Boolean = False
 
@@ -880,7 +880,7 @@ formExit:
                 ' event handler performs the next action, based on
                 ' the worker Canceled property value.
                 e.Cancel = True
-                ComputeFibonacci = 0
+                readErrorList = 0
                 Exit Function
             Else
 
@@ -895,7 +895,7 @@ formExit:
 
         End Try
 
-        ComputeFibonacci = result
+        readErrorList = result
 
     End Function
 
