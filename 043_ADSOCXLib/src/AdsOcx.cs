@@ -61,7 +61,7 @@ namespace ADSOCXLib
 	}
 
 	/// <summary>
-	/// The properties of the dispatch interface (the methods are in Interop.ADSOCXLib.2.cs).
+	/// The properties of the dispatch interface (the methods are in _DAdsOcx.Methods.cs).
 	/// </summary>
 	public partial interface _DAdsOcx
 	{
