@@ -71,17 +71,14 @@ namespace projFormControls
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
             set
             {
-                AsyncCompletedEventHandler value_LoadCompleted = pic_LoadCompleted;
                 // Detach the handler from the previous box first, so a replaced box no longer
                 // triggers resizePic.
-                PictureBox value_pic = _pic;
-                if (value_pic != null)
-                    value_pic.LoadCompleted -= value_LoadCompleted;
+                if (_pic != null)
+                    _pic.LoadCompleted -= pic_LoadCompleted;
                 _pic = value;
-                value_pic = _pic;
                 // Reattach to the new box; a null assignment leaves no handler wired.
-                if (value_pic != null)
-                    value_pic.LoadCompleted += value_LoadCompleted;
+                if (_pic != null)
+                    _pic.LoadCompleted += pic_LoadCompleted;
             }
         }
     }
