@@ -18,7 +18,7 @@ Partial Public Class clsADS
         Dim symbol As TwinCAT.Ads.ITcAdsSymbol
         Dim itemlength(0) As Integer
         Dim aus As String = "ADST_VOID"
-        Dim utMarVal As Object = ""
+        Dim plcValue As Object = ""
         ' The return value is 0 for success and 1 for failure. It starts at 1, so every early Exit
         ' Function reports failure.
         WriteToPLC = 1
@@ -67,38 +67,38 @@ Partial Public Class clsADS
 
                     Case AdsDatatypeId.ADST_INT16
 
-                        utMarVal = Convert.ToInt16(value)
+                        plcValue = Convert.ToInt16(value)
 
 
                     Case AdsDatatypeId.ADST_INT32
 
-                        utMarVal = Convert.ToInt32(value)
+                        plcValue = Convert.ToInt32(value)
 
 
                     Case AdsDatatypeId.ADST_INT64
 
-                        utMarVal = Convert.ToInt64(value)
+                        plcValue = Convert.ToInt64(value)
 
 
                     Case AdsDatatypeId.ADST_INT8
-                        utMarVal = Convert.ToByte(value)
+                        plcValue = Convert.ToByte(value)
 
                     Case AdsDatatypeId.ADST_UINT16
 
-                        utMarVal = Convert.ToUInt16(value)
+                        plcValue = Convert.ToUInt16(value)
 
 
                     Case AdsDatatypeId.ADST_UINT32
 
-                        utMarVal = Convert.ToUInt32(value)
+                        plcValue = Convert.ToUInt32(value)
 
 
                     Case AdsDatatypeId.ADST_UINT64
 
-                        utMarVal = Convert.ToUInt64(value)
+                        plcValue = Convert.ToUInt64(value)
 
                     Case AdsDatatypeId.ADST_UINT8
-                        utMarVal = Convert.ToByte(value)
+                        plcValue = Convert.ToByte(value)
 
                     Case AdsDatatypeId.ADST_REAL32
 
@@ -131,7 +131,7 @@ Partial Public Class clsADS
                         Catch ex As Exception
 
                         End Try
-                        utMarVal = Convert.ToSingle(value)
+                        plcValue = Convert.ToSingle(value)
 
 
                     Case AdsDatatypeId.ADST_REAL64
@@ -159,17 +159,17 @@ Partial Public Class clsADS
 
                         End Try
 
-                        utMarVal = Convert.ToDouble(value)
+                        plcValue = Convert.ToDouble(value)
 
                     Case AdsDatatypeId.ADST_STRING
                         ' Strings are passed unchanged. The written length comes from the symbol
                         ' size below.
-                        utMarVal = value
+                        plcValue = value
                     Case AdsDatatypeId.ADST_BIT
                         ' CBool accepts True/False text or numbers, and any nonzero number is
                         ' True. Other text throws and falls back to False only when the input is
                         ' empty.
-                        utMarVal = CBool(value)
+                        plcValue = CBool(value)
 
                     Case AdsDatatypeId.ADST_BIGTYPE
 
@@ -177,26 +177,26 @@ Partial Public Class clsADS
                         Select Case symbol.Type.ToString.ToUpper
 
                             Case "INT" ' 16 Bit Short
-                                utMarVal = Convert.ToInt16(value)
+                                plcValue = Convert.ToInt16(value)
 
                             Case "UINT" ' 16 Bit Short
-                                utMarVal = Convert.ToUInt16(value)
+                                plcValue = Convert.ToUInt16(value)
 
                             Case "DINT" ' 32 Bit Integer
-                                utMarVal = Convert.ToInt32(value)
+                                plcValue = Convert.ToInt32(value)
 
                             Case "UDINT" ' 32 Bit Integer
-                                utMarVal = Convert.ToUInt32(value)
+                                plcValue = Convert.ToUInt32(value)
 
                             Case "LREAL"
-                                utMarVal = Convert.ToDouble(value)
+                                plcValue = Convert.ToDouble(value)
 
                             Case "REAL"
-                                utMarVal = Convert.ToSingle(value)
+                                plcValue = Convert.ToSingle(value)
 
                             Case "TIME"
                                 ' TIME is converted as a 32-bit unsigned value.
-                                utMarVal = Convert.ToUInt32(value)
+                                plcValue = Convert.ToUInt32(value)
 
                             Case Else
                                 ' An unrecognised BIGTYPE is converted by its byte size. An 8-byte
@@ -204,16 +204,16 @@ Partial Public Class clsADS
                                 ' 8 is reported with nothing written.
                                 Select Case symbol.Size
                                     Case 1
-                                        utMarVal = Convert.ToByte(value)
+                                        plcValue = Convert.ToByte(value)
 
                                     Case 2
-                                        utMarVal = Convert.ToInt16(value)
+                                        plcValue = Convert.ToInt16(value)
 
                                     Case 4
-                                        utMarVal = Convert.ToInt32(value)
+                                        plcValue = Convert.ToInt32(value)
 
                                     Case 8
-                                        utMarVal = Convert.ToDouble(value)
+                                        plcValue = Convert.ToDouble(value)
                                     Case Else
                                         adsErrOut("Wrong BigType WriteToPLC", SPSVarName, symbol.Type.ToString, Nothing)
                                         Exit Function
@@ -237,50 +237,50 @@ Partial Public Class clsADS
 
                         Case AdsDatatypeId.ADST_INT16
 
-                            utMarVal = Convert.ToInt16(0)
+                            plcValue = Convert.ToInt16(0)
 
 
                         Case AdsDatatypeId.ADST_INT32
 
-                            utMarVal = Convert.ToInt32(0)
+                            plcValue = Convert.ToInt32(0)
 
 
                         Case AdsDatatypeId.ADST_INT64
 
-                            utMarVal = Convert.ToInt64(0)
+                            plcValue = Convert.ToInt64(0)
 
 
                         Case AdsDatatypeId.ADST_INT8
-                            utMarVal = Convert.ToByte(0)
+                            plcValue = Convert.ToByte(0)
 
                         Case AdsDatatypeId.ADST_UINT16
 
-                            utMarVal = Convert.ToUInt16(0)
+                            plcValue = Convert.ToUInt16(0)
 
 
                         Case AdsDatatypeId.ADST_UINT32
 
-                            utMarVal = Convert.ToUInt32(0)
+                            plcValue = Convert.ToUInt32(0)
 
 
                         Case AdsDatatypeId.ADST_UINT64
 
-                            utMarVal = Convert.ToUInt64(0)
+                            plcValue = Convert.ToUInt64(0)
 
                         Case AdsDatatypeId.ADST_UINT8
-                            utMarVal = Convert.ToByte(0)
+                            plcValue = Convert.ToByte(0)
 
                         Case AdsDatatypeId.ADST_REAL32
-                            utMarVal = Convert.ToSingle(0)
+                            plcValue = Convert.ToSingle(0)
 
 
                         Case AdsDatatypeId.ADST_REAL64
-                            utMarVal = Convert.ToDouble(0)
+                            plcValue = Convert.ToDouble(0)
 
                         Case AdsDatatypeId.ADST_STRING
-                            utMarVal = ""
+                            plcValue = ""
                         Case AdsDatatypeId.ADST_BIT
-                            utMarVal = Convert.ToBoolean(0)
+                            plcValue = Convert.ToBoolean(0)
 
                         Case AdsDatatypeId.ADST_BIGTYPE
 
@@ -291,25 +291,25 @@ Partial Public Class clsADS
                             Select Case symbol.Type.ToString.ToUpper
 
                                 Case "INT" ' 16 Bit Short
-                                    utMarVal = Convert.ToInt16(value)
+                                    plcValue = Convert.ToInt16(value)
 
                                 Case "UINT" ' 16 Bit Short
-                                    utMarVal = Convert.ToUInt16(value)
+                                    plcValue = Convert.ToUInt16(value)
 
                                 Case "DINT" ' 32 Bit Integer
-                                    utMarVal = Convert.ToInt32(value)
+                                    plcValue = Convert.ToInt32(value)
 
                                 Case "UDINT" ' 32 Bit Integer
-                                    utMarVal = Convert.ToUInt32(value)
+                                    plcValue = Convert.ToUInt32(value)
 
                                 Case "LREAL"
-                                    utMarVal = Convert.ToDouble(value)
+                                    plcValue = Convert.ToDouble(value)
 
                                 Case "REAL"
-                                    utMarVal = Convert.ToSingle(value)
+                                    plcValue = Convert.ToSingle(value)
 
                                 Case "TIME"
-                                    utMarVal = Convert.ToUInt32(value)
+                                    plcValue = Convert.ToUInt32(value)
 
                                 Case Else
                                     adsErrOut("Wrong BigType WriteToPLC", SPSVarName, symbol.Type.ToString, Nothing)
@@ -343,10 +343,10 @@ Partial Public Class clsADS
             If symbol.Datatype = AdsDatatypeId.ADST_STRING Then
 
                 itemlength(0) = symbol.Size
-                ads.WriteAny(symbol.IndexGroup, symbol.IndexOffset, utMarVal, itemlength)
+                ads.WriteAny(symbol.IndexGroup, symbol.IndexOffset, plcValue, itemlength)
                 WriteToPLC = 0
             Else
-                ads.WriteAny(symbol.IndexGroup, symbol.IndexOffset, utMarVal)
+                ads.WriteAny(symbol.IndexGroup, symbol.IndexOffset, plcValue)
                 WriteToPLC = 0
 
             End If
@@ -599,7 +599,7 @@ Partial Public Class clsADS
         Dim symbol As TwinCAT.Ads.ITcAdsSymbol
         Dim itemlength(0) As Integer
         Dim aus As String = "ADST_VOID"
-        Dim utMarVal
+        Dim plcValue
         ReadFromPLC = 1
         ' The array is reset first, so on any failure the caller gets a single False element
         ' instead of its previous contents.
@@ -640,9 +640,9 @@ Partial Public Class clsADS
             End If
             ' The offset is added to the symbol's index offset, which shifts where reading starts.
             ' Passing [bool].GetType makes ReadAny return a Boolean array.
-            utMarVal = ads.ReadAny(symbol.IndexGroup, (symbol.IndexOffset + offset), [bool].GetType, itemlength)
+            plcValue = ads.ReadAny(symbol.IndexGroup, (symbol.IndexOffset + offset), [bool].GetType, itemlength)
 
-            [bool] = utMarVal
+            [bool] = plcValue
             ReadFromPLC = 0
         Catch ex As Exception
             adsErrOut("ReadFromPLC bool()", SPSVarName, aus.ToString, ex)
@@ -664,7 +664,7 @@ Partial Public Class clsADS
         Dim itemlength(0) As Integer
         Dim aus As String = "ADST_VOID"
 
-        Dim utMarVal
+        Dim plcValue
         ReadFromPLC = 1
         ' The array is reset to one zero element, so a failed read never leaves stale data.
         ReDim val(0)
@@ -698,8 +698,8 @@ Partial Public Class clsADS
 
             ' Each Int32 takes 4 bytes, so a 40-byte symbol yields 10 elements.
             itemlength(0) = symbol.Size / 4
-            utMarVal = ads.ReadAny(symbol.IndexGroup, symbol.IndexOffset, val.GetType, itemlength)
-            val = utMarVal
+            plcValue = ads.ReadAny(symbol.IndexGroup, symbol.IndexOffset, val.GetType, itemlength)
+            val = plcValue
             ReadFromPLC = 0
         Catch ex As Exception
             adsErrOut("ReadFromPLC Int32()", SPSVarName, aus.ToString, ex)
