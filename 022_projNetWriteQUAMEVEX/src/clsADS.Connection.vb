@@ -177,7 +177,7 @@ Partial Public Class clsADS
         readIndex += 1
     End Sub
     Private Sub reConnect()
-        Dim stimak As clsAdsConnData
+        Dim aktData As clsAdsConnData
 
         '''Alle Daten wieder anmelden
         If office Then Exit Sub
@@ -204,9 +204,9 @@ Partial Public Class clsADS
         Try
             ' Old registrations are terminated before the client is disposed, because they belong
             ' to that client.
-            For Each stimak In colConnect
+            For Each aktData In colConnect
                 Try
-                    stimak.terminate(ads, False)
+                    aktData.terminate(ads, False)
                 Catch ex As Exception
 
                 End Try
@@ -308,9 +308,9 @@ Partial Public Class clsADS
             If adsErr Then
                 Exit Sub
             End If
-            For Each stimak In colConnect
+            For Each aktData In colConnect
                 Try
-                    connectVar(stimak, False, False)
+                    connectVar(aktData, False, False)
                 Catch ex As Exception
 
                 End Try
