@@ -21,7 +21,7 @@ Partial Public Class AdsConnection
         Dim SPS_symbol As Ads.ITcAdsSymbol
         Dim ValArray(0) As Integer
         Dim debugtype As String = "ADST_VOID"  'Debug
-        Dim debugvalue As Object = ""
+        Dim plcValue As Object = ""
 
         ' Every early exit below leaves this at 1. Only a completed WriteAny sets 0.
         WriteToPLC = 1   ' pessimistic
@@ -69,21 +69,21 @@ Partial Public Class AdsConnection
             Try
                 Select Case SPS_symbol.Datatype
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_INT16
-                        debugvalue = Convert.ToInt16(value)
+                        plcValue = Convert.ToInt16(value)
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_INT32
-                        debugvalue = Convert.ToInt32(value)
+                        plcValue = Convert.ToInt32(value)
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_INT64
-                        debugvalue = Convert.ToInt64(value)
+                        plcValue = Convert.ToInt64(value)
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_INT8
-                        debugvalue = Convert.ToByte(value)
+                        plcValue = Convert.ToByte(value)
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT16
-                        debugvalue = Convert.ToUInt16(value)
+                        plcValue = Convert.ToUInt16(value)
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT32
-                        debugvalue = Convert.ToUInt32(value)
+                        plcValue = Convert.ToUInt32(value)
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT64
-                        debugvalue = Convert.ToUInt64(value)
+                        plcValue = Convert.ToUInt64(value)
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT8
-                        debugvalue = Convert.ToByte(value)
+                        plcValue = Convert.ToByte(value)
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_REAL32
                         Try
                             ' Swaps the decimal mark to match the current culture before parsing.
@@ -109,7 +109,7 @@ Partial Public Class AdsConnection
                         Catch ex As Exception
 
                         End Try
-                        debugvalue = Convert.ToSingle(value)
+                        plcValue = Convert.ToSingle(value)
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_REAL64
                         Try
                             If value.GetType.Name = "String" Then
@@ -130,43 +130,43 @@ Partial Public Class AdsConnection
                         Catch ex As Exception
 
                         End Try
-                        debugvalue = Convert.ToDouble(value)
+                        plcValue = Convert.ToDouble(value)
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_STRING
-                        debugvalue = value
+                        plcValue = value
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_BIT
-                        debugvalue = CBool(value)
+                        plcValue = CBool(value)
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_BIGTYPE
                         ' something different (string,date types,...)
                         debugtype = SPS_symbol.Type.ToString
                         Select Case SPS_symbol.Type.ToString.ToUpper
                             Case "INT"
-                                debugvalue = Convert.ToInt16(value)
+                                plcValue = Convert.ToInt16(value)
                             Case "UINT"
-                                debugvalue = Convert.ToUInt16(value)
+                                plcValue = Convert.ToUInt16(value)
                             Case "DINT"
-                                debugvalue = Convert.ToInt32(value)
+                                plcValue = Convert.ToInt32(value)
                             Case "UDINT"
-                                debugvalue = Convert.ToUInt32(value)
+                                plcValue = Convert.ToUInt32(value)
                             Case "LREAL"
-                                debugvalue = Convert.ToDouble(value)
+                                plcValue = Convert.ToDouble(value)
                             Case "REAL"
-                                debugvalue = Convert.ToSingle(value)
+                                plcValue = Convert.ToSingle(value)
                             ' TIME is written as a 32-bit unsigned number.
                             Case "TIME"
-                                debugvalue = Convert.ToUInt32(value)
+                                plcValue = Convert.ToUInt32(value)
                             Case Else
                                 ' Type names not listed are written by byte size alone: 1 as Byte,
                                 ' 2 as Int16, 4 as Int32, 8 as Double. Any other size is reported
                                 ' and nothing is written.
                                 Select Case SPS_symbol.Size
                                     Case 1
-                                        debugvalue = Convert.ToByte(value)
+                                        plcValue = Convert.ToByte(value)
                                     Case 2
-                                        debugvalue = Convert.ToInt16(value)
+                                        plcValue = Convert.ToInt16(value)
                                     Case 4
-                                        debugvalue = Convert.ToInt32(value)
+                                        plcValue = Convert.ToInt32(value)
                                     Case 8
-                                        debugvalue = Convert.ToDouble(value)
+                                        plcValue = Convert.ToDouble(value)
                                     Case Else
                                         adsErrOut("Wrong BigType WriteToPLC", SPSVarName, CStr(SPS_symbol.Type.ToString), Nothing)
                                         Exit Function
@@ -186,29 +186,29 @@ Partial Public Class AdsConnection
                 Try
                     Select Case SPS_symbol.Datatype
                         Case TwinCAT.Ads.AdsDatatypeId.ADST_INT16
-                            debugvalue = Convert.ToInt16(0)
+                            plcValue = Convert.ToInt16(0)
                         Case TwinCAT.Ads.AdsDatatypeId.ADST_INT32
-                            debugvalue = Convert.ToInt32(0)
+                            plcValue = Convert.ToInt32(0)
                         Case TwinCAT.Ads.AdsDatatypeId.ADST_INT64
-                            debugvalue = Convert.ToInt64(0)
+                            plcValue = Convert.ToInt64(0)
                         Case TwinCAT.Ads.AdsDatatypeId.ADST_INT8
-                            debugvalue = Convert.ToByte(0)
+                            plcValue = Convert.ToByte(0)
                         Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT16
-                            debugvalue = Convert.ToUInt16(0)
+                            plcValue = Convert.ToUInt16(0)
                         Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT32
-                            debugvalue = Convert.ToUInt32(0)
+                            plcValue = Convert.ToUInt32(0)
                         Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT64
-                            debugvalue = Convert.ToUInt64(0)
+                            plcValue = Convert.ToUInt64(0)
                         Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT8
-                            debugvalue = Convert.ToByte(0)
+                            plcValue = Convert.ToByte(0)
                         Case TwinCAT.Ads.AdsDatatypeId.ADST_REAL32
-                            debugvalue = Convert.ToSingle(0)
+                            plcValue = Convert.ToSingle(0)
                         Case TwinCAT.Ads.AdsDatatypeId.ADST_REAL64
-                            debugvalue = Convert.ToDouble(0)
+                            plcValue = Convert.ToDouble(0)
                         Case TwinCAT.Ads.AdsDatatypeId.ADST_STRING
-                            debugvalue = ""
+                            plcValue = ""
                         Case TwinCAT.Ads.AdsDatatypeId.ADST_BIT
-                            debugvalue = Convert.ToBoolean(0)
+                            plcValue = Convert.ToBoolean(0)
                         ' Unlike the other cases, these names convert the original value again. An
                         ' empty value therefore throws here and ends in the conversion error below
                         ' instead of writing 0.
@@ -217,19 +217,19 @@ Partial Public Class AdsConnection
                             Dim workstring As String = SPS_symbol.Type.ToString.ToUpper
                             Select Case workstring
                                 Case "INT"
-                                    debugvalue = Convert.ToInt16(value)
+                                    plcValue = Convert.ToInt16(value)
                                 Case "UINT"
-                                    debugvalue = Convert.ToUInt16(value)
+                                    plcValue = Convert.ToUInt16(value)
                                 Case "DINT"
-                                    debugvalue = Convert.ToInt32(value)
+                                    plcValue = Convert.ToInt32(value)
                                 Case "UDINT"
-                                    debugvalue = Convert.ToUInt32(value)
+                                    plcValue = Convert.ToUInt32(value)
                                 Case "LREAL"
-                                    debugvalue = Convert.ToDouble(value)
+                                    plcValue = Convert.ToDouble(value)
                                 Case "REAL"
-                                    debugvalue = Convert.ToSingle(value)
+                                    plcValue = Convert.ToSingle(value)
                                 Case "TIME"
-                                    debugvalue = Convert.ToUInt32(value)
+                                    plcValue = Convert.ToUInt32(value)
                                 Case Else
                                     adsErrOut("Wrong BigType WriteToPLC", SPSVarName, CStr(SPS_symbol.Type.ToString), Nothing)
                                     Exit Function
@@ -254,10 +254,10 @@ Partial Public Class AdsConnection
             ' argument. All other types are written without one.
             If SPS_symbol.Datatype = 30 Then
                 ValArray(0) = SPS_symbol.Size
-                AdsClient.WriteAny(SPS_symbol.IndexGroup, SPS_symbol.IndexOffset, debugvalue, ValArray)
+                AdsClient.WriteAny(SPS_symbol.IndexGroup, SPS_symbol.IndexOffset, plcValue, ValArray)
                 WriteToPLC = 0  ' OK
             Else
-                AdsClient.WriteAny(SPS_symbol.IndexGroup, SPS_symbol.IndexOffset, debugvalue)
+                AdsClient.WriteAny(SPS_symbol.IndexGroup, SPS_symbol.IndexOffset, plcValue)
                 WriteToPLC = 0  ' OK
             End If
 
