@@ -58,7 +58,7 @@ Partial Friend Class frmEditConvertData
             Dim readerDB As OleDb.OleDbDataReader = Nothing
             Dim myCmd As New OleDbCommand
             Dim actConInner As New OleDb.OleDbConnection
-            Dim fieldCNC As String
+            Dim fieldProfil As String
             Dim FieldColor As String
             Dim specArr As Collection
             Dim colIndex As Integer
@@ -83,7 +83,7 @@ Partial Friend Class frmEditConvertData
                 ' Datensätze raus schreiben
                 If readerDB.HasRows Then
                     Do While readerDB.Read
-                        fieldCNC = readerDB("ProfilName").ToString.Trim
+                        fieldProfil = readerDB("ProfilName").ToString.Trim
                         ' A NULL colour becomes "", so NULL and empty colours form one pair. The
                         ' AV and data queries match this with "Farbe Is Null Or Farbe=''".
                         If readerDB("Farbe") Is System.DBNull.Value Then
@@ -94,15 +94,15 @@ Partial Friend Class frmEditConvertData
 
                         ' The pair currently loaded (sLoadedProfil/sLoadedColor) is left out of
                         ' the list.
-                        If fieldCNC <> sLoadedProfil OrElse FieldColor <> sLoadedColor Then
+                        If fieldProfil <> sLoadedProfil OrElse FieldColor <> sLoadedColor Then
                             ' After trimming, two database groups can give the same key. For
                             ' example, "P1 " and "P1" with a NULL colour both give "P1;", so the
                             ' key check adds only one row.
-                            If Not specArr.Contains(fieldCNC & ";" & FieldColor) Then
-                                specArr.Add(CStr(fieldCNC & ";" & FieldColor), CStr(fieldCNC & ";" & FieldColor), Nothing, Nothing)
+                            If Not specArr.Contains(fieldProfil & ";" & FieldColor) Then
+                                specArr.Add(CStr(fieldProfil & ";" & FieldColor), CStr(fieldProfil & ";" & FieldColor), Nothing, Nothing)
                                 ' The row text is split on ';' into the ProfilName and Farbe
                                 ' columns, in the order they were added above.
-                                selectList.AddRow(fieldCNC & ";" & FieldColor)
+                                selectList.AddRow(fieldProfil & ";" & FieldColor)
                             End If
                         End If
                     Loop
