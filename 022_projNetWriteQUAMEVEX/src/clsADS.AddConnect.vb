@@ -346,7 +346,7 @@ Partial Public Class clsADS
         Dim key1 As String
         Dim myClsConnection As clsAdsConnData = Nothing
         Dim strAdsClient As String = "   "
-        Dim strConnectId As String = CStr(cAdsConnData.key)
+        Dim strConnectId As String = cAdsConnData.key
 
         Try
             ' The client address only appears in messages. If it cannot be found, the text stays

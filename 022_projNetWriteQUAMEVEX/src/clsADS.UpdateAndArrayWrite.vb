@@ -275,7 +275,7 @@ Partial Public Class clsADS
                 ' The error code is read as the second space-separated word of the message, in
                 ' hex: a message "X 70C rest" gives 0x70C = 1804. A second word that is not hex
                 ' throws, which skips only this classification; the message below is still shown.
-                Dim errTeil() As String = e.Message.Split(CType(" ", String))
+                Dim errTeil() As String = e.Message.Split(" ")
                 If (errTeil.GetUpperBound(0) < 1) Then
                 Else
                     errCode = Convert.ToInt32(errTeil(1), 16)
