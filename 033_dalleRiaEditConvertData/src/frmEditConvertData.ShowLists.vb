@@ -99,7 +99,7 @@ Partial Friend Class frmEditConvertData
                             ' example, "P1 " and "P1" with a NULL colour both give "P1;", so the
                             ' key check adds only one row.
                             If Not specArr.Contains(fieldProfil & ";" & FieldColor) Then
-                                specArr.Add(CStr(fieldProfil & ";" & FieldColor), CStr(fieldProfil & ";" & FieldColor), Nothing, Nothing)
+                                specArr.Add(fieldProfil & ";" & FieldColor, fieldProfil & ";" & FieldColor, Nothing, Nothing)
                                 ' The row text is split on ';' into the ProfilName and Farbe
                                 ' columns, in the order they were added above.
                                 selectList.AddRow(fieldProfil & ";" & FieldColor)
