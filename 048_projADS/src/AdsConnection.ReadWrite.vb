@@ -168,14 +168,14 @@ Partial Public Class AdsConnection
                                     Case 8
                                         plcValue = Convert.ToDouble(value)
                                     Case Else
-                                        adsErrOut("Wrong BigType WriteToPLC", SPSVarName, CStr(SPS_symbol.Type.ToString), Nothing)
+                                        adsErrOut("Wrong BigType WriteToPLC", SPSVarName, SPS_symbol.Type.ToString, Nothing)
                                         Exit Function
                                 End Select
                         End Select
 
                     Case Else
                         ' A datatype outside this list is reported and nothing is written.
-                        adsErrOut("Wrong Type WriteToPLC", SPSVarName, CStr(SPS_symbol.Datatype.ToString), Nothing)
+                        adsErrOut("Wrong Type WriteToPLC", SPSVarName, SPS_symbol.Datatype.ToString, Nothing)
                         Exit Function
                 End Select
             Catch ex As Exception
@@ -231,21 +231,21 @@ Partial Public Class AdsConnection
                                 Case "TIME"
                                     plcValue = Convert.ToUInt32(value)
                                 Case Else
-                                    adsErrOut("Wrong BigType WriteToPLC", SPSVarName, CStr(SPS_symbol.Type.ToString), Nothing)
+                                    adsErrOut("Wrong BigType WriteToPLC", SPSVarName, SPS_symbol.Type.ToString, Nothing)
                                     Exit Function
                             End Select
                         Case Else
-                            adsErrOut("Wrong Type WriteToPLC", SPSVarName, CStr(SPS_symbol.Datatype.ToString), Nothing)
+                            adsErrOut("Wrong Type WriteToPLC", SPSVarName, SPS_symbol.Datatype.ToString, Nothing)
                             Exit Function
                     End Select
                     ' Only a non-empty value counts as a conversion failure. An empty one keeps
                     ' the default chosen above.
                     If value.ToString <> "" Then
-                        adsErrOut("Error convert Value: " & value.ToString & " (WriteToPLC)", SPSVarName, CStr(debugtype.ToString), ex)
+                        adsErrOut("Error convert Value: " & value.ToString & " (WriteToPLC)", SPSVarName, debugtype, ex)
                         Exit Function
                     End If
                 Catch exConv As Exception
-                    adsErrOut("Error convert Value: " & value.ToString & " (WriteToPLC)", SPSVarName, CStr(debugtype.ToString), ex)
+                    adsErrOut("Error convert Value: " & value.ToString & " (WriteToPLC)", SPSVarName, debugtype, ex)
                     Exit Function
                 End Try
             End Try
@@ -262,7 +262,7 @@ Partial Public Class AdsConnection
             End If
 
         Catch ex As Exception
-            adsErrOut("WriteToPLC", SPSVarName, CStr(debugtype.ToString), ex)
+            adsErrOut("WriteToPLC", SPSVarName, debugtype, ex)
             Exit Function
         End Try
 
@@ -352,11 +352,11 @@ Partial Public Class AdsConnection
                         If SPS_symbol.Type = "INT" Then
                             size = CInt(SPS_symbol.Size / 2)
                         Else
-                            adsErrOut("Wrong BigType ReadSymbolSize", SPSVarName, CStr(debugtype.ToString), Nothing)
+                            adsErrOut("Wrong BigType ReadSymbolSize", SPSVarName, debugtype, Nothing)
                             Exit Function
                         End If
                     Case Else
-                        adsErrOut("Wrong Type WriteToPLC", SPSVarName, CStr(debugtype.ToString), Nothing)
+                        adsErrOut("Wrong Type WriteToPLC", SPSVarName, debugtype, Nothing)
                         Exit Function
                 End Select
 
@@ -544,7 +544,7 @@ Partial Public Class AdsConnection
             ReadFromPLC = 0  ' OK
 
         Catch ex As Exception
-            adsErrOut("ReadFromPLC bool()", SPSVarName, CStr(debugtype.ToString), ex)
+            adsErrOut("ReadFromPLC bool()", SPSVarName, debugtype, ex)
         End Try
     End Function
     ''' <summary>
@@ -612,7 +612,7 @@ Partial Public Class AdsConnection
             ReadFromPLC = 0  ' OK
 
         Catch ex As Exception
-            adsErrOut("ReadFromPLC Int32()", SPSVarName, CStr(debugtype.ToString), ex)
+            adsErrOut("ReadFromPLC Int32()", SPSVarName, debugtype, ex)
         End Try
     End Function
 
