@@ -122,9 +122,7 @@ Partial Public Class clsADS
                                                 If myCol <> 0 Then
                                                     Dim c As Color = Color.White
                                                     If myCol >= 1 And myCol <= 167 Then
-                                                        Dim dum As KnownColor = 0
-                                                        dum = myCol
-                                                        c = Color.FromKnownColor(dum)
+                                                        c = Color.FromKnownColor(myCol)
                                                     Else
                                                         If myCol = -1 Then
                                                             c = Color.Transparent
@@ -154,9 +152,7 @@ Partial Public Class clsADS
                                                 If myCol <> 0 Then
                                                     Dim c As Color = Color.White
                                                     If myCol >= 1 And myCol <= 167 Then
-                                                        Dim dum As KnownColor = 0
-                                                        dum = myCol
-                                                        c = Color.FromKnownColor(dum)
+                                                        c = Color.FromKnownColor(myCol)
                                                     Else
                                                         If myCol = -1 Then
                                                             c = Color.Transparent
