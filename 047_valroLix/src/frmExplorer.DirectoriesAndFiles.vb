@@ -704,10 +704,10 @@ Partial Class frmExplorer
 
 
     Private Sub addRowToFileListTable(ByVal file As FileInfo)
-        Dim fegtRow As DataRow
+        Dim fileRow As DataRow
         Try
-            fegtRow = dtFileList.NewRow
-            With fegtRow
+            fileRow = dtFileList.NewRow
+            With fileRow
                 ' Columns: 0 name, 1 lower-case extension, 2 size text, 3 to 5 creation, write and
                 ' access time.
                 .Item(0) = file.Name.ToString
@@ -729,16 +729,16 @@ Partial Class frmExplorer
                     End Try
                 End If
             End With
-            dtFileList.Rows.Add(fegtRow)
+            dtFileList.Rows.Add(fileRow)
         Catch
         End Try
     End Sub
 
     Private Sub addRowToFileListTable(ByVal subDir As DirectoryInfo, ByVal fType As String)
-        Dim fegtRow As DataRow
+        Dim fileRow As DataRow
         Try
-            fegtRow = dtFileList.NewRow
-            With fegtRow
+            fileRow = dtFileList.NewRow
+            With fileRow
                 .Item(0) = subDir.Name.ToString
                 ' Column 2 stays empty for folders; FileListViewAction relies on that to tell
                 ' folders from files.
@@ -747,7 +747,7 @@ Partial Class frmExplorer
                 .Item(4) = subDir.LastWriteTime
                 .Item(5) = subDir.LastAccessTime
             End With
-            dtFileList.Rows.Add(fegtRow)
+            dtFileList.Rows.Add(fileRow)
         Catch
         End Try
 

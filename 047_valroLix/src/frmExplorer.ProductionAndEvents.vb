@@ -25,7 +25,7 @@ Partial Class frmExplorer
         Dim k As Integer
         Dim fWrDetail() As String
         Dim mExt As Integer
-        Dim mce As Integer
+        Dim savedRow As Integer
 
         Try
 
@@ -131,7 +131,7 @@ Partial Class frmExplorer
                 If (flagCopied) Then
                     ' The current row is saved before refreshGridView and restored afterwards, so
                     ' the cursor stays on the same row index after the reload.
-                    mce = gridProductionFiles.Row
+                    savedRow = gridProductionFiles.Row
                     refreshGridView()
                     'Show message
                     If ((iMode_ShowApplMsg And 1) <> 0 AndAlso text.Length > 0) Then
@@ -141,7 +141,7 @@ Partial Class frmExplorer
                     End If
                     'Write info text
                     setInfoText(10)
-                    gridProductionFiles.Row = mce
+                    gridProductionFiles.Row = savedRow
                 End If
             Else
                 'no target path defined
@@ -282,7 +282,7 @@ Partial Class frmExplorer
         Dim tmpQ As String
         Dim tmpT As String
         Dim grid As C1TrueDBGrid
-        Dim fwm As String
+        Dim delPath As String
         Dim i, j As Integer
         Dim dr As DialogResult
 
@@ -328,17 +328,17 @@ Partial Class frmExplorer
                                 Try
                                     ' The path is built from aktOrdner, not from the text of
                                     ' stlActualDir.
-                                    fwm = getPath(aktOrdner) & grid.Columns(FILELISTTABLE_COLNAME(0)).CellText(j)
+                                    delPath = getPath(aktOrdner) & grid.Columns(FILELISTTABLE_COLNAME(0)).CellText(j)
                                     If (grid.Columns(FILELISTTABLE_COLNAME(2)).CellText(j).Length = 0) Then
                                         'is a folder
                                         If (flag_EnableFolderSelect) Then
                                             ' Deleted folders and files go to the recycle bin
                                             ' rather than being removed permanently.
-                                            My.Computer.FileSystem.DeleteDirectory(fwm, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin, FileIO.UICancelOption.ThrowException)
+                                            My.Computer.FileSystem.DeleteDirectory(delPath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin, FileIO.UICancelOption.ThrowException)
                                             aktFileProcess = grid.Columns(FILELISTTABLE_COLNAME(0)).CellText(j) & " - " & Now.ToShortTimeString
                                         End If
                                     Else 'Is a File
-                                        My.Computer.FileSystem.DeleteFile(fwm, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin, FileIO.UICancelOption.ThrowException)
+                                        My.Computer.FileSystem.DeleteFile(delPath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin, FileIO.UICancelOption.ThrowException)
                                         aktFileProcess = grid.Columns(FILELISTTABLE_COLNAME(0)).CellText(j) & " - " & Now.ToShortTimeString
                                     End If
                                 Catch ex As Exception
@@ -670,24 +670,24 @@ Partial Class frmExplorer
             If (grid.RowCount) Then
                 'check if more than one row selected
                 If (grid.SelectedRows.Count > 0) Then
-                    Dim fwm As String
+                    Dim delPath As String
                     Dim i As Boolean
                     For Each j As Integer In grid.SelectedRows
                         ' The path comes from the displayed folder, so only entries listed there
                         ' can be opened.
-                        fwm = getPath(stlActualDir.Text) & grid.Columns(FILELISTTABLE_COLNAME(0)).CellText(j)
+                        delPath = getPath(stlActualDir.Text) & grid.Columns(FILELISTTABLE_COLNAME(0)).CellText(j)
                         ' An empty type cell marks a directory, and openfile receives this as a
                         ' flag.
                         i = (grid.Columns(FILELISTTABLE_COLNAME(2)).CellText(j).Length = 0)            'is Directory
-                        openfile(i, fwm)
+                        openfile(i, delPath)
                     Next j
                 Else
                     'Open single file
-                    Dim fwm As String
+                    Dim delPath As String
                     Dim i As Boolean
-                    fwm = getPath(stlActualDir.Text) & grid.Columns(FILELISTTABLE_COLNAME(0)).CellText(grid.Row)
+                    delPath = getPath(stlActualDir.Text) & grid.Columns(FILELISTTABLE_COLNAME(0)).CellText(grid.Row)
                     i = (grid.Columns(FILELISTTABLE_COLNAME(2)).CellText(grid.Row).Length = 0)          'is Directory
-                    openfile(i, fwm)
+                    openfile(i, delPath)
                 End If
             End If
             grid = Nothing
