@@ -845,35 +845,35 @@ Public Class clsNetBDA
             ' Shifts are only recorded for the configuration check when TimeShift1 is set.
             If aktTimeShift1 <> Nothing Then
                 schm = DateDiff(DateInterval.Second, schicht, shiftEnde)
-                Dim cnz As New clsSchichtzeit
-                cnz.shiftNr = shiftNr
-                cnz.anfangsUhrzeit = schicht
-                cnz.endeUhrzeit = shiftEnde
+                Dim schichtZeit As New clsSchichtzeit
+                schichtZeit.shiftNr = shiftNr
+                schichtZeit.anfangsUhrzeit = schicht
+                schichtZeit.endeUhrzeit = shiftEnde
                 ' Hour window one hour wider than the shift on each side. For example, 06:00-14:00
                 ' gives anfang 5 and ende 15. A start at midnight keeps anfang at 0.
                 If schicht.Hour > 0 Then
-                    cnz.anfang = schicht.AddHours(-1).Hour
+                    schichtZeit.anfang = schicht.AddHours(-1).Hour
                 Else
-                    cnz.anfang = 0
+                    schichtZeit.anfang = 0
                 End If
                 If shiftEnde.Hour <= 23 Then
-                    cnz.ende = shiftEnde.AddHours(1).Hour
+                    schichtZeit.ende = shiftEnde.AddHours(1).Hour
                 Else
-                    cnz.ende = 24
+                    schichtZeit.ende = 24
                 End If
                 ' Minutes since midnight. For example, 06:30 gives 390.
-                cnz.konfigAnfang = DateDiff(DateInterval.Minute, Convert.ToDateTime("00:00:00"), Convert.ToDateTime(schicht.Hour & ":" & schicht.Minute & ":00"))
-                cnz.konfigEnde = DateDiff(DateInterval.Minute, Convert.ToDateTime("00:00:00"), Convert.ToDateTime(shiftEnde.Hour & ":" & shiftEnde.Minute & ":00"))
+                schichtZeit.konfigAnfang = DateDiff(DateInterval.Minute, Convert.ToDateTime("00:00:00"), Convert.ToDateTime(schicht.Hour & ":" & schicht.Minute & ":00"))
+                schichtZeit.konfigEnde = DateDiff(DateInterval.Minute, Convert.ToDateTime("00:00:00"), Convert.ToDateTime(shiftEnde.Hour & ":" & shiftEnde.Minute & ":00"))
                 ' A negative start-to-end difference means the end is earlier on the clock than
                 ' the start, so the shift runs past midnight. For shifts 06:00, 14:00 and 22:00,
                 ' the third one ends at 06:00 and gets dayChange.
                 If schm < 0 Then
-                    cnz.dayChange = True
+                    schichtZeit.dayChange = True
                 End If
                 ' Collection keys are strings, so shift 1 is stored under "1", which is how the
                 ' check in initProjectSettings finds it. Each number can be added only once per
                 ' rebuild of the collection.
-                colSchichtAddDay.Add(cnz, shiftNr)
+                colSchichtAddDay.Add(schichtZeit, shiftNr)
             End If
             Catch ex As Exception
                 schicht = Nothing

@@ -149,7 +149,7 @@ Partial Class frmBDAStart
         Try
             Dim worker As System.ComponentModel.BackgroundWorker = CType(sender, System.ComponentModel.BackgroundWorker)
             ' initData runs here on the worker thread. The return value is not used for display.
-            e.Result = ComputeFibonacci(e.Argument, worker, e)
+            e.Result = runInitData(e.Argument, worker, e)
         Catch ex As Exception
 
         End Try
@@ -355,7 +355,7 @@ Partial Class frmBDAStart
     ''' Always returns 0. Cancellation is checked only once, before initData starts, and not while
     ''' it runs.
     ''' </summary>
-    Public Function ComputeFibonacci(ByVal Arg As Object, ByVal worker As System.ComponentModel.BackgroundWorker, ByVal e As System.ComponentModel.DoWorkEventArgs) As Long
+    Public Function runInitData(ByVal Arg As Object, ByVal worker As System.ComponentModel.BackgroundWorker, ByVal e As System.ComponentModel.DoWorkEventArgs) As Long
         Dim lngN As Long
         Dim flag As Boolean = False
         lngN = 0
@@ -370,7 +370,7 @@ Partial Class frmBDAStart
 
         End Try
 
-        ComputeFibonacci = lngN
+        runInitData = lngN
     End Function
 #End Region
 #End Region
