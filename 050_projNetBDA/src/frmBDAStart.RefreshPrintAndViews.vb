@@ -46,7 +46,7 @@ Partial Class frmBDAStart
                         Try
                             ' If prgValue is out of the bar's range, or cannot be converted, the
                             ' bar is shown full instead.
-                            lblPrg.Text = CStr(CInt(prgValue))
+                            lblPrg.Text = CStr(prgValue)
                             prg.Value = CInt(prgValue)
                         Catch ex As Exception
                             Try
