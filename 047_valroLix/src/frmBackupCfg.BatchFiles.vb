@@ -73,7 +73,7 @@ Partial Class frmBackupCfg
                         writeBatchPBackupFiles = True
                         Exit Function
                     End If
-                    vInfo = getBackupProgrammInfos(getBackupProgData(pbackupID, Local_Text(2))) ' "PB_MAIL.zip_exe"
+                    vInfo = getBackupProgrammInfos(getBackupProgData(pbackupID, Local_Text(LOCAL_TEXTID.COLBAK_EXEPATH))) ' "PB_MAIL.zip_exe"
                     ' The version-dependent steps (the Version line and the ZipDefault/ZipName
                     ' pairs) run only when version info could be read.
                     vInfo_check = (vInfo IsNot Nothing AndAlso vInfo.ProductVersion IsNot Nothing)
@@ -81,7 +81,7 @@ Partial Class frmBackupCfg
                     'Find the $SVR batch files
                     Path = Me.tslActProjName.Text + "\" + Me.txtBatchPath.Text
                     bDirectoryInfo = New DirectoryInfo(Path)
-                    batchFiles = bDirectoryInfo.GetFiles("*." + getBackupProgData(pbackupID, Local_Text(5))) 'PB_MAIL.batchname)
+                    batchFiles = bDirectoryInfo.GetFiles("*." + getBackupProgData(pbackupID, Local_Text(LOCAL_TEXTID.COLBAK_CFGEXT))) 'PB_MAIL.batchname)
                     Call showProgressBar(True, True, batchFiles.Count, 1, False)
                     'Work through the files in directory and change
                     For Each sFileName In batchFiles
@@ -382,13 +382,13 @@ Partial Class frmBackupCfg
 
                     writeBatchPBackupFiles = True
                 Else
-                    ShowHintMsgBox(getResText(17, Nothing), Nothing, getResText(0, Nothing), Me, "$1000$", 20)
+                    ShowHintMsgBox(getResText(LOCAL_TEXTID.NO_BAKPATH, Nothing), Nothing, getResText(LOCAL_TEXTID.HEADERBATCHES_TEXT, Nothing), Me, "$1000$", 20)
                 End If
             Else
-                ShowHintMsgBox(getResText(16, Nothing), Nothing, getResText(0, Nothing), Me, "$1000$", 20)
+                ShowHintMsgBox(getResText(LOCAL_TEXTID.NO_PPNAME, Nothing), Nothing, getResText(LOCAL_TEXTID.HEADERBATCHES_TEXT, Nothing), Me, "$1000$", 20)
             End If
         Catch exi As Exception
-            cBase.msgBoxComm(exi, getResText(46, Nothing) & " <BCFG:7>")
+            cBase.msgBoxComm(exi, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <BCFG:7>")
         End Try
     End Function
 
@@ -412,11 +412,11 @@ Partial Class frmBackupCfg
                 If (txtLocalPath.Text.Length > 0 Or txtNetPath.Text.Length > 0 Or txtSpecPath.Text.Length > 0) Then
                     ' The BAT entry names another program entry. An ID of 0 or less writes
                     ' nothing.
-                    fileBackup = getBackupProgExeID(getBackupProgData(filePBackup, Local_Text(3)))
+                    fileBackup = getBackupProgExeID(getBackupProgData(filePBackup, Local_Text(LOCAL_TEXTID.COLBAK_CMDLINE)))
                     If (fileBackup > 0) Then
 
                         pathBackup = tslActProjName.Text + "\" + txtBatchPath.Text
-                        Dim batchPath As String = getBackupProgData(fileBackup, Local_Text(2))
+                        Dim batchPath As String = getBackupProgData(fileBackup, Local_Text(LOCAL_TEXTID.COLBAK_EXEPATH))
 
                         ' Empty means Backup.bat in the batch folder. A bare file name goes into
                         ' the batch folder, and a path with "\" but no ":" is relative to the
@@ -495,13 +495,13 @@ Partial Class frmBackupCfg
 
                 Else
 
-                    ShowHintMsgBox(getResText(17, Nothing), Nothing, getResText(0, Nothing), Me, "$1000$", 20)
+                    ShowHintMsgBox(getResText(LOCAL_TEXTID.NO_BAKPATH, Nothing), Nothing, getResText(LOCAL_TEXTID.HEADERBATCHES_TEXT, Nothing), Me, "$1000$", 20)
                 End If
             Else
-                ShowHintMsgBox(getResText(16, Nothing), Nothing, getResText(0, Nothing), Me, "$1000$", 20)
+                ShowHintMsgBox(getResText(LOCAL_TEXTID.NO_PPNAME, Nothing), Nothing, getResText(LOCAL_TEXTID.HEADERBATCHES_TEXT, Nothing), Me, "$1000$", 20)
             End If
         Catch exi As Exception
-            cBase.msgBoxComm(exi, getResText(46, Nothing) & " <BCFG:8>")
+            cBase.msgBoxComm(exi, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <BCFG:8>")
         End Try
     End Function
 
@@ -528,16 +528,16 @@ Partial Class frmBackupCfg
                 kList = dtBackupBatchList.Select(Local_Text(id) + "='" + batch.Replace("'", "''") + "'")
                 If kList.Count > 0 Then
                     ' Only the first matching row is used.
-                    Select Case kList(0).Item(Local_Text(11)).ToString.ToUpper
+                    Select Case kList(0).Item(Local_Text(LOCAL_TEXTID.COLBATCH_TYP)).ToString.ToUpper
                         Case BACKUPTYP_PERSBACKUP
-                            checkBatchData = checkBatchPBackupFile(path, killArguments(kList(0).Item(Local_Text(10)).ToString), chkPrgVersion, addErrText)
+                            checkBatchData = checkBatchPBackupFile(path, killArguments(kList(0).Item(Local_Text(LOCAL_TEXTID.COLBATCH_CMD)).ToString), chkPrgVersion, addErrText)
                         Case Else
                             ' All other Batches are no problems!
                             checkBatchData = True
                     End Select
                 End If
             Else
-                addErrText = getResText(49, Nothing)
+                addErrText = getResText(LOCAL_TEXTID.HINT_IDENTERR, Nothing)
             End If
         Catch ex As Exception
         End Try
@@ -553,26 +553,26 @@ Partial Class frmBackupCfg
                 If .RowBookmark(.Row) >= 0 Then
                     lvBackupInfo.BeginUpdate()
                     lvBackupInfo.Items.Clear()
-                    lvBackupInfo.Groups(0).Header = .Columns(Local_Text(8)).CellText(.Row).ToString
+                    lvBackupInfo.Groups(0).Header = .Columns(Local_Text(LOCAL_TEXTID.COLBATCH_DESCR)).CellText(.Row).ToString
                     'Dateiname anzeigen
-                    lvBackupInfo.Groups(0).Header += " / " + getResText(12, Nothing) + ": " + .Columns(Local_Text(12)).CellText(.Row).ToString
+                    lvBackupInfo.Groups(0).Header += " / " + getResText(LOCAL_TEXTID.COLBATCH_IDENT, Nothing) + ": " + .Columns(Local_Text(LOCAL_TEXTID.COLBATCH_IDENT)).CellText(.Row).ToString
 
-                    Select Case .Columns(Local_Text(11)).CellText(.Row).ToString.ToUpper
+                    Select Case .Columns(Local_Text(LOCAL_TEXTID.COLBATCH_TYP)).CellText(.Row).ToString.ToUpper
                         Case BACKUPTYP_PERSBACKUP
-                            loadBatchPBackupFile(path, killArguments(.Columns(Local_Text(10)).CellText(.Row).ToString))
+                            loadBatchPBackupFile(path, killArguments(.Columns(Local_Text(LOCAL_TEXTID.COLBATCH_CMD)).CellText(.Row).ToString))
 
                         Case BACKUPTYP_BACKUPEVL
                             ' Show Infos (Descr, Note) here:
-                            batchInfoShow(LOCAL_TEXTID.LBLINFO_DESCR, .Columns(Local_Text(8)).CellText(.Row).ToString)
-                            batchInfoShow(LOCAL_TEXTID.LBLINFO_NOTE, .Columns(Local_Text(9)).CellText(.Row).ToString)
+                            batchInfoShow(LOCAL_TEXTID.LBLINFO_DESCR, .Columns(Local_Text(LOCAL_TEXTID.COLBATCH_DESCR)).CellText(.Row).ToString)
+                            batchInfoShow(LOCAL_TEXTID.LBLINFO_NOTE, .Columns(Local_Text(LOCAL_TEXTID.COLBATCH_GROUP)).CellText(.Row).ToString)
                             ' BACKUPEVL do the complete directory, which have defined in backupCmd.txt
-                            loadBatchBackupEventLogFile(path, killArguments(.Columns(Local_Text(10)).CellText(.Row).ToString))
+                            loadBatchBackupEventLogFile(path, killArguments(.Columns(Local_Text(LOCAL_TEXTID.COLBATCH_CMD)).CellText(.Row).ToString))
 
                         Case Else
-                            batchInfoShow(LOCAL_TEXTID.LBLINFO_DESCR, .Columns(Local_Text(8)).CellText(.Row).ToString) ' nur Infos anzeigen ...
-                            batchInfoShow(LOCAL_TEXTID.LBLINFO_NOTE, .Columns(Local_Text(9)).CellText(.Row).ToString) ' nur Infos anzeigen ...
-                            batchInfoShow(LOCAL_TEXTID.LBLINFO_ZIPNAME, .Columns(Local_Text(10)).CellText(.Row).ToString) ' nur Infos anzeigen ...
-                            batchInfoShow(LOCAL_TEXTID.LBLINFO_TYPE, .Columns(Local_Text(11)).CellText(.Row).ToString) ' nur Infos anzeigen ...
+                            batchInfoShow(LOCAL_TEXTID.LBLINFO_DESCR, .Columns(Local_Text(LOCAL_TEXTID.COLBATCH_DESCR)).CellText(.Row).ToString) ' nur Infos anzeigen ...
+                            batchInfoShow(LOCAL_TEXTID.LBLINFO_NOTE, .Columns(Local_Text(LOCAL_TEXTID.COLBATCH_GROUP)).CellText(.Row).ToString) ' nur Infos anzeigen ...
+                            batchInfoShow(LOCAL_TEXTID.LBLINFO_ZIPNAME, .Columns(Local_Text(LOCAL_TEXTID.COLBATCH_CMD)).CellText(.Row).ToString) ' nur Infos anzeigen ...
+                            batchInfoShow(LOCAL_TEXTID.LBLINFO_TYPE, .Columns(Local_Text(LOCAL_TEXTID.COLBATCH_TYP)).CellText(.Row).ToString) ' nur Infos anzeigen ...
                     End Select
 
                     lvBackupInfo.EndUpdate()
@@ -632,7 +632,7 @@ Partial Class frmBackupCfg
                 If Not checkBatchPBackupFile Then
                     ' addErrText may be passed as Nothing, and then no text is set.
                     If Not addErrText Is Nothing Then
-                        addErrText = getResText(47, Nothing)
+                        addErrText = getResText(LOCAL_TEXTID.HINT_CMDERR, Nothing)
                     End If
                 End If
 
@@ -646,14 +646,14 @@ Partial Class frmBackupCfg
                     ' returned.
                     If pbackupID < 0 Then Exit Function
 
-                    vInfo = getBackupProgrammInfos(getBackupProgData(pbackupID, Local_Text(2))) ' "PB_MAIL.zip_exe"
+                    vInfo = getBackupProgrammInfos(getBackupProgData(pbackupID, Local_Text(LOCAL_TEXTID.COLBAK_EXEPATH))) ' "PB_MAIL.zip_exe"
                     If (vInfo IsNot Nothing) Then
 
                         If Not prgVersion.StartsWith(vInfo.FileMajorPart.ToString) Then
                             If Not addErrText Is Nothing Then
                                 addErrText += "(" + vInfo.ProductName + ": " + vInfo.FileVersion + ")" & vbCrLf
-                                addErrText += vbCrLf + getResText(48, Nothing).Replace("%s", vInfo.FileMajorPart.ToString)
-                                addErrText += vbCrLf + getResText(50, Nothing).Replace("%s", mnuWriteConfig.Text)
+                                addErrText += vbCrLf + getResText(LOCAL_TEXTID.HINT_VERSIONERR, Nothing).Replace("%s", vInfo.FileMajorPart.ToString)
+                                addErrText += vbCrLf + getResText(LOCAL_TEXTID.HINT_CONVERT, Nothing).Replace("%s", mnuWriteConfig.Text)
                             End If
                             checkBatchPBackupFile = False
                         End If

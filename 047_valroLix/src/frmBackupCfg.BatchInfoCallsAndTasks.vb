@@ -93,7 +93,7 @@ Partial Class frmBackupCfg
                 End If
             End Try
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(46, Nothing) & " <BCFG:9>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <BCFG:9>")
         End Try
     End Sub
 
@@ -243,7 +243,7 @@ Partial Class frmBackupCfg
                 If backupProgID >= 0 Then
                     'ermitteln des aktuellen /OUTPUTFILE 
                     Dim aktArgs As String = ""
-                    aktArgs = getBackupProgData(backupProgID, Local_Text(3))
+                    aktArgs = getBackupProgData(backupProgID, Local_Text(LOCAL_TEXTID.COLBAK_CMDLINE))
                     If aktArgs.ToUpper.Contains("/OUTPUTFILE=") Then
                         Dim anfangPos As Integer = aktArgs.ToUpper.IndexOf("/OUTPUTFILE=")
                         ' The value runs from after the 12 characters of "/OUTPUTFILE=" to the
@@ -265,7 +265,7 @@ Partial Class frmBackupCfg
             End Try
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(46, Nothing) & " <BCFG:10>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <BCFG:10>")
         End Try
     End Sub
 
@@ -294,11 +294,11 @@ Partial Class frmBackupCfg
                         Edit.StartInfo.UseShellExecute = False
                         ' For BAT types the program entry is opened as a text file in Notepad
                         ' instead of being run.
-                        If getBackupProgData(backupProgID, Local_Text(1)).ToUpper = BACKUPTYP_BAT Then
+                        If getBackupProgData(backupProgID, Local_Text(LOCAL_TEXTID.COLBAK_PPRGCODE)).ToUpper = BACKUPTYP_BAT Then
                             Edit.StartInfo.FileName = "notepad.exe"
-                            Edit.StartInfo.Arguments = getBackupProgData(backupProgID, Local_Text(2))
+                            Edit.StartInfo.Arguments = getBackupProgData(backupProgID, Local_Text(LOCAL_TEXTID.COLBAK_EXEPATH))
                         Else
-                            Edit.StartInfo.FileName = getBackupProgData(backupProgID, Local_Text(2))
+                            Edit.StartInfo.FileName = getBackupProgData(backupProgID, Local_Text(LOCAL_TEXTID.COLBAK_EXEPATH))
                             If withArgs Then
                                 Edit.StartInfo.Arguments = getArguments(fileName, backupProgID, True, True)
                             End If
@@ -309,7 +309,7 @@ Partial Class frmBackupCfg
                 End If
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(46, Nothing) & " <BCFG:10>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <BCFG:10>")
         End Try
     End Sub
 
@@ -322,13 +322,13 @@ Partial Class frmBackupCfg
             If mnuCallBatch.Enabled Then
                 With gridBackupBatches
                     If Not .RowBookmark(.Row) < 0 Then
-                        Select Case CStr(.Columns(Local_Text(11)).CellText(.Row)).ToUpper()
+                        Select Case CStr(.Columns(Local_Text(LOCAL_TEXTID.COLBATCH_TYP)).CellText(.Row)).ToUpper()
                             Case BACKUPTYP_PERSBACKUP
 
                             Case Else
 
                         End Select
-                        ShellExcecuteBatch(tslActProjName.Text & "\" & txtBatchPath.Text, CStr(gridBackupBatches.Columns(Local_Text(8)).CellText(.Row)), False)
+                        ShellExcecuteBatch(tslActProjName.Text & "\" & txtBatchPath.Text, CStr(gridBackupBatches.Columns(Local_Text(LOCAL_TEXTID.COLBATCH_DESCR)).CellText(.Row)), False)
                     End If
                 End With
             Else
@@ -374,9 +374,9 @@ Partial Class frmBackupCfg
         Try
             With gridBackupBatches
                 If Not .RowBookmark(.Row) < 0 Then
-                    Select Case CStr(.Columns(Local_Text(11)).CellText(.Row)).ToUpper()
+                    Select Case CStr(.Columns(Local_Text(LOCAL_TEXTID.COLBATCH_TYP)).CellText(.Row)).ToUpper()
                         Case BACKUPTYP_PERSBACKUP
-                            shellExcecuteEdit(CStr(.Columns(Local_Text(11)).CellText(.Row)), CStr(.Columns(Local_Text(10)).CellText(.Row)), "", True)
+                            shellExcecuteEdit(CStr(.Columns(Local_Text(LOCAL_TEXTID.COLBATCH_TYP)).CellText(.Row)), CStr(.Columns(Local_Text(LOCAL_TEXTID.COLBATCH_CMD)).CellText(.Row)), "", True)
 
                         Case Else
                             editBatchInList()
@@ -394,7 +394,7 @@ Partial Class frmBackupCfg
             If mnuCallBackupPrg.Enabled Then
                 With gridBackupBatches
                     If Not .RowBookmark(.Row) < 0 Then
-                        Dim backupTyp As String = CStr(.Columns(Local_Text(11)).CellText(.Row))
+                        Dim backupTyp As String = CStr(.Columns(Local_Text(LOCAL_TEXTID.COLBATCH_TYP)).CellText(.Row))
                         ' "Dummy" only passes the non-empty fileName check. With withArgs False no
                         ' arguments are built from it.
                         shellExcecuteEdit(backupTyp, "Dummy", "", False)
@@ -417,7 +417,7 @@ Partial Class frmBackupCfg
                     ' Single quotes are doubled for the DataTable.Select expression, so a'b
                     ' becomes 'a''b'. With no matching row the method returns without asking
                     ' anything.
-                    Dim hrow As DataRow() = dtBackupBatchList.Select(Local_Text(8) & "='" & cmdName.Replace("'", "''") & "'")
+                    Dim hrow As DataRow() = dtBackupBatchList.Select(Local_Text(LOCAL_TEXTID.COLBATCH_DESCR) & "='" & cmdName.Replace("'", "''") & "'")
                     If hrow.Count > 0 Then
                         Dim question As String
 
@@ -425,7 +425,7 @@ Partial Class frmBackupCfg
                         Dim taskName As String = txtTaskName.Text
                         ' Example: "daily.bat" becomes the task name "daily-bat".
                         If txtTaskName.Text.Length = 0 Then
-                            taskName = CStr(hrow(0)(Local_Text(8)))
+                            taskName = CStr(hrow(0)(Local_Text(LOCAL_TEXTID.COLBATCH_DESCR)))
                             taskName = taskName.Replace(".", "-")
                             taskName = taskName.Replace(":", "-")
                         End If
@@ -434,11 +434,11 @@ Partial Class frmBackupCfg
                         ' 3. Routine spezifisch JOB/BAT (BACKUPBAT)
 
                         Dim helperProgID As Integer = getBackupProgExeID(BACKUPTYP_HELPER)
-                        Dim backupProgID As Integer = getBackupProgExeID(CStr(hrow(0)(Local_Text(11))))
-                        question = getResText(26, Nothing)
+                        Dim backupProgID As Integer = getBackupProgExeID(CStr(hrow(0)(Local_Text(LOCAL_TEXTID.COLBATCH_TYP))))
+                        question = getResText(LOCAL_TEXTID.QUEST_TASK, Nothing)
                         ' The first Replace puts the name back followed by a fresh "%s". The
                         ' second Replace fills that with the interval caption.
-                        question = question.Replace("%s", (getIdentedText(CStr(hrow(0)(Local_Text(8))), 5) & "%s "))
+                        question = question.Replace("%s", (getIdentedText(CStr(hrow(0)(Local_Text(LOCAL_TEXTID.COLBATCH_DESCR))), 5) & "%s "))
                         If rbDaily.Checked Then
                             question = question.Replace("%s", rbDaily.Text)
                         ElseIf rbWeekly.Checked Then
@@ -447,7 +447,7 @@ Partial Class frmBackupCfg
                             question = question.Replace("%s", rbMonthly.Text)
                         End If
 
-                        Dim answer As DialogResult = questionAndAnswer(cBase, question, Nothing, getResText(7, Nothing), Nothing, Nothing)
+                        Dim answer As DialogResult = questionAndAnswer(cBase, question, Nothing, getResText(LOCAL_TEXTID.HEADERTASKS_TEXT, Nothing), Nothing, Nothing)
                         If answer = Windows.Forms.DialogResult.Yes Then
 
                             If path.Length = 0 Then
@@ -467,7 +467,7 @@ Partial Class frmBackupCfg
                             End If
                             tt = ts.NewTask
 
-                            tt.RegistrationInfo.Description = Application.ProductName & " > " & hrow(0)(Local_Text(8))
+                            tt.RegistrationInfo.Description = Application.ProductName & " > " & hrow(0)(Local_Text(LOCAL_TEXTID.COLBATCH_DESCR))
 
                             If aktTaskSchedulerVersion = 2 Then
                                 ' No selection, or an index above 3, falls back to
@@ -544,16 +544,16 @@ Partial Class frmBackupCfg
 
                             Dim ctArguments As String
                             ' The last argument is True only when no helper program is configured.
-                            ctArguments = getArguments(CStr(hrow(0)(Local_Text(10))), backupProgID, False, helperProgID < 0)
+                            ctArguments = getArguments(CStr(hrow(0)(Local_Text(LOCAL_TEXTID.COLBATCH_CMD))), backupProgID, False, helperProgID < 0)
                             ' The placeholders %sDate or %sTime need the helper. The helper
                             ' becomes the executable and gets the quoted backup program path
                             ' followed by the arguments. Without a helper, or without
                             ' placeholders, the backup program runs directly.
                             If helperProgID >= 0 AndAlso (ctArguments.Contains("%sDate") OrElse ctArguments.Contains("%sTime")) Then
-                                tt.Actions.Add(New Microsoft.Win32.TaskScheduler.ExecAction(getBackupProgData(helperProgID, Local_Text(2)), _
-                                                                            ControlChars.Quote & getBackupProgData(backupProgID, Local_Text(2)) & ControlChars.Quote & " " & ctArguments, Nothing))
+                                tt.Actions.Add(New Microsoft.Win32.TaskScheduler.ExecAction(getBackupProgData(helperProgID, Local_Text(LOCAL_TEXTID.COLBAK_EXEPATH)), _
+                                                                            ControlChars.Quote & getBackupProgData(backupProgID, Local_Text(LOCAL_TEXTID.COLBAK_EXEPATH)) & ControlChars.Quote & " " & ctArguments, Nothing))
                             Else
-                                tt.Actions.Add(New Microsoft.Win32.TaskScheduler.ExecAction(getBackupProgData(backupProgID, Local_Text(2)), ctArguments, Nothing))
+                                tt.Actions.Add(New Microsoft.Win32.TaskScheduler.ExecAction(getBackupProgData(backupProgID, Local_Text(LOCAL_TEXTID.COLBAK_EXEPATH)), ctArguments, Nothing))
                             End If
                             If aktTaskSchedulerVersion = 2 Then
                                 ts.RootFolder.SubFolders(aktPrivalixTaskIndex).RegisterTaskDefinition(taskName, tt)
@@ -571,7 +571,7 @@ Partial Class frmBackupCfg
             End If
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(46, Nothing) & " <BCFG:11>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <BCFG:11>")
         End Try
     End Sub
 
@@ -585,14 +585,14 @@ Partial Class frmBackupCfg
                     Dim question As String
                     Dim zeile As String
 
-                    question = getResText(23, Nothing)
+                    question = getResText(LOCAL_TEXTID.QUEST_DEL, Nothing)
                     zeile = vbCrLf & vbCrLf
                     For Each aktRow As Integer In .SelectedRows
-                        zeile &= Space(5) & .Columns(Local_Text(28)).CellText(aktRow) & vbCrLf & "  "
+                        zeile &= Space(5) & .Columns(Local_Text(LOCAL_TEXTID.COLTP_DESCR)).CellText(aktRow) & vbCrLf & "  "
                     Next
                     question = question.Replace("%s", zeile & vbCrLf)
 
-                    Dim answer As DialogResult = questionAndAnswer(cBase, question, Nothing, getResText(7, Nothing), Nothing, Nothing)
+                    Dim answer As DialogResult = questionAndAnswer(cBase, question, Nothing, getResText(LOCAL_TEXTID.HEADERTASKS_TEXT, Nothing), Nothing, Nothing)
                     If answer = Windows.Forms.DialogResult.Yes Then
                         Dim aktRow As Integer = 0
                         Dim ts As Microsoft.Win32.TaskScheduler.TaskService = newTaskService()
@@ -607,12 +607,12 @@ Partial Class frmBackupCfg
                         ' the log message and the grid reload.
                         For Each aktRow In .SelectedRows
                             If aktTaskSchedulerVersion = 2 Then
-                                ts.RootFolder.SubFolders(aktPrivalixTaskIndex).DeleteTask(.Columns(Local_Text(28)).CellText(aktRow), True)
+                                ts.RootFolder.SubFolders(aktPrivalixTaskIndex).DeleteTask(.Columns(Local_Text(LOCAL_TEXTID.COLTP_DESCR)).CellText(aktRow), True)
                             Else
-                                ts.RootFolder.DeleteTask(.Columns(Local_Text(28)).CellText(aktRow), True)
+                                ts.RootFolder.DeleteTask(.Columns(Local_Text(LOCAL_TEXTID.COLTP_DESCR)).CellText(aktRow), True)
                             End If
                         Next
-                        cBase.msgBoxComm(getResText(24, Nothing) & "-" & getResText(7, Nothing) & " " & zeile, clsConnBuilder.enumLogEntry.UserLog, EventLogEntryType.Information, False)
+                        cBase.msgBoxComm(getResText(LOCAL_TEXTID.DONE_DEL, Nothing) & "-" & getResText(LOCAL_TEXTID.HEADERTASKS_TEXT, Nothing) & " " & zeile, clsConnBuilder.enumLogEntry.UserLog, EventLogEntryType.Information, False)
 
                         getTasksFromScheduler("")
 

@@ -312,7 +312,7 @@ Partial Class frmBackupCfg
                     End If
                 End If
             Next
-            If errText.Length > 0 Then ShowHintMsgBox(errText, Nothing, getResText(0, Nothing), Me, "$1000$", 20)
+            If errText.Length > 0 Then ShowHintMsgBox(errText, Nothing, getResText(LOCAL_TEXTID.HEADERBATCHES_TEXT, Nothing), Me, "$1000$", 20)
         Catch
         End Try
         Return errText.Length = 0

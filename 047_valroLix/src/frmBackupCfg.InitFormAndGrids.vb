@@ -19,11 +19,11 @@ Partial Class frmBackupCfg
                 ' Columns are named by the current language texts and added in the order 1, 2, 5,
                 ' 3, 4, so text 5 appears in the third place. If two of these texts are equal, Add
                 ' throws and the outer Catch leaves the grid without a data source.
-                .Columns.Add(Local_Text(1), GetType(System.String))
-                .Columns.Add(Local_Text(2), GetType(System.String))
-                .Columns.Add(Local_Text(5), GetType(System.String))
-                .Columns.Add(Local_Text(3), GetType(System.String))
-                .Columns.Add(Local_Text(4), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLBAK_PPRGCODE), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLBAK_EXEPATH), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLBAK_CFGEXT), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLBAK_CMDLINE), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLBAK_CMDEDIT), GetType(System.String))
             End With
 
             ' A failure in the grid setup is swallowed here, and the table created above is kept.
@@ -51,7 +51,7 @@ Partial Class frmBackupCfg
                         c.Locked = True
                         c.Style.VerticalAlignment = AlignVertEnum.Center
                         c.Style.HorizontalAlignment = AlignHorzEnum.Near
-                        If c.Name = Local_Text(4) Then c.HeadingStyle.HorizontalAlignment = AlignHorzEnum.Near
+                        If c.Name = Local_Text(LOCAL_TEXTID.COLBAK_CMDEDIT) Then c.HeadingStyle.HorizontalAlignment = AlignHorzEnum.Near
                     Next
                 End With
             Catch ex As Exception
@@ -70,15 +70,15 @@ Partial Class frmBackupCfg
             With dtBackupBatchList
                 .TableName = "BackupBatchesList"
 
-                .Columns.Add(Local_Text(8), GetType(System.String))
-                .Columns.Add(Local_Text(9), GetType(System.String))
-                .Columns.Add(Local_Text(10), GetType(System.String))
-                .Columns.Add(Local_Text(11), GetType(System.String))
-                .Columns.Add(Local_Text(12), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLBATCH_DESCR), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLBATCH_GROUP), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLBATCH_CMD), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLBATCH_TYP), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLBATCH_IDENT), GetType(System.String))
 
                 ' The sort key is a column name, so it must match the Local_Text(9) used when the
                 ' column was added. With AllowSort off in the grid, this stays the only row order.
-                .DefaultView.Sort = Local_Text(9)
+                .DefaultView.Sort = Local_Text(LOCAL_TEXTID.COLBATCH_GROUP)
             End With
 
             Try
@@ -120,7 +120,7 @@ Partial Class frmBackupCfg
 
                         ' DataField holds the table column name, which is why a language text can
                         ' identify the column.
-                        If c.DataColumn.DataField = Local_Text(8) Then
+                        If c.DataColumn.DataField = Local_Text(LOCAL_TEXTID.COLBATCH_DESCR) Then
                             c.Visible = True
                             c.Style.BackColor = colorSchemaData.getDataFromSchema(valroLix.clsColorSchema.SCHEMADATA_ID.BACKCOLOR, False, 0, Nothing)
 
@@ -136,7 +136,7 @@ Partial Class frmBackupCfg
                             ' Local_Text(8).
                             .AddCellStyle(C1.Win.C1TrueDBGrid.CellStyleFlag.CurrentCell, cellStyle)
 
-                        ElseIf c.DataColumn.DataField = Local_Text(9) Then
+                        ElseIf c.DataColumn.DataField = Local_Text(LOCAL_TEXTID.COLBATCH_GROUP) Then
                             c.Visible = True
                             c.Style.BackColor = colorSchemaData.getDataFromSchema(valroLix.clsColorSchema.SCHEMADATA_ID.COLCAPTIONCOLOR, False, 0, Nothing)
                         End If
@@ -157,13 +157,13 @@ Partial Class frmBackupCfg
             dtTasksList = New DataTable
             With dtTasksList
                 .TableName = "TasksList"
-                .Columns.Add(Local_Text(28), GetType(System.String))
-                .Columns.Add(Local_Text(29), GetType(System.String))
-                .Columns.Add(Local_Text(30), GetType(System.String))
-                .Columns.Add(Local_Text(31), GetType(System.String))
-                .Columns.Add(Local_Text(32), GetType(System.String))
-                .Columns.Add(Local_Text(33), GetType(System.String))
-                .Columns.Add(Local_Text(34), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLTP_DESCR), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLTP_NEXTRUN), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLTP_LASTRUN), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLTP_LASTRES), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLTP_TRIGGER), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLTP_CALL), GetType(System.String))
+                .Columns.Add(Local_Text(LOCAL_TEXTID.COLTP_ACTION), GetType(System.String))
             End With
 
             Try
@@ -190,13 +190,13 @@ Partial Class frmBackupCfg
                         c.Style.VerticalAlignment = AlignVertEnum.Center
                         ' This is checked before firstCol, so the Local_Text(34) column never uses
                         ' up the first-column branch.
-                        If c.DataColumn.DataField = Local_Text(34) Then
+                        If c.DataColumn.DataField = Local_Text(LOCAL_TEXTID.COLTP_ACTION) Then
                             c.HeadingStyle.HorizontalAlignment = AlignHorzEnum.Near
                             c.Style.HorizontalAlignment = AlignHorzEnum.Near
                         ElseIf firstCol Then
                             c.Style.HorizontalAlignment = AlignHorzEnum.Near
                             firstCol = False
-                        ElseIf c.DataColumn.DataField = Local_Text(31) Then
+                        ElseIf c.DataColumn.DataField = Local_Text(LOCAL_TEXTID.COLTP_LASTRES) Then
                             c.Style.HorizontalAlignment = AlignHorzEnum.Far
                         Else
                             c.Style.HorizontalAlignment = AlignHorzEnum.Near
@@ -245,19 +245,19 @@ Partial Class frmBackupCfg
             Try
                 ' Entries are added in the order 53, 55, 54, 56, so index 1 holds text 55 and
                 ' index 2 holds text 54.
-                cmbTaskRunAs.Items.Add(getResText(53, Nothing))
-                cmbTaskRunAs.Items.Add(getResText(55, Nothing))
-                cmbTaskRunAs.Items.Add(getResText(54, Nothing))
-                cmbTaskRunAs.Items.Add(getResText(56, Nothing))
+                cmbTaskRunAs.Items.Add(getResText(LOCAL_TEXTID.TSKLOGON_INTERACTIVTOKEN, Nothing))
+                cmbTaskRunAs.Items.Add(getResText(LOCAL_TEXTID.TSKLOGON_S4U, Nothing))
+                cmbTaskRunAs.Items.Add(getResText(LOCAL_TEXTID.TSKLOGON_INTERACTIVTOKENORPASSW, Nothing))
+                cmbTaskRunAs.Items.Add(getResText(LOCAL_TEXTID.TSKLOGON_SERVICEACC, Nothing))
 
                 ' Every language switch resets the choice to the first entry.
                 cmbTaskRunAs.SelectedIndex = 0
             Catch ex As Exception
             End Try
 
-            tslActProjText.Text = getResText(13, Nothing)
-            lblFileHeader.Text = getResText(0, Nothing)
-            lblTimerTasks.Text = getResText(7, Nothing)
+            tslActProjText.Text = getResText(LOCAL_TEXTID.ACT_PROJ, Nothing)
+            lblFileHeader.Text = getResText(LOCAL_TEXTID.HEADERBATCHES_TEXT, Nothing)
+            lblTimerTasks.Text = getResText(LOCAL_TEXTID.HEADERTASKS_TEXT, Nothing)
             ' These copy the group box captions, so those must already hold the new language.
             rbDaily.Text = grpDaily.Text
             rbWeekly.Text = grpWeekly.Text

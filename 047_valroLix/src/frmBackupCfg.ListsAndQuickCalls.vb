@@ -160,7 +160,7 @@ Partial Class frmBackupCfg
 
                     Dim Msg As String = getResText(LOCAL_TEXTID.QUEST_DEL, Nothing)
                     Msg = Msg.Replace("%s", getIdentedText(ppName, 5))
-                    Dim answ As DialogResult = questionAndAnswer(cBase, Msg, Nothing, getResText(0, Nothing), Nothing, Nothing)
+                    Dim answ As DialogResult = questionAndAnswer(cBase, Msg, Nothing, getResText(LOCAL_TEXTID.HEADERBATCHES_TEXT, Nothing), Nothing, Nothing)
                     If answ = Windows.Forms.DialogResult.Yes Then
                         .Delete(gridBackupProgs.Row)
 
@@ -257,7 +257,7 @@ Partial Class frmBackupCfg
                     If cmdDescr.Length > 0 Then
                         Dim Msg As String = getResText(LOCAL_TEXTID.QUEST_DEL, Nothing)
                         Msg = Msg.Replace("%s", getIdentedText(cmdDescr, 5))
-                        Dim answ As DialogResult = questionAndAnswer(cBase, Msg, Nothing, getResText(0, Nothing), Nothing, Nothing)
+                        Dim answ As DialogResult = questionAndAnswer(cBase, Msg, Nothing, getResText(LOCAL_TEXTID.HEADERBATCHES_TEXT, Nothing), Nothing, Nothing)
                         If answ = Windows.Forms.DialogResult.Yes Then
                             ' Deleting is enabled only around this call, so rows cannot be deleted
                             ' directly in the grid.
@@ -446,7 +446,7 @@ Partial Class frmBackupCfg
                 Dim qCallElement As clsQuickCallData = CType(colQuickCalls(CInt(name(1))), clsQuickCallData)
                 Dim Msg As String = getResText(LOCAL_TEXTID.QUEST_DELQUICKCALL, Nothing)
                 Msg = Msg.Replace("%s", getIdentedText(qCallElement.Descr, 5))
-                Dim answ As DialogResult = questionAndAnswer(cBase, Msg, Nothing, getResText(0, Nothing), Nothing, Nothing)
+                Dim answ As DialogResult = questionAndAnswer(cBase, Msg, Nothing, getResText(LOCAL_TEXTID.HEADERBATCHES_TEXT, Nothing), Nothing, Nothing)
                 If answ = Windows.Forms.DialogResult.Yes Then
                     ' Removing from the Collection shifts later items down one position, so
                     ' positions held in existing button names no longer match; the buttons are

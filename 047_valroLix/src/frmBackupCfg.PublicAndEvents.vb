@@ -140,7 +140,7 @@ Partial Class frmBackupCfg
             setMnuVisible()
             checkBatchPBackupFiles()
         Catch ex As Exception
-            Call cBase.msgBoxComm(ex, getResText(46) & " <BCFG:  1>")
+            Call cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR) & " <BCFG:  1>")
         End Try
         ' This sits outside the Try, so the wait cursor is reset after an error too.
         Me.Cursor = Cursors.Default
@@ -190,16 +190,16 @@ Partial Class frmBackupCfg
                         If rows.Count > 0 Then
                             ' A negative index means no backup program definition exists for the
                             ' row's type, so nothing is started.
-                            idx = getBackupProgExeID(rows(0)(Local_Text(11)).ToString)
+                            idx = getBackupProgExeID(rows(0)(Local_Text(LOCAL_TEXTID.COLBATCH_TYP)).ToString)
                             If idx >= 0 Then
                                 ' The file name is empty only until the first start, so a non-zero
                                 ' length means a batch was launched before. Only then is HasExited
                                 ' asked, and a batch that is still running blocks a second one.
                                 If Proc.StartInfo.FileName.Length Then
                                     If Not Proc.HasExited Then
-                                        Call ShowHintMsgBox(getResText(18).Replace("%s",
+                                        Call ShowHintMsgBox(getResText(LOCAL_TEXTID.PROC_RUNS).Replace("%s",
                                                                                    getIdentedText(Proc.StartInfo.FileName, 5)), Nothing,
-                                                                                   getResText(0), Me, "$1000$",
+                                                                                   getResText(LOCAL_TEXTID.HEADERBATCHES_TEXT), Me, "$1000$",
                                                                                    20)
                                     Else
                                         toExec = True
@@ -212,7 +212,7 @@ Partial Class frmBackupCfg
                         If toExec Then
                             startInfo = New ProcessStartInfo
 
-                            startInfo.FileName = getBackupProgData(idx, Local_Text(2))
+                            startInfo.FileName = getBackupProgData(idx, Local_Text(LOCAL_TEXTID.COLBAK_EXEPATH))
                             ' This is a substring match on the upper-cased name, so both "x.bat"
                             ' and "c:\tools\run.batch.exe" start minimised.
                             If startInfo.FileName.ToUpper.Contains(".BAT") Then
@@ -220,10 +220,10 @@ Partial Class frmBackupCfg
                             Else
                                 startInfo.WindowStyle = ProcessWindowStyle.Normal
                             End If
-                            startInfo.Arguments = getArguments(rows(0)(Local_Text(10)).ToString, idx, False, True)
+                            startInfo.Arguments = getArguments(rows(0)(Local_Text(LOCAL_TEXTID.COLBATCH_CMD)).ToString, idx, False, True)
                             ' This runs after the .BAT rule, so an EVL-type program is always
                             ' minimised whatever its file name.
-                            Select Case getBackupProgData(idx, Local_Text(1)).ToUpper
+                            Select Case getBackupProgData(idx, Local_Text(LOCAL_TEXTID.COLBAK_PPRGCODE)).ToUpper
                                 Case BACKUPTYP_BACKUPEVL
                                     startInfo.WindowStyle = ProcessWindowStyle.Minimized
                                     startInfo.UseShellExecute = True
@@ -244,9 +244,9 @@ Partial Class frmBackupCfg
                             Dim msg As String
 
                             If execByIdent Then
-                                msg = getResText(45).Replace("%s", "Ident")
+                                msg = getResText(LOCAL_TEXTID.HINT_CALLERR).Replace("%s", "Ident")
                             Else
-                                msg = getResText(45).Replace("%s", "BatchName")
+                                msg = getResText(LOCAL_TEXTID.HINT_CALLERR).Replace("%s", "BatchName")
                             End If
                             Call cBase.msgBoxComm(msg & vbNewLine & vbNewLine & batchName)
                         End If
@@ -368,7 +368,7 @@ Partial Class frmBackupCfg
         Call refreshForm()
     End Sub
     Private Sub mnuSetProjectPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        getFolderPath(aktAppPath, tslActProjName.Text, getResText(14), False, True)
+        getFolderPath(aktAppPath, tslActProjName.Text, getResText(LOCAL_TEXTID.DESC_SELECT), False, True)
     End Sub
     Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click
         Try
@@ -377,13 +377,13 @@ Partial Class frmBackupCfg
         End Try
     End Sub
     Private Sub btnGetLocalPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetLocalPath.Click, mnuSetLocalBAKPath.Click
-        getFolderPath("", txtLocalPath.Text, getResText(14), True, True)
+        getFolderPath("", txtLocalPath.Text, getResText(LOCAL_TEXTID.DESC_SELECT), True, True)
     End Sub
     Private Sub btnGetNetPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetNetPath.Click, mnuSetNetBAKPath.Click
-        getFolderPath("", txtNetPath.Text, getResText(14), True, True)
+        getFolderPath("", txtNetPath.Text, getResText(LOCAL_TEXTID.DESC_SELECT), True, True)
     End Sub
     Private Sub btnGetSpecPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetSpecPath.Click
-        getFolderPath("", txtSpecPath.Text, getResText(14), True, True)
+        getFolderPath("", txtSpecPath.Text, getResText(LOCAL_TEXTID.DESC_SELECT), True, True)
     End Sub
     Private Sub getProjPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsTakeProjPath.Click, btnGetProjNumber.Click, mnuTakeProjPath.Click
         txtProjNumber.Text = getProjectName(tslActProjName.Text)
@@ -402,7 +402,7 @@ Partial Class frmBackupCfg
             With gridBackupBatches
                 ' Only a row with a non-negative bookmark is scheduled; any error is ignored.
                 If .RowBookmark(.Row) >= 0 Then
-                    addTask(.Columns(Local_Text(8)).CellText(.Row).ToString, "")
+                    addTask(.Columns(Local_Text(LOCAL_TEXTID.COLBATCH_DESCR)).CellText(.Row).ToString, "")
                 End If
             End With
         Catch
@@ -459,13 +459,13 @@ Partial Class frmBackupCfg
     Private Sub gridBackupBatches_RowColChange(ByVal sender As System.Object, ByVal e As C1.Win.C1TrueDBGrid.RowColChangeEventArgs) Handles gridBackupBatches.RowColChange
         Try
             With gridBackupBatches
-                btnWriteToScheduler.Text = getResText(51)
+                btnWriteToScheduler.Text = getResText(LOCAL_TEXTID.BTN_WRITETASK)
                 ' A row with a negative bookmark clears the batch info and greys the schedule
                 ' button instead of loading a batch.
                 If .RowBookmark(.Row) >= 0 Then
-                    loadBatchData(.Columns(Local_Text(8)).CellText(.Row).ToString,
+                    loadBatchData(.Columns(Local_Text(LOCAL_TEXTID.COLBATCH_DESCR)).CellText(.Row).ToString,
                                   tslActProjName.Text & "\" & txtBatchPath.Text)
-                    btnWriteToScheduler.Text += " (" & .Columns(Local_Text(8)).CellText(.Row).ToString & ")"
+                    btnWriteToScheduler.Text += " (" & .Columns(Local_Text(LOCAL_TEXTID.COLBATCH_DESCR)).CellText(.Row).ToString & ")"
                     btnWriteToScheduler.BackColor = CType(colorSchemaData.getDataFromSchema _
                                                         (clsColorSchema.SCHEMADATA_ID.CELLSELECTCOLOR, False, 0.0F, Nothing), Color)
                 Else
@@ -654,7 +654,7 @@ Partial Class frmBackupCfg
             Call setQuickCallButton()
 
         Catch ex As Exception
-            Call cBase.msgBoxComm(ex, getResText(46) & " <BCFG:  90>")
+            Call cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR) & " <BCFG:  90>")
         End Try
 
 

@@ -38,7 +38,7 @@ Partial Class frmBackupCfg
                             Try
                                 ' Tasks are found by name, taken from the grid column
                                 ' Local_Text(28).
-                                service.RootFolder.SubFolders(iOutTaskIndex).Tasks(gridTimerTasks.Columns(Local_Text(28)).CellText(iRowIndex).ToString).Run()
+                                service.RootFolder.SubFolders(iOutTaskIndex).Tasks(gridTimerTasks.Columns(Local_Text(LOCAL_TEXTID.COLTP_DESCR)).CellText(iRowIndex).ToString).Run()
                             Catch
                                 ' A failed Run is not reported here; it only clears bResult, which
                                 ' stays False for the rest of the loop, so one failure suppresses
@@ -47,7 +47,7 @@ Partial Class frmBackupCfg
                             End Try
                         Else
                             Try
-                                service.RootFolder.Tasks(.Columns(Local_Text(28)).CellText(iRowIndex)).Run()
+                                service.RootFolder.Tasks(.Columns(Local_Text(LOCAL_TEXTID.COLTP_DESCR)).CellText(iRowIndex)).Run()
                             Catch
                                 bResult = False
                             End Try
@@ -65,19 +65,19 @@ Partial Class frmBackupCfg
             ElseIf .RowCount > 0 AndAlso Not .Row < 0 Then
                 If aktTaskSchedulerVersion = 2 Then
                     Try
-                        service.RootFolder.SubFolders(iOutTaskIndex).Tasks(.Columns(Local_Text(28)).CellText(.Row)).Run()
+                        service.RootFolder.SubFolders(iOutTaskIndex).Tasks(.Columns(Local_Text(LOCAL_TEXTID.COLTP_DESCR)).CellText(.Row)).Run()
                     Catch
                         bResult = False
                     End Try
                 Else
                     Try
-                        service.RootFolder.Tasks(.Columns(Local_Text(28)).CellText(.Row)).Run()
+                        service.RootFolder.Tasks(.Columns(Local_Text(LOCAL_TEXTID.COLTP_DESCR)).CellText(.Row)).Run()
                     Catch
                         bResult = False
                     End Try
                 End If
                 If bResult Then
-                    aktBatchCall = "Timetask manual: " & .Columns(Local_Text(28)).CellText(.Row)
+                    aktBatchCall = "Timetask manual: " & .Columns(Local_Text(LOCAL_TEXTID.COLTP_DESCR)).CellText(.Row)
                     setInfoText(LOCAL_TEXTID.BAK_DONE, aktBatchCall & "#" & Now.ToLocalTime)
                 End If
             End If
@@ -281,14 +281,14 @@ Partial Class frmBackupCfg
                     If resStr(i).Length > 0 Then        'Leerstrings verwerfen!
                         ' Single quotes are doubled so an ident containing one does not break the
                         ' filter expression.
-                        dRows = dtBackupBatchList.Select(Local_Text(12) & "='" & resStr(i).Replace("'", "''") & "'")
+                        dRows = dtBackupBatchList.Select(Local_Text(LOCAL_TEXTID.COLBATCH_IDENT) & "='" & resStr(i).Replace("'", "''") & "'")
                         If System.Linq.Enumerable.Count(dRows) > 0 Then
                             oQCData = New clsQuickCallData
-                            oQCData.Group = CType(dRows(0).Item(Local_Text(9)), String)
-                            oQCData.Cmd = CType(dRows(0).Item(Local_Text(10)), String)
-                            oQCData.Descr = CType(dRows(0).Item(Local_Text(8)), String)
-                            oQCData.Typ = CType(dRows(0).Item(Local_Text(11)), String)
-                            oQCData.Ident = CType(dRows(0).Item(Local_Text(12)), String)
+                            oQCData.Group = CType(dRows(0).Item(Local_Text(LOCAL_TEXTID.COLBATCH_GROUP)), String)
+                            oQCData.Cmd = CType(dRows(0).Item(Local_Text(LOCAL_TEXTID.COLBATCH_CMD)), String)
+                            oQCData.Descr = CType(dRows(0).Item(Local_Text(LOCAL_TEXTID.COLBATCH_DESCR)), String)
+                            oQCData.Typ = CType(dRows(0).Item(Local_Text(LOCAL_TEXTID.COLBATCH_TYP)), String)
+                            oQCData.Ident = CType(dRows(0).Item(Local_Text(LOCAL_TEXTID.COLBATCH_IDENT)), String)
                             ' Collection keys must be unique, so a duplicate ident in the saved
                             ' setting makes Add throw and the outer Catch ends the load before any
                             ' buttons are built.
@@ -335,14 +335,14 @@ Partial Class frmBackupCfg
                     Catch
                     End Try
                 End If
-                dRows = dtBackupBatchList.Select(Local_Text(12) & "='" & buttonIdent.Replace("'", "''") & "'")
+                dRows = dtBackupBatchList.Select(Local_Text(LOCAL_TEXTID.COLBATCH_IDENT) & "='" & buttonIdent.Replace("'", "''") & "'")
                 If System.Linq.Enumerable.Count(dRows) > 0 Then
                     oQuickCallData = New clsQuickCallData
-                    oQuickCallData.Group = CType(dRows(0).Item(Local_Text(9)), String)
-                    oQuickCallData.Cmd = CType(dRows(0).Item(Local_Text(10)), String)
-                    oQuickCallData.Descr = CType(dRows(0).Item(Local_Text(8)), String)
-                    oQuickCallData.Typ = CType(dRows(0).Item(Local_Text(11)), String)
-                    oQuickCallData.Ident = CType(dRows(0).Item(Local_Text(12)), String)
+                    oQuickCallData.Group = CType(dRows(0).Item(Local_Text(LOCAL_TEXTID.COLBATCH_GROUP)), String)
+                    oQuickCallData.Cmd = CType(dRows(0).Item(Local_Text(LOCAL_TEXTID.COLBATCH_CMD)), String)
+                    oQuickCallData.Descr = CType(dRows(0).Item(Local_Text(LOCAL_TEXTID.COLBATCH_DESCR)), String)
+                    oQuickCallData.Typ = CType(dRows(0).Item(Local_Text(LOCAL_TEXTID.COLBATCH_TYP)), String)
+                    oQuickCallData.Ident = CType(dRows(0).Item(Local_Text(LOCAL_TEXTID.COLBATCH_IDENT)), String)
                     ' An entry with an empty command is not re-added, so choosing it drops an
                     ' existing favourite with that ident.
                     If oQuickCallData.Cmd.Length > 0 Then
@@ -491,26 +491,26 @@ Partial Class frmBackupCfg
                 indexOfBackupProg = getBackupProgExeID(bakTyp)
             End If
             With labelTexts
-                .DialogHeader = getResText(0, Nothing)
-                .DialogCaption = getResText(21, Nothing)
-                .Label(0) = getResText(9, Nothing)
-                .Label(1) = getResText(8, Nothing)
-                .Label(2) = getResText(10, Nothing)
-                .Label(3) = getResText(11, Nothing)
+                .DialogHeader = getResText(LOCAL_TEXTID.HEADERBATCHES_TEXT, Nothing)
+                .DialogCaption = getResText(LOCAL_TEXTID.QUEST_ADD, Nothing)
+                .Label(0) = getResText(LOCAL_TEXTID.COLBATCH_GROUP, Nothing)
+                .Label(1) = getResText(LOCAL_TEXTID.COLBATCH_DESCR, Nothing)
+                .Label(2) = getResText(LOCAL_TEXTID.COLBATCH_CMD, Nothing)
+                .Label(3) = getResText(LOCAL_TEXTID.COLBATCH_TYP, Nothing)
                 .Label(4) = ""
-                .Label(5) = getResText(12, Nothing)
+                .Label(5) = getResText(LOCAL_TEXTID.COLBATCH_IDENT, Nothing)
                 .ButtonText(0) = cBase.resStr("Ok")
                 .ButtonText(1) = withCopyKey
                 .ButtonText(2) = cBase.resStr("Abbruch")
                 .SelectedFilePath = applpath
                 If indexOfBackupProg < 0 Then
-                    .SelectFileFilter = Local_Text(11) & " (*.*) |*.*"
+                    .SelectFileFilter = Local_Text(LOCAL_TEXTID.COLBATCH_TYP) & " (*.*) |*.*"
                 Else
-                    .SelectFileFilter = getBackupProgData(indexOfBackupProg, Local_Text(1)) _
-                        & " (*." & getBackupProgData(indexOfBackupProg, Local_Text(5)) _
-                        & "|*." & getBackupProgData(indexOfBackupProg, Local_Text(5))
+                    .SelectFileFilter = getBackupProgData(indexOfBackupProg, Local_Text(LOCAL_TEXTID.COLBAK_PPRGCODE)) _
+                        & " (*." & getBackupProgData(indexOfBackupProg, Local_Text(LOCAL_TEXTID.COLBAK_CFGEXT)) _
+                        & "|*." & getBackupProgData(indexOfBackupProg, Local_Text(LOCAL_TEXTID.COLBAK_CFGEXT))
                 End If
-                .FileDialogDescriptionen = getResText(15, Nothing)
+                .FileDialogDescriptionen = getResText(LOCAL_TEXTID.DESC_SELECTPRG, Nothing)
                 .SelectIconYRow = 2
                 .SelectFullPath = False
                 .SelectParamYRow = 2
@@ -524,7 +524,7 @@ Partial Class frmBackupCfg
             inpBox.cmbLabel0.DropDownStyle = ComboBoxStyle.DropDown
             ' Fills the group combo with each distinct non-empty group name from the batch list.
             For i As Integer = 0 To dtBackupBatchList.Rows.Count - 1
-                strValue = CType(dtBackupBatchList.Rows(i).Item(Local_Text(9)), String)
+                strValue = CType(dtBackupBatchList.Rows(i).Item(Local_Text(LOCAL_TEXTID.COLBATCH_GROUP)), String)
                 If strValue.Length > 0 Then
                     If Not (inpBox.cmbLabel0.Items.Contains(strValue)) Then _
                         inpBox.cmbLabel0.Items.Add(strValue)
@@ -538,8 +538,8 @@ Partial Class frmBackupCfg
             For i As Integer = 0 To dtBackupProgList.Rows.Count - 1
                 ' Batch-type programs are left out of the parameter choices; the type is
                 ' upper-cased because it can be entered in any case.
-                If Not getBackupProgData(i, Local_Text(1)).ToUpper = BACKUPTYP_BAT Then
-                    inpBox.cmbGetParameter.Items.Add(getBackupProgData(i, Local_Text(3)))
+                If Not getBackupProgData(i, Local_Text(LOCAL_TEXTID.COLBAK_PPRGCODE)).ToUpper = BACKUPTYP_BAT Then
+                    inpBox.cmbGetParameter.Items.Add(getBackupProgData(i, Local_Text(LOCAL_TEXTID.COLBAK_CMDLINE)))
                 End If
             Next
             ' 2. Argument-Parameter (ab 11/5/7 hier systemweit gültige)
@@ -550,7 +550,7 @@ Partial Class frmBackupCfg
             ' 1. Typ (oder im Hinblick auf Zukunft Nutzung als DropDown mit festen Bezeichnungen)
             inpBox.cmbLabel3.DropDownStyle = ComboBoxStyle.DropDown
             For i As Integer = 0 To dtBackupProgList.Rows.Count - 1
-                inpBox.cmbLabel3.Items.Add(getBackupProgData(i, Local_Text(1)))
+                inpBox.cmbLabel3.Items.Add(getBackupProgData(i, Local_Text(LOCAL_TEXTID.COLBAK_PPRGCODE)))
             Next
         Catch ex As Exception
         End Try
@@ -561,18 +561,18 @@ Partial Class frmBackupCfg
             Dim labelTexts As New MyResourceInputBox.labeltext
             With labelTexts
                 .DialogHeader = lblBackupProgs.Text
-                .DialogCaption = getResText(6, Nothing)
-                .Label(0) = getResText(1, Nothing)
-                .Label(1) = getResText(2, Nothing)
-                .Label(2) = getResText(3, Nothing)
-                .Label(3) = getResText(4, Nothing)
-                .Label(4) = getResText(5, Nothing)
+                .DialogCaption = getResText(LOCAL_TEXTID.HEADERBAKPRGCFG, Nothing)
+                .Label(0) = getResText(LOCAL_TEXTID.COLBAK_PPRGCODE, Nothing)
+                .Label(1) = getResText(LOCAL_TEXTID.COLBAK_EXEPATH, Nothing)
+                .Label(2) = getResText(LOCAL_TEXTID.COLBAK_CMDLINE, Nothing)
+                .Label(3) = getResText(LOCAL_TEXTID.COLBAK_CMDEDIT, Nothing)
+                .Label(4) = getResText(LOCAL_TEXTID.COLBAK_CFGEXT, Nothing)
                 .ButtonText(0) = cBase.resStr("Ok")
                 .ButtonText(1) = ""
                 .ButtonText(2) = cBase.resStr("Abbruch")
                 .SelectedFilePath = "C:\"
                 .SelectFileFilter = "EXE-File (*.exe)|*.exe|Batch-File (*.bat)|*.bat"
-                .FileDialogDescriptionen = getResText(15, Nothing)
+                .FileDialogDescriptionen = getResText(LOCAL_TEXTID.DESC_SELECTPRG, Nothing)
                 .SelectIconYRow = 1
                 ' Selecting an entry in the type list calls threadsSafed_DropDownSelectedCheck to
                 ' fill default parameters.
@@ -629,7 +629,7 @@ Partial Class frmBackupCfg
                     'keine uinteresant
             End Select
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(46, Nothing) & " <BCFG:190>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <BCFG:190>")
         End Try
     End Sub
 
@@ -648,7 +648,7 @@ Partial Class frmBackupCfg
                         ' Like treats * and % in the entered type as wildcards, and DataTable
                         ' comparisons ignore case unless CaseSensitive is set, so an existing type
                         ' is replaced whatever its case.
-                        Dim altRows() As DataRow = dtBackupProgList.Select(Local_Text(1) & " Like '" & .cmbLabel0.Text.Replace("'", "''") & "'")
+                        Dim altRows() As DataRow = dtBackupProgList.Select(Local_Text(LOCAL_TEXTID.COLBAK_PPRGCODE) & " Like '" & .cmbLabel0.Text.Replace("'", "''") & "'")
                         Dim iInList As Integer = altRows.GetUpperBound(0)
                         For idf As Integer = 0 To iInList
                             dtBackupProgList.Rows.Remove(altRows(idf))
