@@ -31,7 +31,7 @@ Partial Class frmExplorer
             ' fillDrive sets aktOrdner, so it has to run before showSelectPath reads it.
             Call fillDrive(aktSrcPath)
             Call showSelectPath(trvVerzeichnis, aktOrdner)
-            Call setCallInfo(getResText(4).Replace(":", ""), Nothing)
+            Call setCallInfo(getResText(LOCAL_TEXTID.BASEPATH).Replace(":", ""), Nothing)
 
             Call setMnuVisible(showMaximized)
 
@@ -63,7 +63,7 @@ Partial Class frmExplorer
 
             Call fillDrive(aktSrcPath)
             Call showSelectPath(trvVerzeichnis, aktOrdner)
-            Call setCallInfo(getResText(1).Replace(":", "") + " / " + ext, Nothing)
+            Call setCallInfo(getResText(LOCAL_TEXTID.FILEFOLDER).Replace(":", "") + " / " + ext, Nothing)
 
             Call setMnuVisible(showMaximized)
 
@@ -243,10 +243,10 @@ Partial Class frmExplorer
                     aktOrdner = Application.StartupPath + "\" + pathToDispl
                 End If
             Else
-                Dim fehlerString As String = getResText(16) 'Quellverzeichnis %s ist nicht bekannt!
+                Dim fehlerString As String = getResText(LOCAL_TEXTID.PATHNOTFOUND) 'Quellverzeichnis %s ist nicht bekannt!
                 fehlerString = fehlerString.Replace("%s", vbNewLine + vbNewLine + pathToDispl)
-                fehlerString = fehlerString + vbNewLine + vbNewLine + getResText(4) + My.Computer.FileSystem.CurrentDirectory
-                ShowHint(fehlerString, Nothing, getResText(0), True)
+                fehlerString = fehlerString + vbNewLine + vbNewLine + getResText(LOCAL_TEXTID.BASEPATH) + My.Computer.FileSystem.CurrentDirectory
+                ShowHint(fehlerString, Nothing, getResText(LOCAL_TEXTID.GRIDNAME), True)
             End If
         End If
 
@@ -279,7 +279,7 @@ Partial Class frmExplorer
                 End If
             Next
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(21) + " <PEXP:10>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR) + " <PEXP:10>")
         End Try
     End Sub
 
@@ -626,7 +626,7 @@ Partial Class frmExplorer
                     Call gridFileSelectDeselect()
                     dtFileList.Clear()
                     If flag_EnableFolderSelect Then
-                        Dim folderLiteral As String = getResText(1)
+                        Dim folderLiteral As String = getResText(LOCAL_TEXTID.FILEFOLDER)
                         For Each diUndFolder In diFolder.GetDirectories
                             ' Hidden, system and read-only folders are left out; folder rows are
                             ' added before file rows.
@@ -654,7 +654,7 @@ Partial Class frmExplorer
 
                     Grid_ColAutoSize(gridProductionFiles)
                 Catch ex As Exception
-                    cBase.msgBoxComm(ex, getResText(21) + " <PEXP:60>")
+                    cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR) + " <PEXP:60>")
                 Finally
                     Me.Cursor = Cursors.Default
                 End Try
@@ -676,7 +676,7 @@ Partial Class frmExplorer
                     dtFileList.Clear()
                     If flag_EnableFolderSelect Then
                         If fbw.dirInfos.Count > 0 Then
-                            Dim folderLiteral As String = getResText(1)
+                            Dim folderLiteral As String = getResText(LOCAL_TEXTID.FILEFOLDER)
                             For Each diUndFolder In fbw.dirInfos
                                 Call addRowToFileListTable(diUndFolder, folderLiteral)
                             Next
@@ -687,7 +687,7 @@ Partial Class frmExplorer
                     ' added while setInfoText(20) runs; Refresh redraws the status strip because
                     ' the loop keeps the UI thread busy.
                     For fbw.fileCount = 0 To fbw.fileInfos.Count - 1
-                        Call setInfoText(20)
+                        Call setInfoText(LOCAL_TEXTID.BGLOAD_RUNS)
 
                         ToolStrip1.Refresh()
                         Call addRowToFileListTable(fbw.fileInfos(fbw.fileCount))
@@ -695,7 +695,7 @@ Partial Class frmExplorer
 
                     Grid_ColAutoSize(gridProductionFiles)
                 Catch ex As Exception
-                    cBase.msgBoxComm(ex, getResText(21) + " <PEXP:60>")
+                    cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR) + " <PEXP:60>")
                 End Try
             End If
         Catch

@@ -59,11 +59,11 @@ Partial Friend Class frmExplorer
             mnuSubVersion.Text = ProductName & vbCrLf & Me.Name & " / V 1.0.0.15"
             setBeckhoffStyle()
 
-            Grid_WriteCaptiontext(gridProductionFiles, -1, getResText(0), "")
+            Grid_WriteCaptiontext(gridProductionFiles, -1, getResText(LOCAL_TEXTID.GRIDNAME), "")
             ' A ":" means setCallInfo has shown a button call, which is kept. The default text has
             ' its colons removed so that it does not block later updates.
             If Not stlActualCall.Text.Contains(":") Then
-                setCallInfo(getResText(4).Replace(":", ""), Nothing)
+                setCallInfo(getResText(LOCAL_TEXTID.BASEPATH).Replace(":", ""), Nothing)
             End If
 
         Catch
@@ -185,7 +185,7 @@ Partial Friend Class frmExplorer
             Dim msg = getResText(aktInfoID)
             ' Message 20 shows background worker progress, so its numbers come from the worker
             ' data rather than the grid.
-            If aktInfoID = 20 Then
+            If aktInfoID = LOCAL_TEXTID.BGLOAD_RUNS Then
                 msg = msg.Replace("%s2", fileBgWorkerData.fileCountMax.ToString)
                 msg = msg.Replace("%s1", fileBgWorkerData.fileCount.ToString)
             Else
@@ -429,7 +429,7 @@ Partial Friend Class frmExplorer
                 Process.Start(file.ToString)
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(21) & " <PEXP:61>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR) & " <PEXP:61>")
         End Try
     End Sub
 

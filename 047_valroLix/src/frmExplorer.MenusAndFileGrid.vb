@@ -58,7 +58,7 @@ Partial Friend Class frmExplorer
 
     Private Sub mnuSetBasePath_Click(sender As Object, e As System.EventArgs) Handles mnuSetBasePath.Click
         Try
-            Dim sQuery As String = getResText(19)
+            Dim sQuery As String = getResText(LOCAL_TEXTID.FUNC_START)
             sQuery = sQuery.Replace("%s", getResText(LOCAL_TEXTID.FN_SETSRCPATH))
             Try
                 Select Case questionAndAnswer(cBase, sQuery, , getResText(LOCAL_TEXTID.GRIDNAME))
@@ -68,7 +68,7 @@ Partial Friend Class frmExplorer
                         ' Any answer other than Yes changes nothing.
                         If getFolderPath(aktSelAppPath, aktSrcPath, getResText(LOCAL_TEXTID.GRIDNAME) & ": " & getResText(LOCAL_TEXTID.FN_SETSRCPATH)) Then
                             FormSettings.item(FRMRES_FILESRCPATH) = aktSrcPath
-                            cBase.msgBoxComm(getResText(14) & " " & aktSrcPath, clsConnBuilder.enumLogEntry.None, EventLogEntryType.Information)
+                            cBase.msgBoxComm(getResText(LOCAL_TEXTID.SETTINGSRCPATH) & " " & aktSrcPath, clsConnBuilder.enumLogEntry.None, EventLogEntryType.Information)
                             ShowDir(aktSrcPath, True)
                         End If
                     Case Else
@@ -84,7 +84,7 @@ Partial Friend Class frmExplorer
 
     Private Sub mnuSetTargetPath_Click(sender As Object, e As System.EventArgs) Handles mnuSetTargetPath.Click
         Try
-            Dim sQuery As String = getResText(19)
+            Dim sQuery As String = getResText(LOCAL_TEXTID.FUNC_START)
             sQuery = sQuery.Replace("%s", getResText(LOCAL_TEXTID.FN_SETTRGPATH))
             Select Case questionAndAnswer(cBase, sQuery, , getResText(LOCAL_TEXTID.GRIDNAME))
                 Case Windows.Forms.DialogResult.Yes
@@ -95,7 +95,7 @@ Partial Friend Class frmExplorer
 
                     If getFolderPath(aktSelAppPath & "\Prod", aktTrgPath, getResText(LOCAL_TEXTID.GRIDNAME) & ": " & getResText(LOCAL_TEXTID.FN_SETTRGPATH)) Then
                         FormSettings.item(FRMRES_FILETRGPATH) = aktTrgPath
-                        cBase.msgBoxComm(getResText(15) & " " & aktTrgPath, clsConnBuilder.enumLogEntry.None, EventLogEntryType.Information)
+                        cBase.msgBoxComm(getResText(LOCAL_TEXTID.SETTINGTRGPATH) & " " & aktTrgPath, clsConnBuilder.enumLogEntry.None, EventLogEntryType.Information)
                     End If
                 Case Else
                     'nothing
@@ -142,7 +142,7 @@ Partial Friend Class frmExplorer
     Private Sub initFileList()
         Try
             dtFileList = New DataTable
-            dtFileList.TableName = getResText(0, Nothing)
+            dtFileList.TableName = getResText(LOCAL_TEXTID.GRIDNAME, Nothing)
 
             dtFileList.Columns.Add(FILELISTTABLE_COLNAME(0), GetType(String))
             dtFileList.Columns.Add(FILELISTTABLE_COLNAME(1), GetType(String))

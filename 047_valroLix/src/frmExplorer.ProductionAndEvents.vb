@@ -135,21 +135,21 @@ Partial Class frmExplorer
                     refreshGridView()
                     'Show message
                     If ((iMode_ShowApplMsg And 1) <> 0 AndAlso text.Length > 0) Then
-                        msg = getResText(9, Nothing)
+                        msg = getResText(LOCAL_TEXTID.DONE_COPY, Nothing)
                         msg = msg.Replace("%s", text & vbNewLine)
-                        ShowHintMsgBox(msg, getResText(8, Nothing), getResText(0, Nothing), Me, "$1000$", 20)
+                        ShowHintMsgBox(msg, getResText(LOCAL_TEXTID.HEADER_COPY, Nothing), getResText(LOCAL_TEXTID.GRIDNAME, Nothing), Me, "$1000$", 20)
                     End If
                     'Write info text
-                    setInfoText(10)
+                    setInfoText(LOCAL_TEXTID.INFOLINE_COPY)
                     gridProductionFiles.Row = savedRow
                 End If
             Else
                 'no target path defined
-                ShowHintMsgBox(getResText(17, Nothing), getResText(8, Nothing), getResText(0, Nothing), Me, "$1000$", 20)
+                ShowHintMsgBox(getResText(LOCAL_TEXTID.SRCEQTRG, Nothing), getResText(LOCAL_TEXTID.HEADER_COPY, Nothing), getResText(LOCAL_TEXTID.GRIDNAME, Nothing), Me, "$1000$", 20)
             End If
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(21, Nothing) & " <PEXP:62>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <PEXP:62>")
         End Try
 
     End Sub
@@ -165,7 +165,7 @@ Partial Class frmExplorer
                 copyToProduction(False, param)
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(21, Nothing) & " <PEXP:64>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <PEXP:64>")
         End Try
 
     End Sub
@@ -293,7 +293,7 @@ Partial Class frmExplorer
             If (flag_EnableDeletefunc) Then
                 If (grid.SelectedRows.Count) Then
                     'Get question string
-                    tmpQ = getResText(6, Nothing)
+                    tmpQ = getResText(LOCAL_TEXTID.QUEST_DEL, Nothing)
                     'list of selected entries
                     tmpT = vbNewLine & Space(60) & vbNewLine & "  "
                     Try
@@ -304,10 +304,10 @@ Partial Class frmExplorer
                             If (grid.Columns(FILELISTTABLE_COLNAME(2)).CellText(i).Length = 0) Then
                                 'is a folder
                                 If (flag_EnableFolderSelect) Then
-                                    tmpT &= getResText(2, Nothing) & grid.Columns(FILELISTTABLE_COLNAME(0)).CellText(i) & vbNewLine & "  "
+                                    tmpT &= getResText(LOCAL_TEXTID.SELFOLDER, Nothing) & grid.Columns(FILELISTTABLE_COLNAME(0)).CellText(i) & vbNewLine & "  "
                                 End If
                             Else 'is a file
-                                tmpT &= getResText(3, Nothing) & grid.Columns(FILELISTTABLE_COLNAME(0)).CellText(i) & vbNewLine & "  "
+                                tmpT &= getResText(LOCAL_TEXTID.SELFILE, Nothing) & grid.Columns(FILELISTTABLE_COLNAME(0)).CellText(i) & vbNewLine & "  "
                             End If
                         Next i
                     Catch
@@ -316,7 +316,7 @@ Partial Class frmExplorer
                     tmpQ = tmpQ.Replace("%s", tmpT & vbNewLine)
 
                     'Ask user
-                    dr = questionAndAnswer(cBase, tmpQ, Nothing, getResText(0, Nothing), Nothing, Nothing)
+                    dr = questionAndAnswer(cBase, tmpQ, Nothing, getResText(LOCAL_TEXTID.GRIDNAME, Nothing), Nothing, Nothing)
                     If (dr = System.Windows.Forms.DialogResult.Yes) Then
                         'Delete all files
                         Try
@@ -342,19 +342,19 @@ Partial Class frmExplorer
                                         aktFileProcess = grid.Columns(FILELISTTABLE_COLNAME(0)).CellText(j) & " - " & Now.ToShortTimeString
                                     End If
                                 Catch ex As Exception
-                                    cBase.msgBoxComm(ex, getResText(21, Nothing) & " <PEXP:63>")
+                                    cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <PEXP:63>")
                                 End Try
                             Next j
                             'show message Process finished = delete all selected files
-                            cBase.msgBoxComm(getResText(7, Nothing) & " " & tmpT, enumLogEntry.UserLog, EventLogEntryType.Information, False)
+                            cBase.msgBoxComm(getResText(LOCAL_TEXTID.DONE_DEL, Nothing) & " " & tmpT, enumLogEntry.UserLog, EventLogEntryType.Information, False)
                             'refresh grid and write data
                             refreshGridView()
-                            setInfoText(11)
+                            setInfoText(LOCAL_TEXTID.INFOLINE_DEL)
                         Catch
                         End Try
                     End If
                 Else
-                    ShowHintMsgBox(getResText(18, Nothing), getResText(5, Nothing), getResText(0, Nothing), Me, "$1000$", 20)
+                    ShowHintMsgBox(getResText(LOCAL_TEXTID.NO_DATASEL, Nothing), getResText(LOCAL_TEXTID.HEADER_DEL, Nothing), getResText(LOCAL_TEXTID.GRIDNAME, Nothing), Me, "$1000$", 20)
                 End If
             End If
             grid = Nothing
@@ -583,7 +583,7 @@ Partial Class frmExplorer
             setFrmColorSchema(mod1)
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(21, Nothing) & " <PEXP:  90>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <PEXP:  90>")
         End Try
     End Sub
 
@@ -646,7 +646,7 @@ Partial Class frmExplorer
                         ' report the same error or result again.
                         .resetClass()
                     Case fileBgWorkData.workState.IS_ACTIVE
-                        setInfoText(20)
+                        setInfoText(LOCAL_TEXTID.BGLOAD_RUNS)
                     Case fileBgWorkData.workState.WORK_OK
                         'read file and write display
                         getData(fileBgWorkerData.filePath, fileBgWorkerData)
@@ -692,7 +692,7 @@ Partial Class frmExplorer
             End If
             grid = Nothing
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(21, Nothing) & " <PEXP:20>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <PEXP:20>")
         End Try
 
     End Sub
