@@ -3,14 +3,14 @@ Imports System.Globalization
 
 Partial Friend Class frmBDAStart
 	Inherits System.Windows.Forms.Form
-    Private h As Boolean                                ' läuft initData schon?
-    Private g As String = ""                             ' Pfad der zuletzt geöffneten Datenbank
+    Private initDataRuns As Boolean                             ' läuft initData schon?
+    Private openedDbPath As String = ""                  ' Pfad der zuletzt geöffneten Datenbank
     Sub initData()
 
         ' This returns at once while a run is in progress. The flag is set here and cleared only
         ' at ende, which both the normal path and the error paths reach.
-        If h = True Then Exit Sub
-        h = True
+        If initDataRuns = True Then Exit Sub
+        initDataRuns = True
         Dim row As DataRow
         Dim sqlSelect As String
         Dim minDatum As DateTime
@@ -139,10 +139,10 @@ Partial Friend Class frmBDAStart
             End If
 
             Try
-                ' When the path differs from the one stored in g after the last successful open,
+                ' When the path differs from the one stored in openedDbPath after the last successful open,
                 ' the old connection is closed and the date lists are rebuilt from the new
                 ' database.
-                If g <> modBDA.aktmPath Then
+                If openedDbPath <> modBDA.aktmPath Then
                     Try
                         If conn IsNot Nothing Then
                             conn.Close()
@@ -166,14 +166,14 @@ Partial Friend Class frmBDAStart
                     If conn.State <> ConnectionState.Open Then
                         conn.Open()
                     End If
-                    g = modBDA.aktmPath
+                    openedDbPath = modBDA.aktmPath
                 End If
 
             Catch ex As Exception
-                ' After a failed open, g is cleared and conn gets an empty connection string. The
+                ' After a failed open, openedDbPath is cleared and conn gets an empty connection string. The
                 ' next run then sees a new path, builds a fresh connection and reloads the date
                 ' lists. This run jumps straight to ende.
-                g = ""
+                openedDbPath = ""
                 Try
                     app.msgBoxComm(ex, "Error open Database! " & vbCrLf & modBDA.aktmPath)
                 Catch ex1 As Exception
@@ -197,7 +197,7 @@ Partial Friend Class frmBDAStart
             ' cleared and the title shows the error.
             If (conn.ConnectionString = "") Then
                 Try
-                    g = ""
+                    openedDbPath = ""
                     gMeld.DataSource = Nothing
                     gProd.DataSource = Nothing
                     gProdStat.DataSource = Nothing
@@ -1623,7 +1623,7 @@ Partial Friend Class frmBDAStart
             anzErr = ex.ToString
         End Try
 ende:
-        h = False
+        initDataRuns = False
         Try
             If useWorker = 0 Then
                 If Not (oldDsAnz Is Nothing) Then

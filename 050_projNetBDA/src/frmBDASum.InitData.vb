@@ -6,7 +6,7 @@ Imports C1.C1Excel
 
 Partial Friend Class frmBDASum
     Inherits System.Windows.Forms.Form
-    Private ad As Boolean                               ' läuft initData schon?
+    Private initDataRuns As Boolean                           ' läuft initData schon?
 
 #Region "BDA Daten auflisten"
 
@@ -53,8 +53,8 @@ Partial Friend Class frmBDASum
         ' The value set here is cleared only at initDataEnde, so a call made while this one runs
         ' returns at once. Any new way out of the method must jump to initDataEnde rather than
         ' leave, or every later call will return without loading.
-        If ad Then Exit Sub
-        ad = True ' Programm läuft bereits
+        If initDataRuns Then Exit Sub
+        initDataRuns = True ' Programm läuft bereits
 
         Dim nr As Integer
         Dim tmpDauer As Double
@@ -1236,7 +1236,7 @@ Partial Friend Class frmBDASum
 ' Reached by the normal end and by both jumps. The first-run window is shown here, maximized only
 ' when app.isOffice.
 initDataEnde:
-        ad = False
+        initDataRuns = False
         Try
             If flagFirstTime Then
                 Visible = True
