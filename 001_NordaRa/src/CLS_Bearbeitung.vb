@@ -134,7 +134,7 @@ Public Class CLS_Bearbeitung
             ret.R_Parameter.Add(kvp.Key, CType(kvp.Value.Clone, CLS_RParameter))
         Next
 
-        Return CType(ret, Object)
+        Return ret
     End Function
 
     Public Sub ToTreeview(ByVal TV As TreeView)
