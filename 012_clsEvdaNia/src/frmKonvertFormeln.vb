@@ -463,8 +463,8 @@ Friend Class frmKonvertFormeln
                 sName = Me.grid.Columns("Formelname").CellText(row)
 
                 If sName <> "" Then
-                    ' 1 + 4096 is OK/Cancel plus system modal. Only OK deletes.
-                    res = MsgBox("Delete Formel=" & sName & " ?", 1 + 4096)
+                    ' Only OK deletes.
+                    res = MsgBox("Delete Formel=" & sName & " ?", MsgBoxStyle.OkCancel Or MsgBoxStyle.SystemModal)
                     If res = MsgBoxResult.Ok Then
                         Try
                             ' Removes every row with this name, not just the selected one.
