@@ -63,9 +63,9 @@ Friend Class frmInputBox
                 e.SuppressKeyPress = True
                 txtInput.AppendText(vbTab)
             End If
-            ' Keys.Add (107) is keypad plus; its "+" is suppressed and "k" is appended at the end
+            ' Keys.Add is keypad plus; its "+" is suppressed and "k" is appended at the end
             ' of the text instead.
-            If e.KeyCode = 107 Then
+            If e.KeyCode = Keys.Add Then
                 e.SuppressKeyPress = True
                 txtInput.AppendText("k")
             End If
