@@ -9,7 +9,6 @@ namespace DrabeVex
 {
     public class TPYTreeView : TreeView
     {
-        private TPYSymbolTree _symbolTree = null;
         private List<TPYSymbolTree> _symbolTrees = new List<TPYSymbolTree>();
 
         private TreeNode _mouseOverNode = null;
@@ -150,15 +149,14 @@ namespace DrabeVex
             string projectName = fileName.Substring(lastSlash + 1, lastDot - (lastSlash + 1));
             TreeNode rootNode = Nodes.Add(fileName, projectName, 1, 1);
 
-            // Replaced for every file read; each tree is kept so GetTPYNode looks in all files,
-            // the file read last first.
-            _symbolTree = new TPYSymbolTree();
-            _symbolTree.LoadTPYFile(fileName);
-            _symbolTrees.Insert(0, _symbolTree);
+            // Each file's tree is kept, so GetTPYNode looks in all files, the file read last first.
+            TPYSymbolTree symbolTree = new TPYSymbolTree();
+            symbolTree.LoadTPYFile(fileName);
+            _symbolTrees.Insert(0, symbolTree);
 
             TreeNode newNode = null;
 
-            foreach (TPYSymbolTreeNode node in _symbolTree.SymbolList)
+            foreach (TPYSymbolTreeNode node in symbolTree.SymbolList)
             {
                 newNode = rootNode.Nodes.Add(node.Name, node.Name);
                 if (!node.IsSimple)  // node is a complex structure, calculate Tooltip Text
