@@ -86,7 +86,10 @@ Public Class CLS_Ads
             ' Lets pending UI messages run before the blocking connect.
             Application.DoEvents()
             Connect(_ADS_NetID, _ADS_Port)                                      ' AMS Router verbindung Herstellen
-            TryReadState(tcadsState)                                            ' Status des Twincat abfragen
+            If TryReadState(tcadsState) <> AdsErrorCode.NoError Then            ' Status des Twincat abfragen
+                RaiseEvent TwincatState(False)
+                Exit Sub
+            End If
             ' DeviceState 0 or 1 counts as TwinCAT running. This method only ever sets the flag to
             ' True; it goes back to False only in the router notification.
             If tcadsState.DeviceState = 0 Or tcadsState.DeviceState = 1 Then    ' Wenn Twincat im RUN Modus ist *
