@@ -133,6 +133,7 @@ Public Class CLS_BeladelisteItem
             p = New Pen(Color.LightGray)
             p.DashStyle = DashStyle.Dot
             g.DrawLine(p, 0, OffsetY, Settings.BeladeBildWidth, OffsetY)
+            p.Dispose()
         End If
 
         x = 0
@@ -146,7 +147,9 @@ Public Class CLS_BeladelisteItem
             Try
                 ' A file that cannot be loaded or is not a metafile leaves pic as Nothing, and the
                 ' row is drawn without a picture.
-                pic = DirectCast(Image.FromFile(tF.FullName), Imaging.Metafile)
+                Dim img As Image = Image.FromFile(tF.FullName)
+                pic = TryCast(img, Imaging.Metafile)
+                If pic Is Nothing Then img.Dispose()
             Catch ex
             End Try
 
@@ -169,6 +172,7 @@ Public Class CLS_BeladelisteItem
                 g.DrawImage(pic, tR, New Rectangle(0, 0, pic.Width, pic.Height), GraphicsUnit.Pixel)
 
             End If
+            If pic IsNot Nothing Then pic.Dispose()
         End If
 
         x += _WidthBild
@@ -229,7 +233,9 @@ Public Class CLS_BeladelisteItem
         If tF.Exists Then
             pic = Nothing
             Try
-                pic = DirectCast(Image.FromFile(tF.FullName), Imaging.Metafile)
+                Dim img As Image = Image.FromFile(tF.FullName)
+                pic = TryCast(img, Imaging.Metafile)
+                If pic Is Nothing Then img.Dispose()
             Catch ex
             End Try
 
@@ -248,6 +254,8 @@ Public Class CLS_BeladelisteItem
 
                 g.DrawImage(pic, tR, New Rectangle(0, 0, pic.Width, pic.Height), GraphicsUnit.Pixel)
             End If
+
+            If pic IsNot Nothing Then pic.Dispose()
 
             ' Top-left label, for example "P1  4x" for profile P1 with count 4.
             tSF = g.MeasureString(String.Format("{0}  {1}x", _Profilname, Anzahl), _F) 'Profilname Zeichnen
