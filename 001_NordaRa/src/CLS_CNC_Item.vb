@@ -31,6 +31,7 @@ Public Class CLS_CNC_Item
             Item = reader.GetAttribute("Item")
             Desc = reader.GetAttribute("Description")
         End If
+        reader.Skip()
     End Sub
 
     Public Sub WriteXml(writer As System.Xml.XmlWriter) Implements System.Xml.Serialization.IXmlSerializable.WriteXml
