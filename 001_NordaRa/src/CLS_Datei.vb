@@ -352,7 +352,7 @@ Public Class CLS_Datei
                 End If
                 Pointer += 1
                 If Pointer > Zeilen.Count - 1 Then
-                    Throw Texte.AsException("Nach Fortsetzung ""C"" keine weiteren Zeile {0}:{1}{2}Fehler bei Position: {3}", Pointer + 1, Zeilen(Pointer), vbCrLf, AktZeile)
+                    Throw Texte.AsException("Nach Fortsetzung ""C"" keine weiteren Zeile {0}:{1}{2}Fehler bei Position: {3}", Pointer, Zeilen(Pointer - 1), vbCrLf, AktZeile)
                 End If
                 AktZeile = Zeilen(Pointer)
                 If CheckIdentifier(AktZeile, "KB") = True Then
@@ -390,7 +390,7 @@ Public Class CLS_Datei
                 End If
                 Pointer += 1
                 If Pointer > Zeilen.Count - 1 Then
-                    Throw Texte.AsException("Nach Fortsetzung ""C"" keine weiteren Zeile {0}:{1}{2}Fehler bei Position: {3}", Pointer + 1, Zeilen(Pointer), vbCrLf, AktZeile)
+                    Throw Texte.AsException("Nach Fortsetzung ""C"" keine weiteren Zeile {0}:{1}{2}Fehler bei Position: {3}", Pointer, Zeilen(Pointer - 1), vbCrLf, AktZeile)
                 End If
                 AktZeile = Zeilen(Pointer)
                 If CheckIdentifier(AktZeile, "KS") = True Then
@@ -552,7 +552,7 @@ Public Class CLS_Datei
                 End If
                 Pointer += 1
                 If Pointer > Zeilen.Count - 1 Then
-                    Throw Texte.AsException("Nach Fortsetzung ""C"" keine weiteren Zeile {0}:{1}{2}Fehler bei Position: {3}", Pointer + 1, Zeilen(Pointer), vbCrLf, AktZeile)
+                    Throw Texte.AsException("Nach Fortsetzung ""C"" keine weiteren Zeile {0}:{1}{2}Fehler bei Position: {3}", Pointer, Zeilen(Pointer - 1), vbCrLf, AktZeile)
                 End If
                 AktZeile = Zeilen(Pointer)
                 If CheckIdentifier(AktZeile, "KT") = True Then
@@ -597,7 +597,7 @@ Public Class CLS_Datei
                 End If
                 Pointer += 1
                 If Pointer > Zeilen.Count - 1 Then
-                    Throw Texte.AsException("Nach Fortsetzung ""C"" keine weiteren Zeile {0}:{1}{2}Fehler bei Position: {3}", Pointer + 1, Zeilen(Pointer), vbCrLf, AktZeile)
+                    Throw Texte.AsException("Nach Fortsetzung ""C"" keine weiteren Zeile {0}:{1}{2}Fehler bei Position: {3}", Pointer, Zeilen(Pointer - 1), vbCrLf, AktZeile)
                 End If
                 AktZeile = Zeilen(Pointer)
                 If CheckIdentifier(AktZeile, "KR") = True Then
@@ -998,8 +998,9 @@ FoundProfilbearb:
     ''' </summary>
     Public Function DeleteBarcodeInSBZTeiledaten(ByVal Path As String, ByVal Barcode As String) As String
         Dim retValue As String = Nothing
+        Dim conn2 As OleDb.OleDbConnection = Nothing
         Try
-            Dim conn2 As New OleDb.OleDbConnection(String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0}", Path))
+            conn2 = New OleDb.OleDbConnection(String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0}", Path))
             conn2.Open()
             Dim Sql As String
             Dim OleCmd As OleDb.OleDbCommand
@@ -1016,6 +1017,7 @@ FoundProfilbearb:
                 FormatedDataReader(OleReader, "LosName", StrValue)
                 LosList.Add(StrValue)
             Loop
+            OleReader.Close()
 
 
             For Each Los In LosList
@@ -1035,6 +1037,7 @@ FoundProfilbearb:
             conn2.ResetState()
             conn2.Close()
         Catch ex As Exception
+            If conn2 IsNot Nothing Then conn2.Close()
             Return Texte.AsString("Fehler beim löschen des Barcodes {0}", Barcode)
         End Try
     End Function
@@ -1302,6 +1305,8 @@ FoundProfilbearb:
         Catch ex As Exception
 
         End Try
+        gr.Dispose()
+        gr2.Dispose()
         Return retValue
     End Function
 

@@ -375,4 +375,15 @@ Public Class NordaRaTests
         Dim s2 As New CLS_Settings With {.Datei = s.Datei}
         Assert.Equal(3.5, s2.Saegeblattbreite)
     End Sub
+
+    ''' <summary>A TX lot whose last line ends with the continuation "C" is refused with a message naming that line.</summary>
+    <Fact>
+    Public Sub DataServer_TxLotEndingInContinuation_NamesItsLastLine()
+        Env.Start()
+        Dim dir As String = Path.Combine(Env.appPath, "DataServer")
+        File.WriteAllText(Path.Combine(dir, "Los7.tmp"), "KBN001TBP1      L60000" & vbCrLf & "KSN001" & vbCrLf & "KTN0001L15000BIB71;C")
+        File.Move(Path.Combine(dir, "Los7.tmp"), Path.Combine(dir, "Los7.TX"))
+        Dim fehler As String = Path.Combine(dir, "Los7_Error.TXT")
+        Assert.True(Env.WarteAuf(Function() File.Exists(fehler) AndAlso File.ReadAllText(fehler).Contains("keine weiteren Zeile 3:KTN0001L15000BIB71;C")))
+    End Sub
 End Class
