@@ -86,13 +86,14 @@ Public Class CLS_Maschdat_WB_Abwahl
       ' Reloads only when the file's timestamp changes. The first call always loads because the
       ' field starts at the default date.
       If FI.LastWriteTime = _LastWriteTime Then Exit Sub
-      _LastWriteTime = FI.LastWriteTime
       Dim TBCon As String = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0}", Filename)
       Dim DBCon As New System.Data.OleDb.OleDbConnection(TBCon)
+      Dim TBReader As System.Data.OleDb.OleDbDataReader = Nothing
+      Try
       DBCon.Open()
       Dim TBComTXT As String = "SELECT [WB-Abwahl].Ident, [WB-Abwahl].[WB Nummer], [WB-Abwahl].Anwahl, [WB-Abwahl].[OptimierParameterReihenfolge], [WB-Abwahl].[PositionImEinfahrmenu] FROM [WB-Abwahl];"
       Dim TBCom As New System.Data.OleDb.OleDbCommand(TBComTXT, DBCon)
-      Dim TBReader As System.Data.OleDb.OleDbDataReader = TBCom.ExecuteReader
+      TBReader = TBCom.ExecuteReader
       Do While TBReader.Read
         Dim tmp As New CLS_WB_Abwahl
         FormatedDataReader(TBReader, "WB Nummer", tmp.Name)
@@ -112,8 +113,11 @@ Public Class CLS_Maschdat_WB_Abwahl
           _WBs(tmp.Name) = tmp
         End If
       Loop
-      TBReader.Close()
-      DBCon.Close()
+      Finally
+        If TBReader IsNot Nothing Then TBReader.Close()
+        DBCon.Close()
+      End Try
+      _LastWriteTime = FI.LastWriteTime
     End If
   End Sub
 
