@@ -191,6 +191,7 @@ Imports System.Data.OleDb
                 Command.Parameters.AddWithValue("LosName", _Name)
                 reader = Command.ExecuteReader
                 If reader.Read Then
+                    reader.Close()
                     If Flags.ShowOverrideLos Then
                         'Bei unbenutzten Löschen/Überschreiben nachfragen
                         Dim msgb As New MyMessageBox(Texte("Das Fertigungslos ""{0}"" ist bereits in der Prog.MDB. Soll es überschrieben werden?", _Name), Texte("Sicherheitsabfrage"), MessageBoxButtons.YesNo)
@@ -240,6 +241,7 @@ Imports System.Data.OleDb
                 Else
                     _newLos = True
                 End If
+                reader.Close()
 
             End If
             If _newLos Then
@@ -319,6 +321,7 @@ Imports System.Data.OleDb
                 For i As Integer = 0 To _Stabdaten.Length - 1
                     StabnummerLos += 1
                     If _Stabdaten(i).StabNr < StabnummerLos Then _Stabdaten(i).StabNr = StabnummerLos
+                    StabnummerLos = _Stabdaten(i).StabNr
                     If Not _Stabdaten(i).Teiledaten Is Nothing AndAlso _Stabdaten(i).Teiledaten.Length > 0 Then
                         For t As Integer = 0 To _Stabdaten(i).Teiledaten.Length - 1
                             ' Every part carries its bar's final StabNr, so this copy must follow
