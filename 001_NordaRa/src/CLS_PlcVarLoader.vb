@@ -72,6 +72,7 @@ Public Class CLS_PlcVarLoader
             SelectSymbol(TV, SelectedSymbol)
             TV.Visible = True
             TV.FindForm.Controls.Remove(Helper)
+            Helper.Dispose()
         End Sub
 
         ''' <summary>
@@ -219,9 +220,9 @@ Public Class CLS_PlcVarLoader
         Public Overrides Function ToString() As String
             Dim T As String = ""
             Dim U As String
-            If Decoration <> "" Then U = Decoration & ": "
+            If Decoration <> "" Then T = Decoration & ": "
             T &= Name
-            U = T.PadRight(40)
+            T = T.PadRight(40)
             If IsDefinedInLibrary = 1 Then T += " <LIB>"
             If FbParameter <> "" Then T &= " <" & FbParameter & "(" & VarClass & ")>"
             U = T
@@ -502,9 +503,14 @@ Public Class CLS_PlcVarLoader
         If Not GefundenImPuffer Or NochNichtGeladen Then
             Dim TR As New StreamReader(Spsname)
             Dim TS As New XmlSerializer(PLC.GetType)
-            PLC = CType(TS.Deserialize(TR), Struct_PLC_PLCProjectInfo)
-
-            TR.Close()
+            Try
+                PLC = CType(TS.Deserialize(TR), Struct_PLC_PLCProjectInfo)
+            Catch
+                StatusFenster.Dispose()
+                Throw
+            Finally
+                TR.Close()
+            End Try
 
             ' Entries already in the buffer are not added again, which keeps the ComboBox free of
             ' duplicates. Their PLC stays empty, so the file is read again on each later
@@ -713,8 +719,16 @@ Public Class CLS_PlcVarLoader
         Next
         SF = Gr.MeasureString(TypeName.Substring(0, T), F)
         ' A light copy drawn 1 px to the right and a black copy 1 px higher give a raised look.
-        Gr.DrawString(TypeName.Substring(0, T), F, New Drawing.SolidBrush(HellFarbe), ((39 - SF.Width) / 2) + 1, ((15 - SF.Height) / 2))
-        Gr.DrawString(TypeName.Substring(0, T), F, New Drawing.SolidBrush(Drawing.Color.Black), ((39 - SF.Width) / 2), ((15 - SF.Height) / 2) - 1)
+        Using HB As New Drawing.SolidBrush(HellFarbe)
+            Gr.DrawString(TypeName.Substring(0, T), F, HB, ((39 - SF.Width) / 2) + 1, ((15 - SF.Height) / 2))
+        End Using
+        Using SB As New Drawing.SolidBrush(Drawing.Color.Black)
+            Gr.DrawString(TypeName.Substring(0, T), F, SB, ((39 - SF.Width) / 2), ((15 - SF.Height) / 2) - 1)
+        End Using
+        Gb.Dispose()
+        Gp.Dispose()
+        F.Dispose()
+        Gr.Dispose()
         Return I
 
     End Function
