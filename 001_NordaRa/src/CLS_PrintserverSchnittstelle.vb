@@ -61,6 +61,7 @@ Public Class CLS_PrintserverSchnittstelle
     If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
 
     End If
+    frm.Dispose()
   End Sub
 
 

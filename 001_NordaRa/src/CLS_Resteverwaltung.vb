@@ -134,6 +134,7 @@ Public Class CLS_Resteverwaltung
             Call CLS_Rest.AddResteToDatabase(_profil.Name, _profil.Profilfarbe, frm.Value)
             Call UpdateDGV()
         End If
+        frm.Dispose()
     End Sub
 
     ''' <summary>
@@ -230,6 +231,7 @@ Public Class CLS_Resteverwaltung
             Rest.Laenge = frm.EditValue
             Rest.Update()
         End If
+        frm.Dispose()
         If Me.TSC_Profil.Text = Texte("Alle Reste") Then
             _profil = New CLS_Profil
         End If

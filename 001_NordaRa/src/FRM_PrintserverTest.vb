@@ -318,6 +318,7 @@ Public Class FRM_PrintserverTest
             If SetupDlg.ShowDialog = DialogResult.OK Then
 
             End If
+            SetupDlg.Dispose()
             Return
         End If
 
@@ -329,6 +330,7 @@ Public Class FRM_PrintserverTest
             If PrintPreview.ShowDialog = DialogResult.OK Then
 
             End If
+            PrintPreview.Dispose()
         End If
     End Sub
 
