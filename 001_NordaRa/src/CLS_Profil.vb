@@ -226,8 +226,8 @@ End Property
         retVal.Zuschnittoffset = _Zuschnittoffset
         retVal.MindestRest = _MindestRest
         retVal.GrenzeRest = _GrenzeRest
-        ' Going through the Integer property rounds the clone's support value to a whole number.
-        retVal.ProfilAuflage = CInt(_ProfilAuflage)
+        ' The field is copied directly, so the clone keeps the unrounded support value.
+        retVal._ProfilAuflage = _ProfilAuflage
 
         ' Processing steps and extensions are cloned item by item, so the copy can be changed
         ' without affecting this profile.
@@ -348,10 +348,11 @@ End Property
         Dim ConnStr As String = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0}", Filename)
         Dim Conn As New OleDbConnection(ConnStr)
         Conn.Open()
-
-        ReadProfileKopf(Conn, ProfilName, MachineID)
-
-        Conn.Close()
+        Try
+            ReadProfileKopf(Conn, ProfilName, MachineID)
+        Finally
+            Conn.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -395,6 +396,8 @@ End Property
                 _ZuschnittoffsetFarbe = 0
                 _ProfilAuflageFarbe = 0
             End If
+            Reader.Close()
+            Conn.Close()
 
         End If
 
@@ -432,6 +435,7 @@ End Property
         Dim ConnStr As String = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0}", Filename)
         Dim Conn As New OleDbConnection(ConnStr)
         Conn.Open()
+        Try
 
         ' Kopf auslesen
         ReadProfileKopf(Conn, ProfilName, MachineID)
@@ -507,8 +511,9 @@ End Property
             End If
         End While
         Reader.Close()
-
-        Conn.Close()
+        Finally
+            Conn.Close()
+        End Try
 
         ' The check comes after the reader loop and after the connection is closed. The header may
         ' have matched no row even though the processing rows were read.
