@@ -268,12 +268,11 @@ Public Class CLS_ProfilBearb
             SQL.AddValueParameter("YOffset", _YPos)
             SQL.AddValueParameter("ZOffset", _ZPos)
 
-            Dim Command As New OleDb.OleDbCommand(SQL.GetInsertString("Werkzeugdaten"), conn)
-            Command.Parameters.AddRange(SQL.Parameters)
-            Command.ExecuteNonQuery()
-            Command.Dispose()
+            Using Command As New OleDb.OleDbCommand(SQL.GetInsertString("Werkzeugdaten"), conn)
+                Command.Parameters.AddRange(SQL.Parameters)
+                Command.ExecuteNonQuery()
+            End Using
             SQL.Clear()
-            Command.Dispose()
         Catch ex As Exception
             Return Texte("Fehler beim schreiben von Fertigungsdaten in die Prog.MDB(Ebene:{0}, Msg:{1}", Me.GetType.Name, ex.Message)
         End Try
