@@ -160,7 +160,13 @@ Public Class CLS_Profil_Extension
         ' Types are compared by name, so a Type restored from XML and one taken from the reader
         ' both match. Single and Double values pass through ToString and back to Double before
         ' formatting. String values are parsed as numbers, so non-numeric text throws. Any other
-        ' column type throws.
+        ' column type throws. A NULL or empty value is written as 0, as the profile's other empty
+        ' fields are, so the answer never keeps the previous profile's value.
+        If IsDBNull(_Column_Val) OrElse _Column_Val Is Nothing OrElse _Column_Val.ToString() = "" Then
+            Writer.WriteElementString(_Column_Name, "0")
+            Exit Sub
+        End If
+
         Select Case _Column_Type.ToString()
             Case GetType(Byte).ToString
                 Writer.WriteElementString(_Column_Name, CByte(_Column_Val).ToString)
