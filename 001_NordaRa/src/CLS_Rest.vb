@@ -93,14 +93,17 @@ Public Class CLS_Rest
         conn = New OleDbConnection(ConnStr)
 
         conn.Open()
-        ' All lengths share one connection, and each length becomes its own row with empty
-        ' planning fields. An empty list opens and closes the connection without inserting
-        ' anything.
-        For Each Lnge As Double In Reste
-            Dim Rest As New CLS_Rest(Profilname, Profilfarbe, Lnge)
-            AddRestToDatabase(conn, Rest)
-        Next
-        conn.Close()
+        Try
+            ' All lengths share one connection, and each length becomes its own row with empty
+            ' planning fields. An empty list opens and closes the connection without inserting
+            ' anything.
+            For Each Lnge As Double In Reste
+                Dim Rest As New CLS_Rest(Profilname, Profilfarbe, Lnge)
+                AddRestToDatabase(conn, Rest)
+            Next
+        Finally
+            conn.Close()
+        End Try
     End Sub
 
     Public Shared Sub AddRestToDatabase(Rest As CLS_Rest)
@@ -110,8 +113,11 @@ Public Class CLS_Rest
         conn = New OleDbConnection(ConnStr)
 
         conn.Open()
-        AddRestToDatabase(conn, Rest)
-        conn.Close()
+        Try
+            AddRestToDatabase(conn, Rest)
+        Finally
+            conn.Close()
+        End Try
     End Sub
 
 
@@ -148,6 +154,7 @@ Public Class CLS_Rest
         If dr.Read Then
             NewId = dr.GetInt32(0)
         End If
+        dr.Close()
         cmd.Dispose()
 
         Return NewId
@@ -169,10 +176,13 @@ Public Class CLS_Rest
         conn = New OleDbConnection(ConnStr)
 
         conn.Open()
-        Dim Reste As List(Of CLS_Rest) = GetReste(conn, Profilname, ProfilFarbe, IncludeVerplant)
+        Try
+            Dim Reste As List(Of CLS_Rest) = GetReste(conn, Profilname, ProfilFarbe, IncludeVerplant)
 
-        conn.Close()
-        Return Reste
+            Return Reste
+        Finally
+            conn.Close()
+        End Try
     End Function
 
     Public Shared Function GetReste(ByVal Conn As OleDbConnection, ByVal Profilname As String, ByVal ProfilFarbe As String, ByVal ShowVerpant As Boolean) As List(Of CLS_Rest)
@@ -216,6 +226,7 @@ Public Class CLS_Rest
         While dr.Read
             Reste.Add(New CLS_Rest(dr))
         End While
+        dr.Close()
 
         Return Reste
     End Function
@@ -233,11 +244,13 @@ Public Class CLS_Rest
         conn = New OleDbConnection(ConnStr)
 
         conn.Open()
-        Dim Rest As CLS_Rest = GetRest(conn, ID)
+        Try
+            Dim Rest As CLS_Rest = GetRest(conn, ID)
 
-        conn.Close()
-
-        Return Rest
+            Return Rest
+        Finally
+            conn.Close()
+        End Try
     End Function
 
 
@@ -265,6 +278,7 @@ Public Class CLS_Rest
         If dr.Read Then
             Rest = New CLS_Rest(dr)
         End If
+        dr.Close()
         Return Rest
     End Function
 
@@ -284,30 +298,33 @@ Public Class CLS_Rest
         conn = New OleDbConnection(ConnStr)
 
         conn.Open()
+        Try
 
-        Dim strSQL As String
-        ' Used pieces are not filtered out here, so their colours appear too. Duplicates are
-        ' dropped and the list is sorted. A profile with no pieces gives an empty list.
-        strSQL = "SELECT ProfilFarbe"
-        strSQL = strSQL & " FROM ResteverwaltungSYRINEX"
-        strSQL = strSQL & " WHERE (((ResteverwaltungSYRINEX.ProfilName)=?));"
+            Dim strSQL As String
+            ' Used pieces are not filtered out here, so their colours appear too. Duplicates are
+            ' dropped and the list is sorted. A profile with no pieces gives an empty list.
+            strSQL = "SELECT ProfilFarbe"
+            strSQL = strSQL & " FROM ResteverwaltungSYRINEX"
+            strSQL = strSQL & " WHERE (((ResteverwaltungSYRINEX.ProfilName)=?));"
 
-        cmd = New OleDbCommand(strSQL, conn)
-        cmd.Parameters.AddWithValue("@ProfilName", If(ProfilName, ""))
+            cmd = New OleDbCommand(strSQL, conn)
+            cmd.Parameters.AddWithValue("@ProfilName", If(ProfilName, ""))
 
-        dr = cmd.ExecuteReader()
-        While dr.Read
-            Dim s As String = ""
-            FormatedDataReader(dr, "ProfilFarbe", s)
-            If Not Farben.Contains(s) Then
-                Farben.Add(s)
-            End If
+            dr = cmd.ExecuteReader()
+            While dr.Read
+                Dim s As String = ""
+                FormatedDataReader(dr, "ProfilFarbe", s)
+                If Not Farben.Contains(s) Then
+                    Farben.Add(s)
+                End If
 
-        End While
+            End While
 
-        dr.Close()
-        cmd.Dispose()
-        conn.Close()
+            dr.Close()
+            cmd.Dispose()
+        Finally
+            conn.Close()
+        End Try
 
         Farben.Sort()
 
@@ -322,8 +339,11 @@ Public Class CLS_Rest
         conn = New OleDbConnection(ConnStr)
 
         conn.Open()
-        Update(conn)
-        conn.Close()
+        Try
+            Update(conn)
+        Finally
+            conn.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -369,8 +389,11 @@ Public Class CLS_Rest
         conn = New OleDbConnection(ConnStr)
 
         conn.Open()
-        DeleteReste(conn, ResteIds)
-        conn.Close()
+        Try
+            DeleteReste(conn, ResteIds)
+        Finally
+            conn.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -409,8 +432,11 @@ Public Class CLS_Rest
         conn = New OleDbConnection(ConnStr)
 
         conn.Open()
-        ChangeVerplanung(conn, ResteID, Losname, StabNr)
-        conn.Close()
+        Try
+            ChangeVerplanung(conn, ResteID, Losname, StabNr)
+        Finally
+            conn.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -445,8 +471,11 @@ Public Class CLS_Rest
         conn = New OleDbConnection(ConnStr)
 
         conn.Open()
-        SetRestBenutzt(conn, ResteID)
-        conn.Close()
+        Try
+            SetRestBenutzt(conn, ResteID)
+        Finally
+            conn.Close()
+        End Try
     End Sub
 
     ''' <summary>
