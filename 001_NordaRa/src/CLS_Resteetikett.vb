@@ -142,12 +142,14 @@ Public Class CLS_ResteEtikett
             End If
             Dim [String] As String = String.Format(s(5), Profilname, ProfilFarbe, Laenge, vbCrLf)
             g.DrawString([String], f, Drawing.Brushes.Black, CSng(Val(s(3))), CSng(Val(s(4))))
+            f.Dispose()
           End If
         End If
 
       Next
       g.Dispose()
       bmp.Save(IO.Path.Combine(Settings.PC_Printserver_Pfad, Filename), Drawing.Imaging.ImageFormat.Png)
+      bmp.Dispose()
 
       Return Filename
     End If
@@ -215,12 +217,14 @@ Public Class CLS_ResteEtikett
             ' {4} CRLF.
             Dim [String] As String = String.Format(s(5), Losname, Teilenummer, TeileLaenge, Barcode.ToUpper, vbCrLf)
             g.DrawString([String], f, Drawing.Brushes.Black, CSng(Val(s(3))), CSng(Val(s(4))))
+            f.Dispose()
           End If
         End If
 
       Next
       g.Dispose()
       bmp.Save(IO.Path.Combine(Settings.PC_Printserver_Pfad, Filename), Drawing.Imaging.ImageFormat.Png)
+      bmp.Dispose()
 
       Return Filename
     End If
