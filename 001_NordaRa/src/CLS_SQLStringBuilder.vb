@@ -85,7 +85,7 @@ Public Class CLS_SQLStringBuilder
             GetUpdateString &= "(("
             GetUpdateString &= _WhereParameters(I).ParameterName
             GetUpdateString &= ")="
-            GetUpdateString &= "@" & _WhereParameters(I).ParameterName
+            GetUpdateString &= "@" & _WhereParameters(I).ParameterName.Replace("[", "").Replace("]", "")
             GetUpdateString &= ")"
             If I < _WhereParameters.Length - 1 Then GetUpdateString &= " AND "
         Next
@@ -98,7 +98,7 @@ Public Class CLS_SQLStringBuilder
             GetDeleteString &= "(("
             GetDeleteString &= _WhereParameters(I).ParameterName
             GetDeleteString &= ")="
-            GetDeleteString &= "@" & _WhereParameters(I).ParameterName
+            GetDeleteString &= "@" & _WhereParameters(I).ParameterName.Replace("[", "").Replace("]", "")
             GetDeleteString &= ")"
             If I < _WhereParameters.Length - 1 Then GetDeleteString &= " AND "
         Next
