@@ -562,8 +562,9 @@ Imports System.Collections.Generic
         Dim connstr As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Filename
         Dim conn As New OleDbConnection(connstr)
         Dim cmd As OleDbCommand
-        Dim Reader As OleDbDataReader
+        Dim Reader As OleDbDataReader = Nothing
 
+        Try
         conn.Open()
 
         If Machine = E_MachineID.SZA Then
@@ -698,7 +699,10 @@ Imports System.Collections.Generic
         End While
         Reader.Close()
 
-        conn.Close()
+        Finally
+            If Reader IsNot Nothing Then Reader.Close()
+            conn.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -768,10 +772,11 @@ Imports System.Collections.Generic
     ''' </summary>
     Function increaseStueckzahlCounterInProgMDB(ByVal Losname As String)
         Dim ErrStr As String = Nothing
+        Dim conn As OleDbConnection = Nothing
 
         Try
             Dim connstr As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Settings.Path_Prog
-            Dim conn As New OleDbConnection(connstr)
+            conn = New OleDbConnection(connstr)
             Dim cmd As OleDbCommand
 
             conn.Open()
@@ -794,6 +799,8 @@ Imports System.Collections.Generic
 
         Catch ex As Exception
             Return Texte("Fehler beim schreiben von Fertigungsdaten in die Prog.MDB(Ebene:{0}, Msg:{1}", Me.GetType.Name, ex.Message)
+        Finally
+            If conn IsNot Nothing Then conn.Close()
         End Try
 
         Return ErrStr
@@ -850,7 +857,7 @@ Imports System.Collections.Generic
 
     ''' <summary>
     ''' Used by List.Sort; the global sort mode decides the keys. Either StabNr alone, or raw
-    ''' length, then offcut length, then StabNr. For example, 6000 against 6500 gives -500. Any
+    ''' length, then offcut length, then StabNr. For example, 6000 against 6500 gives -1. Any
     ''' other object type compares as equal.
     ''' </summary>
     Function CompareTo(ByVal obj As Object) As Integer Implements IComparable.CompareTo
@@ -864,7 +871,7 @@ Imports System.Collections.Generic
                 Dim Compresult As Double = Rohlaenge - DirectCast(obj, CLS_Stabdaten).Rohlaenge
                 If Compresult = 0 Then Compresult = Restelaenge - DirectCast(obj, CLS_Stabdaten).Restelaenge
                 If Compresult = 0 Then Compresult = StabNr - DirectCast(obj, CLS_Stabdaten).StabNr
-                Return CInt(Compresult)
+                Return Math.Sign(Compresult)
             End If
         End If
 
@@ -911,7 +918,7 @@ Imports System.Collections.Generic
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
