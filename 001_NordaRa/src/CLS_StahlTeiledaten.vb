@@ -180,7 +180,7 @@ Public Class CLS_StahlTeiledaten
                         _Laenge = XMLVal(Attribut)
 
                     Case "PVCTeileNr", "PVCPieceNo"
-                        _PVCTeileNr = Attribut.Value
+                        _PVCTeileNr = Val(Attribut.Value)
 
                     Case "PVCLosName", "PVCBatch"
                         _PVCLosName = Attribut.Value

@@ -386,4 +386,17 @@ Public Class NordaRaTests
         Dim fehler As String = Path.Combine(dir, "Los7_Error.TXT")
         Assert.True(Env.WarteAuf(Function() File.Exists(fehler) AndAlso File.ReadAllText(fehler).Contains("keine weiteren Zeile 3:KTN0001L15000BIB71;C")))
     End Sub
+
+    ''' <summary>A lot whose steel part has no PVC part number (empty attribute) is imported like the others.</summary>
+    <Fact>
+    Public Sub DataServer_ImportsLotWithSteelPartWithoutPvcNumber()
+        Env.Start()
+        Dim dir As String = Path.Combine(Env.appPath, "DataServer")
+        File.WriteAllText(Path.Combine(dir, "Los9.tmp"), "<Datei Name=""Los9""><OptiZuschnittdaten><Optidaten Name=""Los9""><Stabdaten StabNr=""1"" Rohlaenge=""6000"" ProfilName=""P1"" Farbe=""weiss"">" &
+            "<Teiledaten StabNr=""1"" TeileNr=""1"" Laenge=""900"" AnGehrung=""90"" AbGehrung=""90"" Barcode=""B91""/></Stabdaten></Optidaten>" &
+            "<StahlOptidaten Name=""Los9""><StahlStabdaten StabNr=""1"" Rohlaenge=""6000""><StahlTeiledaten StabNr=""1"" TeileNr=""1"" Laenge=""850"" PVCTeileNr=""""/></StahlStabdaten></StahlOptidaten></OptiZuschnittdaten></Datei>")
+        File.Move(Path.Combine(dir, "Los9.tmp"), Path.Combine(dir, "Los9.XML"))
+        Assert.True(Env.WarteAuf(Function() File.Exists(Path.Combine(dir, "Backup", "Los9.XML")) OrElse File.Exists(Path.Combine(dir, "Los9.XML.ERR"))))
+        Assert.Equal(1L, CLng(Env.Wert("SELECT COUNT(*) FROM TeileDaten WHERE LosName='Los9'")))
+    End Sub
 End Class
