@@ -400,7 +400,9 @@ Public Class CLS_Teiledaten : Implements ICloneable
         'Kindnodes ausgeben
         'Etikettendaten
         If Not _Etikettendaten Is Nothing AndAlso _Etikettendaten.Length > 0 Then
-            Etikettendaten(0).WriteXMLFile(Writer)
+            For Z As Integer = 0 To _Etikettendaten.Length - 1
+                _Etikettendaten(Z).WriteXMLFile(Writer)
+            Next
         End If
         'Werkzeugdaten
         For Z As Integer = 0 To _Werkzeugdaten.Length - 1
@@ -533,7 +535,7 @@ Public Class CLS_Teiledaten : Implements ICloneable
         Dim connstring As String               'Connection String
         Dim strsql As String                   'Abfrage
         Dim cmd As OleDbCommand                'Commando zum Ausführen auf der DB
-        Dim reader As OleDbDataReader          'Reader
+        Dim reader As OleDbDataReader = Nothing 'Reader
 
         'Connection aufbauen
         connstring = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0}", Filename)
@@ -553,20 +555,23 @@ Public Class CLS_Teiledaten : Implements ICloneable
         cmd.Parameters.AddWithValue("@LosName", If(_Losname, ""))
         cmd.Parameters.AddWithValue("@TeileNr", _Teilenummer)
 
-        'Reader ausführen
-        reader = cmd.ExecuteReader
-        ' Only the first matching row is used. If no row matches, the method throws.
-        If reader.Read Then
-            ReadProgMDB(conn, reader, Machine)
-            FormatedDataReader(reader, "StabDaten.ProfilName", Profilname)
-            FormatedDataReader(reader, "ProfilFarbe", Profilfarbe)
-        Else
-            Throw Texte.AsException("Fehler beim lesen eines Teils : Los:{0} Teil:{1}", _Losname, _Teilenummer)
-        End If
-
-        'Wegräumen
-        cmd.Dispose()
-        conn.Close()
+        Try
+            'Reader ausführen
+            reader = cmd.ExecuteReader
+            ' Only the first matching row is used. If no row matches, the method throws.
+            If reader.Read Then
+                ReadProgMDB(conn, reader, Machine)
+                FormatedDataReader(reader, "StabDaten.ProfilName", Profilname)
+                FormatedDataReader(reader, "ProfilFarbe", Profilfarbe)
+            Else
+                Throw Texte.AsException("Fehler beim lesen eines Teils : Los:{0} Teil:{1}", _Losname, _Teilenummer)
+            End If
+        Finally
+            'Wegräumen
+            If reader IsNot Nothing Then reader.Close()
+            cmd.Dispose()
+            conn.Close()
+        End Try
 
     End Sub
     ''' <summary>
