@@ -29,14 +29,20 @@ Public Class CLS_ToolStripMenuItem
         R = New Rectangle(0, 0, Me.Height, Me.Height)
         w = 24
         ' Draw background
-        e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(R, _ColorTable.ToolStripContentPanelGradientBegin, _ColorTable.ToolStripContentPanelGradientEnd, Drawing2D.LinearGradientMode.Horizontal), R)
+        Using BgBrush As New Drawing2D.LinearGradientBrush(R, _ColorTable.ToolStripContentPanelGradientBegin, _ColorTable.ToolStripContentPanelGradientEnd, Drawing2D.LinearGradientMode.Horizontal)
+            e.Graphics.FillRectangle(BgBrush, R)
+        End Using
         If Me.Selected Then
             ' Minus one keeps the border drawn next inside the item.
             R.Width = Me.Width - 1
             R.Height = Me.Height - 1
             ' Draw background
-            e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(R, _ColorTable.ToolStripPanelGradientBegin, _ColorTable.ToolStripPanelGradientEnd, Drawing2D.LinearGradientMode.Horizontal), R)
-            e.Graphics.DrawRectangle(New Pen(_ColorTable.Highlight), R)
+            Using SelBrush As New Drawing2D.LinearGradientBrush(R, _ColorTable.ToolStripPanelGradientBegin, _ColorTable.ToolStripPanelGradientEnd, Drawing2D.LinearGradientMode.Horizontal)
+                e.Graphics.FillRectangle(SelBrush, R)
+            End Using
+            Using SelPen As New Pen(_ColorTable.Highlight)
+                e.Graphics.DrawRectangle(SelPen, R)
+            End Using
         End If
         ' Draw image
         If Not (Me.Image Is Nothing) Then
@@ -50,7 +56,9 @@ Public Class CLS_ToolStripMenuItem
         If Not (String.IsNullOrEmpty(MyBase.Text)) Then
             S = e.Graphics.MeasureString(MyBase.Text, Me.Font)
             ' Text starts 4 pixels after the image width, or after 24 when there is no image.
-            e.Graphics.DrawString(MyBase.Text, Me.Font, New SolidBrush(_ColorTable.ControlText), w + 4, (Me.Height - S.Height) / 2)
+            Using TextBrush As New SolidBrush(_ColorTable.ControlText)
+                e.Graphics.DrawString(MyBase.Text, Me.Font, TextBrush, w + 4, (Me.Height - S.Height) / 2)
+            End Using
         End If
         ' Draw check
         If Checked Then
