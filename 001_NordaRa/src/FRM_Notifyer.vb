@@ -71,13 +71,17 @@ Public Class FRM_Notifyer
             formater.Alignment = StringAlignment.Center
             Dim message As String = NotifyPuffer(0).Text
             Dim area As SizeF = grafphictool.MeasureString(message, Label2.Font, Label2.Width, formater)
+            grafphictool.Dispose()
+            formater.Dispose()
             ' Shrinks or grows the form by the space Label2 leaves unused. Label2 is anchored top
             ' and bottom, so the next notice measures against its current height.
             Height = CInt(Height - (Label2.Height - area.Height))
             Left = Screen.PrimaryScreen.WorkingArea.Width - Width
             Top = Screen.PrimaryScreen.WorkingArea.Height - Height
             ' Recreated per notice because the height changes with the text.
+            Dim oldBild As Image = _antiFlickerBild
             _antiFlickerBild = New Bitmap(ClientRectangle.Width, ClientRectangle.Height, Imaging.PixelFormat.Format32bppArgb)
+            If oldBild IsNot Nothing Then oldBild.Dispose()
             Timer1.Enabled = True
         Catch ex As Exception
             Stop
@@ -98,11 +102,17 @@ Public Class FRM_Notifyer
             g.DrawString(NotifyPuffer(0).Title, Label1.Font, Brushes.Black, Label1.Bounds, formater)
             g.DrawString(NotifyPuffer(0).Text, Label2.Font, Brushes.Black, Label2.Bounds, formater)
             If NotifyPuffer(0).ModeError = E_Mode.Err Then
-                g.DrawImageUnscaled(SystemIcons.Warning.ToBitmap, 3, 3)
+                Using iconBild As Bitmap = SystemIcons.Warning.ToBitmap
+                    g.DrawImageUnscaled(iconBild, 3, 3)
+                End Using
             Else
-                g.DrawImageUnscaled(SystemIcons.Information.ToBitmap, 3, 4)
+                Using iconBild As Bitmap = SystemIcons.Information.ToBitmap
+                    g.DrawImageUnscaled(iconBild, 3, 4)
+                End Using
             End If
             g.Dispose()
+            pth.Dispose()
+            formater.Dispose()
             e.Graphics.DrawImageUnscaled(_antiFlickerBild, 0, 0)
         Else
             MyBase.OnPaint(e)
