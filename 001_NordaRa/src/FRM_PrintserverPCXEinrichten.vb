@@ -44,13 +44,21 @@ Public Class FRM_PrintserverPCXEinrichten
 
     Private Sub NUD_X_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NUD_X.ValueChanged, NUD_Y.ValueChanged
         ' Cleared first so a missing file or failed conversion leaves the preview empty.
+        Dim oldImage As System.Drawing.Image = PictureBox1.Image
         PictureBox1.Image = Nothing
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
 
         Try
             Dim t As New IO.FileInfo(Me.TB_LastFile.Text)
             If _loaded AndAlso t.Exists Then
-                Me.PictureBox1.Image = MagickNet.Image.ToBitmap(MOD_GetMagickImage.GetMagickImage(t.FullName, New Size(CInt(Me.NUD_X.Value), CInt(Me.NUD_Y.Value))))
+                Dim magickImage As MagickNet.Image = MOD_GetMagickImage.GetMagickImage(t.FullName, New Size(CInt(Me.NUD_X.Value), CInt(Me.NUD_Y.Value)))
+                Try
+                    Me.PictureBox1.Image = MagickNet.Image.ToBitmap(magickImage)
+                Finally
+                    Dim disposable As IDisposable = TryCast(CObj(magickImage), IDisposable)
+                    If disposable IsNot Nothing Then disposable.Dispose()
+                End Try
             End If
         Catch ex As Exception
 
