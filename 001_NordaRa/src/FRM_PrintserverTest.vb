@@ -41,6 +41,7 @@ Public Class FRM_PrintserverTest
                 G.DrawRectangle(Pens.Black, Settings.PC_Printverser_X1, Settings.PC_Printverser_Y1, Settings.PC_Printverser_X2, Settings.PC_Printverser_Y2)
             End If
             G.Dispose()
+            image.Dispose()
 
             e.HasMorePages = False
         End If
@@ -145,7 +146,7 @@ Public Class FRM_PrintserverTest
 
         'Verbindung zur Datenbank aufbauen--------------------------------------------------------------------------------------------------------
         Dim conStringMDB As String = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0}", _ProgMdbPath)
-        Dim conMDB As OleDb.OleDbConnection = New OleDb.OleDbConnection(conStringMDB)
+        Using conMDB As OleDb.OleDbConnection = New OleDb.OleDbConnection(conStringMDB)
         conMDB.Open()
 
         Dim sqlString As String
@@ -166,6 +167,7 @@ Public Class FRM_PrintserverTest
 
         rs.Close()
         conMDB.Close()
+        End Using
 
         ' Selecting the first lot fires ComboBox1_SelectedIndexChanged, which loads the parts,
         ' selects the first one and so loads its label data.
@@ -180,7 +182,7 @@ Public Class FRM_PrintserverTest
 
         'Verbindung zur Datenbank aufbauen--------------------------------------------------------------------------------------------------------
         Dim conStringMDB As String = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0}", _ProgMdbPath)
-        Dim conMDB As OleDb.OleDbConnection = New OleDb.OleDbConnection(conStringMDB)
+        Using conMDB As OleDb.OleDbConnection = New OleDb.OleDbConnection(conStringMDB)
         conMDB.Open()
 
         Dim sqlString As String
@@ -204,6 +206,7 @@ Public Class FRM_PrintserverTest
 
         rs.Close()
         conMDB.Close()
+        End Using
 
         ' Fires ComboBox2_SelectedIndexChanged, which fills the data box. With no parts, the box
         ' keeps its previous text.
@@ -228,11 +231,15 @@ Public Class FRM_PrintserverTest
         Me.Close()
     End Sub
 
+    Private Sub FRM_PrintserverTest_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler PrintServer.PrintServer.PrinterResponse, AddressOf Response
+    End Sub
+
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         Try
             'Verbindung zur Datenbank aufbauen--------------------------------------------------------------------------------------------------------
             Dim conStringMDB As String = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0}", _ProgMdbPath)
-            Dim conMDB As New OleDb.OleDbConnection(conStringMDB)
+            Using conMDB As New OleDb.OleDbConnection(conStringMDB)
             conMDB.Open()
 
             Dim sqlString As String
@@ -259,7 +266,7 @@ Public Class FRM_PrintserverTest
 
                 comMDB = New OleDb.OleDbCommand(sqlString, conMDB)
                 comMDB.Parameters.AddWithValue("@LosName", ComboBox1.Text)
-                Dim rs As OleDb.OleDbDataReader = comMDB.ExecuteReader
+                Using rs As OleDb.OleDbDataReader = comMDB.ExecuteReader
                 Dim etikettendaten As String = ""
 
                 If rs.Read Then
@@ -274,12 +281,14 @@ Public Class FRM_PrintserverTest
                 ' If no row matches, the box is cleared.
                 TB_Druckdaten.Text = etikettendaten
                 rs.Close()
+                End Using
                 comMDB.Dispose()
             ElseIf Settings.Drucker_SelbstdruckIntermecEnable Then
                 TB_Druckdaten.Text = Etiketten.GetSelbstdruckEtikettIntermec(ComboBox1.Text, CInt(ComboBox2.Text))
             End If
 
             conMDB.Close()
+            End Using
         Catch ex As Exception
             Log.Add(ex.Message, E_MachineID.BRALANOR, CLS_Log.E_LogType.Error)
         End Try
