@@ -80,6 +80,9 @@ Module Mod_DrawTextWinkel
 
         g.FillRectangle(SystemBrushes.Control, R.Left - 2, R.Top, R.Width + 4, R.Height)
         g.DrawRectangle(pen, R.Left - 2, R.Top, R.Width + 4, R.Height)
-        g.DrawString(Text, F, New SolidBrush(pen.Color), P, SF)
+        Using TextBrush As New SolidBrush(pen.Color)
+            g.DrawString(Text, F, TextBrush, P, SF)
+        End Using
+        SF.Dispose()
     End Sub
 End Module
