@@ -44,12 +44,16 @@ Public Module Mod_RoundRect
     ''' </summary>
     Public Sub DrawRoundRect(ByVal g As Graphics, ByVal p As Pen, ByVal x As Double, ByVal y As Double, _
         ByVal width As Double, ByVal height As Double, ByVal radius As Double)
-        g.DrawPath(p, RoundRectPath(x, y, width, height, radius))
+        Using path As GraphicsPath = RoundRectPath(x, y, width, height, radius)
+            g.DrawPath(p, path)
+        End Using
     End Sub
 
 
     Public Sub DrawRoundRect(ByVal g As Graphics, ByVal p As Pen, ByVal rect As RectangleF, ByVal radius As Double)
-        g.DrawPath(p, RoundRectPath(rect.X, rect.Y, rect.Width, rect.Height, radius))
+        Using path As GraphicsPath = RoundRectPath(rect.X, rect.Y, rect.Width, rect.Height, radius)
+            g.DrawPath(p, path)
+        End Using
     End Sub
 
 
