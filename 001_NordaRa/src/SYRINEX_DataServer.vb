@@ -58,8 +58,9 @@ Public Class SYRINEX_DataServer
                 cApp.msgBoxComm(ex)
             End Try
             AddHandler cBuild.evUserFkt, AddressOf cBuild_evUserFkt
-            ' If Settings.DataServerPath does not exist, this constructor throws and the rest of
-            ' the setup is skipped by the outer Catch.
+            ' If Settings.DataServerPath does not exist, ScannDir creates it first where possible;
+            ' otherwise the rest of the setup is skipped and the outer Catch reports it.
+            If Not IO.Directory.Exists(Settings.DataServerPath) Then ScannDir(Settings.DataServerPath)
             Me.FolderViewer = New IO.FileSystemWatcher(Settings.DataServerPath)
             AddHandler Me.FolderViewer.Renamed, AddressOf NewFileInXmlScannfolder
             AddHandler Me.FolderViewer.Changed, AddressOf NewFileInXmlScannfolder
@@ -70,7 +71,7 @@ Public Class SYRINEX_DataServer
             If frmMain IsNot Nothing Then cApp.msgBoxComm("frmMain übergeben")
 
         Catch ex As Exception
-
+            Mod_Main.Notifyer.AddNotify(Texte.Item("SYRINEX_DataServer"), ex.Message, True, True)
         End Try
 
     End Sub
@@ -113,14 +114,23 @@ Public Class SYRINEX_DataServer
                 If destFiName.Exists Then destFiName.Delete()
                 SelectedFi.CopyTo(destFiName.FullName)
                 ' The scan is run directly here rather than waiting for the watcher. A second scan
-                ' triggered by the watcher finds the file already moved and skips it.
-                ScannDir(Settings.DataServerPath)
+                ' triggered by the watcher finds the file already moved and skips it. While a
+                ' watcher's scan runs (it may wait for this thread to refresh the offcut list), this
+                ' thread does not wait for it: the watcher's scan for the copied file follows.
+                If System.Threading.Monitor.TryEnter(_scanLock) Then
+                    Try
+                        ScannDir(Settings.DataServerPath)
+                    Finally
+                        System.Threading.Monitor.Exit(_scanLock)
+                    End Try
+                End If
             End If
 
         End If
     End Sub
 
     Private WithEvents FolderViewer As IO.FileSystemWatcher
+    Private ReadOnly _scanLock As New Object
     Private Sub NewFileInXmlScannfolder(ByVal source As System.Object, ByVal e As System.IO.FileSystemEventArgs)
         Dim cFi As New IO.FileInfo(e.FullPath)
         'Warten bis File wieder freigegeben ist :
@@ -129,7 +139,11 @@ Public Class SYRINEX_DataServer
             ' A short pause gives the writer time to finish. Renamed, Changed and Created can all
             ' fire for one file, and each triggers a full rescan of the folder.
             System.Threading.Thread.Sleep(100)
-            ScannDir(Settings.DataServerPath)
+            Try
+                ScannDir(Settings.DataServerPath)
+            Catch ex As Exception
+                Log.Add(ex.Message, E_MachineID.BRALANOR, CLS_Log.E_LogType.Error)
+            End Try
         End If
     End Sub
 
@@ -138,13 +152,13 @@ Public Class SYRINEX_DataServer
     ''' the remaining files.
     ''' </summary>
     Public Sub ScannDir(ByVal path As String)
-
+        SyncLock _scanLock
         Try
             Dim Mode As E_Mode
             Dim di As New IO.DirectoryInfo(path)
             If Not di.Exists Then
                 Dim dri As New IO.DriveInfo(di.Root.Name)
-                If (dri.DriveType And IO.DriveType.Fixed) <> 0 Then
+                If dri.DriveType = IO.DriveType.Fixed Then
                     di.Create()
                 Else
                     ' When the folder is not created, GetFiles below throws and the Catch turns it
@@ -209,8 +223,10 @@ Public Class SYRINEX_DataServer
                 End If
             Next
         Catch ex As Exception
+            Log.Add(ex.ToString, E_MachineID.BRALANOR, CLS_Log.E_LogType.Error)
             Throw Texte.AsException("[90] unbekannter Fehler im XML-Data Server")
         End Try
+        End SyncLock
     End Sub
 
     ''' <summary>

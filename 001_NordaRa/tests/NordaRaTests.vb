@@ -399,4 +399,22 @@ Public Class NordaRaTests
         Assert.True(Env.WarteAuf(Function() File.Exists(Path.Combine(dir, "Backup", "Los9.XML")) OrElse File.Exists(Path.Combine(dir, "Los9.XML.ERR"))))
         Assert.Equal(1L, CLng(Env.Wert("SELECT COUNT(*) FROM TeileDaten WHERE LosName='Los9'")))
     End Sub
+
+    ''' <summary>A data server whose folder does not exist yet creates it and imports a lot dropped there.</summary>
+    <Fact>
+    Public Sub DataServer_CreatesMissingFolder_AndImportsLotDroppedThere()
+        Env.Start()
+        Dim alt As String = Mod_Main.Settings.DataServerPath
+        Dim neu As String = Path.Combine(Env.appPath, "DataServerNeu")
+        Mod_Main.Settings.DataServerPath = neu
+        Try
+            Dim server As New SYRINEX_DataServer
+            File.WriteAllText(Path.Combine(neu, "Los8.tmp"), "<Datei Name=""Los8""><OptiZuschnittdaten><Optidaten Name=""Los8""><Stabdaten StabNr=""1"" Rohlaenge=""6000"" ProfilName=""P1"" Farbe=""weiss"">" &
+                "<Teiledaten StabNr=""1"" TeileNr=""1"" Laenge=""900"" AnGehrung=""90"" AbGehrung=""90"" Barcode=""B81""/></Stabdaten></Optidaten></OptiZuschnittdaten></Datei>")
+            File.Move(Path.Combine(neu, "Los8.tmp"), Path.Combine(neu, "Los8.XML"))
+            Assert.True(Env.WarteAuf(Function() CLng(Env.Wert("SELECT COUNT(*) FROM TeileDaten WHERE LosName='Los8'")) = 1))
+        Finally
+            Mod_Main.Settings.DataServerPath = alt
+        End Try
+    End Sub
 End Class

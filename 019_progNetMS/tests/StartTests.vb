@@ -467,7 +467,8 @@ Public Class StartTests
     ''' <summary>
     ''' /Ende after the machine screen's Scan TPY in TwinCAT mode, on a desktop with a tray, where the scan's status
     ''' window showed its icon. The user's clicks on the 1280x1024 screen: OK on the start's boxes, the tray menu's
-    ''' header item, the system menu's Login as Admin (OK on its box), then its Scan TPY and the parser's SCAN.
+    ''' header item, the system menu's Login as Admin (OK on its box), then its Scan TPY and the parser's SCAN. The machine
+    ''' screen opens one cascade step down and right of the plug-in's start notices.
     ''' </summary>
     <Fact>
     Public Sub EndeAfterAScanTpyEndsTheProgram()
@@ -492,17 +493,17 @@ Public Class StartTests
             klicke(8, 8, 3, 2000)
             klicke(50, 20, 1, 25000)
             ok()
-            klicke(600, 521, 3, 2000)
-            klicke(661, 650, 1, 3000)
+            klicke(622, 543, 3, 2000)
+            klicke(683, 672, 1, 3000)
             klicke(774, 462, 1, 1500)
             klicke(620, 482, 1, 1000)
             klicke(680, 494, 1, 500)
             tray.Tippe("admin")
             klicke(634, 534, 1, 4000)
             ok()
-            klicke(600, 521, 3, 2000)
-            klicke(675, 410, 1, 5000)
-            klicke(728, 444, 1, 20000)
+            klicke(622, 543, 3, 2000)
+            klicke(697, 410, 1, 5000)
+            klicke(750, 466, 1, 20000)
             Dim gescannt = File.Exists(Path.Combine(ordner, "Maschine.tpe"))
             tray.Starte("progNetMS.exe", "/Ende", ordner).WaitForExit(60000)
             Dim code = tray.EndeCode(p)
