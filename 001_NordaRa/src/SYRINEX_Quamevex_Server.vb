@@ -6,6 +6,7 @@ Public Class SYRINEX_Quamevex_Server
     Private WithEvents _Ads As CLS_Ads
     Private _JobList As New List(Of CLS_QUAMEVEX_Server_Puffer)
     Private _DataServerTask As New Threading.Thread(AddressOf DataServerTask)
+    Private _WorkerRunning As Boolean
 
     Public Sub New()
         Try
@@ -18,11 +19,16 @@ Public Class SYRINEX_Quamevex_Server
             _Ads.AddDeviceNotificationEx(Settings.QUAMEVEX_TestStruktur & Settings.QUAMEVEX_Anf_Trigger, TwinCAT.Ads.AdsTransMode.OnChange, 0, 0, "Stab:" & Settings.QUAMEVEX_TestStruktur, GetType(Boolean))
             _Ads.AddDeviceNotificationEx(Settings.QUAMEVEX_TestStruktur2 & Settings.QUAMEVEX_Anf_Trigger, TwinCAT.Ads.AdsTransMode.OnChange, 0, 0, "Teil:" & Settings.QUAMEVEX_TestStruktur2, GetType(Boolean))
             ' If the queue is empty the thread ends after a single pass. New requests start a
-            ' fresh thread when the old one is no longer alive.
-            _DataServerTask.Start()
+            ' fresh thread when no worker is running.
+            SyncLock _JobList
+                If Not _WorkerRunning Then
+                    _WorkerRunning = True
+                    _DataServerTask.Start()
+                End If
+            End SyncLock
             Notifyer.AddNotify(Texte("SYRINEX_Quamevex_Server"), Texte("SYRINEX_Quamevex_Server Version {0} gestartet!", GetVersionFromResource), False, False)
         Catch ex As Exception
-
+            Notifyer.AddNotify(Texte("SYRINEX_Quamevex_Server"), ex.Message, True, True)
         End Try
     End Sub
 
@@ -31,17 +37,23 @@ Public Class SYRINEX_Quamevex_Server
         ' Only a trigger changing to True queues work. The False written back after processing is
         ' ignored here.
         If e.UserData.ToString.StartsWith("Stab:") AndAlso CBool(e.Value) Then
-            _JobList.Add(New CLS_QUAMEVEX_Server_Puffer(_Ads, e.UserData.ToString.Substring(5), CLS_QUAMEVEX_Server_Puffer.E_Quamevex_Type.Stab))
-            If _DataServerTask.IsAlive = False Then
-                _DataServerTask = New Threading.Thread(AddressOf DataServerTask)
-                _DataServerTask.Start()
-            End If
+            SyncLock _JobList
+                _JobList.Add(New CLS_QUAMEVEX_Server_Puffer(_Ads, e.UserData.ToString.Substring(5), CLS_QUAMEVEX_Server_Puffer.E_Quamevex_Type.Stab))
+                If Not _WorkerRunning Then
+                    _WorkerRunning = True
+                    _DataServerTask = New Threading.Thread(AddressOf DataServerTask)
+                    _DataServerTask.Start()
+                End If
+            End SyncLock
         ElseIf e.UserData.ToString.StartsWith("Teil:") AndAlso CBool(e.Value) Then
-            _JobList.Add(New CLS_QUAMEVEX_Server_Puffer(_Ads, e.UserData.ToString.Substring(5), CLS_QUAMEVEX_Server_Puffer.E_Quamevex_Type.Teil))
-            If _DataServerTask.IsAlive = False Then
-                _DataServerTask = New Threading.Thread(AddressOf DataServerTask)
-                _DataServerTask.Start()
-            End If
+            SyncLock _JobList
+                _JobList.Add(New CLS_QUAMEVEX_Server_Puffer(_Ads, e.UserData.ToString.Substring(5), CLS_QUAMEVEX_Server_Puffer.E_Quamevex_Type.Teil))
+                If Not _WorkerRunning Then
+                    _WorkerRunning = True
+                    _DataServerTask = New Threading.Thread(AddressOf DataServerTask)
+                    _DataServerTask.Start()
+                End If
+            End SyncLock
         End If
 
     End Sub
@@ -51,15 +63,24 @@ Public Class SYRINEX_Quamevex_Server
     ''' the queue is empty.
     ''' </summary>
     Private Sub DataServerTask()
-        Try
-            Do
-                If _JobList.Count > 0 Then
-                    _JobList(0).DoWork()
-                    _JobList.RemoveAt(0)
+        Dim job As CLS_QUAMEVEX_Server_Puffer
+        Do
+            SyncLock _JobList
+                If _JobList.Count = 0 Then
+                    _WorkerRunning = False
+                    Exit Do
                 End If
-            Loop While _JobList.Count <> 0
-        Catch ex As Exception
-        End Try
+                job = _JobList(0)
+            End SyncLock
+            Try
+                job.DoWork()
+            Catch ex As Exception
+                Notifyer.AddNotify(Texte("SYRINEX_Quamevex_Server"), ex.Message, False, False)
+            End Try
+            SyncLock _JobList
+                _JobList.RemoveAt(0)
+            End SyncLock
+        Loop
     End Sub
 
 End Class
