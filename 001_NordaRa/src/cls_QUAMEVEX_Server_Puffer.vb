@@ -204,18 +204,22 @@ Public Class CLS_QUAMEVEX_Server_Puffer
         ' Verbindung herstellen
         con = New System.Data.OleDb.OleDbConnection(conString)
         con.Open()
+        Dim comsql As System.Data.OleDb.OleDbCommand = Nothing
+        Try
         ' Beschreibung des Abfragestrings auf die Datenbank
         Dim CommandString As String = "SELECT COUNT (*)"
         CommandString = CommandString & " FROM StabDaten INNER JOIN TeileDaten ON (StabDaten.LosName = TeileDaten.LosName) AND (StabDaten.StabNr = TeileDaten.StabNr)"
         CommandString = CommandString & " WHERE (((StabDaten.Freigabe) Is Not Null) AND ((StabDaten.Stornierung) Is Null) AND ((StabDaten.Fertig) Is Null));"
 
-        Dim comsql As New System.Data.OleDb.OleDbCommand(CommandString, con)
+        comsql = New System.Data.OleDb.OleDbCommand(CommandString, con)
 
         ' Datenbank auslesen
         anzahl = CInt(comsql.ExecuteScalar)
-        comsql.Dispose()
-        ' Verbindung schließen
-        con.Close()
+        Finally
+            If comsql IsNot Nothing Then comsql.Dispose()
+            ' Verbindung schließen
+            con.Close()
+        End Try
         Return anzahl
     End Function
 
