@@ -20,6 +20,7 @@ Module Datensatz
 
         If Form1.dgvStabdaten.RowCount = 0 Then Return
 
+        Stahl_vorhanden = False
         Try
             ' Clearing the steel rows keeps cuts from an earlier run out of this file. Any error
             ' from Clear is ignored.
@@ -45,6 +46,7 @@ Module Datensatz
         ' FileMode.Create replaces an existing file of the same name.
         Dim Ausgabe_Stream As New FileStream(Path.Combine(Pfad, dateiname), FileMode.Create)
         Dim Ausgabe_Datei As New StreamWriter(Ausgabe_Stream)
+        Try
 
         Dim teilanzahl As Integer = 1
         Dim stabanzahl As Integer = 1
@@ -54,9 +56,9 @@ Module Datensatz
         Dim Wagensort As New SortiererFach()
 
         Ausgabe_Datei.WriteLine("<?xml version=""1.0"" encoding=""UTF-8""?>" + vbCrLf + _
-                                "<Datei Name=""" + dateiname + ".xml" + """>" + vbCrLf + _
+                                "<Datei Name=""" + SecurityElement.Escape(dateiname) + """>" + vbCrLf + _
                                 "<OptiZuschnittdaten>" + vbCrLf + _
-                                "<Optidaten Name=""" + dateiname + """ Lauf=""" + dateiname + """>" + vbCrLf)
+                                "<Optidaten Name=""" + SecurityElement.Escape(dateiname) + """ Lauf=""" + SecurityElement.Escape(dateiname) + """>" + vbCrLf)
 
 
         If Form1.dgvStabdaten.SelectedRows.Count = 0 Then
@@ -70,12 +72,12 @@ Module Datensatz
             ' to the right data row.
             Dim drvStabdaten As DataSet1.StabdatenRow = CType(Form1.StabdatenBindingSource.Item(Form1.dgvStabdaten.SelectedRows.Item(i).Index), DataRowView).Row
 
-            Ausgabe_Datei.WriteLine("<Stabdaten" + " StabNr=""" + CStr(stabanzahl) + """ Rohlaenge=""" + CStr(drvStabdaten.Rohlaenge) + """ Normlaenge=""" + CStr(drvStabdaten.Rohlaenge) + """ " + "Laufbahn=""" + "1" + """ " + "Bezeichnung=""" + drvStabdaten.Bezeichnung + """ " + "ProfilName=""" + drvStabdaten.Profilname + """ " + "Farbe=""" + """" + " > ")
+            Ausgabe_Datei.WriteLine("<Stabdaten" + " StabNr=""" + CStr(stabanzahl) + """ Rohlaenge=""" + CStr(drvStabdaten.Rohlaenge) + """ Normlaenge=""" + CStr(drvStabdaten.Rohlaenge) + """ " + "Laufbahn=""" + "1" + """ " + "Bezeichnung=""" + SecurityElement.Escape(drvStabdaten.Bezeichnung) + """ " + "ProfilName=""" + SecurityElement.Escape(drvStabdaten.Profilname) + """ " + "Farbe=""" + """" + " > ")
             ' These ersetzen slots feed the label placeholders #S, #P, #B and #O.
             ersetzen(2) = CStr(stabanzahl)
-            ersetzen(5) = drvStabdaten.Profilname
-            ersetzen(6) = drvStabdaten.Bezeichnung
-            ersetzen(7) = Form1.txtDateiname.Text
+            ersetzen(5) = SecurityElement.Escape(drvStabdaten.Profilname)
+            ersetzen(6) = SecurityElement.Escape(drvStabdaten.Bezeichnung)
+            ersetzen(7) = SecurityElement.Escape(Form1.txtDateiname.Text)
 
             Dim drv2 As New DataView(Form1.DataSet1.Teiledaten)
             drv2.Sort = "TeilOrder ASC"
@@ -236,10 +238,9 @@ Module Datensatz
 
         Ausgabe_Datei.WriteLine("</Optidaten>")
 
-        ' Stahl_vorhanden is module level, so once True it stays True for later calls in the same
-        ' session.
+        ' Stahl_vorhanden is module level and is reset at the start of each call.
         If Stahl_vorhanden Then
-            Ausgabe_Datei.WriteLine("<StahlOptidaten Name=""" + dateiname + """ Lauf=""" + dateiname + """>")
+            Ausgabe_Datei.WriteLine("<StahlOptidaten Name=""" + SecurityElement.Escape(dateiname) + """ Lauf=""" + SecurityElement.Escape(dateiname) + """>")
 
 
             Dim Stabnummer As Integer = 1
@@ -265,14 +266,14 @@ Module Datensatz
                     'Ausnahme: Fuhrwerk
                     If tmpStahl.Stahlanwahl = 3 Then Continue For
 
-                    ' A piece is placed only if the bar still has a positive remainder after its
-                    ' length plus 4.
-                    If übrigelänge - tmpStahl.Stahllaenge - 4 <= 0 Then Exit For
+                    ' After the first piece of a bar, a piece is placed only if the bar still has
+                    ' a positive remainder after its length plus 4.
+                    If j > i AndAlso übrigelänge - tmpStahl.Stahllaenge - 4 <= 0 Then Exit For
 
                     ' A steel bar holds only consecutive pieces with the same steel name; the
                     ' first other name starts a new bar.
                     If (alterstahlstabname = tmpStahl.Stahlname) Then
-                        Ausgabe_Datei.WriteLine("      <StahlTeiledaten TeileNr=""" + CStr(tmpStahl.StahlteileNr) + """ Kommission=""" + Form1.txtDateiname.Text + """ TeileLaenge=""" + CStr(tmpStahl.Stahllaenge) + """ AnGehrung=""90"" AbGehrung=""90"" Stahlanwahl=""" + CStr(CInt(tmpStahl.Stahlanwahl)) + """ PVCTeileNr=""" + CStr(tmpStahl.PVCTeilenummer) + """ />")
+                        Ausgabe_Datei.WriteLine("      <StahlTeiledaten TeileNr=""" + CStr(tmpStahl.StahlteileNr) + """ Kommission=""" + SecurityElement.Escape(Form1.txtDateiname.Text) + """ TeileLaenge=""" + CStr(tmpStahl.Stahllaenge) + """ AnGehrung=""90"" AbGehrung=""90"" Stahlanwahl=""" + CStr(CInt(tmpStahl.Stahlanwahl)) + """ PVCTeileNr=""" + CStr(tmpStahl.PVCTeilenummer) + """ />")
                     Else
                         Exit For
                     End If
@@ -292,7 +293,9 @@ Module Datensatz
         Ausgabe_Datei.WriteLine("</Datei>")
 
         ' Close flushes the writer and releases the file.
-        Ausgabe_Datei.Close()
+        Finally
+            Ausgabe_Datei.Close()
+        End Try
         MessageBox.Show("Der Datensatz """ & Form1.txtDateiname.Text & """" & "wurde erstellt.")
 
     End Sub

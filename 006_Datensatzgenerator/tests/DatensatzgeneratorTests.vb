@@ -122,6 +122,28 @@ Public Class DatensatzgeneratorTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A steel piece longer than the raw steel bar still gets its cut, and a description with "&amp;" gives a
+    ''' readable file.
+    ''' </summary>
+    <Fact>
+    Public Sub Datensatz_LangerStahlUndBezeichnungMitUnd()
+        Using u As New Umgebung()
+            Dim f = u.Hauptfenster()
+            Variablen._CopyValid = True
+            f.lstStahl.SelectedIndex = 2
+            StabMitTeil(f, "P70", "6400")
+            Stab(f).Bezeichnung = "Rahmen & Flügel"
+            f.txtDateiname.Text = "Lang"
+            f.cmdGenXML.PerformClick()
+
+            Dim Datei = XDocument.Load(Path.Combine(u.Ordner, "Projekte/Lang.xml"))
+            Assert.Equal("Rahmen & Flügel", Datei.Descendants("Stabdaten").Single().Attribute("Bezeichnung").Value)
+            ' 6400 - 2 * 70 = 6260, longer than the 6000 raw steel
+            Assert.Equal("6260", Datei.Descendants("StahlTeiledaten").Single().Attribute("TeileLaenge").Value)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Datensatz_UnregistrierteKopieErzeugtNichts()
         Using u As New Umgebung()

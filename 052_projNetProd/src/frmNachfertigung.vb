@@ -883,8 +883,8 @@ Friend Class frmNachfertigung
                     For i = 0 To reader.FieldCount - 1
                         fieldName = ""
                         fieldName = reader.GetName(i)
-                        ' Column names are compared in lower case here and in the part block. Only
-                        ' Bezeichnung is XML-escaped; every other value is written raw.
+                        ' Column names are compared in lower case here and in the part block. Values
+                        ' are XML-escaped, as a description or profile name may hold free text.
                         Select Case fieldName.ToLower
                             Case ""
                             Case "id"
@@ -918,6 +918,7 @@ Friend Class frmNachfertigung
                                 sWert = ""
                                 Try
                                     sWert = reader.Item(i).ToString
+                                    sWert = Security.SecurityElement.Escape(sWert)
                                 Catch ex As Exception
                                     sWert = ""
                                 End Try
@@ -1441,6 +1442,7 @@ clLength:
                                 sWert = ""
                                 Try
                                     sWert = reader.Item(i).ToString
+                                    sWert = Security.SecurityElement.Escape(sWert)
                                 Catch ex As Exception
                                     sWert = ""
                                 End Try

@@ -1082,9 +1082,8 @@ Friend Class frmReorderJob
                         colName = ""
                         colName = drStab.GetName(j)
                         ' Identity, status and key columns are dropped because the new job sets
-                        ' its own. Farbe, ProfilFarbe and Bezeichnung are escaped because they may
-                        ' hold free text. All other columns are written through ToString
-                        ' unescaped.
+                        ' its own. Values are escaped because they may hold free text, such as a
+                        ' profile name with an ampersand.
                         Select Case colName
                             Case ""
                             Case "ID"
@@ -1140,6 +1139,7 @@ Friend Class frmReorderJob
                                 colData = ""
                                 Try
                                     colData = drStab(j).ToString
+                                    colData = System.Security.SecurityElement.Escape(colData)
                                 Catch ex As Exception
                                     colData = ""
                                 End Try
@@ -1719,6 +1719,7 @@ Friend Class frmReorderJob
                                 colData = ""
                                 Try
                                     colData = drStab(j).ToString
+                                    colData = System.Security.SecurityElement.Escape(colData)
                                 Catch ex As Exception
                                     colData = ""
                                 End Try

@@ -90,6 +90,22 @@ Public Class ProdTests
     End Sub
 
     <Fact>
+    Public Sub NachfertigungWritesAProfileNameWithAnAmpersandAsAValidJobFile()
+        Dim p = Start()
+        Sql("prog.mdb", "INSERT INTO LosNamen (LosName, LadeDatum) VALUES ('G7','2026-03-06 08:00:00');" &
+            "INSERT INTO StabDaten (ID, LosName, StabNr, Laufbahn, Bezeichnung, ProfilName, RohLaenge) VALUES (9,'G7',1,0,'Sprosse','P&80',6000);" &
+            "INSERT INTO TeileDaten (LosName, StabNr, TeileNr, Bezeichnung, TeileLaenge, AnGehrung, AbGehrung) VALUES ('G7',1,1,'Quer',600,90,90);")
+        p.showNachf()
+        Dim f = projNetProd.modNetProd.fNachf
+        Waehle(f.gridWahl, "Bezeichnung", "Sprosse")
+        f.mnuAddSelect.PerformClick()
+        Dim vorher = Directory.GetFiles(Path.Combine(appPath, "Prod"), "ReCut*.xml")
+        f.mnuNachf.PerformClick()
+        Dim neu = Directory.GetFiles(Path.Combine(appPath, "Prod"), "ReCut*.xml").Except(vorher).Single()
+        Assert.Equal("P&80", XDocument.Load(neu).Descendants("Stabdaten").Single().Attribute("ProfilName").Value)
+    End Sub
+
+    <Fact>
     Public Sub PlcReCutRequestOfAnUnknownBarcodeAnswersNoDataFound()
         Start().showNachf()
         SetPlc("Value", "AddPieceBarcodeIfVisible#BC-XX")
