@@ -9,7 +9,8 @@ Public Class DxfReader
 #Region "lokale Variablen"
 
     ''' <summary>
-    ''' Every line of the drawing, held in memory, with each "." already turned into ",".
+    ''' Every line of the drawing, held in memory, with each "." already turned into the current
+    ''' culture's decimal separator.
     ''' </summary>
     Private _dxfStream As String()
 
@@ -40,9 +41,9 @@ Public Class DxfReader
                 _dxfStream = FS.File.ReadAllLines(_File)
                 For i As Integer = 0 To _dxfStream.Count - 1
                     ' This runs on every line, not only numbers, so the later implicit and CSng
-                    ' conversions read "12,5" as twelve and a half under a comma culture. Names
-                    ' containing a dot are stored with a comma instead.
-                    _dxfStream(i) = _dxfStream(i).Replace(".", ",")
+                    ' conversions read "12.5" as twelve and a half under the current culture. Under
+                    ' a comma culture, names containing a dot are stored with a comma instead.
+                    _dxfStream(i) = _dxfStream(i).Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
                 Next
 
                 ' _ReadCAD catches its own exceptions, so the message below only appears for
@@ -78,6 +79,7 @@ Public Class DxfReader
                             Dim _LinienRaster As String = String.Empty
                             ''''''Layer einlesen
                             For j As Integer = i + 1 To _dxfStream.Count - 2
+                                If _dxfStream(j).ToString = "  0" And _dxfStream(j + 1).ToString = "ENDTAB" Then Exit For
                                 If _dxfStream(j).ToString = "  2" Then
                                     Select Case _dxfStream(j + 1).ToString
                                         Case "LAYER"
@@ -104,21 +106,20 @@ Public Class DxfReader
                                                                 ' into column _6.
                                                                 _LayerName = _dxfStream(l + 1).ToString
                                                             Case "  0"
+                                                                ' A record is written only when the next "  0"
+                                                                ' (following record or ENDTAB) is reached, which
+                                                                ' collects all of its fields first.
+                                                                Dim _Row As GrafikElementeDataSet.LayerRow = _dataset.Layer.NewLayerRow()
+                                                                _Row._2 = _Layer
+                                                                _Row._62 = _Farbe
+                                                                _Row._6 = _LayerName
+                                                                _Row._Objekt = _Objekt
+                                                                _dataset.Layer.Rows.Add(_Row)
                                                                 If _dxfStream(l + 1).ToString = "ENDTAB" Then
                                                                     ' Next i adds one, so the outer scan resumes at
                                                                     ' index l, the "  0" line before ENDTAB.
                                                                     i = l - 1
                                                                     GoTo _Ende
-                                                                Else
-                                                                    ' A record is written only when the "  0" of the
-                                                                    ' following record is reached, which collects all of
-                                                                    ' its fields first.
-                                                                    Dim _Row As GrafikElementeDataSet.LayerRow = _dataset.Layer.NewLayerRow()
-                                                                    _Row._2 = _Layer
-                                                                    _Row._62 = _Farbe
-                                                                    _Row._6 = _LayerName
-                                                                    _Row._Objekt = _Objekt
-                                                                    _dataset.Layer.Rows.Add(_Row)
                                                                 End If
                                                                 ' Setting k to l - 1 makes Next k land on l, which
                                                                 ' is the "  0" that opens the next record.
@@ -159,16 +160,15 @@ Public Class DxfReader
                                                                 End If
 
                                                             Case "  0"
+                                                                Dim _Row As GrafikElementeDataSet.LinienRow = _dataset.Linien.NewLinienRow()
+                                                                _Row._2 = _Layer
+                                                                _Row._3 = _Linientyp
+                                                                _Row._LineRaster = _LinienRaster
+                                                                _Row._Objekt = _Objekt
+                                                                _dataset.Linien.Rows.Add(_Row)
                                                                 If _dxfStream(l + 1).ToString = "ENDTAB" Then
                                                                     i = l - 1
                                                                     GoTo _Ende
-                                                                Else
-                                                                    Dim _Row As GrafikElementeDataSet.LinienRow = _dataset.Linien.NewLinienRow()
-                                                                    _Row._2 = _Layer
-                                                                    _Row._3 = _Linientyp
-                                                                    _Row._LineRaster = _LinienRaster
-                                                                    _Row._Objekt = _Objekt
-                                                                    _dataset.Linien.Rows.Add(_Row)
                                                                 End If
                                                                 k = l - 1
                                                                 Exit For
@@ -191,8 +191,8 @@ Public Class DxfReader
                         Case "SECTION"
 
                             For j As Integer = i + 1 To _dxfStream.Count - 2
-                                ' Only the ENTITIES section is read. Other sections are passed
-                                ' over line by line.
+                                ' Only the ENTITIES section is read here. Other sections are left
+                                ' to the outer scan.
                                 If _dxfStream(j).ToString = "  2" And _dxfStream(j + 1).ToString = "ENTITIES" Then
 
                                     For k As Integer = j + 1 To _dxfStream.Count - 2
@@ -372,6 +372,8 @@ _Weiter:
                                         ' restart inside entities already read.
                                         j = k - 1
                                     Next
+                                ElseIf _dxfStream(j).ToString = "  2" Then
+                                    Exit For
                                 End If
                                 ' Keeps the outer index near the section scan so those lines are
                                 ' not matched again as TABLE or SECTION.

@@ -73,10 +73,9 @@ Partial Public Class Form1
                                             LineRaster_length = LineRaster.Count - 1
                                             For lrl As Integer = 0 To LineRaster_length
                                                 ' DashPattern does not accept zero-length entries,
-                                                ' so zeros become a short dash. "0,5" is read by
-                                                ' CSng in the current culture, so it only means 0.5
-                                                ' where the comma is the decimal separator.
-                                                If LineRaster(lrl) = "0" Then LineRaster(lrl) = "0,5"
+                                                ' so zeros become a short dash of 0.5, written in
+                                                ' the current culture that CSng reads it back in.
+                                                If LineRaster(lrl) = "0" Then LineRaster(lrl) = CStr(0.5)
                                             Next
                                             ' With 0 or 1 entries, or more than 7, the pen stays
                                             ' solid.
@@ -111,7 +110,7 @@ Partial Public Class Form1
                                     Dim LineRaster_length As Integer
                                     LineRaster_length = LineRaster.Count - 1
                                     For lrl As Integer = 0 To LineRaster_length
-                                        If LineRaster(lrl) = "0" Then LineRaster(lrl) = "0,5"
+                                        If LineRaster(lrl) = "0" Then LineRaster(lrl) = CStr(0.5)
                                     Next
                                     Select Case LineRaster.Count
                                         Case 0

@@ -461,11 +461,11 @@ Partial Public Class Form1
 
     Private Sub txtInfoProfilname_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtInfoProfilname.TextChanged
         If txtInfoProfilname.Text = String.Empty Then Exit Sub
-        ' The flag is false while the Profil table is emptied and refilled. Invalidate only queues
+        ' The flag is false while the tables are emptied and refilled. Invalidate only queues
         ' a repaint, so the drawing happens after the flag is true again.
         Variablen._ZeichnenProfil = False
         Dim reader As New DxfReader
-        Me.GrafikElementeDataSet.Profil.Clear()
+        Me.GrafikElementeDataSet.Clear()
         ' This runs on TextChanged, so every change to the name reloads the drawing file from the
         ' Bilder\Profile folder under Variablen.ATName.
         reader.ReadDxf(Variablen.ATName & "Bilder/Profile/" & txtInfoProfilname.Text & ".dxf", Me.GrafikElementeDataSet, "Profil")

@@ -223,6 +223,33 @@ Public Class DatensatzgeneratorTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The drawing's layers and line types are read, once however often it is loaded, and a decimal
+    ''' point reads as one where the culture writes it so.
+    ''' </summary>
+    <Fact>
+    Public Sub DxfZeichnung_LayerLinientypenUndDezimalpunkt()
+        Dim Kultur = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Using u As New Umgebung()
+                Dim f = u.Hauptfenster()
+                f.txtInfoProfilname.Text = "P70"
+                f.txtInfoProfilname.Text = "P7"
+                f.txtInfoProfilname.Text = "P70"
+                Assert.Equal({"ACHSE", "0"}, f.GrafikElementeDataSet.Layer.Select(Function(l) l._2).ToArray())
+                Assert.Equal("5;3", f.GrafikElementeDataSet.Linien.Single(Function(l) l._2 = "DASHED")._LineRaster)
+
+                File.WriteAllLines(Path.Combine(u.Ordner, "Bilder/Profile/R12.dxf"), {"  0", "SECTION", "  2", "ENTITIES", "  0", "CIRCLE", "  8", "0", " 10", "12.5", " 20", "0", " 40", "2.5", "  0", "ENDSEC", "  0", "EOF"})
+                f.txtInfoProfilname.Text = "R12"
+                Assert.Equal(12.5F, f.GrafikElementeDataSet.Profil.Single()._10)
+                Assert.Equal(5.0F, f.GrafikElementeDataSet.Profil.Single()._40)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Kultur
+        End Try
+    End Sub
+
     <Fact>
     Public Sub EinstellungenUndDatensatz_WerdenUnterDataGespeichertUndGeladen()
         Using u As New Umgebung()
