@@ -52,7 +52,7 @@ Partial Public Class Form1
                     ' This works out to a downward shift of height / 0.95 drawing units. Example:
                     ' height 80 gives about 84.2. It makes room for the negated y values used in
                     ' _Draw.
-                    .TranslateTransform(10, panDraw.Size.Height / CSng(panDraw.Height / CDbl(txtInfoHöhe.Text) * 0.95))
+                    .TranslateTransform(10, panDraw.Size.Height / CSng(panDraw.Height / fProfilHeight * 0.95))
                 End With
                 ' Rows with a negative _62 are not drawn. Other values pick the RGB row from
                 ' _ACADColour, so they must lie inside that table.
@@ -138,6 +138,7 @@ Partial Public Class Form1
                         _Draw(g, L.ElementTyp, L._10, L._11, L._20, L._21, L._40, L._50, L._51, p)
                     Catch ex As Exception
                     End Try
+                    p.Dispose()
                 End If
             Next
         Catch ex As Exception
@@ -445,9 +446,6 @@ Partial Public Class Form1
             End If
         End If
 
-        ' The part row is added before the steel conversions below. If one of them throws, the
-        ' part stays without a Stahldaten row.
-        DataSet1.Teiledaten.Rows.Add(dr)
         '###########Stahlberechnungen########
         Dim _calcStahl As clsCalcStahl
         _calcStahl = New clsCalcStahl
@@ -455,6 +453,9 @@ Partial Public Class Form1
         ' Stahlberechnung returns its results through the VarStahl* values read below, so this
         ' call must come first.
         _calcStahl.Stahlberechnung(lstStahl.SelectedIndex, CDbl(txtteilelaenge.Text), CDbl(txtStahllaenge.Text), CDbl(txtStahleinschubtiefe.Text), CDbl(txtKorrTiefe.Text), CDbl(txtInfoHöhe.Text), CDbl(txtInfoUeberschlag.Text), optStahlAutoCalc.Checked)
+        ' The part row is added after the steel conversions above, so if one of them throws, no
+        ' part is left without a Stahldaten row.
+        DataSet1.Teiledaten.Rows.Add(dr)
         Dim drStahl As DataSet1.StahldatenRow
         drStahl = DataSet1.Stahldaten.NewStahldatenRow
         ' The TeilID is taken from the table's last row, which is the part added above. The grid

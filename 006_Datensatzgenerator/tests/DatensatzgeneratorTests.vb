@@ -42,6 +42,19 @@ Public Class DatensatzgeneratorTests
     End Sub
 
     <Fact>
+    Public Sub TeilHinzufuegen_OhneStahllaengeLegtKeinTeilOhneStahlAn()
+        Using u As New Umgebung()
+            Dim f = u.Hauptfenster()
+            f.optStahlManCalc.Checked = True
+            f.lstStahl.SelectedIndex = 1
+            f.txtStahllaenge.Text = ""
+            Assert.ThrowsAny(Of InvalidCastException)(Sub() StabMitTeil(f, "P70", "1000"))
+            Assert.Equal(1, f.DataSet1.Stabdaten.Count)
+            Assert.Empty(f.DataSet1.Teiledaten)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Stahlberechnung_AktualisiertStahlDesStabes()
         Using u As New Umgebung()
             Dim f = u.Hauptfenster()
