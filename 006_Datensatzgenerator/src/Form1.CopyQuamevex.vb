@@ -371,7 +371,7 @@ Partial Public Class Form1
 
         Dim objconn As New OleDbConnection
         Dim objcmd As New OleDbCommand
-        Dim objreader As OleDbDataReader
+        Dim objreader As OleDbDataReader = Nothing
         Dim objdt As New DataTable
         Dim objRow As DataSet2.StabdatenRow
         Dim objrow2 As DataSet2.QuamevexRow
@@ -388,6 +388,7 @@ Partial Public Class Form1
         objcmd.Connection = objconn
         objcmd.CommandText = "select * from profilliste"
 
+        Try
         objconn.Open()
         objreader = objcmd.ExecuteReader()
 
@@ -453,6 +454,10 @@ Partial Public Class Form1
 
         objreader.Close()
         objconn.Close()
+        Finally
+            If objreader IsNot Nothing Then objreader.Close()
+            objconn.Close()
+        End Try
 
 
     End Sub
