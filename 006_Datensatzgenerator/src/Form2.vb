@@ -41,7 +41,7 @@ Public Class Form2
         Dim tempstring As String
         Dim tempFilterliste As New List(Of String)
 
-        If CheckedListBox1.SelectedIndex = 0 Then
+        If CheckedListBox1.SelectedIndex = -1 Then
             Exit Sub
         End If
 
