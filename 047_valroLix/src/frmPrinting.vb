@@ -390,8 +390,7 @@ Partial Friend Class frmPrinting
 
     ''' <summary>
     ''' Paints the caption with a gradient or a solid fill, depending on GradientMode, and draws the
-    ''' text centered in the clip rectangle. A text 200 px wide on a clip 768 px wide starts at x =
-    ''' 284.
+    ''' text centered in the label. A text 200 px wide on a label 768 px wide starts at x = 284.
     ''' </summary>
     Private Sub lblLabelData_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles lblLabelData.Paint
         Try
@@ -399,7 +398,7 @@ Partial Friend Class frmPrinting
             Dim ltOrientationBrush As Brush
 
             'Graphic-Fläche erzeugen (entspricht jeweils dem gp-Rechteck!!)
-            rectTitle = New Rectangle(0, 0, e.ClipRectangle.Width, e.ClipRectangle.Height)
+            rectTitle = New Rectangle(0, 0, lblLabelData.ClientRectangle.Width, lblLabelData.ClientRectangle.Height)
 
             Dim colorCapFrom As Color = CType(colorSchemaData.getDataFromSchema(clsColorSchema.SCHEMADATA_ID.CAPTIONCOLOR, False, 0, BaseGridDisplFormat.DefaultGridSplitCaptionColor), Color)
             Dim colorCapTo As Color = CType(colorSchemaData.getDataFromSchema(clsColorSchema.SCHEMADATA_ID.CAPTIONCOLOR2, False, 0, BaseGridDisplFormat.DefaultGridSplitCaptionColor2), Color)
@@ -426,12 +425,14 @@ Partial Friend Class frmPrinting
             drawFont = New Font(lblLabelData.Font.Name, 10)
             Dim tsize As SizeF = GetTextSize(lblLabelData.Text, lblLabelData)
 
-            Dim gp As New Point(CInt((e.ClipRectangle.Width - tsize.Width) / 2), CInt((e.ClipRectangle.Height - tsize.Height) / 2))
+            Dim gp As New Point(CInt((rectTitle.Width - tsize.Width) / 2), CInt((rectTitle.Height - tsize.Height) / 2))
             Try
                 e.Graphics.DrawString(lblLabelData.Text, drawFont, drawBrush, gp)
             Catch
 
             End Try
+            drawBrush.Dispose()
+            drawFont.Dispose()
 
 
 

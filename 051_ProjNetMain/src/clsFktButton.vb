@@ -1625,7 +1625,7 @@ Friend Class clsFktButton
                 Dim img As Image = Me.Image
 
                 'set a retangle to be painted, 1 less on each side to be able to paint the borders afterwards
-                Dim r As New Rectangle(e.ClipRectangle.X, e.ClipRectangle.Y, e.ClipRectangle.Width - 1, e.ClipRectangle.Height - 1)
+                Dim r As New Rectangle(0, 0, Me.ClientRectangle.Width - 1, Me.ClientRectangle.Height - 1)
 
                 If isActive Then
                     ' Gradient from a lighter tint to the base colour. Hover reverses it and a
@@ -1659,25 +1659,30 @@ Friend Class clsFktButton
                 G.Clear(Me.Parent.BackColor) 'erstmal alles löschen? Dann brauche ich kein Transparent nur Parent Ebene
                 'draw the gradient filled rectangle
                 G.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-                G.FillRectangle(New Drawing2D.LinearGradientBrush(r, col1, col2, Drawing2D.LinearGradientMode.ForwardDiagonal), r)
+                Using gradBrush As New Drawing2D.LinearGradientBrush(r, col1, col2, Drawing2D.LinearGradientMode.ForwardDiagonal)
+                    G.FillRectangle(gradBrush, r)
+                End Using
                 ' Without an image, lblText goes top left and the button text is centred. With an
                 ' image, the text goes in a strip at the bottom.
+                Using lblBrush As New SolidBrush(lblcol)
+                    G.DrawString(lblText, Font, lblBrush, 0.0F, 0.0F)
+                End Using
                 Select Case If(img Is Nothing, 1, 0)
                     Case 1
                         Dim text As New StringFormat()
 
                         'Set the parameters for the text placement
-                        G.DrawString(lblText, Font, New SolidBrush(lblcol), 0.0F, 0.0F)
                         text.Alignment = StringAlignment.Center
                         text.LineAlignment = StringAlignment.Center
                         text.Trimming = StringTrimming.Character
-                        G.DrawString(MyBase.Text, Font, New SolidBrush(fontcol), e.ClipRectangle, text) 'paint the text
+                        Using textBrush As New SolidBrush(fontcol)
+                            G.DrawString(MyBase.Text, Font, textBrush, Me.ClientRectangle, text) 'paint the text
+                        End Using
                     Case 0
-                        G.DrawString(lblText, Font, New SolidBrush(lblcol), 0.0F, 0.0F)
                         If MyBase.Text = "" Then
-                            drawImage(G, img, e.ClipRectangle)
+                            drawImage(G, img, Me.ClientRectangle)
                         Else
-                            drawImageWithText(G, img, MyBase.Text, fontcol, e.ClipRectangle)
+                            drawImageWithText(G, img, MyBase.Text, fontcol, Me.ClientRectangle)
                         End If
                 End Select
 
@@ -1732,7 +1737,9 @@ Friend Class clsFktButton
             strFormat.Trimming = StringTrimming.Character
             ' 20 px text strip ending 2 px above the bottom of rec.
             strRec = New Rectangle(rec.Left, rec.Top + rec.Height - 22, rec.Width, 20)
-            Graphics.DrawString(Me.Text, Font, New SolidBrush(StringColor), strRec, strFormat)
+            Using textBrush As New SolidBrush(StringColor)
+                Graphics.DrawString(Me.Text, Font, textBrush, strRec, strFormat)
+            End Using
         End Sub
 
         Public Sub drawImage(ByRef Graphics As Graphics, ByRef img As Image, ByVal rec As Rectangle)
