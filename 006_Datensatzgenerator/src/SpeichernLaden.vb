@@ -190,7 +190,8 @@ Module SpeichernLaden
         myfs.InitialDirectory = Variablen.AppPath & "\Projekte\"
         myfs.Filter = "xml|*.xml"
 
-        If myfs.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+        If myfs.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
+            Exit Sub
         End If
 
         'Setdaten u. Teiledaten leeren

@@ -288,6 +288,24 @@ Public Class DatensatzgeneratorTests
     End Sub
 
     <Fact>
+    Public Sub SetLaden_AbbrechenBehaeltDaten()
+        Using u As New Umgebung()
+            Dim f = u.Hauptfenster()
+            StabMitTeil(f, "P70", "1000")
+            Dim Abbruch As New Timer With {.Interval = 50}
+            AddHandler Abbruch.Tick, Sub()
+                                         For Each d As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "DialogForm").ToList()
+                                             Abbruch.Stop()
+                                             d.DialogResult = DialogResult.Cancel
+                                         Next
+                                     End Sub
+            Abbruch.Start()
+            f.SetLadenToolStripMenuItem.PerformClick()
+            Assert.Equal(1, f.DataSet1.Teiledaten.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ToDo_NotizenAnlegenUndErledigen()
         Using u As New Umgebung()
             Dim f = u.Hauptfenster()
