@@ -8,17 +8,18 @@ Module Visualisierung
     Public Sub t()
         ' The panel is cleared before any checks, so a zero length or a missing current row leaves
         ' it empty rather than showing the previous part.
-        Form1.panZeichen.CreateGraphics.Clear(Form1.BackColor)
+        Dim g As Graphics = Form1.panZeichen.CreateGraphics
+        g.Clear(Form1.BackColor)
+        Dim stiftschwarz As New Pen(System.Drawing.Color.Black, 2)
+        Dim stiftrot As New Pen(System.Drawing.Color.Red, 1)
+        Dim stiftgrün As New Pen(System.Drawing.Color.Green, 1)
+        Dim fontArail As New Font("Arial", 8)
+        Dim myBrush As Brush = New SolidBrush(Color.Red)
         Try
             Dim drDatavievw As DataSet1.TeiledatenRow
             drDatavievw = CType(CType(Form1.TeiledatenBindingSource.Current(), DataRowView).Row, DataSet1.TeiledatenRow)
             If drDatavievw.Laenge = 0 Then Exit Sub
 
-            Dim stiftschwarz As New Pen(System.Drawing.Color.Black, 2)
-            Dim stiftrot As New Pen(System.Drawing.Color.Red, 1)
-            Dim stiftgrün As New Pen(System.Drawing.Color.Green, 1)
-            Dim fontArail As New Font("Arial", 8)
-            Dim myBrush As Brush = New SolidBrush(Color.Red)
             Dim Winkel_AN_ID As Integer
             Dim Winkel_AB_ID As Integer
             ' This shifts every shape down 20 px, so the part outline occupies y = 40 to 70.
@@ -65,63 +66,63 @@ Module Visualisierung
 
             'Anschnitt
             If Winkel_AN_ID = 1 Then
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 5, 20 + yverschiebe, 35, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 5, 20 + yverschiebe, 35, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 5, 20 + yverschiebe, 35, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 5, 20 + yverschiebe, 35, 20 + yverschiebe)
             ElseIf Winkel_AN_ID = 2 Then
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 5, 20 + yverschiebe, 5, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 5, 20 + yverschiebe, 35, 20 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 5, 50 + yverschiebe, 35, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 5, 20 + yverschiebe, 5, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 5, 20 + yverschiebe, 35, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 5, 50 + yverschiebe, 35, 50 + yverschiebe)
             ElseIf Winkel_AN_ID = 3 Then
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 5, 35 + yverschiebe, 20, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 5, 35 + yverschiebe, 20, 20 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 20, 50 + yverschiebe, 35, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 20, 20 + yverschiebe, 35, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 5, 35 + yverschiebe, 20, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 5, 35 + yverschiebe, 20, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 20, 50 + yverschiebe, 35, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 20, 20 + yverschiebe, 35, 20 + yverschiebe)
             ElseIf Winkel_AN_ID = 4 Then
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 5, 35 + yverschiebe, 20, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 5, 35 + yverschiebe, 5, 20 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 20, 50 + yverschiebe, 35, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 5, 20 + yverschiebe, 35, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 5, 35 + yverschiebe, 20, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 5, 35 + yverschiebe, 5, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 20, 50 + yverschiebe, 35, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 5, 20 + yverschiebe, 35, 20 + yverschiebe)
             ElseIf Winkel_AN_ID = 5 Then
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 5, 35 + yverschiebe, 5, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 5, 35 + yverschiebe, 20, 20 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 5, 50 + yverschiebe, 35, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 20, 20 + yverschiebe, 35, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 5, 35 + yverschiebe, 5, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 5, 35 + yverschiebe, 20, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 5, 50 + yverschiebe, 35, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 20, 20 + yverschiebe, 35, 20 + yverschiebe)
             ElseIf Winkel_AN_ID = 0 Then
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 5, 20 + yverschiebe, 35, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 5, 20 + yverschiebe, 35, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 5, 20 + yverschiebe, 35, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 5, 20 + yverschiebe, 35, 20 + yverschiebe)
             End If
 
             'Abschnitt
             If Winkel_AB_ID = 1 Then
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 35 + endx, 50 + yverschiebe, 65 + endx, 20 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 35 + endx, 20 + yverschiebe, 65 + endx, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 35 + endx, 50 + yverschiebe, 65 + endx, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 35 + endx, 20 + yverschiebe, 65 + endx, 20 + yverschiebe)
             ElseIf Winkel_AB_ID = 2 Then
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 65 + endx, 20 + yverschiebe, 65 + endx, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 35 + endx, 20 + yverschiebe, 65 + endx, 20 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 35 + endx, 50 + yverschiebe, 65 + endx, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 65 + endx, 20 + yverschiebe, 65 + endx, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 35 + endx, 20 + yverschiebe, 65 + endx, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 35 + endx, 50 + yverschiebe, 65 + endx, 50 + yverschiebe)
             ElseIf Winkel_AB_ID = 3 Then
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 65 + endx, 35 + yverschiebe, 50 + endx, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 65 + endx, 35 + yverschiebe, 50 + endx, 20 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 50 + endx, 50 + yverschiebe, 35 + endx, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 50 + endx, 20 + yverschiebe, 35 + endx, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 65 + endx, 35 + yverschiebe, 50 + endx, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 65 + endx, 35 + yverschiebe, 50 + endx, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 50 + endx, 50 + yverschiebe, 35 + endx, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 50 + endx, 20 + yverschiebe, 35 + endx, 20 + yverschiebe)
             ElseIf Winkel_AB_ID = 4 Then
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 65 + endx, 35 + yverschiebe, 50 + endx, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 65 + endx, 35 + yverschiebe, 65 + endx, 20 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 50 + endx, 50 + yverschiebe, 35 + endx, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 65 + endx, 20 + yverschiebe, 35 + endx, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 65 + endx, 35 + yverschiebe, 50 + endx, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 65 + endx, 35 + yverschiebe, 65 + endx, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 50 + endx, 50 + yverschiebe, 35 + endx, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 65 + endx, 20 + yverschiebe, 35 + endx, 20 + yverschiebe)
             ElseIf Winkel_AB_ID = 5 Then
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 65 + endx, 35 + yverschiebe, 65 + endx, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 65 + endx, 35 + yverschiebe, 50 + endx, 20 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 65 + endx, 50 + yverschiebe, 35 + endx, 50 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 50 + endx, 20 + yverschiebe, 35 + endx, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 65 + endx, 35 + yverschiebe, 65 + endx, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 65 + endx, 35 + yverschiebe, 50 + endx, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 65 + endx, 50 + yverschiebe, 35 + endx, 50 + yverschiebe)
+                g.DrawLine(stiftschwarz, 50 + endx, 20 + yverschiebe, 35 + endx, 20 + yverschiebe)
             ElseIf Winkel_AB_ID = 0 Then
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 35 + endx, 50 + yverschiebe, 65 + endx, 20 + yverschiebe)
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 35 + endx, 20 + yverschiebe, 65 + endx, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 35 + endx, 50 + yverschiebe, 65 + endx, 20 + yverschiebe)
+                g.DrawLine(stiftschwarz, 35 + endx, 20 + yverschiebe, 65 + endx, 20 + yverschiebe)
             End If
 
             'Verbindung
-            Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 35, 20 + yverschiebe, 35 + endx, 20 + yverschiebe)
-            Form1.panZeichen.CreateGraphics.DrawLine(stiftschwarz, 35, 50 + yverschiebe, 35 + endx, 50 + yverschiebe)
+            g.DrawLine(stiftschwarz, 35, 20 + yverschiebe, 35 + endx, 20 + yverschiebe)
+            g.DrawLine(stiftschwarz, 35, 50 + yverschiebe, 35 + endx, 50 + yverschiebe)
 
             'Bearbeitungswerkzeuge eintragen'
             Dim j As Integer
@@ -138,16 +139,18 @@ Module Visualisierung
                     ' This uses the same scale as the part outline, and the +5 below matches the
                     ' outline's start at x = 5. For example, XPos 1000 is drawn at x ≈ 233.6.
                     tempposition = 0.22857142857142856 * drBearbeitung.XPos
-                    Form1.panZeichen.CreateGraphics.DrawLine(stiftrot, 5 + tempposition, 15 + yverschiebe, 5 + tempposition, 55 + yverschiebe)
-                    With Form1.panZeichen.CreateGraphics
-                        ' The label origin omits the 5 px offset. The -90° rotation makes the text
-                        ' run upward from the top of the red line. ResetTransform affects only
-                        ' this Graphics, not the ones used for the lines.
-                        .TranslateTransform(tempposition, 15 + yverschiebe)
-                        .RotateTransform(-90)
-                        .DrawString(drBearbeitung.QuamevexNr, fontArail, myBrush, 0, 0)
-                        .ResetTransform()
-                    End With
+                    g.DrawLine(stiftrot, 5 + tempposition, 15 + yverschiebe, 5 + tempposition, 55 + yverschiebe)
+                    Using gText As Graphics = Form1.panZeichen.CreateGraphics
+                        With gText
+                            ' The label origin omits the 5 px offset. The -90° rotation makes the text
+                            ' run upward from the top of the red line. ResetTransform affects only
+                            ' this Graphics, not the ones used for the lines.
+                            .TranslateTransform(tempposition, 15 + yverschiebe)
+                            .RotateTransform(-90)
+                            .DrawString(drBearbeitung.QuamevexNr, fontArail, myBrush, 0, 0)
+                            .ResetTransform()
+                        End With
+                    End Using
                 End If
             Next
 
@@ -156,10 +159,17 @@ Module Visualisierung
                 xstep = _XMarkPos / 0.22857142857142856
                 ' _XMarkPos is used directly as a panel x coordinate, with neither scaling nor the
                 ' 5 px offset.
-                Form1.panZeichen.CreateGraphics.DrawLine(stiftgrün, CSng(_XMarkPos), 10 + yverschiebe, CSng(_XMarkPos), 60 + yverschiebe)
+                g.DrawLine(stiftgrün, CSng(_XMarkPos), 10 + yverschiebe, CSng(_XMarkPos), 60 + yverschiebe)
             End If
 
         Catch ex As Exception
+        Finally
+            stiftschwarz.Dispose()
+            stiftrot.Dispose()
+            stiftgrün.Dispose()
+            fontArail.Dispose()
+            myBrush.Dispose()
+            g.Dispose()
         End Try
     End Sub
 
