@@ -74,6 +74,7 @@ Public Class XLS
             Dim CountRows As Int16 = 1
             'Infos schreiben
             For Each row As DataSet1.ToDoRow In Form1.DataSet1.ToDo
+                If row.RowState = DataRowState.Deleted Then Continue For
                 ' Row 1 keeps the template header. Entry n goes to row n+1, and any template rows
                 ' below are shifted down.
                 ws_new.InsertRow(CountRows + 1, 1)
@@ -114,6 +115,8 @@ Public Class XLS
 
             _ExcelFile.Save()
         End Using
+        _excel.Dispose()
+        _stream.Dispose()
 
         System.Diagnostics.Process.Start(Pfad)
     End Sub
@@ -161,6 +164,8 @@ Public Class XLS
             dt.Rows.Add(datarow)
         Next
 
+        _excel.Dispose()
+        _stream.Dispose()
         Return dt
     End Function
 End Class
