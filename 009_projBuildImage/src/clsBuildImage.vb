@@ -100,17 +100,18 @@ Public Class clsBuildImage
                 mFile = f
                 If printDoc Is Nothing Then
                     printDoc = New PrintDocument
+                    ' The handler is attached only when the document is created, so repeated
+                    ' calls do not print each page twice.
+                    AddHandler printDoc.PrintPage, AddressOf Me.PrintPage
+                    ' This replaces the default controller so that no printing progress dialog
+                    ' is shown.
+                    printDoc.PrintController = New StandardPrintController
                     If Not printDoc.PrinterSettings.IsValid Then
                         errRet = "Error: cannot find the default printer."
                         MsgBox("Error: cannot find the default printer.")
                     Else
-                        ' The handler is attached only when the document is created, so repeated
-                        ' calls do not print each page twice.
-                        AddHandler printDoc.PrintPage, AddressOf Me.PrintPage
-                        ' This replaces the default controller so that no printing progress dialog
-                        ' is shown.
-                        printDoc.PrintController = New StandardPrintController
                         printDoc.Print()
+                        retVal = 0
                     End If
                 Else
                     If Not printDoc.PrinterSettings.IsValid Then
@@ -118,6 +119,7 @@ Public Class clsBuildImage
                         MsgBox("Error: cannot find the default printer.")
                     Else
                         printDoc.Print()
+                        retVal = 0
                     End If
                 End If
             End If
@@ -133,6 +135,7 @@ Public Class clsBuildImage
         Dim m As Drawing.Imaging.Metafile = New Drawing.Imaging.Metafile(mFile)
         ' This draws a single page at the top-left, since HasMorePages stays False.
         ev.Graphics.DrawImage(m, New Point(0, 0))
+        m.Dispose()
     End Sub
 
     ''' <summary>
@@ -182,12 +185,12 @@ Public Class clsBuildImage
 
         ' *Select Case
         Select Case UCase(IO.Path.GetExtension(f))
-            ' Extensions other than those listed save nothing, and ".TIF" and ".JPEG" are not
-            ' matched. With errors ignored, the result is 0 in every case.
+            ' Extensions other than those listed save nothing and return 1, and ".TIF" and ".JPEG"
+            ' are not matched. A failed step also returns 1.
             Case ".EMF"
-                bmp.Save(f, System.Drawing.Imaging.ImageFormat.Emf)
+                retVal = genRestImage(f, para)
             Case ".WMF"
-                bmp.Save(f, System.Drawing.Imaging.ImageFormat.Wmf)
+                retVal = genRestImage(f, para)
             Case ".JPG"
                 bmp.Save(f, System.Drawing.Imaging.ImageFormat.Jpeg)
             Case ".BMP"
@@ -200,7 +203,14 @@ Public Class clsBuildImage
                 bmp.Save(f, System.Drawing.Imaging.ImageFormat.Icon)
             Case ".TIFF"
                 bmp.Save(f, System.Drawing.Imaging.ImageFormat.Tiff)
+            Case Else
+                retVal = 1
         End Select
+        If Err.Number <> 0 Then retVal = 1
+        imgGraphics.Dispose()
+        Font.Dispose()
+        Font2.Dispose()
+        bmp.Dispose()
         Err.Clear()
         '####################################################################
         Return retVal
@@ -242,11 +252,14 @@ Public Class clsBuildImage
         Dim Font2 As New Font("Arial", 10)
 
         imgGraphics.Save()
-        myMetafile.Dispose()
         imgGraphics.Dispose()
+        myMetafile.Dispose()
+        Font.Dispose()
+        Font2.Dispose()
+        form.Dispose()
 
-        ' On Error Resume Next skips any failed step, and retVal is never changed, so this always
-        ' returns 0.
+        ' On Error Resume Next skips any failed step, and a failed step makes this return 1.
+        If Err.Number <> 0 Then retVal = 1
         Err.Clear()
         '####################################################################
         Return retVal

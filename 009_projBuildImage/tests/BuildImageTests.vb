@@ -42,8 +42,13 @@ Public Class BuildImageTests
     <Fact>
     Public Sub GenRestImageBMP_UnknownExtensionSavesNothing()
         Dim f = Path.Combine(dir, "rest.jpeg")
-        Assert.Equal(0S, New clsBuildImage().genRestImageBMP(f, {"1250"}))
+        Assert.Equal(1S, New clsBuildImage().genRestImageBMP(f, {"1250"}))
         Assert.False(File.Exists(f))
+    End Sub
+
+    <Fact>
+    Public Sub GenRestImageBMP_FailedSaveReturnsError()
+        Assert.Equal(1S, New clsBuildImage().genRestImageBMP(Path.Combine(dir, "missing", "rest.png"), {"1250"}))
     End Sub
 
     <Fact>
