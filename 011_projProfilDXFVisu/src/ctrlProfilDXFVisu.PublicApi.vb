@@ -222,7 +222,7 @@ Partial Public Class ctrlProfilDXFVisu
     '****************************************************************************
 
     Public Function LoadDXFProfilPicture(ByVal profilname As String, Optional ByVal withGrid As Boolean = True) As Integer
-        ' Forwards to LoadProfilPicture, which always returns 0.
+        ' Forwards to LoadProfilPicture, which returns 0 unless an exception is caught (1000).
         Return LoadProfilPicture(profilname, withGrid)
     End Function
 
@@ -286,11 +286,11 @@ Partial Public Class ctrlProfilDXFVisu
                 End With
             End If
         Catch
-
+            iErr = 1000
         End Try
 
-        ' iErr is never changed, so this returns 0 even when nothing is drawn or an exception is
-        ' swallowed.
+        ' iErr is changed only when an exception is caught, so this returns 0 even when nothing
+        ' is drawn.
         Return iErr
     End Function
 
@@ -315,7 +315,7 @@ Partial Public Class ctrlProfilDXFVisu
                                               Optional ByVal toolColor As Color = Nothing, _
                                               Optional ByVal withGrid As Boolean = True) As Object
 
-        ' This stays CALL_SUCCEED on every path, including when the editor is off and when an
+        ' This stays CALL_SUCCEED on every path, including when the editor is off, unless an
         ' exception is caught.
         Dim iErr As Object = visuDxf_ReturnIds.CALL_SUCCEED
 
@@ -328,6 +328,7 @@ Partial Public Class ctrlProfilDXFVisu
                     .BNr = bearbNr
                     .ParameterName = getNcParametername(paramName)
                     .bParamFromExtern = False
+                    .WkzColor = toolColor
                     .bShowGrid = withGrid
                     'ohne Buttons
                     .BackgroundState = 10
@@ -336,7 +337,7 @@ Partial Public Class ctrlProfilDXFVisu
                 End With
             End If
         Catch
-
+            iErr = visuDxf_ReturnIds.GEN_EXCEPTION
         End Try
 
 
@@ -412,7 +413,7 @@ Partial Public Class ctrlProfilDXFVisu
                 End With
             End If
         Catch
-
+            iErr = 1000
         End Try
 
         Return iErr
