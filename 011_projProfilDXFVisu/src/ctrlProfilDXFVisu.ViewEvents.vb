@@ -100,9 +100,10 @@ Partial Public Class ctrlProfilDXFVisu
 
         Dim running As Integer = 0                                  'interner Rückgabewert der Funktion, zunächst alles als fehlerhaft ausgeführt angenommen
 
+        Dim dbDxfConnection As New OleDbConnection
+        Dim dbDxfCommand As New OleDbCommand
+
         Try
-            Dim dbDxfConnection As New OleDbConnection
-            Dim dbDxfCommand As New OleDbCommand
             Dim actReader As OleDbDataReader
             Dim profils As String() = Nothing, cntr As Integer = 0
 
@@ -140,7 +141,7 @@ Partial Public Class ctrlProfilDXFVisu
                         ' is not held open while the converter runs.
                         dbDxfConnection.Close()
 
-                        If Not profils Is Nothing AndAlso profils.GetLength(0) > 0 Then
+                        If Not profils Is Nothing AndAlso cntr > 0 Then
                             ' This overload uses the stored paths as they are, with no trimming
                             ' and no trailing backslash added.
                             If IO.Directory.Exists(sCvDxfPath) Then
@@ -164,6 +165,9 @@ Partial Public Class ctrlProfilDXFVisu
 
         Catch
             running = 1000
+        Finally
+            dbDxfCommand.Dispose()
+            dbDxfConnection.Dispose()
         End Try
 
         Return running
