@@ -18,7 +18,9 @@ Partial Public Class ctrlProfilDXFVisu
             Dim cn As New OleDbConnection
             Dim dCmd As New OleDbCommand
             Dim sqlStr As String
+            Dim dReader As OleDbDataReader = Nothing
 
+            Try
             cn.ConnectionString = sDBConnectionString
             cn.Open()
             dCmd.Connection = cn
@@ -29,10 +31,10 @@ Partial Public Class ctrlProfilDXFVisu
             dCmd.CommandText = sqlStr
 
             ' Cleared before reading, so each load replaces earlier entries. A duplicate ID makes
-            ' Add throw, and the Catch then ends loading with only the rows read so far.
+            ' Add throw, and the Catch then ends loading and clears the entries read so far.
             dicNCParameter.Clear()
 
-            Dim dReader As OleDbDataReader = dCmd.ExecuteReader
+            dReader = dCmd.ExecuteReader
             If dReader.HasRows Then
 
                 Dim sName As String
@@ -69,8 +71,13 @@ Partial Public Class ctrlProfilDXFVisu
 
             End If
             cn.Close()
+            Finally
+                If dReader IsNot Nothing Then dReader.Close()
+                cn.Dispose()
+            End Try
 
         Catch ex As Exception 'this is allowed
+            dicNCParameter.Clear()
 
         End Try
 
@@ -453,6 +460,8 @@ Partial Public Class ctrlProfilDXFVisu
 
             ElseIf Not modDxf.ConvertDxfProfil_Runs Then
 
+                Dim dReader As OleDbDataReader = Nothing
+                Try
                 cn.ConnectionString = sDBConnectionString
                 cn.Open()
                 dCmd.Connection = cn
@@ -462,7 +471,7 @@ Partial Public Class ctrlProfilDXFVisu
                 "From Profilliste"
                 dCmd.CommandText = sqlStr
 
-                Dim dReader As OleDbDataReader = dCmd.ExecuteReader
+                dReader = dCmd.ExecuteReader
 
                 If dReader.HasRows Then
                     With dReader
@@ -475,6 +484,10 @@ Partial Public Class ctrlProfilDXFVisu
                     End With
                 End If
                 cn.Close()
+                Finally
+                    If dReader IsNot Nothing Then dReader.Close()
+                    cn.Dispose()
+                End Try
 
                 Dim k As String = ""
 
@@ -505,7 +518,7 @@ Partial Public Class ctrlProfilDXFVisu
                 End If
 
                 If Not sName Is Nothing Then
-                    If sName.GetLength(0) > 0 Then
+                    If iCount > 0 Then
                         If Directory.Exists(sCvDxfPath) Then
 
                             ' converts all zipped dxf's at sDxfPath to sCvDxfPath
