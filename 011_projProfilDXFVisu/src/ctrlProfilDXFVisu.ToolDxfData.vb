@@ -334,7 +334,7 @@ Partial Public Class ctrlProfilDXFVisu
                             ' brackets. Each row is one named parameter with its value in Wert.
                             objCommand.CommandText = "Select * FROM  [NC-ParameterListe Query] Where IDParameter=" & actBearbData.IDParam
                             objDataReader = objCommand.ExecuteReader()
-                            ' The loop runs inside the Try, so a name or value that fails to
+                            ' The loop runs inside the Try, so a name that fails to
                             ' convert ends it, and the later parameters are not read.
                             Do While objDataReader.Read
                                 Dim sKey As String
@@ -345,9 +345,9 @@ Partial Public Class ctrlProfilDXFVisu
                                 With objDataReader
                                     sKey = .Item("Parametername").ToString
                                     sVal = .Item("Wert").ToString
-                                    ' Wert must be numeric text. CDbl parses it with the current
-                                    ' culture.
-                                    dVal = CDbl(sVal)
+                                    ' Wert must be numeric text in the current culture. Rows
+                                    ' with an empty or non-numeric Wert are skipped.
+                                    If Not Double.TryParse(sVal, dVal) Then Continue Do
 
                                     ' Names with "sTiefe" must be tested before "Tiefe", because
                                     ' VorPosTiefe names contain both.
