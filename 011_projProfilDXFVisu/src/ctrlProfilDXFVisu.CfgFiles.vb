@@ -370,9 +370,10 @@ Partial Public Class ctrlProfilDXFVisu
                                 End If
                             End If
                         Loop Until sTmp Is Nothing
-                        sw.Close()
                     Catch ex As Exception
 
+                    Finally
+                        If sw IsNot Nothing Then sw.Close()
                     End Try
 
                     ' The defaults below only fill gaps left by the file. A value read from the
@@ -648,19 +649,21 @@ Partial Public Class ctrlProfilDXFVisu
                             sArr(1) = sArr(1).Trim
                             sArr(1) = sArr(1).ToUpper
                             Try
-                                tc.Angle = sArr(1)
+                                tc.Angle = Val(sArr(1).Replace(",", "."))
                             Catch ex As Exception
                                 tc.Angle = 0
                             End Try
 
-                            ' The length field is optional. Two-field lines set only the angle.
+                            ' The length field is optional. Two-field lines get a length of 0.
                             If sArr.GetUpperBound(0) > 1 Then
                                 sArr(2) = sArr(2).Trim.ToUpper
                                 Try
-                                    tc.Length = sArr(2)
+                                    tc.Length = Val(sArr(2).Replace(",", "."))
                                 Catch ex As Exception
                                     tc.Length = 0
                                 End Try
+                            Else
+                                tc.Length = 0
                             End If
 
                             Try
@@ -771,7 +774,7 @@ Partial Public Class ctrlProfilDXFVisu
                             sArr(1) = sArr(1).ToUpper
                             Dim dvalue As Double
                             Try
-                                dvalue = sArr(1)
+                                dvalue = Val(sArr(1).Replace(",", "."))
                             Catch ex As Exception
                                 dvalue = 0
                             End Try
