@@ -508,10 +508,10 @@ Partial Public Class ctrlProfilDXFVisu
                                                                     ' If evaluation reports errors or throws, the tool
                                                                     ' number divided by 10 is used instead. For example,
                                                                     ' tool number 125 becomes 12.5.
-                                                                    dataRow = dbResult.Item(.varTool(0)) / 10
+                                                                    dataRow = dbResult.Item(.varTool(0)) / 10 & ";"
                                                                 End If
                                                             Catch
-                                                                dataRow = dbResult.Item(.varTool(0)) / 10
+                                                                dataRow = dbResult.Item(.varTool(0)) / 10 & ";"
                                                             End Try
 
                                                         End If
@@ -605,6 +605,7 @@ Partial Public Class ctrlProfilDXFVisu
                             fsWrite.WriteLine(dataRow)
 
                             For j = 0 To arrModule.GetUpperBound(0)
+                                For i = 0 To .sTables.GetUpperBound(0)
                                 Try
                                     xDoc.Load(.path & arrModule(j) & "\" & .sTables(i) & ".xml")
 
@@ -643,6 +644,7 @@ Partial Public Class ctrlProfilDXFVisu
 
                                 Catch
                                 End Try
+                                Next
                             Next
                         Catch
 
