@@ -241,8 +241,8 @@ Partial Public Class ctrlProfilDXFVisu
                         End Try
                     End If
                     ' The folder is checked without the trailing separator, and the separator is
-                    ' appended afterwards.
-                    If Not sCvDxfPath.EndsWith("\") Then sCvDxfPath &= "\"
+                    ' appended afterwards to a non-empty path.
+                    If sCvDxfPath.Length > 0 AndAlso Not sCvDxfPath.EndsWith("\") Then sCvDxfPath &= "\"
 
                 Catch
                     sCvDxfPath = ""
