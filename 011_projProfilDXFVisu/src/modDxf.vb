@@ -207,8 +207,7 @@ Module modDxf
                                      ByVal picWidth As Integer, ByVal picHeight As Integer, _
                                      Optional ByVal usePicSize As Boolean = False, Optional ByVal useProfillage As Boolean = False) As Boolean
         ' Starts the batch conversion in the background and returns True if it started. An empty
-        ' list or an empty target path returns False, as does a start that throws, for example
-        ' while the worker is still busy.
+        ' list, an empty target path or a busy worker returns False, as does a start that throws.
         Dim bRetVal As Boolean = False
         Try
             ' The worker is created once. Handlers are added only here, so repeated calls do not
@@ -219,7 +218,7 @@ Module modDxf
                 AddHandler convertDxfWorker.RunWorkerCompleted, AddressOf convertWorker_Completed
                 convertDxfWorker.WorkerSupportsCancellation = True
             End If
-            If sProfile.Length > 0 AndAlso cvPath.Length > 0 Then
+            If Not convertDxfWorker.IsBusy AndAlso sProfile.Length > 0 AndAlso cvPath.Length > 0 Then
                 ' The array is kept by reference, and the worker strips prefixes and extensions in
                 ' place, so the caller's array changes.
                 convertDxfProfile.Name = sProfile
@@ -261,7 +260,7 @@ Module modDxf
         Dim bRetVal As Boolean = False
         Try
             importWorker_Init()
-            If filePathDXF.Length > 0 Then
+            If Not importDxfWorker.IsBusy AndAlso filePathDXF.Length > 0 Then
                 importDxfData = Nothing
                 importDxfData = New DxfImportData
                 importDxfData.filePath = filePathDXF
@@ -283,7 +282,7 @@ Module modDxf
         Dim bRetVal As Boolean = False
         Try
             importWorker_Init()
-            If filePathbitmap.Length > 0 Then
+            If Not importDxfWorker.IsBusy AndAlso filePathbitmap.Length > 0 Then
                 importDxfData = Nothing
                 importDxfData = New DxfImportData
                 importDxfData.filePath = filePathbitmap
@@ -461,6 +460,7 @@ Module modDxf
         Try
             disposeBitmap(bmpProfil)
             disposeBitmap(bmpTool)
+            disposeBitmap(bmpCnvProfil)
             If importDxfWorker IsNot Nothing Then
                 If importDxfWorker.IsBusy Then importDxfWorker.CancelAsync()
                 RemoveHandler importDxfWorker.DoWork, AddressOf importWorker_DoWork
@@ -523,10 +523,9 @@ Module modDxf
                     Next i
                     For j = 0 To dxfToPaint.Block.GetUpperBound(0)
                         If dxfToPaint.Block(j).Entities IsNot Nothing Then
-                            ' Black block entities are drawn green with alpha 255 - 2j. From block
-                            ' 128 on the alpha is negative, FromArgb throws, and the remaining
-                            ' entities are not drawn.
-                            Col = Color.FromArgb(255 - 2 * j, Color.Green)
+                            ' Black block entities are drawn green with alpha 255 - 2j, which
+                            ' starts again at 255 from block 128 on.
+                            Col = Color.FromArgb(255 - (2 * j) Mod 256, Color.Green)
                             For i = 0 To dxfToPaint.Block(j).Entities.GetUpperBound(0)
                                 showDXFGeometrie(g, dxfToPaint.Block(j).Entities, i, 0, 0, 0, 0, Layer, Col)
                             Next i
@@ -583,7 +582,9 @@ Module modDxf
                 actVisuData.SafetyData.PrfWidth = dxfRef.xBound.Max
             End If
             If visuData.Ok Then
+                Dim oldImage As Image = picB.Image
                 picB.Image = New Bitmap(picB.Width, picB.Height)
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 Using g As Graphics = Graphics.FromImage(picB.Image)
                     g.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.HighSpeed
                     g.PixelOffsetMode = System.Drawing.Drawing2D.PixelOffsetMode.HighSpeed
@@ -624,8 +625,10 @@ Module modDxf
             ' bitmap resolution: a 2 mm difference becomes 2 / 25.4 * 192 = 15.1 px. Y is negated
             ' because DXF Y runs opposite to bitmap Y.
             With dxfRef.actDotShift
-                .dX = modDxf.MillimetersToPixels(lastPoint.X - newPoint.X, 192)
-                .dY = -modDxf.MillimetersToPixels(lastPoint.Y - newPoint.Y, 192)
+                ' scalPicToVisuData multiplies the shift by ActualScaling, so it is passed in
+                ' picture-box pixels.
+                .dX = modDxf.MillimetersToPixels(lastPoint.X - newPoint.X, 192) / visuData.ActualScaling
+                .dY = -modDxf.MillimetersToPixels(lastPoint.Y - newPoint.Y, 192) / visuData.ActualScaling
                 .OnVisuInPixel = srcPoint
             End With
             Show_ProfilAndTool(picB, dxfRef, actVisuData, resetRefData, mausInfo)
@@ -847,6 +850,8 @@ Module modDxf
                 Loop
             End If
         Catch
+        Finally
+            If drawPen IsNot Nothing Then drawPen.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -947,9 +952,11 @@ Module modDxf
         Dim scalY As Single
         Dim pRecW, pRecH As Single
         Try
-            ' g comes from bmpProfil, so every mm/pixel conversion below uses the 192 dpi of the
-            ' base bitmap, not the screen DPI.
-            Using g As Graphics = Graphics.FromImage(bmpProfil)
+            ' g comes from a small bitmap of its own with the 192 dpi of the base bitmap, so every
+            ' mm/pixel conversion below uses that resolution, not the screen DPI.
+            Using bmpDpi As Bitmap = New Bitmap(1, 1)
+            bmpDpi.SetResolution(192, 192)
+            Using g As Graphics = Graphics.FromImage(bmpDpi)
                 If ((picBSize.Width <> vData.trgRectangle.Width) OrElse (picBSize.Height <> vData.trgRectangle.Height)) Then changedSizeToVisu = True
                 If (Not (vData.Ok) OrElse resetVisuData) OrElse changedSizeToVisu Then
                     ' Bounds width with MinFrame added on both sides. Example: X from -20 to 80 mm
@@ -1050,6 +1057,7 @@ Module modDxf
                         End If
                     End If
                 End If
+            End Using
             End Using
         Catch exc As Exception
         End Try
@@ -1154,6 +1162,7 @@ Module modDxf
             CheckFileformat = 0
         Finally
             fr.BaseStream.Seek(0, SeekOrigin.Begin)
+            fr.DiscardBufferedData()
         End Try
     End Function
 #End Region
@@ -1212,6 +1221,7 @@ Module modDxf
         Catch exc As Exception
         Finally
             fr.BaseStream.Seek(0, SeekOrigin.Begin)
+            fr.DiscardBufferedData()
         End Try
     End Function
     ''' <summary>
@@ -1461,8 +1471,8 @@ Module modDxf
                     tG.Data(0).Value = cVal(Geo.Data, 10)
                     tG.Data(1).Value = cVal(Geo.Data, 20)
                     tG.Data(2).Value = cVal(Geo.Data, 40)
-                    tG.Data(3).Value = modDxf.RoundVal(cVal(Geo.Data, 50), 5)
-                    tG.Data(4).Value = modDxf.RoundVal(cVal(Geo.Data, 51), 5)
+                    tG.Data(3).Value = CDbl(modDxf.RoundVal(cVal(Geo.Data, 50), 5))
+                    tG.Data(4).Value = CDbl(modDxf.RoundVal(cVal(Geo.Data, 51), 5))
                     ' A negative extrusion Z mirrors the arc across the Y axis. The centre X
                     ' changes sign, and the start and end angles are mirrored and swapped, so
                     ' 30°..90° becomes 90°..150°, still counter-clockwise.
@@ -1476,16 +1486,16 @@ Module modDxf
                     ReDim tG.Data(2)
                     Dim dim0 As Integer = 1
                     ' Circles and ellipses are mirrored only for an extrusion Z of exactly -1.
-                    If cVal(Geo.Data, 230) = -1 Then dim0 = -1
-                    tG.Data(0).Value = cVal(Geo.Data, 10) * dim0
+                    If Val(cVal(Geo.Data, 230)) = -1 Then dim0 = -1
+                    tG.Data(0).Value = Val(cVal(Geo.Data, 10)) * dim0
                     tG.Data(1).Value = cVal(Geo.Data, 20)
                     tG.Data(2).Value = cVal(Geo.Data, 40)
                     ReDim Geo.Data(2)
                 Case "ELLIPSE"
                     ReDim tG.Data(6)
                     Dim dim0 As Integer = 1
-                    If cVal(Geo.Data, 230) = -1 Then dim0 = -1
-                    tG.Data(0).Value = cVal(Geo.Data, 10) * dim0
+                    If Val(cVal(Geo.Data, 230)) = -1 Then dim0 = -1
+                    tG.Data(0).Value = Val(cVal(Geo.Data, 10)) * dim0
                     tG.Data(1).Value = cVal(Geo.Data, 20)
                     tG.Data(2).Value = cVal(Geo.Data, 11)
                     tG.Data(3).Value = cVal(Geo.Data, 21)
@@ -1602,6 +1612,7 @@ Module modDxf
                                 ByVal cX As Single, ByVal cY As Single, ByVal angle As Double, Optional ByVal Tiefe As Double = 0, _
                                 Optional ByVal lay As String = "", Optional ByVal mergeColour As Color? = Nothing, Optional ByVal bNoPicRotate As Boolean = True)
         Dim X1, Y1, X2, Y2, cx_1, cy_1, Angle1, Angle2, Ang1, Ang2, rad As Double
+        Dim drawPen As Pen = Nothing
         Try
             ' ruft die einzelnen Unterroutinen auf ....
             If lay <> "" And lay <> dxfGeo(geoIndex).Layer_8 Then Exit Sub
@@ -1651,7 +1662,7 @@ Module modDxf
                     Ang2 = Val(dxfGeo(geoIndex).Data(4).Value)
                     ' Arcs whose start and end angles lie within 1°, also across 360° (e.g. 359.5°
                     ' to 0.3°), are drawn as a straight line between their end points. This path
-                    ' uses the raw centre, without rotation, offset or plunge.
+                    ' moves the end points like a line, with rotation, offset and plunge.
                     If Abs(Ang1 - Ang2) <= 1 Or (Ang1 > Ang2 And 360 + Ang2 - Ang1 <= 1) Then
                         ' Hier zeichne ich in Wahrheit kein Bogen ...sondern eine Linie
                         rad = Val(dxfGeo(geoIndex).Data(2).Value)
@@ -1659,7 +1670,31 @@ Module modDxf
                         cy_1 = Sin(Val(dxfGeo(geoIndex).Data(3).Value) * PI / 180) * rad + Y1
                         X2 = Cos(Val(dxfGeo(geoIndex).Data(4).Value) * PI / 180) * rad + X1
                         Y2 = Sin(Val(dxfGeo(geoIndex).Data(4).Value) * PI / 180) * rad + Y1
-                        showDXFLine(g, drawPen, 1, cx_1, cy_1, X2, Y2)
+                        X1 = cx_1
+                        Y1 = cy_1
+                        If angle <> 0 Then
+                            cx_1 = modDxf.RotationX(X1, Y1, angle)
+                            cy_1 = modDxf.RotationY(X1, Y1, angle)
+                            X1 = cx_1
+                            Y1 = cy_1
+                            cx_1 = modDxf.RotationX(X2, Y2, angle)
+                            cy_1 = modDxf.RotationY(X2, Y2, angle)
+                            X2 = cx_1
+                            Y2 = cy_1
+                        End If
+                        X1 = X1 + cX
+                        Y1 = Y1 + cY
+                        X2 = X2 + cX
+                        Y2 = Y2 + cY
+                        If Tiefe <> 0 Then
+                            cx_1 = modDxf.EintauchenX(Tiefe, angle)
+                            cy_1 = modDxf.EintauchenY(Tiefe, angle)
+                            X1 = X1 + cx_1
+                            Y1 = Y1 + cy_1
+                            X2 = X2 + cx_1
+                            Y2 = Y2 + cy_1
+                        End If
+                        showDXFLine(g, drawPen, 1, X1, Y1, X2, Y2)
                     Else
                         rad = Val(dxfGeo(geoIndex).Data(2).Value)
                         Angle1 = Val(dxfGeo(geoIndex).Data(3).Value)
@@ -1748,6 +1783,8 @@ Module modDxf
                 Case Else
             End Select
         Catch exc As Exception
+        Finally
+            If drawPen IsNot Nothing Then drawPen.Dispose()
         End Try
     End Sub
     Public Sub SetGeoDataKey(ByRef Geo As Geometrie)
@@ -2059,7 +2096,14 @@ Module modDxf
             ftf = New Font("Arial", Size)
             fb = New SolidBrush(colour)
             g.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias
-            g.DrawString(text, ftf, fb, (X1) * scaling, (Y1) * scaling)
+            Dim gState As Drawing2D.GraphicsState = g.Save()
+            Try
+                g.TranslateTransform((X1) * scaling, (-Y1) * scaling)
+                g.RotateTransform(CSng(-angle))
+                g.DrawString(text, ftf, fb, 0, 0)
+            Finally
+                g.Restore(gState)
+            End Try
         Catch
         End Try
     End Sub

@@ -15,4 +15,37 @@ Public Class CtrlProfilDXFVisuTests
         ' The sample profile: four lines of the outline, the dashed axis, a circle and an arc.
         Assert.Equal(7, data.Entities.Length)
     End Sub
+
+    ''' <summary>
+    ''' A drawing longer than the reader's buffer, written with decimal points, read on a machine whose culture writes a
+    ''' decimal comma: every entity comes in, the circle keeps its centre (mirrored by its extrusion) and the arc its angles.
+    ''' </summary>
+    <Fact>
+    Public Sub LongDxfIsReadWholeWithItsDecimals()
+        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While Not Directory.Exists(Path.Combine(d.FullName, "machine"))
+            d = d.Parent
+        End While
+        Dim z As New List(Of String)(File.ReadAllLines(Path.Combine(d.FullName, "machine", "Bilder", "Profile", "P70.dxf")).TakeWhile(Function(s) s <> "ENTITIES"))
+        z.Add("ENTITIES")
+        For i As Integer = 1 To 60
+            z.AddRange({"  0", "LINE", "  8", "0", " 10", i & ".5", " 20", "0", " 11", i & ".5", " 21", "80"})
+        Next
+        z.AddRange({"  0", "CIRCLE", "  8", "0", " 10", "12.5", " 20", "40", " 40", "15", "230", "-1.0"})
+        z.AddRange({"  0", "ARC", "  8", "0", " 10", "35", " 20", "40", " 40", "25", " 50", "30.5", " 51", "150.25", "  0", "ENDSEC", "  0", "EOF"})
+        Dim f As String = Path.GetTempFileName()
+        File.WriteAllLines(f, z)
+        Dim data As New modDxf.dxfData
+        Dim kultur As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.True(modDxf.ImportDXF(f, data, True))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = kultur
+            File.Delete(f)
+        End Try
+        Assert.Equal(62, data.Entities.Length)
+        Assert.Equal(-12.5, Val(data.Entities(60).Data(0).Value))
+        Assert.Equal({30.5, 150.25}, {Val(data.Entities(61).Data(3).Value), Val(data.Entities(61).Data(4).Value)})
+    End Sub
 End Class
