@@ -142,6 +142,7 @@ Partial Friend Class frmKonvertData
             End If
 
             ' Connection 
+            If Not conn Is Nothing Then conn.Close()
             conn = New OleDbConnection
             conn.ConnectionString = getConString(prodFile)
 
@@ -252,7 +253,7 @@ Partial Friend Class frmKonvertData
                 End Try
 
                 dsProdListView = dsProdListe.Tables(qProdListe).DefaultView
-                dsProdListView.Sort = konvertsort
+                If dsProdListe.Tables(qProdListe).Columns.Contains("ID") Then dsProdListView.Sort = konvertsort
 
                 grid.DataSource = dsProdListView
                 grid.DataMember = ""
@@ -416,11 +417,11 @@ Partial Friend Class frmKonvertData
                 If (objColumn1.DataField.ToUpper <> "AKTIV") Then
                     sFilterCol = ""
 
-                    sFilterCol = objColumn1.FilterText
+                    sFilterCol = escapeLikeValue(objColumn1.FilterText)
 
 
-                    ' Filter text goes into the expression as typed. A quote in it makes RowFilter
-                    ' throw, and the message below then shows the whole filter string.
+                    ' Quotes, brackets and wildcards in the filter text are escaped, so they are
+                    ' matched as typed.
                     If sFilterCol <> "" Then
                         If sFilter <> "" Then
                             sFilter &= " and "
@@ -576,9 +577,11 @@ Partial Friend Class frmKonvertData
                     ' A description that already exists is refused. This keeps the Bezeichnung
                     ' lookup in AfterColEdit to one row.
                     If dr.HasRows = True Then
+                        dr.Close()
                         cBuild.msgBoxComm("Description " & prodBez & " already declared!")
                         Return
                     End If
+                    dr.Close()
 
                     sSql = "Select MAX(ID) as MID from [Konvert] "
                     cmd = New OleDb.OleDbCommand(sSql, conn)

@@ -98,6 +98,21 @@ Module modEvdaNia
 
     End Function
 
+    Public Function escapeLikeValue(ByVal s As String) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each c As Char In s
+            Select Case c
+                Case "*"c, "%"c, "["c, "]"c
+                    sb.Append("[").Append(c).Append("]")
+                Case "'"c
+                    sb.Append("''")
+                Case Else
+                    sb.Append(c)
+            End Select
+        Next
+        Return sb.ToString()
+    End Function
+
     Public Function GetTables(ByVal conn As OleDbConnection) As DataTable
         Dim result As DataTable
         ' The fourth restriction "TABLE" limits the list to user tables.

@@ -94,4 +94,16 @@ Public Class EvdaNiaTests
         Next
         Assert.Equal({"P70", "P70"}, profile.ToArray())
     End Sub
+
+    ''' <summary>A conversion table of the old structure, without ID, gets its ID column when the table opens, and its active rows show.</summary>
+    <Fact>
+    Public Sub KonvertDataWithoutIdGetsItsIdColumn()
+        Env.Start()
+        Env.Sql("konvert.mdb", "CREATE TABLE k AS SELECT ProfilName, Farbe, AVBearbNr, BearbNr, Bezeichnung, Macro, WerkzNr, XOffset, Formelname, Aktiv FROM Konvert;" &
+                "DROP TABLE Konvert; ALTER TABLE k RENAME TO Konvert;")
+        Fire("DRE~showKonvertData")
+        Dim g As C1TrueDBGrid = Grid(Of C1TrueDBGrid)("frmKonvertData")
+        Assert.NotEqual(-1, g.Columns.IndexOf("ID"))
+        Assert.Equal(2, g.RowCount)
+    End Sub
 End Class
