@@ -20,6 +20,7 @@ Friend Class frmKonvertFormeln
     Dim cmdbuildProd As OleDb.OleDbCommandBuilder
 
     Dim sFilterMark As String = " - "
+    Dim sEditName As String = ""
 
     ''' <summary>
     ''' A user close is turned into Hide, so the form, its connection and its resources stay alive
@@ -108,6 +109,9 @@ Friend Class frmKonvertFormeln
                 prodFile = modEvdaNia.appPath & "\system\konvert.mdb"
             End If
 
+            If Not conn Is Nothing Then
+                conn.Close()
+            End If
             conn = New OleDb.OleDbConnection
 
             conn.ConnectionString = modEvdaNia.getConString(prodFile)
@@ -333,7 +337,7 @@ Friend Class frmKonvertFormeln
             For Each col As C1.Win.C1TrueDBGrid.C1DataColumn In Me.grid.Columns
                 colfilter = ""
 
-                colfilter = col.FilterText
+                colfilter = escapeLikeValue(col.FilterText)
                 If colfilter <> "" Then
                     If newtakfilt <> "" Then
                         newtakfilt = newtakfilt & " and "
@@ -359,6 +363,14 @@ Friend Class frmKonvertFormeln
 
     End Sub
 
+    Private Sub grid_BeforeColEdit(ByVal sender As Object, ByVal e As C1.Win.C1TrueDBGrid.BeforeColEditEventArgs) Handles grid.BeforeColEdit
+        Try
+            sEditName = Me.grid.Columns("Formelname").CellText(Me.grid.Row)
+        Catch ex As Exception
+            sEditName = ""
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Writes the edited cell straight to the database. The row is keyed by its Formelname, so that
     ''' value identifies the row.
@@ -370,6 +382,9 @@ Friend Class frmKonvertFormeln
             Dim row As Integer
             row = Me.grid.Row
             sName = Me.grid.Columns("Formelname").CellText(row)
+            If e.Column.DataColumn.DataField = "Formelname" AndAlso sEditName <> "" Then
+                sName = sEditName
+            End If
 
             If sName <> "" Then
                 ' Single quotes are doubled so the name stays a valid SQL literal.

@@ -95,6 +95,22 @@ Public Class EvdaNiaTests
         Assert.Equal({"P70", "P70"}, profile.ToArray())
     End Sub
 
+    ''' <summary>A formula renamed in its own name cell, in the formula table opened from the conversion table, is stored under the new name.</summary>
+    <Fact>
+    Public Sub FormulaRenamedInItsNameCellIsStored()
+        Fire("DRE~showKonvertData")
+        Dim k As Form = Env.OpenForm("frmKonvertData")
+        CType(k.Controls.Find("MenuStrip1", True)(0), MenuStrip).Items("mnuFormeln").PerformClick()
+        Env.Warte()
+        Dim g As C1TrueDBGrid = Grid(Of C1TrueDBGrid)("frmKonvertFormeln")
+        g.CurrentCell = CType(g, DataGridView)(CType(g, DataGridView).Columns("Formelname").Index, 0)
+        g.BeginEdit(True)
+        g.EditingControl.Text = "Mitte2"
+        g.EndEdit()
+        Env.Warte()
+        Assert.Equal({"Mitte2"}, Env.Sql("konvert.mdb", "SELECT Formelname FROM Formeln").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
+    End Sub
+
     ''' <summary>A conversion table of the old structure, without ID, gets its ID column when the table opens, and its active rows show.</summary>
     <Fact>
     Public Sub KonvertDataWithoutIdGetsItsIdColumn()
