@@ -98,6 +98,9 @@ Friend Class frmKonvertMacros
             If (prodFile = "") Then
                 prodFile = appPath & "\system\konvert.mdb"
             End If
+            If Not (conn Is Nothing) Then
+                conn.Close()
+            End If
             conn = New System.Data.OleDb.OleDbConnection
             conn.ConnectionString = getConString(prodFile)
         Catch ex As Exception
@@ -330,14 +333,14 @@ Friend Class frmKonvertMacros
                     End If
                     If (col.DataType.Name = "String") Then
                         If IsNumeric(f) Then
-                            sFilter = sFilter & "[" & col.DataField & "] Like '%" & f & "%'"
+                            sFilter = sFilter & "[" & col.DataField & "] Like '%" & escapeLikeValue(f) & "%'"
                         Else
-                            sFilter = sFilter & "" & col.DataField & " Like '%" & f & "%'"
+                            sFilter = sFilter & "" & col.DataField & " Like '%" & escapeLikeValue(f) & "%'"
                         End If
                     Else
                         ' Non-string columns are converted to text so that Like can match part of
                         ' a number.
-                        sFilter = sFilter & "Convert(" & col.DataField & ", 'System.String') Like '%" & f & "%'"
+                        sFilter = sFilter & "Convert(" & col.DataField & ", 'System.String') Like '%" & escapeLikeValue(f) & "%'"
                     End If
                 End If
             Next col
