@@ -39,17 +39,17 @@ Module modEvdaNia
                 Try
                     fHandEingabe = New frmHandEingabe
                 Catch ex As Exception
-
+                    cBuild.msgBoxComm(ex, "Error create form frmHandEingabe!")
                 End Try
                 Try
                     fProdData = New frmProdData
                 Catch ex As Exception
-
+                    cBuild.msgBoxComm(ex, "Error create form frmProdData!")
                 End Try
                 Try
                     fKonvertData = New frmKonvertData
                 Catch ex As Exception
-
+                    cBuild.msgBoxComm(ex, "Error create form frmKonvertData!")
                 End Try
             End If
         Catch ex As Exception
@@ -74,11 +74,11 @@ Module modEvdaNia
         If e.fktName = "DRE" Then
             Select Case e.subFktName
                 Case "showHandEingabe"
-                    fHandEingabe.showHandEingabe()
+                    If Not fHandEingabe Is Nothing Then fHandEingabe.showHandEingabe()
                 Case "showProdData"
-                    fProdData.showProdData("")
+                    If Not fProdData Is Nothing Then fProdData.showProdData("")
                 Case "showKonvertData"
-                    fKonvertData.showKonvertData()
+                    If Not fKonvertData Is Nothing Then fKonvertData.showKonvertData()
             End Select
         End If
     End Sub
