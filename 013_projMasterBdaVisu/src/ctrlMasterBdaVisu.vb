@@ -303,9 +303,9 @@ Public Class ctrlMasterBdaVisu
 
                     'Maschineneinstellungen übernehmen
                     '###################################
-                    If bFirstStart OrElse bdaMaschName.Length = 0 Then
-                        ' OrElse keeps bdaMaschName.Length from being read on first start, while
-                        ' the name is still Nothing. Cycle time and connection string are taken
+                    If bFirstStart OrElse String.IsNullOrEmpty(bdaMaschName) Then
+                        ' IsNullOrEmpty also covers a name that is still Nothing, e.g. on first
+                        ' start. Cycle time and connection string are taken
                         ' from the settings only then, or for the main machine. A non-positive
                         ' cycle time falls back to 25 seconds.
                         bdaCycletime = cBdaSettings.item("Teile-Taktzyklus (sec)")
@@ -389,6 +389,7 @@ Public Class ctrlMasterBdaVisu
         Try
             Try
                 If bdaMode = 1 Then
+                    bdaDbPathFile = ""
                     Dim sdr As System.IO.StreamReader = Nothing
                     Try
                         sdr = New System.IO.StreamReader(aktAppPath & "\MachineKonfig")
@@ -1002,7 +1003,7 @@ Public Class ctrlMasterBdaVisu
     Private Sub dtp_DropDown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bdaDTP.DropDown
         Try
             ' Timer reads pause while the calendar is open. If the same day is picked again,
-            ' CloseUp leaves them paused until the next refreshVisu.
+            ' CloseUp resumes them.
             bSwitchOffDbAccess = True
 
         Catch ex As Exception
@@ -1023,6 +1024,8 @@ Public Class ctrlMasterBdaVisu
                 bSwitchOffDbAccess = False
                 bdaData.aktualStep = 0
                 refreshVisu()
+            Else
+                bSwitchOffDbAccess = False
             End If
         Catch ex As Exception
 
@@ -1301,7 +1304,11 @@ Public Class ctrlMasterBdaVisu
                                     dictJob.Add(aktJobString, CInt(Val(bdaData.reader("Jobs").ToString)))
                                 End If
                             Else
-                                dictJob.Add(aktJobString, CInt(Val(bdaData.reader("Jobs").ToString)))
+                                If dictJob.Keys.Contains(aktJobString) Then
+                                    dictJob(aktJobString) += Val(bdaData.reader("Jobs").ToString)
+                                Else
+                                    dictJob.Add(aktJobString, CInt(Val(bdaData.reader("Jobs").ToString)))
+                                End If
                             End If
                         Else
                             dictJob.Add(aktJobString, CInt(Val(bdaData.reader("Jobs").ToString)))
@@ -1501,7 +1508,7 @@ Public Class ctrlMasterBdaVisu
                     If bdaCycletimeFast = 0 Then
                         bdaCycletimeFast = cycletime
                         bSwitch = True
-                    ElseIf cycletime < bdaCycletimeFast Then
+                    ElseIf cycletime > 0 AndAlso cycletime < bdaCycletimeFast Then
                         bdaCycletimeFast = cycletime
                         bSwitch = True
                     Else
@@ -1703,7 +1710,7 @@ Public Class ctrlMasterBdaVisu
                     writeTimeInformations(MASTERBDAMSGID.TXT_AUTOMATICSTART.ToString, FormatDateTime(bdaData.reader("AutoStart").ToString, DateFormat.ShortTime))
                     writeTimeInformations(MASTERBDAMSGID.TXT_AUTOMATICLAST.ToString, FormatDateTime(bdaData.reader("AutoEnd").ToString, DateFormat.ShortTime))
                     ' Pause is summed and divided by 60 in the query and read as minutes.
-                    writeTimeInformations(MASTERBDAMSGID.TXT_PAUSE.ToString, String.Format("{0:hh}:{0:mm}:{0:ss}", TimeSpan.FromMinutes(bdaData.reader("Pause"))))
+                    writeTimeInformations(MASTERBDAMSGID.TXT_PAUSE.ToString, String.Format("{0:hh}:{0:mm}:{0:ss}", TimeSpan.FromMinutes(If(IsDBNull(bdaData.reader("Pause")), 0, bdaData.reader("Pause")))))
 
                 Else
 

@@ -70,7 +70,15 @@ Public Class DashboardTests
         Next
         Assert.Equal("00:03:30", dauer)
         Assert.Equal("09:30", ende)
+        ' The day's pauses are all empty: no pause is shown, and the list goes on painting.
+        Assert.Equal("00:00:00", zeiten(zeiten.IndexOfKey("TXT_PAUSE")).SubItems(1).Text)
         f.CtrlMasterBdaVisu1.btnCallBdaTables.PerformClick()
         Assert.Contains(Application.OpenForms.Cast(Of Form)(), Function(x) x.Name = "frmBDAStart" AndAlso x.Visible)
+        ' The day calendar opened and closed on the same day lets the timer read on.
+        Dim kalender = CType(f.CtrlMasterBdaVisu1.ToolStrip1.Items(1), ToolStripControlHost).Control
+        For Each ereignis In {"OnDropDown", "OnCloseUp"}
+            GetType(DateTimePicker).GetMethod(ereignis, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(kalender, {EventArgs.Empty})
+        Next
+        Assert.False(f.CtrlMasterBdaVisu1.bSwitchOffDbAccess)
     End Sub
 End Class
