@@ -16,12 +16,15 @@ Module DBLesen
 
             cnText.Open()
 
-            drText = cmText.ExecuteReader
-            tablehersteller.Clear()
-            tablehersteller.Reset()
-            tablehersteller.Load(drText)
-            drText.Close()
-            cnText.Close()
+            Try
+                drText = cmText.ExecuteReader
+                tablehersteller.Clear()
+                tablehersteller.Reset()
+                tablehersteller.Load(drText)
+                drText.Close()
+            Finally
+                cnText.Close()
+            End Try
 
             FormMain.dgvHerstellerListe.DataSource = tablehersteller
             data_ready_HerstellerListe = True
@@ -49,12 +52,16 @@ Module DBLesen
 
             cnText.Open()
 
-            drText = cmText.ExecuteReader
-            tablemain.Clear()
-            tablemain.Reset()
-            tablemain.Load(drText)
-            drText.Close()
-            cnText.Close()
+            Try
+                drText = cmText.ExecuteReader
+                tablemain.Clear()
+                tablemain.Reset()
+                tablemain.Load(drText)
+                drText.Close()
+            Finally
+                cnText.Close()
+                cmText.Dispose()
+            End Try
 
             FormMain.dgvMain.DataSource = tablemain
             data_ready_ProfilListe = True
@@ -150,12 +157,15 @@ Module DBLesen
 
             cnText.Open()
 
-            drText = cmText.ExecuteReader
-            tablemain.Clear()
-            tablemain.Reset()
-            tablemain.Load(drText)
-            drText.Close()
-            cnText.Close()
+            Try
+                drText = cmText.ExecuteReader
+                tablemain.Clear()
+                tablemain.Reset()
+                tablemain.Load(drText)
+                drText.Close()
+            Finally
+                cnText.Close()
+            End Try
 
             FormMain.dgvMain.DataSource = tablemain
 
