@@ -62,9 +62,12 @@ Module DBSchreiben
             End If
             If ret = Windows.Forms.DialogResult.No Then Exit Sub
 
-            cnText.Open()
-            cmText.ExecuteNonQuery()
-            cnText.Close()
+            Try
+                cnText.Open()
+                cmText.ExecuteNonQuery()
+            Finally
+                cnText.Close()
+            End Try
         Else
             Exit Sub
         End If
@@ -141,7 +144,7 @@ Module DBSchreiben
                     If Daten_sammel_ret = False Then
 
                         ret = MessageBox.Show(cmText.CommandText, "Bitte bestätigen", MessageBoxButtons.YesNoCancel)
-                        If ret = Windows.Forms.DialogResult.No Then Exit Sub
+                        If ret = Windows.Forms.DialogResult.No OrElse ret = Windows.Forms.DialogResult.Cancel Then Exit Sub
 
                         ret = MessageBox.Show("Sollen alle Datensätze geändert werden?", "???", MessageBoxButtons.YesNo)
                         If ret = Windows.Forms.DialogResult.Yes Then
@@ -152,9 +155,12 @@ Module DBSchreiben
 
                 End If
 
-                cnText.Open()
-                cmText.ExecuteNonQuery()
-                cnText.Close()
+                Try
+                    cnText.Open()
+                    cmText.ExecuteNonQuery()
+                Finally
+                    cnText.Close()
+                End Try
 
             Next
         Else
