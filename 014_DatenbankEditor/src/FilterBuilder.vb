@@ -126,6 +126,7 @@ Class FilterBuilder
         Return Tempint
     End Function
     Public Function _ColDataType(_Header As String) As System.Type
+        If tablemain.Columns.Contains(_Header) = False AndAlso tablehersteller.Columns.Contains(_Header) Then Return tablehersteller.Columns(_Header).DataType
         Return tablemain.Columns(_Header).DataType
     End Function
     Public Function Filter_NC(Optional Hersteller As Boolean = False) As String
@@ -145,7 +146,7 @@ Class FilterBuilder
         If FormMain.chkFilter1.Checked = True Then
             If FormMain.lstFilter1.Text = String.Empty Then FormMain.chkFilter1.Checked = False
             If FormMain.lstFilter1_vergleich.Text = String.Empty Then FormMain.chkFilter1.Checked = False
-            If tablemain.Columns.Contains(FormMain.lstFilter1.Text) = False Then
+            If If(Hersteller, tablehersteller, tablemain).Columns.Contains(FormMain.lstFilter1.Text) = False Then
                 MessageBox.Show("Die Suchspalte existiert nicht!")
                 FormMain.chkFilter1.Checked = False
             End If
@@ -153,7 +154,7 @@ Class FilterBuilder
         If FormMain.chkFilter2.Checked = True Then
             If FormMain.lstFilter2.Text = String.Empty Then FormMain.chkFilter2.Checked = False
             If FormMain.lstFilter2_vergleich.Text = String.Empty Then FormMain.chkFilter2.Checked = False
-            If tablemain.Columns.Contains(FormMain.lstFilter2.Text) = False Then
+            If If(Hersteller, tablehersteller, tablemain).Columns.Contains(FormMain.lstFilter2.Text) = False Then
                 MessageBox.Show("Die Suchspalte existiert nicht!")
                 FormMain.chkFilter2.Checked = False
             End If
@@ -161,7 +162,7 @@ Class FilterBuilder
         If FormMain.chkFilter3.Checked = True Then
             If FormMain.lstFilter3.Text = String.Empty Then FormMain.chkFilter3.Checked = False
             If FormMain.lstFilter3_vergleich.Text = String.Empty Then FormMain.chkFilter3.Checked = False
-            If tablemain.Columns.Contains(FormMain.lstFilter3.Text) = False Then
+            If If(Hersteller, tablehersteller, tablemain).Columns.Contains(FormMain.lstFilter3.Text) = False Then
                 MessageBox.Show("Die Suchspalte existiert nicht!")
                 FormMain.chkFilter3.Checked = False
             End If
