@@ -102,6 +102,8 @@ Public Class FormMain
     End Sub
 
     Private Sub SubDGVLesen(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdeinlesensub.Click
+        ' _LastTable keeps naming the table shown in the main grid.
+        Dim pstrMainTable As String = Variablen._LastTable
         TableNamen_Schreiben()
 
         If optNCAbfrage.Checked Then
@@ -110,6 +112,7 @@ Public Class FormMain
         Else
             DBLesen.DBLesenSub()
         End If
+        Variablen._LastTable = pstrMainTable
         
     End Sub
 
@@ -119,9 +122,10 @@ Public Class FormMain
 
     Private Sub ProfilListeDataGridView_CellContentChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMain.CellEndEdit
         Dim pblnValueNULL As Boolean
-        ' This resets changed_column_where to the plain key column name of the current table.
+        ' This resets changed_column_where to the plain key column name of the table read into
+        ' the grid, whichever option button is checked now.
         ' Column_Index_ermitteln below compares that unbracketed name against the header texts.
-        TableNamen_Schreiben()
+        TableNamen_Schreiben(Variablen._LastTable)
 
 
         ' Writes happen only once data_ready_ProfilListe is set. Cell edits made while no data is
@@ -152,7 +156,7 @@ Public Class FormMain
                 If objFilterBuilder._ColDataType(dgvMain.Columns(e.ColumnIndex).HeaderText) Is GetType(String) Then
                     ' Stahldaten rows are identified additionally by Stahlname, passed as a quoted
                     ' string. Every other table clears this value.
-                    If optStahldaten.Checked = True Then
+                    If Variablen._LastTable = "Stahldaten" Then
                         Variablen.changed_column_where_Value_Steel = _SqlString(CStr(dgvMain.Rows(e.RowIndex).Cells(objFilterBuilder._ColID(Variablen.changed_column_where_Steel)).Value.ToString))
                     Else
                         Variablen.changed_column_where_Value_Steel = String.Empty
@@ -162,7 +166,7 @@ Public Class FormMain
                     Variablen.changed_cell_content = "''"
                     pblnValueNULL = True
                 Else
-                    If optStahldaten.Checked = True Then
+                    If Variablen._LastTable = "Stahldaten" Then
                         Variablen.changed_column_where_Value_Steel = _SqlString(CStr(dgvMain.Rows(e.RowIndex).Cells(objFilterBuilder._ColID(Variablen.changed_column_where_Steel)).Value.ToString))
                     Else
                         Variablen.changed_column_where_Value_Steel = String.Empty
@@ -174,7 +178,7 @@ Public Class FormMain
             Else
                 ' zu setzender Wert
                 If objFilterBuilder._ColDataType(dgvMain.Columns(e.ColumnIndex).HeaderText) Is GetType(String) Then
-                    If optStahldaten.Checked = True Then
+                    If Variablen._LastTable = "Stahldaten" Then
                         Variablen.changed_column_where_Value_Steel = _SqlString(CStr(dgvMain.Rows(e.RowIndex).Cells(objFilterBuilder._ColID(Variablen.changed_column_where_Steel)).Value.ToString))
                     Else
                         Variablen.changed_column_where_Value_Steel = String.Empty
@@ -184,7 +188,7 @@ Public Class FormMain
                     ' their text without quotes.
                     Variablen.changed_cell_content = _SqlString(dgvMain.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString)
                 Else
-                    If optStahldaten.Checked = True Then
+                    If Variablen._LastTable = "Stahldaten" Then
                         Variablen.changed_column_where_Value_Steel = _SqlString(CStr(dgvMain.Rows(e.RowIndex).Cells(objFilterBuilder._ColID(Variablen.changed_column_where_Steel)).Value.ToString))
                     Else
                         Variablen.changed_column_where_Value_Steel = String.Empty
@@ -195,7 +199,7 @@ Public Class FormMain
 
             ' The NC query view writes through its own path; the empty mode marks a single cell
             ' edit. Both paths reread only when an empty cell was replaced.
-            If optNCAbfrage.Checked = True Then
+            If Variablen._LastTable = "NCAbfrage" Then
                 DBSchreiben.DBSchreiben_NCAbfrage("")
                 If pblnValueNULL = True Then
                     DBLesen.DBLesenMain_Abfrage_NCParameter()
@@ -424,36 +428,36 @@ Public Class FormMain
     ''' <summary>
     ''' _LastTable is the key for the stored column layouts. changed_Table is the name used in the
     ''' statement, bracketed where it holds a hyphen. NCParameter and NCAbfrage share one database
-    ''' table but keep separate layouts.
+    ''' table but keep separate layouts. pstrTable names the table; empty takes the checked option.
     ''' </summary>
-    Private Sub TableNamen_Schreiben()
+    Private Sub TableNamen_Schreiben(Optional ByVal pstrTable As String = "")
 
-        If optBearbeitungsdaten.Checked = True Then
+        If pstrTable = "Bearbeitungsdaten" OrElse (pstrTable = "" AndAlso optBearbeitungsdaten.Checked = True) Then
             Variablen._LastTable = "Bearbeitungsdaten"
             Variablen.changed_Table = "Bearbeitungsdaten"
             Variablen.changed_column_where = "IDParameter"
             Variablen.changed_column_where_Steel = String.Empty
-        ElseIf optHerstellerliste.Checked = True Then
+        ElseIf pstrTable = "Herstellerliste" OrElse (pstrTable = "" AndAlso optHerstellerliste.Checked = True) Then
             Variablen._LastTable = "Herstellerliste"
             Variablen.changed_Table = "Herstellerliste"
             Variablen.changed_column_where = "IDHersteller"
             Variablen.changed_column_where_Steel = String.Empty
-        ElseIf optNCParameter.Checked = True Then
+        ElseIf pstrTable = "NCParameter" OrElse (pstrTable = "" AndAlso optNCParameter.Checked = True) Then
             Variablen._LastTable = "NCParameter"
             Variablen.changed_Table = "[NC-ParameterListe]"
             Variablen.changed_column_where = "ID"
             Variablen.changed_column_where_Steel = String.Empty
-        ElseIf optProfilliste.Checked = True Then
+        ElseIf pstrTable = "Profilliste" OrElse (pstrTable = "" AndAlso optProfilliste.Checked = True) Then
             Variablen._LastTable = "Profilliste"
             Variablen.changed_Table = "ProfilListe"
             Variablen.changed_column_where = "IDProfilname"
             Variablen.changed_column_where_Steel = String.Empty
-        ElseIf optNCAbfrage.Checked = True Then
+        ElseIf pstrTable = "NCAbfrage" OrElse (pstrTable = "" AndAlso optNCAbfrage.Checked = True) Then
             Variablen._LastTable = "NCAbfrage"
             Variablen.changed_Table = "[NC-ParameterListe]"
             Variablen.changed_column_where = "ID"
             Variablen.changed_column_where_Steel = String.Empty
-        ElseIf optStahldaten.Checked = True Then
+        ElseIf pstrTable = "Stahldaten" OrElse (pstrTable = "" AndAlso optStahldaten.Checked = True) Then
             Variablen._LastTable = "Stahldaten"
             Variablen.changed_Table = "Stahldaten"
             Variablen.changed_column_where = "IDProfilname"
@@ -641,6 +645,9 @@ Public Class FormMain
 
         myHitTestColInfo = dgvMain.HitTest(e.X, e.Y)
         intColIndex_Fix = myHitTestColInfo.ColumnIndex
+        If intColIndex_Fix < 0 Then
+            Exit Sub
+        End If
         Variablen.dgvMain_Fix(2) = intColIndex_Fix
 
         ContextDGV.Show(dgvMain, e.Location)
@@ -662,6 +669,7 @@ Public Class FormMain
             dgvMain.Columns(intRow).Frozen = False
         Next
         Variablen.dgvMain_Fix(0) = 0
+        Variablen.dgvMain_Fix(1) = 0
     End Sub
 
     Private Sub mnuDGVMainMoveBeginning_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDGVMainMoveBeginning.Click

@@ -136,6 +136,23 @@ Public Class DatenbankEditorTests
     End Sub
 
     <Fact>
+    Public Sub SubFenster_ZelleDesHauptfenstersGehtInSeineTabelle()
+        Lesen(f.optProfilliste)
+        f.optHerstellerliste.Checked = True
+        f.cmdeinlesensub.PerformClick()
+        Dim Zeile = f.dgvMain.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("Profilname").Value) = "F80")
+        f.dgvMain.CurrentCell = Zeile.Cells("IDHersteller")
+        f.dgvMain.BeginEdit(True)
+        f.dgvMain.EditingControl.Text = "2"
+        f.dgvMain.EndEdit()
+        Assert.Equal(2L, Wert("SELECT IDHersteller FROM ProfilListe WHERE Profilname = 'F80'"))
+        ' the main grid's layout is not stored under the sub grid's table
+        Lesen(f.optStahldaten)
+        Lesen(f.optHerstellerliste)
+        Assert.Equal(2, Variablen.tablemain.Rows.Count)
+    End Sub
+
+    <Fact>
     Public Sub Spalten_FixierenAusblendenUndMerken()
         Lesen(f.optProfilliste)
         Variablen.dgvMain_Fix(2) = f.dgvMain.Columns("Profilname").Index
