@@ -248,24 +248,26 @@ Public Class frmExtAnzeige
                flagUrl = Val(s)
             End If
             sw = False
-            ' Picture controls are compared by their ToString text. If any does not match the
+            ' Picture controls are compared by their type. If any does not match the
             ' configured type, all slots get new controls of that type.
             For Each c As Control In pic
                If Not c Is Nothing Then
                   If flagUrl = 0 Then
-                     If c.ToString.ToUpper = "SYSTEM.WINDOWS.FORMS.WEBBROWSER" Then
+                     If TypeOf c Is WebBrowser Then
                         sw = True
                         Try
                            Panel1.Controls.Remove(c)
+                           c.Dispose()
                         Catch ex As Exception
 
                         End Try
                      End If
                   Else
-                     If c.ToString.ToUpper <> "SYSTEM.WINDOWS.FORMS.WEBBROWSER" Then
+                     If Not TypeOf c Is WebBrowser Then
                         sw = True
                         Try
                            Panel1.Controls.Remove(c)
+                           c.Dispose()
                         Catch ex As Exception
 
                         End Try
@@ -486,7 +488,7 @@ Public Class frmExtAnzeige
             If i + dispRws <= maxR Then
                firstRow = i
             Else
-               firstRow = maxR - dispRws
+               firstRow = Math.Max(0, maxR - dispRws)
             End If
          End If
       Catch ex As Exception
@@ -563,6 +565,9 @@ Bauteil:
          ' One text box per text column and row, because column 1 is the picture. 3 rows and 4
          ' columns give 9 boxes, and box ix belongs to row ix \ (maxCol - 1).
          If (cell.Count <> displRows * (maxCol - 1)) Or Not controlsReady Then
+            For i = displRows * (maxCol - 1) To cell.Count - 1
+               If Not cell(i) Is Nothing Then cell(i).Visible = False
+            Next
             ReDim Preserve cell(displRows * (maxCol - 1) - 1)
             i = 0
             Dim ct As RichTextBox
@@ -1072,19 +1077,23 @@ left:
             Try
                Dim x As Integer
                Dim prrFehler As Integer
-               x = CInt(s)
+               x = firstRow + CInt(s) \ (maxCol - 1)
                ' wer mag kann hier hin ein wenig landschaft pflegen ;-)
                prrFehler = -1
                If varSelect <> "" Then
-                  selectLine = x
-                  ' The controller receives the tag plus one, in the same 1-based counting as the
+                  ' The controller receives the row plus one, in the same 1-based counting as the
                   ' row values read from it.
                   prrFehler = cBuild.WriteToPLC(varSelect, x + 1)
+                  If prrFehler = 0 Then
+                     selectLine = x
+                  Else
+                     cBuild.msgBoxComm("Fehler beim Schreiben der Auswahl (" & prrFehler & ")")
+                  End If
                Else
                   selectLine = -1
                End If
             Catch ex As Exception
-
+               cBuild.msgBoxComm(ex)
             End Try
          End If
       Catch ex As Exception

@@ -85,4 +85,19 @@ Public Class NetAnzeigeTests
         f.GetType().GetMethod("ct_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {ct, EventArgs.Empty})
         Assert.Equal(2S, CShort(client.ReadSymbol(".selectBauteilListe", GetType(Short), False)))
     End Sub
+
+    <Fact>
+    Public Sub ClickAfterScrollingWritesTheRowShown()
+        Dim f = Start()
+        Dim taste = f.GetType().GetMethod("frmExtAnzeige_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        taste.Invoke(f, {f, New KeyEventArgs(Keys.Down)})
+        Try
+            ' the second row shown is now the list's third
+            Dim ct As New Label With {.Tag = "1"}
+            f.GetType().GetMethod("ct_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {ct, EventArgs.Empty})
+            Assert.Equal(3S, CShort(client.ReadSymbol(".selectBauteilListe", GetType(Short), False)))
+        Finally
+            taste.Invoke(f, {f, New KeyEventArgs(Keys.Up)})
+        End Try
+    End Sub
 End Class
