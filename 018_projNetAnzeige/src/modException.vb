@@ -56,13 +56,16 @@ Module modException
                 stError = stError.Substring(0, 30000) + "..."
             End If
 
-            ' Creating an event source needs administrator rights. If this throws, the shared Try
-            ' also skips the message box below.
-            If Not EventLog.SourceExists(My.Application.Info.Title) Then
-                EventLog.CreateEventSource(My.Application.Info.Title, "Application")
-            End If
-            EventLog.WriteEntry(My.Application.Info.Title, _
-                    stError, EventLogEntryType.Error, 0, 0)
+            ' Creating an event source needs administrator rights. If this throws, only the log
+            ' entry is skipped and the message box below is still shown.
+            Try
+                If Not EventLog.SourceExists(My.Application.Info.Title) Then
+                    EventLog.CreateEventSource(My.Application.Info.Title, "Application")
+                End If
+                EventLog.WriteEntry(My.Application.Info.Title, _
+                        stError, EventLogEntryType.Error, 0, 0)
+            Catch ex2 As Exception
+            End Try
 
             ' The box shows only the message. The call trace goes to the event log alone.
             stError = ex
@@ -162,7 +165,7 @@ Module modException
                     Try
                         fr = stackTrace.GetFrame(x)
                         If fr IsNot Nothing Then
-                            filename = fr.GetFileName
+                            filename = If(fr.GetFileName, "")
                             linenumber = fr.GetFileLineNumber()
                             m = fr.GetMethod
                             If m IsNot Nothing Then

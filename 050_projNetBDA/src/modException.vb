@@ -47,12 +47,14 @@ Module modException
          ' Caps the entry at 30000 characters plus "..." to stay under the event log's message
          ' size limit.
          If fehler.Length > 30000 Then fehler = fehler.Substring(0, 30000) & "..."
-         ' Creating a source needs administrator rights; if it throws, the message box is skipped
-         ' too and Ok is returned.
-         If Not EventLog.SourceExists(My.Application.Info.Title) Then
-            Call EventLog.CreateEventSource(My.Application.Info.Title, "Application")
-         End If
-         Call EventLog.WriteEntry(My.Application.Info.Title, fehler, EventLogEntryType.Error, 0, 0)
+         ' Creating a source needs administrator rights; if it throws, only the log entry is skipped.
+         Try
+            If Not EventLog.SourceExists(My.Application.Info.Title) Then
+               Call EventLog.CreateEventSource(My.Application.Info.Title, "Application")
+            End If
+            Call EventLog.WriteEntry(My.Application.Info.Title, fehler, EventLogEntryType.Error, 0, 0)
+         Catch exx2 As Exception
+         End Try
          ' The box shows only the message, without the stack detail written to the log.
          fehler = ex
          msgboxEx = MsgBox(fehler, MsgBoxStyle.OkCancel Or MsgBoxStyle.SystemModal, Nothing)
@@ -131,7 +133,7 @@ Module modException
                Try
                   sf = st.GetFrame(frameI)
                   If Not (sf Is Nothing) Then
-                     fileName = sf.GetFileName()
+                     fileName = If(sf.GetFileName(), "")
                      lineNum = sf.GetFileLineNumber()
                      mb = sf.GetMethod
                      If Not (mb Is Nothing) Then

@@ -61,12 +61,14 @@ Module modException
             If exmeld.Length > 30000 Then exmeld = exmeld.Substring(0, 30000) & "..."
 
             'Logeinträge mit source erzeugen. wird hier über das Programm realisiert
-            If (Not EventLog.SourceExists(My.Application.Info.Title)) Then
-                ' Creating a source needs administrative rights. Any failure in this block also
-                ' skips the MsgBox and returns Ok.
-                EventLog.CreateEventSource(My.Application.Info.Title, "Application")
-            End If
-            EventLog.WriteEntry(My.Application.Info.Title, exmeld, EventLogEntryType.Error, 0, CType(0, Int16))
+            ' Creating a source needs administrative rights; if it fails, only the log entry is skipped.
+            Try
+                If (Not EventLog.SourceExists(My.Application.Info.Title)) Then
+                    EventLog.CreateEventSource(My.Application.Info.Title, "Application")
+                End If
+                EventLog.WriteEntry(My.Application.Info.Title, exmeld, EventLogEntryType.Error, 0, CType(0, Int16))
+            Catch
+            End Try
 
             exmeld = ex
             ret = MsgBox(exmeld, MsgBoxStyle.OkCancel Or MsgBoxStyle.SystemModal)
