@@ -33,7 +33,7 @@ Public Class clsNetMS
     End Sub
     ''' <summary>
     ''' Registers a region with cBuild and updates the splash unless flagSilent is set. Errors are
-    ''' reported through cBuild.
+    ''' reported through cBuild, or in a message box when cBuild is unset.
     ''' </summary>
     Public Sub initMachine(ByVal region As clsConnBuilder.enumRegion)
         Try
@@ -44,7 +44,11 @@ Public Class clsNetMS
             cBuild.addRegion(region)
 
         Catch ex As Exception
-            cBuild.msgBoxComm(ex)
+            If cBuild IsNot Nothing Then
+                cBuild.msgBoxComm(ex)
+            Else
+                MsgBox(ex.ToString)
+            End If
         End Try
 
     End Sub
