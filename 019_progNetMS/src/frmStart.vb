@@ -5,6 +5,7 @@ Imports ProjNetMain.clsConnBuilder.enumRegion
 ''' lazily created instance per module.
 ''' </summary>
 Public Class frmStart
+    Private bdaIconSet As Boolean = False
     ''' <summary>
     ''' The designer starts the form maximized, so it is hidden again on every activation. flagStop
     ''' is rechecked here as well as in Load.
@@ -60,6 +61,7 @@ Public Class frmStart
         Me.Visible = False
         If flagBDA Then
             NotifyIcon1.Icon = My.Resources.BDA
+            bdaIconSet = True
         End If
 
         If flagStop Then
@@ -428,7 +430,7 @@ Public Class frmStart
 
                 ' This sets the BDA icon when flagBDA becomes true after Load, since Load sets it
                 ' only if the flag is already on.
-                If NotifyIcon1.Icon IsNot My.Resources.BDA Then NotifyIcon1.Icon = My.Resources.BDA
+                If Not bdaIconSet Then NotifyIcon1.Icon = My.Resources.BDA : bdaIconSet = True
 
                 ' The same BDA caption opens the master view when flagMasterBDA is set, and the
                 ' plain BDA view otherwise.
@@ -441,9 +443,11 @@ Public Class frmStart
                 'Wartung nur, wenn es die entsprechende configDAta gibt.
                 Try
 
-                    ' cBda is created only by the BDA menu handlers, so it can still be Nothing
-                    ' here. The exception is then caught, and the maintenance, user reason and
-                    ' pause entries stay out of the menu for this opening.
+                    ' cBda is created here if no BDA menu handler has created it yet, so the
+                    ' maintenance, user reason and pause entries can be offered.
+                    If cBda Is Nothing Then
+                        cBda = New projNetBDA.clsNetBDA
+                    End If
                     If cBda.MachineVersion > 0 Then
                         mnuItText = "Wartung"
                         langId = "~mnu.txt.Notify~" & mnuItText
