@@ -49,6 +49,7 @@ Public Class clsRezeptAnzeige
     ''' </summary>
     Public Sub close()
         Try
+            If tmr IsNot Nothing Then tmr.Enabled = False
             If gRes IsNot Nothing Then
                 gRes.close()
                 gRes = Nothing
@@ -648,6 +649,7 @@ Public Class clsRezeptAnzeige
 
                         tag.ds.WriteXml(tag.fname)
                     Catch ex As Exception
+                        app.msgBoxComm(ex)
                     End Try
                 Else
                     Try
@@ -667,7 +669,7 @@ Public Class clsRezeptAnzeige
                         ' just the shown section.
                         n.OwnerDocument.Save(tag.fname)
                     Catch ex As Exception
-
+                        app.msgBoxComm(ex)
                     End Try
 
                 End If
@@ -1334,7 +1336,7 @@ Public Class clsRezeptAnzeige
                         ' time.
                         key = "~node.txt~rezept." & key
 
-                        res = app.resStr(res, newText, key, key)
+                        res = app.resStr(res, key, newText, key)
                     Catch ex As Exception
                         res = node.Text
                     End Try
