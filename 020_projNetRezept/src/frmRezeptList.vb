@@ -230,6 +230,8 @@ Class frmRezeptList
             rezName = rezPath & "\" & rezName & ".xml"
             cRezept.Download(rezName)
         Catch ex As Exception
+            app.msgBoxComm(ex)
+            Exit Sub
         End Try
 
         Try
@@ -301,7 +303,7 @@ Class frmRezeptList
                     File.Copy(rez, newR1)
                     loadRezepte()
                     Dim newRow As DataRow = ds.Tables("Table").Rows.Find(newR)
-                    grid1.Bookmark = newRow("LfdNr")
+                    grid1.Bookmark = CInt(newRow("LfdNr")) - 1
                 Catch ex As Exception
                     app.msgBoxComm(ex)
                 End Try

@@ -162,6 +162,16 @@ Public Class NetRezeptTests
     End Sub
 
     <Fact>
+    Public Sub CopyIsTheSelectedRowAfterwards()
+        Dim liste = Start()
+        Waehle(liste, "A1")
+        eingabe = "Kopie"
+        Click(liste, "mnuCopyRezept")
+        Dim g = Grid(liste)
+        Assert.Equal("Kopie", CStr(g(Spalte(g, "Rezept"), g.CurrentCell.RowIndex).Value))
+    End Sub
+
+    <Fact>
     Public Sub RefreshFromTheMasterBringsAllRecipesIntoLine()
         Dim liste = Start()
         ' A2 lacks Achse.Kraft of the master: it gets it as 0 and keeps its own values
