@@ -77,23 +77,31 @@ Partial Public Class clsADS
         Try
             '''''Kündigen und Verbinden
             For Each data In colConnect
-                If resName <> "" Then
-                    If data.resourceName = resName Then
+                Try
+                    If resName <> "" Then
+                        If data.resourceName = resName Then
+                            data.terminate(ads, False)
+                        End If
+                    Else
                         data.terminate(ads, False)
                     End If
-                Else
-                    data.terminate(ads, False)
-                End If
+                Catch ex As Exception
+
+                End Try
             Next
 
             For Each data In colConnect
-                If resName <> "" Then
-                    If data.resourceName = resName Then
+                Try
+                    If resName <> "" Then
+                        If data.resourceName = resName Then
+                            connectVar(data, False, False)
+                        End If
+                    Else
                         connectVar(data, False, False)
                     End If
-                Else
-                    connectVar(data, False, False)
-                End If
+                Catch ex As Exception
+
+                End Try
             Next
 
         Catch ex As Exception
@@ -224,9 +232,9 @@ Partial Public Class clsADS
                 If rootForm.InvokeRequired Or conZyklus Then
                     ''On old computer rootForm.InvokeRequired did not work
                     Try
-                        ' The client is rebuilt only if the previous attempt reached Run; after a
-                        ' failed attempt the existing client object is connected again.
-                        If wasConnected Then
+                        ' The client is rebuilt if the previous attempt reached Run or the old
+                        ' client has been disposed.
+                        If wasConnected Or ads.Disposed Then
                             Try
                                 ads = Nothing
                             Catch ex As Exception
@@ -246,6 +254,10 @@ Partial Public Class clsADS
                         ads.Connect(adsPort)
                     End If
                 Else
+                    If ads.Disposed Then
+                        ads = New TwinCAT.Ads.TcAdsClient
+                        wasConnected = False
+                    End If
                     If adsNetId <> "" Then
                         ads.Connect(adsNetId, adsPort)
                     Else

@@ -82,6 +82,32 @@ Public Class WriteQUAMEVEXHostTests
             Function(f) f.GetType.Name = "frmMsg" AndAlso f.Controls.Find("lblPrompt", True)(0).Text.Contains("job1 bar 2"))))
     End Sub
 
+    Private Function startModule() As Object
+        Dim host As Reflection.Assembly = Reflection.Assembly.Load("projNetWriteQUAMEVEX")
+        Return Activator.CreateInstance(host.GetType("projNetWriteQUAMEVEX.clsModule"), Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic, Nothing,
+            New Object() {CreateObject("projWriteQUAMEVEX.clsWriteQUAMEVEX"), bcnf}, Nothing)
+    End Function
+
+    <Fact>
+    Public Sub Trigger_PlcInRunOnlyAfterTheStart_IsAnswered()
+        ' The program is started (its tray form is the root form) while the PLC is still stopped.
+        Dim rootForm As Reflection.FieldInfo = Reflection.Assembly.Load("projNetWriteQUAMEVEX").GetType("projNetWriteQUAMEVEX.modADS").GetField("rootForm", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic)
+        CallByName(cModule, "CloseIt", CallType.Method)
+        rootForm.SetValue(Nothing, New Form)
+        PlcRuntime.SetState("", 851, AdsState.Stop)
+        Dim late As Object = startModule()
+        Try
+            PlcRuntime.SetState("", 851, AdsState.Run)
+            plc.WriteSymbol("MAIN.QUAMEVEX.bRequest", True, False)
+
+            Assert.True(pumpUntil(Function() plcValue("MAIN.QUAMEVEX.bRequest") = "False"))
+            Assert.Equal("6000", plcValue("MAIN.QUAMEVEX.Bar.Length"))
+        Finally
+            CallByName(late, "CloseIt", CallType.Method)
+            rootForm.SetValue(Nothing, Nothing)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub EditConfig_SavedDataVariableIsWritten()
         ' 051's event log cannot make its source here and says so in a message box: confirm it.

@@ -274,23 +274,29 @@ Partial Public Class AdsConnection
         End Try
         Try
             For Each rConnect In colConnect
-                If resName <> "" Then
-                    If rConnect.resourceName = resName Then
+                Try
+                    If resName <> "" Then
+                        If rConnect.resourceName = resName Then
+                            rConnect.terminate(AdsClient)
+                        End If
+                    Else
                         rConnect.terminate(AdsClient)
                     End If
-                Else
-                    rConnect.terminate(AdsClient)
-                End If
+                Catch
+                End Try
             Next
 
             For Each rConnect In colConnect
-                If resName <> "" Then
-                    If rConnect.resourceName = resName Then
+                Try
+                    If resName <> "" Then
+                        If rConnect.resourceName = resName Then
+                            connectVar(rConnect)
+                        End If
+                    Else
                         connectVar(rConnect)
                     End If
-                Else
-                    connectVar(rConnect)
-                End If
+                Catch
+                End Try
             Next
 
         Catch
@@ -404,8 +410,8 @@ Partial Public Class AdsConnection
             End Try
             Try
                 If Not rootForm Is Nothing Then
-                    ' A new client is created only here. If this condition is false, the disposed
-                    ' client is used for Connect, and the resulting exception sets adsErr.
+                    ' The client is rebuilt here after a connection reached Run; otherwise the
+                    ' disposed client is replaced just before Connect.
                     If rootForm.InvokeRequired Or _cyclicConnect Then
                         ' reorganisieren letzte Verbindung zu PLC
                         Try
@@ -427,6 +433,7 @@ Partial Public Class AdsConnection
                     End If
                 End If
                 ' An empty net id connects to the port on the local router.
+                If AdsClient.Disposed Then AdsClient = New TcAdsClient
                 If adsNetId <> "" Then
                     AdsClient.Connect(adsNetId, adsPort)
                 Else

@@ -24,4 +24,27 @@ Public Class AdsConnectionTests
             plc.Dispose()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub PlcInRunOnlyAfterTheStart_IsReached()
+        ' The connection is made while the PLC is still stopped.
+        Dim tpy = IO.Path.Combine(IO.Path.GetTempPath(), "projADS.Tests.tpy")
+        IO.File.WriteAllText(tpy, "<PlcProjectInfo><Symbols><Symbol><Name>MAIN.nBar</Name><Type>INT</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>16</BitSize></Symbol></Symbols></PlcProjectInfo>")
+        PlcRuntime.LoadTpy(tpy, "", 851)
+        PlcRuntime.SetState("", 851, AdsState.Stop)
+        Dim ads As New AdsConnection("", -1, "", 851, "test")
+        Try
+            PlcRuntime.SetState("", 851, AdsState.Run)
+            Dim val As Short = 0
+            Dim until As Date = Now.AddSeconds(10)
+            While ads.ReadFromPLC("MAIN.nBar", val, True) <> 0 AndAlso Now < until
+                System.Windows.Forms.Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            End While
+            Assert.Equal(0L, ads.ReadFromPLC("MAIN.nBar", val, True))
+        Finally
+            ads.close()
+            PlcRuntime.SetState("", 851, AdsState.Run)
+        End Try
+    End Sub
 End Class

@@ -141,23 +141,31 @@ Partial Public Class clsADS
             ' All matching connections are ended first and only then connected again, in two
             ' passes.
             For Each cData In colConnect
-                ' An empty resName refreshes every connection.
-                If resName <> "" Then
-                    If cData.resourceName = resName Then
+                Try
+                    ' An empty resName refreshes every connection.
+                    If resName <> "" Then
+                        If cData.resourceName = resName Then
+                            cData.terminate(ads, False)
+                        End If
+                    Else
                         cData.terminate(ads, False)
                     End If
-                Else
-                    cData.terminate(ads, False)
-                End If
+                Catch ex As Exception
+
+                End Try
             Next
             For Each cData In colConnect
-                If resName <> "" Then
-                    If cData.resourceName = resName Then
+                Try
+                    If resName <> "" Then
+                        If cData.resourceName = resName Then
+                            Me.connectVar(cData, False, False)
+                        End If
+                    Else
                         Me.connectVar(cData, False, False)
                     End If
-                Else
-                    Me.connectVar(cData, False, False)
-                End If
+                Catch ex As Exception
+
+                End Try
             Next
         Catch ex As Exception
 
