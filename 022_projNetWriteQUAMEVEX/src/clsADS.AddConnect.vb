@@ -44,7 +44,7 @@ Partial Public Class clsADS
 
             ' Only this variable is polled with a 1 ms cycle. All other error variables use 200
             ' ms.
-            If VarName = ".collect_msg_current_array" Then
+            If VarName = ".collect_msg_current_array" OrElse VarName = GVLName & ".collect_msg_current_array" Then
                 cAdsConnData.refresh = 1
             Else
                 cAdsConnData.refresh = 200

@@ -35,7 +35,7 @@ Partial Public Class AdsConnection
             cAdsConnData.convertType = convType
 
             ' This variable is polled with a refresh of 1. Every other error variable uses 200.
-            If VarName = ".collect_msg_current_array" Then
+            If VarName = ".collect_msg_current_array" OrElse VarName = GVLName & ".collect_msg_current_array" Then
                 cAdsConnData.refresh = 1
             Else
                 cAdsConnData.refresh = 200

@@ -77,8 +77,9 @@ Partial Public Class clsADS
             aData.maxVal = maxVal
             aData.connectType = clsAdsConnData.enumAdsConnectType.PLCErr
             aData.convertType = convType
-            ' Only this exact name is polled at refresh 1. All other error variables use 200.
-            If VarName = ".collect_msg_current_array" Then
+            ' Only this variable, with or without its GVL prefix, is polled at refresh 1. All other
+            ' error variables use 200.
+            If VarName = ".collect_msg_current_array" OrElse VarName = GVLName & ".collect_msg_current_array" Then
                 aData.refresh = 1
             Else
                 aData.refresh = 200
