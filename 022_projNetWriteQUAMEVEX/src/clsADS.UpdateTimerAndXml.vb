@@ -30,6 +30,7 @@ Partial Public Class clsADS
 
             c = Nothing
             ' delAktive is True only while the first entry is read and removed.
+            If aktUpdate Is Nothing Then
             delAktive = True
             Try
                 ' Collection indices start at 1, so this takes the oldest queued entry. Only one
@@ -44,9 +45,10 @@ Partial Public Class clsADS
 
             End Try
             delAktive = False
-            ' aktUpdate takes precedence over the queue entry just removed. That entry is not
-            ' applied on this tick, and aktUpdate is cleared so that it is applied only once.
-            If aktUpdate IsNot Nothing Then
+            End If
+            ' aktUpdate takes precedence, and the oldest queue entry then stays queued for a later
+            ' tick. aktUpdate is cleared so that it is applied only once.
+            If c Is Nothing AndAlso aktUpdate IsNot Nothing Then
                 c = aktUpdate
                 aktUpdate = Nothing
             End If
@@ -344,7 +346,7 @@ Partial Public Class clsADS
 #Region "WriteXML"
 
     Public Function writeDataSet(plc As String, ds As DataSet, xpath As String, table As String) As Long
-        Dim ret As Long = 0
+        Dim ret As Long = 1
         Try
             If cXMLDataSvr Is Nothing Then
                 cXMLDataSvr = New clsXMLDataSvr
@@ -375,7 +377,7 @@ Partial Public Class clsADS
                             ds.Tables(0).TableName = varName
                         End If
                         cXMLDataSvr.IgnoreOrder = True
-                        cXMLDataSvr.WriteXmlToSymbol(adsNetId, adsPort, plc, ds.GetXml, "/dataentry" & xpath, True)
+                        ret = cXMLDataSvr.WriteXmlToSymbol(adsNetId, adsPort, plc, ds.GetXml, "/dataentry" & xpath, True)
 
                     Else
                         msgboxComm("WriteXmlToSymbol: No PLC connect defined !", True)
@@ -480,9 +482,10 @@ Partial Public Class clsADS
         If writeSymbolToXML(plc, xml, xPath) = 0 Then
             ' Deleting first makes the append an overwrite. File.Delete does not fail when the
             ' file is missing.
+            Err.Clear()
             System.IO.File.Delete(file)
             System.IO.File.AppendAllText(file, xml)
-            writeSymbolToFile = 0
+            If Err.Number = 0 Then writeSymbolToFile = 0
         Else
         End If
 
@@ -657,7 +660,7 @@ Partial Public Class clsADS
         Dim sr As StringReader
         Try
             sr = New StringReader(xml)
-            DS = New DataSet
+            If DS Is Nothing Then DS = New DataSet Else DS.Reset()
             DS.ReadXml(sr)
             ret = 0
         Catch ex As Exception

@@ -60,6 +60,7 @@ Partial Public Class AdsConnection
             End If
             If cnt > 2 Then cnt = 2
             Dim conn As clsAdsConnData = Nothing
+            If aktUpdate Is Nothing Then
             delAktive = True
             Try
                 ' Collection is 1-based. Index 1 is the oldest entry, and only one entry is
@@ -74,10 +75,11 @@ Partial Public Class AdsConnection
 
             End Try
             delAktive = False
+            End If
 
-            ' A pending aktUpdate takes precedence. The entry just removed from colUpdate is then
-            ' not processed.
-            If aktUpdate IsNot Nothing Then
+            ' A pending aktUpdate takes precedence, and the oldest queue entry then stays queued for
+            ' a later tick.
+            If conn Is Nothing AndAlso aktUpdate IsNot Nothing Then
                 conn = aktUpdate
                 aktUpdate = Nothing
             End If
@@ -386,8 +388,7 @@ Partial Public Class AdsConnection
     'Write ADO Objects
 
     Public Function writeDataSet(ByVal plc As String, ByVal ds As DataSet, ByVal xpath As String, ByVal table As String) As Long
-        ' rc is never set after this, so the function returns 0 on every path.
-        Dim rc As Long = 0
+        Dim rc As Long = 1
         Try
             If cXMLDataSvr Is Nothing Then cXMLDataSvr = New clsXMLDataSvr
             If cXMLDataSvr Is Nothing Then Return rc
@@ -413,7 +414,7 @@ Partial Public Class AdsConnection
 
                 End If
                 cXMLDataSvr.IgnoreOrder = True
-                cXMLDataSvr.WriteXmlToSymbol(adsNetId, adsPort, plc, ds.GetXml, "/dataentry" & xpath, True)
+                rc = cXMLDataSvr.WriteXmlToSymbol(adsNetId, adsPort, plc, ds.GetXml, "/dataentry" & xpath, True)
 
             Else
                 modMsg.msgboxComm("WriteXmlToSymbol: No PLC connect defined !", True)
@@ -510,10 +511,10 @@ Partial Public Class AdsConnection
 
         If writeSymbolToXML(plc, sXml, xPath) = 0 Then
             ' Delete then append overwrites the file; File.Delete does not fail on a missing file.
-            ' Under On Error Resume Next, a failed delete or write does not change the 0 result.
+            Err.Clear()
             System.IO.File.Delete(file)
             System.IO.File.AppendAllText(file, sXml)
-            writeSymbolToFile = 0
+            If Err.Number = 0 Then writeSymbolToFile = 0
 
         Else
         End If

@@ -24,6 +24,7 @@ Partial Public Class clsADS
             ux = Nothing
             ' delAktive stays True only while the oldest entry is taken from the 1-based
             ' collection and removed.
+            If aktUpdate Is Nothing Then
             delAktive = True
             Try
                 ux = colUpdate.Item(1)
@@ -34,9 +35,10 @@ Partial Public Class clsADS
             Catch ex As Exception
             End Try
             delAktive = False
-            ' If an aktUpdate is pending, it is processed in this tick in place of the dequeued
-            ' entry. It is then cleared so that it runs only once.
-            If aktUpdate IsNot Nothing Then
+            End If
+            ' If an aktUpdate is pending, it is processed in this tick and the oldest queue entry
+            ' stays queued for a later tick. It is then cleared so that it runs only once.
+            If ux Is Nothing AndAlso aktUpdate IsNot Nothing Then
                 ux = aktUpdate
                 aktUpdate = Nothing
             End If
@@ -251,10 +253,11 @@ Partial Public Class clsADS
     End Sub
 
     ''' <summary>
-    ''' The return value is always 0. Failures are reported only as messages.
+    ''' Returns the server's result, or 1 when nothing was written. Failures are also reported as
+    ''' messages.
     ''' </summary>
     Public Function writeDataSet(ByVal plc As String, ByVal ds As DataSet, ByVal xpath As String, ByVal table As String) As Long
-        Dim lg As Long = 0
+        Dim lg As Long = 1
         Try
             If Not cXMLDataSvr Is Nothing Then
                 If isRunning Then
@@ -280,7 +283,7 @@ Partial Public Class clsADS
                             ds.Tables(0).TableName = w
                         End If
                         cXMLDataSvr.IgnoreOrder = True
-                        cXMLDataSvr.WriteXmlToSymbol(adsNetId, adsPort, plc, ds.GetXml(), "/dataentry" & xpath, True)
+                        lg = cXMLDataSvr.WriteXmlToSymbol(adsNetId, adsPort, plc, ds.GetXml(), "/dataentry" & xpath, True)
 
                     Else
                         cLog.msgBoxComm("WriteXmlToSymbol: No PLC connect defined !")
@@ -378,11 +381,11 @@ Partial Public Class clsADS
         Dim xml As String = ""
 
         If writeSymbolToXML(plc, xml, xPath) = 0 Then
-            ' Deleting first makes the append produce a file that holds only this XML. Under
-            ' Resume Next, errors from either call do not change the return value of 0.
+            ' Deleting first makes the append produce a file that holds only this XML.
+            Err.Clear()
             IO.File.Delete(file)
             IO.File.AppendAllText(file, xml)
-            writeSymbolToFile = 0
+            If Err.Number = 0 Then writeSymbolToFile = 0
         Else
             Exit Function
         End If
@@ -548,7 +551,7 @@ Partial Public Class clsADS
         Dim lg As Long = 1
         Try
             Dim sr As StringReader = New StringReader(xml)
-            DS = New DataSet()
+            If DS Is Nothing Then DS = New DataSet() Else DS.Reset()
             DS.ReadXml(sr)
             lg = 0
         Catch ex As Exception
