@@ -162,7 +162,6 @@ Friend Class clsAdsConnData
             End If
             If hdlConnect <> 0 Then
                 ads.DeleteDeviceNotification(hdlConnect)
-                ads.DeleteVariableHandle(hdlConnect)
 
                 ' Reset so a second terminate does not delete the handle again.
                 hdlConnect = 0

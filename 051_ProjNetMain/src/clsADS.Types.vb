@@ -165,12 +165,10 @@ End Class
                 ' is left unchanged.
                 If (ads Is Nothing) Then Return
                 If (ads.Disposed) Then Return
-                ' The same handle is used for the notification and the variable handle. The
-                ' notification is deleted first, and the handle is then zeroed so a second
+                ' The handle is a notification handle. It is deleted, and then zeroed so a second
                 ' terminate does nothing.
                 If hdlConnect <> 0 Then
                     ads.DeleteDeviceNotification(hdlConnect)
-                    ads.DeleteVariableHandle(hdlConnect)
                     hdlConnect = 0
                 End If
             Catch ex As Exception
