@@ -173,6 +173,8 @@ Friend Class clsModule
             netId = cWriteQUAMEVEX.netId
             runtime = cWriteQUAMEVEX.runtime
             Try
+                If Not cAds Is Nothing Then cAds.close()
+                cAds = New clsADS(netId, runtime, eventSource, False)
                 If connectVar <> "" Then
                     cAds.addConnect(connectVar, "1", 1, eventSource, 1)
                 End If

@@ -133,4 +133,37 @@ Public Class WriteQUAMEVEXHostTests
         Assert.True(pumpUntil(Function() plcValue("MAIN.QUAMEVEX.Bar2.Length") = "6000"))
         confirm.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub EditConfig_SavedRuntimePortIsWatched()
+        ' A second PLC runtime on port 852 asks for the same bar.
+        PlcRuntime.LoadTpy(Path.Combine(appPath, "plc.tpy"), "", 852)
+        Dim plc852 As New TcAdsClient()
+        plc852.Connect(852)
+        plc852.WriteSymbol("MAIN.QUAMEVEX.sJob", "job1", False)
+        plc852.WriteSymbol("MAIN.QUAMEVEX.nBar", 1, False)
+        Dim confirm As New Timer With {.Interval = 200, .Enabled = True}
+        AddHandler confirm.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
+                                         f.Close()
+                                     Next
+                                 End Sub
+        CallByName(cModule, "editConfig", CallType.Method)
+        Dim editor As Form = Nothing
+        Assert.True(pumpUntil(Function()
+                                  editor = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "frmEditSettings")
+                                  Return editor IsNot Nothing
+                              End Function))
+
+        ' The user points the module at the runtime on port 852 and saves.
+        Dim cSet As Object = member(cModule, "cSet")
+        cSet.DataSource.Tables(cSet.DataMember).Select("Setting='Runtime'")(0)("Value") = "852"
+        CType(member(editor, "mnuSave"), ToolStripMenuItem).PerformClick()
+        plc852.WriteSymbol("MAIN.QUAMEVEX.bRequest", True, False)
+
+        Assert.True(pumpUntil(Function() plc852.ReadSymbol(plc852.ReadSymbolInfo("MAIN.QUAMEVEX.bRequest")).ToString = "False"))
+        Assert.Equal("6000", plc852.ReadSymbol(plc852.ReadSymbolInfo("MAIN.QUAMEVEX.Bar.Length")).ToString)
+        confirm.Dispose()
+        plc852.Dispose()
+    End Sub
 End Class
