@@ -694,7 +694,7 @@ Friend Class clsXMLDataSvr
             End If
 
 
-            tc.WriteSymbolToXmlFile("", adsPort, sSymName, fileName, sXPath, bAddMissing)
+            tc.WriteSymbolToXmlFile(adsNetId, adsPort, sSymName, fileName, sXPath, bAddMissing)
 
             hr = 0
 

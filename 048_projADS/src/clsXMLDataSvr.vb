@@ -499,7 +499,7 @@ Class clsXMLDataSvr
             If TwinCATVersion = 3 Then
                 If sSymName.StartsWith(".") Then sSymName = GVLName & sSymName
             End If
-            tc.WriteSymbolToXmlFile("", adsPort, sSymName, fileName, sXPath, bAddMissing)
+            tc.WriteSymbolToXmlFile(adsNetId, adsPort, sSymName, fileName, sXPath, bAddMissing)
             nErrId = 0
         Catch ex As Exception
             Try

@@ -567,8 +567,7 @@ Friend Class clsXMLDataSvr
                     sSymName = GVLName & sSymName
                 End If
             End If
-            ' The server receives an empty NetId here, whatever adsNetId holds.
-            tc.WriteSymbolToXmlFile("", adsPort, sSymName, fileName, sXPath, bAddMissing)
+            tc.WriteSymbolToXmlFile(adsNetId, adsPort, sSymName, fileName, sXPath, bAddMissing)
             WriteSymbolToXmlFile = 0
         Catch ex As Exception
             Try
