@@ -10,7 +10,7 @@ Friend Class frmWriteQUAMEVEX
     Dim isEnde As Boolean
 
 
-    Private debug As Boolean = True
+    Private debug As Boolean = False
 
 
     Private rootAppPath As String = Application.StartupPath
@@ -424,6 +424,7 @@ go:
             File.WriteAllText(fname, bat)
 
             Process.Start(Application.StartupPath + "\update.bat")
+            Me.Close()
 
 
         Catch ex As Exception
