@@ -331,21 +331,21 @@ Module modADS
                                             isArr = True
                                         End If
                                     Else
-                                        If sym.Type.Contains("INT") Then
+                                        If sym.Type.Contains("INT") And Not sym.Type.Contains("DINT") And Not sym.Type.Contains("UINT") And Not sym.Type.Contains("SINT") Then
                                             getAnyTypeFromADSType = Type.GetType("System.Int16")
                                             If sym.Type.ToUpper.Contains("ARRAY") Then
                                                 getAnyTypeFromADSType = Type.GetType("System.Int16[]")
                                                 isArr = True
                                             End If
                                         Else
-                                            If sym.Type.Contains("DINT") Then
+                                            If sym.Type.Contains("DINT") And Not sym.Type.Contains("UDINT") Then
                                                 getAnyTypeFromADSType = Type.GetType("System.Int32")
                                                 If sym.Type.ToUpper.Contains("ARRAY") Then
                                                     getAnyTypeFromADSType = Type.GetType("System.Int32[]")
                                                     isArr = True
                                                 End If
                                             Else
-                                                If sym.Type.Contains("UINT") Or sym.Type.Contains("WORD") Then
+                                                If sym.Type.Contains("UINT") Or (sym.Type.Contains("WORD") And Not sym.Type.Contains("DWORD")) Then
                                                     getAnyTypeFromADSType = Type.GetType("System.UInt16")
                                                     If sym.Type.ToUpper.Contains("ARRAY") Then
                                                         getAnyTypeFromADSType = Type.GetType("System.UInt16[]")
@@ -359,7 +359,7 @@ Module modADS
                                                             isArr = True
                                                         End If
                                                     Else
-                                                        If sym.Type.Contains("REAL") Then
+                                                        If sym.Type.Contains("REAL") And Not sym.Type.Contains("LREAL") Then
                                                             getAnyTypeFromADSType = Type.GetType("System.Single")
                                                             If sym.Type.ToUpper.Contains("ARRAY") Then
                                                                 getAnyTypeFromADSType = Type.GetType("System.Single[]")
