@@ -90,10 +90,13 @@ Module modMsg
     ''' Every error is swallowed.
     ''' </summary>
     Friend Sub CaptureScreen(ByVal frmMain As Form, Optional ByVal overwrite As Boolean = True)
+        Dim gr As Graphics = Nothing
+        Dim bmp As Bitmap = Nothing
+        Dim g1 As Graphics = Nothing
         Try
             Dim strPath As String = ""
 
-            Dim gr As Graphics = frmMain.CreateGraphics()
+            gr = frmMain.CreateGraphics()
             Dim frmSize As Size = frmMain.Size
             strPath = System.Windows.Forms.Application.StartupPath & "\Bilder"
             If Not Directory.Exists(strPath) Then
@@ -105,8 +108,8 @@ Module modMsg
             End If
 
 
-            Dim bmp As New Bitmap(frmSize.Width, frmSize.Height, gr)
-            Dim g1 As Graphics = Graphics.FromImage(bmp)
+            bmp = New Bitmap(frmSize.Width, frmSize.Height, gr)
+            g1 = Graphics.FromImage(bmp)
             ' Pixels are copied from the screen at the form's position, so any window covering the
             ' form appears in the image.
             g1.CopyFromScreen(frmMain.Location.X, frmMain.Location.Y, 0, 0, frmSize)
@@ -144,6 +147,10 @@ Module modMsg
             System.Diagnostics.Process.Start(psi)
         Catch ex As Exception
 
+        Finally
+            If g1 IsNot Nothing Then g1.Dispose()
+            If bmp IsNot Nothing Then bmp.Dispose()
+            If gr IsNot Nothing Then gr.Dispose()
         End Try
 
 

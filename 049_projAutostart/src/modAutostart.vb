@@ -499,17 +499,18 @@ Module modAutostart
     ''' errors are swallowed, so the caller learns nothing of a failure.
     ''' </summary>
     Friend Sub CaptureScreen(ByVal frmMain As System.Windows.Forms.Form, Optional ByVal overwrite As Boolean = True)
+        Dim myImage As Bitmap = Nothing
+        Dim formGraphics As Graphics = Nothing
+        Dim myGraphics As Graphics = Nothing
         Try
-            Dim myImage As Bitmap
             Dim folder As String
             Dim file As String
             folder = System.Windows.Forms.Application.StartupPath & "\Bilder\ScreenCapture"
 
             ' Make a Graphics object from the Form
-            Dim myGraphics As Graphics
 
             Dim s As Size
-            myGraphics = frmMain.CreateGraphics()
+            formGraphics = frmMain.CreateGraphics()
             ' Find out the shielded rectangle size.
             s = frmMain.Size
             Try
@@ -520,7 +521,7 @@ Module modAutostart
             Catch ex As Exception
             End Try
             ' Create the Bitmap object.
-            myImage = New Bitmap(s.Width, s.Height, myGraphics)
+            myImage = New Bitmap(s.Width, s.Height, formGraphics)
             ' The form's Graphics only supplied the resolution for the bitmap. From here on,
             ' drawing goes into the bitmap.
             myGraphics = Graphics.FromImage(myImage)
@@ -556,6 +557,10 @@ Module modAutostart
             System.Diagnostics.Process.Start(info)
             ' always use ShellExecuteEX for its superior handling
         Catch ex As Exception
+        Finally
+            If myGraphics IsNot Nothing Then myGraphics.Dispose()
+            If myImage IsNot Nothing Then myImage.Dispose()
+            If formGraphics IsNot Nothing Then formGraphics.Dispose()
         End Try
     End Sub
 

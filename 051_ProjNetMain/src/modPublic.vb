@@ -467,19 +467,21 @@ Module modPublic
     End Function
 
     Friend Sub CaptureScreen(ByVal frmMain As Form, Optional ByVal overwrite As Boolean = True)
+        Dim drawing As Bitmap = Nothing
+        Dim memoryGraphics As Graphics = Nothing
+        Dim dc2 As Graphics = Nothing
         Try
-            Dim drawing As Bitmap
             Dim path As String = appPath & "\Bilder\ScreenCapture"
             Dim changeableFile As String
 
-            Dim memoryGraphics As Graphics = frmMain.CreateGraphics()
+            memoryGraphics = frmMain.CreateGraphics()
             Dim s As Size = frmMain.Size
             ' The Graphics only supplies the bitmap's resolution. The pixels come from
             ' CopyFromScreen, so windows covering the form appear in the image, and Location is
             ' taken as screen coordinates.
             drawing = New Bitmap(s.Width, s.Height, memoryGraphics)
 
-            Dim dc2 As Graphics = Graphics.FromImage(drawing)
+            dc2 = Graphics.FromImage(drawing)
             dc2.CopyFromScreen(frmMain.Location.X, frmMain.Location.Y, 0, 0, s)
 
             If Not System.IO.Directory.Exists(path) Then
@@ -512,6 +514,10 @@ Module modPublic
             Process.Start(info)
         Catch ex As System.Exception
 
+        Finally
+            If dc2 IsNot Nothing Then dc2.Dispose()
+            If drawing IsNot Nothing Then drawing.Dispose()
+            If memoryGraphics IsNot Nothing Then memoryGraphics.Dispose()
         End Try
     End Sub
 
