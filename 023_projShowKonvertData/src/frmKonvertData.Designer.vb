@@ -22,6 +22,7 @@ Partial Class frmKonvertData
     'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmKonvertData))
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
@@ -29,8 +30,8 @@ Partial Class frmKonvertData
         Me.mnuMacroliste = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuAktivOnOff = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuExit = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ImageList3 = New System.Windows.Forms.ImageList()
-        Me.mnuContextGrid = New System.Windows.Forms.ContextMenuStrip()
+        Me.ImageList3 = New System.Windows.Forms.ImageList(Me.components)
+        Me.mnuContextGrid = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.mnuPopUpInsertLine = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuPopUpDeleteLine = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuPopUpCopyLine = New System.Windows.Forms.ToolStripMenuItem()
@@ -38,7 +39,7 @@ Partial Class frmKonvertData
         Me.lblSPS = New System.Windows.Forms.Label()
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer()
         Me.gridL = New C1.Win.C1TrueDBGrid.C1TrueDBGrid()
-        Me.mnuContextGridL = New System.Windows.Forms.ContextMenuStrip()
+        Me.mnuContextGridL = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.mnuPopUpInsertLineGridL = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuPopUpDeleteLineGridL = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuPopUpDeleteFilterGridL = New System.Windows.Forms.ToolStripMenuItem()

@@ -22,15 +22,16 @@ Partial Class frmKonvertMacros
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmKonvertMacros))
         Me.grid = New C1.Win.C1TrueDBGrid.C1TrueDBGrid()
-        Me.mnuContextGrid = New System.Windows.Forms.ContextMenuStrip()
+        Me.mnuContextGrid = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.mnuPopUpInsertLine = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuPopUpDeleteLine = New System.Windows.Forms.ToolStripMenuItem()
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.mnuExit = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ImageList3 = New System.Windows.Forms.ImageList()
+        Me.ImageList3 = New System.Windows.Forms.ImageList(Me.components)
         Me.lblSPS = New System.Windows.Forms.Label()
         CType(Me.grid, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.mnuContextGrid.SuspendLayout()
