@@ -163,6 +163,9 @@ Friend Class frmKonvertData
             If prodFile = "" Then
                 prodFile = appPath + "\system\konvert.mdb"
             End If
+            If Not conn Is Nothing Then
+                conn.Close()
+            End If
             conn = New System.Data.OleDb.OleDbConnection()
             conn.ConnectionString = getConString(prodFile)
 
@@ -610,12 +613,12 @@ Friend Class frmKonvertData
                     ' An empty name or colour matches both Null and ''. The delete and duplicate
                     ' checks use the same rule.
                     If profilName <> "" Then
-                        qZ = "ProfilName='" + profilName + "'"
+                        qZ = "ProfilName='" + profilName.Replace("'", "''") + "'"
                     Else
                         qZ = "(ProfilName is Null or ProfilName='')"
                     End If
                     If farbe <> "" Then
-                        qZ = qZ + " And Farbe='" + farbe + "'"
+                        qZ = qZ + " And Farbe='" + farbe.Replace("'", "''") + "'"
                     Else
                         qZ = qZ + " And (Farbe is Null or Farbe='')"
                     End If
@@ -1282,9 +1285,11 @@ Friend Class frmKonvertData
             dataReader = sqlCmd.ExecuteReader
 
             If dataReader.HasRows Then
+                dataReader.Close()
                 Call cBuild.msgBoxComm("ProfileName " + rezProf + " and Color " + rezFarbe + " are already declared!")
                 Exit Sub
             End If
+            dataReader.Close()
 
             ' Ermittlen MAX :
             sSql = "Select MAX(ID) as MID from [Konvert] "

@@ -62,6 +62,22 @@ Public Class KonvertDataTests
         Assert.Equal(1, Anzahl("ProfilName='P90' AND Farbe='rot'"))
     End Sub
 
+    ''' <summary>A profile with an apostrophe in its name, picked in the list, shows its own conversion rows only.</summary>
+    <Fact>
+    Public Sub ProfileWithApostropheShowsItsRowsOnly()
+        Env.Start()
+        Env.Sql("konvert.mdb", "INSERT INTO Konvert (ProfilName, Farbe, BearbNr, Aktiv) VALUES ('Q''70', 'rot', 310, 1)")
+        Dim f As Form = Show()
+        Dim gl As DataGridView = Feld(Of C1TrueDBGrid)(f, "gridL")
+        Dim spalteL As Integer = gl.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.DataPropertyName = "ProfilName").Index
+        gl.CurrentCell = gl(spalteL, Array.IndexOf(Spalte(gl, "ProfilName"), "Q'70"))
+        Env.Warte()
+        Dim bearbNr As String() = Spalte(Feld(Of C1TrueDBGrid)(f, "grid"), "BearbNr")
+        gl.CurrentCell = gl(spalteL, 0)
+        Assert.Contains("310", bearbNr)
+        Assert.DoesNotContain("110", bearbNr)
+    End Sub
+
     Private Shared Function Anzahl(where As String) As Long
         Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(Env.appPath, "System", "konvert.mdb"))
             c.Open()
