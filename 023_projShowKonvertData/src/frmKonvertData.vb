@@ -563,7 +563,7 @@ Friend Class frmKonvertData
                 ' the filter bar.
                 If col.DataField.ToUpper <> "AKTIV" Then
                     filterText = ""
-                    filterText = col.FilterText
+                    filterText = escapeLikeValue(col.FilterText)
                     If filterText <> "" Then
                         If qKey <> "" Then
                             qKey = qKey + " and "
@@ -656,7 +656,7 @@ Friend Class frmKonvertData
             qKey = ""
             For Each col In gridL.Columns
                 Dim filterText As String = ""
-                filterText = col.FilterText
+                filterText = escapeLikeValue(col.FilterText)
                 If filterText <> "" Then
                     If qKey <> "" Then
                         qKey = qKey + " and "

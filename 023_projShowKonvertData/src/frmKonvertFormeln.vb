@@ -21,6 +21,7 @@ Friend Class frmKonvertFormeln
 
     '
     Private sFilterMark As String = " - "
+    Private sEditKey As String = ""
     '
 
     Private Sub frmData_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
@@ -103,6 +104,9 @@ Friend Class frmKonvertFormeln
             ' The default database path is used only when no file has been set.
             If prodFile = "" Then
                 prodFile = appPath & "\system\konvert.mdb"
+            End If
+            If Not conn Is Nothing Then
+                conn.Dispose()
             End If
             conn = New OleDbConnection
             '
@@ -300,7 +304,7 @@ Friend Class frmKonvertFormeln
             s = ""
             For Each c In grid.Columns
                 u = ""
-                u = c.FilterText
+                u = escapeLikeValue(c.FilterText)
                 '
                 If u <> "" Then
                     ' Filters on several columns must all match.
@@ -329,6 +333,14 @@ Friend Class frmKonvertFormeln
         End Try
     End Sub
 
+    Private Sub grid_BeforeColEdit(ByVal sender As Object, ByVal e As C1.Win.C1TrueDBGrid.BeforeColEditEventArgs) Handles grid.BeforeColEdit
+        Try
+            sEditKey = grid.Columns("Formelname").CellText(grid.Row)
+        Catch ex As Exception
+            sEditKey = ""
+        End Try
+    End Sub
+
     Private Sub grid_AfterColEdit(ByVal sender As Object, ByVal e As C1.Win.C1TrueDBGrid.ColEventArgs) Handles grid.AfterColEdit
         Static beforeCall As Boolean = False
         '
@@ -348,6 +360,9 @@ Friend Class frmKonvertFormeln
             Dim sKey As String = ""
             Dim bm As Integer = grid.Row
             sKey = grid.Columns("Formelname").CellText(bm)
+            If e.Column.DataColumn.DataField = "Formelname" Then
+                sKey = sEditKey
+            End If
             If sKey <> "" Then
                 ' The row is found by Formelname, so a single quote in the name is doubled for
                 ' SQL. Example: O'Brien becomes 'O''Brien'. Every row with that name gets the

@@ -382,8 +382,8 @@ Friend Class frmKonvertMacros
             For Each column As C1.Win.C1TrueDBGrid.C1DataColumn In grid.Columns
                 eintrag = ""
                 ' Quotes are doubled so the text stays inside the RowFilter string literal, e.g.
-                ' O'Neil becomes O''Neil.
-                eintrag = Replace(column.FilterText, "'", "''")
+                ' O'Neil becomes O''Neil; brackets are enclosed, so [1] becomes [[]1[]].
+                eintrag = escapeLikeValue(column.FilterText)
 
                 If eintrag <> "" Then
                     ' Non-empty column filters are combined with AND. If all are empty, RowFilter

@@ -187,6 +187,25 @@ Module modKonvertData
         Return ret
     End Function
 
+    ''' <summary>
+    ''' Filter text for a RowFilter Like: quotes doubled, brackets enclosed, so O'Neil or [1] stay
+    ''' literal text.
+    ''' </summary>
+    Friend Function escapeLikeValue(ByVal v As String) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each ch As Char In v
+            Select Case ch
+                Case "["c, "]"c
+                    sb.Append("[").Append(ch).Append("]")
+                Case "'"c
+                    sb.Append("''")
+                Case Else
+                    sb.Append(ch)
+            End Select
+        Next
+        Return sb.ToString()
+    End Function
+
     Public Sub writeEditKonvert()
         Try
             ' Errors writing the flag are ignored.

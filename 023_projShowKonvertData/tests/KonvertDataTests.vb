@@ -78,6 +78,21 @@ Public Class KonvertDataTests
         Assert.DoesNotContain("110", bearbNr)
     End Sub
 
+    ''' <summary>A formula renamed in its grid is stored under the new name.</summary>
+    <Fact>
+    Public Sub RenamedFormulaIsStored()
+        Feld(Of ToolStripMenuItem)(Show(), "mnuFormeln").PerformClick()
+        Env.Warte()
+        Dim g As DataGridView = Feld(Of C1TrueDBGrid)(Env.OpenForm("frmKonvertFormeln"), "grid")
+        g.CurrentCell = g(g.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.DataPropertyName = "Formelname").Index, 0)
+        Assert.True(g.BeginEdit(True))
+        g.EditingControl.Text = "Halb"
+        g.NotifyCurrentCellDirty(True)
+        g.EndEdit()
+        Env.Warte()
+        Assert.Equal(1, Env.Sql("konvert.mdb", "SELECT * FROM Formeln WHERE Formelname='Halb' AND Formel='L/2'").Rows.Count)
+    End Sub
+
     Private Shared Function Anzahl(where As String) As Long
         Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(Env.appPath, "System", "konvert.mdb"))
             c.Open()
