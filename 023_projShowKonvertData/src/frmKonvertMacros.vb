@@ -122,6 +122,9 @@ Friend Class frmKonvertMacros
             End If
             ' Every initFrm replaces the connection, so the data is reloaded each time the form is
             ' shown.
+            If Not conn Is Nothing Then
+                conn.Close()
+            End If
             conn = New OleDb.OleDbConnection
             conn.ConnectionString = getConString(prodFile)
         Catch ex As Exception
