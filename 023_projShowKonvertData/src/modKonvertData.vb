@@ -121,12 +121,13 @@ Module modKonvertData
                     ' stored query created with that text. The function still returns "" in that
                     ' case.
                     sql = "CREATE PROCEDURE [" & queryName & "] AS " & defaultSelectString
-                    Dim cmd As OleDbCommand = New OleDbCommand(sql, conn)
+                    Using cmd As OleDbCommand = New OleDbCommand(sql, conn)
                     Try
                         cmd.ExecuteNonQuery()
                     Catch ex As Exception
                         cBuild.msgBoxComm(ex, "Error create query " & queryName & "!")
                     End Try
+                    End Using
                 End If
             End If
         Catch ex As Exception
@@ -220,7 +221,7 @@ Module modKonvertData
     Public Function inputBoxModal(owner As Form, prompt As String, ByRef defaultText As String, title As String) As MsgBoxResult
         Dim hstr As MsgBoxResult = MsgBoxResult.Cancel
         Try
-            Dim f As New frmInputModal(prompt, defaultText, title)
+            Using f As New frmInputModal(prompt, defaultText, title)
             If owner Is Nothing Then
                 f.ShowDialog()
             Else
@@ -230,6 +231,7 @@ Module modKonvertData
                 defaultText = f.txtInput1.Text
                 hstr = MsgBoxResult.Ok
             End If
+            End Using
         Catch ex As Exception
         End Try
         Return hstr
