@@ -112,9 +112,11 @@ Friend Class clsGetRootNames
             ' Reverse check if there is a rootname for this data
             insSymbolDeco(itC)
 
-            ' addDataTypeType may overwrite itC.Deco, so the member query below uses the
-            ' decoration it leaves, not the one passed in.
+            ' addDataTypeType may overwrite itC.Deco, so it is restored before the member
+            ' query below.
+            Dim sDeco As String = itC.Deco
             addDataTypeType(itC, colSubItems)
+            itC.Deco = sDeco
 
             ' synchronize root list and root sublist
             n = nTypes.SelectNodes("DataType/SubItem/Type[@Decoration='" & itC.Deco & "']")
@@ -141,7 +143,9 @@ Friend Class clsGetRootNames
                             itC.Deco = itRed.SelectSingleNode("@Decoration").Value
                             Try
                                 ' Reverse check if there is a rootname for this data
+                                sDeco = itC.Deco
                                 addDataTypeType(itC, colSubItems)
+                                itC.Deco = sDeco
                                 ' Collection.Add throws on a duplicate key, so the key is checked
                                 ' first.
                                 If Not colSubItems.Contains(itC.Deco) Then

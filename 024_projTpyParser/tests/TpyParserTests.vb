@@ -140,4 +140,21 @@ Public Class TpyParserTests
         Assert.Equal(1L, NewParser().showFormTpyScan(tpy, appPath))
         Assert.False(Directory.Exists(Path.Combine(appPath, "Maschdat")))
     End Sub
+
+    <Fact>
+    Public Sub ScanTpy_FindsSymbolsHoldingTheTypeAsMemberWhenTheTypeIsAlsoExtended()
+        ' ST_AXIS carries MDATA; ST_AXIS_EX is built on it and ST_MACHINE holds it as a member.
+        File.WriteAllText(tpy, File.ReadAllText(tpy).Replace("  </DataTypes>",
+            "<DataType><Name Decoration=""16#0002"">ST_AXIS_EX</Name><BitSize>64</BitSize><Type Decoration=""16#0001"">ST_AXIS</Type></DataType>" &
+            "<DataType><Name Decoration=""16#0003"">ST_MACHINE</Name><BitSize>64</BitSize><SubItem><Name>Axis</Name><Type Decoration=""16#0001"">ST_AXIS</Type><BitSize>64</BitSize><BitOffs>0</BitOffs></SubItem></DataType>" &
+            "</DataTypes>").Replace("  </Symbols>",
+            "<Symbol><Name>MAIN.Machine</Name><Type Decoration=""16#0003"">ST_MACHINE</Type><IGroup>16448</IGroup><IOffset>16</IOffset><BitSize>64</BitSize></Symbol></Symbols>"))
+
+        Assert.Equal(0L, NewParser().scanTpy(tpy, "MDATA", appPath & "\Maschdat"))
+
+        Dim doc As New XmlDocument
+        doc.Load(Path.Combine(appPath, "Maschdat", "MDATA.xml"))
+        Assert.NotNull(doc.SelectSingleNode("/dataentry/MAIN/Axis1/Speed"))
+        Assert.NotNull(doc.SelectSingleNode("/dataentry/MAIN/Machine/Axis/Speed"))
+    End Sub
 End Class
