@@ -617,7 +617,7 @@ Friend Class clsTpy
                 order = ""
             End If
             sBG.AppendLine("</Global.>")
-            If findProp = "MSG" Then
+            If findProp = "MSG" And Not stopParsing Then
                 Dim outFile As String = tpy.Substring(0, tpy.Length - 4) & ".tpe"
                 ' sBM holds one IF block per BOOL message, while non-BOOL messages only set
                 ' flagWriteMsgId. If both kinds appear, they are refused together and no collector
@@ -1913,8 +1913,8 @@ insertResult:
                         End If
                     End If
                     ' Strings use the override or the declared default as element text, escaped
-                    ' for XML. An empty default gives an empty element.
-                    returnTypeVal = System.Security.SecurityElement.Escape(defVal)
+                    ' for XML. An empty default keeps the single space.
+                    If Not defVal = "" Then returnTypeVal = System.Security.SecurityElement.Escape(defVal)
 
                 End If
             End If
