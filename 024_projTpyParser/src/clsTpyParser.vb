@@ -366,7 +366,7 @@ closeForm:
             Dim tfrm As New frmMsgBox("Logoff and Logon your Projekt to get effect!" & vbCrLf & "Click OK, when done!", Nothing)
             If File.Exists(t2pe) Then File.Delete(t2pe)
         Catch ex As Exception
-
+            msgBoxComm("Error deleteMsgTask" & vbCrLf & ex.ToString)
         End Try
     End Function
 

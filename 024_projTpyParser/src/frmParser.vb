@@ -153,6 +153,7 @@ Class frmParser
                         chkListbox.SetItemChecked(i, False)
                     Next
                     chkListbox.SetItemChecked(0, True)
+                    If e.Index = 0 Then e.NewValue = CheckState.Checked
             End Select
         Catch ex As Exception
 
@@ -231,7 +232,7 @@ Class frmParser
             If IO.File.Exists(tpeName) Then IO.File.Delete(tpeName)
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbCritical, "Error")
         End Try
     End Sub
 End Class
