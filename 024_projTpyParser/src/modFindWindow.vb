@@ -8,6 +8,7 @@ Module modFindWindow
 ReScan:
             For Each p In Process.GetProcessesByName("TCatPlcCtrl")
                 If p.MainWindowTitle.ToString.ToUpper.Contains(pro.ToUpper) Then
+                    p.Kill()
                     cnt += 1
                     If cnt > 20 Then
                         Exit For
