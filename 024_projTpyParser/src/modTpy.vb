@@ -29,6 +29,8 @@ Public Module modTpy
                     Dim nnAtt As XmlNode = nnName.SelectSingleNode("@Decoration")
                     If nnAtt IsNot Nothing Then
                         dec = nnAtt.InnerText
+                    Else
+                        dec = ""
                     End If
                 Catch ex As Exception
                     dec = ""
