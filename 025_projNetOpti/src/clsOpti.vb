@@ -255,6 +255,7 @@ Public Class clsOpti
                 Sqls = stabSqlOrg & Sqls & " GROUP BY StabDaten.ID, StabDaten.LosName, StabDaten.StabNr, StabDaten.Laufbahn, StabDaten.Bezeichnung, StabDaten.ProfilName, Stabdaten.Farbe, StabDaten.RohLaenge, Teiledaten.StahlNr, teileDaten.TeileNr, StabDaten.Freigabe, LosNamen.Freigabe, LosNamen.Fertig, StabDaten.Fertig, LosNamen.Stornierung, StabDaten.Stornierung " & _
                 " ORDER BY StabDaten.ID, StabDaten.StabNr "
 
+                Err.Clear()
                 stahlDat.Open(Sqls, profilcon, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
                 If Err.Number <> 0 Then
                     Fehler = "Keine Stabdaten gefunden ! "
@@ -706,10 +707,9 @@ Public Class clsOpti
                                                     End If
 
                                                     Bezeichnung = stabDat.Fields("Bezeichnung").Value
-                                                    ' Both quote types are doubled so the description
+                                                    ' Single quotes are doubled so the description
                                                     ' can sit inside the SQL literal.
                                                     Bezeichnung = Replace(Bezeichnung, "'", "''")
-                                                    Bezeichnung = Replace(Bezeichnung, """", """""")
 
                                                     If farbe = "" Then
                                                         ' The new bar starts with RohLaenge -1 and
@@ -717,21 +717,21 @@ Public Class clsOpti
                                                         ' StabNr, then writes the real raw length and rest.
                                                         Sqls = "Insert into StabDaten (ID,LosName, StabNr, Laufbahn, Bezeichnung, ProfilName, RohLaenge, ResteLaenge,ResteKennung, Freigabe) " _
                                                                & "Values (" & ID & ",'" _
-                                                               & stabDat.Fields("LosName").Value & "'," _
+                                                               & sqlText(stabDat.Fields("LosName").Value) & "'," _
                                                                & StabNr & "," _
                                                                & stabDat.Fields("Laufbahn").Value & ",'" _
                                                                & Bezeichnung & "','" _
-                                                               & stabDat.Fields("ProfilName").Value & "',-1,0,0,'" _
+                                                               & sqlText(stabDat.Fields("ProfilName").Value) & "',-1,0,0,'" _
                                                                & Now() & "')"
                                                     Else
                                                         Sqls = "Insert into StabDaten (ID,LosName, StabNr, Laufbahn, Bezeichnung, ProfilName, Farbe, RohLaenge, ResteLaenge,ResteKennung, Freigabe) " _
                                                                & "Values (" & ID & ",'" _
-                                                               & stabDat.Fields("LosName").Value & "'," _
+                                                               & sqlText(stabDat.Fields("LosName").Value) & "'," _
                                                                & StabNr & "," _
                                                                & stabDat.Fields("Laufbahn").Value & ",'" _
                                                                & Bezeichnung & "','" _
-                                                               & stabDat.Fields("ProfilName").Value & "','" _
-                                                               & stabDat.Fields("Farbe").Value & "',-1,0,0,'" _
+                                                               & sqlText(stabDat.Fields("ProfilName").Value) & "','" _
+                                                               & sqlText(stabDat.Fields("Farbe").Value) & "',-1,0,0,'" _
                                                                & Now() & "')"
                                                     End If
 
@@ -876,7 +876,7 @@ Public Class clsOpti
                                                                 End If
                                                                 If newTp = False Then
                                                                     'schauen ob teiledaten dazugehören
-                                                                    For i1 = 0 To colStahl.Count - 1
+                                                                    For i1 = 1 To colStahl.Count
                                                                         lamm1 = Nothing
                                                                         lamm1 = colStahl(i1)
                                                                         If colStahl.Contains(Str(stahlTeileDat.Fields("teileNr").Value)) Then
