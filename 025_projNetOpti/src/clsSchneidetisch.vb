@@ -205,9 +205,13 @@ Friend Class clsSchneidetisch
             Do
                 Dim laenge As Double
                 anzahl = 1
-                ' CLng rounds both lengths to whole units before the division. The count is then
-                ' capped at the uncut pieces.
-                anzahl = CType(CLng(restlaenge) \ CLng(auftraege.Lamellenlaenge(index)), Int16)
+                ' The count is the number of whole pieces, including their trim when trim cuts are
+                ' enabled, that fit into the remaining length. It is then capped at the uncut pieces.
+                Dim stueck As Double = auftraege.Lamellenlaenge(index)
+                If conf.flagVerschn Then
+                    stueck += getVerschn(auftraege.LamellenBallen(index), plan)
+                End If
+                anzahl = CType(Math.Floor(restlaenge / stueck), Int16)
                 If anzahl > auftraege.AnzahlLamellen(index, True) Then
                     anzahl = auftraege.AnzahlLamellen(index, True)
                 End If
