@@ -435,6 +435,7 @@ Public Class clsShowPLCVars
                     Catch ex As Exception
                         bOk = False
                     End Try
+                    If ds.Tables.Count = 0 Then bOk = False
                     If bOk Then
                         Dim dt As DataTable
                         dt = ds.Tables(ds.Tables.Count - 1)

@@ -113,4 +113,16 @@ Public Class ShowPLCVarsTests
         Assert.Equal("1", v)
         f.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub AnXmlFileWithoutTablesLeavesTheTreeUsable()
+        Start().Dispose()
+        File.WriteAllText(Path.Combine(appPath, "Watch", "Leer.xml"), "<dataentry />")
+        Dim f As projShowPLCVars.frmPLCData = CreateObject("projShowPLCVars.frmPLCData")
+        f.Show()
+        Dim c As projShowPLCVars.clsShowPLCVars = CType(Feld(f, "Panel4"), Panel).Controls.OfType(Of projShowPLCVars.clsShowPLCVars).Single
+        Assert.True(WarteAuf(Function() Zeile(Flex(c), "NSPEED") > 0), "tree row of Watch\Achsen.xml")
+        Assert.True(Flex(c).Visible And Flex(c).Enabled)
+        f.Dispose()
+    End Sub
 End Class
