@@ -91,7 +91,7 @@ Public Class frmPLCData
         Try
             cShowPlc = New clsShowPLCVars(appPath & "\" & plcSubDir, Me, resF, Panel4, RESSub, RESName, plcName)
         Catch ex As Exception
-
+            app.msgBoxComm(ex)
         End Try
 
     End Sub
