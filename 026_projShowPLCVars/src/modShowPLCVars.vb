@@ -94,7 +94,7 @@ Module modShowPLCVars
             sText = node.Name.ToUpper
             sText = app.resStr(sText, projNetMain.clsResourceKeys.menueText.ToString("PLCTree", sText))
             flex(r, 0) = sText
-            If node.Attributes.Count > 0 Then
+            If Not node.Attributes Is Nothing AndAlso node.Attributes.Count > 0 Then
                 Try
                     Dim index As Integer
                     ' If there is no "index" attribute, Value fails on Nothing. The exception is
@@ -365,8 +365,13 @@ Module modShowPLCVars
         sFile = menuPath & "\" & sName & ".xml"
 
 
-        If cAds.writeSymbolToFile(sName, sFile, "") = 0 Then
-
+        Dim ret As Long = 1
+        Err.Clear()
+        ret = cAds.writeSymbolToFile(sName, sFile, "")
+        If ret <> 0 Or Err.Number <> 0 Then
+            MsgBox(sFile & " " & Err.Description, MsgBoxStyle.Exclamation)
+        Else
+            createWatchData = 0
         End If
 
 

@@ -626,7 +626,7 @@ Friend Class clsVerfolgungRefreshTeil
             flex.Rows.Add()
 
             flex(row, 0) = node.Name
-            If node.Attributes.Count > 0 Then
+            If node.Attributes IsNot Nothing AndAlso node.Attributes.Count > 0 Then
                 '
                 Try
                     ' A non-numeric or missing index throws, and the row keeps the plain name.

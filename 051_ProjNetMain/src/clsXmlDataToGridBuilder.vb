@@ -434,6 +434,8 @@ Module modWatch
         res = cAds.writeSymbolToFile(adr, fn, "")
         If res = 0 Then
             watchFname = fn
+        Else
+            MsgBox(fn, MsgBoxStyle.Exclamation)
         End If
 
         Exit Function
