@@ -25,15 +25,30 @@ Public Class frmXMLEditor
 
     Private Sub SaveToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripMenuItem.Click
         If f <> "" Then
-            ds.WriteXml(f)
+            Dim d As XmlDocument = EditedDocument()
+            If d IsNot Nothing Then
+                d.Save(f)
+            Else
+                ds.WriteXml(f)
+            End If
         End If
     End Sub
+
+    Private Function EditedDocument() As XmlDocument
+        For Each t As DataTable In ds.Tables
+            If t.Columns.Contains("Node") AndAlso t.Rows.Count > 0 AndAlso TypeOf t.Rows(0)("Node") Is XmlNode Then
+                Return CType(t.Rows(0)("Node"), XmlNode).OwnerDocument
+            End If
+        Next
+        Return Nothing
+    End Function
 
     Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
         Me.Close()
     End Sub
 
     Private Sub ReloadToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReloadToolStripMenuItem.Click
+        On Error Resume Next
         If File.Exists(fname) = True Then
             ds = New DataSet
             ds.ReadXml(fname)
@@ -103,7 +118,8 @@ Public Class frmXMLEditor
         tx = New TCXMLDATASRVLib.TcXmlDataSrv
         On Error Resume Next
         tx.IgnoreOrder = True
-        tx.WriteXmlToSymbol("", 801, "", ds.GetXml, "")
+        Dim d As XmlDocument = EditedDocument()
+        tx.WriteXmlToSymbol("", 801, "", If(d Is Nothing, ds.GetXml, d.DocumentElement.OuterXml), "")
         If Err.Number Then
             MsgBox("Error:" & Err.Number & "/" & Err.Description)
         End If

@@ -200,15 +200,30 @@ Public Class XMLEditorTests
         Assert.Equal("300", doc.SelectSingleNode("/dataentry/Achse/Speed").InnerText)
     End Sub
 
-    ' After the tree view is built the DataSet also holds the tree's tables, whose Node column
-    ' cannot be written as XML: the write reports the error instead of sending anything.
+    ' After a grid edit in the tree view, Save and the write to the PLC take the edited document.
     <Fact>
-    Public Sub WriteToPlcAfterTreeViewReportsTheError()
+    Public Sub SaveAndWriteToPlcAfterTreeViewTakeTheEditedValues()
+        System.IO.File.WriteAllText(Path.Combine(dir, "achse.tpy"), "<PlcProjectInfo><Symbols>" &
+            "<Symbol><Name>Achse.Speed</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>1004</IOffset><BitSize>32</BitSize></Symbol></Symbols></PlcProjectInfo>")
+        TwinCAT.Ads.PlcRuntime.LoadTpy(Path.Combine(dir, "achse.tpy"), "", 801)
+        System.IO.File.WriteAllText(file, "<?xml version=""1.0""?><dataentry><Achse><Speed>100</Speed></Achse></dataentry>")
         Open()
+        SelectNode("Achse")
+        Grid.Focus()
+        Grid.CurrentCell = Grid.Rows(0).Cells(1)
+        Assert.True(Grid.BeginEdit(True))
+        Grid.EditingControl.Text = "250"
+        Grid.NotifyCurrentCellDirty(True)
+        Assert.True(Grid.EndEdit())
+        Click("SaveToolStripMenuItem")
+        Dim doc As New XmlDocument()
+        doc.Load(file)
+        Assert.Equal("<dataentry><Achse><Speed>250</Speed></Achse></dataentry>", doc.DocumentElement.OuterXml)
         Click("WriteXMLToPLCToolStripMenuItem")
-        WaitFor(Function() messages.Count > 0)
-        Assert.Single(messages)
-        Assert.Contains("Error:", messages(0))
+        Assert.Empty(messages)
+        Dim plc As New TwinCAT.Ads.TcAdsClient()
+        plc.Connect(801)
+        Assert.Equal(250, CInt(plc.ReadSymbol("Achse.Speed", GetType(Integer), False)))
     End Sub
     <Fact>
     Public Sub ParsingATpyWritesTheXmlDataAndTheMessageTask()
