@@ -192,7 +192,7 @@ Public Class frmStart
                     strKey = "Wartung"
                     txt = "~mnu.txt.Notify~" & strKey
                     str = cBuild.resStr(strKey, txt)
-                    tscmd = mnuNotify.Items.Add(" Wartung", iml.Images("WARTUNG"), AddressOf mnuNotify_Wartung)
+                    tscmd = mnuNotify.Items.Add(" " & str, iml.Images("WARTUNG"), AddressOf mnuNotify_Wartung)
                     tscmd.BackColor = Color.LightGray
 
                     strKey = "Get User Reason"
