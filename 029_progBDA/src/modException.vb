@@ -36,8 +36,11 @@ Module modException
             ' Cut to 30000 characters plus "..." to stay below the size limit of an event log
             ' entry.
             If txt.Length > 30000 Then txt = txt.Substring(0, 30000) & "..."
-            If Not EventLog.SourceExists(My.Application.Info.Title) Then EventLog.CreateEventSource(My.Application.Info.Title, "Application")
-            EventLog.WriteEntry(My.Application.Info.Title, txt, EventLogEntryType.Error, 0, CType(0, Short))
+            Try
+                If Not EventLog.SourceExists(My.Application.Info.Title) Then EventLog.CreateEventSource(My.Application.Info.Title, "Application")
+                EventLog.WriteEntry(My.Application.Info.Title, txt, EventLogEntryType.Error, 0, CType(0, Short))
+            Catch ex2 As Exception
+            End Try
             txt = ex
             ' System-modal, so the box stays on top even though the program has no visible window.
             ' The OK or Cancel choice is returned.
