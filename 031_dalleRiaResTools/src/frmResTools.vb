@@ -230,6 +230,7 @@ Public Class frmResTools
                         If Not leaveEnable Then .Rows(ir)("LockedUserRights") = ""
 
                     Next
+                    PKDescriptionChanged = True
 
                     Call GetSelectedPage(0, "")
 
@@ -431,9 +432,8 @@ Public Class frmResTools
 
                                 End Try
                             Next
-                            ' Settings are saved before the XML file. A failed XML write is
-                            ' swallowed, and the method still returns 0 and clears the change
-                            ' flag.
+                            ' Settings are saved before the XML file. A failed XML write makes
+                            ' the method return 1 and keeps the change flag.
                             writeProfilKopfPage.saveToDisk()
 
                         End If
@@ -443,10 +443,11 @@ Public Class frmResTools
                     Try
                         If Not IsNothing(processbar) Then processbar.PerformStep()
                         PKDataSet.WriteXml(path & "\LangRes\Grid\Profildaten\ProfilKopf.xgrd")
-                    Catch
-
+                    Catch ex As Exception
+                        ErrorEx = ex
+                        retval = 1
                     End Try
-                    PKDescriptionChanged = False
+                    If retval = 0 Then PKDescriptionChanged = False
                 End If
             Catch ex As Exception
                 ErrorEx = ex
@@ -525,7 +526,7 @@ Public Class frmResTools
             Try
                 If paramIndex >= 0 Then
                     With PKDataSet.Tables("Columns")
-                        If .Rows(paramIndex)("Page") <> pageName Then
+                        If .Rows(paramIndex)("Page").ToString <> pageName Then
                             .Rows(paramIndex)("Page") = pageName
                             PKDescriptionChanged = True
                         End If
@@ -887,8 +888,8 @@ Public Class frmResTools
 
     Private Sub chkPrfkEnable_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkPrfkChiefStaff.CheckedChanged, chkPrfkService.CheckedChanged, _
         chkPrfkStaff.CheckedChanged, chkPrfkSupervisor.CheckedChanged
-        ' Ticking or unticking any rights box clears Unsichtbar.
-        chkPrfkInVisible.Checked = False
+        ' Ticking any rights box clears Unsichtbar.
+        If CType(sender, CheckBox).Checked Then chkPrfkInVisible.Checked = False
     End Sub
 
 
@@ -1259,6 +1260,14 @@ Public Class frmResTools
 
     Private Sub Profilkopf_LoadListe(ByVal applPath As String)
         Try
+            If Not profilkopfdaten Is Nothing Then
+                profilkopfdaten.TDBDataView.Dispose()
+                For i As Integer = Me.tabProfilkopfdaten.TabPages.Count - 1 To 0 Step -1
+                    Dim oldPage As TabPage = Me.tabProfilkopfdaten.TabPages(i)
+                    Me.tabProfilkopfdaten.TabPages.RemoveAt(i)
+                    oldPage.Dispose()
+                Next
+            End If
             profilkopfdaten = New clsProfilKopfDatalist(applPath)
 
             Call modABTools.ShowProgressBar(Me.progressBar.ProgressBar, True, True, 100, 1, False)

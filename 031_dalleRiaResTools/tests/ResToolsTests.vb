@@ -37,4 +37,19 @@ Public Class ResToolsTests
         Assert.Equal({"""ServerPath"",""D:\Prod""", """ClientPath"",""" & app & """", """NC-DatenPfad"",""" & app & "\NCDaten""",
                       """XML-Parse"",""C:\Backup\Prod""", """ServerBackup"",0", """RefreshCycle"",1000"}, zeilen)
     End Sub
+
+    ''' <summary>
+    ''' On the profile-header tab, a field with no stored page (Profilname) moved to page 1 from the context
+    ''' menu gets that page: the tab "Bereich: 1" is added and stays.
+    ''' </summary>
+    <Fact>
+    Public Sub FieldWithoutPageMovedToPageOne()
+        Dim f As Form = Oeffne()
+        Feld(Of TabControl)(f, "tabTools").SelectedIndex = 1
+        Env.Warte()
+        Feld(Of dalleRiaResTools.frmResTools.clsProfilKopfDatalist)(f, "profilkopfdaten").TDBDataView.SelectedRows.Add(0)
+        Feld(Of ToolStripMenuItem)(f, "cMnuToPage_1").PerformClick()
+        Env.Warte()
+        Assert.Contains("Bereich: 1", Feld(Of TabControl)(f, "tabProfilkopfdaten").TabPages.Cast(Of TabPage).Select(Function(p) p.Text))
+    End Sub
 End Class
