@@ -414,6 +414,7 @@ nextColumn:
 			End Using
 
 		Catch ex As Exception
+			cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing))
 		End Try
 
 	End Sub
@@ -471,6 +472,7 @@ nextColumn:
 			End Using
 
 		Catch ex As Exception
+			cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing))
 		End Try
 
 	End Sub
@@ -517,6 +519,7 @@ nextColumn:
 			If DialogResult.Yes = myReply Then delete_MacroName(myTitle)
 
 		Catch ex As Exception
+			cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing))
 		End Try
 
 	End Sub
