@@ -552,13 +552,13 @@ Partial Friend Class frmEditConvertData
                         ' UpdateData first pushes the pending cell edit into the table, otherwise
                         ' the adapter would miss it. The table is then cleared and refilled so the
                         ' grid shows what the database holds after the write. Save errors are
-                        ' swallowed.
+                        ' reported to the user.
                         gridConvertData.UpdateData()
                         Call adapConvertData.Update(dsConvertData.Tables(dsConvertDataTabName))
                         dsConvertData.Tables(dsConvertDataTabName).Clear()
                         Call adapConvertData.Fill(dsConvertData.Tables(dsConvertDataTabName))
-                    Catch
-
+                    Catch ex As Exception
+                        cBase.msgBoxComm(ex, getResText(29, Nothing))
                     End Try
 
                     ' The refill resets the grid layout, so restyling is queued through the timer.
