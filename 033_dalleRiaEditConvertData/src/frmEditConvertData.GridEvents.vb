@@ -17,7 +17,8 @@ Partial Friend Class frmEditConvertData
             For Each cCol In myGrid.Columns
                 ' Columns with blank filter text are skipped. When every column is blank, the
                 ' filter is an empty string and the view shows all rows again.
-                If cCol.FilterText.Trim.Length > 0 Then
+                If cCol.FilterText.Trim.Length > 0 AndAlso (cCol.DataType Is GetType(String) OrElse cCol.DataType Is GetType(Int16) _
+                    OrElse cCol.DataType Is GetType(Int32) OrElse cCol.DataType Is GetType(Double)) Then
                     ' Each non-empty column filter is joined with AND, so a row must match all of
                     ' them.
                     If filterStr.Length > 0 Then filterStr.Append(" AND ")
@@ -26,7 +27,7 @@ Partial Friend Class frmEditConvertData
                         ' numeric columns below are converted to text and match by prefix. For
                         ' example, filter text 12 on an Int32 column keeps 12, 120 and 1234 but
                         ' not 312.
-                        filterStr.Append(cCol.DataField & " LIKE '%" & cCol.FilterText & "*%'")
+                        filterStr.Append(cCol.DataField & " LIKE '%" & cCol.FilterText & "%'")
                     ElseIf cCol.DataType Is GetType(Int16) Then
                         filterStr.Append("Convert(" & cCol.DataField & ", 'System.String') LIKE '" & cCol.FilterText & "*'")
                     ElseIf cCol.DataType Is GetType(Int32) Then
@@ -128,6 +129,7 @@ Partial Friend Class frmEditConvertData
                             dsConvertData.Tables(dsConvertFormelTabName).Clear()
                             adapFormelnData.Fill(dsConvertData.Tables(dsConvertFormelTabName))
                         Catch ex As Exception
+                            cBase.msgBoxComm(ex, "Formula data could not be saved")
                         End Try
                     End If
                 End If
@@ -154,6 +156,7 @@ Partial Friend Class frmEditConvertData
                             dsConvertData.Tables(dsConvertMacroNameTabName).Clear()
                             adapMacroNameData.Fill(dsConvertData.Tables(dsConvertMacroNameTabName))
                         Catch ex As Exception
+                            cBase.msgBoxComm(ex, "Macro name data could not be saved")
                         End Try
                     End If
                 End If
@@ -278,11 +281,11 @@ Partial Friend Class frmEditConvertData
             Select Case grid.DataMember
                 Case dsConvertProfilTabName
                     If selStr2.Length > 0 Then
-                        selRows = dsConvertData.Tables(dsConvertProfilTabName).Select("ProfilName='" & selStr1 & "' AND Farbe='" & selStr2 & "'")
+                        selRows = dsConvertData.Tables(dsConvertProfilTabName).Select("ProfilName='" & selStr1.Replace("'", "''") & "' AND Farbe='" & selStr2.Replace("'", "''") & "'")
                     Else 'ProfilFarbe ist null
                         ' With no colour given, an empty colour and a NULL colour are treated as
                         ' the same.
-                        selRows = dsConvertData.Tables(dsConvertProfilTabName).Select("ProfilName='" & selStr1 & "' AND (Farbe='' OR Farbe IS Null)")
+                        selRows = dsConvertData.Tables(dsConvertProfilTabName).Select("ProfilName='" & selStr1.Replace("'", "''") & "' AND (Farbe='' OR Farbe IS Null)")
                     End If
                     If selRows.Count > 0 Then
                         selectFound = True
@@ -309,7 +312,7 @@ Partial Friend Class frmEditConvertData
                             End If
                             If selectFound AndAlso selStr3.Length > 0 Then
                                 selRows = dsConvertData.Tables(dsConvertDataTabName).Select("ProfilName='" & selStr1 & "' AND AVBearbNr='" & selStr3 & "'")
-                                If selRows.Count > 0 Then selectFound = True
+                                selectFound = selRows.Count > 0
                             End If
                         Else
                             ' Without a colour, a match needs a Konvert row for this profile and

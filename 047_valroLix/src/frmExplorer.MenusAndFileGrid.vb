@@ -304,7 +304,7 @@ Partial Friend Class frmExplorer
                     If item.FilterText.Trim.Length > 0 Then
                         If sb.Length > 0 Then sb.Append(" And ")
                         If item.DataType Is GetType(String) Then
-                            sb.Append(item.DataField & " Like '%" & item.FilterText.Replace("'", "''") & "*%'")
+                            sb.Append(item.DataField & " Like '%" & item.FilterText.Replace("'", "''") & "%'")
                         ElseIf item.DataType Is GetType(Int16) Then
                             ' Numeric columns are converted to text and matched by prefix, so "12"
                             ' finds 12, 120 and 1234.

@@ -716,7 +716,7 @@ Partial Friend Class frmPrinting
 
     ''' <summary>
     ''' Builds a DataView RowFilter from every filter bar cell, joined with AND. Text columns match
-    ''' anywhere, for example "LosName LIKE '%A1*%'". Int32 and Double columns match as a string
+    ''' anywhere, for example "LosName LIKE '%A1%'". Int32 and Double columns match as a string
     ''' prefix, so "12" finds 12, 120 and 1234. Columns of any other type are ignored. Single quotes
     ''' are doubled.
     ''' </summary>
@@ -731,12 +731,12 @@ Partial Friend Class frmPrinting
 
             For Each col In gridPieces.Columns
 
-                If col.FilterText.Length > 0 Then
+                If col.FilterText.Length > 0 AndAlso (col.DataType Is GetType(String) OrElse col.DataType Is GetType(Int32) OrElse col.DataType Is GetType(Double)) Then
                     'Aufbau des Filterstring gemäss Sql-Abfrage-Syntax
                     If filterString.Length > 0 Then filterString.Append(" AND ")
 
                     If col.DataType Is GetType(String) Then
-                        filterString.Append(col.DataField + " LIKE " + "'" + "%" + col.FilterText.Replace("'", "''") + "*" + "%" + "'")
+                        filterString.Append(col.DataField + " LIKE " + "'" + "%" + col.FilterText.Replace("'", "''") + "%" + "'")
                     ElseIf col.DataType Is GetType(Int32) Then
                         filterString.Append("Convert(" + col.DataField + ", 'System.String') LIKE " + "'" + col.FilterText.Replace("'", "''") + "*" + "'")
                     ElseIf col.DataType Is GetType(Double) Then
