@@ -38,6 +38,7 @@ Partial Friend Class frmEditConvertData
                 readerDB.Close()
 
             Catch excToAll As Exception
+                cBase.msgBoxComm(excToAll, getResText(29, Nothing)) 'RESTEXT
 
             Finally
                 If Not actConInner Is Nothing Then
@@ -112,6 +113,7 @@ Partial Friend Class frmEditConvertData
                 readerDB.Close()
 
             Catch excToAll As Exception
+                cBase.msgBoxComm(excToAll, getResText(29, Nothing)) 'RESTEXT
 
             Finally
                 If Not actConInner Is Nothing Then
@@ -155,6 +157,7 @@ Partial Friend Class frmEditConvertData
                 readerDB.Close()
 
             Catch excToAll As Exception
+                cBase.msgBoxComm(excToAll, getResText(29, Nothing)) 'RESTEXT
 
             Finally
                 If Not actConInner Is Nothing Then
