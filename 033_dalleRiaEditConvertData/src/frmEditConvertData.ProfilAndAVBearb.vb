@@ -461,8 +461,8 @@ Partial Friend Class frmEditConvertData
                     Dim i As Integer
                     Dim k As String
                     Dim val As String
-                    'Dictionary mit den gefundenen Zeilen erstellen
-                    Dim aRowDic As New System.Collections.Generic.Dictionary(Of String, String)
+                    'Liste mit den gefundenen Zeilen erstellen
+                    Dim aRowDic As New System.Collections.Generic.List(Of System.Collections.Generic.KeyValuePair(Of String, String))
                     Dim emptyColorCode As String = ""
 
                     For i = 0 To inpbox.gridSelectList.SelectedRows.Count - 1
@@ -480,10 +480,9 @@ Partial Friend Class frmEditConvertData
                         End Try
 
                         If Not k Is Nothing Then
-                            ' Keyed by profile name only. If two selected rows share a name, Add
-                            ' throws, the outer Catch reports it, and nothing is copied, because
-                            ' copying starts only after this loop.
-                            aRowDic.Add(k, val)
+                            ' Each selected name and colour is kept as its own entry; copying
+                            ' starts only after this loop.
+                            aRowDic.Add(New System.Collections.Generic.KeyValuePair(Of String, String)(k, val))
                         End If
 
                     Next
@@ -492,9 +491,10 @@ Partial Friend Class frmEditConvertData
                         'leere Farbe? ------------------------------------------
                         If pair.Value Is Nothing OrElse _
                         pair.Value.Length = 0 Then
-                            ' Looked up only for an empty colour. Otherwise the value from the
-                            ' previous pair is passed on.
+                            ' Looked up only for an empty colour; a pair with a colour passes "".
                             emptyColorCode = gridGetEmptyColorCode(pair.Key)
+                        Else
+                            emptyColorCode = ""
                         End If
 
                         ' Each selected step, or the current one if none is selected, is copied to
@@ -544,9 +544,9 @@ Partial Friend Class frmEditConvertData
                     Dim aRow As DataRow = dsConvertData.Tables(dsConvertDataTabName).NewRow
                     aRow.Item("ProfilName") = gridProfile(gridProfile.Row, "ProfilName").ToString
                     If gridProfile(gridProfile.Row, "Farbe").ToString.Length = 0 Then
-                        ' An empty colour is written in the same form ('' or Nothing) the profile
+                        ' An empty colour is written in the same form ('' or Null) the profile
                         ' already uses. The queries elsewhere match both forms.
-                        aRow.Item("Farbe") = gridGetEmptyColorCode(gridProfile(gridProfile.Row, "ProfilName").ToString)
+                        aRow.Item("Farbe") = If(CObj(gridGetEmptyColorCode(gridProfile(gridProfile.Row, "ProfilName").ToString)), System.DBNull.Value)
                     Else
                         aRow.Item("Farbe") = gridProfile(gridProfile.Row, "Farbe").ToString
                     End If
