@@ -279,11 +279,13 @@ Partial Friend Class frmEditConvertData
                             If typ Is GetType(Boolean) Then
                                 par = cmdC.Parameters.Add(fieldName, OleDbType.Boolean)
                             ElseIf typ Is GetType(Integer) Then
-                                ' Every Integer column other than those handled above is written
-                                ' as -1 instead of its source value.
+                                ' Integer columns keep their source value; only the ID column is
+                                ' set to -1.
                                 par = cmdC.Parameters.Add(fieldName, OleDbType.Integer, rowConvert(fieldName).ToString().Length)
                                 'default value '-1' for this column
-                                rowConvert(fieldName) = -1
+                                If fieldName = "ID" Then
+                                    rowConvert(fieldName) = -1
+                                End If
 
                             Else
                                 par = cmdC.Parameters.Add(fieldName, OleDbType.Char, rowConvert(fieldName).ToString().Length)
@@ -357,6 +359,7 @@ Partial Friend Class frmEditConvertData
                                     adapConvertData.DeleteCommand.CommandText = cmdDel & gridConvertData.Item(gridConvertData.Row, "ID").ToString & ";"
                                     .Delete()
                                     .UpdateData()
+                                    adapConvertData.Update(dsConvertData.Tables(dsConvertDataTabName))
                                 Next
                                 infoText += getResText(20, Nothing)
 
@@ -377,8 +380,8 @@ Partial Friend Class frmEditConvertData
 
                             End If
 
-                            ' This writes the grid deletions to the database. Up to here the rows
-                            ' were only removed from the DataSet.
+                            ' This writes any remaining grid deletions to the database. Selected
+                            ' rows were already written one by one inside the loop.
                             adapConvertData.Update(dsConvertData.Tables(dsConvertDataTabName))
 
                             infoText += getResText(25, Nothing)

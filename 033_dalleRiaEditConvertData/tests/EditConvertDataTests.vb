@@ -112,6 +112,18 @@ Public Class EditConvertDataTests
             End Sub)
     End Sub
 
+    ''' <summary>An AV machining copied to another profile (P70/weiss AV 10 to P91/blau) keeps its numbers.</summary>
+    <Fact>
+    Public Sub AVMachiningCopiedToAProfileKeepsItsNumbers()
+        Bearbeiten(
+            Sub(f)
+                Eingabe("P91", "blau")
+                Klick(f, "cMnuAVBearbCopyToProfile")
+                Assert.Equal(Zeile("SELECT BearbNr, WerkzNr FROM Konvert WHERE ProfilName='P70' AND AVBearbNr=10"),
+                             Zeile("SELECT BearbNr, WerkzNr FROM Konvert WHERE ProfilName='P91' AND AVBearbNr=10"))
+            End Sub)
+    End Sub
+
     ''' <summary>A new macro name (with its AV machining) and a renamed formula are written to konvert.mdb.</summary>
     <Fact>
     Public Sub MacroAddedAndFormulaRenamed()
