@@ -74,7 +74,7 @@ Partial Friend Class MyApplication
                 For i = 0 To CShort(CommandLine.Count - 1)
                     s = CommandLine(i)
                     If c.Contains(s) = False Then
-                        c.Add(s)
+                        c.Add(s, s)
                     End If
                 Next
             End If

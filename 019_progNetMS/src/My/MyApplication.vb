@@ -36,7 +36,7 @@ Namespace My
                         End If
 
                     ElseIf Not instanzen.Contains(cmd) Then
-                        instanzen.Add(cmd)
+                        instanzen.Add(cmd, cmd)
                     End If
 
                 Next i

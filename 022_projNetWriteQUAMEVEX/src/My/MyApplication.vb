@@ -33,7 +33,7 @@ Namespace My
                 If CommandLine.Count > 0 Then
                     For idx = 0 To CommandLine.Count - 1
                         targetFilename = CommandLine.Item(idx)
-                        If items.Contains(targetFilename) = False Then items.Add(targetFilename)
+                        If items.Contains(targetFilename) = False Then items.Add(targetFilename, targetFilename)
                     Next idx
                 End If
             Catch ex As Exception

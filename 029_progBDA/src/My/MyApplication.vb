@@ -52,7 +52,7 @@ Namespace My
                 For argInt = 0 To e.CommandLine.Count - 1
                     argStr = e.CommandLine(argInt)
                     If Not argList.Contains(argStr) Then
-                        argList.Add(argStr)
+                        argList.Add(argStr, argStr)
                     End If
 
                 Next

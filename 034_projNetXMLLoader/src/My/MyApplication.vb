@@ -34,7 +34,7 @@ Partial Class MyApplication
                 For I = 0 To CommandLine.Count - 1
                     cmd = CommandLine(I)
                     If c.Contains(cmd) = False Then
-                        c.Add(cmd)
+                        c.Add(cmd, cmd)
                     End If
                 Next
             End If

@@ -44,7 +44,7 @@ Namespace My
                     For nCom = 0 To CShort(CommandLine.Count - 1)
                         sCom = CommandLine(nCom)
                         If lCommands.Contains(sCom) = False Then
-                            lCommands.Add(sCom)
+                            lCommands.Add(sCom, sCom)
                         End If
                         'check for Registry
                         If sCom.ToUpper.Contains("REGSERVER") Then
