@@ -34,7 +34,7 @@ Public Class frmEditSetting
             c.Reorganize()
             Me.Close()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -58,7 +58,7 @@ Public Class frmEditSetting
             c.saveToDisk()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -99,7 +99,7 @@ Public Class frmEditSetting
             ' Column 0 holds the entry name, and names ending in FILE or DATEI open a file picker
             ' whose result goes into the clicked cell.
             If r.ToUpper.EndsWith("FILE") Or r.ToUpper.EndsWith("DATEI") Then
-                Dim o = New OpenFileDialog()
+                Using o As New OpenFileDialog()
                 Dim p As String = Convert.ToString(Grid(e.ColumnIndex, e.RowIndex).Value)
                 If p <> "" Then
                     ' A stored value without a drive colon is taken as relative to the application
@@ -121,6 +121,7 @@ Public Class frmEditSetting
                     End If
                     Grid(e.ColumnIndex, e.RowIndex).Value = neu
                 End If
+                End Using
             End If
         Catch ex As Exception
 
