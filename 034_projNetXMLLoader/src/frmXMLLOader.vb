@@ -372,7 +372,7 @@ fallback:
             ' The batch loops while tasklist still lists the executable, waits 4 seconds, then
             ' starts it again.
             str = str & ":test" & vbNewLine
-            str = str & "tasklist /FI " & Chr(34) & "IMAGENAME eq " & updateFilePath & Chr(34) & " | find /I " & Chr(34) & updateFilePath & Chr(34) & " > nul" & vbNewLine
+            str = str & "tasklist /FI " & Chr(34) & "IMAGENAME eq " & System.IO.Path.GetFileName(updateFilePath) & Chr(34) & " | find /I " & Chr(34) & System.IO.Path.GetFileName(updateFilePath) & Chr(34) & " > nul" & vbNewLine
             str = str & "IF %ERRORLEVEL% equ 0 goto test" & vbNewLine
             str = str & "echo Program " & updateFilePath & " closed!" & vbNewLine
 
@@ -385,6 +385,7 @@ fallback:
             System.IO.File.WriteAllText(path, str)
 
             Process.Start(path)
+            Me.Close()
         Catch
         End Try
     End Sub
