@@ -79,6 +79,8 @@ Friend Module modMsg
             ' Copies screen pixels at the form's position, so windows overlapping it are captured
             ' too.
             injector.CopyFromScreen(frmMain.Location.X, frmMain.Location.Y, 0, 0, Area)
+            injector.Dispose()
+            grf.Dispose()
             ' Check if path exists
             If Not IO.Directory.Exists(path) Then IO.Directory.CreateDirectory(path)
             Dim fpath As String
@@ -93,6 +95,7 @@ Friend Module modMsg
                 If IO.File.Exists(fpath) Then IO.File.Delete(fpath)
             End If
             ctlImage.Save(fpath, Imaging.ImageFormat.Png)
+            ctlImage.Dispose()
             Dim pi As New ProcessStartInfo
             pi.Verb = "print"
             pi.WindowStyle = ProcessWindowStyle.Hidden
