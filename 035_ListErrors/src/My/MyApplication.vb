@@ -60,7 +60,7 @@ Namespace My
                         S = CommandLine.Item(i)
                         ' Duplicate arguments are dropped. Collection is 1-based, so the loop
                         ' below starts at 1.
-                        If Not cmdLine.Contains(S) Then cmdLine.Add(S)
+                        If Not cmdLine.Contains(S) Then cmdLine.Add(S, S)
                     Next
                 End If
             Catch ex As Exception
