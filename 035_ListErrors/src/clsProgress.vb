@@ -97,12 +97,13 @@ Public Class clsProgress
             frm.StartPosition = FormStartPosition.CenterParent
             frm.Text = "Running"
             If owner Is Nothing Then
+                frm.StartPosition = FormStartPosition.CenterScreen
                 frm.Show()
             Else
                 frm.Show(owner)
+                frm.Left = owner.Left + (owner.Width / 2) - (frm.Width / 2)
+                frm.Top = owner.Top + (owner.Height / 2) - (frm.Height / 2)
             End If
-            frm.Left = owner.Left + (owner.Width / 2) - (frm.Width / 2)
-            frm.Top = owner.Top + (owner.Height / 2) - (frm.Height / 2)
         Catch ex As Exception
 
         End Try
