@@ -223,7 +223,7 @@ Public Module modListErrors
         Dim cp As New clsProgress(Nothing)
 
         Try
-            ' A failure here is ignored, and the later write then fails silently.
+            ' A failure here is ignored, and the later write then fails.
             If Not (IO.Directory.Exists(dirToExport)) Then
                 IO.Directory.CreateDirectory(dirToExport)
             End If
@@ -233,9 +233,10 @@ Public Module modListErrors
         Try
             ' Quelle aktualisieren
             Dim SubKey As String = "SYSTEM\CurrentControlSet\Services\EventLog"
-            Dim regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(SubKey)
             Dim regSubkeys As String()
-            regSubkeys = regKey.GetSubKeyNames()
+            Using regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(SubKey)
+                regSubkeys = regKey.GetSubKeyNames()
+            End Using
             For i = 0 To regSubkeys.Length - 1
                 regValue = regSubkeys(i)
                 ' Keying the collection by name stops a log from being read twice.
@@ -310,6 +311,7 @@ Public Module modListErrors
             ds.WriteXml(dirToExport + "\" + Format(Now, "yyyyMMdd-HHmmss") + ".ev")
 
         Catch ex As Exception
+            MsgBox("Error exportEvents : " + ex.ToString, MsgBoxStyle.SystemModal)
         End Try
 
         Try
@@ -324,11 +326,12 @@ Public Module modListErrors
 
     Friend Sub GetAllEvents(ByVal t As DataTable, ByVal Eventsource As String, ByVal cp As clsProgress)
 
+        Dim evLog As EventLog = Nothing
         Try
             Dim r As DataRow
             Dim ii As Long
             Dim source As String
-            Dim evLog As EventLog = New EventLog(Eventsource)
+            evLog = New EventLog(Eventsource)
             Dim aktEintragszahl As Integer = 0
             Dim s As EventLogEntry
             Dim appSource As String = ""
@@ -364,6 +367,11 @@ Public Module modListErrors
             End Try
         Catch ex As Exception
             MsgBox("Error getAllEvents : " + ex.ToString, MsgBoxStyle.SystemModal)
+        Finally
+            Try
+                If evLog IsNot Nothing Then evLog.Close()
+            Catch ex As Exception
+            End Try
         End Try
 
     End Sub
