@@ -703,7 +703,7 @@ Public Class ctrlNetSlide
                                 flag = RotateFlipType.Rotate180FlipX
                             Case 8
                                 flagLenHeight = True
-                                flag = RotateFlipType.Rotate270FlipX
+                                flag = RotateFlipType.Rotate90FlipX
                             Case Else
                                 direction = 0
                         End Select
@@ -747,6 +747,9 @@ Public Class ctrlNetSlide
                         g.DrawImage(bmp, CInt(ImgLeft), CInt(ImgTop))
                     Catch ex As Exception
 
+                    Finally
+                        If bmp IsNot Nothing Then bmp.Dispose()
+                        img.Dispose()
                     End Try
                 End If
             Catch ex As Exception

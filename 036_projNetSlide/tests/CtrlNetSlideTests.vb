@@ -60,4 +60,29 @@ Public Class CtrlNetSlideTests
         Assert.False(c.sld.Visible)
         Assert.EndsWith("F80.bmp", c.FileName)
     End Sub
+
+    ''' <summary>
+    ''' Position code 8 turns the picture a quarter and mirrors it the other way than code 6: the corner that
+    ''' is top left in the file stays top left.
+    ''' </summary>
+    <Fact>
+    Public Sub PositionCode8KeepsTheTopLeftCorner()
+        Directory.CreateDirectory(Ordner)
+        Dim name As String = Path.Combine(Ordner, "F90.bmp")
+        Using b As New Bitmap(20, 10)
+            Using g As Graphics = Graphics.FromImage(b)
+                g.Clear(Color.White)
+                g.FillRectangle(Brushes.Red, 0, 0, 10, 5)
+            End Using
+            b.Save(name, Imaging.ImageFormat.Bmp)
+        End Using
+        Dim p = Pic(Zeige(name & ":8"))
+        Using shot As New Bitmap(p.Width, p.Height)
+            p.DrawToBitmap(shot, New Rectangle(0, 0, p.Width, p.Height))
+            Dim rot = (From y In Enumerable.Range(0, p.Height \ 4) From x In Enumerable.Range(0, p.Width \ 4)
+                       Let c = shot.GetPixel(x * 4, y * 4) Where c.R > 200 AndAlso c.G < 80 Select y * 4).ToList()
+            Assert.NotEmpty(rot)
+            Assert.True(rot.Average() < p.Height / 2)
+        End Using
+    End Sub
 End Class

@@ -227,7 +227,7 @@ convert:
                             rotated = RotateFlipType.Rotate180FlipX
                         Case 8 'enDirection.Rotate270FlipX
                             swap = True
-                            rotated = RotateFlipType.Rotate270FlipX
+                            rotated = RotateFlipType.Rotate90FlipX
                         Case Else
                             direction = 0
                     End Select
