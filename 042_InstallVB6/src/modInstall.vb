@@ -28,6 +28,7 @@ Public Module modInstall
 
     End Sub
     Friend Sub regOCX(Optional force As Boolean = False)
+        Dim forceSetup As Boolean = force
         'extract
         Try
             If force Then
@@ -130,6 +131,12 @@ Public Module modInstall
                     Catch ex As Exception
                     End Try
 
+                    Dim extracted As Boolean = False
+                    Try
+                        extracted = Directory.GetFiles(appPath & "\cab").Length > 0
+                    Catch ex As Exception
+                    End Try
+
                     Try
                         Directory.Delete(appPath & "\cab", True)
                     Catch exp As Exception
@@ -137,7 +144,7 @@ Public Module modInstall
                     End Try
 
                     Try
-                        File.Delete(appPath & "\PreInstallation.cab")
+                        If extracted Then File.Delete(appPath & "\PreInstallation.cab")
                     Catch exp As Exception
                         MsgBox(exp.ToString, MsgBoxStyle.SystemModal)
                     End Try
@@ -525,14 +532,14 @@ Public Module modInstall
             Dim dirE As String, fileE As String
             fileE = "\todg8.ocx"
             dirE = systemPath
-            If Not File.Exists(dirE & fileE) Or force Then
+            If Not File.Exists(dirE & fileE) Or forceSetup Then
 
                 fileE = "\dll\vb6\MinSetup\MinSetup1.exe"
                 dirE = appPath
                 dirE = dirE & fileE
                 If File.Exists(dirE) Then
                     Dim res As MsgBoxResult
-                    If force Then
+                    If forceSetup Then
                         res = MsgBoxResult.Ok
                     Else
                         res = MsgBox("Installation missing !  Run: " & dirE & "!", MsgBoxStyle.OkCancel + MsgBoxStyle.SystemModal)
@@ -1088,6 +1095,8 @@ checkFolder:
                     End If
                 Catch exp As Exception
 
+                Finally
+                    If Reg1 IsNot Nothing Then Reg1.Close()
                 End Try
                 Try
                     If Not esa Then
@@ -1107,6 +1116,8 @@ checkFolder:
                         Reg1.Close()
                     End If
                 Catch exp As Exception
+                Finally
+                    If Reg1 IsNot Nothing Then Reg1.Close()
                 End Try
             Catch exp As Exception
             End Try

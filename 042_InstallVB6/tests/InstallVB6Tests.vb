@@ -79,4 +79,19 @@ Public Class InstallVB6Tests
         Assert.Equal("Installation End ! Please close Application! ", frm.lblInstall.Text)
         Assert.Equal(Drawing.Color.LightGreen, frm.lst.BackColor)
     End Sub
+
+    ''' <summary>A PreInstallation.cab of which nothing could be unpacked is kept for another run.</summary>
+    <Fact>
+    Public Sub CabThatWasNotUnpackedIsKept()
+        Dim cab As String = Path.Combine(baseDir, "PreInstallation.cab")
+        File.WriteAllText(cab, "cab")
+        Try
+            Open()
+            modInstall.simulation = True
+            frm.btnInstall.PerformClick()
+            Assert.True(File.Exists(cab))
+        Finally
+            File.Delete(cab)
+        End Try
+    End Sub
 End Class

@@ -153,7 +153,10 @@ Module modRegistry
                         regKeyHklm.SetAccessControl(securityOut)
                         regKeyHklm.Close()
                     End If
-                Catch : End Try
+                Catch
+                Finally
+                    If regKeyHklm IsNot Nothing Then regKeyHklm.Close()
+                End Try
                 Try
                     If foundEveryOneRegAccess = False Then
                         regKeyHklm = Registry.LocalMachine.OpenSubKey("Software\Beckhoff\TWinCat-Application", True)
@@ -166,7 +169,10 @@ Module modRegistry
                         regKeyHklm.SetAccessControl(securityOut)
                         regKeyHklm.Close()
                     End If
-                Catch : End Try
+                Catch
+                Finally
+                    If regKeyHklm IsNot Nothing Then regKeyHklm.Close()
+                End Try
             Catch : End Try
         Catch : End Try
 

@@ -216,6 +216,8 @@ Module modRegistry
 
                     Catch ex As Exception
 
+                    Finally
+                        If tempRegistryHKLM IsNot Nothing Then tempRegistryHKLM.Close()
                     End Try
                 End If
 
@@ -236,6 +238,8 @@ Module modRegistry
 
                     Catch ex As Exception
 
+                    Finally
+                        If tempRegistryHKLM IsNot Nothing Then tempRegistryHKLM.Close()
                     End Try
                 End If
             Catch ex As Exception
