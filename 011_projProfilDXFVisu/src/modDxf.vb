@@ -1634,29 +1634,7 @@ Module modDxf
                 Case "LINE"
                     X2 = Val(dxfGeo(geoIndex).Data(2).Value)
                     Y2 = Val(dxfGeo(geoIndex).Data(3).Value)
-                    If angle <> 0 Then
-                        cx_1 = modDxf.RotationX(X1, Y1, angle)
-                        cy_1 = modDxf.RotationY(X1, Y1, angle)
-                        X1 = cx_1
-                        Y1 = cy_1
-                        cx_1 = modDxf.RotationX(X2, Y2, angle)
-                        cy_1 = modDxf.RotationY(X2, Y2, angle)
-                        X2 = cx_1
-                        Y2 = cy_1
-                    End If
-                    X1 = X1 + cX
-                    Y1 = Y1 + cY
-                    X2 = X2 + cX
-                    Y2 = Y2 + cY
-                    If Tiefe <> 0 Then
-                        cx_1 = modDxf.EintauchenX(Tiefe, angle)
-                        cy_1 = modDxf.EintauchenY(Tiefe, angle)
-                        X1 = X1 + cx_1
-                        Y1 = Y1 + cy_1
-                        X2 = X2 + cx_1
-                        Y2 = Y2 + cy_1
-                    End If
-                    showDXFLine(g, drawPen, 1, X1, Y1, X2, Y2)
+                    showDXFLineMoved(g, drawPen, X1, Y1, X2, Y2, cX, cY, angle, Tiefe)
                 Case "ARC"
                     Ang1 = Val(dxfGeo(geoIndex).Data(3).Value)
                     Ang2 = Val(dxfGeo(geoIndex).Data(4).Value)
@@ -1670,31 +1648,7 @@ Module modDxf
                         cy_1 = Sin(Val(dxfGeo(geoIndex).Data(3).Value) * PI / 180) * rad + Y1
                         X2 = Cos(Val(dxfGeo(geoIndex).Data(4).Value) * PI / 180) * rad + X1
                         Y2 = Sin(Val(dxfGeo(geoIndex).Data(4).Value) * PI / 180) * rad + Y1
-                        X1 = cx_1
-                        Y1 = cy_1
-                        If angle <> 0 Then
-                            cx_1 = modDxf.RotationX(X1, Y1, angle)
-                            cy_1 = modDxf.RotationY(X1, Y1, angle)
-                            X1 = cx_1
-                            Y1 = cy_1
-                            cx_1 = modDxf.RotationX(X2, Y2, angle)
-                            cy_1 = modDxf.RotationY(X2, Y2, angle)
-                            X2 = cx_1
-                            Y2 = cy_1
-                        End If
-                        X1 = X1 + cX
-                        Y1 = Y1 + cY
-                        X2 = X2 + cX
-                        Y2 = Y2 + cY
-                        If Tiefe <> 0 Then
-                            cx_1 = modDxf.EintauchenX(Tiefe, angle)
-                            cy_1 = modDxf.EintauchenY(Tiefe, angle)
-                            X1 = X1 + cx_1
-                            Y1 = Y1 + cy_1
-                            X2 = X2 + cx_1
-                            Y2 = Y2 + cy_1
-                        End If
-                        showDXFLine(g, drawPen, 1, X1, Y1, X2, Y2)
+                        showDXFLineMoved(g, drawPen, cx_1, cy_1, X2, Y2, cX, cY, angle, Tiefe)
                     Else
                         rad = Val(dxfGeo(geoIndex).Data(2).Value)
                         Angle1 = Val(dxfGeo(geoIndex).Data(3).Value)
@@ -1786,6 +1740,37 @@ Module modDxf
         Finally
             If drawPen IsNot Nothing Then drawPen.Dispose()
         End Try
+    End Sub
+    ''' <summary>
+    ''' Draws the line from X1, Y1 to X2, Y2 turned by angle, moved by cX, cY and, with a plunge depth Tiefe, moved
+    ''' further opposite the rotation direction, as showDXFGeometrie moves every entity.
+    ''' </summary>
+    Private Sub showDXFLineMoved(ByVal g As Graphics, ByVal drawPen As Pen, ByVal X1 As Double, ByVal Y1 As Double, ByVal X2 As Double, ByVal Y2 As Double, _
+                                 ByVal cX As Single, ByVal cY As Single, ByVal angle As Double, ByVal Tiefe As Double)
+        Dim cx_1, cy_1 As Double
+        If angle <> 0 Then
+            cx_1 = modDxf.RotationX(X1, Y1, angle)
+            cy_1 = modDxf.RotationY(X1, Y1, angle)
+            X1 = cx_1
+            Y1 = cy_1
+            cx_1 = modDxf.RotationX(X2, Y2, angle)
+            cy_1 = modDxf.RotationY(X2, Y2, angle)
+            X2 = cx_1
+            Y2 = cy_1
+        End If
+        X1 = X1 + cX
+        Y1 = Y1 + cY
+        X2 = X2 + cX
+        Y2 = Y2 + cY
+        If Tiefe <> 0 Then
+            cx_1 = modDxf.EintauchenX(Tiefe, angle)
+            cy_1 = modDxf.EintauchenY(Tiefe, angle)
+            X1 = X1 + cx_1
+            Y1 = Y1 + cy_1
+            X2 = X2 + cx_1
+            Y2 = Y2 + cy_1
+        End If
+        showDXFLine(g, drawPen, 1, X1, Y1, X2, Y2)
     End Sub
     Public Sub SetGeoDataKey(ByRef Geo As Geometrie)
         Dim u As Integer
