@@ -37,25 +37,25 @@ Public Class SYRINEX_Quamevex_Server
         ' Only a trigger changing to True queues work. The False written back after processing is
         ' ignored here.
         If e.UserData.ToString.StartsWith("Stab:") AndAlso CBool(e.Value) Then
-            SyncLock _JobList
-                _JobList.Add(New CLS_QUAMEVEX_Server_Puffer(_Ads, e.UserData.ToString.Substring(5), CLS_QUAMEVEX_Server_Puffer.E_Quamevex_Type.Stab))
-                If Not _WorkerRunning Then
-                    _WorkerRunning = True
-                    _DataServerTask = New Threading.Thread(AddressOf DataServerTask)
-                    _DataServerTask.Start()
-                End If
-            End SyncLock
+            AddJob(e.UserData.ToString.Substring(5), CLS_QUAMEVEX_Server_Puffer.E_Quamevex_Type.Stab)
         ElseIf e.UserData.ToString.StartsWith("Teil:") AndAlso CBool(e.Value) Then
-            SyncLock _JobList
-                _JobList.Add(New CLS_QUAMEVEX_Server_Puffer(_Ads, e.UserData.ToString.Substring(5), CLS_QUAMEVEX_Server_Puffer.E_Quamevex_Type.Teil))
-                If Not _WorkerRunning Then
-                    _WorkerRunning = True
-                    _DataServerTask = New Threading.Thread(AddressOf DataServerTask)
-                    _DataServerTask.Start()
-                End If
-            End SyncLock
+            AddJob(e.UserData.ToString.Substring(5), CLS_QUAMEVEX_Server_Puffer.E_Quamevex_Type.Teil)
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Queues a request and starts a worker thread when none is running.
+    ''' </summary>
+    Private Sub AddJob(ByVal struktur As String, ByVal type As CLS_QUAMEVEX_Server_Puffer.E_Quamevex_Type)
+        SyncLock _JobList
+            _JobList.Add(New CLS_QUAMEVEX_Server_Puffer(_Ads, struktur, type))
+            If Not _WorkerRunning Then
+                _WorkerRunning = True
+                _DataServerTask = New Threading.Thread(AddressOf DataServerTask)
+                _DataServerTask.Start()
+            End If
+        End SyncLock
     End Sub
 
     ''' <summary>
