@@ -28,8 +28,7 @@ Public Class WriteQUAMEVEXHostTests
         bcnfText = File.ReadAllText(bcnf)
         Dim host As Reflection.Assembly = Reflection.Assembly.Load("projNetWriteQUAMEVEX")
         host.GetType("projNetWriteQUAMEVEX.modPublic").GetField("appPath", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, appPath)
-        cModule = Activator.CreateInstance(host.GetType("projNetWriteQUAMEVEX.clsModule"), Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic, Nothing,
-            New Object() {CreateObject("projWriteQUAMEVEX.clsWriteQUAMEVEX"), bcnf}, Nothing)
+        cModule = startModule()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -88,6 +87,29 @@ Public Class WriteQUAMEVEXHostTests
             New Object() {CreateObject("projWriteQUAMEVEX.clsWriteQUAMEVEX"), bcnf}, Nothing)
     End Function
 
+    ''' <summary>
+    ''' The user opens the module's settings editor, gives one setting a new value and saves. 051's event log cannot make its
+    ''' source here and says so in a message box: the returned timer confirms it until the test disposes it.
+    ''' </summary>
+    Private Function saveSetting(setting As String, value As String) As Timer
+        Dim confirm As New Timer With {.Interval = 200, .Enabled = True}
+        AddHandler confirm.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
+                                         f.Close()
+                                     Next
+                                 End Sub
+        CallByName(cModule, "editConfig", CallType.Method)
+        Dim editor As Form = Nothing
+        Assert.True(pumpUntil(Function()
+                                  editor = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "frmEditSettings")
+                                  Return editor IsNot Nothing
+                              End Function))
+        Dim cSet As Object = member(cModule, "cSet")
+        cSet.DataSource.Tables(cSet.DataMember).Select("Setting='" & setting & "'")(0)("Value") = value
+        CType(member(editor, "mnuSave"), ToolStripMenuItem).PerformClick()
+        Return confirm
+    End Function
+
     <Fact>
     Public Sub Trigger_PlcInRunOnlyAfterTheStart_IsAnswered()
         ' The program is started (its tray form is the root form) while the PLC is still stopped.
@@ -110,24 +132,8 @@ Public Class WriteQUAMEVEXHostTests
 
     <Fact>
     Public Sub EditConfig_SavedDataVariableIsWritten()
-        ' 051's event log cannot make its source here and says so in a message box: confirm it.
-        Dim confirm As New Timer With {.Interval = 200, .Enabled = True}
-        AddHandler confirm.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
-                                         f.Close()
-                                     Next
-                                 End Sub
-        CallByName(cModule, "editConfig", CallType.Method)
-        Dim editor As Form = Nothing
-        Assert.True(pumpUntil(Function()
-                                  editor = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "frmEditSettings")
-                                  Return editor IsNot Nothing
-                              End Function))
-
         ' The user points the module at another PLC structure and saves.
-        Dim cSet As Object = member(cModule, "cSet")
-        cSet.DataSource.Tables(cSet.DataMember).Select("Setting='DataVar'")(0)("Value") = "MAIN.QUAMEVEX.Bar2"
-        CType(member(editor, "mnuSave"), ToolStripMenuItem).PerformClick()
+        Dim confirm As Timer = saveSetting("DataVar", "MAIN.QUAMEVEX.Bar2")
         plc.WriteSymbol("MAIN.QUAMEVEX.bRequest", True, False)
 
         Assert.True(pumpUntil(Function() plcValue("MAIN.QUAMEVEX.Bar2.Length") = "6000"))
@@ -142,23 +148,8 @@ Public Class WriteQUAMEVEXHostTests
         plc852.Connect(852)
         plc852.WriteSymbol("MAIN.QUAMEVEX.sJob", "job1", False)
         plc852.WriteSymbol("MAIN.QUAMEVEX.nBar", 1, False)
-        Dim confirm As New Timer With {.Interval = 200, .Enabled = True}
-        AddHandler confirm.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
-                                         f.Close()
-                                     Next
-                                 End Sub
-        CallByName(cModule, "editConfig", CallType.Method)
-        Dim editor As Form = Nothing
-        Assert.True(pumpUntil(Function()
-                                  editor = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "frmEditSettings")
-                                  Return editor IsNot Nothing
-                              End Function))
-
         ' The user points the module at the runtime on port 852 and saves.
-        Dim cSet As Object = member(cModule, "cSet")
-        cSet.DataSource.Tables(cSet.DataMember).Select("Setting='Runtime'")(0)("Value") = "852"
-        CType(member(editor, "mnuSave"), ToolStripMenuItem).PerformClick()
+        Dim confirm As Timer = saveSetting("Runtime", "852")
         plc852.WriteSymbol("MAIN.QUAMEVEX.bRequest", True, False)
 
         Assert.True(pumpUntil(Function() plc852.ReadSymbol(plc852.ReadSymbolInfo("MAIN.QUAMEVEX.bRequest")).ToString = "False"))
