@@ -120,7 +120,7 @@ Public Class Form1
                 strArr = Strings.Split(fileinfo.path, "\")
                 strResult = ""
                 For i_cnt_Token = 0 To strArr.GetUpperBound(0) - 1
-                    If strResult.Length > 0 Then
+                    If i_cnt_Token > 0 Then
                         strResult = strResult + "\"
                     End If
                     strResult = strResult + strArr(i_cnt_Token)
@@ -689,7 +689,8 @@ Public Class Form1
         Try
             write_Resourcefiles()
         Catch ex As Exception
-
+            Me.set_ProgressbarData(20, 1)
+            MessageBox.Show(ex.Message, String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
     End Sub
 
@@ -771,7 +772,8 @@ Public Class Form1
         Try
             write_Resourcefiles()
         Catch ex As Exception
-
+            Me.set_ProgressbarData(20, 1)
+            MessageBox.Show(ex.Message, String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
     End Sub
 
