@@ -123,8 +123,8 @@ Public Class clsResourceGrid
                                         ' The caption defaults to the name until a Caption line
                                         ' overrides it.
                                         ResDataGridView(pageNo).Rows(RowIdx).Cells(3).Value = RowSplits(1)
-                                        ColName = RowSplits(1)
                                     End If
+                                    ColName = RowSplits(1)
                                 End If
 
 
@@ -528,6 +528,9 @@ Public Class clsResourceGrid
                         ' and recreated, and only such replaced queries are listed in profilViews.
                         qdef = Database.CreateQueryDef(queryName, sqlStr)
                     Catch ex As Exception
+                        ' The statement is first checked in a temporary query, so the saved query
+                        ' is only replaced when the new one can be created.
+                        Database.CreateQueryDef("", sqlStr)
                         Database.QueryDefs.Delete(queryName)
                         qdef = Database.CreateQueryDef(queryName, sqlStr)
 

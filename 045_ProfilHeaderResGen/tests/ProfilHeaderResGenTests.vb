@@ -99,4 +99,18 @@ Public Class ProfilHeaderResGenTests
         Assert.Equal(Color.FromArgb(255, 128, 0).ToArgb(), g.Rows(i).DefaultCellStyle.BackColor.ToArgb())
     End Sub
 
+    <Fact>
+    Public Sub ResourceCsv_ReadIntoAFilledPage_KeepsEachCaptionInItsRow()
+        Dim dir As String = TempDir()
+        File.WriteAllLines(Path.Combine(dir, "a.csv"), {"""col.Breite.Order"",""1"""})
+        File.WriteAllLines(Path.Combine(dir, "b.csv"), {"""col.Hoehe.Order"",""2""", """col.Breite.Caption"",""Width""", """col.Hoehe.Caption"",""Height"""})
+        Dim r As New clsResourceGrid()
+        Assert.Equal(0, r.Read_CSVDataToGrid(Path.Combine(dir, "a.csv"), 0))
+        Assert.Equal(0, r.Read_CSVDataToGrid(Path.Combine(dir, "b.csv"), 0))
+
+        Dim g As DataGridView = r.ResDataGridView(0)
+        Assert.Equal("Width", CStr(g.Rows(Names(g).IndexOf("Breite")).Cells(3).Value))
+        Assert.Equal("Height", CStr(g.Rows(Names(g).IndexOf("Hoehe")).Cells(3).Value))
+    End Sub
+
 End Class
