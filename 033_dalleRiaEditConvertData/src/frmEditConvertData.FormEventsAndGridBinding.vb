@@ -154,8 +154,8 @@ Partial Friend Class frmEditConvertData
     End Sub
 
     Private Sub resF_refreshForm() Handles ResF.refreshForm
-        ' Field sizing is locked whenever LockResize is not 1.
-        setFieldSizingLocked(cBase.LockResize <> 1)
+        ' Field sizing is locked for any nonzero LockResize, as on show.
+        setFieldSizingLocked(cBase.LockResize <> 0)
         refreshForm(0)
     End Sub
 #End Region

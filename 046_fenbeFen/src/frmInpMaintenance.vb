@@ -472,7 +472,7 @@ Friend Class frmInpMaintenance
     End Sub
     Private Sub resF_refreshForm() Handles ResF.refreshForm
         '-------------------------------------------
-        setFieldSizingLocked(Not cBase.LockResize = 1)
+        setFieldSizingLocked(cBase.LockResize <> 0)
         refreshForm()
         '
     End Sub
@@ -493,8 +493,8 @@ Friend Class frmInpMaintenance
                 If flagWithBackgroundFunc = False Then
                     lblLastCheck.Text = getResText(LOCAL_TEXTID.FUNC_SWITCHOFF).Replace(" <%s> ", " ")
                 Else
-                    checkEntriesDateTime = CDate("28.03.2019 00:00:00")
-                    lblLastCheck.Text = "FIX: " & checkEntriesDateTime.ToShortDateString
+                    checkEntriesDateTime = Now.Date
+                    lblLastCheck.Text = checkEntriesDateTime.ToShortDateString
                 End If
             End If
             inputDescription_Format = GetCheckedSettingParameter(FormSettings.Item(FRMRES_INPDESCFMT), 0, "0#4")
@@ -858,6 +858,10 @@ Friend Class frmInpMaintenance
                     displPicture.Image = Nothing
                     If displayedImage IsNot Nothing Then displayedImage.Dispose()
                 Else
+                    Dim oldImage As Image = displPicture.Image
+                    displPicture.Image = Nothing
+                    If oldImage IsNot Nothing AndAlso oldImage IsNot displayedImage Then oldImage.Dispose()
+                    If displayedImage IsNot Nothing Then displayedImage.Dispose()
                     displayedImage = New Bitmap(picFile)
                     Try
                         displPicture.Image = cBase.ConnBuilder.StyleIcons.ImageScalToSize(displayedImage, displPicture.Width, displPicture.Height, False)
@@ -1651,8 +1655,8 @@ Friend Class frmInpMaintenance
                 FormSettings.Item(FRMRES_LASTCHECKDATE) = checkEntriesDateTime.ToShortDateString
                 flagNewDay = True
             End If
-            checkEntriesDateTime = CDate("28.03.2019 00:00:00")
-            lblLastCheck.Text = "FIX: " & checkEntriesDateTime.ToShortDateString
+            checkEntriesDateTime = Now.Date
+            lblLastCheck.Text = checkEntriesDateTime.ToShortDateString
 
             If flagNewDay AndAlso dtInpMaintenance.Rows.Count > 0 Then
                 For Each inputDataRow As DataRow In dtInpMaintenance.Rows
@@ -2217,7 +2221,9 @@ Friend Class frmInpMaintenance
                     infoText = msgText
                     If .SelectedRows.Count > 0 Then
                         ' Each selected row is found again by name, and an empty name is looked up
-                        ' with "is null". Only the first match is deleted.
+                        ' with "is null". All rows are found before any is deleted, and for each
+                        ' selection only the first match not already taken is deleted.
+                        Dim delRows As New List(Of DataRow)
                         For intVal = 0 To .SelectedRows.Count - 1
                             selEntry = gridInpMaintenance(.SelectedRows(intVal), INPMAINTENANCETABLE_COLNAME(INPMAINTENANCETABLE_COLUMNS.COL_INPUTNAME)).ToString
                             If selEntry.Length > 0 Then
@@ -2225,10 +2231,16 @@ Friend Class frmInpMaintenance
                             Else
                                 selRows = dtInpMaintenance.Select(INPMAINTENANCETABLE_COLNAME(INPMAINTENANCETABLE_COLUMNS.COL_INPUTNAME) & " is null")
                             End If
-                            If selRows.Count > 0 Then
-                                selRows(0).Delete()
-                                flagDataChanged = True
-                            End If
+                            For Each selRow As DataRow In selRows
+                                If Not delRows.Contains(selRow) Then
+                                    delRows.Add(selRow)
+                                    Exit For
+                                End If
+                            Next
+                        Next
+                        For Each delRow As DataRow In delRows
+                            delRow.Delete()
+                            flagDataChanged = True
                         Next
                         .SelectedRows.Clear()
                         ' After the loop intVal equals the number of selected rows, e.g. 3
@@ -2405,7 +2417,7 @@ Friend Class frmInpMaintenance
                     ' plain counter updates stay in memory until the next save. False saves
                     ' without asking.
                     If changeData Then saveEntrys(False)
-                    lblLastCheck.Text = "FIX: " & checkEntriesDateTime.ToShortDateString & " / " & Now.ToShortTimeString
+                    lblLastCheck.Text = checkEntriesDateTime.ToShortDateString & " / " & Now.ToShortTimeString
                 Catch
 
                 End Try
@@ -2442,6 +2454,8 @@ Friend Class frmInpMaintenance
                 oleDbCon.Close()
             Catch ex As Exception
 
+            Finally
+                oleDbCon.Close()
             End Try
         Catch ex As Exception
             '
@@ -2482,7 +2496,7 @@ Friend Class frmInpMaintenance
                     checkEntriesTable.Columns.Add("Meldetext", GetType(String))
                     Try
                         Dim evQuery As New System.Diagnostics.Eventing.Reader.EventLogQuery(eventLogPath, System.Diagnostics.Eventing.Reader.PathType.LogName, eventLogQueryActual)
-                        Dim evReader As New System.Diagnostics.Eventing.Reader.EventLogReader(evQuery)
+                        Using evReader As New System.Diagnostics.Eventing.Reader.EventLogReader(evQuery)
                         Dim everec As System.Diagnostics.Eventing.Reader.EventRecord = evReader.ReadEvent()
                         If everec IsNot Nothing Then
                             Dim xD As New XmlDocument
@@ -2520,9 +2534,11 @@ Friend Class frmInpMaintenance
                                 Catch ex As Exception
 
                                 End Try
+                                everec.Dispose()
                                 everec = evReader.ReadEvent
                             End While
                         End If
+                        End Using
                     Catch ex As Exception
                     End Try
                 End If
@@ -2625,7 +2641,6 @@ Friend Class frmInpMaintenance
                 ' XmlTextReader returns the Select text unescaped, but the rebuilt query is XML
                 ' again, so the comparison signs of the new clause are written as &gt; and &lt;.
                 termstr = "TimeCreated[@SystemTime&gt;='" & GetStringDateTime(Now, "T00:00:00.000Z") & "' and @SystemTime&lt;='" & GetStringDateTime(Now, "T23:59:59.999Z") & "']" ' 2018-08-15T10:08:26.262Z
-                termstr = "TimeCreated[@SystemTime&gt;='2019-03-28T00:00:00.000Z' and @SystemTime&lt;='2019-03-28T23:59:59.999Z']" ' 2018-08-15T10:08:26.262Z
                 flagReady = True
             End If
             If flagReady Then

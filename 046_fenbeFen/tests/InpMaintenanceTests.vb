@@ -42,6 +42,17 @@ Public Class InpMaintenanceTests
         Assert.Equal(0, CInt(Zeile("E124.0")("Aktueller_Zähler")))
         Assert.Empty(Fragen())
     End Sub
+
+    <Fact>
+    Public Sub MessagesOfAnEarlierDayAreNotCounted()
+        Start()
+        Sql("logdatei.mdb", "DELETE FROM LogDatei; INSERT INTO LogDatei (Datum, MeldeArt, Meldetext) VALUES ('" & Now.AddDays(-1).ToString("yyyy-MM-dd") & " 06:28:41','2','E124.1 Spannzange')")
+        Dim r = Zeile("E124.1")
+        r("Erstes_Ereignis") = ""
+        r("Aktueller_Zähler") = 0
+        Zaehle()
+        Assert.Equal(0, CInt(r("Aktueller_Zähler")))
+    End Sub
     Private Shared Function Grid() As C1TrueDBGrid
         Return Feld(Of C1TrueDBGrid)(Frm(), "_gridInpMaintenance")
     End Function
@@ -114,6 +125,27 @@ Public Class InpMaintenanceTests
         Assert.Equal({"E200.0", "E200.1"}, angeboten.ToArray())
         SetSetting("ScanInputBeschreibung", "0")
         SetSetting("CodeInputBeschreibungsformat", "1")
+        Menue("mnuEditOnOff")
+    End Sub
+
+    <Fact>
+    Public Sub SeveralSelectedEntriesAreDeletedTogether()
+        Start()
+        Menue("mnuEditOnOff")
+        For Each eingang In {"E300.0", "E300.1"}
+            Eingabe(eingang, "Test", "4")
+            Menue("cMnuInpTabNewEntry")
+        Next
+        Dim g = Grid()
+        g.SelectedRows.Clear()
+        For r As Integer = 0 To g.RowCount - 1
+            If Convert.ToString(g(r, "Eingang")).StartsWith("E300") Then g.SelectedRows.Add(r)
+        Next
+        JaAntworten()
+        Menue("cMnuInpTabDelEntry")
+        Assert.Null(Zeile("E300.0"))
+        Assert.Null(Zeile("E300.1"))
+        Assert.NotNull(Zeile("E124.0"))
         Menue("mnuEditOnOff")
     End Sub
 
