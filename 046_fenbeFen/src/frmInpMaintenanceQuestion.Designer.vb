@@ -70,7 +70,7 @@ Partial Class frmInpMaintenanceQuestion
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.Help_Button.BackColor = System.Drawing.SystemColors.Info
-        Me.Help_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Help_Button.DialogResult = System.Windows.Forms.DialogResult.None
         Me.Help_Button.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Help_Button.Location = New System.Drawing.Point(348, 6)
         Me.Help_Button.Name = "Help_Button"
@@ -97,6 +97,7 @@ Partial Class frmInpMaintenanceQuestion
         Me.Cancel_Button.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Cancel_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Cancel_Button.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!)
         Me.Cancel_Button.Location = New System.Drawing.Point(120, 6)
         Me.Cancel_Button.Name = "Cancel_Button"
