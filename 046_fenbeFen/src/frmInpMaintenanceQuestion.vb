@@ -186,7 +186,7 @@ Public Class frmInpMaintenanceQuestion
 
                 ShowInTaskbar = True
                 ' Displayzeit is in seconds; the default 20 gives an interval of 20000 ms.
-                tmrToDisplay.Interval = .Displayzeit * 1000
+                If .Displayzeit > 0 Then tmrToDisplay.Interval = .Displayzeit * 1000
                 tmrToDisplay.Enabled = (.Displayzeit > 0)
                 inputKennung = .inputID
                 Func_QuitMaintenanceEntry = .quitMaintenanceEntry
@@ -309,6 +309,7 @@ Public Class frmInpMaintenanceQuestion
                 pProcess.EnableRaisingEvents = False
                 pProcess.StartInfo = pStartInfo
                 pProcess.Start()
+                pProcess.Dispose()
 
                 ' Stops the auto close so the dialog stays open, only minimized, while the help
                 ' file is shown.
