@@ -177,7 +177,7 @@ Public Class MyDataInputBox
             tmpsize.Height = 200
             tmpsize.Width = Me.cmbLabel0.Width
             Me.gridSelectList.Size = tmpsize
-            Me.gridSelectList.Location = Me.cmbLabel0.Location
+            Me.gridSelectList.Location = New Point(Me.cmbLabel0.Location.X, Me.cmbLabel0.Location.Y + shiftYvalue)
             tmpsize = Me.Size
             tmpsize.Height += Me.gridSelectList.Height + 19
             Me.Size = tmpsize
