@@ -90,8 +90,8 @@ Public Class MyResourceInputBox
                 Me.cmbLabel0.Items.Clear()
                 Me.cmbLabel0.DropDownStyle = ComboBoxStyle.Simple
                 '
-                Me.cmbLabel2.Items.Clear()
-                Me.cmbLabel2.DropDownStyle = ComboBoxStyle.Simple
+                Me.cmbLabel1.Items.Clear()
+                Me.cmbLabel1.DropDownStyle = ComboBoxStyle.Simple
                 '
                 Me.cmbLabel2.Items.Clear()
                 Me.cmbLabel2.DropDownStyle = ComboBoxStyle.Simple
