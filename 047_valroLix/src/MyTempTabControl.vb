@@ -151,6 +151,8 @@ Public Class MyTempTabControl
             If tabPageInternIndex >= 0 AndAlso tabPageInternIndex <= arrTabPage.GetUpperBound(0) Then
                 If arrTabPage(tabPageInternIndex).Enabled Then
                     Me.SelectTab(arrTabPage(tabPageInternIndex).VisuIndex)
+                Else
+                    Me.SelectTab(0)
                 End If
             Else
                 Me.SelectTab(0)
