@@ -207,7 +207,7 @@ Public Class clsBardata
       ' loc_MaxStabNr is set only by set_BarCutLengths and is reset to 0 at the end, so
       ' SetBarCutLengths must run again before each resize.
       If loc_MaxStabNr > 0 Then
-        Dim conDB As New OleDbConnection
+        Using conDB As New OleDbConnection
         Dim cMD As New OleDbCommand
         Dim DBTrans As OleDbTransaction
         conDB.ConnectionString = DB_GetConString(loc_prodDBPath, False)
@@ -238,7 +238,7 @@ Public Class clsBardata
             Try
               '----------------------------
               '08xx.12 für Kennung toggeln
-              cMD.CommandText = "Update Stabdaten " &
+              cMD.CommandText = "Update " & loc_TabName & "Stabdaten " &
                                 "Set ResteKennung=" & restekennung & strWhere
               cMD.ExecuteNonQuery()
 
@@ -246,7 +246,7 @@ Public Class clsBardata
 
             End Try
             Try
-              cMD.CommandText = "Update Stabdaten " &
+              cMD.CommandText = "Update " & loc_TabName & "Stabdaten " &
                                 "Set ResteTeileNr=0 " & strWhere
               cMD.ExecuteNonQuery()
 
@@ -255,7 +255,7 @@ Public Class clsBardata
             End Try
             If loc_WithOpti Then
               Try
-                cMD.CommandText = "Update Stabdaten " &
+                cMD.CommandText = "Update " & loc_TabName & "Stabdaten " &
                                   "Set FlagOpti=1 " & strWhere
                 cMD.ExecuteNonQuery()
 
@@ -384,6 +384,7 @@ Public Class clsBardata
           checkDBGetOver(cMD, "Rohlaenge", inpLen)
         End If
         conDB.Close()
+        End Using
       End If
       loc_MaxStabNr = 0
     Catch ex As Exception
@@ -398,7 +399,7 @@ Public Class clsBardata
     Dim bRet As Boolean = False
     Try
       If loc_MaxStabNr > 0 Then
-        Dim conDB As New OleDbConnection
+        Using conDB As New OleDbConnection
         Dim cMD As New OleDbCommand
         Dim DBTrans As OleDbTransaction
         conDB.ConnectionString = DB_GetConString(loc_prodDBPath, False)
@@ -424,7 +425,7 @@ Public Class clsBardata
             Try
               '----------------------------
               '08xx.12 für Kennung toggeln
-              cMD.CommandText = "Update Stabdaten " &
+              cMD.CommandText = "Update " & loc_TabName & "Stabdaten " &
                                 "Set ResteKennung=" & restekennung & strWhere
               cMD.ExecuteNonQuery()
 
@@ -432,7 +433,7 @@ Public Class clsBardata
 
             End Try
             Try
-              cMD.CommandText = "Update Stabdaten " &
+              cMD.CommandText = "Update " & loc_TabName & "Stabdaten " &
                                 "Set ResteTeileNr=0 " & strWhere
               cMD.ExecuteNonQuery()
 
@@ -441,7 +442,7 @@ Public Class clsBardata
             End Try
             If loc_WithOpti Then
               Try
-                cMD.CommandText = "Update Stabdaten " &
+                cMD.CommandText = "Update " & loc_TabName & "Stabdaten " &
                                   "Set FlagOpti=1 " & strWhere
                 cMD.ExecuteNonQuery()
 
@@ -502,9 +503,11 @@ Public Class clsBardata
                   newRow("StabNr") = loc_MaxStabNr
                   newRow("Rohlaenge") = loc_ProfData.Normbar
                   newRow("ResteKennung") = restekennung
-                  newRow("ID") = CInt(newRow("ID")) + 1
+                  newRow("ID") = CInt(dtStabdaten.Rows(dtStabdaten.Rows.Count - 1).Item("ID")) + 1
+                  cMD.CommandText = "UPDATE " & loc_TabName & "Stabdaten SET ID=ID+1 WHERE ((ID>" & CInt(dtStabdaten.Rows(dtStabdaten.Rows.Count - 1).Item("ID")) & "));"
+                  cMD.ExecuteNonQuery()
                   dtStabdaten.Rows(staebeIndex).Item("Rohlaenge") = selBarLength
-                  dtStabdaten.Rows(staebeIndex).Item("ResteLaenge") = inpLen - sumLen
+                  dtStabdaten.Rows(staebeIndex).Item("ResteLaenge") = selBarLength - sumLen
                   dtStabdaten.Rows(staebeIndex).Item("ResteKennung") = restekennung
                   dtStabdaten.Rows.Add(newRow)
                   ' This grows the array by one, because ReDim takes the upper bound. Three bars
@@ -517,11 +520,11 @@ Public Class clsBardata
                 Else
                   '-- kein neuer Stab in der Liste, algo neu ausfüllen
                   dtStabdaten.Rows(staebeIndex).Item("Rohlaenge") = selBarLength
-                  dtStabdaten.Rows(staebeIndex).Item("ResteLaenge") = inpLen - sumLen
+                  dtStabdaten.Rows(staebeIndex).Item("ResteLaenge") = selBarLength - sumLen
                   dtStabdaten.Rows(staebeIndex).Item("ResteKennung") = restekennung
                   staebeIndex += 1
                   sumLen = loc_ProfData.FirstCutRest + piece.Teilelaenge
-                  If dr("StabNr") <> loc_Staebe(staebeIndex) Then
+                  If dr("StabNr") = loc_Staebe(staebeIndex) Then
                     If dtStabdaten.Rows(staebeIndex).Item("Rohlaenge") < sumLen Then
                       staebeIndex += 1
                     End If
@@ -589,6 +592,7 @@ Public Class clsBardata
           checkDBGetOver(cMD, "Rohlaenge", inpLen)
         End If
         conDB.Close()
+        End Using
       End If
       loc_MaxStabNr = 0
     Catch ex As Exception
@@ -697,6 +701,8 @@ Public Class clsBardata
 
         Throw
 
+      Finally
+        conDB.Close()
       End Try
     Catch ex As Exception
 
@@ -919,9 +925,9 @@ Public Class clsBardata
               Else
                 loc_MaxBarLength = CDbl(daReader.Item("Rohlaenge").ToString)
               End If
-              daReader.Close()
             Catch ex As Exception
             End Try
+            daReader.Close()
           Catch
             loc_MaxBarLength = loc_ProfData.Normbar
           End Try
@@ -1015,8 +1021,8 @@ Public Class clsBardata
               tmpPieceInfo.Teilelaenge = CDbl(daReader.Item("Teilelaenge").ToString)
               tmpPieceInfo.CutDist = cutDist
               tmpPieceInfo.MinStab = lastLen
-              ' Add throws on a duplicate TeileNr. The catch then ends the read loop, and
-              ' loc_MinBarLength keeps its previous value.
+              ' Add throws on a duplicate TeileNr. The catch then ends the read loop, and the
+              ' method returns False.
               loc_DicPieceInfo.Add(tmpPieceInfo.TeileNr, tmpPieceInfo)
 
               Dim pTL As String = Format(CDbl(daReader.Item("TeileLaenge").ToString), "0.0")
@@ -1058,6 +1064,9 @@ Public Class clsBardata
             End If
             loc_MinBarLength = lastLen
           Catch
+            daReader.Close()
+            conDB.Close()
+            Return False
           End Try
           daReader.Close()
 
@@ -1069,7 +1078,7 @@ Public Class clsBardata
             Dim daAdapter As New OleDbDataAdapter
             cMD.CommandText = "SELECT StabDaten.ID, TeileDaten.TeilePos, TeileDaten.TeileNr, " &
                               "StabDaten.LosName " &
-                              "FROM StabDaten INNER Join TeileDaten On " &
+                              "FROM " & tabName & "StabDaten AS StabDaten INNER Join " & tabName & "TeileDaten AS TeileDaten On " &
                               "(StabDaten.StabNr = TeileDaten.StabNr) And " &
                               "(StabDaten.LosName = TeileDaten.LosName) " &
                               "WHERE ((StabDaten.LosName)='" & SqlText(losName) & "') " &
@@ -1079,7 +1088,7 @@ Public Class clsBardata
 
             For Each dr As DataRow In sdt.Rows
               Try
-                cMD.CommandText = "UPDATE Teiledaten " &
+                cMD.CommandText = "UPDATE " & tabName & "Teiledaten " &
                                   "Set TeilePos=" & itemTeileNr & " " &
                                   "WHERE (([LosName]='" & SqlText(losName) & "' )" &
                                   " AND ([TeileNr]=" & dr("TeileNr") & "));"
@@ -1116,7 +1125,7 @@ Public Class clsBardata
                              ByVal bWriteIncIndex As Boolean)
     Try
       If prodDBPath.Length > 0 Then
-        Dim conDB As New OleDbConnection
+        Using conDB As New OleDbConnection
         Dim cMD As New OleDbCommand
         Dim DBTrans As OleDbTransaction
         conDB.ConnectionString = DB_GetConString(prodDBPath, False)
@@ -1134,7 +1143,7 @@ Public Class clsBardata
                             "WHERE (([LosNamen.ID]>=" & zielLosId & "));"
           cMD.ExecuteNonQuery()
         Catch ex As Exception
-
+          Throw
         End Try
 
         Try
@@ -1143,7 +1152,7 @@ Public Class clsBardata
                             "WHERE (([LosName]='" & SqlText(dragLos) & "' ));"
           cMD.ExecuteNonQuery()
         Catch ex As Exception
-
+          Throw
         End Try
 
         Try
@@ -1163,7 +1172,7 @@ Public Class clsBardata
           End If
           cMD.ExecuteNonQuery()
         Catch ex As Exception
-
+          Throw
         End Try
 
         If blockEndID <> stabID Then
@@ -1179,6 +1188,7 @@ Public Class clsBardata
               Try
                 cnt = cMD.ExecuteNonQuery
               Catch ex As Exception
+                Throw
               End Try
               If cnt > 0 Then
                 offSetId += 1
@@ -1202,6 +1212,7 @@ Public Class clsBardata
             Try
               cMD.ExecuteNonQuery()
             Catch ex As Exception
+              Throw
             End Try
 
           End If
@@ -1219,12 +1230,13 @@ Public Class clsBardata
             cMD.ExecuteNonQuery()
 
           Catch ex As Exception
-
+            Throw
           End Try
         End If
-        ' Failed statements are swallowed, and the transaction is committed anyway.
+        ' The transaction is committed only when every statement succeeded.
         DBTrans.Commit()
         conDB.Close()
+        End Using
 
       End If
 
@@ -1278,6 +1290,7 @@ Public Class clsBardata
           Catch ex As Exception
             Exit Do
           End Try
+          daReader.Close()
           daReader = cmd.ExecuteReader
         End If
       Loop Until lLoops >= 200000
