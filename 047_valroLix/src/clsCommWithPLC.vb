@@ -277,6 +277,7 @@ Partial Public Class clsCommWithPLC
             Dim cmd As OleDbCommand = New OleDbCommand
             Dim dataReader As OleDbDataReader
             Dim maxIDNr As Long
+            Dim bDelBar As Boolean = False
 
             Try
                 ' When opening fails, it is retried once after 10 ms, and a second failure ends in
@@ -334,6 +335,7 @@ Partial Public Class clsCommWithPLC
                                 If pvcRestlaenge < 9 Then
 
                                     cmd.CommandText = "DELETE FROM StabDaten WHERE ((LosName=?) AND (StabNr=" & stabNr & "));"
+                                    bDelBar = True
 
                                 Else
                                     ' In acknowledged-only mode BarInput is cleared too, so the
@@ -371,9 +373,13 @@ Partial Public Class clsCommWithPLC
 
             If iRet = 1 Then
 
-                Dim rowsSelect As DataRow() = cCommData.ds.Tables(cCommData.dsListe).Select("LosName='" & losName & "'AND StabNr=" & stabNr)
+                Dim rowsSelect As DataRow() = cCommData.ds.Tables(cCommData.dsListe).Select("LosName='" & losName.Replace("'", "''") & "'AND StabNr=" & stabNr)
                 Dim count_i As Integer
                 For count_i = 0 To rowsSelect.GetUpperBound(0)
+                    If bDelBar Then
+                        cCommData.ds.Tables(cCommData.dsListe).Rows.Remove(rowsSelect(count_i))
+                        Continue For
+                    End If
                     ' The local rows get the same new ID, so the list order matches the database
                     ' without a reload.
                     rowsSelect(count_i)("StabDaten.ID") = maxIDNr
@@ -501,14 +507,13 @@ Partial Public Class clsCommWithPLC
 
             If iRet = 1 Then
 
-                Dim rowsSelect As DataRow() = cCommData.ds.Tables(cCommData.dsListe).Select("LosName='" & losName & "'AND StabNr=" & stabNr)
+                Dim rowsSelect As DataRow() = cCommData.ds.Tables(cCommData.dsListe).Select("LosName='" & losName.Replace("'", "''") & "'AND StabNr=" & stabNr)
                 Dim count_i As Integer
                 For count_i = 0 To rowsSelect.GetUpperBound(0)
                     Try
-                        ' A row marked with Delete stays in the table until changes are accepted.
-                        ' Select in the PLC writes returns only current rows, so the row is not
-                        ' sent.
-                        rowsSelect(count_i).Delete()
+                        ' The row is taken out of the table, so neither the PLC writes nor loops
+                        ' over all rows meet it.
+                        cCommData.ds.Tables(cCommData.dsListe).Rows.Remove(rowsSelect(count_i))
                     Catch
 
                     End Try
@@ -894,7 +899,8 @@ Partial Public Class clsCommWithPLC
 
             Else
                 If bAdr Then
-                    If cAds.WriteToPLC(plcVarName & ".Value", value, False) = 0 Then
+                    lret = cAds.WriteToPLC(plcVarName & ".Value", value, False)
+                    If lret = 0 Then
                         bRet = True
                     Else
                         If bAdr Then
@@ -1328,7 +1334,7 @@ Partial Public Class clsCommWithPLC
             If onlyAckBars Then
                 ' The rows keep the sort of the table's DefaultView, so the PLC gets the same
                 ' order as the bound view.
-                dRows = ds.Tables(dsL).Select("Not BarInput Is Null", ds.Tables(dsL).DefaultView.Sort)
+                dRows = ds.Tables(dsL).Select("Not BarInput Is Null And BarInput <> ''", ds.Tables(dsL).DefaultView.Sort)
             Else
                 dRows = ds.Tables(dsL).Select("", ds.Tables(dsL).DefaultView.Sort)
             End If
@@ -1337,13 +1343,13 @@ Partial Public Class clsCommWithPLC
             ' are cut down to the first four.
             If dRows.Count < arrSize Then
                 For iRowLoop = 0 To dRows.Count - 1
-                    dsProddataPLC.Tables(dsL).ImportRow(dRows(iRowLoop))
+                    dsProddataPLC.Tables(plcItemName).ImportRow(dRows(iRowLoop))
                 Next
 
-                writeEmptyRowToDataTable(dsProddataPLC, dsProddataPLC.Tables(dsL).TableName, arrSize)
+                writeEmptyRowToDataTable(dsProddataPLC, dsProddataPLC.Tables(plcItemName).TableName, arrSize)
             Else
                 For iRowLoop = 0 To arrSize - 1
-                    dsProddataPLC.Tables(dsL).ImportRow(dRows(iRowLoop))
+                    dsProddataPLC.Tables(plcItemName).ImportRow(dRows(iRowLoop))
                 Next
             End If
 
@@ -1398,7 +1404,11 @@ Partial Public Class clsCommWithPLC
             If onlyAckBars Then
                 ' In this layout an empty BarInput also counts as unacknowledged. PVC lists sort
                 ' by the joined Stabdaten.ID column and other lists by ID.
-                dRows = ds.Tables(dsL).Select("Not BarInput Is Null And BarInput <> ''", "Stabdaten.ID ASC, StabNr ASC")
+                If plcItemName.Length = 0 Then
+                    dRows = ds.Tables(dsL).Select("Not BarInput Is Null And BarInput <> ''", "Stabdaten.ID ASC, StabNr ASC")
+                Else
+                    dRows = ds.Tables(dsL).Select("Not BarInput Is Null And BarInput <> ''", "ID ASC, StabNr ASC")
+                End If
             Else
                 If plcItemName.Length = 0 Then
                     dRows = ds.Tables(dsL).Select("", "Stabdaten.ID ASC, StabNr ASC")
@@ -1677,6 +1687,9 @@ Partial Public Class clsCommWithPLC
                     Dim dataReader As OleDbDataReader = cmd.ExecuteReader()
                     Try
                         While dataReader.Read()
+                            ' Until an open row is found, bar_ID stays one above the highest ID
+                            ' read, so without open rows the bar goes to the end.
+                            If CInt(dataReader(databaseName & "StabDaten.ID")) >= bar_ID Then bar_ID = CInt(dataReader(databaseName & "StabDaten.ID")) + 1
                             If dataReader("BarInput").ToString.Length = 0 Then
                                 ' The first row with an empty BarInput marks where the
                                 ' unacknowledged bars begin. The column name carries the table
@@ -1752,7 +1765,7 @@ Partial Public Class clsCommWithPLC
             End Try
 
             If iRet = 1 Then
-                Dim rowsSelect As DataRow() = cCommData.ds.Tables(cCommData.dsListe).Select("LosName='" & losName & "'AND StabNr=" & stabNr)
+                Dim rowsSelect As DataRow() = cCommData.ds.Tables(cCommData.dsListe).Select("LosName='" & losName.Replace("'", "''") & "'AND StabNr=" & stabNr)
                 Dim count_i As Integer
                 For count_i = 0 To rowsSelect.GetUpperBound(0)
                     rowsSelect(count_i)("BarInput") = setVal
@@ -1902,7 +1915,7 @@ Partial Public Class clsCommWithPLC
 
                 If iRet = 1 Then
                     Dim findRows() As DataRow
-                    findRows = cCommData.ds.Tables(cCommData.dsListe).Select("LosName='" & losName & "'AND StabNr=" & stabNr)
+                    findRows = cCommData.ds.Tables(cCommData.dsListe).Select("LosName='" & losName.Replace("'", "''") & "'AND StabNr=" & stabNr)
 
                     Dim count_i As Integer
 
@@ -2043,7 +2056,7 @@ Partial Public Class clsCommWithPLC
 
             If iRet = 1 Then
                 Dim findRows() As DataRow
-                findRows = cCommData.ds.Tables(cCommData.dsListe).Select("LosName='" & losName & "'AND TeileNr=" & teileNr)
+                findRows = cCommData.ds.Tables(cCommData.dsListe).Select("LosName='" & losName.Replace("'", "''") & "'AND TeileNr=" & teileNr)
 
                 Dim count_i As Integer
 
@@ -2107,7 +2120,7 @@ Partial Public Class clsCommWithPLC
 
                         '*** PVC/Stahldaten synchronisieren / Stahl-Fertig Info in PVC löschen ***
                         Dim findRows() As DataRow
-                        findRows = cCommData.ds.Tables(cCommData.dsListe).Select("LosName='" & loc_losName & "'AND TeileNr=" & loc_teileNr)
+                        findRows = cCommData.ds.Tables(cCommData.dsListe).Select("LosName='" & loc_losName.Replace("'", "''") & "'AND TeileNr=" & loc_teileNr)
 
                         Dim count_i As Integer
 

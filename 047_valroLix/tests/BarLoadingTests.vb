@@ -44,4 +44,48 @@ Public Class BarLoadingTests
         Assert.True(liste.IndexOf(Format(3200.0, "0.0")) < liste.IndexOf(Format(3000.0, "0.0")), liste)
         Assert.DoesNotContain("!!", liste)
     End Sub
+
+    ''' <summary>
+    ''' An acknowledgement taken back while every listed bar is acknowledged puts the bar behind them.
+    ''' </summary>
+    <Fact>
+    Public Sub ClearedAcknowledgementOfAFullyAcknowledgedListGoesLast()
+        Env.Start()
+        Env.Sql("prog.mdb", "INSERT INTO LosNamen (LosName) VALUES ('Q2'); INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Freigabe, BarInput) VALUES " &
+                "(1,'Q2',1,'P70','2026-03-01 08:00:00','x'),(2,'Q2',2,'P70','2026-03-01 08:00:00','x'),(3,'Q2',3,'P70','2026-03-01 08:00:00','x')")
+        Dim ds As New Data.DataSet("PVC")
+        ds.Tables.Add(Env.Sql("prog.mdb", "SELECT * FROM BeladeProdMenge WHERE LosName = 'Q2'"))
+        ds.Tables(0).TableName = "BeladeProdMenge"
+        Dim conn As Object = Activator.CreateInstance(GetType(clsCommWithPLC).Assembly.GetType("System.Data.OleDb.OleDbConnection"),
+                                                      "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.Combine(Env.appPath, "System", "prog.mdb"))
+        Dim daten As New clsCommWithPLC.clsCommData With {.ds = ds, .dsListe = "BeladeProdMenge", .connDatabase = conn}
+
+        Assert.Equal(2, New clsCommWithPLC(Env.appPath).Set_QuitBar(daten, New clsCommWithPLC.cAdsConnection With {.msgPlcVarName = ""}, 1))
+
+        Dim bars = Env.Sql("prog.mdb", "SELECT StabNr FROM StabDaten WHERE LosName = 'Q2' ORDER BY ID")
+        Assert.Equal({1L, 3L, 2L}, bars.Rows.Cast(Of Data.DataRow).Select(Function(r) CLng(r("StabNr"))))
+    End Sub
+
+    ''' <summary>
+    ''' A bar cancelled from the list leaves it, so the next bar can still be acknowledged.
+    ''' </summary>
+    <Fact>
+    Public Sub BarAfterACancelledBarIsAcknowledged()
+        Env.Start()
+        Env.Sql("prog.mdb", "INSERT INTO LosNamen (LosName) VALUES ('Q3'); INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Freigabe) VALUES " &
+                "(1,'Q3',1,'P70','2026-03-01 08:00:00'),(2,'Q3',2,'P70','2026-03-01 08:00:00');" &
+                "INSERT INTO TeileDaten (LosName, StabNr, TeileNr, TeileLaenge) VALUES ('Q3',1,1,1000),('Q3',2,2,1000)")
+        Dim ds As New Data.DataSet("PVC")
+        ds.Tables.Add(Env.Sql("prog.mdb", "SELECT * FROM BeladeProdMenge WHERE LosName = 'Q3'"))
+        ds.Tables(0).TableName = "BeladeProdMenge"
+        Dim conn As Object = Activator.CreateInstance(GetType(clsCommWithPLC).Assembly.GetType("System.Data.OleDb.OleDbConnection"),
+                                                      "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.Combine(Env.appPath, "System", "prog.mdb"))
+        Dim daten As New clsCommWithPLC.clsCommData With {.ds = ds, .dsListe = "BeladeProdMenge", .connDatabase = conn}
+        Dim plc As New clsCommWithPLC(Env.appPath)
+
+        Assert.Equal(2, plc.CancelDelete_PVCBarFromDB(12, daten, "Q3", 1))
+        Assert.Equal(2, plc.Set_QuitBar(daten, New clsCommWithPLC.cAdsConnection With {.msgPlcVarName = ""}))
+
+        Assert.NotEqual("", Env.Sql("prog.mdb", "SELECT BarInput FROM StabDaten WHERE LosName = 'Q3' AND StabNr = 2").Rows(0)(0).ToString())
+    End Sub
 End Class
