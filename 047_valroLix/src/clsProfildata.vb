@@ -25,6 +25,7 @@ Public Class clsProfildata
     Public Function LoadDataFromDB(ByVal appPath As String, ByVal profName As String, ByVal firstCut As Double, ByVal cutDist As Double) As Boolean
         Dim conn As New OleDbConnection
         Dim cmd As New OleDbCommand
+        Dim dokreader As OleDbDataReader = Nothing
 
         Try
             ' create (open) connection
@@ -42,7 +43,7 @@ Public Class clsProfildata
             ' string.
             cmd.CommandText = "SELECT * FROM ProfilListe  WHERE (Profilname=?);"
             cmd.Parameters.AddWithValue("Profilname", If(profName, String.Empty))
-            Dim dokreader As OleDbDataReader = cmd.ExecuteReader()
+            dokreader = cmd.ExecuteReader()
             ' The result of Read is ignored. With no matching row the first column access throws,
             ' and the load returns False.
             dokreader.Read()
@@ -104,6 +105,12 @@ Public Class clsProfildata
         Catch ex As Exception
             Me.LoadID = 0
             LoadDataFromDB = False
+        Finally
+            If dokreader IsNot Nothing Then
+                dokreader.Close()
+            End If
+            cmd.Dispose()
+            conn.Dispose()
         End Try
 
     End Function
