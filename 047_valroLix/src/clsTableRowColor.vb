@@ -61,6 +61,8 @@ Public Class clsTableRowColor
 
 
     Private currentDomain
+    ' The process-wide exception handlers are attached by the first instance only.
+    Private Shared handlersAdded As Boolean = False
 
 
     ''' <summary>
@@ -116,8 +118,11 @@ Public Class clsTableRowColor
     Public Sub New(ByRef selGrid As C1.Win.C1TrueDBGrid.C1TrueDBGrid)
 
         Try
-            AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf MYExceptionHandler
-            AddHandler Application.ThreadException, AddressOf MYThreadHandler
+            If Not handlersAdded Then
+                AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf MYExceptionHandler
+                AddHandler Application.ThreadException, AddressOf MYThreadHandler
+                handlersAdded = True
+            End If
         Catch ex As Exception
 
         End Try
@@ -171,8 +176,11 @@ Public Class clsTableRowColor
                    Optional ByVal fontSize As String = "")
 
         Try
-            AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf MYExceptionHandler
-            AddHandler Application.ThreadException, AddressOf MYThreadHandler
+            If Not handlersAdded Then
+                AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf MYExceptionHandler
+                AddHandler Application.ThreadException, AddressOf MYThreadHandler
+                handlersAdded = True
+            End If
         Catch ex As Exception
 
         End Try
@@ -550,7 +558,7 @@ Public Class clsTableRowColor
                             Case "#", "#LE", "#GE"
                                 newrowcolor.rowColor = Colors.RowBaseBack
                             Case Else      ' sonst alle anderen (evtl. abweichende)
-                                If last.rowColor = Drawing.Color.White Then
+                                If last.rowColor = Colors.RowBaseBack Then
                                     newrowcolor.rowColor = Colors.RowToggle
                                 Else
                                     newrowcolor.rowColor = Colors.RowBaseBack
@@ -1002,7 +1010,7 @@ Public Class clsTableRowColor
 
     End Class
 
-    Private Sub MYExceptionHandler(ByVal sender As Object, ByVal e As UnhandledExceptionEventArgs)
+    Private Shared Sub MYExceptionHandler(ByVal sender As Object, ByVal e As UnhandledExceptionEventArgs)
         Dim errorMsg As String = "MyException:" & ControlChars.NewLine
         Dim ex As Exception
         Try
@@ -1043,7 +1051,7 @@ Public Class clsTableRowColor
     ''' <summary>
     ''' Same report for exceptions on the UI thread, which the CatchException mode routes here.
     ''' </summary>
-    Private Sub MYThreadHandler(ByVal sender As Object, ByVal e As ThreadExceptionEventArgs)
+    Private Shared Sub MYThreadHandler(ByVal sender As Object, ByVal e As ThreadExceptionEventArgs)
         Dim errorMsg As String = "MyThreadException:" & ControlChars.NewLine
         Dim ex As Exception
         Try
