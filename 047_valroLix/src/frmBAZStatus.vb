@@ -237,8 +237,13 @@ Public Class frmBAZStatus
                 If retWert = Windows.Forms.DialogResult.Yes Then
                     ' Deletes from the highest selection index down, so deleting a row does not
                     ' move the rows still to be deleted.
-                    For selIdx As Integer = gridStationen.SelectedRows.Count - 1 To 0 Step -1
-                        gridStationen.Bookmark = gridStationen.SelectedRows(selIdx)
+                    Dim selRows As New System.Collections.Generic.List(Of Integer)
+                    For Each rownr As Integer In gridStationen.SelectedRows
+                        selRows.Add(rownr)
+                    Next
+                    selRows.Sort()
+                    For selIdx As Integer = selRows.Count - 1 To 0 Step -1
+                        gridStationen.Bookmark = selRows(selIdx)
                         gridStationen.Delete()
                     Next
                     gridStationen.SelectedRows.Clear()
@@ -270,11 +275,10 @@ Public Class frmBAZStatus
                     If CBool(gridStationen.Columns("Aktiv").CellText(timerRowPLC)) Then
                         Dim actSelPLCVar As String = gridStationen.Columns("PLCMODULNAME").CellText(timerRowPLC)
                         If actSelPLCVar.Length > 0 Then
-                            ' Polls one station per tick. Ident is taken as the 1-based position
-                            ' of the station in the data table, so Ident 3 writes its state into
-                            ' Rows(2). The grid row itself comes from the sorted, filtered view,
-                            ' so Ident values have to match the table order.
-                            If getStationState(actSelPLCVar, FormSettings.item(FRMRES_PLCSTATUSVAR_MHI), CInt(CDbl(gridStationen.Columns("Ident").CellText(timerRowPLC)) - 1)) Then
+                            ' Polls one station per tick. The grid row comes from the sorted,
+                            ' filtered view, so its data row is looked up in the data table to
+                            ' get the table index the state is written to.
+                            If getStationState(actSelPLCVar, FormSettings.item(FRMRES_PLCSTATUSVAR_MHI), dsStationen.Tables(0).Rows.IndexOf(dsStationen.Tables(0).DefaultView(timerRowPLC).Row)) Then
                                 gridStationen.Refresh()
                                 Call writeVBStatusInformation(actSelPLCVar, timerRowPLC)
                             End If
@@ -782,8 +786,8 @@ Public Class frmBAZStatus
                     tblMachine = Nothing
                 End If
             End If
-        Catch
-            'do nothing
+        Catch ex As Exception
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR))
         End Try
     End Sub
     Private Sub saveGridResourcen()
@@ -1204,8 +1208,9 @@ Public Class frmBAZStatus
             xmlDoc.XmlResolver = Nothing
             xmlDoc.Load(fullPath)
             Dim xmlNodes As XmlNodeList = xmlDoc.SelectNodes(xPath)
-            If msgID >= 0 AndAlso IsNothing(xmlNodes) Then
+            If msgID >= 0 AndAlso (IsNothing(xmlNodes) OrElse xmlNodes.Count = 0) Then
                 modABTools.ShowHintMsgBox(getResText(msgID), Nothing, getResText(LOCAL_TEXTID.HEADER_MNU), Me, "$1000$", 20)
+                xmlNodes = Nothing
             End If
             selectXMLNodes = xmlNodes
         Catch ex As Exception
