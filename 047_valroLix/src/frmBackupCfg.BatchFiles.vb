@@ -85,6 +85,7 @@ Partial Class frmBackupCfg
                     Call showProgressBar(True, True, batchFiles.Count, 1, False)
                     'Work through the files in directory and change
                     For Each sFileName In batchFiles
+                        Try
                         lReader = New StreamReader(Path + "\" + sFileName.Name)
                         ' The temp file is UTF-16 whatever the source encoding was. It replaces
                         ' the original, so every rewritten job file ends up UTF-16.
@@ -108,7 +109,7 @@ Partial Class frmBackupCfg
                         ' path is set, and one aimed at the special target only when the special
                         ' path is set. Every other file depends on the local-path test. A file
                         ' that fails the whole test keeps its content.
-                        If (((bCorrectPB = False) And (txtLocalPath.MaxLength > 0)) Or (bCorrectPB) Or (bCorrectPB_Spc)) Then
+                        If (((bCorrectPB = False) And (txtLocalPath.Text.Length > 0)) Or (bCorrectPB) Or (bCorrectPB_Spc)) Then
                             sLineBuffer = lReader.ReadLine()
                             Do While sLineBuffer IsNot Nothing
                                 'Split memory one line in line[0]=ID & line[1]=First Value
@@ -149,7 +150,7 @@ Partial Class frmBackupCfg
                                             If sLineData(1).StartsWith("-") Then
                                                 If sLineData(1).Contains("AT") Then
                                                     If Len(txtProjNumber.Text) > 0 Then
-                                                        If txtProjNumber.Text.Substring(0, 2) = "AT" OrElse txtProjNumber.Text.Substring(0, 2) = "SE" Then
+                                                        If txtProjNumber.Text.StartsWith("AT", StringComparison.Ordinal) OrElse txtProjNumber.Text.StartsWith("SE", StringComparison.Ordinal) Then
                                                             sLineBuffer = sLineData(0) + "=" + txtProjNumber.Text + "#" + sLineData(1).Substring(sLineData(1).IndexOf("#") + 1)
                                                         Else
                                                             sLineBuffer = sLineData(0) + "=AT" + txtProjNumber.Text + "#" + sLineData(1).Substring(sLineData(1).IndexOf("#") + 1)
@@ -159,7 +160,7 @@ Partial Class frmBackupCfg
                                                     End If
                                                 ElseIf sLineData(1).Contains("SE") Then
                                                     If Len(txtProjNumber.Text) > 0 Then
-                                                        If txtProjNumber.Text.Substring(0, 2) = "AT" OrElse txtProjNumber.Text.Substring(0, 2) = "SE" Then
+                                                        If txtProjNumber.Text.StartsWith("AT", StringComparison.Ordinal) OrElse txtProjNumber.Text.StartsWith("SE", StringComparison.Ordinal) Then
                                                             sLineBuffer = sLineData(0) + "=" + txtProjNumber.Text + "#" + sLineData(1).Substring(sLineData(1).IndexOf("#") + 1)
                                                         Else
                                                             sLineBuffer = sLineData(0) + "=SE" + txtProjNumber.Text + "#" + sLineData(1).Substring(sLineData(1).IndexOf("#") + 1)
@@ -192,7 +193,7 @@ Partial Class frmBackupCfg
                                                     aktZipName = sLineData(1).Substring(0, sLineData(1).IndexOf("-"))
                                                     If sLineData(1).Contains("AT") Then
                                                         If Len(txtProjNumber.Text) > 0 Then
-                                                            If txtProjNumber.Text.Substring(0, 2) = "AT" OrElse txtProjNumber.Text.Substring(0, 2) = "SE" Then
+                                                            If txtProjNumber.Text.StartsWith("AT", StringComparison.Ordinal) OrElse txtProjNumber.Text.StartsWith("SE", StringComparison.Ordinal) Then
                                                                 sLineBuffer = sLineData(0) + "=" + aktZipName + "-" + txtProjNumber.Text + "#" + sLineData(1).Substring(sLineData(1).IndexOf("#") + 1)
                                                             Else
                                                                 sLineBuffer = sLineData(0) + "=" + aktZipName + "-AT" + txtProjNumber.Text + "#" + sLineData(1).Substring(sLineData(1).IndexOf("#") + 1)
@@ -202,7 +203,7 @@ Partial Class frmBackupCfg
                                                         End If
                                                     ElseIf sLineData(1).Contains("SE") Then
                                                         If Len(txtProjNumber.Text) > 0 Then
-                                                            If txtProjNumber.Text.Substring(0, 2) = "AT" OrElse txtProjNumber.Text.Substring(0, 2) = "SE" Then
+                                                            If txtProjNumber.Text.StartsWith("AT", StringComparison.Ordinal) OrElse txtProjNumber.Text.StartsWith("SE", StringComparison.Ordinal) Then
                                                                 sLineBuffer = sLineData(0) + "=" + aktZipName + "-" + txtProjNumber.Text + "#" + sLineData(1).Substring(sLineData(1).IndexOf("#") + 1)
                                                             Else
                                                                 sLineBuffer = sLineData(0) + "=" + aktZipName + "-SE" + txtProjNumber.Text + "#" + sLineData(1).Substring(sLineData(1).IndexOf("#") + 1)
@@ -374,6 +375,10 @@ Partial Class frmBackupCfg
 
                             Call showProgressBar(True, False, 100, 1, False)
                         End If
+                        Finally
+                            If lWriter IsNot Nothing Then lWriter.Close()
+                            If lReader IsNot Nothing Then lReader.Close()
+                        End Try
                     Next
                     Call showProgressBar(False, False, 100, 1, False)
 
@@ -477,17 +482,19 @@ Partial Class frmBackupCfg
                             If Not lReader Is Nothing Then lReader.Close()
                             ' A missing template fails before the writer opens and leaves the old
                             ' batch file in place. After a failure inside the loop, the old batch
-                            ' file is replaced by the lines copied so far.
+                            ' file is kept as well.
                             If Not lWriter Is Nothing Then
                                 lWriter.Close()
-                                Try
-                                    Kill(batchPath)
-                                Catch ex As Exception
-                                End Try
-                                Try
-                                    Rename(pathBackup & "\$backup.tmp", batchPath)
-                                Catch ex As Exception
-                                End Try
+                                If writeBatchBATFile Then
+                                    Try
+                                        Kill(batchPath)
+                                    Catch ex As Exception
+                                    End Try
+                                    Try
+                                        Rename(pathBackup & "\$backup.tmp", batchPath)
+                                    Catch ex As Exception
+                                    End Try
+                                End If
                             End If
                             Call showProgressBar(False, False, 100, 1, False)
                         End Try

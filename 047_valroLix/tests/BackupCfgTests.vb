@@ -65,4 +65,22 @@ Public Class BackupCfgTests
         Assert.True(hinweis())
         Assert.True(CType(f, Form).Visible)
     End Sub
+
+    ''' <summary>
+    ''' Writing the configuration with a one-character project number rewrites the PBACKUP job file's
+    ''' archive name with the number and its prefix.
+    ''' </summary>
+    <Fact>
+    Public Sub WriteConfigWithAOneCharacterProjectNumberRewritesTheJobFile()
+        Dim p As String = Env.Start()
+        Directory.CreateDirectory(Path.Combine(p, "Backup"))
+        File.WriteAllText(Path.Combine(p, "Backup", "BackupConfig.xml"),
+            "<BackupConfig><BackupProg Code=""PBACKUP"" ExePath=""/bin/cp"" CfgExt=""svr"" CmdLine="""" CmdEdit="""" /></BackupConfig>")
+        File.WriteAllText(Path.Combine(p, "Backup", "Daily.svr"), "ZipName=-AT1#Full" & vbCrLf)
+        Dim f As Object = ShowComObject("valroLix.frmBackupCfg", "ShowBackupConfigMenue")
+        Ctl(Of TextBox)(f, "txtLocalPath").Text = Path.Combine(p, "BackupLocal")
+        Ctl(Of TextBox)(f, "txtProjNumber").Text = "7"
+        Click(f, "mnuWriteConfig")
+        Assert.Contains("ZipName=AT7#Full", File.ReadAllText(Path.Combine(p, "Backup", "Daily.svr")))
+    End Sub
 End Class
