@@ -348,6 +348,7 @@ Partial Class frmBackupCfg
         End If
 
         Dim Count As Integer
+        Dim baseText As String = strRet
         Try
             ' An exact match (LIKE without wildcards, case-insensitive by default) means the text
             ' is taken; the prefix search then counts it and every suffixed copy. With rows
@@ -361,11 +362,11 @@ Partial Class frmBackupCfg
                     Count = qRows.Count()
                 End If
                 ' The second check catches a suffix already in use after an earlier copy was
-                ' deleted. This branch builds from the raw sText with the one-argument cleanup,
-                ' not from the uppercased form.
+                ' deleted. This branch builds from the same cleaned base text as the first
+                ' suffix.
                 qRows = dtBackupBatchList.Select(Local_Text(searchInCol) & " LIKE '" & strRet.Replace("'", "''") & "%'")
                 If qRows.Count() > 0 Then
-                    strRet = replaceSpecialChars(sText) & " (" & (Count + 1).ToString() & ")"
+                    strRet = baseText & " (" & (Count + 1).ToString() & ")"
                 End If
             End If
         Catch
