@@ -86,7 +86,7 @@ Partial Class frmExplorer
                 Call showSelectPath(trvVerzeichnis, aktOrdner)
                 Call setCallInfo(keyCode, ctrl)
 
-                Call setMnuVisible(False)
+                Call setMnuVisible(showMiximized)
 
                 Call setFocusOnDisplay()
                 Call setFieldSizingLocked(cBase.LockResize <> 0)
@@ -226,7 +226,7 @@ Partial Class frmExplorer
                     newDrive.Tag = driver
 
                     subPath = newDrive.Nodes.Add(subPaths(subPaths.Length - 1))
-                    subPath.Tag = subPaths(subPaths.Length - 1)
+                    subPath.Tag = pathToDispl
                 End If
 
             End If
@@ -261,9 +261,9 @@ Partial Class frmExplorer
             pathFound = False
             For Each subPath In n.Nodes
                 testPath = subPath.Text.ToLower() 'Unterelement
-                ' Every segment of the path is tried, not only the one for this depth; the first
-                ' match per level is selected, opened and searched further.
-                For i = 1 To aktSelCol.Count
+                ' Only the path segment for this depth is tried; a match is selected, opened and
+                ' searched further.
+                For i = subPath.Level + 1 To Math.Min(subPath.Level + 1, aktSelCol.Count)
                     If CStr(aktSelCol.Item(i)).ToLower = testPath Then
                         pathFound = True
                         With trvVerzeichnis
@@ -518,7 +518,9 @@ Partial Class frmExplorer
                     ' Stays "" when cBase is not set or the setting cannot be read;
                     ' addRowToFileListTable then skips the backup date.
                     sPath = GetCheckedSettingParameter(cBase.getSettings(NACHF_SETTINGS).Item("ProduktionsDatenDirBackup"), "")
-                    sPath = getFullPath(applPath, sPath)
+                    If sPath <> "" Then
+                        sPath = getFullPath(applPath, sPath)
+                    End If
                 End If
             Catch
             End Try
