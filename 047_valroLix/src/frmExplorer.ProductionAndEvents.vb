@@ -187,7 +187,9 @@ Partial Class frmExplorer
                 flagRelease = False
                 flagConverter = False
 
-                'set attribute for file output
+                'set attribute for file output (option words for the copy process are not attributes;
+                'Replace gives Nothing for an empty text)
+                writeAttr = If(Replace(Replace(writeAttr, "NOTDELFILE", "", Compare:=CompareMethod.Text), "ONLYCOPY", "", Compare:=CompareMethod.Text), "")
                 If (writeAttr.Contains("R") OrElse writeAttr.ToLower.Contains("userelease")) Then
                     flagRelease = True
                 End If
@@ -249,7 +251,9 @@ Partial Class frmExplorer
                 ds.WriteXml(sPath & sFilename & convExt)
                 'close data set
                 ds.Dispose()
-            Catch
+            Catch ex As Exception
+                cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <PEXP:66>")
+                Exit Sub
             End Try
 
             'Replace original file with converted file
@@ -261,7 +265,8 @@ Partial Class frmExplorer
                 ' because RenameFile fails when the target name already exists. RenameFile takes a
                 ' bare name, so sFilename must not contain a path.
                 My.Computer.FileSystem.RenameFile(sPath & sFilename & convExt, sFilename)
-            Catch
+            Catch ex As Exception
+                cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <PEXP:67>")
             End Try
 
         Catch
@@ -466,7 +471,7 @@ Partial Class frmExplorer
                                         e.handled = True
                                     Case LOCFRMRESFKEY_FUNCTOPROD
                                         'copy all selected files into production environment
-                                        writeToProduction(e.parameter.Trim)
+                                        writeToProduction(If(e.parameter, "").Trim)
                                         e.handled = True
                                     Case LOCFRMRESFKEY_DELFILTER
                                         'reset tabfilter

@@ -68,4 +68,24 @@ Public Class ExplorerTests
         Assert.Equal(1, Directory.GetFiles(Path.Combine(p, "JOBS")).Length)
         ex.close()
     End Sub
+
+    ''' <summary>
+    ''' The function-to-production key's parameter "R/NOTDELFILE" (release, keep the source) puts the
+    ''' selected job into PROD released only: the option word's letters are no attributes.
+    ''' </summary>
+    <Fact>
+    Public Sub ReleaseWithTheKeepOptionWritesOnlyRelease()
+        Dim p As String = Env.Start()
+        Dim ex As New clsProdExplorer
+        ex.showProdExplorer(True)
+        Env.WarteAuf(Function() Ctl(Of C1.Win.C1TrueDBGrid.C1TrueDBGrid)(Env.OpenForm("frmExplorer"), "gridProductionFiles").RowCount = 2)
+        Dim f As Form = Env.OpenForm("frmExplorer")
+        Dim grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Ctl(Of C1.Win.C1TrueDBGrid.C1TrueDBGrid)(f, "gridProductionFiles")
+        grid.Row = 0
+        Invoke(f, "writeToProduction", "R/NOTDELFILE")
+        Dim opti As XElement = XDocument.Load(Path.Combine(p, "PROD", grid.Columns(0).CellText(0))).Root.Element("OptiData")
+        Assert.Equal("1", opti.Attribute("Release").Value)
+        Assert.Null(opti.Attribute("Optimize"))
+        ex.close()
+    End Sub
 End Class
