@@ -399,7 +399,7 @@ Partial Friend Class frmExplorer
                                         ' replaced with DaysInMonth(2024, 3).
                                         If sD(0) = "0" Then
                                             sFilterText = ">(#" & sFilterText & " 00:00:00#) And [" & item.DataField & "] <(#" &
-                                                        sFilterText.Replace("/01/", "/" & System.DateTime.DaysInMonth(CInt(sD(2)), CInt(sD(1))).ToString & "/") &
+                                                        sFilterText.Replace("/01/", "/" & System.DateTime.DaysInMonth(CInt(sFilterText.Split("/"c)(2)), CInt(sFilterText.Split("/"c)(0))).ToString & "/") &
                                                         " 23:59:59#)"
                                         Else
                                             sFilterText = ">(#" & sFilterText & " 00:00:00#) And [" & item.DataField & "] <(#" &
@@ -678,7 +678,9 @@ Partial Friend Class frmExplorer
 
             Try
                 If e.Text.Length > 0 Then
+                    oFont.Dispose()
                     oFont = New Font(e.Style.Font.FontFamily.Name, e.Style.Font.Size, e.Style.Font.Style)
+                    oTextBrush.Dispose()
                     oTextBrush = New SolidBrush(e.Style.ForeColor)
                     rect = New RectangleF(e.CellRect.X + fontSize.Width, e.CellRect.Y, e.CellRect.Width - fontSize.Width, e.CellRect.Height)
                     oStringFormat.LineAlignment = StringAlignment.Center
@@ -694,6 +696,8 @@ Partial Friend Class frmExplorer
 
             ' Tells the grid the cell is fully drawn, so it does not paint its own content over
             ' it.
+            oFont.Dispose()
+            oTextBrush.Dispose()
             e.Handled = True
 
         Catch
