@@ -143,8 +143,9 @@ Partial Class frmExplorer
             If SortSpalteIndex > 0 Then
                 ' Für die Sortierung über die Spalteninhalte werden die beiden
                 ' zu vergleichenden Spalteninhalte extrahiert ...
-                If (CType(Element1, ListViewItem)).SubItems.Count > SortSpalteIndex Then
-                    ' Only Element1's sub-item count is checked before both texts are read.
+                If (CType(Element1, ListViewItem)).SubItems.Count > SortSpalteIndex AndAlso _
+                   (CType(Element2, ListViewItem)).SubItems.Count > SortSpalteIndex Then
+                    ' Both items' sub-item counts are checked before the texts are read.
                     canConvert1 = _
                         DateTime.TryParse( _
                             (CType(Element1, ListViewItem)).SubItems(SortSpalteIndex).Text, _
@@ -158,13 +159,13 @@ Partial Class frmExplorer
                 ' ... und geprüft, ob Datumsfelder vorliegen
                 If Not (canConvert1 AndAlso canConvert2) Then
                     ' A date column only orders two rows when both texts parse as dates; otherwise
-                    ' they count as equal, so non-date text keeps no defined order. Element1
-                    ' tagged "Folder" also compares equal, in both this branch and the name
-                    ' branch.
+                    ' they count as equal, so non-date text keeps no defined order. Two items
+                    ' tagged "Folder" compare equal and a folder sorts before a file, in both
+                    ' this branch and the name branch.
                     Return 0
 
-                ElseIf CType(Element1, ListViewItem).Tag.ToString = "Folder" Then
-                    Return 0
+                ElseIf IsFolder(Element1) OrElse IsFolder(Element2) Then
+                    Return IsFolder(Element2).CompareTo(IsFolder(Element1))
                 Else
                     Select Case SortReihenfolge
                         Case SortOrder.Ascending
@@ -177,8 +178,8 @@ Partial Class frmExplorer
                     End Select
                 End If
             Else
-                If CType(Element1, ListViewItem).Tag.ToString = "Folder" Then
-                    Return 0
+                If IsFolder(Element1) OrElse IsFolder(Element2) Then
+                    Return IsFolder(Element2).CompareTo(IsFolder(Element1))
                 Else
                     Select Case SortReihenfolge
                         Case SortOrder.Ascending
@@ -194,6 +195,10 @@ Partial Class frmExplorer
                     Return 0
                 End If
             End If
+        End Function
+
+        Private Shared Function IsFolder(ByVal Element As Object) As Boolean
+            Return CType(Element, ListViewItem).Tag.ToString = "Folder"
         End Function
     End Class
 
