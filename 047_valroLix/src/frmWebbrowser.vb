@@ -244,7 +244,7 @@ Public Class frmWebbrowser
                         ' With a page queued, the timer keeps running and the next tick with bReq
                         ' cleared opens it. cancelRequestOnHmi has just cleared bWithRequest, so
                         ' the queued state carries False and the elapsed time restarts at 0.
-                        If nxtWebSide.sWebSideAddress.Length <> 0 Then  'next webbrowser wait
+                        If Not String.IsNullOrEmpty(nxtWebSide.sWebSideAddress) Then  'next webbrowser wait
                             aktWebSide.SetPlcRequestFunction(TC3HMIFUNC.CALL_NEXTSIDE, aktWebSide.bWithRequest)
                         Else        'no further waiting
                             Me.tmrRequestTc3HMI.Enabled = False
@@ -314,6 +314,18 @@ Public Class frmWebbrowser
     ''' </summary>
     Private Sub WebContextMenuShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.HtmlElementEventArgs)
         e.ReturnValue = False
+    End Sub
+
+    ''' <summary>
+    ''' Attaches the context menu handler to the document of the page that has finished loading.
+    ''' </summary>
+    Private Sub WebBrowser_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser.DocumentCompleted
+        Try
+            RemoveHandler Me.WebBrowser.Document.ContextMenuShowing, AddressOf WebContextMenuShowing
+            AddHandler Me.WebBrowser.Document.ContextMenuShowing, AddressOf WebContextMenuShowing
+        Catch
+            'not Important
+        End Try
     End Sub
 #End Region
 
@@ -768,6 +780,9 @@ Public Class frmWebbrowser
                     trgInfo.sWebSideIPAddress = trgInfo.sWebSideAddress.Substring(ipStartAddrPos, trgInfo.sWebSideAddress.Substring(ipStartAddrPos).IndexOf(":"))
                 Else
                     trgInfo.sWebSideIPAddress = trgInfo.sWebSideAddress.Substring(ipStartAddrPos)
+                End If
+                If trgInfo.sWebSideIPAddress.Contains("/") Then
+                    trgInfo.sWebSideIPAddress = trgInfo.sWebSideIPAddress.Substring(0, trgInfo.sWebSideIPAddress.IndexOf("/"))
                 End If
 
                 ' With a request, the controller must first switch its display off before this
