@@ -478,6 +478,12 @@ Public Module modABTools
                 Catch ex As Exception
 
                 End Try
+
+                Try
+                    Me.hasDefaultColorChanged(Color.LightCyan.ToArgb, Me.DefaultGridAlternatingRowColor)
+                Catch ex As Exception
+
+                End Try
                 blnFlag = True
             Catch ex As Exception
 
@@ -685,8 +691,7 @@ Public Module modABTools
                     ' FROM vorhanden ?
                     i16 = CShort(InStr(sql_txt.ToUpper, "FROM"))
                     If i16 > 0 Then
-                        Dim tmptxt As String = sql_txt.Substring(i16 - 1, 4)
-                        sql_txt = sql_txt.Replace(tmptxt, ", " & fieldName & " " & tmptxt)
+                        sql_txt = sql_txt.Insert(i16 - 1, ", " & fieldName & " ")
                     End If
                     ' GROUP BY vorhanden ?
                     i16 = CShort(InStr(sql_txt.ToUpper, "GROUP BY"))
@@ -880,9 +885,9 @@ Public Module modABTools
                 Dim prz As New Process
                 ' The reader is started by executable name only, so it must be found through the
                 ' system's application lookup. The page and view options travel in the /A
-                ' argument; page 12 gives "...&page=12 <path>".
+                ' argument; page 12 gives "...&page=12" followed by the quoted path.
                 prz.StartInfo.FileName = "AcroRd32.exe"
-                prz.StartInfo.Arguments = "/A zoom=75&navpanes=1&toolbar=0&page=" & helpFilePage & " " & path
+                prz.StartInfo.Arguments = "/A zoom=75&navpanes=1&toolbar=0&page=" & helpFilePage & " """ & path & """"
                 prz.Start()
                 ' Dispose only releases this process handle; the started reader keeps running. A
                 ' missing reader or file raises an error that is swallowed.
@@ -1068,7 +1073,8 @@ Public Module modABTools
     ''' <param name="defValue">Boolean-default value</param>
     ''' <returns>True(1) or False(0)</returns>
     Public Function GetCheckedSettingParameter(ByVal resValue As String, ByVal defValue As Boolean) As Boolean
-        ' Only the first character after trimming and upper-casing decides. It is looked up in
+        ' Apart from a leading "OF", which gives False, only the first character after trimming
+        ' and upper-casing decides. It is looked up in
         ' TRUE_CHARS first, then in FALSE_CHARS. Anything else, an empty string or Nothing gives
         ' defValue. Examples: "yes", "true" and "1" give True; "no", "false" and "0" give False.
         Dim blnFlag As Boolean = defValue
@@ -1078,6 +1084,7 @@ Public Module modABTools
                 blnFlag = defValue
                 Exit Try
             End If
+            If tmp_val.StartsWith("OF", StringComparison.Ordinal) Then blnFlag = False : Exit Try
             If InStr(TRUE_CHARS, tmp_val.Substring(0, 1)) <> 0 Then blnFlag = True : Exit Try
             If InStr(FALSE_CHARS, tmp_val.Substring(0, 1)) <> 0 Then blnFlag = False : Exit Try
             blnFlag = defValue
@@ -1561,7 +1568,7 @@ Public Module modABTools
                         blnChanged = False
 
                         ' der alternative Rowcolor
-                        Do While navNode.MoveToNextAttribute And Not (blnChanged)
+                        Do
 
                             Select Case navNode.Name
                                 Case "AlternatingRows"
@@ -1571,7 +1578,7 @@ Public Module modABTools
                                     End If
                             End Select
 
-                        Loop
+                        Loop While Not (blnChanged) AndAlso navNode.MoveToNextAttribute
                     End If
 
                     If blnChanged Then myXMLDoc.Save(fileInfo.FullName)
@@ -1629,7 +1636,7 @@ Public Module modABTools
                     If navNode.HasAttributes Then
                         navNode.MoveToFirstAttribute()
 
-                        Do While navNode.MoveToNextAttribute
+                        Do
                             Select Case navNode.Name
                                 Case "CaptionBackColor", _
                                      "CaptionBackColor2", _
@@ -1650,7 +1657,7 @@ Public Module modABTools
                                     End Try
 
                             End Select
-                        Loop
+                        Loop While navNode.MoveToNextAttribute
                         If colName.Count > 0 Then
                             ' Moves from the last attribute back to the Grid element, so
                             ' CreateAttribute below adds to the element itself.
@@ -1748,6 +1755,8 @@ Public Module modABTools
                                                                 navNode.SetValue(CStr(userRights))
                                                                 attChange = True
                                                                 resChange = True
+                                                            Else
+                                                                attChange = True
                                                             End If
                                                     End Select
 
@@ -1768,6 +1777,8 @@ Public Module modABTools
                                             Else
                                                 navNode.MoveToParent()
                                             End If
+                                        Else
+                                            navNode.MoveToParent()
                                         End If
                                     End If
                                 End If
@@ -2416,13 +2427,14 @@ Public Module modABTools
     Public Sub Grid_SetColNotVisible(ByVal grid As C1TrueDBGrid, Optional ByVal colNamesNotVisble As String = "")
         Try
             If colNamesNotVisble IsNot Nothing AndAlso colNamesNotVisble.Length > 0 Then
-                ' Names are matched by substring on "#" plus the field name. The leading "#" is
-                ' added so that the first listed name matches like the others.
+                ' Names are matched by substring on the field name enclosed in "#". A leading and
+                ' a trailing "#" are added so that the first and last listed names match like the others.
                 If Not (colNamesNotVisble.StartsWith("#")) Then
                     colNamesNotVisble = "#" & colNamesNotVisble
                 End If
+                colNamesNotVisble &= "#"
                 For Each dispCol As C1DisplayColumn In grid.Splits(0).DisplayColumns
-                    If colNamesNotVisble.Contains("#" & dispCol.DataColumn.DataField) Then
+                    If colNamesNotVisble.Contains("#" & dispCol.DataColumn.DataField & "#") Then
                         dispCol.Visible = False
                     End If
                 Next
