@@ -126,7 +126,7 @@ Module modInit
         '----- SplashScreen, gleich hier zu Beginn anzeigen
         frmMainStartUp = New frmStartup
         ' The splash form is shown last, after the settings and the environment are set up.
-        Call frmMainStartUp.Show()
+        Call Application.Run(frmMainStartUp)
     End Sub
 
     ''' <summary>
