@@ -87,8 +87,10 @@ Partial Public Class clsADS
                                                     Case adsData.ctrl.Tag
                                                         ' alt Image gleich neuem lassen
                                                     Case Else
+                                                        Dim oldImg As IDisposable = TryCast(CallByName(adsData.ctrl, adsData.propName, CallType.Get), IDisposable)
                                                         CallByName(adsData.ctrl, adsData.propName, CallType.Set, Image.FromFile(adsValue))
                                                         adsData.ctrl.Tag = adsValue
+                                                        If oldImg IsNot Nothing Then oldImg.Dispose()
                                                 End Select
                                             Catch ex As Exception
                                                 ' "-1" and "-2" never equal a path, so after a
@@ -376,7 +378,7 @@ Partial Public Class clsADS
 
     ''' <summary>
     ''' Writes an Int32 array into a symbol at a byte offset and returns 0 only on success.
-    ''' Acceptance depends on the datatype alone, not on Size and offset as in the Boolean overload.
+    ''' As in the Boolean overload, the array must fit into the symbol from offset on.
     ''' </summary>
     Friend Overridable Function WriteToPLC(ByVal SPSVarName As String, ByVal offset As Long, ByVal int() As Integer, Optional ByVal silent As Boolean = False) As Long
         Dim symInfo As ITcAdsSymbol
@@ -406,8 +408,12 @@ Partial Public Class clsADS
                 Catch ex As Exception
                 End Try
                 If symInfo.Datatype = AdsDatatypeId.ADST_INT32 Then
-                    ads.WriteAny(symInfo.IndexGroup, symInfo.IndexOffset + offset, int)
-                    WriteToPLC = 0
+                    If symInfo.Size >= int.GetLongLength(0) * 4 + offset Then
+                        ads.WriteAny(symInfo.IndexGroup, symInfo.IndexOffset + offset, int)
+                        WriteToPLC = 0
+                    Else
+                        adsErrOut("WriteInt32() OverWrite", SPSVarName, symType.ToString, Nothing)
+                    End If
                 Else
                     adsErrOut("Wrong Type WriteInt32()", SPSVarName, symType.ToString, Nothing)
                 End If

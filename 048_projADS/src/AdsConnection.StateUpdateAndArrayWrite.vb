@@ -231,8 +231,10 @@ Partial Public Class AdsConnection
                                                 Select Case bufName
                                                     Case obj.ctrl.Tag
                                                     Case Else
+                                                        Dim oldImg As IDisposable = TryCast(CallByName(obj.ctrl, obj.propName, CallType.Get), IDisposable)
                                                         CallByName(obj.ctrl, obj.propName, CallType.Set, System.Drawing.Image.FromFile(bufName))
                                                         obj.ctrl.Tag = bufName
+                                                        If oldImg IsNot Nothing Then oldImg.Dispose()
                                                 End Select
                                             Catch ex As Exception
                                                 ' A marker no path can equal, so the next poll tries
@@ -576,8 +578,12 @@ Partial Public Class AdsConnection
             ' Only symbols typed ADST_INT32 are written. offset is in bytes, so offset 8 starts at
             ' the third Int32 element.
             If pSymbol.Datatype = TwinCAT.Ads.AdsDatatypeId.ADST_INT32 Then
-                AdsClient.WriteAny(pSymbol.IndexGroup, pSymbol.IndexOffset + offset, int)
-                Return 0
+                If pSymbol.Size >= (int.GetLongLength(0) * 4 + offset) Then
+                    AdsClient.WriteAny(pSymbol.IndexGroup, pSymbol.IndexOffset + offset, int)
+                    Return 0
+                Else
+                    adsErrOut("WriteInt32() OverWrite", SPSVarName, varType.ToString)
+                End If
             Else
                 adsErrOut("Wrong Type WriteInt32()", SPSVarName, varType.ToString)
             End If

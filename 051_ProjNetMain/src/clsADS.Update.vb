@@ -136,8 +136,10 @@ Partial Public Class clsADS
                                                 ' load error Tag becomes "-1", which never matches a
                                                 ' path, so the next update tries again.
                                                 If pathPicture <> data.ctrl.Tag Then
+                                                    Dim oldImg As IDisposable = TryCast(CallByName(data.ctrl, data.propName, CallType.Get), IDisposable)
                                                     CallByName(data.ctrl, data.propName, CallType.Set, Image.FromFile(pathPicture))
                                                     data.ctrl.Tag = pathPicture
+                                                    If oldImg IsNot Nothing Then oldImg.Dispose()
                                                 End If
                                             Catch ex As Exception
                                                 data.ctrl.Tag = "-1"
@@ -546,12 +548,15 @@ Partial Public Class clsADS
             Catch
             End Try
 
-            ' Unlike the Boolean overload, the only check here is that the symbol's data type is
-            ' ADST_INT32.
+            ' Like the Boolean overload, the array must fit into the symbol from offset on.
             If sym.Datatype = TwinCAT.Ads.AdsDatatypeId.ADST_INT32 Then
-                ads.WriteAny(sym.IndexGroup, sym.IndexOffset + offset, int)
+                If sym.Size >= (int.GetLongLength(0) * 4 + offset) Then
+                    ads.WriteAny(sym.IndexGroup, sym.IndexOffset + offset, int)
 
-                WriteToPLC = 0
+                    WriteToPLC = 0
+                Else
+                    adsErrOut("WriteInt32() OverWrite", SPSVarName, symType.ToString)
+                End If
             Else
                 adsErrOut("Wrong Type WriteInt32()", SPSVarName, symType.ToString)
             End If
