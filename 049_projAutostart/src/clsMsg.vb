@@ -88,7 +88,7 @@ Class clsMsg
             If cStartup Is Nothing Then GoTo endTick
             If cStartup.firstTime Then GoTo endTick
             If cStartup.restart Then GoTo endTick
-            If res Is Nothing Then Exit Sub
+            If res Is Nothing Then GoTo endTick
 
             If restartStarted Then
                 startzeit = Now
@@ -131,9 +131,9 @@ Class clsMsg
 
                     ' Pads minutes to two digits, e.g. 3 h 5 min gives "3:05".
                     If zeit.Minutes < 10 Then
-                        runningTime = CType(zeit.Hours, String) & ":0" & CType(zeit.Minutes, String) & " " & sRunning & "   "
+                        runningTime = runningTime & CType(zeit.Hours, String) & ":0" & CType(zeit.Minutes, String) & " " & sRunning & "   "
                     Else
-                        runningTime = CType(zeit.Hours, String) & ":" & CType(zeit.Minutes, String) & " " & sRunning & "   "
+                        runningTime = runningTime & CType(zeit.Hours, String) & ":" & CType(zeit.Minutes, String) & " " & sRunning & "   "
                     End If
 
                     ' TotalHours includes whole days, so 1 day 2 h counts as 26.
@@ -276,9 +276,9 @@ Class clsMsg
                         Dim zeit2 As TimeSpan = msgDateTime.AddMinutes(userMsgZyklusTime) - Now
                         ' Pads seconds to two digits.
                         If zeit2.Seconds > 9 Then
-                            sCountdown = "Countdown " & zeit2.Minutes & ":" & zeit2.Seconds & " (" & regValCompress & ")   "
+                            sCountdown = "Countdown " & CInt(Int(zeit2.TotalMinutes)) & ":" & zeit2.Seconds & " (" & regValCompress & ")   "
                         Else
-                            sCountdown = "Countdown " & zeit2.Minutes & ":0" & zeit2.Seconds & " (" & regValCompress & ")   "
+                            sCountdown = "Countdown " & CInt(Int(zeit2.TotalMinutes)) & ":0" & zeit2.Seconds & " (" & regValCompress & ")   "
                         End If
                     End If
 
