@@ -937,6 +937,7 @@ nextProcess:
             File.WriteAllText(cnfFile, str.ToString())
 
         Catch ex As Exception
+            msgboxComm("!**** Error Save StartUp File :" & ex.Message & vbCrLf & "===>> " & cnfFile, True)
         End Try
         Try
             Try
@@ -1055,7 +1056,7 @@ nextProcess:
     Private Function getStartup(Optional ByVal zielindex As Integer = -1) As Boolean
         getStartup = False
         Try
-            Dim frmStrParameter As New frmStartupParameter
+            Using frmStrParameter As New frmStartupParameter
             frmStrParameter.ShowDialog()
             If frmStrParameter.ok Then
                 Try
@@ -1072,6 +1073,7 @@ nextProcess:
                 Catch ex As Exception
                 End Try
             End If
+            End Using
         Catch ex As Exception
         End Try
     End Function

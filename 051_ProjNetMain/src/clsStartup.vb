@@ -270,7 +270,7 @@ Class clsStartup
             IO.File.WriteAllText(cnfFile, txt.ToString)
 
         Catch ex As Exception
-
+            cLog.msgBoxComm(ex, "Error Save StartUp File: " & cnfFile, True)
         End Try
     End Sub
 
@@ -354,7 +354,7 @@ Class clsStartup
     Private Function getStartup(Optional zielindex As Integer = -1) As Boolean
         getStartup = False
         Try
-            Dim frmP As New frmStartupParameter
+            Using frmP As New frmStartupParameter
             frmP.ShowDialog()
             If frmP.ok Then
                 Try
@@ -374,6 +374,7 @@ Class clsStartup
 
                 End Try
             End If
+            End Using
 
         Catch ex As Exception
 
