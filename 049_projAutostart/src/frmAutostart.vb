@@ -42,10 +42,14 @@ Friend Class frmAutostart
             ' are ignored.
             reg = My.Computer.Registry.ClassesRoot.OpenSubKey("ev_auto_file")
             If reg Is Nothing Then
-                My.Computer.Registry.ClassesRoot.CreateSubKey("ev_auto_file\shell\open\command").SetValue("", Application.ExecutablePath & " ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
+                Using cmdKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey("ev_auto_file\shell\open\command")
+                    cmdKey.SetValue("", Application.ExecutablePath & " ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
+                End Using
             Else
                 reg.Close()
-                My.Computer.Registry.ClassesRoot.CreateSubKey("ev_auto_file\shell\open\command").SetValue("", Application.ExecutablePath & " ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
+                Using cmdKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey("ev_auto_file\shell\open\command")
+                    cmdKey.SetValue("", Application.ExecutablePath & " ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
+                End Using
             End If
 
         Catch ex As Exception
@@ -340,7 +344,7 @@ Friend Class frmAutostart
             ' construction throws, cStartup stays Nothing.
             cStartup = New clsStartup(Application.StartupPath)
         Catch ex As Exception
-
+            msgboxComm("Startup could not be initialized: " & ex.Message, True)
         End Try
         Try
             NotifyIcon1.Text = "Autostart  - " & Application.StartupPath
