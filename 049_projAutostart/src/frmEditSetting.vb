@@ -30,6 +30,7 @@ Public Class frmEditSetting
             c.Reorganize()
             Me.Close()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -52,6 +53,7 @@ Public Class frmEditSetting
             ' This only saves; unlike Save, it neither reorganizes nor closes the form.
             Call c.saveToDisk()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -77,10 +79,10 @@ Public Class frmEditSetting
 
     Private Sub Grid_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Grid.CellClick
         Try
-            Dim aktText As String = Grid(e.RowIndex, 0).ToString
+            Dim aktText As String = Convert.ToString(Grid("Setting", e.RowIndex).Value)
             If aktText.ToUpper.EndsWith("FILE") Or aktText.ToUpper.EndsWith("DATEI") Then
                 Dim ofd As New OpenFileDialog
-                Dim aktValue As String = Grid(e.RowIndex, e.ColumnIndex).ToString
+                Dim aktValue As String = Convert.ToString(Grid("Value", e.RowIndex).Value)
                 If aktValue <> "" Then
                     ' A path without a drive is taken relative to appPath, e.g. cfg\a.ini opens in
                     ' appPath\cfg; an empty value opens appPath.
@@ -101,7 +103,7 @@ Public Class frmEditSetting
                             ret = ret.Remove(0, c.appPath.Length + 1)
                         End If
                     End If
-                    Grid(e.RowIndex, e.ColumnIndex).Value = ret
+                    Grid("Value", e.RowIndex).Value = ret
                 End If
             End If
         Catch ex As Exception

@@ -163,7 +163,7 @@ Public Class clsMySettings
         Try
             saveSettings(False)
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Private Function saveSettings(Optional ByVal fireEvent As Boolean = False) As Long
@@ -183,6 +183,7 @@ Public Class clsMySettings
             If cnfFile <> "" Then settingsFile = cnfFile
             dataSetSetting.WriteXml(settingsFile)
         Catch ex As Exception
+            If cLog Is Nothing Then Throw
             cLog.msgBoxComm(ex, "SaveSettings:" & name, True)
         End Try
         Try
