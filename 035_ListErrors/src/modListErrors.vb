@@ -210,9 +210,9 @@ Public Module modListErrors
     ''' <summary>
     ''' Gathers every log, numbers the rows newest first and writes the DataSet as XML named by the
     ''' current time. Given a day (exportDailyEvents), only that day's entries are written, to a file
-    ''' named by the day, yyyyMMdd.ev.
+    ''' named by the day, yyyyMMdd.ev. Returns True when the file was written.
     ''' </summary>
-    Public Sub exportEvents(Optional ByVal day As String = "")
+    Public Function exportEvents(Optional ByVal day As String = "") As Boolean
         Dim eventsSources As New Collection
         Dim i As Integer
         Dim regValue As String = ""
@@ -304,11 +304,13 @@ Public Module modListErrors
                 Next
                 dt.AcceptChanges()
                 ds.WriteXml(dirToExport + "\" + Format(d, "yyyyMMdd") + ".ev")
+                exportEvents = True
                 Exit Try
             End If
 
             ' Copy all protocolls
             ds.WriteXml(dirToExport + "\" + Format(Now, "yyyyMMdd-HHmmss") + ".ev")
+            exportEvents = True
 
         Catch ex As Exception
             MsgBox("Error exportEvents : " + ex.ToString, MsgBoxStyle.SystemModal)
@@ -321,7 +323,7 @@ Public Module modListErrors
         Catch ex As Exception
         End Try
 
-    End Sub
+    End Function
 
 
     Friend Sub GetAllEvents(ByVal t As DataTable, ByVal Eventsource As String, ByVal cp As clsProgress)
@@ -458,7 +460,7 @@ Public Module modListErrors
             If v IsNot Nothing Then r("Message") = IIf(v = "", "See Detail!", v.Trim)
             v = tagText("Detail")
             If v IsNot Nothing Then r("Detail") = v.Trim
-            Dim src As String = r("Protocol").ToString
+            Dim src As String = r("Source").ToString
             If src.ToUpper.StartsWith("PROJ") Or src.ToUpper.StartsWith("PROG") Then
                 r("EntryType") = src
             End If

@@ -1040,6 +1040,7 @@ Public Class frmListErrors
             End Try
             f = New frmList(m)
             f.ShowDialog()
+            f.Dispose()
         Catch ex As Exception
         End Try
     End Sub
@@ -1214,10 +1215,10 @@ Public Class frmListErrors
                             Dim xSys As Xml.XmlNode = xEvent.SelectSingleNode("System")
                             Dim xData As Xml.XmlNode = xEvent.SelectSingleNode("EventData")
                             Dim xView As Xml.XmlNode = xEvent.SelectSingleNode("RenderingInfo")
-                            Dim cSrc As String = xSys.SelectSingleNode("Channel").InnerText 'Source
+                            Dim cSrc As String = xSys.SelectSingleNode("Provider").Attributes("Name").InnerText 'Source
                             Dim [cType] As Integer = CInt(xSys.SelectSingleNode("Level").InnerText) 'Type
                             Dim xUser As Xml.XmlNode = xEvent.SelectSingleNode("UserData")
-                            Dim cProto As String = xSys.SelectSingleNode("Provider").Attributes("Name").InnerText 'Protokoll
+                            Dim cProto As String = xSys.SelectSingleNode("Channel").InnerText 'Protokoll
                             Dim cTime As String = xSys.SelectSingleNode("TimeCreated").Attributes("SystemTime").InnerText 'Time
                             Dim cMsg As String = ""
                             Dim row As DataRow
@@ -1377,7 +1378,7 @@ Public Class frmListErrors
                                 i1.Tag = "1"
                                 i1.Image = iml.Images("ok")
                             Case "WIND"
-                                If entry.Substring(0, 13).ToUpper = "WINDOWS ERROR" Then
+                                If entry.ToUpper.StartsWith("WINDOWS ERROR") Then
                                     i1.Tag = "1"
                                     i1.Image = iml.Images("ok")
                                 Else
@@ -1385,7 +1386,7 @@ Public Class frmListErrors
                                     i1.Image = Nothing
                                 End If
                             Case "MICR"
-                                If entry.Contains("BOOT") Or entry.Contains("POWER") Or entry.Contains("WINLOGON") Then
+                                If entry.ToUpper.Contains("BOOT") Or entry.ToUpper.Contains("POWER") Or entry.ToUpper.Contains("WINLOGON") Then
                                     i1.Tag = "1"
                                     i1.Image = iml.Images("ok")
                                 Else
@@ -1608,7 +1609,8 @@ Public Class frmListErrors
     End Sub
 
     ''' <summary>
-    ''' The logs are exported before they are deleted, and the list is reloaded afterwards.
+    ''' The logs are exported first and deleted only when the export was written; the list is
+    ''' reloaded afterwards.
     ''' </summary>
     Private Sub mnuDeleteAllEvents_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDeleteAllEvents.Click
         Dim d As String = "c:\EventExports"
@@ -1620,11 +1622,7 @@ Public Class frmListErrors
         End Try
 
         Try
-            exportEvents()
-        Catch ex As Exception
-        End Try
-        Try
-            deleteAllEvents()
+            If exportEvents() Then deleteAllEvents()
         Catch ex As Exception
         End Try
         Try
