@@ -37,6 +37,7 @@ Friend Class frmStartup
             cStartup.save()
             lblInfo.Text = cStartup.settingInfo
         Catch ex As Exception
+            stsLabel.Text = Now.ToShortTimeString & ": Error Save Settings: " & ex.Message
 
         End Try
 
@@ -494,6 +495,7 @@ Friend Class frmStartup
             ' ShowDialog blocks, so the setting info is reloaded only after the dialog has closed.
             Dim f As New frmEditSetting(cs)
             f.ShowDialog()
+            f.Dispose()
             cStartup.getInfoSettings()
         Catch ex As Exception
 
