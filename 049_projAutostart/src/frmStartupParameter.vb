@@ -97,7 +97,7 @@ Friend Class frmStartupParameter
 #If CONFIG = "Debug" Then
             cStartup.debugToConsole("frmStartupParameter_btnFile_Click calls")
 #End If
-            Dim fileDlg As New OpenFileDialog
+            Using fileDlg As New OpenFileDialog
             If shown Then
                 fileDlg.InitialDirectory = cStartup.appPath
                 shown = False
@@ -111,6 +111,7 @@ Friend Class frmStartupParameter
                 Catch exc As Exception
                 End Try
             End If
+            End Using
 
         Catch exc As Exception
         End Try
@@ -125,7 +126,7 @@ Friend Class frmStartupParameter
 #If CONFIG = "Debug" Then
             cStartup.debugToConsole("frmStartupParameter_btnParameter_Click calls")
 #End If
-            Dim fileDlg As New OpenFileDialog
+            Using fileDlg As New OpenFileDialog
             If shown Then
                 fileDlg.InitialDirectory = cStartup.appPath
                 shown = False
@@ -139,6 +140,7 @@ Friend Class frmStartupParameter
                 Catch exc As Exception
                 End Try
             End If
+            End Using
 
         Catch exc As Exception
         End Try

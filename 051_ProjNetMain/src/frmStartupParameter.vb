@@ -50,7 +50,7 @@ Friend Class frmStartupParameter
         Try
             ' Static keeps its value per form instance, so only the first click starts in appPath.
             Static first As Boolean = True
-            Dim dlg As New OpenFileDialog
+            Using dlg As New OpenFileDialog
             If first = True Then
                 dlg.InitialDirectory = appPath
                 first = False
@@ -66,6 +66,7 @@ Friend Class frmStartupParameter
 
                 End Try
             End If
+            End Using
         Catch ex As Exception
 
         End Try
@@ -74,7 +75,7 @@ Friend Class frmStartupParameter
     Private Sub btnParameter_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnParameter.Click
         Try
             Static first As Boolean = True
-            Dim dlg As New OpenFileDialog
+            Using dlg As New OpenFileDialog
             If first = True Then
                 dlg.InitialDirectory = appPath
                 first = False
@@ -91,6 +92,7 @@ Friend Class frmStartupParameter
 
                 End Try
             End If
+            End Using
         Catch ex As Exception
 
         End Try
