@@ -107,10 +107,11 @@ Module modCompress
 
         Else
             ' i counts primary-key fields and t counts relation index fields, matched
-            ' case-insensitively through UCase. The schema passes only when both come to exactly
-            ' 6.
+            ' case-insensitively through UCase. The schema passes only when i comes to exactly 6
+            ' and t to tSoll.
             Dim i As Integer = 0
             Dim t As Integer = 0
+            Dim tSoll As Integer = 6
             Dim tb As Object = Nothing
             ' A missing table raises an error under Resume Next, so tb stays Nothing and Err stays
             ' set. Later messages therefore append that Err.Description.
@@ -222,10 +223,11 @@ Module modCompress
                 testOpenProgMDBfalse = True
             End If
             tb = Nothing
-            ' A missing Bauteildaten table is not reported on its own. It only shows up through a
-            ' wrong t total.
+            ' Bauteildaten is optional. Where it exists, its relation to TeileDaten adds 3 to the
+            ' expected t.
             tb = m_dataConnection.TableDefs("Bauteildaten")
             If tb IsNot Nothing Then
+                tSoll = 9
                 Dim idx As Object
                 For Each idx In tb.Indexes
                     Select Case UCase(idx.name)
@@ -275,8 +277,8 @@ Module modCompress
                 msgboxComm("!*** Error PrimaryKey lost!  File:" & dbName & vbNewLine & Err.Description, False)
             End If
             ' Every counted relation field adds to t. Any extra or missing field makes the total
-            ' differ from 6, and the file is then treated as damaged.
-            If Not t = 6 Then
+            ' differ from tSoll (6, or 9 with Bauteildaten), and the file is then treated as damaged.
+            If Not t = tSoll Then
                 msgboxComm("!*** Error Relations lost!  File:" & dbName & vbNewLine & Err.Description, False)
                 testOpenProgMDBfalse = True
             End If
@@ -1505,7 +1507,7 @@ nextDB:
                 File.Copy(innerProg, fProg)
             End If
         Catch ex As Exception
-
+            msgboxComm("!*** Error Copy MDB: " & ex.ToString & "    " & fProg, False)
         End Try
     End Sub
 
@@ -1541,6 +1543,8 @@ nextDB:
             Try
                 ' A table that does not exist in the target is skipped.
                 If Not DBTableExists(dataConnection, tbl) Then
+                    dataConnection.Close()
+                    dataConnectionS.Close()
                     Exit Sub
                 End If
             Catch ex As Exception
@@ -1561,6 +1565,8 @@ nextDB:
                 dataReader = dataCommand.ExecuteReader
             Catch ex As Exception
                 msgboxComm("!*** Error Copy Field Select: " & ex.ToString, False)
+                dataConnection.Close()
+                dataConnectionS.Close()
                 Exit Sub
             End Try
             Try
@@ -1868,9 +1874,7 @@ nextDB:
                 dataReader = dataCommand.ExecuteReader
                 If dataReader.HasRows Then
                     Try
-                        sql = "Delete * from ToolReadyList"
-                        dataCommand = New OleDbCommand(sql, dataConnection)
-                        dataCommand.ExecuteNonQuery()
+                        Dim insList As New Collection
                         While dataReader.Read
                             sqlA = ""
                             sqlB = ""
@@ -1917,20 +1921,32 @@ nextDB:
                                 End If
                             Next
                             sql = "Insert into ToolReadyList (" & sqlB & ") VALUES (" & sqlA & ")"
-                            dataCommand = New OleDbCommand(sql, dataConnection)
+                            insList.Add(sql)
+                        End While
+                        ' The reader is closed before the delete and the inserts, which run on the
+                        ' same connection.
+                        dataReader.Close()
+                        sql = "Delete * from ToolReadyList"
+                        dataCommand = New OleDbCommand(sql, dataConnection)
+                        dataCommand.ExecuteNonQuery()
+                        For Each sqlIns As String In insList
+                            dataCommand = New OleDbCommand(sqlIns, dataConnection)
                             Try
                                 dataCommand.ExecuteNonQuery()
                             Catch ex4 As Exception
                                 strPath = ex4.ToString()
+                                msgboxComm("!*** Error Compress ToolReadyList: " & strPath & "   " & sqlIns, False)
                             End Try
-                        End While
+                        Next
 
                     Catch ex4 As Exception
                         strPath = ex4.ToString()
+                        msgboxComm("!*** Error Compress ToolReadyList: " & strPath & "   " & sql, False)
                     End Try
                 End If
             Catch ex7 As Exception
                 strPath = ex7.ToString()
+                msgboxComm("!*** Error Compress ToolReadyList: " & strPath, False)
 
             End Try
             Try
@@ -2042,6 +2058,8 @@ nextDB:
                                     ' The check runs on fProg after the copy. A damaged file jumps
                                     ' straight to the cleanup, and fProg stays as it was.
                                     If testCompactError(fProg, "before compact") Then
+                                        If Marshal.IsComObject(jet) Then Marshal.ReleaseComObject(jet)
+                                        jet = Nothing
                                         GoTo compactError
                                     End If
                                 Catch ex As Exception
@@ -2075,6 +2093,8 @@ nextDB:
                                         End Try
                                         Try
                                             If testCompactError(fProg, "after compact") Then
+                                                If Marshal.IsComObject(jet) Then Marshal.ReleaseComObject(jet)
+                                                jet = Nothing
                                                 GoTo compactError
                                             End If
                                         Catch ex As Exception

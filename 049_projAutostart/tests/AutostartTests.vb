@@ -197,6 +197,19 @@ Public Class AutostartTests
         Assert.Equal("A1", Scalar(prog, "SELECT LosName FROM LosNamen"))
     End Sub
 
+    ''' <summary>The sample prog.mdb with the optional Bauteildaten table and its relation to TeileDaten is sound too.</summary>
+    <Fact>
+    Public Sub AProgMdbWithBauteildatenIsFoundSound()
+        Dim prog = Path.Combine(sys, "prog.mdb")
+        ' The build copies the sample's System folder beside the program.
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "System", "prog.mdb"), prog)
+        Sql(prog, "CREATE TABLE Bauteildaten (LosName TEXT(50), StabNr INT, TeileNr INT)",
+            "CREATE INDEX [Bauteildaten|TeileDatenBauteildaten] ON Bauteildaten (LosName, StabNr, TeileNr)").Close()
+        SqliteConnection.ClearAllPools()
+
+        Assert.False(modCompress.testProgMdb(prog, True))
+    End Sub
+
     <Fact>
     Public Sub ADamagedDatabaseIsRestoredFromTheGoodCopy()
         Dim prog = Path.Combine(sys, "Storage.mdb")
