@@ -636,7 +636,10 @@ Module modDelete
                 ' greater, so with a setting of 7 a file is deleted from day 8 on.
                 tage = DateDiff("d", daten, Now)
                 If tage > terminProgBak Then
-                    File.Delete(dirs)
+                    Try
+                        File.Delete(dirs)
+                    Catch ex As Exception
+                    End Try
                 End If
             Next
         Catch ex As Exception
@@ -657,7 +660,10 @@ Module modDelete
                 Dim daten As DateTime = File.GetLastWriteTime(dirs)
                 tage = DateDiff("d", daten, Now)
                 If tage > terminEVBak Then
-                    File.Delete(dirs)
+                    Try
+                        File.Delete(dirs)
+                    Catch ex As Exception
+                    End Try
                 End If
             Next
 
@@ -682,7 +688,10 @@ Module modDelete
                 ' A subfolder is removed only when no files are left in it. Directory.Delete
                 ' without the recursive flag also fails if the folder still holds subfolders.
                 If files.Length = 0 Then
-                    Directory.Delete(dir)
+                    Try
+                        Directory.Delete(dir)
+                    Catch ex As Exception
+                    End Try
                 End If
             Next
         Catch ex As Exception
@@ -705,6 +714,7 @@ Module modDelete
                 tage = DateDiff("d", daten, Now)
                 If tage > terminCADImages Then
                     Dim ext2 As String = Path.GetExtension(dirs).ToUpper
+                    Try
                     Select Case ext2
                         Case ".BMP"
                             File.Delete(dirs)
@@ -728,6 +738,8 @@ Module modDelete
                             File.Delete(dirs)
                         Case Else
                     End Select
+                    Catch ex As Exception
+                    End Try
                 End If
             Next
 
