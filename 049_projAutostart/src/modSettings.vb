@@ -75,8 +75,8 @@ Module modSettings
                 prodDir = appPath & "\" & "Prod"
             End If
             ' A value without a drive colon is taken as relative to appPath, e.g. "Prod" becomes
-            ' appPath\Prod, while "D:\Prod" is kept as it is.
-            If InStr(s, ":") = 0 Then
+            ' appPath\Prod, while "D:\Prod" and a share "\\srv\Prod" are kept as they are.
+            If InStr(s, ":") = 0 AndAlso Not s.StartsWith("\\") Then
                 prodDir = appPath & "\" & s
             Else
                 prodDir = s
@@ -96,7 +96,7 @@ Module modSettings
         If s = "Server\Prog.bak" Then
             prodBakDir = appPath & "\" & "Server\Prog.bak"
         End If
-        If InStr(s, ":") = 0 Then
+        If InStr(s, ":") = 0 AndAlso Not s.StartsWith("\\") Then
             prodBakDir = appPath & "\" & s
         Else
             prodBakDir = s
@@ -148,7 +148,7 @@ Module modSettings
                 If Not s.StartsWith("\\") Then s = s.Substring(1)
             End If
             prodBakNCDir = s
-            If InStr(prodBakNCDir, ":") = 0 Then
+            If InStr(prodBakNCDir, ":") = 0 AndAlso Not prodBakNCDir.StartsWith("\\") Then
                 prodBakNCDir = appPath & "\" & prodBakNCDir
             End If
 

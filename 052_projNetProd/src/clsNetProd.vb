@@ -328,8 +328,8 @@ Public Class clsNetProd
                 prodDir = appPath & "\" & "Prod"
             End If
             ' A value without ":" is taken as relative to appPath. For example, "Prod" becomes
-            ' appPath\Prod and "D:\Prod" is used as is.
-            If InStr(sTemp, ":") = 0 Then
+            ' appPath\Prod and "D:\Prod" or a share "\\srv\Prod" is used as is.
+            If InStr(sTemp, ":") = 0 AndAlso Not sTemp.StartsWith("\\") Then
                 prodDir = appPath & "\" & sTemp
             Else
                 prodDir = sTemp
@@ -345,7 +345,7 @@ Public Class clsNetProd
             If sTemp = "Server\Prog.bak" Then
                 prodBakDir = appPath & "\" & "Server\Prog.bak"
             End If
-            If InStr(sTemp, ":") = 0 Then
+            If InStr(sTemp, ":") = 0 AndAlso Not sTemp.StartsWith("\\") Then
                 prodBakDir = appPath & "\" & sTemp
             Else
                 prodBakDir = sTemp
@@ -507,7 +507,7 @@ Public Class clsNetProd
                         End If
                     End If
                     prodBakNCDir = sTemp
-                    If InStr(prodBakNCDir, ":") = 0 Then
+                    If InStr(prodBakNCDir, ":") = 0 AndAlso Not prodBakNCDir.StartsWith("\\") Then
                         prodBakNCDir = appPath & "\" & prodBakNCDir
                     End If
                 End If
