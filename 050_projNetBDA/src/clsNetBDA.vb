@@ -856,7 +856,7 @@ Public Class clsNetBDA
                 Else
                     schichtZeit.anfang = 0
                 End If
-                If shiftEnde.Hour <= 23 Then
+                If shiftEnde.Hour < 23 Then
                     schichtZeit.ende = shiftEnde.AddHours(1).Hour
                 Else
                     schichtZeit.ende = 24
