@@ -81,9 +81,9 @@ Class clsPrintForm
     ''' <param name="Ratio">Jpg quality</param>
     Public Sub SaveAsJpg(ByVal mFrm As Form, ByVal Filename As String, Optional ByVal Ratio As Integer = 85)
         Try
-            Using Bm As Bitmap = New Bitmap(m_Frm.Width, m_Frm.Height)
+            Using Bm As Bitmap = New Bitmap(mFrm.Width, mFrm.Height)
                 Dim r As New Rectangle
-                r.Size = m_Frm.Size
+                r.Size = mFrm.Size
                 mFrm.DrawToBitmap(Bm, r)
                 Dim myEncoderParameters As New EncoderParameters(1)
                 ' CLng picks the Long overload that the quality parameter expects; useful values
@@ -128,7 +128,7 @@ Class clsPrintForm
         ' preview starts at the page corner, so it uses zero.
         Dim ExistingMarginX As Single = Doc.DefaultPageSettings.HardMarginX
         Dim ExistingMarginY As Single = Doc.DefaultPageSettings.HardMarginY
-        If m_Preview Then
+        If Doc.PrintController IsNot Nothing AndAlso Doc.PrintController.IsPreview Then
             ExistingMarginX = 0
             ExistingMarginY = 0
         End If
