@@ -326,12 +326,11 @@ Partial Friend Class frmBDAStart
                                         If dicWoche.Keys.Contains(sTemp) = False Then
                                             d = aktDatum
                                             t = aktDatum
-                                            ' This steps back to Monday: a Wednesday (3) moves
-                                            ' back 2 days. A Sunday (0) is not moved, so its range
-                                            ' runs Sunday to Saturday; every other range runs
-                                            ' Monday to Sunday.
-                                            If (aktDatum.DayOfWeek > DayOfWeek.Monday) Then
-                                                diff = CInt(aktDatum.DayOfWeek) - 1
+                                            ' This steps back to Sunday: a Wednesday (3) moves
+                                            ' back 3 days. A Sunday (0) is not moved, so every
+                                            ' range runs Sunday to Saturday.
+                                            If (aktDatum.DayOfWeek > DayOfWeek.Sunday) Then
+                                                diff = CInt(aktDatum.DayOfWeek)
                                                 t = aktDatum.AddDays(-diff)
                                             End If
                                             d = t.AddDays(6)
@@ -462,8 +461,8 @@ Partial Friend Class frmBDAStart
                 ' and konfigEnde 840 keep rows from 06:00 to 14:00, counted in minutes since
                 ' midnight. Both hour bounds are inclusive.
                 If first = True Then
-                    ' On SQL Server this branch matches only the date. Because first is True, no
-                    ' ShiftNo condition is added further down either.
+                    ' On SQL Server this branch matches only the date. The ShiftNo condition is
+                    ' added further down.
                     If flagSqlServer = True Then
                         If flagDT = 0 Then
                             aktWhere = " MsgDate='" & aktDate.Year & "/" & aktDate.Month & "/" & aktDate.Day & "'"
@@ -507,7 +506,7 @@ Partial Friend Class frmBDAStart
                     ' an existing GROUP BY list.
                     aktGroup &= " ,UserName "
                 End If
-                If sSchicht <> "" And first = False Then
+                If sSchicht <> "" And (first = False Or flagSqlServer = True) Then
                     ' Val returns 0 for text that does not start with a number, so such a shift
                     ' matches ShiftNo 0.
                     aktWhere = aktWhere & " and ShiftNo=" & CLng(Val(sSchicht))
