@@ -63,6 +63,7 @@ Partial Friend Class frmBDAStart
             e.Graphics.DrawString(text, _
                 fontDraw, myBrush, CType(e.CellRect, System.Drawing.RectangleF))
             myBrush.Dispose()
+            fontDraw.Dispose()
 
             ' Handled is set only after background and text were drawn; if parsing or drawing
             ' throws, the Catch skips this line.
@@ -278,6 +279,7 @@ Partial Friend Class frmBDAStart
 
 
         Call File.WriteAllText(strPath, str)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.SystemModal)
 
     End Sub
 
