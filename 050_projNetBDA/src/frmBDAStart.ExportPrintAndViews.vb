@@ -23,7 +23,7 @@ Partial Friend Class frmBDAStart
       strDruck = formatTime(value)
       Dim brush As System.Drawing.Brush
       Dim negativeValue As Int32 = 0
-      If negativeValue < 900 Then
+      If value < 900 Then
         Dim bg As Color = e.Style.BackColor
         brush = New SolidBrush(bg)
         e.Graphics.FillRectangle(brush, e.CellRect)
@@ -81,6 +81,7 @@ Partial Friend Class frmBDAStart
           c1Chart1, Me, True)
     Catch exx As Exception
       doExport = 0
+      app.msgBoxComm(exx)
     End Try
     Try
       If Me.Visible Then
