@@ -207,7 +207,7 @@ Partial Class frmBDASum
                     mnuProdanzeigeTeilezahlen.Checked = False
                 Case "Tool"
                     mnuProdanzeigeProduktionszahlen.Checked = False
-                    mnuProdanzeigeBearbeitungszahlen.Checked = True
+                    mnuProdanzeigeBearbeitungszahlen.Checked = False
                     mnuProdanzeigeWartungszahlen.Checked = True
                     mnuProdanzeigeTeilezahlen.Checked = False
                 Case "Toollist"
