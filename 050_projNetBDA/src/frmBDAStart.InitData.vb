@@ -817,6 +817,7 @@ Partial Friend Class frmBDAStart
                     anzErr = ex.ToString
                     arrd.Clear()
                     arrAutom.Clear()
+                    arrMsg.Clear()
                     stopZeit = 0
                     autoZeit = 0
                     fehlZeit = 0

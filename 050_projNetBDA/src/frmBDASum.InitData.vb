@@ -543,7 +543,7 @@ Partial Friend Class frmBDASum
                                     If von < bis Then ' von größer z.B. bei Tests! oder 1 sec.
                                         von = bis
                                     Else
-                                        von.AddSeconds(1)
+                                        von = von.AddSeconds(1)
                                     End If
 
                                     arrAutom.Add(anzPieceInside)
@@ -590,6 +590,7 @@ Partial Friend Class frmBDASum
                     Catch ex As Exception
                         arrd.Clear()
                         arrAutom.Clear()
+                        arrMsg.Clear()
                         gesAnzAutom = 0
                         gesAnzStop = 0
                         gesAnzFault = 0
