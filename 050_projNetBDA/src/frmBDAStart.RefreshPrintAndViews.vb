@@ -553,6 +553,7 @@ Partial Class frmBDAStart
 
 
         Dim g As Graphics = Me.CreateGraphics()
+        If formImage IsNot Nothing Then formImage.Dispose()
         formImage = New Bitmap(Me.Size.Width, Me.Size.Height, g)
 
 
@@ -580,6 +581,8 @@ Partial Class frmBDAStart
 
         ' Each HDC must be released before its Graphics object can be used again.
         memoryGraphics.ReleaseHdc(dc2)
+        memoryGraphics.Dispose()
+        g.Dispose()
 
     End Sub
 #End Region

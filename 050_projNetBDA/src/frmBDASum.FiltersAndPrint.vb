@@ -447,6 +447,7 @@ Partial Friend Class frmBDASum
 
         Dim g As Graphics = Me.CreateGraphics()
         Dim s As Size = Me.Size
+        If formImage IsNot Nothing Then formImage.Dispose()
         formImage = New Bitmap(s.Width, s.Height, g)
 
         Dim mg As Graphics
@@ -472,6 +473,8 @@ Partial Friend Class frmBDASum
         ' handle is held.
         g.ReleaseHdc(formhDC)
         mg.ReleaseHdc(myImagehDC)
+        mg.Dispose()
+        g.Dispose()
 
     End Sub
     Private Sub mnuProdanzeigeProduktionszahlen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuProdanzeigeProduktionszahlen.Click
