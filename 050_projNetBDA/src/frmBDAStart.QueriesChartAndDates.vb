@@ -559,7 +559,9 @@ Partial Friend Class frmBDAStart
                 End If
             End If
             If e.Delta < 0 Then
-                c1Chart1.ChartArea.AxisX.ScrollBar.Scale += (e.Delta / 2000)
+                If c1Chart1.ChartArea.AxisX.ScrollBar.Scale + e.Delta / 2000 > 0 Then
+                    c1Chart1.ChartArea.AxisX.ScrollBar.Scale += (e.Delta / 2000)
+                End If
             End If
         Catch ex As Exception
 

@@ -636,7 +636,9 @@ Partial Friend Class frmBDASum
             End If
 
             If e.Delta < 0 Then
-                c1Chart1.ChartArea.AxisX.ScrollBar.Scale += e.Delta / 2000.0
+                If c1Chart1.ChartArea.AxisX.ScrollBar.Scale + e.Delta / 2000.0 > 0 Then
+                    c1Chart1.ChartArea.AxisX.ScrollBar.Scale += e.Delta / 2000.0
+                End If
             End If
         Catch ex As Exception
 

@@ -502,6 +502,7 @@ Module modBDA
             Catch ex As Exception
             End Try
         Catch ex As Exception
+            app.msgBoxComm(ex)
         End Try
         If dsOrg IsNot Nothing Then
             Try
