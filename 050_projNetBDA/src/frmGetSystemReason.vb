@@ -236,14 +236,15 @@ Friend Class frmGetSystemReason
 
 
         Try
-            If e.fktName = "BDA-SystemReason" Then
+            If e.fktName = "BDA-SystemReason" OrElse e.fktName = "BDA-UserReason" Then
                 Select Case e.subFktName
                     Case "Show"
 
                     Case "Ende"
 
-                        ' Only hides. Hide does not raise FormClosing, so unlike Exit, Escape and
-                        ' the close box, no response is written.
+                        ' Hide does not raise FormClosing, so the response is written here as in
+                        ' Exit, Escape and the close box.
+                        writeResponse("")
                         Me.Hide()
                     Case "NeuerGrund"
                         neuerGrund()
@@ -522,9 +523,9 @@ Friend Class frmGetSystemReason
                 'Alles moegliche in die PLC schreiben
                 cADS.WriteToPLC(".productionConfig.SystemReason.MsgText", "No given Reason", False)
                 cADS.WriteToPLC(".productionConfig.SystemReason.MsgID", 100, False)
-                cADS.WriteToPLC(".productionConfig.SystemReason.PauseStart", pauseStart, False)
+                cADS.WriteToPLC(".productionConfig.PauseStart", pauseStart, False)
                 cADS.WriteToPLC(".productionConfig.PauseStop", pauseStop, False)
-                cADS.WriteToPLC(".productionConfig.Response", True, False)
+                cADS.WriteToPLC(".productionConfig.SystemReason.Response", True, False)
             Catch ex1 As Exception
             End Try
 
@@ -695,6 +696,7 @@ Friend Class frmGetSystemReason
             gtBrush = New System.Drawing.Drawing2D.LinearGradientBrush(gtPoint1, gtPoint2, col, Color.White)
             rect = New RectangleF(e.CellRect.X, e.CellRect.Y, e.CellRect.Width, CSng(e.CellRect.Height))
             e.Graphics.FillRectangle(gtBrush, e.CellRect)
+            gtBrush.Dispose()
 
             DrawGridBorder(e.Graphics, e.CellRect, BorderStyle.Fixed3D, False)
 
@@ -717,6 +719,7 @@ Friend Class frmGetSystemReason
             sze.Height = sze.Height + 4
 
             'Zellen Inhalt anzeigen
+            fontCaption.Dispose()
             fontCaption = Nothing
 
             fontCaption = New Font(e.Style.Font.FontFamily.Name, CSng(confFontSize))
@@ -777,23 +780,27 @@ Friend Class frmGetSystemReason
                 gr.DrawLine(the_pen, rect.X, rect.Y, _
                             rect.X + rect.Width - 1, rect.Y)
                 ' Draw the inner top, left edges.
+                the_pen.Dispose()
                 the_pen = New Pen(clrs(1))
                 gr.DrawLine(the_pen, rect.X + 1, _
                             rect.Y + rect.Height - 2, rect.X + 1, rect.Y + 1)
                 gr.DrawLine(the_pen, rect.X + 1, rect.Y + 1, _
                             rect.X + rect.Width - 2, rect.Y + 1)
                 ' Draw the bottom, right edges.
+                the_pen.Dispose()
                 the_pen = New Pen(clrs(2))
                 gr.DrawLine(the_pen, rect.X, rect.Y + rect.Height - 1, _
                             rect.X + rect.Width - 1, rect.Y + rect.Height - 1)
                 gr.DrawLine(the_pen, rect.X + rect.Width - 1, _
                             rect.Y + rect.Height - 1, rect.X + rect.Width - 1, rect.Y)
                 ' Draw the inner bottom, right edges.
+                the_pen.Dispose()
                 the_pen = New Pen(clrs(3))
                 gr.DrawLine(the_pen, rect.X + 1, rect.Y + rect.Height - 2, _
                             rect.X + rect.Width - 2, rect.Y + rect.Height - 2)
                 gr.DrawLine(the_pen, rect.X + rect.Width - 2, _
                             rect.Y + rect.Height - 2, rect.X + rect.Width - 2, rect.Y + 1)
+                the_pen.Dispose()
 
         End Select
     End Sub

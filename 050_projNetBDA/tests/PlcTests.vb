@@ -42,6 +42,22 @@ Public Class PlcTests
         Assert.Equal(tile.Split("#"c)(0) & ": " & tile.Split("#"c)(1), PlcWert(block & ".MsgText", GetType(String)))
     End Sub
 
+    <Theory>
+    <InlineData("SystemReason")>
+    Public Sub EndKeyOfTheReasonDialogAnswersThePlcRequest(block As String)
+        Start()
+        Dim f As Form = If(block = "UserReason", CType(fgetUserReason, Form), fgetSystemReason)
+        f.Hide()
+        plc.WriteSymbol("GVL.productionConfig." & block & ".Response", False, False)
+        plc.WriteSymbol("GVL.productionConfig." & block & ".Request", True, False)
+        WarteAuf(Function() f.Visible)
+        ' F12 "Ende", as clsFormRes hands it on when the key is released.
+        Dim e As New ProjNetMain.clsFormRes.evUserFktArgs With {.fktName = "BDA-" & block, .subFktName = "Ende", .buttonUp = True}
+        f.GetType().GetMethod("Fres_evUserFkt", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {e})
+        Assert.False(f.Visible)
+        Assert.True(CBool(PlcWert(block & ".Response", GetType(Boolean))))
+    End Sub
+
     <Fact>
     Public Sub MaintenanceRequestedByTheProdStatServerIsShownOnTheNextRefresh()
         Start()
