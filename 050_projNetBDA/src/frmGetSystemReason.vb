@@ -550,6 +550,7 @@ Friend Class frmGetSystemReason
             DS = New DataSet("DataSet")
 
             tab = New DataTable(DBTab)
+            If maxCol = 0 Then maxCol = 2
             For c = 0 To maxCol - 1
                 ' Str puts a leading space before non-negative numbers, so the column names are "
                 ' 0", " 1", and so on.

@@ -220,6 +220,7 @@ Friend Class frmGetUserReason
                 Select Case Args.subFktName
                     Case "Show" ' temp
                     Case "Ende"
+                        writeResponse("")
                         Me.Hide()
                     Case "NeuerGrund"
                         neuerGrund()
@@ -464,9 +465,9 @@ Friend Class frmGetUserReason
             Try
                 cADS.WriteToPLC(".productionConfig.UserReason.MsgText", "No given Reason")
                 cADS.WriteToPLC(".productionConfig.UserReason.MsgID", 100)
-                cADS.WriteToPLC(".productionConfig.UserReason.PauseStart", pauseStart)
+                cADS.WriteToPLC(".productionConfig.PauseStart", pauseStart)
                 cADS.WriteToPLC(".productionConfig.PauseStop", pauseStop)
-                cADS.WriteToPLC(".productionConfig.Response", True)
+                cADS.WriteToPLC(plcVar & ".Response", True)
             Catch exp As Exception
 
             End Try
@@ -490,6 +491,7 @@ Friend Class frmGetUserReason
             DS = New System.Data.DataSet("DataSet")
 
             aDataTable = New DataTable(DBTab)
+            If maxCol = 0 Then maxCol = 2
             ' Str puts a leading blank before non-negative numbers, so the columns are named " 0",
             ' " 1" and so on.
             For iCol = 0 To maxCol - 1
@@ -625,6 +627,7 @@ Friend Class frmGetUserReason
 
             rectf = New RectangleF(e.CellRect.X, e.CellRect.Y, e.CellRect.Width, CSng(e.CellRect.Height))
             e.Graphics.FillRectangle(linGrBrush, e.CellRect)
+            linGrBrush.Dispose()
             ' sunken = False gives raised tiles: light edges top and left, dark edges bottom and
             ' right.
             DrawGridBorder(e.Graphics, e.CellRect, BorderStyle.Fixed3D, False)
@@ -647,6 +650,7 @@ Friend Class frmGetUserReason
 
             SizeF.Height = SizeF.Height + 4
 
+            drawFont.Dispose()
             drawFont = Nothing
             drawFont = New Font(e.Style.Font.FontFamily.Name, confFontSize)
             rectf = New RectangleF(e.CellRect.X, e.CellRect.Y + SizeF.Height, e.CellRect.Width, e.CellRect.Height - SizeF.Height)
@@ -670,6 +674,9 @@ Friend Class frmGetUserReason
             textBrush.Dispose()                                     'Brush freigeben
         Catch ex As Exception
 
+        Finally
+            If drawFont IsNot Nothing Then drawFont.Dispose()
+            strFormat.Dispose()
         End Try
 
         e.Handled = True
@@ -704,15 +711,19 @@ Friend Class frmGetUserReason
                 Dim pen As New Pen(clrs(0))
                 gr.DrawLine(pen, rect.X, rect.Y + rect.Height - 1, rect.X, rect.Y)
                 gr.DrawLine(pen, rect.X, rect.Y, rect.X + rect.Width - 1, rect.Y)
+                pen.Dispose()
                 pen = New Pen(clrs(1))
                 gr.DrawLine(pen, rect.X + 1, rect.Y + rect.Height - 2, rect.X + 1, rect.Y + 1)
                 gr.DrawLine(pen, rect.X + 1, rect.Y + 1, rect.X + rect.Width - 2, rect.Y + 1)
+                pen.Dispose()
                 pen = New Pen(clrs(2))
                 gr.DrawLine(pen, rect.X, rect.Y + rect.Height - 1, rect.X + rect.Width - 1, rect.Y + rect.Height - 1)
                 gr.DrawLine(pen, rect.X + rect.Width - 1, rect.Y + rect.Height - 1, rect.X + rect.Width - 1, rect.Y)
+                pen.Dispose()
                 pen = New Pen(clrs(3))
                 gr.DrawLine(pen, rect.X + 1, rect.Y + rect.Height - 2, rect.X + rect.Width - 2, rect.Y + rect.Height - 2)
                 gr.DrawLine(pen, rect.X + rect.Width - 2, rect.Y + rect.Height - 2, rect.X + rect.Width - 2, rect.Y + 1)
+                pen.Dispose()
         End Select
     End Sub
     Private Sub frmGetUserReason_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp

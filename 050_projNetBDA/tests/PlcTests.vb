@@ -43,6 +43,7 @@ Public Class PlcTests
     End Sub
 
     <Theory>
+    <InlineData("UserReason")>
     <InlineData("SystemReason")>
     Public Sub EndKeyOfTheReasonDialogAnswersThePlcRequest(block As String)
         Start()
