@@ -54,7 +54,7 @@ Friend Class frmInsToolNo
         ' If the text does not convert, On Error Resume Next skips the assignment and tNo stays 0,
         ' which leads to the rejection message.
         tNo = txtToolNo.Text
-        If tNo > 0 Then
+        If tNo > 0 And tNo <= Integer.MaxValue Then
             insWartung(tNo)
             Me.Hide()
         Else
@@ -149,7 +149,7 @@ Friend Class frmInsToolNo
             ins = True
             Dim tNo As Long = 0
             tNo = txtToolNo.Text
-            If tNo > 0 Then
+            If tNo > 0 And tNo <= Integer.MaxValue Then
                 insWartung(tNo)
                 Me.Hide()
             Else
@@ -168,9 +168,12 @@ Friend Class frmInsToolNo
         On Error Resume Next
         Err().Clear()
         Dim strsql As String
-        Dim db As New DAO.DBEngine
-        Dim dbs As DAO.Database = db.OpenDatabase(appPath & "\System\ProductionLog.mdb")
-        Dim rst As DAO.Recordset
+        Dim db As New ADODB.Connection
+        Dim datenbank As String = appPath & "\System\ProductionLog.mdb"
+        If BDAConnectionString <> "" Then datenbank = BDAConnectionString
+        db.ConnectionString = getConnStr(datenbank)
+        db.Open()
+        Dim rst As ADODB.Recordset
 
         Dim ToolNo As Long
 
@@ -182,7 +185,8 @@ Friend Class frmInsToolNo
         rst = Nothing
         strsql = "Select MAX(ToolNo) as Tool from ToolReady;"
 
-        rst = dbs.OpenRecordset(strsql)
+        rst = New ADODB.Recordset
+        rst.Open(strsql, db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         If Err().Number <> 0 Then
             app.msgBoxComm("Error generating Maitenance Messages: " & vbCrLf & Err().Description)
         Else
@@ -191,7 +195,9 @@ Friend Class frmInsToolNo
             Else
                 ToolNo = rst.Fields("Tool").Value
                 strsql = "Select * from ToolReady where ToolNo=" & ToolNo
-                rst = dbs.OpenRecordset(strsql)
+                rst.Close()
+                rst = New ADODB.Recordset
+                rst.Open(strsql, db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
                 If Err().Number <> 0 Then
                     app.msgBoxComm("Error generating Maitenance Messages: " & vbCrLf & Err().Description)
                 Else
@@ -218,7 +224,7 @@ Friend Class frmInsToolNo
             End If
         End If
         rst.Close()
-        dbs.Close()
+        db.Close()
 
         Err().Clear()
         ' Mono's ShowDialog disables the other forms and enables them again only when the dialog closes, not when it hides (ende).
