@@ -157,14 +157,14 @@ Friend Class frmRefresh
             If schicht1 <> Date.MinValue Then
                 secs = DateDiff(DateInterval.Second, schicht1, Now)
                 If secs >= 0 Then
-                    schicht1 = schicht1.AddDays(1)
                     secs = 0
                     ' secs is reset and reused to take the shift number read back from the
                     ' controller.
                     cADS.ReadFromPLC(".productionConfig.ShiftNo", secs, False)
                     ' The new number is written after the read, so the comparison below still sees
                     ' the previous shift.
-                    cADS.WriteToPLC(".productionConfig.ShiftNo", 1, False)
+                    If cADS.WriteToPLC(".productionConfig.ShiftNo", 1, False) <> 0 Then Exit Try
+                    schicht1 = schicht1.AddDays(1)
                     ' Entries are closed here only when the same shift starts again; a change to a
                     ' different shift number closes nothing.
                     If secs = 1 Then
@@ -179,10 +179,10 @@ Friend Class frmRefresh
             If schicht2 <> Date.MinValue Then
                 secs = DateDiff(DateInterval.Second, schicht2, Now)
                 If secs >= 0 Then
-                    schicht2 = schicht2.AddDays(1)
                     secs = 0
                     cADS.ReadFromPLC(".productionConfig.ShiftNo", secs, False)
-                    cADS.WriteToPLC(".productionConfig.ShiftNo", 2, False)
+                    If cADS.WriteToPLC(".productionConfig.ShiftNo", 2, False) <> 0 Then Exit Try
+                    schicht2 = schicht2.AddDays(1)
                     If secs = 2 Then
                         cADS.WriteToPLC(".productionConfig.CloseActEntrys", True, False)
                     End If
@@ -195,10 +195,10 @@ Friend Class frmRefresh
             If schicht3 <> Date.MinValue Then
                 secs = DateDiff(DateInterval.Second, schicht3, Now)
                 If secs >= 0 Then
-                    schicht3 = schicht3.AddDays(1)
                     secs = 0
                     cADS.ReadFromPLC(".productionConfig.ShiftNo", secs, False)
-                    cADS.WriteToPLC(".productionConfig.ShiftNo", 3, False)
+                    If cADS.WriteToPLC(".productionConfig.ShiftNo", 3, False) <> 0 Then Exit Try
+                    schicht3 = schicht3.AddDays(1)
                     If secs = 3 Then
                         cADS.WriteToPLC(".productionConfig.CloseActEntrys", True, False)
                     End If
@@ -211,10 +211,10 @@ Friend Class frmRefresh
             If schicht4 <> Date.MinValue Then
                 secs = DateDiff(DateInterval.Second, schicht4, Now)
                 If secs >= 0 Then
-                    schicht4 = schicht4.AddDays(1)
                     secs = 0
                     cADS.ReadFromPLC(".productionConfig.ShiftNo", secs, False)
-                    cADS.WriteToPLC(".productionConfig.ShiftNo", 4, False)
+                    If cADS.WriteToPLC(".productionConfig.ShiftNo", 4, False) <> 0 Then Exit Try
+                    schicht4 = schicht4.AddDays(1)
                     If secs = 4 Then
                         cADS.WriteToPLC(".productionConfig.CloseActEntrys", True, False)
                     End If
@@ -227,10 +227,10 @@ Friend Class frmRefresh
             If schicht5 <> Date.MinValue Then
                 secs = DateDiff(DateInterval.Second, schicht5, Now)
                 If secs >= 0 Then
-                    schicht5 = schicht5.AddDays(1)
                     secs = 0
                     cADS.ReadFromPLC(".productionConfig.ShiftNo", secs, False)
-                    cADS.WriteToPLC(".productionConfig.ShiftNo", 5, False)
+                    If cADS.WriteToPLC(".productionConfig.ShiftNo", 5, False) <> 0 Then Exit Try
+                    schicht5 = schicht5.AddDays(1)
                     If secs = 5 Then
                         cADS.WriteToPLC(".productionConfig.CloseActEntrys", True, False)
                     End If
