@@ -324,6 +324,7 @@ Module modBDA
             Catch ex As Exception
             End Try
         Catch ex As Exception
+            app.msgBoxComm(ex, "Error reading user texts database")
         End Try
     End Sub
 
@@ -455,6 +456,9 @@ Module modBDA
             Dim msgTextFont As Font = Nothing
             Dim splitHeadingStyle As C1.Win.C1TrueDBGrid.Style = Nothing
             Dim splitHeadingFont As Font = Nothing
+            Dim splitHeadingTrimming As StringTrimming
+            Dim splitHeadingVAlign As C1.Win.C1TrueDBGrid.AlignVertEnum
+            Dim splitHeadingWrap As C1.Win.C1TrueDBGrid.TextWrapping
             ' The screen fonts are saved and replaced by smaller print fonts. An error here (e.g.
             ' no "MsgText" column) keeps the changes made before it.
             Try
@@ -468,6 +472,9 @@ Module modBDA
                 gridMain.Style.Font = New Font("Arial", 9)
                 splitHeadingStyle = gridMain.Splits(0).HeadingStyle
                 splitHeadingFont = gridMain.Splits(0).HeadingStyle.Font
+                splitHeadingTrimming = gridMain.Splits(0).HeadingStyle.Trimming
+                splitHeadingVAlign = gridMain.Splits(0).HeadingStyle.VerticalAlignment
+                splitHeadingWrap = gridMain.Splits(0).HeadingStyle.Wrap
                 gridMain.Splits(0).HeadingStyle.Font = New Font("Arial", 6)
                 gridMain.Splits(0).HeadingStyle.Trimming = StringTrimming.None
                 gridMain.Splits(0).HeadingStyle.VerticalAlignment = C1.Win.C1TrueDBGrid.AlignVertEnum.Center
@@ -498,6 +505,9 @@ Module modBDA
                 gridMain.Style.Font = New Font(styleFont.FontFamily, styleFont.Size)
                 gridMain.Splits(0).HeadingStyle = splitHeadingStyle
                 gridMain.Splits(0).HeadingStyle.Font = New Font(splitHeadingFont.FontFamily, splitHeadingFont.Size)
+                gridMain.Splits(0).HeadingStyle.Trimming = splitHeadingTrimming
+                gridMain.Splits(0).HeadingStyle.VerticalAlignment = splitHeadingVAlign
+                gridMain.Splits(0).HeadingStyle.Wrap = splitHeadingWrap
                 gridMain.Splits(0).DisplayColumns("MsgText").Style.Font = New Font(msgTextFont.FontFamily, msgTextFont.Size)
             Catch ex As Exception
             End Try
@@ -720,7 +730,7 @@ Module modBDA
                 sec = sec * 100
                 sec = sec \ 86400
                 sec = sec Mod 100
-                If Not (sec < 10) Then sec = CInt(sec / 10)
+                sec = sec \ 10
                 txt = part & "," & sec
                 If part > 1 Then
                     txt = txt & " " & lstr(24)
