@@ -130,6 +130,9 @@ get_table:
 
 loop_table:
       o_proc.tick()
+      If quellDS IsNot Nothing Then quellDS.Close()
+      If zielDS IsNot Nothing Then zielDS.Close()
+      If zielDB IsNot Nothing Then zielDB.Close()
       zielDB = Nothing
       zielDB = oDaoEngine.OpenDatabase(zielDBName)
       If zielDB Is Nothing Then
