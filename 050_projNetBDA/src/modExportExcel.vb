@@ -16,6 +16,7 @@ Module modExportExcel
             gridExport.ExportToExcel(filename1)
             app.msgBoxComm("File exported! " & filename1, True)
         Catch ex As Exception
+            app.msgBoxComm(ex, "Error Export Excel File:" & appPath & "\System\1.xls")
         End Try
     End Sub
 
@@ -86,12 +87,12 @@ Module modExportExcel
             '----- Allg --------------------------------------------------------------------------------
             Try
                 g0 = gAllg
-                retDs = dsClone(g0, frm)
                 path = appPath & "\System\bda.xls"
                 ' All grids share this scratch file. Deleting it first means that when an export
                 ' fails, the check below finds no file and skips the sheet instead of reusing the
                 ' previous grid's data.
                 If System.IO.File.Exists(path) Then System.IO.File.Delete(path)
+                retDs = dsClone(g0, frm)
                 g0.ExportToExcel(path, False)
                 ' This runs only after a successful export, so the file holds the grid's data as
                 ' it was when the export ran.
@@ -121,9 +122,9 @@ Module modExportExcel
             '----- ProdStat -----------------------------------------------------------------------------
             Try
                 g0 = gProdStat
-                retDs = dsClone(g0, frm)
                 path = appPath & "\System\bda.xls"
                 If System.IO.File.Exists(path) Then System.IO.File.Delete(path)
+                retDs = dsClone(g0, frm)
                 g0.ExportToExcel(path, False)
                 g0.DataSource = retDs
 
@@ -147,9 +148,9 @@ Module modExportExcel
             '----- Meld -----------------------------------------------------------------------------
             Try
                 g0 = gMeld
-                retDs = dsClone(g0, frm)
                 path = appPath & "\System\bda.xls"
                 If System.IO.File.Exists(path) Then System.IO.File.Delete(path)
+                retDs = dsClone(g0, frm)
                 g0.ExportToExcel(path, False)
                 g0.DataSource = retDs
             Catch ex As Exception
@@ -172,9 +173,9 @@ Module modExportExcel
             '----- Prod -----------------------------------------------------------------------------
             Try
                 g0 = gProd
-                retDs = dsClone(g0, frm)
                 path = appPath & "\System\bda.xls"
                 If System.IO.File.Exists(path) Then System.IO.File.Delete(path)
+                retDs = dsClone(g0, frm)
                 g0.ExportToExcel(path, False)
                 g0.DataSource = retDs
             Catch ex As Exception
@@ -197,9 +198,9 @@ Module modExportExcel
             '----- PieceReady -----------------------------------------------------------------------------
             Try
                 g0 = gPieceReady
-                retDs = dsClone(g0, frm)
                 path = appPath & "\System\bda.xls"
                 If System.IO.File.Exists(path) Then System.IO.File.Delete(path)
+                retDs = dsClone(g0, frm)
                 g0.ExportToExcel(path, False)
                 g0.DataSource = retDs
             Catch ex As Exception
@@ -234,7 +235,9 @@ Module modExportExcel
             Try
                 If System.IO.File.Exists(path) Then
                     Excel0 = New C1.C1Excel.C1XLBook
-                    EmfImage = Image.FromFile(path).Clone()
+                    Using srcImage As Image = Image.FromFile(path)
+                        EmfImage = srcImage.Clone()
+                    End Using
                     ' A freshly created book supplies the empty sheet that is cloned here.
                     Dim _sheet As C1.C1Excel.XLSheet = Excel0.Sheets(0).Clone()
                     _sheet.Name = "Chart"
