@@ -3,8 +3,8 @@ Module modQuery
 
     ''' <summary>
     ''' Creates BDA-UserTexte.mdb and its three tables if they are missing, and fills each table
-    ''' with defaults only when it is empty. Returns 0 on every path because no result is ever
-    ''' assigned.
+    ''' with defaults only when it is empty. Returns -1 if the database can be neither opened nor
+    ''' created, otherwise 0.
     ''' </summary>
     Friend Function generateBDATexte() As Integer
 
@@ -36,6 +36,10 @@ Module modQuery
             db = dbe.CreateDatabase(path, DAO.LanguageConstants.dbLangGeneral, DAO.DatabaseTypeEnum.dbEncrypt)
             db.Close()
             db = dbe.OpenDatabase(path)
+        End If
+        If db Is Nothing Then
+            Err.Clear()
+            Return -1
         End If
 
         ' Open the table.
@@ -515,7 +519,7 @@ errExit1:
 
 errExit2:
 
-        ' Close runs on every path. Earlier errors were skipped, so reaching this line does not
+        ' Close runs on every path once the database is open. Earlier errors were skipped, so reaching this line does not
         ' mean the tables were built.
         db.Close()
 
