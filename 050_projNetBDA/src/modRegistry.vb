@@ -35,7 +35,7 @@ Module modRegistry
     End Function
 
     ''' <summary>
-    ''' Returns 0 whether or not the write succeeded, because every failure is caught and dropped.
+    ''' Returns 0 if the write succeeded and -1 if it failed.
     ''' </summary>
     Friend Function writeOptionRegistry(ByVal path As String, ByVal key As String, ByVal value As String) As Long
 
@@ -55,6 +55,7 @@ Module modRegistry
 
         Catch ex As Exception
             keyValue = ""
+            response = -1
         End Try
 
         Return response
