@@ -129,12 +129,18 @@ Module modMDB
 
         If Err.Number <> 0 Then
             cLog.msgBoxComm("Error SetTableName open Table:" & tab & vbCrLf & Err.Description)
+            db.Close()
             Exit Function
         End If
 
-        ' With Resume Next a refused rename, such as a name already in use, raises no message
-        ' here.
+        ' With Resume Next a refused rename, such as a name already in use, is only seen in
+        ' Err.Number.
         tbl.Name = newTab
+
+        If Err.Number <> 0 Then
+            cLog.msgBoxComm("Error SetTableName rename Table:" & tab & vbCrLf & Err.Description)
+            retC = 1
+        End If
 
         'Close
         db.Close()
@@ -181,11 +187,12 @@ Module modMDB
     ''' </summary>
     Friend Function createPrimaryKey(ByVal file As String, ByVal table As String) As Long
         Dim retC As Long = 1
+        Dim db As Database = Nothing
 
         Try
             'Dao
             Dim wks As New DBEngine
-            Dim db As Database = wks.OpenDatabase(file)
+            db = wks.OpenDatabase(file)
             Dim tbl As TableDef = db.TableDefs(table)
 
             If tbl IsNot Nothing Then
@@ -236,6 +243,12 @@ Module modMDB
 
         Catch ex As Exception
             cLog.msgBoxComm(ex, "MDB: " & file & "  Table:" & table, True)
+            If db IsNot Nothing Then
+                Try
+                    db.Close()
+                Catch
+                End Try
+            End If
             Err.Clear()
         End Try
 
@@ -433,7 +446,7 @@ Module modMDB
 
         ' The word is matched anywhere and in any case, so a condition that already contains
         ' "where" gets no prefix.
-        If Not where.ToLower.Contains("where") Then
+        If Len(where) > 0 AndAlso Not where.ToLower.Contains("where") Then
             where = "Where " & where
         End If
 
@@ -458,7 +471,7 @@ Module modMDB
                 sSql = Left$(sSql, i - 1)
 
                 'GROUP BY
-                i = InStr(sMove, "GROUP")
+                i = InStr(1, sMove, "GROUP", CompareMethod.Text)
                 If i > 0 Then
                     'There is an Begin sGroup Found
                     sGroup = Right$(sMove, Len(sMove) - i + 1)

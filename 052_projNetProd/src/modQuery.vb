@@ -322,8 +322,8 @@ fehler1:
         part = Right(sqlStr, Len(sqlStr) - pos - 5)
         sqlStr = Left(sqlStr, pos - 1)
 
-        ' part keeps its original case here, so only an upper-case GROUP is found.
-        pos = InStr(part, "GROUP")
+        ' part keeps its original case here, so GROUP is searched without regard to case.
+        pos = InStr(1, part, "GROUP", CompareMethod.Text)
         If pos > 0 Then
           order = Right(part, Len(part) - pos + 1)
           part = Left(part, pos - 1)
