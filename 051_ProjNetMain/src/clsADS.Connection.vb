@@ -287,8 +287,8 @@ Partial Public Class clsADS
                     If rootForm.InvokeRequired Or conZyklus Then
                         Try
 
-                            ' The client is only replaced after an earlier connection succeeded;
-                            ' before the first success the existing client instance is reused.
+                            ' The client is replaced here after an earlier connection succeeded;
+                            ' otherwise the disposed client is replaced just before Connect.
                             If wasConnected Then
                                 Try
                                     ads = Nothing
