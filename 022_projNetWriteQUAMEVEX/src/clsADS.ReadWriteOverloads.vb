@@ -10,9 +10,8 @@ Partial Public Class clsADS
 
 
     ''' <summary>
-    ''' Returns 0 on success and 1 on any failure. strVal is "" on failure, except for an
-    ''' unsupported type, where it holds the type message. When isRunning is False it returns 1
-    ''' without any message.
+    ''' Returns 0 on success and 1 on any failure. strVal is "" on failure. When isRunning is
+    ''' False it returns 1 without any message.
     ''' </summary>
     Public Overridable Function ReadFromPLC(ByVal SPSVarName As String, ByRef strVal As String, Optional ByVal silent As Boolean = False) As Long
         ReadFromPLC = 1
@@ -67,7 +66,7 @@ Partial Public Class clsADS
             anz(0) = d.Size
             typ = getTypeFromADSType(d)
             If typ Is Nothing Then
-                strVal = "Type not supported! " & d.Type & "= " & d.Datatype.ToString
+                strVal = ""
                 adsErrOut("Type not supported! ReadFromPLC strVal", SPSVarName, ADSDatatypeName.ToString, Nothing)
                 GoTo L0
             Else

@@ -4,7 +4,7 @@ Partial Public Class AdsConnection
 
     ''' <summary>
     ''' Reads a symbol as a string. Returns 0 on success and 1 otherwise. strVal is cleared first,
-    ''' so it is "" on every failure except the unsupported-type case. The scalar overloads below
+    ''' so it is "" on every failure. The scalar overloads below
     ''' follow the same pattern with their own reset value.
     ''' </summary>
     Public Overridable Function ReadFromPLC(ByVal SPSVarName As String, ByRef strVal As String, Optional ByVal silent As Boolean = False) As Long
@@ -53,8 +53,7 @@ Partial Public Class AdsConnection
                 sz(0) = s.Size
                 typ = getTypeFromADSType(s)
                 If typ Is Nothing Then
-                    ' strVal carries the reason text even though the call fails with 1.
-                    strVal = "Type not supported! " & s.Type & "= " & s.Datatype.ToString
+                    strVal = ""
                     adsErrOut("Type not supported! ReadFromPLC strVal", SPSVarName, sret.ToString, Nothing)
                     Exit Function
                 Else
