@@ -286,10 +286,10 @@ End Class
                         NetId = cAds.adsAmsNetId
                         Port = cAds.adsPortNr
                     Else
-                        ' The runtime text is used directly as the port number through Val, not
-                        ' through adsPort. With a net id and an empty runtime, Port stays 0, and
-                        ' the key becomes "<netId>#0".
-                        If Runtime <> "" Then Port = Val(Runtime)
+                        ' The runtime text is mapped to a port number through adsPort, using the
+                        ' global entry when settings fell back to it. With a net id and an empty
+                        ' runtime, Port stays 0, and the key becomes "<netId>#0".
+                        If Runtime <> "" Then Port = If(cAdsProp.exist(id.ToString()), cAdsProp.adsPort(id.ToString()), cAdsProp.adsPort(""))
                     End If
                     key = NetId & "#" & CStr(Port)
                     If colAds.Contains(key) Then
@@ -356,8 +356,8 @@ End Class
         End Class
 
         ''' <summary>
-        ''' This defaults to version 2 and selects the port family in adsPort. Any value other than
-        ''' 2 uses the 85x ports.
+        ''' This defaults to the TwinCAT version in use and selects the port family in adsPort. Any
+        ''' value other than 2 uses the 85x ports.
         ''' </summary>
         Private vTWINCatVersion As Short = 2
         ' TwinCAT 2 and 3 version
@@ -367,7 +367,7 @@ End Class
             Try
                 dic = New System.Collections.Generic.Dictionary(Of String, clsAdsPropVal)
                 cGlobalAdsPropVal = New clsAdsPropVal
-                vTWINCatVersion = 2
+                vTWINCatVersion = modConnBuilder.TwinCATVersion
             Catch ex As Exception
             End Try
         End Sub

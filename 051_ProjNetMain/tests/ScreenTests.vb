@@ -63,6 +63,26 @@ Public Class ScreenTests
     End Sub
 
     ''' <summary>
+    ''' A dynamic form's own ADS setting "#1" (runtime 1) reaches the PLC of runtime 1, on port 851 under
+    ''' TwinCAT 3.
+    ''' </summary>
+    <Fact>
+    Public Sub DynamicFormRuntimeReachesItsPlc()
+        Env.Start()
+        Env.client.WriteSymbol("MAIN.MaxSpeed", 300, False)
+        Dim props As New clsADSPropertys
+        props.add("7", "#1", "")
+        Dim ctrl As New clsAdsCtrl("Dyn")
+        Try
+            Dim wert As Integer = 0
+            Assert.True(PlcScreenTests.Bis(Function() ctrl(props, 7).ReadFromPLC("MAIN.MaxSpeed", wert, True) = 0))
+            Assert.Equal(300, wert)
+        Finally
+            ctrl.close()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' A DXF background: the builder draws the drawing's JPEG, which the CAD viewer writes beside it as "&lt;name&gt;~.jpg";
     ''' the picture is the drawing's dark lines on white.
     ''' </summary>
