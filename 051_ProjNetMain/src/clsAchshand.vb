@@ -162,6 +162,15 @@ Friend Class clsAchshand
         Catch ex As Exception
 
         End Try
+        Try
+            If tmrUpdate IsNot Nothing Then
+                tmrUpdate.Enabled = False
+                tmrUpdate.Dispose()
+                tmrUpdate = Nothing
+            End If
+        Catch ex As Exception
+
+        End Try
 
     End Sub
     ''' <summary>
@@ -986,24 +995,28 @@ ende:
                         adsRet = ads.Read(16384 + achsId, 8, adsStream)
                     Catch ex As Exception
                         cLog.msgBoxComm(ex, "Manual Start Typ:" & theData.typ & " ! Ziel:" & theData.ziel & " Geschw:" & theData.geschw & " ID:" & achsId & vbCrLf & "(ADS.ReadGeschw)", True)
+                        Exit Sub
                     End Try
                 Case enumZielTyp.MinFast
                     Try
                         adsRet = ads.Read(16384 + achsId, 9, adsStream)
                     Catch ex As Exception
                         cLog.msgBoxComm(ex, "Manual Start Typ:" & theData.typ & " ! Ziel:" & theData.ziel & " Geschw:" & theData.geschw & " ID:" & achsId & vbCrLf & "(ADS.ReadGeschw)", True)
+                        Exit Sub
                     End Try
                 Case enumZielTyp.MaxSlow
                     Try
                         adsRet = ads.Read(16384 + achsId, 8, adsStream)
                     Catch ex As Exception
                         cLog.msgBoxComm(ex, "Manual Start Typ:" & theData.typ & " ! Ziel:" & theData.ziel & " Geschw:" & theData.geschw & " ID:" & achsId & vbCrLf & "(ADS.ReadGeschw)", True)
+                        Exit Sub
                     End Try
                 Case enumZielTyp.MaxFast
                     Try
                         adsRet = ads.Read(16384 + achsId, 9, adsStream)
                     Catch ex As Exception
                         cLog.msgBoxComm(ex, "Manual Start Typ:" & theData.typ & " ! Ziel:" & theData.ziel & " Geschw:" & theData.geschw & " ID:" & achsId & vbCrLf & "(ADS.ReadGeschw)", True)
+                        Exit Sub
                     End Try
             End Select
             Try
