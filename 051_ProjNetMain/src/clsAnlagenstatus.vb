@@ -146,6 +146,7 @@ Friend Class clsAnlagenstatus
     Friend Function init(Optional ByVal station As Short = 0) As Boolean
         Dim i As Short
         Dim ok As Boolean = False
+        SyncLock colPlc
         Try
             Dim s As String
             Dim lngHand As Long = 0
@@ -264,6 +265,7 @@ Friend Class clsAnlagenstatus
         Catch ex As Exception
             cLog.msgBoxComm(ex, "Error Init Anlagenstatus ", True)
         End Try
+        End SyncLock
         Return ok
     End Function
     ''' <summary>
@@ -417,6 +419,7 @@ Friend Class clsAnlagenstatus
                 Dim plc As String
                 Dim dtSource As DataTable = DS.Tables(0)
                 i = 0
+                SyncLock colPlc
                 Try
                     i = colPlc.Count
                     ' Adds blank rows at the end or removes rows from the front until DS has one
@@ -584,6 +587,7 @@ Friend Class clsAnlagenstatus
                 Catch ex As Exception
 
                 End Try
+                End SyncLock
             Catch ex As Exception
                 ' The message box is shown only when there is no thread, so the background loop
                 ' never waits on a dialog.
