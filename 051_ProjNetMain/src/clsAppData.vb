@@ -1187,7 +1187,7 @@ Public Class clsAppData
         Try
             Dim st As New StackTrace(True)
             If st.FrameCount > 1 Then
-                For i As Integer = 1 To st.FrameCount - 1
+                For i As Integer = 2 To st.FrameCount - 1
                     Dim frame As StackFrame = Nothing
                     Dim methodName As String = ""
                     Try
@@ -1202,11 +1202,13 @@ Public Class clsAppData
 
                                 If methodName.StartsWith("frm") Then
                                     tmpNameFrm = methodName
+                                    Exit For
                                 End If
                                 If methodName.StartsWith("cls") Then
                                     tmpNameCls = methodName
+                                    Exit For
                                 End If
-                                If methodName.StartsWith("mod") Then
+                                If methodName.StartsWith("mod") AndAlso tmpNameMod = "" Then
                                     tmpNameMod = methodName
                                 End If
                             End If
