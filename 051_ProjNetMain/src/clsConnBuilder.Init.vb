@@ -205,7 +205,7 @@ Partial Public Class clsConnBuilder
                         ' The current culture object can be read-only, so a clone is changed
                         ' and assigned back.
                         Dim cl2 = CType(Threading.Thread.CurrentThread.CurrentCulture.Clone, Globalization.CultureInfo)
-                        cl2.NumberFormat.CurrencyGroupSeparator = " "
+                        cl2.NumberFormat.NumberGroupSeparator = " "
                         Threading.Thread.CurrentThread.CurrentCulture = cl2
                     End If
 
