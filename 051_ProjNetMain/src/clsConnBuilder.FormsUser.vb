@@ -530,6 +530,7 @@ DoState:
             End If
 
             If Not splash.Visible Then
+                splash.Dispose()
                 splash = Nothing
                 splash = New frmSplash
                 splash.Show()
