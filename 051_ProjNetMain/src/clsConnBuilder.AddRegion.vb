@@ -167,6 +167,7 @@ Partial Public Class clsConnBuilder
                 ' The dictionary is rebuilt from scratch over every connection in colData, not
                 ' only the area just added. Every area switched on so far is keyed again.
                 colFlex = New Dictionary(Of String, clsConn)
+                Dim colRenamed As New Dictionary(Of String, clsConn)
                 ' Error, text and watch connections get no shared key and never enter colFlex.
                 For Each _conn As clsConn In colData
                     If _conn.region = enumRegion.SPSFehler Then
@@ -280,7 +281,7 @@ Partial Public Class clsConnBuilder
                         ' Paired areas share the same uBereich. The first one keyed claims the
                         ' entry, and its partners usually arrive here as duplicates.
                         e = _conn.uBereich
-                        If colFlex.Keys.Contains(e) = False Then
+                        If colFlex.Keys.Contains(e) = False AndAlso colRenamed.ContainsKey(e) = False Then
                             colFlex.Add(e, _conn)
                         Else
                             ' A duplicate that was absorbed as a partner leaves the existing
@@ -289,32 +290,37 @@ Partial Public Class clsConnBuilder
                             ' On a genuine clash, both connections are renamed with their file
                             ' name as a prefix. For example, FileName "C:\d\Press.xml" with
                             ' Bereich "Axis1" becomes "Press\Axis1". The first entry is
-                            ' removed and re-added under its new key.
-                            Dim _conn1 As clsConn = colFlex(e)
-                            colFlex.Remove(e)
-                            e = System.IO.Path.GetFileNameWithoutExtension(_conn1.FileName) & "\" & _conn1.Bereich
-                            _conn1.Bereich = e
-                            ' The new key keeps the original casing, but uBereich gets the
-                            ' upper-cased form. These renames are written into the clsConn
-                            ' objects in colData, so later rebuilds start from the prefixed
-                            ' names.
-                            _conn1.uBereich = e.ToUpper
-                            If colFlex.Keys.Contains(e) = False Then
-                                colFlex.Add(e, _conn1)
-                            Else
-                                ' The prefixed key is still taken, so the message is shown and
-                                ' this connection stays out of colFlex. Its Bereich has
-                                ' already been renamed.
-                                cLog.msgBoxComm("Double Data Area's found! " & vbCrLf & _conn.Bereich & vbCrLf _
-                                & _conn.DBtable & vbCrLf & _conn.FileName & vbCrLf & _conn1.FileName)
+                            ' removed and re-added under its new key. Later connections with
+                            ' the same name are only renamed themselves.
+                            Dim _conn1 As clsConn = Nothing
+                            If colRenamed.TryGetValue(e, _conn1) = False Then
+                                _conn1 = colFlex(e)
+                                colRenamed.Add(e, _conn1)
+                                colFlex.Remove(e)
+                                e = System.IO.Path.GetFileNameWithoutExtension(_conn1.FileName) & "\" & _conn1.Bereich
+                                _conn1.Bereich = e
+                                ' The new key is the upper-cased form stored in uBereich.
+                                ' These renames are written into the clsConn
+                                ' objects in colData, so later rebuilds start from the prefixed
+                                ' names.
+                                _conn1.uBereich = e.ToUpper
+                                If colFlex.Keys.Contains(_conn1.uBereich) = False Then
+                                    colFlex.Add(_conn1.uBereich, _conn1)
+                                Else
+                                    ' The prefixed key is still taken, so the message is shown and
+                                    ' this connection stays out of colFlex. Its Bereich has
+                                    ' already been renamed.
+                                    cLog.msgBoxComm("Double Data Area's found! " & vbCrLf & _conn1.Bereich & vbCrLf _
+                                    & _conn1.DBtable & vbCrLf & _conn.FileName & vbCrLf & _conn1.FileName)
+                                End If
                             End If
-                            ' The plain key is now free again. A third connection with the
-                            ' same uBereich is therefore stored under the unprefixed name.
+                            ' The plain key stays reserved. A third connection with the
+                            ' same uBereich is therefore renamed with its prefix as well.
                             e = System.IO.Path.GetFileNameWithoutExtension(_conn.FileName) & "\" & _conn.Bereich
                             _conn.Bereich = e
                             _conn.uBereich = e.ToUpper
-                            If colFlex.Keys.Contains(e) = False Then
-                                colFlex.Add(e, _conn)
+                            If colFlex.Keys.Contains(_conn.uBereich) = False Then
+                                colFlex.Add(_conn.uBereich, _conn)
                             Else
                                 cLog.msgBoxComm("Double  Data Area's found! " & vbCrLf & _conn.Bereich & vbCrLf _
                                 & _conn.DBtable & vbCrLf & _conn.FileName & vbCrLf & _conn1.FileName)
