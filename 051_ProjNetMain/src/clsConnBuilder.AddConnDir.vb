@@ -38,6 +38,8 @@ Partial Public Class clsConnBuilder
         Dim cmdStr As String = ""
         Dim tableName As String
         Dim FehlerFiles As String = ""
+        Dim FehlerDs As DataSet = Nothing
+        Dim FehlerMsgIdWrite As Boolean = False
         Dim notifyStr As String
         Dim flagTab As Boolean
 
@@ -84,10 +86,10 @@ Partial Public Class clsConnBuilder
                                             If cmdStr.Length + akFiles.Length > 63 Then
                                                 Dim iii As Integer
                                                 iii = 60 - cmdStr.Length
-                                                If iii < akFiles.Length Then
+                                                If iii > 0 AndAlso iii < akFiles.Length Then
                                                     notify.Text = cmdStr & "..." & akFiles.Substring(akFiles.Length - iii, iii)
                                                 Else
-                                                    notify.Text = cmdStr
+                                                    notify.Text = cmdStr.Substring(0, Math.Min(cmdStr.Length, 63))
                                                 End If
                                             Else
                                                 notify.Text = cmdStr & akFiles
@@ -138,7 +140,7 @@ Partial Public Class clsConnBuilder
                                         ' primary key. ID is preferred over Ident, and the chosen
                                         ' column is also recorded in c.PrimaryKey.
                                         If ds.Tables(tableName).PrimaryKey.Count = 0 Then
-                                            If ds.Tables(tableName).Rows.Count = 0 Then
+                                            If Not ds.Tables(tableName).Columns.Contains("ID") AndAlso Not ds.Tables(tableName).Columns.Contains("Ident") Then
                                                 cLog.msgBoxComm("No Primary Key found! Table:" & tableName & "!" & vbNewLine & akFiles)
                                                 catDat = ds.Tables(tableName).Columns(0)
                                                 pKey(0) = catDat
@@ -317,6 +319,7 @@ Partial Public Class clsConnBuilder
 
                         Catch ex As Exception
                             msgBoxComm(ex, "Error load File:" & akFiles)
+                            splash.PauseView = False
                             Continue For
                         End Try
 
@@ -361,6 +364,8 @@ Partial Public Class clsConnBuilder
                             If Region = enumRegion.SPSFehler Then
                                 If colData.Contains("~MSG~") = False Then
                                     FehlerFiles = akFiles
+                                    FehlerDs = ds
+                                    FehlerMsgIdWrite = flagInsMsgIdWrite
                                 End If
                             Else
                                 If Region = enumRegion.SPSTexte Then
@@ -392,10 +397,10 @@ Partial Public Class clsConnBuilder
                                             If cmdStr.Length + akFiles.Length > 63 Then
                                                 Dim iii As Integer
                                                 iii = 60 - cmdStr.Length
-                                                If iii < akFiles.Length Then
+                                                If iii > 0 AndAlso iii < akFiles.Length Then
                                                     notify.Text = cmdStr & "..." & akFiles.Substring(akFiles.Length - iii, iii)
                                                 Else
-                                                    notify.Text = cmdStr
+                                                    notify.Text = cmdStr.Substring(0, Math.Min(cmdStr.Length, 63))
                                                 End If
                                             Else
                                                 notify.Text = cmdStr & akFiles
@@ -587,14 +592,14 @@ Partial Public Class clsConnBuilder
         ' once the whole subtree has been loaded. The rows are also kept in msgRows.
         Try
             If FehlerFiles <> "" Then
-                If ds.Tables.Contains("~MSG~") Then
-                    If flagInsMsgIdWrite Then
-                        cConnData.addConnRow(Region, FehlerFiles, "~MSG~", "", Nothing, ds.Tables("~MSG~").Rows, 0, 0, True, Nothing, 1)
+                If FehlerDs.Tables.Contains("~MSG~") Then
+                    If FehlerMsgIdWrite Then
+                        cConnData.addConnRow(Region, FehlerFiles, "~MSG~", "", Nothing, FehlerDs.Tables("~MSG~").Rows, 0, 0, True, Nothing, 1)
                     Else
-                        cConnData.addConnRow(Region, FehlerFiles, "~MSG~", "", Nothing, ds.Tables("~MSG~").Rows, 0, 0, True, Nothing, 0)
+                        cConnData.addConnRow(Region, FehlerFiles, "~MSG~", "", Nothing, FehlerDs.Tables("~MSG~").Rows, 0, 0, True, Nothing, 0)
                     End If
 
-                    msgRows = ds.Tables("~MSG~").Rows
+                    msgRows = FehlerDs.Tables("~MSG~").Rows
 
                 End If
             End If
