@@ -15,7 +15,7 @@ Partial Public Class clsConnBuilder
     Public Const BTNTEXT_OK As String = "Ok"
     Public Const BTNTEXT_CANCEL As String = "Abbruch"
     Public Const BTNTEXT_YES As String = "Ja"
-    Public Const BTNTEXT_NO As String = "No"
+    Public Const BTNTEXT_NO As String = "Nein"
     Public Const BTNTEXT_HELP As String = "Hilfe"
 
     Private notify As NotifyIcon
