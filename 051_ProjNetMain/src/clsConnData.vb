@@ -270,7 +270,7 @@ NoPLCVars:
                 If PLCVar <> "" Then
                     PLCVar = modConnBuilder.getPlcVarName(PLCVar, errMsg)
                     If PLCVar <> "" Then
-                        If PrimKey.Count > 0 Then
+                        If Not (PrimKey Is Nothing) AndAlso PrimKey.Count > 0 Then
                             ' Each error table is linked under "file#table" and read as a
                             ' BoolArray, with minVal and maxVal passed through.
                             cAdsError.addErrConnect(PLCVar, errMsg, file & "#" & table, tbRows, file & "#" & table, minVal, maxVal, clsConnBuilder.enumRegion.SPSFehler.ToString, clsAdsConnData.enumAdsConvertType.BoolArray)
@@ -316,9 +316,10 @@ NoPLCVars:
                 pb.Visible = True
             End If
 
-            ' One Try covers the whole loop, so an exception on one row leaves the remaining
-            ' rows unwritten without a message.
+            ' Each row has its own Try, so an exception on one row is logged and the remaining
+            ' rows are still written.
             For Each cRow In connDataSet.Tables("ConnTable").Rows
+                Try
 
 
                 sReg = cRow.Item("Region").ToString
@@ -352,6 +353,10 @@ NoPLCVars:
 
                 End If
 
+                Catch ex As Exception
+                    cLog.msgBoxComm(ex, True)
+                    result = 1
+                End Try
             Next
         Catch ex As Exception
 
