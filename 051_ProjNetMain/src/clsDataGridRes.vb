@@ -688,8 +688,10 @@ Public Class clsDataGridRes
 
                 'the missing property will be set with the value of the original column
                 'data property name
-                colDr = getRow("Columns", col.DataPropertyName, flagNew)
-                colDr("DataField") = col.DataPropertyName
+                Dim colKey As String = col.DataPropertyName
+                If colKey = "" Then colKey = col.Name
+                colDr = getRow("Columns", colKey, flagNew)
+                colDr("DataField") = colKey
 
                 ' Only a row created just now gets the header text as caption and empty colours
                 ' and rights.
@@ -701,8 +703,9 @@ Public Class clsDataGridRes
                 End If
 
                 resVal = colDr("Caption").ToString
-                ' The resource key is columnText.Key followed by the DataPropertyName.
-                resKey = clsResourceKeys.columnText.Key & col.DataPropertyName
+                ' The resource key is columnText.Key followed by the DataPropertyName, or the
+                ' column Name for an unbound column.
+                resKey = clsResourceKeys.columnText.Key & colKey
                 colDr("KeyCaption") = resKey
                 If resVal <> "" Then
                     ' res is shared, so its resName is set to this grid's subdirectory before
@@ -1309,7 +1312,9 @@ Public Class clsDataGridRes
                 Dim colName As String
                 Dim flagNew As Boolean
 
-                dr = getRow("Columns", e.Column.DataPropertyName, flagNew)
+                Dim colKey As String = e.Column.DataPropertyName
+                If colKey = "" Then colKey = e.Column.Name
+                dr = getRow("Columns", colKey, flagNew)
 
                 colName = ""
                 colName = dr("VisibleUserRights").ToString

@@ -282,3 +282,22 @@ Public Class FormResourceTests
         End Using
     End Sub
 End Class
+
+Public Class GridResourceTests
+
+    ''' <summary>
+    ''' A grid's unbound columns (no data property) each keep their own settings row and header text.
+    ''' </summary>
+    <Fact>
+    Public Sub UnboundColumnsKeepTheirOwnHeaders()
+        Env.Start()
+        Using f As New Form, grid As New DataGridView
+            f.Controls.Add(grid)
+            grid.Columns.Add("colErste", "Erste")
+            grid.Columns.Add("colZweite", "Zweite")
+            Dim r As New clsDataGridRes(Nothing, f, grid, "UnboundColumns", "")
+            Assert.Equal({"Erste", "Zweite"}, grid.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText).ToArray())
+        End Using
+    End Sub
+
+End Class
