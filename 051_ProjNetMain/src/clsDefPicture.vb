@@ -2,6 +2,7 @@ Class clsDefPicture
 
     Private col As New Collection
     Private fName As String = ""
+    Private loadOk As Boolean = True
 
     Sub New(Name As String)
 
@@ -50,7 +51,7 @@ Class clsDefPicture
                 End If
             End If
         Catch ex As Exception
-
+            loadOk = False
         End Try
 
     End Sub
@@ -116,23 +117,25 @@ Class clsDefPicture
 
     Public Sub Save()
         Try
-            If System.IO.Directory.Exists(appPath & "\DLL\Bilder") Then
+            If loadOk AndAlso System.IO.Directory.Exists(appPath & "\DLL\Bilder") Then
 
                 Dim sb As New System.Text.StringBuilder
 
-                ' The file is deleted first so the append writes only the current list.
-                If System.IO.File.Exists(fName) Then
-                    System.IO.File.Delete(fName)
-                End If
+                ' The list is written to a temporary file first, which then replaces the stored file.
                 For Each pic As clsPicData In col
 
                     sb.AppendLine(pic.picName & ";" & pic.ctrlName & ";" & pic.ctrlPath & "~")
 
                 Next
-                System.IO.File.AppendAllText(fName, sb.ToString)
+                System.IO.File.WriteAllText(fName & ".tmp", sb.ToString)
+                If System.IO.File.Exists(fName) Then
+                    System.IO.File.Replace(fName & ".tmp", fName, Nothing)
+                Else
+                    System.IO.File.Move(fName & ".tmp", fName)
+                End If
             End If
         Catch ex As Exception
-
+            cLog.msgBoxComm(ex, True)
         End Try
     End Sub
 
