@@ -864,7 +864,7 @@ StartUInt32_3:
                                                             ' ix for bit arrays, the single variable otherwise.
                                                             flagVarChanged(0) = False
                                                             If cAds.convertType = clsAdsConnData.enumAdsConvertType.BoolArray Then
-                                                                modADS.cAds.WriteToPLC(stempVar, ix, flagVarChanged, False)
+                                                                modADS.cAds.WriteToPLC(cAds.varName, ix, flagVarChanged, False)
                                                             Else
                                                                 modADS.cAds.WriteToPLC(stempVar, flagVarChanged(0), False)
                                                             End If
