@@ -13,6 +13,7 @@ Public Class clsFavoriteSettings
         Try
             fFavoriteSettings.ShowMenue(Nothing)
         Catch ex As Exception
+            If fFavoriteSettings IsNot Nothing Then MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
     Public Sub close()
