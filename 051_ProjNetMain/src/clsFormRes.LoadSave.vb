@@ -578,8 +578,11 @@ Begain:
             End If
 
         Catch ex As Exception
-            ' If reading fails, the file is written from whatever ds holds at that point.
-            Me.saveSettings()
+            ' If reading fails, the error is reported and an existing file is left as it is.
+            cLog.msgBoxComm(ex, True)
+            If System.IO.File.Exists(f) = False Then
+                Me.saveSettings()
+            End If
 
         End Try
         Return ret
@@ -601,9 +604,10 @@ Begain:
             Catch ex As Exception
             End Try
 
-            ' Write errors are swallowed. The result is 1 in every case.
+            ' Write errors are reported. The result is 1 in every case.
             dsNew.WriteXml(resFileName)
         Catch ex As Exception
+            cLog.msgBoxComm(ex, True)
         End Try
         Return ret
     End Function

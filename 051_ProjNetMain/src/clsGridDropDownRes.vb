@@ -543,6 +543,7 @@ Public Class clsGridDropDownRes
 			End If
 			ds.WriteXml(resFileName)
 		Catch ex1 As Exception
+			cLog.msgBoxComm(ex1, True)
 		End Try
 		
 		
