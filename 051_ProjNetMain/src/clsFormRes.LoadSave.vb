@@ -260,8 +260,9 @@ Partial Public Class clsFormRes
 
 
                     Try
+                        RemoveHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
                         AddHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
-                        colMouseMoveCtrl.Add(obj)
+                        If Not inMouseMoveCol(obj) Then colMouseMoveCtrl.Add(obj)
                     Catch ex As Exception
                     End Try
 
@@ -290,8 +291,9 @@ Partial Public Class clsFormRes
                 Case "C1TrueDBGrid"
 
                     Try
+                        RemoveHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
                         AddHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
-                        colMouseMoveCtrl.Add(obj)
+                        If Not inMouseMoveCol(obj) Then colMouseMoveCtrl.Add(obj)
                     Catch ex As Exception
                     End Try
 
@@ -328,8 +330,9 @@ Partial Public Class clsFormRes
                 Case "C1TrueDBDropdown"
 
                     Try
+                        RemoveHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
                         AddHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
-                        colMouseMoveCtrl.Add(obj)
+                        If Not inMouseMoveCol(obj) Then colMouseMoveCtrl.Add(obj)
                     Catch ex As Exception
                     End Try
                     Try
@@ -348,8 +351,9 @@ Partial Public Class clsFormRes
                 Case "ctrlNetPictureBox"
 
                     Try
+                        RemoveHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
                         AddHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
-                        colMouseMoveCtrl.Add(obj)
+                        If Not inMouseMoveCol(obj) Then colMouseMoveCtrl.Add(obj)
                     Catch ex As Exception
                     End Try
                     Try
@@ -374,8 +378,9 @@ Partial Public Class clsFormRes
                             ' Only a control at the top of a walk can still be unnamed here.
                             ' Unnamed children are named before recursion.
                             If obj.Name <> "" Then
+                                RemoveHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
                                 AddHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
-                                colMouseMoveCtrl.Add(obj)
+                                If Not inMouseMoveCol(obj) Then colMouseMoveCtrl.Add(obj)
                             End If
 
                         Catch ex As Exception

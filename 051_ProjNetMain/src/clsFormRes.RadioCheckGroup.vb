@@ -14,8 +14,9 @@ Partial Public Class clsFormRes
         retL = 0
         '_________________________________
         Try
+            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
             AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            colMouseMoveCtrl.Add(ctrl)
+            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
         Catch ex As Exception
 
         End Try
@@ -237,8 +238,9 @@ Partial Public Class clsFormRes
         retL = 0
         '_________________________________
         Try
+            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
             AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            colMouseMoveCtrl.Add(ctrl)
+            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
         Catch ex As Exception
 
         End Try
@@ -409,8 +411,9 @@ Partial Public Class clsFormRes
         retL = 0
         '_________________________________
         Try
+            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
             AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            colMouseMoveCtrl.Add(ctrl)
+            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
         Catch ex As Exception
 
         End Try

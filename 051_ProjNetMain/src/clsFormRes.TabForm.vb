@@ -17,8 +17,9 @@ Partial Public Class clsFormRes
         ' The handler is registered before the Nothing test. For Nothing the call throws and the
         ' empty Catch swallows it.
         Try
+            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
             AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            colMouseMoveCtrl.Add(ctrl)
+            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
         Catch ex As Exception
 
         End Try
@@ -275,8 +276,9 @@ Partial Public Class clsFormRes
         Dim flagnew As Boolean
 
         Try
+            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
             AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            colMouseMoveCtrl.Add(ctrl)
+            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
         Catch ex As Exception
 
         End Try
@@ -467,8 +469,9 @@ Partial Public Class clsFormRes
 
 
         Try
+            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
             AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            colMouseMoveCtrl.Add(ctrl)
+            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
         Catch ex As Exception
 
         End Try

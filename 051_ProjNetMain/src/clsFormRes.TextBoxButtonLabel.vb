@@ -70,6 +70,13 @@ Partial Public Class clsFormRes
     End Function
 
 
+    Private Function inMouseMoveCol(ByVal ctrl As Object) As Boolean
+        For Each o As Object In colMouseMoveCtrl
+            If o Is ctrl Then Return True
+        Next
+        Return False
+    End Function
+
     ''' <summary>
     ''' Applies the stored row to a text box: font size, user-function object and enabled state, and
     ''' records it in colCtrl. Text and colours are not read from the row here.
@@ -77,11 +84,12 @@ Partial Public Class clsFormRes
     Friend Overridable Function getItem(ByVal ctrl As TextBox) As Long
         Dim flagDefault As Boolean
         Try
-            ' MouseMove is not removed first, so each call adds another subscription and another
-            ' colMouseMoveCtrl entry. This runs before the Nothing check, so a Nothing control
+            ' MouseMove is removed first and the control is listed once in colMouseMoveCtrl.
+            ' This runs before the Nothing check, so a Nothing control
             ' throws here and the exception is swallowed.
+            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
             AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            colMouseMoveCtrl.Add(ctrl)
+            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
         Catch ex As Exception
         End Try
 
@@ -209,8 +217,9 @@ Partial Public Class clsFormRes
         Dim flagDefault As Boolean
 
         Try
+            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
             AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            colMouseMoveCtrl.Add(ctrl)
+            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
         Catch ex As Exception
         End Try
 
@@ -526,8 +535,9 @@ Partial Public Class clsFormRes
     Friend Overridable Function getItem(ByVal ctrl As Label) As Long
         Dim flagDefault As Boolean
         Try
+            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
             AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            colMouseMoveCtrl.Add(ctrl)
+            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
         Catch ex As Exception
         End Try
 
