@@ -20,8 +20,9 @@ Partial Public Class clsFormRes
         Try
             ' This runs before the Nothing check. For a Nothing item the failure is swallowed
             ' here, and the check below skips everything else.
+            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
             AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            colMouseMoveCtrl.Add(ctrl, Nothing, Nothing, Nothing)
+            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl, Nothing, Nothing, Nothing)
         Catch ex As Exception
         End Try
 
@@ -211,8 +212,9 @@ Partial Public Class clsFormRes
         Dim res As Long = 0
 
         Try
+            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
             AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            colMouseMoveCtrl.Add(ctrl, Nothing, Nothing, Nothing)
+            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl, Nothing, Nothing, Nothing)
         Catch ex As Exception
         End Try
 
@@ -292,8 +294,9 @@ Partial Public Class clsFormRes
         Dim res As Long = 0
 
         Try
+            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
             AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            colMouseMoveCtrl.Add(ctrl, Nothing, Nothing, Nothing)
+            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl, Nothing, Nothing, Nothing)
         Catch ex As Exception
         End Try
 
@@ -433,8 +436,9 @@ Partial Public Class clsFormRes
         Dim res As Long = 0
 
         Try
+            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
             AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            colMouseMoveCtrl.Add(ctrl, Nothing, Nothing, Nothing)
+            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl, Nothing, Nothing, Nothing)
         Catch ex As Exception
         End Try
 
