@@ -2,8 +2,7 @@ Imports ProjFip.clsMsgSize
 
 Partial Public Class clsFormRes
     ''' <summary>
-    ''' Always returns 1, even when saving fails, because any exception is swallowed after the
-    ''' return value is set.
+    ''' Returns 1 on success and 0 when saving fails.
     ''' </summary>
     Friend Function update() As Long
         update = 1
@@ -39,6 +38,8 @@ Partial Public Class clsFormRes
             Save()
             refresh()
         Catch ex As Exception
+            update = 0
+            cLog.msgBoxComm(ex, True)
         End Try
     End Function
     Friend Sub fireFktButtonEvent(ByRef e As evUserFktArgs)
@@ -166,6 +167,7 @@ Partial Public Class clsFormRes
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.SystemModal)
         End Try
     End Function
     Private Function handleLabel(ByVal lblName As String, ByVal buttonUp As Boolean, ByVal mouseClick As Boolean) As Long
@@ -246,6 +248,7 @@ Partial Public Class clsFormRes
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.SystemModal)
         End Try
     End Function
 

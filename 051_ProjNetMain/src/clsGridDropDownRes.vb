@@ -907,6 +907,8 @@ Public Class clsGridDropDownRes
 			Save()
 			refresh()
 		Catch err As Exception
+			update = 0
+			cLog.msgBoxComm(err, True)
 		End Try
 	End Function
 	

@@ -326,7 +326,7 @@ Partial Public Class clsGridRes
 
 
     Friend Function update() As Long
-        ' Always returns 1. Only rows whose key was stored by getItem and whose caption is not
+        ' Returns 0 when storing or saving fails. Only rows whose key was stored by getItem and whose caption is not
         ' empty are written back to the resources.
         update = 1
 
@@ -375,6 +375,8 @@ Partial Public Class clsGridRes
 
             Me.refresh()
         Catch ex As Exception
+            update = 0
+            cLog.msgBoxComm(ex, True)
         End Try
 
     End Function
