@@ -475,9 +475,8 @@ Public Class clsDataGridRes
             End If
 
         Catch ex As Exception
-            ' A failed read leaves ds empty or partly filled, and saveSettings writes that to
-            ' resFileName, replacing the unreadable file.
-            Call saveSettings()
+            cLog.msgBoxComm(ex, True)
+            Call addResourceTable()
         End Try
 
 
@@ -541,6 +540,7 @@ Public Class clsDataGridRes
             ds.WriteXml(resFileName)
 
         Catch ex As Exception
+            cLog.msgBoxComm(ex, True)
         End Try
 
         Try
@@ -990,7 +990,8 @@ Public Class clsDataGridRes
             Me.refresh()
 
         Catch ex As Exception
-
+            update = 0
+            cLog.msgBoxComm(ex, True)
         End Try
     End Function
 

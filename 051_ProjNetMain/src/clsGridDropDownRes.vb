@@ -87,6 +87,10 @@ Public Class clsGridDropDownRes
 		Catch ex As Exception
 			cLog.msgBoxComm(ex, "Error loading DropDown !", True)
 			Exit Sub
+		Finally
+			If Not conn Is Nothing Then
+				conn.Close()
+			End If
 		End Try
 		
 		Try
@@ -500,7 +504,8 @@ Public Class clsGridDropDownRes
 					ds.WriteXml(s)
 			End If
 		Catch ex1 As Exception
-			saveSettings()
+			cLog.msgBoxComm(ex1, True)
+			addResourceTable()
 		End Try
 		Try
 			s = resLayoutFileName

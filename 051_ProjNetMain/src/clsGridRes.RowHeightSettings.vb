@@ -449,9 +449,9 @@ Partial Public Class clsGridRes
                 ds.WriteXml(fileName)
             End If
         Catch ex As Exception
-            ' A failed read or write ends in saveSettings, which rewrites the files from whatever
-            ' the DataSet holds at that moment.
-            saveSettings()
+            ' A failed read or write is reported; the file is left as it is.
+            cLog.msgBoxComm(ex, True)
+            addResourceTable()
         End Try
         Try
             fileName = resLayoutFileName
