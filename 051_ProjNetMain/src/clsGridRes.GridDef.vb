@@ -375,13 +375,13 @@ Partial Public Class clsGridRes
 
             grid.Splits(0).HeadingStyle.GradientMode = gradientModeGrid
             Try
-                If gridSplitCaptionBackColor <> 0 Then
+                If gridHeaderBackColor <> 0 Then
                     grid.Splits(0).HeadingStyle.BackColor = Color.FromArgb(gridHeaderBackColor)
                 Else
                     grid.Splits(0).HeadingStyle.BackColor = Color.SkyBlue
                 End If
 
-                If gridSplitCaptionBackColor2 <> 0 Then
+                If gridHeaderBackColor2 <> 0 Then
                     grid.Splits(0).HeadingStyle.BackColor2 = Color.FromArgb(gridHeaderBackColor2)
                 Else
                     grid.Splits(0).HeadingStyle.BackColor2 = Color.WhiteSmoke
@@ -398,13 +398,13 @@ Partial Public Class clsGridRes
 
             grid.HeadingStyle.GradientMode = gradientModeGrid
             Try
-                If gridSplitCaptionBackColor <> 0 Then
+                If gridHeaderBackColor <> 0 Then
                     grid.HeadingStyle.BackColor = Color.FromArgb(gridHeaderBackColor)
                 Else
                     grid.HeadingStyle.BackColor = Color.SkyBlue
                 End If
 
-                If gridSplitCaptionBackColor2 <> 0 Then
+                If gridHeaderBackColor2 <> 0 Then
                     grid.HeadingStyle.BackColor2 = Color.FromArgb(gridHeaderBackColor2)
                 Else
                     grid.HeadingStyle.BackColor2 = Color.WhiteSmoke
