@@ -58,15 +58,14 @@ Partial Public Class clsGridRes
 						pos = pos + 1
 					Next dc
 					
-					' Unlike ColumnLayout, a missing RowLayout is only reported, not created.
-					' Rows.Clear then throws, and the outer catch skips WriteXml, so
-					' flagSaveLayout stays True.
+					' Like ColumnLayout, a missing RowLayout is reported and then created.
 					If Not lds.Tables.Contains("RowLayout") Then
 						Try
                             modLogdatei.cLog.msgBoxComm("Grid Resource :" & resName & "  Table :" & "RowLayout" & " missing!")
 						Catch ex As Exception
 							
 						End Try
+						addLayoutTable()
 					End If
 					lds.Tables("RowLayout").Rows.Clear()
 					rowH = lds.Tables("RowLayout").NewRow
