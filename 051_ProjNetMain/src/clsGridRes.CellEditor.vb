@@ -534,9 +534,10 @@ Partial Public Class clsGridRes
                     Dim row As Integer = grid.Row
                     Dim col As Integer = grid.Col
                     If grid.Splits(0).DisplayColumns(col).Button Then Exit Sub
-                    Dim cellText As String = grid.Item(row, col).ToString
+                    Dim dataCol As Integer = grid.Columns.IndexOf(grid.Splits(0).DisplayColumns(col).DataColumn)
+                    Dim cellText As String = grid.Item(row, dataCol).ToString
                     If cBuild.textBoxInput(cellText) Then
-                        grid.Item(row, col) = cellText
+                        grid.Item(row, dataCol) = cellText
                         Me.Text = cellText
                         grid.EditActive = False
                         cRes.callUpdateAfterTouchInput(row, col)

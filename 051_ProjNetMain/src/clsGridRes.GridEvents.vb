@@ -339,12 +339,12 @@ Partial Public Class clsGridRes
                 ' The lookup key is DataField, or Caption for unbound columns. ColResize and
                 ' OwnerDrawCell use the same rule, so colLangCol entries and "Columns" rows must
                 ' be keyed the same way.
-                nameCol = e.Column.DataColumn.DataField
-                If nameCol = "" Then
-                    nameCol = e.Column.DataColumn.Caption
+                Dim keyCol As String = e.Column.DataColumn.DataField
+                If keyCol = "" Then
+                    keyCol = e.Column.DataColumn.Caption
                 End If
 
-                If colLangCol.Contains(nameCol) Then
+                If colLangCol.Contains(keyCol) Then
                     If nameCol <> "" Then
                         If oldValue <> "" Then
                             If nameCol <> oldValue Then
@@ -683,6 +683,7 @@ Partial Public Class clsGridRes
 
                 e.Graphics.DrawString(s, e.Style.Font, bg, rect, sFormat)
                 bg.Dispose()
+                sFormat.Dispose()
 
                 e.Handled = True
 
@@ -830,6 +831,7 @@ Partial Public Class clsGridRes
         Dim obj As Object
         Dim strObj As String
         Dim ret As Boolean
+        Dim dataCol As Integer
 
         Try
             gridMain.CellContaining(e.X, e.Y, row, col)
@@ -853,7 +855,8 @@ Partial Public Class clsGridRes
                     ' textBoxInput returns True.
                     If Not gridMain.Splits(0).DisplayColumns(col).Locked And gridMain.Splits(0).DisplayColumns(col).AllowFocus And Not gridMain.Splits(0).DisplayColumns(col).Button Then
 
-                        obj = gridMain.Item(row, col)
+                        dataCol = gridMain.Columns.IndexOf(gridMain.Splits(0).DisplayColumns(col).DataColumn)
+                        obj = gridMain.Item(row, dataCol)
 
                         ' A Nothing cell value throws here and the Catch skips the input.
                         strObj = obj.ToString
@@ -861,7 +864,7 @@ Partial Public Class clsGridRes
                         ret = cBuild.textBoxInput(strObj)
 
                         If ret Then
-                            gridMain.Item(row, col) = strObj
+                            gridMain.Item(row, dataCol) = strObj
 
                             RaiseEvent updateAfterTouchInput(row, col)
                         End If
