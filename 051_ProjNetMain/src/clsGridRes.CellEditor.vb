@@ -129,6 +129,7 @@ Partial Public Class clsGridRes
             fillBrush = New SolidBrush(e.Style.ForeColor)
             e.Graphics.DrawString(resVal, dispCol.Style.Font, fillBrush, rect, sf)
             fillBrush.Dispose()
+            sf.Dispose()
             ' Stops the grid from drawing the default content over this drawing.
             e.Handled = True
         Catch ex As Exception
