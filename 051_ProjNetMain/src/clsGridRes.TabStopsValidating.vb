@@ -155,13 +155,16 @@ Partial Public Class clsGridRes
                         ' Only the cell recorded in editRow and editCol is written. If the grid
                         ' now points at another cell, nothing changes.
                         If zrow <> cRes.editRow Then
+                            escape = False
                             Exit Sub
                         End If
                         If zcol <> cRes.editCol Then
+                            escape = False
                             Exit Sub
                         End If
                         'geschrieben werden dürfen nur Zellen, die nicht locked sind.
                         If grd.Splits(0).DisplayColumns(CInt(zcol)).Locked = True Then
+                            escape = False
                             Exit Sub
                         End If
 
@@ -348,9 +351,11 @@ Partial Public Class clsGridRes
                                 If cRes.calcValue = calcValueType.calcEnglish Then
                                     If ss.Contains(",") Then ss = ss.Replace(",", ".")
                                 Else
-                                    ' For example, a result of "2.5" becomes "2,5" unless
-                                    ' calcEnglish is set.
-                                    If ss.Contains(".") Then ss = ss.Replace(".", ",")
+                                    ' For example, a result of "2.5" becomes "2,5" under a
+                                    ' comma culture unless calcEnglish is set.
+                                    If CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = "," Then
+                                        If ss.Contains(".") Then ss = ss.Replace(".", ",")
+                                    End If
                                 End If
                             Else
                                 If bolalInt Then
