@@ -87,13 +87,17 @@ Partial Public Class clsGridRes
             If subDir = "" Then subDir = "SubDir"
             If subDir <> "" Then
                 resFileName = resFileName & subDir & "\"
-                If Not IO.Directory.Exists(resFileName) Then
-                    IO.Directory.CreateDirectory(resFileName)
-                End If
                 resLayoutFileName = resFileName & "Layout\"
-                If Not IO.Directory.Exists(resLayoutFileName) Then
-                    IO.Directory.CreateDirectory(resLayoutFileName)
-                End If
+                Try
+                    If Not IO.Directory.Exists(resFileName) Then
+                        IO.Directory.CreateDirectory(resFileName)
+                    End If
+                    If Not IO.Directory.Exists(resLayoutFileName) Then
+                        IO.Directory.CreateDirectory(resLayoutFileName)
+                    End If
+                Catch ex As Exception
+                    cLog.msgBoxComm(ex, True)
+                End Try
             End If
             ' Example: appPath "C:\App", empty subDirectory and name "Orders" give
             ' "C:\App\LangRes\Grid\SubDir\Orders.xgrd" and "...\SubDir\Layout\Orders.xlay".
@@ -370,8 +374,12 @@ Partial Public Class clsGridRes
                 If t.Name = "DataSet" Then
                     Dim ds As DataSet
                     ds = gridMain.DataSource
-                    ' Uses the first table of the DataSet, not the DataMember.
-                    p.PageHeader = ds.Tables(0).TableName
+                    ' Uses the table named by the DataMember, or the first table when it is empty.
+                    If gridMain.DataMember <> "" Then
+                        p.PageHeader = ds.Tables(gridMain.DataMember).TableName
+                    Else
+                        p.PageHeader = ds.Tables(0).TableName
+                    End If
                 End If
                 If t.Name = "DataTable" Then
                     Dim tab As DataTable
