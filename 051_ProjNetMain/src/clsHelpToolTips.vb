@@ -69,7 +69,9 @@ Friend Class clsHelpToolTips
     ''' </summary>
     Friend Sub closeIt()
         Try
+            If isActive Then deActivateEdit()
             tt.RemoveAll()
+            tt.Dispose()
             tt = Nothing
             menuOnOff = Nothing
             mainFrm = Nothing
@@ -123,9 +125,12 @@ Friend Class clsHelpToolTips
 
     Private Sub insertDropDown(ByVal it As ToolStripMenuItem, ByVal setIt As Boolean)
         Try
-            For Each item As ToolStripMenuItem In it.DropDownItems
+            For Each entry As ToolStripItem In it.DropDownItems
+                Dim item As ToolStripMenuItem = TryCast(entry, ToolStripMenuItem)
+                If item Is Nothing Then Continue For
                 Try
-                    If setIt Then
+                    If menuOnOff Is item Then
+                    ElseIf setIt Then
                         AddHandler item.MouseDown, AddressOf clickOnHelp
                     Else
                         RemoveHandler item.MouseDown, AddressOf clickOnHelp
@@ -210,14 +215,15 @@ Friend Class clsHelpToolTips
             If e.Button = Windows.Forms.MouseButtons.Right Then
                 Dim ctlName As String = CType(sender, Object).name
 
-                Dim frm As New frmQuestToolTip(ctlName)
-                frm.ShowDialog()
-                If frm.edit Then
-                    editToolTip(ctlName)
-                End If
-                If frm.delete Then
-                    deleteToolTip(ctlName)
-                End If
+                Using frm As New frmQuestToolTip(ctlName)
+                    frm.ShowDialog()
+                    If frm.edit Then
+                        editToolTip(ctlName)
+                    End If
+                    If frm.delete Then
+                        deleteToolTip(ctlName)
+                    End If
+                End Using
             End If
         Catch ex As Exception
             cLog.msgBoxComm(ex, "Error Edit Help:", True)
@@ -252,7 +258,8 @@ Friend Class clsHelpToolTips
 
             End Try
 
-        Catch
+        Catch ex As Exception
+            cLog.msgBoxComm(ex, "Error Edit Help:", True)
         End Try
     End Sub
 
