@@ -578,8 +578,9 @@ Partial Public Class clsConnBuilder
     ''' </summary>
     Public Sub showLogdatei()
         Try
-            Dim frmLog As New frmLogdatei
-            frmLog.ShowDialog()
+            Using frmLog As New frmLogdatei
+                frmLog.ShowDialog()
+            End Using
         Catch ex As Exception
 
         End Try

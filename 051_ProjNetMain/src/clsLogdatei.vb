@@ -906,8 +906,9 @@ Friend Class clsLogdatei
   Public Function showLogdatei() As Long
     showLogdatei = 1
     Try
-      Dim tempForm As New frmLogdatei
-      tempForm.ShowDialog()
+      Using tempForm As New frmLogdatei
+        tempForm.ShowDialog()
+      End Using
     Catch ex As Exception
     End Try
   End Function

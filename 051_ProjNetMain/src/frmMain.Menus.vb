@@ -205,8 +205,9 @@ Partial Friend Class frmMain
                         Dim l As New frmLanguage
                         l.ShowDialog()
                     Case "ShowLogdatei"
-                        Dim l As New frmLogdatei
-                        l.ShowDialog()
+                        Using l As New frmLogdatei
+                            l.ShowDialog()
+                        End Using
                     Case "ShowWatchlist"
                         cBuild.showWatchList("")
                 End Select
