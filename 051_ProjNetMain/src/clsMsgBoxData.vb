@@ -16,6 +16,7 @@ Friend Class clsMsgBoxData
 
     Public Sub New(ByVal msgSource As String, ByVal userMsgText As String, Optional ByVal exceptDetail As String = "", Optional ByVal logType As clsConnBuilder.enumLogEntry = clsConnBuilder.enumLogEntry.ApplicationLog, Optional ByVal entryType As EventLogEntryType = EventLogEntryType.Information, Optional ByVal priority As Integer = 1, Optional ByVal plcVarName As String = "", Optional ByRef Fktkey As clsMsgBoxFunc = Nothing, Optional ByVal multiMsgBox As Collection = Nothing, Optional ByVal Reset As Short = 0, Optional ByVal colkey As String = "", Optional ByVal plcVarNameBool As String = "")
         msg = userMsgText
+        source = msgSource
         msgType = logType
         lType = entryType
         prior = priority
