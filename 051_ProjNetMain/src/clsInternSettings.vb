@@ -252,11 +252,11 @@ Class clsInternSettings
             dr = ds.Tables(name).Rows.Find(Setting)
             Try
                 ' Drops appPath and the following separator, e.g. "C:\Prog\cfg\a.xml" becomes
-                ' "cfg\a.xml". The prefix test ignores case. A value equal to appPath makes Remove
-                ' throw, and it is then stored unchanged.
+                ' "cfg\a.xml". The prefix test ignores case. A value equal to appPath is stored
+                ' unchanged.
                 If Setting.ToUpper.EndsWith("FILE") Then
                     If value.Contains(":") Then
-                        If value.ToUpper.StartsWith(appPath.ToUpper) Then
+                        If value.ToUpper.StartsWith(appPath.ToUpper & "\") Then
                             value = value.Remove(0, appPath.Length + 1)
                         End If
                     End If
@@ -304,7 +304,7 @@ Class clsInternSettings
                 Try
                     If setting.ToUpper.EndsWith("FILE") Then
                         If defaultValue.Contains(":") Then
-                            If defaultValue.ToUpper.StartsWith(appPath.ToUpper) Then
+                            If defaultValue.ToUpper.StartsWith(appPath.ToUpper & "\") Then
 
                                 defaultValue = defaultValue.Remove(0, appPath.Length + 1)
                             End If

@@ -112,7 +112,7 @@ Public Class clsMySettings
     ''' </summary>
     Public Sub close()
         Try
-            If dicSetRes.ContainsKey(name) Then
+            If dicSetRes.ContainsKey(name) AndAlso dicSetRes(name) Is Me Then
                 dicSetRes.Remove(name)
             End If
             dataSetSetting.Clear()
@@ -486,7 +486,7 @@ Public Class clsMySettings
                         End If
 
                         If value.Length > appPath.Length + 1 Then
-                            If value.ToUpper.StartsWith(appPath.ToUpper) Then
+                            If value.ToUpper.StartsWith(appPath.ToUpper & "\") Then
                                 value = value.Remove(0, appPath.Length + 1)
                             End If
                         End If
@@ -508,6 +508,13 @@ Public Class clsMySettings
                 Save()
             Else
                 Me.add(Setting, value, help)
+                If fav <> "" Then
+                    row = dataSetSetting.Tables(name).Rows.Find(Setting)
+                    If Not row Is Nothing Then
+                        row.Item("Favorite") = fav
+                        Save()
+                    End If
+                End If
             End If
 
         Catch ex As Exception
@@ -557,7 +564,7 @@ Public Class clsMySettings
                             End If
 
                             If defaultValue.Length > appPath.Length + 1 Then
-                                If defaultValue.ToUpper.StartsWith(appPath.ToUpper) Then
+                                If defaultValue.ToUpper.StartsWith(appPath.ToUpper & "\") Then
                                     defaultValue = defaultValue.Remove(0, appPath.Length + 1)
                                 End If
                             End If
@@ -644,7 +651,7 @@ Public Class clsMySettings
                 For Each row In dataSetSetting.Tables(name).Rows
                     key = row.Item("Setting").ToString
                     If Not colKey.Contains(key) Then
-                        row.Delete()
+                        dataSetSetting.Tables(name).Rows.Remove(row)
                         GoTo nextItem
                     Else
                         ' Only the first FunctionButtonStyle value that differs from

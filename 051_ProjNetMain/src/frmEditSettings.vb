@@ -256,7 +256,7 @@ Friend Class frmEditSettings
                         'auf laufwerk c, d, e etc.
                         'schauen ob pfad der app drin enthalten ist
                         If strRelFilename.Length > appPath.Length + 1 Then
-                            If strRelFilename.ToUpper.StartsWith(appPath.ToUpper) Then
+                            If strRelFilename.ToUpper.StartsWith(appPath.ToUpper & "\") Then
 
                                 ' This removes appPath plus the separator. For example,
                                 ' "C:\App\cfg\a.ini" becomes "cfg\a.ini". The length check keeps
@@ -304,7 +304,7 @@ Friend Class frmEditSettings
                             strRelPath = "#AppPath#"
                         End If
                         If strRelPath.Length > appPath.Length + 1 Then
-                            If strRelPath.ToUpper.StartsWith(appPath.ToUpper) Then
+                            If strRelPath.ToUpper.StartsWith(appPath.ToUpper & "\") Then
                                 strRelPath = strRelPath.Remove(0, appPath.Length + 1)
                             End If
                         End If

@@ -299,5 +299,19 @@ Public Class GridResourceTests
             Assert.Equal({"Erste", "Zweite"}, grid.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText).ToArray())
         End Using
     End Sub
+End Class
 
+Public Class SettingsFavoriteTests
+
+    ''' <summary>
+    ''' A new setting given with a favourite keeps that favourite.
+    ''' </summary>
+    <Fact>
+    Public Sub NewSettingKeepsItsFavorite()
+        TestEnv.newAppPath()
+        Dim s As New clsMySettings("FavSettings")
+        s.item("Neu", "Hilfe", "1") = "x"
+        Assert.Equal("1", s.Favorite("Neu"))
+        s.close()
+    End Sub
 End Class
