@@ -298,6 +298,15 @@ Friend Class clsNCIKanal
 
     Public Sub close()
         Try
+            If Not Me.tmrUpdate Is Nothing Then
+                Me.tmrUpdate.Enabled = False
+                Me.tmrUpdate.Dispose()
+                Me.tmrUpdate = Nothing
+            End If
+        Catch ex As Exception
+
+        End Try
+        Try
             If Not Me.dsNCI Is Nothing Then
                 Me.dsNCI.Clear()
             End If
@@ -644,7 +653,7 @@ Friend Class clsNCIKanal
             If Len(cmdVal) > 0 Then
                 stream = New AdsStream(Len(cmdVal))
                 writer = New AdsBinaryWriter(stream)
-                writer.Write(cmdVal)
+                writer.WritePlcAnsiString(cmdVal, Len(cmdVal))
                 ads.Write(8704 + kanalActive.KanalID, 4, stream)
             End If
         Catch ex As Exception
