@@ -82,6 +82,8 @@ Class clsRegistryWatcher
         Private mRoot As HKEY_ROOTS
         Private mPath, mID, mValue As String
         Private mStop As Boolean
+        Private mReady As New Threading.ManualResetEvent(False)
+        Private mError As Exception
 
 
         ReadOnly Property Root() As HKEY_ROOTS
@@ -124,6 +126,10 @@ Class clsRegistryWatcher
             Dim t As New Threading.Thread(AddressOf Watcher)
             t.IsBackground = True
             t.Start()
+            mReady.WaitOne()
+            If mError IsNot Nothing Then
+                Throw New InvalidOperationException("The registry notification query could not be started for " & NewID & ".", mError)
+            End If
         End Sub
 
 #End Region
@@ -143,9 +149,9 @@ Class clsRegistryWatcher
             ' mPath, so Path returns the doubled form afterwards.
             mPath = Replace(mPath, "\", "\\")
             ro = Nothing
-            WMI = GetObject("winmgmts:")
 
             Try
+                WMI = GetObject("winmgmts:")
                 If mValue = "" Then
                     qry = "SELECT * FROM RegistryKeyChangeEvent WHERE Hive='" & mRoot.ToString & "' AND KeyPath='" & Replace(mPath, "'", "\'") & "'"
                     Obj(0) = qry
@@ -156,7 +162,11 @@ Class clsRegistryWatcher
                     ro = CallByName(WMI, "ExecNotificationQuery", CallType.Method, Obj)
                 End If
             Catch ex As Exception
+                mError = ex
+                mReady.Set()
+                Exit Sub
             End Try
+            mReady.Set()
 
             While (True)
                 Try
