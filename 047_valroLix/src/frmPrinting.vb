@@ -223,6 +223,9 @@ Partial Friend Class frmPrinting
             Else
                 aktAppPath = applPath
             End If
+            If aktConn IsNot Nothing Then
+                aktConn.Close()
+            End If
             aktConn = New OleDb.OleDbConnection()
             aktConn.ConnectionString = DB_GetConString(aktAppPath & "\system\prog.mdb")
 
