@@ -593,6 +593,7 @@ Module modAutostart
                 Else
                     testErrMsg &= "  Log file path = " & vbTab & " <not set>"
                 End If
+                logKey.Close()
             End If
 
             ' Takes the maximum before it is raised, so the text below shows the old value.
