@@ -10,6 +10,7 @@ Module modRegistry
             '##########################################################
             'read registry
             regKeyHklm = Registry.LocalMachine.OpenSubKey("Software\Beckhoff\TWinCat-Application\" & regSubpath, False)
+            If regKeyHklm Is Nothing = True Then Return ""
             RegistryValue = ""
             RegistryValue = CStr(regKeyHklm.GetValue(regKey))
             regKeyHklm.Close()
@@ -125,12 +126,12 @@ Module modRegistry
                     Dim strRegAccesscurrentRow As String = regAccess.IdentityReference.ToString
                     If strRegAccesscurrentRow = strUserReadRegAccessName Then
                         Try
-                            If regAccess.RegistryRights = RegistryRights.FullControl Then foundUserReadRegAccess = True
+                            If regAccess.RegistryRights = (RegistryRights.ReadKey Or RegistryRights.WriteKey) Then foundUserReadRegAccess = True
                         Catch : End Try
                     Else
                         If strRegAccesscurrentRow = strEveryOneRegAccessName Then
                             Try
-                                If regAccess.RegistryRights = RegistryRights.FullControl Then foundEveryOneRegAccess = True
+                                If regAccess.RegistryRights = RegistryRights.ReadKey Then foundEveryOneRegAccess = True
                             Catch : End Try
                         Else
                         End If
@@ -138,6 +139,7 @@ Module modRegistry
                 Next
                 regKeyHklm.Close()
             Catch ex As Exception
+                setRegistryAccess = False
             End Try
 
             Try
@@ -146,7 +148,7 @@ Module modRegistry
                         regKeyHklm = Registry.LocalMachine.OpenSubKey("Software\Beckhoff\TWinCat-Application", True)
                         Dim securityOut As RegistrySecurity = regKeyHklm.GetAccessControl()
                         Dim usersAccount As RegistryAccessRule = _
-                            New RegistryAccessRule(strUserReadRegAccessName, RegistryRights.FullControl, _
+                            New RegistryAccessRule(strUserReadRegAccessName, RegistryRights.ReadKey Or RegistryRights.WriteKey, _
                             InheritanceFlags.ObjectInherit Or InheritanceFlags.ContainerInherit, _
                                 PropagationFlags.None, AccessControlType.Allow)
                         securityOut.SetAccessRule(usersAccount)
@@ -154,6 +156,7 @@ Module modRegistry
                         regKeyHklm.Close()
                     End If
                 Catch
+                    setRegistryAccess = False
                 Finally
                     If regKeyHklm IsNot Nothing Then regKeyHklm.Close()
                 End Try
@@ -162,7 +165,7 @@ Module modRegistry
                         regKeyHklm = Registry.LocalMachine.OpenSubKey("Software\Beckhoff\TWinCat-Application", True)
                         Dim securityOut As RegistrySecurity = regKeyHklm.GetAccessControl()
                         Dim usersAccount As RegistryAccessRule = _
-                            New RegistryAccessRule(strEveryOneRegAccessName, RegistryRights.FullControl, _
+                            New RegistryAccessRule(strEveryOneRegAccessName, RegistryRights.ReadKey, _
                             InheritanceFlags.ObjectInherit Or InheritanceFlags.ContainerInherit, _
                                 PropagationFlags.None, AccessControlType.Allow)
                         securityOut.SetAccessRule(usersAccount)
@@ -170,6 +173,7 @@ Module modRegistry
                         regKeyHklm.Close()
                     End If
                 Catch
+                    setRegistryAccess = False
                 Finally
                     If regKeyHklm IsNot Nothing Then regKeyHklm.Close()
                 End Try
@@ -191,7 +195,7 @@ Module modRegistry
             strCommand &= "ECHO Wait while closing running application" & vbCrLf
             strCommand &= "ECHO OFF" & vbCrLf
             strCommand &= ":test" & vbCrLf
-            strCommand &= "tasklist /FI ""IMAGENAME eq " & strAppPath & """ | find /I """ & strAppPath & """ > nul" & vbCrLf
+            strCommand &= "tasklist /FI ""IMAGENAME eq " & strExeFilename & """ | find /I """ & strExeFilename & """ > nul" & vbCrLf
             strCommand &= "IF %ERRORLEVEL% equ 0 goto test" & vbCrLf
             strCommand &= "echo Program " & strAppPath & " closed!" & vbCrLf
             strCommand &= "TIMEOUT /T 4" & vbCrLf
