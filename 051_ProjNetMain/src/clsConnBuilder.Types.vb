@@ -270,6 +270,8 @@ convert:
                 End Try
 
             End If
+            If Not BM Is Nothing Then BM.Dispose()
+            If Not img Is Nothing Then img.Dispose()
 
         Catch ex As System.Exception
         End Try
@@ -384,6 +386,7 @@ convert:
                 G.PageUnit = GraphicsUnit.Display
                 sz = G.MeasureString("8", l.Font)
             End Using
+            l.Dispose()
             s = New Size With {.Height = sz.Height, .Width = sz.Width}
         Catch exp As Exception
         Finally
@@ -402,6 +405,7 @@ convert:
                 G.PageUnit = GraphicsUnit.Display
                 sz = G.MeasureString("8", l.Font)
             End Using
+            l.Dispose()
         Catch exp As Exception
         Finally
             getFontSizeAsGraphic = sz
@@ -415,6 +419,7 @@ End Class
         Private dom As Xml.XmlDocument
         Private WithEvents bGrid As C1.Win.C1TrueDBGrid.C1TrueDBGrid
         Private WithEvents sGrid As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+        Private editRow, editCol As Integer
         ''' <summary>
         ''' Any exception leaves the pop-up grid unbound and hidden. The base grid is then not
         ''' hooked, so no write-back happens.
@@ -453,16 +458,18 @@ End Class
                 Dim w, t As Integer
                 w = 0
                 t = 0
-                ' w ends as the width of the column at index baseGrid.Col. If Col is past the last
-                ' column, w is the last column's width.
+                ' w ends as the summed widths of the columns up to index baseGrid.Col. If Col is past
+                ' the last column, w is the width of all columns.
                 For Each col In baseGrid.Splits(0).DisplayColumns
-                    w = col.Width
+                    w = w + col.Width
                     If baseGrid.Col = t Then Exit For
                     t = t + 1
                 Next
                 grid.Left = baseGrid.Left + baseGrid.RecordSelectorWidth + w
                 grid.Top = baseGrid.Top + baseGrid.RowTop(baseGrid.Row)
                 grid.Visible = True
+                editRow = baseGrid.Row
+                editCol = baseGrid.Col
                 bGrid = baseGrid
                 sGrid = grid
 
@@ -481,8 +488,8 @@ End Class
             End Try
         End Function
         ''' <summary>
-        ''' Any move in the base grid closes the pop-up and stores the edit. The handler stays
-        ''' attached, so every later move writes again.
+        ''' Any move in the base grid closes the pop-up and stores the edit in the cell it was
+        ''' opened for. The handler is then detached, so later moves write nothing.
         ''' </summary>
         Private Sub bGrid_RowColChange(ByVal sender As Object, ByVal e As C1.Win.C1TrueDBGrid.RowColChangeEventArgs) Handles bGrid.RowColChange
             sGrid.Visible = False
@@ -490,6 +497,7 @@ End Class
             sGrid.UpdateData()
             ' The cell gets the whole DataSet as GetXml text, without the DOCTYPE of the loaded
             ' string.
-            bGrid.Item(bGrid.Row, bGrid.Col) = ds.GetXml.ToString
+            bGrid.Item(editRow, editCol) = ds.GetXml.ToString
+            bGrid = Nothing
         End Sub
     End Class
