@@ -957,8 +957,10 @@ Friend Class clsFktButton
                         If up Then
                             If fktButtonStyle >= 3 Then
                                 lb.BackColor = b.BackColor
-                            Else
+                            ElseIf fktLabelBackColor <> 0 Then
                                 lb.BackColor = Color.FromArgb(fktLabelBackColor)
+                            Else
+                                lb.BackColor = If(fktButtonStyle = 0, Color.DarkBlue, Color.DarkGray)
                             End If
                             lb.BorderStyle = BorderStyle.None
                         Else
@@ -1516,7 +1518,6 @@ Friend Class clsFktButton
                 Else
                     isActive = True
                 End If
-                isActive = True
                 Me.Invalidate() 'redraw the control
             End Set
         End Property
@@ -1678,6 +1679,7 @@ Friend Class clsFktButton
                         Using textBrush As New SolidBrush(fontcol)
                             G.DrawString(MyBase.Text, Font, textBrush, Me.ClientRectangle, text) 'paint the text
                         End Using
+                        text.Dispose()
                     Case 0
                         If MyBase.Text = "" Then
                             drawImage(G, img, Me.ClientRectangle)
@@ -1740,6 +1742,7 @@ Friend Class clsFktButton
             Using textBrush As New SolidBrush(StringColor)
                 Graphics.DrawString(Me.Text, Font, textBrush, strRec, strFormat)
             End Using
+            strFormat.Dispose()
         End Sub
 
         Public Sub drawImage(ByRef Graphics As Graphics, ByRef img As Image, ByVal rec As Rectangle)
