@@ -96,7 +96,9 @@ Partial Public Class clsADS
                                             bmp = appPath & "\Bilder\" & bmp
                                             If System.IO.File.Exists(bmp) Then
                                                 Try
+                                                    Dim oldImg As IDisposable = TryCast(CallByName(c.ctrl, c.propName, CallType.Get), IDisposable)
                                                     CallByName(c.ctrl, c.propName, CallType.Set, Image.FromFile(bmp))
+                                                    If oldImg IsNot Nothing Then oldImg.Dispose()
                                                 Catch ex As Exception
 
                                                 End Try

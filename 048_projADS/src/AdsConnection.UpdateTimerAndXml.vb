@@ -125,8 +125,10 @@ Partial Public Class AdsConnection
                                             If File.Exists(sData) Then
                                                 Try
                                                     ' Image.FromFile keeps the file locked while the
-                                                    ' image is in use.
+                                                    ' image is in use, so the replaced image is disposed.
+                                                    Dim oldImg As IDisposable = TryCast(CallByName(conn.ctrl, conn.propName, CallType.Get), IDisposable)
                                                     CallByName(conn.ctrl, conn.propName, CallType.Set, Image.FromFile(sData))
+                                                    If oldImg IsNot Nothing Then oldImg.Dispose()
                                                 Catch ex As Exception
 
                                                 End Try
