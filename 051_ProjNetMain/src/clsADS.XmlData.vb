@@ -88,7 +88,9 @@ Partial Public Class clsADS
                                             sopt = appPath & "\Bilder\" & sopt
                                             If IO.File.Exists(sopt) Then
                                                 Try
+                                                    Dim oldImg As IDisposable = TryCast(CallByName(ux.ctrl, ux.propName, CallType.Get), IDisposable)
                                                     CallByName(ux.ctrl, ux.propName, CallType.Set, Drawing.Image.FromFile(sopt))
+                                                    If oldImg IsNot Nothing Then oldImg.Dispose()
                                                 Catch ex As Exception
                                                 End Try
                                             Else
