@@ -447,7 +447,7 @@ Partial Public Class clsADS
                 End Try
 
                 ' sym.Size in bytes is the extra argument passed to AddDeviceNotificationEx for
-                ' the array, string and big-type conversions.
+                ' the array, string and big-type conversions (a UInt32 array takes a quarter).
                 refresh1(0) = myClsConnection.sym.Size
                 ' The Boolean and UInt32 array conversions register and return here, so they never
                 ' reach the string handling or the shared registration below.
@@ -466,6 +466,7 @@ Partial Public Class clsADS
 
                     ElseIf myClsConnection.convertType = clsAdsConnData.enumAdsConvertType.Uint32Array Then
                         systemtype = System.Type.GetType("System.UInt32[]")
+                        refresh1(0) = myClsConnection.sym.Size \ 4
                         myClsConnection.hdlConnect = ads.AddDeviceNotificationEx(myClsConnection.varName,
                             TwinCAT.Ads.AdsTransMode.OnChange, myClsConnection.refresh, 0, myClsConnection, systemtype, refresh1)
                         If myClsConnection.hdlConnect <> 0 Then

@@ -419,7 +419,8 @@ Partial Public Class AdsConnection
 
             End Try
 
-            ' The symbol size is used as the array length for array conversions and big types.
+            ' The symbol size is used as the array length for array conversions and big types
+            ' (a UInt32 array takes a quarter of it below).
             tabSize(0) = cAdsConnData1.sym.Size
 
 
@@ -446,6 +447,7 @@ Partial Public Class AdsConnection
 
                 If cAdsConnData1.convertType = clsAdsConnData.enumAdsConvertType.Uint32Array Then
                     expTyp = System.Type.GetType("System.UInt32[]")
+                    tabSize(0) = cAdsConnData1.sym.Size \ 4
 
                     cAdsConnData1.hdlConnect = AdsClient.AddDeviceNotificationEx(cAdsConnData1.varName, AdsTransMode.OnChange, cAdsConnData1.refresh, 0, cAdsConnData1, expTyp, tabSize)
                     If Not cAdsConnData1.hdlConnect = 0 Then

@@ -471,8 +471,8 @@ Partial Public Class clsADS
             ' ADST_BIGTYPE symbols are accepted only as BoolArray, or when useBigType is set. With
             ' useBigType the data arrives as a Byte[] of the symbol size.
             If cAdsConnDataOld.sym.Datatype <> TwinCAT.Ads.AdsDatatypeId.ADST_BIGTYPE Then
-                ' BoolArray and Uint32Array subscribe here with the symbol size as the array
-                ' length and return at once, so getTypeFromADSType is never asked.
+                ' BoolArray and Uint32Array subscribe here with the element count of the symbol as
+                ' the array length and return at once, so getTypeFromADSType is never asked.
                 If cAdsConnDataOld.convertType = clsAdsConnData.enumAdsConvertType.BoolArray Then
                     'Boolean*array*datatype
                     adsType = System.Type.GetType("System.Boolean[]")
@@ -505,6 +505,7 @@ Partial Public Class clsADS
                 If cAdsConnDataOld.convertType = clsAdsConnData.enumAdsConvertType.Uint32Array Then
                     'Uint32*array*datatype
                     adsType = System.Type.GetType("System.UInt32[]")
+                    arLen(0) = cAdsConnDataOld.sym.Size \ 4
                     cAdsConnDataOld.hdlConnect = ads.AddDeviceNotificationEx(cAdsConnDataOld.varName, _
                                         AdsTransMode.OnChange, _
                                         cAdsConnDataOld.refresh, _

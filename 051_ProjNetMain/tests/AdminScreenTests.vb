@@ -572,6 +572,28 @@ Public Class AdminScreenTests
     End Sub
 
     ''' <summary>
+    ''' The fault list reads the PLC's message array and nothing past it: with the array full, a fault
+    ''' number in the variable behind it (MAIN.Speed) is no message.
+    ''' </summary>
+    <Fact>
+    Public Sub PlcFaultListReadsOnlyTheMessageArray()
+        Main()
+        Env.cBuild.showPlcErrList()
+        Dim l = Shown(Of frmErrorList)()
+        Dim faults = Function() Enumerable.Range(0, l.grid.Rows.Count).Select(Function(r) Convert.ToString(l.grid(r, "Meldetext"))).ToList()
+        Dim speed = Env.client.ReadSymbol("MAIN.Speed", GetType(Integer), False)
+        Try
+            Env.client.WriteSymbol("MAIN.Speed", 1, False)
+            Env.client.WriteSymbol("GVL.collect_msg_current_array", New UInteger() {2, 3, 4, 5, 6, 7, 8, 9, 10, 11}, False)
+            Assert.True(PlcScreenTests.Bis(Function() faults().Count >= 10))
+            Assert.DoesNotContain(faults(), Function(m) m.StartsWith("Not-Aus"))
+        Finally
+            Env.client.WriteSymbol("GVL.collect_msg_current_array", New UInteger(9) {}, False)
+            Env.client.WriteSymbol("MAIN.Speed", speed, False)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The Help user function (Help~Show~file under appPath) opens the help file; a missing file is
     ''' reported. Mono has no program for a .chm: the start fails and the code logs it.
     ''' </summary>
