@@ -422,9 +422,7 @@ Partial Public Class AdsConnection
                                 End Try
                                 AdsClient = New TcAdsClient
 
-                                ' Cleared so that repeated failing attempts reuse this client
-                                ' instead of creating another one. It is set again once Run is
-                                ' reached.
+                                ' Cleared here. It is set again once Run is reached.
                                 wasConnected = False
                             End If
                         Catch ex As Exception
