@@ -20,7 +20,7 @@ Module modException
         stError = "Exception: "
         ret = MsgBoxResult.Ok
         Try
-            stError += ex.Source & "  " & ex.Message
+            stError += ex.Source & "  " & ex.ToString()
             ret = msgboxEx(stError)
         Catch ex1 As Exception
         End Try
@@ -67,7 +67,7 @@ Module modException
             Catch ex2 As Exception
             End Try
 
-            ' The box shows only the message. The call trace goes to the event log alone.
+            ' The box shows only the given text. The call trace goes to the event log alone.
             stError = ex
             ' Returns Ok when the box was never shown.
             ret = MsgBox(stError, MsgBoxStyle.OkCancel + MsgBoxStyle.SystemModal)

@@ -11,7 +11,7 @@ Module modException
         Dim msgtx As String = "Exception: "
         msgboxEx = MsgBoxResult.Ok
         Try
-            msgtx = msgtx & ex.Source & "  " & ex.Message
+            msgtx = msgtx & ex.Source & "  " & ex.ToString()
             msgboxEx = msgboxEx(msgtx)
         Catch ex1 As Exception
         End Try

@@ -17,7 +17,7 @@ Module modException
       Dim fehler As String = "Exception: "
       msgboxEx = MsgBoxResult.Ok
       Try
-         fehler &= ex.Source & "  " & ex.Message
+         fehler &= ex.Source & "  " & ex.ToString()
          msgboxEx = msgboxEx(fehler)
       Catch exx As Exception
       End Try
@@ -55,7 +55,7 @@ Module modException
             Call EventLog.WriteEntry(My.Application.Info.Title, fehler, EventLogEntryType.Error, 0, 0)
          Catch exx2 As Exception
          End Try
-         ' The box shows only the message, without the stack detail written to the log.
+         ' The box shows only the given text, without the call stack detail written to the log.
          fehler = ex
          msgboxEx = MsgBox(fehler, MsgBoxStyle.OkCancel Or MsgBoxStyle.SystemModal, Nothing)
       Catch exx As Exception

@@ -18,7 +18,7 @@ Module modException
         Try
 
             ' If ex is Nothing, the error is caught and Ok is returned without showing anything.
-            exmeld = exmeld & ex.Source & "  " & ex.Message
+            exmeld = exmeld & ex.Source & "  " & ex.ToString()
             ret = msgboxEx(exmeld)
 
         Catch
