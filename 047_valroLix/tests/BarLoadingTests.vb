@@ -5,26 +5,32 @@ Imports valroLix
 ''' clsCommWithPLC stamps the bar's StabDaten.BarInput in the database and in the list.
 ''' </summary>
 Public Class BarLoadingTests
+    ''' <summary>
+    ''' The loading list as the part's callers hand it over: the list's rows in the data set "PVC", with the
+    ''' part's own Jet connection (System.Data.OleDb of the part).
+    ''' </summary>
+    Private Shared Function LoadingList(rows As Data.DataTable) As clsCommWithPLC.clsCommData
+        Dim ds As New Data.DataSet("PVC")
+        ds.Tables.Add(rows)
+        rows.TableName = "BeladeProdMenge"
+        Dim conn As Object = Activator.CreateInstance(GetType(clsCommWithPLC).Assembly.GetType("System.Data.OleDb.OleDbConnection"),
+                                                      "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.Combine(Env.appPath, "System", "prog.mdb"))
+        Return New clsCommWithPLC.clsCommData With {.ds = ds, .dsListe = "BeladeProdMenge", .connDatabase = conn}
+    End Function
+
     <Fact>
     Public Sub QuitBarStampsTheFirstOpenBarOfTheLoadingList()
         Env.Start()
         Env.Sql("prog.mdb", "INSERT INTO LosNamen (LosName) VALUES ('Q1'); INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Freigabe) VALUES " &
                 "(1,'Q1',1,'P70','2026-03-01 08:00:00'),(2,'Q1',2,'P70','2026-03-01 08:00:00')")
-        Dim ds As New Data.DataSet("PVC")
-        ds.Tables.Add(Env.Sql("prog.mdb", "SELECT * FROM BeladeProdMenge WHERE LosName = 'Q1'"))
-        ds.Tables(0).TableName = "BeladeProdMenge"
-        ' The part's own Jet connection (System.Data.OleDb of the part, as its callers hand it over).
-        Dim conn As Object = Activator.CreateInstance(GetType(clsCommWithPLC).Assembly.GetType("System.Data.OleDb.OleDbConnection"),
-                                                      "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.Combine(Env.appPath, "System", "prog.mdb"))
-        Dim daten As New clsCommWithPLC.clsCommData With {.ds = ds, .dsListe = "BeladeProdMenge"}
-        daten.connDatabase = conn
+        Dim daten = LoadingList(Env.Sql("prog.mdb", "SELECT * FROM BeladeProdMenge WHERE LosName = 'Q1'"))
 
         Assert.Equal(2, New clsCommWithPLC(Env.appPath).Set_QuitBar(daten, New clsCommWithPLC.cAdsConnection With {.msgPlcVarName = ""}))
 
         Dim bars = Env.Sql("prog.mdb", "SELECT StabNr, BarInput FROM StabDaten WHERE LosName = 'Q1' ORDER BY StabNr")
         Assert.NotEqual("", bars.Rows(0)("BarInput").ToString())
         Assert.True(IsDBNull(bars.Rows(1)("BarInput")))
-        Assert.Equal(bars.Rows(0)("BarInput").ToString(), ds.Tables(0).Rows(0)("BarInput").ToString())
+        Assert.Equal(bars.Rows(0)("BarInput").ToString(), daten.ds.Tables(0).Rows(0)("BarInput").ToString())
     End Sub
 
     ''' <summary>
@@ -53,12 +59,7 @@ Public Class BarLoadingTests
         Env.Start()
         Env.Sql("prog.mdb", "INSERT INTO LosNamen (LosName) VALUES ('Q2'); INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Freigabe, BarInput) VALUES " &
                 "(1,'Q2',1,'P70','2026-03-01 08:00:00','x'),(2,'Q2',2,'P70','2026-03-01 08:00:00','x'),(3,'Q2',3,'P70','2026-03-01 08:00:00','x')")
-        Dim ds As New Data.DataSet("PVC")
-        ds.Tables.Add(Env.Sql("prog.mdb", "SELECT * FROM BeladeProdMenge WHERE LosName = 'Q2'"))
-        ds.Tables(0).TableName = "BeladeProdMenge"
-        Dim conn As Object = Activator.CreateInstance(GetType(clsCommWithPLC).Assembly.GetType("System.Data.OleDb.OleDbConnection"),
-                                                      "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.Combine(Env.appPath, "System", "prog.mdb"))
-        Dim daten As New clsCommWithPLC.clsCommData With {.ds = ds, .dsListe = "BeladeProdMenge", .connDatabase = conn}
+        Dim daten = LoadingList(Env.Sql("prog.mdb", "SELECT * FROM BeladeProdMenge WHERE LosName = 'Q2'"))
 
         Assert.Equal(2, New clsCommWithPLC(Env.appPath).Set_QuitBar(daten, New clsCommWithPLC.cAdsConnection With {.msgPlcVarName = ""}, 1))
 
@@ -75,12 +76,7 @@ Public Class BarLoadingTests
         Env.Sql("prog.mdb", "INSERT INTO LosNamen (LosName) VALUES ('Q3'); INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Freigabe) VALUES " &
                 "(1,'Q3',1,'P70','2026-03-01 08:00:00'),(2,'Q3',2,'P70','2026-03-01 08:00:00');" &
                 "INSERT INTO TeileDaten (LosName, StabNr, TeileNr, TeileLaenge) VALUES ('Q3',1,1,1000),('Q3',2,2,1000)")
-        Dim ds As New Data.DataSet("PVC")
-        ds.Tables.Add(Env.Sql("prog.mdb", "SELECT * FROM BeladeProdMenge WHERE LosName = 'Q3'"))
-        ds.Tables(0).TableName = "BeladeProdMenge"
-        Dim conn As Object = Activator.CreateInstance(GetType(clsCommWithPLC).Assembly.GetType("System.Data.OleDb.OleDbConnection"),
-                                                      "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.Combine(Env.appPath, "System", "prog.mdb"))
-        Dim daten As New clsCommWithPLC.clsCommData With {.ds = ds, .dsListe = "BeladeProdMenge", .connDatabase = conn}
+        Dim daten = LoadingList(Env.Sql("prog.mdb", "SELECT * FROM BeladeProdMenge WHERE LosName = 'Q3'"))
         Dim plc As New clsCommWithPLC(Env.appPath)
 
         Assert.Equal(2, plc.CancelDelete_PVCBarFromDB(12, daten, "Q3", 1))
