@@ -66,7 +66,6 @@ Partial Public Class clsADS
             anz(0) = d.Size
             typ = getTypeFromADSType(d)
             If typ Is Nothing Then
-                strVal = ""
                 adsErrOut("Type not supported! ReadFromPLC strVal", SPSVarName, ADSDatatypeName.ToString, Nothing)
                 GoTo L0
             Else

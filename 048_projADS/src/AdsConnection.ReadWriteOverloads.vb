@@ -53,7 +53,6 @@ Partial Public Class AdsConnection
                 sz(0) = s.Size
                 typ = getTypeFromADSType(s)
                 If typ Is Nothing Then
-                    strVal = ""
                     adsErrOut("Type not supported! ReadFromPLC strVal", SPSVarName, sret.ToString, Nothing)
                     Exit Function
                 Else

@@ -58,7 +58,6 @@ Partial Public Class clsADS
             length(0) = adsSymbol.Size
             typ = modADS.getTypeFromADSType(adsSymbol)
             If (typ Is Nothing) Then
-                strVal = ""
                 adsErrOut("Type not supported! ReadFromPLC strVal", SPSVarName, adstype.ToString, Nothing)
                 Exit Function
             End If
