@@ -11,7 +11,7 @@ Module modException
 
 
     ''' <summary>
-    ''' Builds "Exception: &lt;Source&gt;  &lt;Message&gt;" and passes it to the string overload. If
+    ''' Builds "Exception: &lt;Source&gt;  &lt;ex.ToString()&gt;" (message and stack trace) and passes it to the string overload. If
     ''' building it fails, for example because ex is Nothing, nothing is shown and Ok is returned.
     ''' </summary>
     Friend Function msgboxEx(ex As Exception) As MsgBoxResult

@@ -4,7 +4,7 @@ Imports System.Reflection
 Module modException
     Friend cAppData As Object = Nothing
     ''' <summary>
-    ''' Builds "Exception: &lt;Source&gt;  &lt;Message&gt;". The result stays Ok if building the
+    ''' Builds "Exception: &lt;Source&gt;  &lt;ex.ToString()&gt;" (message and stack trace). The result stays Ok if building the
     ''' text fails.
     ''' </summary>
     Friend Function msgboxEx(ByVal ex As Exception) As MsgBoxResult
