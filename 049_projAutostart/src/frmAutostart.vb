@@ -36,21 +36,15 @@ Friend Class frmAutostart
     Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Try
             Dim reg As Microsoft.Win32.RegistryKey
-            ' Both branches write the same command, so the file type's open command is rewritten
-            ' on each start. This keeps it pointing at the current executable path, with the
+            ' The file type's open command is rewritten on each start, whether the type exists or
+            ' not. This keeps it pointing at the current executable path, with the
             ' opened file's path as argument. Failures, for example missing rights on ClassesRoot,
             ' are ignored.
             reg = My.Computer.Registry.ClassesRoot.OpenSubKey("ev_auto_file")
-            If reg Is Nothing Then
-                Using cmdKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey("ev_auto_file\shell\open\command")
-                    cmdKey.SetValue("", Application.ExecutablePath & " ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
-                End Using
-            Else
-                reg.Close()
-                Using cmdKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey("ev_auto_file\shell\open\command")
-                    cmdKey.SetValue("", Application.ExecutablePath & " ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
-                End Using
-            End If
+            If reg IsNot Nothing Then reg.Close()
+            Using cmdKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey("ev_auto_file\shell\open\command")
+                cmdKey.SetValue("", Application.ExecutablePath & " ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
+            End Using
 
         Catch ex As Exception
 
