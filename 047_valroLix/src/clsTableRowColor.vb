@@ -61,8 +61,17 @@ Public Class clsTableRowColor
 
 
     Private currentDomain
-    ' The process-wide exception handlers are attached by the first instance only.
-    Private Shared handlersAdded As Boolean = False
+    ''' <summary>
+    ''' The process-wide exception handlers are attached once, before the first instance.
+    ''' </summary>
+    Shared Sub New()
+        Try
+            AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf MYExceptionHandler
+            AddHandler Application.ThreadException, AddressOf MYThreadHandler
+        Catch ex As Exception
+
+        End Try
+    End Sub
 
 
     ''' <summary>
@@ -118,15 +127,6 @@ Public Class clsTableRowColor
     Public Sub New(ByRef selGrid As C1.Win.C1TrueDBGrid.C1TrueDBGrid)
 
         Try
-            If Not handlersAdded Then
-                AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf MYExceptionHandler
-                AddHandler Application.ThreadException, AddressOf MYThreadHandler
-                handlersAdded = True
-            End If
-        Catch ex As Exception
-
-        End Try
-        Try
             ' SetUnhandledExceptionMode throws once the application has created windows, so
             ' construction goes on without it.
             Call Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
@@ -175,15 +175,6 @@ Public Class clsTableRowColor
                    Optional ByVal schemaSrc As String = "",
                    Optional ByVal fontSize As String = "")
 
-        Try
-            If Not handlersAdded Then
-                AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf MYExceptionHandler
-                AddHandler Application.ThreadException, AddressOf MYThreadHandler
-                handlersAdded = True
-            End If
-        Catch ex As Exception
-
-        End Try
         Try
             Call Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
         Catch ex As Exception
