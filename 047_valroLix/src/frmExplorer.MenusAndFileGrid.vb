@@ -688,7 +688,6 @@ Partial Friend Class frmExplorer
                     oStringFormat.Alignment = StringAlignment.Near
 
                     e.Graphics.DrawString(e.Text, oFont, oTextBrush, rect, oStringFormat)
-                    oTextBrush.Dispose()
                 End If
             Catch
 
