@@ -1401,20 +1401,13 @@ Partial Public Class clsCommWithPLC
             dsProddataPLC = ds.Clone
 
             Dim dRows As DataRow()
+            ' PVC lists sort by the joined Stabdaten.ID column and other lists by ID.
+            Dim idSort As String = If(plcItemName.Length = 0, "Stabdaten.ID ASC, StabNr ASC", "ID ASC, StabNr ASC")
             If onlyAckBars Then
-                ' In this layout an empty BarInput also counts as unacknowledged. PVC lists sort
-                ' by the joined Stabdaten.ID column and other lists by ID.
-                If plcItemName.Length = 0 Then
-                    dRows = ds.Tables(dsL).Select("Not BarInput Is Null And BarInput <> ''", "Stabdaten.ID ASC, StabNr ASC")
-                Else
-                    dRows = ds.Tables(dsL).Select("Not BarInput Is Null And BarInput <> ''", "ID ASC, StabNr ASC")
-                End If
+                ' In this layout an empty BarInput also counts as unacknowledged.
+                dRows = ds.Tables(dsL).Select("Not BarInput Is Null And BarInput <> ''", idSort)
             Else
-                If plcItemName.Length = 0 Then
-                    dRows = ds.Tables(dsL).Select("", "Stabdaten.ID ASC, StabNr ASC")
-                Else
-                    dRows = ds.Tables(dsL).Select("", "ID ASC, StabNr ASC")
-                End If
+                dRows = ds.Tables(dsL).Select("", idSort)
             End If
 
             If dRows.Count < arrSize Then
