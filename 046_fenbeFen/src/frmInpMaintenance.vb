@@ -855,13 +855,9 @@ Friend Class frmInpMaintenance
                 If Not picFile.Contains("\") Then picFile = basePath & "\" & picFile
                 If Not picFile.Contains(".") Then picFile &= BASEEXT_TOOLPICTURES
                 If Not IO.File.Exists(picFile) Then
-                    displPicture.Image = Nothing
-                    If displayedImage IsNot Nothing Then displayedImage.Dispose()
+                    clearPicture()
                 Else
-                    Dim oldImage As Image = displPicture.Image
-                    displPicture.Image = Nothing
-                    If oldImage IsNot Nothing AndAlso oldImage IsNot displayedImage Then oldImage.Dispose()
-                    If displayedImage IsNot Nothing Then displayedImage.Dispose()
+                    clearPicture()
                     displayedImage = New Bitmap(picFile)
                     Try
                         displPicture.Image = cBase.ConnBuilder.StyleIcons.ImageScalToSize(displayedImage, displPicture.Width, displPicture.Height, False)
@@ -871,11 +867,19 @@ Friend Class frmInpMaintenance
                     End Try
                 End If
             Else
-                displPicture.Image = Nothing
-                If displayedImage IsNot Nothing Then displayedImage.Dispose()
+                clearPicture()
             End If
         Catch ex As Exception
         End Try
+    End Sub
+    ''' <summary>
+    ''' Empties the picture box and disposes the shown (scaled) image and the loaded bitmap.
+    ''' </summary>
+    Private Sub clearPicture()
+        Dim oldImage As Image = displPicture.Image
+        displPicture.Image = Nothing
+        If oldImage IsNot Nothing AndAlso oldImage IsNot displayedImage Then oldImage.Dispose()
+        If displayedImage IsNot Nothing Then displayedImage.Dispose()
     End Sub
     Private Sub showHelpfile(ByVal helpFile As String, ByVal basePath As String)
         '------------------------------------------------
