@@ -140,29 +140,23 @@ Partial Public Class clsConnBuilder
                                         ' primary key. ID is preferred over Ident, and the chosen
                                         ' column is also recorded in c.PrimaryKey.
                                         If ds.Tables(tableName).PrimaryKey.Count = 0 Then
-                                            If Not ds.Tables(tableName).Columns.Contains("ID") AndAlso Not ds.Tables(tableName).Columns.Contains("Ident") Then
-                                                cLog.msgBoxComm("No Primary Key found! Table:" & tableName & "!" & vbNewLine & akFiles)
-                                                catDat = ds.Tables(tableName).Columns(0)
+                                            If ds.Tables(tableName).Columns.Contains("ID") Then
+                                                catDat = ds.Tables(tableName).Columns("ID")
                                                 pKey(0) = catDat
+                                                ds.Tables(tableName).PrimaryKey = pKey
+                                                c.PrimaryKey = catDat.ColumnName
                                             Else
-                                                If ds.Tables(tableName).Columns.Contains("ID") Then
-                                                    catDat = ds.Tables(tableName).Columns("ID")
+                                                If ds.Tables(tableName).Columns.Contains("Ident") Then
+                                                    catDat = ds.Tables(tableName).Columns("Ident")
                                                     pKey(0) = catDat
                                                     ds.Tables(tableName).PrimaryKey = pKey
                                                     c.PrimaryKey = catDat.ColumnName
                                                 Else
-                                                    If ds.Tables(tableName).Columns.Contains("Ident") Then
-                                                        catDat = ds.Tables(tableName).Columns("Ident")
-                                                        pKey(0) = catDat
-                                                        ds.Tables(tableName).PrimaryKey = pKey
-                                                        c.PrimaryKey = catDat.ColumnName
-                                                    Else
-                                                        cLog.msgBoxComm("No Primary Key found! Table:" & tableName & "!" & vbNewLine & akFiles)
-                                                        catDat = ds.Tables(tableName).Columns(0)
-                                                        pKey(0) = catDat
-                                                    End If
-
+                                                    cLog.msgBoxComm("No Primary Key found! Table:" & tableName & "!" & vbNewLine & akFiles)
+                                                    catDat = ds.Tables(tableName).Columns(0)
+                                                    pKey(0) = catDat
                                                 End If
+
                                             End If
 
                                         Else
