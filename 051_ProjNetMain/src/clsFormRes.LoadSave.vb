@@ -260,9 +260,7 @@ Partial Public Class clsFormRes
 
 
                     Try
-                        RemoveHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
-                        AddHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
-                        If Not inMouseMoveCol(obj) Then colMouseMoveCtrl.Add(obj)
+                        hookMouseMove(obj)
                     Catch ex As Exception
                     End Try
 
@@ -291,9 +289,7 @@ Partial Public Class clsFormRes
                 Case "C1TrueDBGrid"
 
                     Try
-                        RemoveHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
-                        AddHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
-                        If Not inMouseMoveCol(obj) Then colMouseMoveCtrl.Add(obj)
+                        hookMouseMove(obj)
                     Catch ex As Exception
                     End Try
 
@@ -330,9 +326,7 @@ Partial Public Class clsFormRes
                 Case "C1TrueDBDropdown"
 
                     Try
-                        RemoveHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
-                        AddHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
-                        If Not inMouseMoveCol(obj) Then colMouseMoveCtrl.Add(obj)
+                        hookMouseMove(obj)
                     Catch ex As Exception
                     End Try
                     Try
@@ -351,9 +345,7 @@ Partial Public Class clsFormRes
                 Case "ctrlNetPictureBox"
 
                     Try
-                        RemoveHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
-                        AddHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
-                        If Not inMouseMoveCol(obj) Then colMouseMoveCtrl.Add(obj)
+                        hookMouseMove(obj)
                     Catch ex As Exception
                     End Try
                     Try
@@ -378,9 +370,7 @@ Partial Public Class clsFormRes
                             ' Only a control at the top of a walk can still be unnamed here.
                             ' Unnamed children are named before recursion.
                             If obj.Name <> "" Then
-                                RemoveHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
-                                AddHandler obj.MouseMove, AddressOf Me.MouseMoveCtrl
-                                If Not inMouseMoveCol(obj) Then colMouseMoveCtrl.Add(obj)
+                                hookMouseMove(obj)
                             End If
 
                         Catch ex As Exception

@@ -14,9 +14,7 @@ Partial Public Class clsFormRes
         retL = 0
         '_________________________________
         Try
-            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
+            hookMouseMove(ctrl)
         Catch ex As Exception
 
         End Try
@@ -238,9 +236,7 @@ Partial Public Class clsFormRes
         retL = 0
         '_________________________________
         Try
-            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
+            hookMouseMove(ctrl)
         Catch ex As Exception
 
         End Try
@@ -411,9 +407,7 @@ Partial Public Class clsFormRes
         retL = 0
         '_________________________________
         Try
-            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
+            hookMouseMove(ctrl)
         Catch ex As Exception
 
         End Try

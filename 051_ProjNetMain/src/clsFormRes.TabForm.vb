@@ -17,9 +17,7 @@ Partial Public Class clsFormRes
         ' The handler is registered before the Nothing test. For Nothing the call throws and the
         ' empty Catch swallows it.
         Try
-            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
+            hookMouseMove(ctrl)
         Catch ex As Exception
 
         End Try
@@ -276,9 +274,7 @@ Partial Public Class clsFormRes
         Dim flagnew As Boolean
 
         Try
-            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
+            hookMouseMove(ctrl)
         Catch ex As Exception
 
         End Try
@@ -469,9 +465,7 @@ Partial Public Class clsFormRes
 
 
         Try
-            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
+            hookMouseMove(ctrl)
         Catch ex As Exception
 
         End Try

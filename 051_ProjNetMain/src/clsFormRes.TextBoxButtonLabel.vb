@@ -78,6 +78,21 @@ Partial Public Class clsFormRes
     End Function
 
     ''' <summary>
+    ''' Joins the item's MouseMove to MouseMoveCtrl once, also when refresh or reload walks the form
+    ''' again, and records the item in colMouseMoveCtrl.
+    ''' </summary>
+    Private Sub hookMouseMove(ByVal ctrl As Control)
+        RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
+        AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
+        If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
+    End Sub
+    Private Sub hookMouseMove(ByVal ctrl As ToolStripItem)
+        RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
+        AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
+        If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
+    End Sub
+
+    ''' <summary>
     ''' Applies the stored row to a text box: font size, user-function object and enabled state, and
     ''' records it in colCtrl. Text and colours are not read from the row here.
     ''' </summary>
@@ -87,9 +102,7 @@ Partial Public Class clsFormRes
             ' MouseMove is removed first and the control is listed once in colMouseMoveCtrl.
             ' This runs before the Nothing check, so a Nothing control
             ' throws here and the exception is swallowed.
-            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
+            hookMouseMove(ctrl)
         Catch ex As Exception
         End Try
 
@@ -217,9 +230,7 @@ Partial Public Class clsFormRes
         Dim flagDefault As Boolean
 
         Try
-            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
+            hookMouseMove(ctrl)
         Catch ex As Exception
         End Try
 
@@ -535,9 +546,7 @@ Partial Public Class clsFormRes
     Friend Overridable Function getItem(ByVal ctrl As Label) As Long
         Dim flagDefault As Boolean
         Try
-            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl)
+            hookMouseMove(ctrl)
         Catch ex As Exception
         End Try
 

@@ -20,9 +20,7 @@ Partial Public Class clsFormRes
         Try
             ' This runs before the Nothing check. For a Nothing item the failure is swallowed
             ' here, and the check below skips everything else.
-            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl, Nothing, Nothing, Nothing)
+            hookMouseMove(ctrl)
         Catch ex As Exception
         End Try
 
@@ -212,9 +210,7 @@ Partial Public Class clsFormRes
         Dim res As Long = 0
 
         Try
-            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl, Nothing, Nothing, Nothing)
+            hookMouseMove(ctrl)
         Catch ex As Exception
         End Try
 
@@ -294,9 +290,7 @@ Partial Public Class clsFormRes
         Dim res As Long = 0
 
         Try
-            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl, Nothing, Nothing, Nothing)
+            hookMouseMove(ctrl)
         Catch ex As Exception
         End Try
 
@@ -436,9 +430,7 @@ Partial Public Class clsFormRes
         Dim res As Long = 0
 
         Try
-            RemoveHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            AddHandler ctrl.MouseMove, AddressOf MouseMoveCtrl
-            If Not inMouseMoveCol(ctrl) Then colMouseMoveCtrl.Add(ctrl, Nothing, Nothing, Nothing)
+            hookMouseMove(ctrl)
         Catch ex As Exception
         End Try
 
