@@ -160,11 +160,7 @@ Public Class clsMySettings
 
     End Function
     Public Sub saveToDisk()
-        Try
-            saveSettings(False)
-        Catch ex As Exception
-            Throw
-        End Try
+        saveSettings(False)
     End Sub
     Private Function saveSettings(Optional ByVal fireEvent As Boolean = False) As Long
         saveSettings = 1
