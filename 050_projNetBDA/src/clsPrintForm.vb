@@ -16,7 +16,6 @@ Class clsPrintForm
     Private m_Header As String
     Private m_Zoom As Single
     Private m_AutoZoom As Boolean = True
-    Private m_Preview As Boolean
     Private m_FontName As String
     Private m_FontSize As Integer
     Private m_FontBold As Boolean
@@ -59,7 +58,6 @@ Class clsPrintForm
     Public Sub Print(Optional ByVal mZoom As Single = 100, Optional ByVal mZoomAutomatic As Boolean = True, Optional ByVal mImageHorizontalCenter As Boolean = True, Optional ByVal AsPreview As Boolean = False, Optional ByVal PrinterName As String = Nothing)
         ' PrintPage reads these fields when each page renders, so they must be set before the
         ' preview or print starts.
-        Me.m_Preview = AsPreview
         Me.m_Zoom = mZoom
         Me.m_AutoZoom = mZoomAutomatic
         Me.m_ImageHorizontalCenter = mImageHorizontalCenter

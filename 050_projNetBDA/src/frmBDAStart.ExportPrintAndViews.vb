@@ -22,7 +22,6 @@ Partial Friend Class frmBDAStart
       Dim columnName As String = e.Column.DataColumn.DataField.ToUpper
       strDruck = formatTime(value)
       Dim brush As System.Drawing.Brush
-      Dim negativeValue As Int32 = 0
       If value < 900 Then
         Dim bg As Color = e.Style.BackColor
         brush = New SolidBrush(bg)

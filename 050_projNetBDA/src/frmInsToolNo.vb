@@ -169,9 +169,7 @@ Friend Class frmInsToolNo
         Err().Clear()
         Dim strsql As String
         Dim db As New ADODB.Connection
-        Dim datenbank As String = appPath & "\System\ProductionLog.mdb"
-        If BDAConnectionString <> "" Then datenbank = BDAConnectionString
-        db.ConnectionString = getConnStr(datenbank)
+        db.ConnectionString = frmShowWartung.connString()
         db.Open()
         Dim rst As ADODB.Recordset
 
