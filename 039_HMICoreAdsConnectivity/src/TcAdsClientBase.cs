@@ -22,7 +22,7 @@ namespace HMI.Core.AdsConnectivity
 
         #region Private Memebers
         /// <summary>
-        /// This list is guarded by notificationListLock while entries are added, connected or
+        /// This list is guarded by notificationListLock while entries are added, removed, connected or
         /// disconnected.
         /// </summary>
         private List<TcAdsNotificationItem> notificationList;
@@ -547,15 +547,18 @@ namespace HMI.Core.AdsConnectivity
 
             try
             {
-                foreach (var storedItem in notificationList)
+                lock (notificationListLock)
                 {
-                    // Only the first match is removed; several entries with the same address and
-                    // handler need one call each. Returning inside the loop is fine because
-                    // enumeration stops before the list is used again.
-                    if (storedItem.IndexGroup == indexGroup && storedItem.IndexOffset == indexOffset && storedItem.ValueChangedEvent == plcVariableHandler)
+                    foreach (var storedItem in notificationList)
                     {
-                        this.DeleteDeviceNotification(storedItem.NotificationHandle);
-                        return this.RemoveNotificationItem(storedItem);
+                        // Only the first match is removed; several entries with the same address and
+                        // handler need one call each. Returning inside the loop is fine because
+                        // enumeration stops before the list is used again.
+                        if (storedItem.IndexGroup == indexGroup && storedItem.IndexOffset == indexOffset && storedItem.ValueChangedEvent == plcVariableHandler)
+                        {
+                            this.DeleteDeviceNotification(storedItem.NotificationHandle);
+                            return this.RemoveNotificationItem(storedItem);
+                        }
                     }
                 }
 
@@ -582,12 +585,15 @@ namespace HMI.Core.AdsConnectivity
 
             try
             {
-                foreach (var storedItem in notificationList)
+                lock (notificationListLock)
                 {
-                    if (storedItem.SymbolName == plcVariableName && storedItem.ValueChangedEvent == plcVariableHandler)
+                    foreach (var storedItem in notificationList)
                     {
-                        this.DeleteDeviceNotification(storedItem.NotificationHandle);
-                        return this.RemoveNotificationItem(storedItem);
+                        if (storedItem.SymbolName == plcVariableName && storedItem.ValueChangedEvent == plcVariableHandler)
+                        {
+                            this.DeleteDeviceNotification(storedItem.NotificationHandle);
+                            return this.RemoveNotificationItem(storedItem);
+                        }
                     }
                 }
 
