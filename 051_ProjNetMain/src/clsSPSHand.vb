@@ -147,7 +147,6 @@ Friend Class clsSPSHand
                                     rastendState = Not rastendState
                                     plcRes = cAds.WriteToPLC(varName, rastendState, False)
                                 End If
-                                plcRes = cAds.WriteToPLC(varName, rastendState, False)
                             Else
                                 ' The primary key is the bit offset into plcVar. A non-numeric key
                                 ' throws, the exception is caught and nothing is written. Negative
@@ -340,7 +339,7 @@ endOut:
                         rowID = Convert.ToInt32(varName)
                     End If
                     ' An ID outside the status array leaves the cell styled as off.
-                    If rowID < plcBoolStatus.GetUpperBound(0) Then
+                    If rowID <= plcBoolStatus.GetUpperBound(0) Then
                         If plcBoolStatus(rowID) = True Then
                             aktState = True
                         End If
@@ -518,6 +517,7 @@ endOut:
 
             e.Graphics.DrawString(txt, col.Style.Font, brush, cellRectF, format)
             brush.Dispose()
+            format.Dispose()
             ' Stops the grid from drawing the cell again over this output.
             e.Handled = True
         Catch
@@ -576,12 +576,12 @@ endOut:
                     If varName <> "" Then
                         rowID = Convert.ToInt32(varName)
                     End If
-                    If rowID < plcBool.GetUpperBound(0) Then
+                    If rowID <= plcBool.GetUpperBound(0) Then
                         If plcBool(rowID) = True Then
                             e.CellStyle.BackColor = Color.DarkRed
                         End If
                     End If
-                    If rowID < plcBoolStatus.GetUpperBound(0) Then
+                    If rowID <= plcBoolStatus.GetUpperBound(0) Then
                         If plcBoolStatus(rowID) Then
                             e.CellStyle.ForegroundImage = fRefresh.imgEditFrm.Images("LICHTEIN")
                             e.CellStyle.ForeGroundPicturePosition = ForeGroundPicturePositionEnum.RightOfText
