@@ -7,11 +7,11 @@ Imports System.Xml
 Class clsTranslate
 
     Const Name = "LanguageHelper"
-    Private Const ReplacementAnd = "%27"
-    Private Const ReplacementHash = "%24"
-    Private Const ReplacementPlus = "%2C"
-    Private Const ReplacementGT = "%3F"
-    Private Const ReplacementLT = "%3D"
+    Private Const ReplacementAnd = "%26"
+    Private Const ReplacementHash = "%23"
+    Private Const ReplacementPlus = "%2B"
+    Private Const ReplacementGT = "%3E"
+    Private Const ReplacementLT = "%3C"
 
     Private proxyAssigned As Boolean
 
@@ -25,41 +25,45 @@ Class clsTranslate
             Dim returnText As String = ""
 
             Dim myWebClient As System.Net.WebClient = New System.Net.WebClient
-            Dim start = "<span title="""
-            Url = "http://translate.google.com/?hl=en&ie=UTF8&text=" & s & "&langpair=" & sourceLName & "%7C" & targetLName
+            Try
+                Dim start = "<span title="""
+                Url = "http://translate.google.com/?hl=en&ie=UTF8&text=" & s & "&langpair=" & sourceLName & "%7C" & targetLName
 
-            If myWebClient IsNot Nothing Then
-                ' A proxy is set only when proxyAddress is not empty.
-                If proxyAddress <> "" Then myWebClient.Proxy = New System.Net.WebProxy(proxyAddress)
-                returnText = myWebClient.DownloadString(Url)
+                If myWebClient IsNot Nothing Then
+                    ' A proxy is set only when proxyAddress is not empty.
+                    If proxyAddress <> "" Then myWebClient.Proxy = New System.Net.WebProxy(proxyAddress)
+                    returnText = myWebClient.DownloadString(Url)
 
-                returnText = returnText.Replace("<br>", vbNewLine)
+                    returnText = returnText.Replace("<br>", vbNewLine)
 
-                ' Collects the text between each span-with-title tag and the next "<" and appends
-                ' the pieces in order. For example, <span title="Hallo">Hello</span> adds "Hello".
-                ' An empty span text ends the scan.
-                While True
-                    Dim sp As Integer = returnText.IndexOf(start)
-                    If sp > 0 Then
-                        returnText = returnText.Substring(sp + start.Length)
-                        sp = returnText.IndexOf(">")
+                    ' Collects the text between each span-with-title tag and the next "<" and appends
+                    ' the pieces in order. For example, <span title="Hallo">Hello</span> adds "Hello".
+                    ' An empty span text ends the scan.
+                    While True
+                        Dim sp As Integer = returnText.IndexOf(start)
                         If sp > 0 Then
-                            returnText = returnText.Substring(sp + 1)
-                            sp = returnText.IndexOf("<")
+                            returnText = returnText.Substring(sp + start.Length)
+                            sp = returnText.IndexOf(">")
                             If sp > 0 Then
-                                Translate &= returnText.Substring(0, sp)
+                                returnText = returnText.Substring(sp + 1)
+                                sp = returnText.IndexOf("<")
+                                If sp > 0 Then
+                                    Translate &= returnText.Substring(0, sp)
+                                Else
+                                    Exit While
+                                End If
                             Else
                                 Exit While
                             End If
                         Else
                             Exit While
                         End If
-                    Else
-                        Exit While
-                    End If
-                End While
+                    End While
+                End If
+            Finally
+                myWebClient.Dispose()
                 myWebClient = Nothing
-            End If
+            End Try
 
         Catch ex As Exception
 
@@ -99,8 +103,8 @@ Class clsTranslate
             Dim u As New UTF8Encoding(True, True)
             Dim dBuffer() As [Byte]
 
-            'convert to xml security element
-            s = System.Security.SecurityElement.Escape(s)
+            'percent-encode quotes for the query
+            s = s.Replace("'", "%27").Replace("""", "%22")
 
             'convert to byte-stream
             dBuffer = u.GetBytes(s)
