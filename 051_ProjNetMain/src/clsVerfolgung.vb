@@ -511,7 +511,7 @@ Friend Class clsVerfolgung
                             ' Mirroring counts from the other end. With min=1 and max=9, position
                             ' 1 becomes 9 and 9 becomes 1.
                             If spiegeln Then nr = max - nr + min    'positionsnummer
-                            If nr >= 0 And nr <= max Then
+                            If nr >= min And nr <= max Then
 
                                 aktVal = Str(z)
 
@@ -614,7 +614,7 @@ Friend Class clsVerfolgung
 
             If spiegeln Then aktPos = max - aktPos + min                'positionsnummer
 
-            If aktPos >= 0 And aktPos <= max Then
+            If aktPos >= min And aktPos <= max Then
                 Dim pvwText As String = colName.DataColumn.CellText(e.Row)
                 Dim pvwText_ar() As String = pvwText.Split(CChar("#"))
                 Dim color_VL As Color
@@ -750,6 +750,7 @@ Friend Class clsVerfolgung
                 lgBrush = New LinearGradientBrush(p1, p2, color_HL, GetLighterColor(color_HL, 150))
 
                 e.Graphics.FillRectangle(lgBrush, e.CellRect)
+                lgBrush.Dispose()
 
                 ft = New Font(colName.Style.Font.FontFamily.Name, 7.8, FontStyle.Bold)
                 stSize = e.Graphics.MeasureString("1", ft)
@@ -762,6 +763,7 @@ Friend Class clsVerfolgung
 
                 fRect = New System.Drawing.RectangleF(e.CellRect.X + 8, e.CellRect.Y + stSize.Height + 4, e.CellRect.Width - 16, e.CellRect.Height - stSize.Height - 12)
                 e.Graphics.FillRectangle(lgBrush, fRect)
+                lgBrush.Dispose()
 
 
                 ' With sunken False the edge is drawn raised, light on top and left and dark at
@@ -777,6 +779,7 @@ Friend Class clsVerfolgung
 
                 stSize.Height = stSize.Height + 4
                 ' ft is cleared so the value text is drawn in the cell style font.
+                ft.Dispose()
                 ft = CType(Nothing, Font)
 
                 fRect = New System.Drawing.RectangleF(e.CellRect.X, e.CellRect.Y + stSize.Height, e.CellRect.Width, e.CellRect.Height - stSize.Height)
@@ -809,6 +812,7 @@ Friend Class clsVerfolgung
         End Try
         ' The cell is always marked handled, so the grid draws nothing of its own, also for
         ' positions outside the range.
+        frmt.Dispose()
         e.Handled = True
     End Sub
 
@@ -827,6 +831,7 @@ Friend Class clsVerfolgung
                 pn.StartCap = Drawing2D.LineCap.Round
                 pn.DashCap = Drawing2D.DashCap.Round
                 gr.DrawRectangle(pn, rect)
+                pn.Dispose()
 
                 rect.X += 1
                 rect.Y += 1
@@ -834,6 +839,7 @@ Friend Class clsVerfolgung
                 rect.Height -= 2
                 pn = New System.Drawing.Pen(GetLighterColor(col, 60))
                 gr.DrawRectangle(pn, rect)
+                pn.Dispose()
 
                 rect.X += 1
                 rect.Y += 1
@@ -841,6 +847,7 @@ Friend Class clsVerfolgung
                 rect.Height -= 2
                 pn = New System.Drawing.Pen(col)
                 gr.DrawRectangle(pn, rect)
+                pn.Dispose()
 
             Case BorderStyle.Fixed3D
                 ' cr(0) and cr(1) are the outer and inner top-left lines, and cr(2) and cr(3) the
@@ -862,12 +869,14 @@ Friend Class clsVerfolgung
                 gr.DrawLine(pn, rect.X,
                             rect.Y + rect.Height - 1, rect.X, rect.Y)
                 gr.DrawLine(pn, rect.X, rect.Y, rect.X + rect.Width - 1, rect.Y)
+                pn.Dispose()
 
                 pn = New System.Drawing.Pen(cr(1))
                 gr.DrawLine(pn, rect.X + 1, rect.Y + rect.Height - 2,
                             rect.X + 1, rect.Y + 1)
                 gr.DrawLine(pn, rect.X + 1, rect.Y + 1,
                             rect.X + rect.Width - 2, rect.Y + 1)
+                pn.Dispose()
 
                 pn = New System.Drawing.Pen(cr(2))
 
@@ -875,12 +884,14 @@ Friend Class clsVerfolgung
                             rect.X + rect.Width - 1, rect.Y + rect.Height - 1)
                 gr.DrawLine(pn, rect.X + rect.Width - 1,
                     rect.Y + rect.Height - 1, rect.X + rect.Width - 1, rect.Y)
+                pn.Dispose()
 
                 pn = New System.Drawing.Pen(cr(3))
                 gr.DrawLine(pn, rect.X + 1, rect.Y + rect.Height - 2,
                             rect.X + rect.Width - 2, rect.Y + rect.Height - 2)
                 gr.DrawLine(pn, rect.X + rect.Width - 2,
                             rect.Y + rect.Height - 2, rect.X + rect.Width - 2, rect.Y + 1)
+                pn.Dispose()
         End Select
 
 
