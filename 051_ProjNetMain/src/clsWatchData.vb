@@ -24,6 +24,7 @@ Public Class clsWatchData
             lAdd.visibleVar = visibleVar
             lAdd.lockedRights = lockedRights
             lAdd.type = type
+            lAdd.autosize = autosize
             If ds IsNot Nothing Then
                 ' DataSet.Clone copies only the schema (tables, columns, relations), not the rows,
                 ' so the copy starts with empty tables.
