@@ -138,7 +138,9 @@ Friend Class clsWriteMaschdat
             Exit Sub
         End If
         Try
-            colMasch.Add(r)
+            SyncLock colMasch
+                colMasch.Add(r)
+            End SyncLock
             If isMaschInit Then
                 If Not work.IsBusy Then
                     work.RunWorkerAsync()
@@ -197,6 +199,11 @@ Friend Class clsWriteMaschdat
             Else
                 ' Rows added while draining are handled in the same run.
                 Do While (colMasch.Count > 0)
+                    ' doMasch leaves the row queued while ADS or the XML server is unavailable, so
+                    ' the run ends here and a later timer tick starts the worker again.
+                    If cAds Is Nothing OrElse cXMLDataSvr Is Nothing OrElse Not cAds.isRunning Then
+                        Exit Do
+                    End If
                     isWriteDone = True
                     Try
                         doMasch()
@@ -240,7 +247,9 @@ Friend Class clsWriteMaschdat
 
             If colMasch.Count > 0 Then
                 ' Collection is 1-based, so item 1 is the oldest queued row.
-                dr = colMasch.Item(1)
+                SyncLock colMasch
+                    dr = colMasch.Item(1)
+                End SyncLock
                 Try
                     Dim xmlDoc As XmlDocument
                     Dim docPath = ""
@@ -504,12 +513,16 @@ Friend Class clsWriteMaschdat
                 End If
                 ' Reached only without an exception. The catch below removes the row as well, so a
                 ' failing row cannot block the queue.
-                colMasch.Remove(1)
+                SyncLock colMasch
+                    colMasch.Remove(1)
+                End SyncLock
             End If
         Catch ex As Exception
-            If colMasch.Count > 0 Then
-                colMasch.Remove(1)
-            End If
+            SyncLock colMasch
+                If colMasch.Count > 0 Then
+                    colMasch.Remove(1)
+                End If
+            End SyncLock
         End Try
     End Sub
 
@@ -570,10 +583,10 @@ Friend Class clsWriteMaschdat
             End If
         Catch ex As Exception
             If Not sXml = "" Then
-                cLog.msgBoxComm(ex, "Error Write WriteXmlToSymbol: " + plc + vbCrLf + sXml.Substring(0, 150), True)
+                cLog.msgBoxComm(ex, "Error Write WriteXmlToSymbol: " + plc + vbCrLf + Strings.Left(sXml, 150), True)
             Else
 
-                cLog.msgBoxComm(ex, "Error Write WriteXmlToSymbol: " + plc + "  XPath:" + XPath + vbCrLf + ds.GetXml.Substring(0, 150), True)
+                cLog.msgBoxComm(ex, "Error Write WriteXmlToSymbol: " + plc + "  XPath:" + XPath + vbCrLf + Strings.Left(ds.GetXml, 150), True)
             End If
 
         End Try
@@ -665,7 +678,7 @@ Friend Class clsWriteMaschdat
                         Try
                             dw.ReadXml(newXmlFn)
                         Catch ex As Exception
-                            cLog.msgBoxComm(ex, "Error load File to DataSet: " + newXmlFn + "   PLC:" + plc + "  XPath:" + XPath + vbCrLf + ds.GetXml.Substring(0, 150), True)
+                            cLog.msgBoxComm(ex, "Error load File to DataSet: " + newXmlFn + "   PLC:" + plc + "  XPath:" + XPath + vbCrLf + Strings.Left(ds.GetXml, 150), True)
                             Exit Function
                         End Try
                         Dim i As Integer
@@ -707,7 +720,7 @@ Friend Class clsWriteMaschdat
                                         Next
                                         Return r
                                     Catch ex As Exception
-                                        cLog.msgBoxComm("Error write field:" + field + " to PLC PLC:" + plc + "  XPath:" + XPath + vbCrLf + ds.GetXml.Substring(0, 150))
+                                        cLog.msgBoxComm("Error write field:" + field + " to PLC PLC:" + plc + "  XPath:" + XPath + vbCrLf + Strings.Left(ds.GetXml, 150))
                                         Return r
                                     End Try
                                 Else
@@ -715,19 +728,19 @@ Friend Class clsWriteMaschdat
                                     ' position, so index 0 is the first column. An index beyond
                                     ' the column count is only logged.
                                     If i >= t.Columns.Count Then
-                                        cLog.msgBoxComm("PLC Var size too small ! Datasize of PLC:" + plc + "  XPath:" + XPath + vbCrLf + ds.GetXml.Substring(0, 150))
+                                        cLog.msgBoxComm("PLC Var size too small ! Datasize of PLC:" + plc + "  XPath:" + XPath + vbCrLf + Strings.Left(ds.GetXml, 150))
                                     Else
                                         If t.Columns(i).ColumnMapping = MappingType.Element Then
                                             t.Rows(t.Rows.Count - 1)(i) = v
                                         Else
-                                            cLog.msgBoxComm("Error Write WriteXmlToSymbol: Datasize of PLC:" + plc + "  XPath:" + XPath + vbCrLf + ds.GetXml.Substring(0, 150))
+                                            cLog.msgBoxComm("Error Write WriteXmlToSymbol: Datasize of PLC:" + plc + "  XPath:" + XPath + vbCrLf + Strings.Left(ds.GetXml, 150))
                                         End If
 
                                     End If
 
                                 End If
                             Catch ex As Exception
-                                cLog.msgBoxComm(ex, "Error Write WriteXmlToSymbol: " + plc + "  XPath:" + XPath + vbCrLf + ds.GetXml.Substring(0, 150), True)
+                                cLog.msgBoxComm(ex, "Error Write WriteXmlToSymbol: " + plc + "  XPath:" + XPath + vbCrLf + Strings.Left(ds.GetXml, 150), True)
 
                             End Try
 
@@ -751,12 +764,12 @@ Friend Class clsWriteMaschdat
                                 dw.WriteXml(appPath + "\xml\" + plc + ".xml")
                             End If
                         Catch ex As Exception
-                            cLog.msgBoxComm(ex, "Error Write WriteXmlToSymbol: " + plc + "  XPath:" + XPath + vbCrLf + dw.GetXml.Substring(0, 150), True)
+                            cLog.msgBoxComm(ex, "Error Write WriteXmlToSymbol: " + plc + "  XPath:" + XPath + vbCrLf + Strings.Left(dw.GetXml, 150), True)
                             dw.WriteXml(appPath + "\xml\" + plc + ".err")
                         End Try
 
                     Catch ex As Exception
-                        cLog.msgBoxComm(ex, "Error Write WriteXmlToSymbol: " + plc + "  XPath:" + XPath + vbCrLf + ds.GetXml.Substring(0, 150), True)
+                        cLog.msgBoxComm(ex, "Error Write WriteXmlToSymbol: " + plc + "  XPath:" + XPath + vbCrLf + Strings.Left(ds.GetXml, 150), True)
                         ds.WriteXml(appPath + "\xml\" + plc + ".err")
                     End Try
                 Else
@@ -764,7 +777,7 @@ Friend Class clsWriteMaschdat
                 End If
             End If
         Catch ex As Exception
-            cLog.msgBoxComm(ex, "Error Write WriteXmlToSymbol: " + plc + "  XPath:" + XPath + vbCrLf + ds.GetXml.Substring(0, 150), True)
+            cLog.msgBoxComm(ex, "Error Write WriteXmlToSymbol: " + plc + "  XPath:" + XPath + vbCrLf + Strings.Left(ds.GetXml, 150), True)
             ds.WriteXml(appPath + "\xml\" + plc + ".err")
 
         End Try
