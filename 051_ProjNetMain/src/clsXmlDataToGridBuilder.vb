@@ -36,6 +36,10 @@ Module modUpdate
             Dim newer As Boolean = False
             Dim dix As Integer = 0
 
+            If Not prog Is Nothing Then
+                prog.close()
+                prog = Nothing
+            End If
             If Not frm Is Nothing Then
                 prog = New clsProgress(frm)
             Else
@@ -117,7 +121,8 @@ Module modUpdate
                         GoTo Cleanup
                     End If
                 Catch ex As Exception
-
+                    MsgBox("Error update Application!" & vbCrLf & ex.ToString, MsgBoxStyle.SystemModal)
+                    GoTo Cleanup
                 End Try
                 If Not newer Then
                     MsgBox("Application is up to date!", MsgBoxStyle.SystemModal)
@@ -149,9 +154,11 @@ Module modUpdate
                     prog.text = "Copy program!"
                 Catch ex As Exception
                     MsgBox("Error Read Update:" & ex.ToString, MsgBoxStyle.SystemModal)
+                    dlst.Close()
+                    dirReqResponse.Close()
                     GoTo Cleanup
                 End Try
-                If ff <> "" And ftp_dt.ToString <> "" Then
+                If ff <> "" And (ftp_dt <> Date.MinValue Or Not ff.Contains(".")) Then
 
                     If ff.Contains(".") Then
                         flist.Add(New clsFtpData(ff, ftp_dt))
@@ -160,9 +167,13 @@ Module modUpdate
                     End If
                 Else
                     MsgBox("Error read file info! " & ff & "/" & ftp_dt, MsgBoxStyle.SystemModal)
+                    dlst.Close()
+                    dirReqResponse.Close()
                     GoTo Cleanup
                 End If
             Loop
+            dlst.Close()
+            dirReqResponse.Close()
 
             If dix = 0 Then
                 MsgBox("No DLL's found!", MsgBoxStyle.SystemModal)
@@ -289,6 +300,7 @@ Cleanup:
             req.Credentials = Credentials
             Dim response As Net.FtpWebResponse = req.GetResponse()
             getFtpFileTime = response.LastModified
+            response.Close()
         Catch ex As Exception
 
         End Try
