@@ -36,7 +36,7 @@ Friend NotInheritable Class frmAbout
         Me.LabelProductName.Text = My.Application.Info.ProductName
         Me.LabelVersion.Text = String.Format("Version {0}", My.Application.Info.Version.ToString)
         Try
-            Me.LabelVersion.Text = Me.LabelVersion.Text & "  " & System.IO.File.GetLastAccessTime(Application.ExecutablePath)
+            Me.LabelVersion.Text = Me.LabelVersion.Text & "  " & System.IO.File.GetLastWriteTime(Application.ExecutablePath)
         Catch ex As Exception
         End Try
         '
