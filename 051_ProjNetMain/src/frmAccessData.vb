@@ -79,7 +79,7 @@ Partial Friend Class frmAccessData
                 resGChild1.close()
             End If
             If Not resGChild2 Is Nothing Then
-                resGChild3.close()
+                resGChild2.close()
             End If
             If Not resGChild3 Is Nothing Then
                 resGChild3.close()
@@ -1111,7 +1111,7 @@ Partial Friend Class frmAccessData
 
                 Else
                     If getRowFilterString <> "" Then
-                        getRowFilterString = getRowFilterString & " and  " & col & "=" & val & " "
+                        getRowFilterString = getRowFilterString & " and  " & getRowFilterString("", col, val)
                     Else
                         ' A space-separated pair gives an inclusive range: "10 20" gives (col>=10
                         ' and col<=20).
@@ -1359,10 +1359,14 @@ Partial Friend Class frmAccessData
     Private Function formatSqlLiteral(ByVal val As String) As String
         Dim num As Double
         Dim flag As Boolean
-        ' Numbers are accepted only in invariant format and returned trimmed, so "1.5" passes and
-        ' "1,5" is rejected. Booleans become True/False. Anything else throws.
+        ' Numbers in invariant format are returned trimmed, so "1.5" passes. Numbers in the current
+        ' culture's format are returned in invariant format. Booleans become True/False. Anything
+        ' else throws.
         If Double.TryParse(val, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, num) Then
             Return val.Trim
+        End If
+        If Double.TryParse(val, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.CurrentCulture, num) Then
+            Return num.ToString("R", System.Globalization.CultureInfo.InvariantCulture)
         End If
         If Boolean.TryParse(val, flag) Then
             Return If(flag, "True", "False")
