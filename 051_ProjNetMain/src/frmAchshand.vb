@@ -4,6 +4,7 @@ Friend Class frmAchshand
   Private WithEvents resF As clsFormRes
   Private resG As clsGridRes
   Private col As New Collection
+  Private imgFrg As New System.Collections.Generic.Dictionary(Of String, System.Drawing.Image)
 
   ''' <summary>
   ''' A user close only hides the form, after saving the grid layout, so the same instance and its
@@ -14,8 +15,11 @@ Friend Class frmAchshand
     Try
       If e.CloseReason = CloseReason.UserClosing Then
         e.Cancel = True
-        resG.Save()
-        Me.Hide()
+        Try
+          resG.Save()
+        Catch ex As Exception
+        End Try
+        closeIt()
         Return
       End If
     Catch ex As Exception
@@ -345,7 +349,12 @@ Friend Class frmAchshand
           bldNo = appPath & "\Bilder\Achshand\" & fInfo & ".png"
           If System.IO.File.Exists(bldNo) Then
             Try
-              e.CellStyle.BackgroundImage = System.Drawing.Image.FromFile(bldNo)
+              Dim img As System.Drawing.Image = Nothing
+              If Not imgFrg.TryGetValue(bldNo, img) Then
+                img = System.Drawing.Image.FromFile(bldNo)
+                imgFrg(bldNo) = img
+              End If
+              e.CellStyle.BackgroundImage = img
             Catch ex As Exception
             End Try
           Else
