@@ -61,6 +61,8 @@ Friend Class frmDeleteLanguage
             ' The box accepts typed text; empty text deletes nothing.
             Dim s As String = ComboBox1.Text
             s = s.Replace("LG_", "") 'remove the LG_ prefix
+            ' Built-in languages become empty so nothing is deleted.
+            If s = "Neutral" Or s = "German" Or s = "English" Then s = ""
             If s <> "" Then
                 ' The language in use is never deleted, only reported.
                 If s = aktLanguageStr Then
@@ -75,7 +77,7 @@ Friend Class frmDeleteLanguage
                 End If
             End If
         Catch ex As Exception
-
+            cLog.msgBoxComm(ex.Message)
         End Try
     End Sub
 End Class

@@ -272,6 +272,23 @@ Public Class AdminScreenTests
         End Try
     End Sub
 
+    ''' <summary>A built-in language typed into frmDeleteLanguage (not in its list) stays.</summary>
+    <Fact>
+    Public Sub BuiltInLanguageIsNotDeleted()
+        Dim e = FormResources(Main())
+        Try
+            Dialog(Of frmEditResource)(Sub() e.mnuLanguageResource.PerformClick(),
+                Sub(r) Dialog(Of frmDeleteLanguage)(Sub() r.mnuDeleteLanguage.PerformClick(),
+                    Sub(d)
+                        d.ComboBox1.Text = "English"
+                        d.btnDelete.PerformClick()
+                    End Sub))
+            Assert.Contains("English", LanguageColumns())
+        Finally
+            e.ende()
+        End Try
+    End Sub
+
     Private Shared Function LanguageColumns() As List(Of String)
         Return Sql("SELECT name FROM pragma_table_info('Resources')")
     End Function
