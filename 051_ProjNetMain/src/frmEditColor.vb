@@ -59,7 +59,7 @@ Friend Class frmEditColor
         Try
             ' Input made only of decimal digits is read as a decimal ARGB value, so a hex value
             ' needs a letter, "&h" or "#" to reach the hex branch.
-            If IsNumeric(txtDezimalColor.Text) = True Then
+            If IsNumeric(txtDezimalColor.Text) = True AndAlso txtDezimalColor.Text.Trim.ToLower.StartsWith("&h") = False Then
                 setColor = Val(txtDezimalColor.Text).ToString
             Else
                 tmpStr = txtDezimalColor.Text
@@ -68,6 +68,10 @@ Friend Class frmEditColor
                 tmpStr = tmpStr.Replace("&", "")
                 tmpStr = tmpStr.Replace("h", "")
                 tmpStr = tmpStr.Replace("#", "")
+                If tmpStr = "" Then
+                    setColor = ""
+                    Exit Sub
+                End If
                 ' Short hex input is padded with leading zeros to six digits, so "ff" becomes
                 ' blue.
                 While tmpStr.Length < 6
@@ -222,7 +226,7 @@ Friend Class frmEditColor
                 Case "DG_SelectedRowColor"
                     tmpColor = gridSelectedRowColor
                 Case "DG_SelectedRowColor2"
-                    tmpColor = gridSelectedRowColor
+                    tmpColor = gridSelectedRowColor2
                 Case "DG_SelectedCellColor"
                     tmpColor = gridSelectedCellColor
                 Case "DG_SelectedCellColor2"
