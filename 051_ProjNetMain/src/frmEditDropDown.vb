@@ -145,24 +145,24 @@ Friend Class frmEditDropDown
             ' Columns are only listed when the path points to an existing file. Otherwise both
             ' lists hold just the blank item.
             If System.IO.File.Exists(diskPath) Then
-                Dim db As New System.Data.OleDb.OleDbConnection
-                db.ConnectionString = getConnString(diskPath)
-                Dim myDS As New System.Data.DataSet("dataentry")
+                Using db As New System.Data.OleDb.OleDbConnection
+                    db.ConnectionString = getConnString(diskPath)
+                    Dim myDS As New System.Data.DataSet("dataentry")
 
-                db.Open()  'open myDB
+                    db.Open()  'open myDB
 
-                Dim dataAdapter As New System.Data.OleDb.OleDbDataAdapter( _
-                                "Select * from [" & t.Replace("]", "") & "]", db)
-                ' Loads only the column structure, no rows, into a table named t, which the next
-                ' line looks up.
-                dataAdapter.FillSchema(myDS, System.Data.SchemaType.Source, t)
-                For Each column As System.Data.DataColumn In myDS.Tables(t).Columns
-                    Me.cboField.Items.Add(column.ColumnName)
-                    Me.cboTranslate.Items.Add(column.ColumnName)
-                Next
+                    Dim dataAdapter As New System.Data.OleDb.OleDbDataAdapter( _
+                                    "Select * from [" & t.Replace("]", "") & "]", db)
+                    ' Loads only the column structure, no rows, into a table named t, which the next
+                    ' line looks up.
+                    dataAdapter.FillSchema(myDS, System.Data.SchemaType.Source, t)
+                    For Each column As System.Data.DataColumn In myDS.Tables(t).Columns
+                        Me.cboField.Items.Add(column.ColumnName)
+                        Me.cboTranslate.Items.Add(column.ColumnName)
+                    Next
 
-                myDS.Clear()
-                db.Close() 'close myDB again
+                    myDS.Clear()
+                End Using 'close myDB again
             End If
             ' The table name is kept even when the schema cannot be read.
             v(1) = cboTable.Text
