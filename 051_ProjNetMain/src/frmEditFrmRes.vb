@@ -398,6 +398,7 @@ Friend Class frmEditFrmRes
                 connectVar = f.setConnectVar
                 l = 1
             End If
+            f.Dispose()
             Return l
         Catch ex As Exception
 
@@ -439,6 +440,7 @@ Friend Class frmEditFrmRes
                 grid.Item(grid.Row, "FontSize") = f.setFontSize
                 grid.Item(grid.Row, "Property") = f.setProperty.ToString
             End If
+            f.Dispose()
             ' This runs even if the dialog was cancelled. When the user function for this key has
             ' a default icon, Image is overwritten with "$$$\" plus the icon name, and ImageSize
             ' and ImageConnectVar are cleared.
@@ -753,7 +755,7 @@ Friend Class frmEditFrmRes
             clsR.update()
             Me.Close()
         Catch ex As Exception
-
+            cLog.msgBoxComm(ex, True)
         End Try
     End Sub
 
@@ -1092,6 +1094,7 @@ Friend Class frmEditFrmRes
         Try
             Dim f As New frmEditResource
             f.ShowDialog()
+            f.Dispose()
 
         Catch ex As Exception
 
