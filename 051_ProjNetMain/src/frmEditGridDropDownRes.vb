@@ -17,6 +17,18 @@ Friend Class frmEditGridDropDownRes
     Private cGridRes As clsGridRes
     Private clsR As clsGridDropDownRes
     Private resName As String
+    Private imgCache As New System.Collections.Generic.Dictionary(Of String, Image)(StringComparer.OrdinalIgnoreCase)
+
+    Private Function getCachedImage(ByVal path As String) As Image
+        Dim img As Image = Nothing
+        If Not imgCache.TryGetValue(path, img) Then
+            Using src As Image = Image.FromFile(path)
+                img = New Bitmap(src)
+            End Using
+            imgCache(path) = img
+        End If
+        Return img
+    End Function
 
     ''' <summary>
     ''' Binds the column table's DefaultView, sorted by DataField. Each call closes the previous
@@ -61,7 +73,7 @@ Friend Class frmEditGridDropDownRes
             Dim ds As DataSet
             Dim strT As String
 
-            Me.resName = Name
+            Me.resName = clsR.Name
             ds = Me.clsR.DataSource()
             strT = Me.clsR.DataMemberColumns()
             Me.clsR.reloadRestStr()
@@ -191,7 +203,7 @@ Friend Class frmEditGridDropDownRes
             Dim ds As DataSet
             Dim strT As String
 
-            Me.resName = Name
+            Me.resName = clsR.Name
             ds = Me.clsR.DataSource()
             strT = Me.clsR.DataMemberGrid()
             Me.clsR.reloadRestStr()
@@ -311,6 +323,14 @@ Friend Class frmEditGridDropDownRes
         Catch ex As Exception
 
         End Try
+        Try
+            For Each img As Image In imgCache.Values
+                img.Dispose()
+            Next
+            imgCache.Clear()
+        Catch ex As Exception
+
+        End Try
 
     End Sub
 
@@ -353,7 +373,7 @@ Friend Class frmEditGridDropDownRes
 
             Me.Close()
         Catch ex As Exception
-
+            cLog.msgBoxComm(ex, True)
         End Try
     End Sub
 
@@ -418,8 +438,8 @@ Friend Class frmEditGridDropDownRes
             Dim setConnectVar As String = ""
 
             ' This is a substring match, so every field whose name contains "Caption" takes this
-            ' branch.
-            If e.Column.DataColumn.DataField.Contains("Caption") Then
+            ' branch, except the caption colour fields.
+            If e.Column.DataColumn.DataField.Contains("Caption") AndAlso Not e.Column.DataColumn.DataField.Contains("BackColor") Then
                 Dim setText As String
                 Dim frmEditUserText As frmEditUserText
                 Dim res As String()
@@ -581,8 +601,9 @@ Friend Class frmEditGridDropDownRes
                 "CaptionBackColor", "CaptionBackColor2", "SplitBackColor", "SplitBackColor2", _
                 "HeadBackColor", "HeadBackColor2"
                     kontrol = True
+                Case Else
+                    kontrol = False
             End Select
-            kontrol = False
 
 
             If kontrol Then
@@ -685,8 +706,8 @@ Friend Class frmEditGridDropDownRes
                     txtImage = appPath & "\Bilder\" & txtImage
                     If System.IO.File.Exists(txtImage) Then
                         Try
-                            ' The file is read from disk on every style fetch for this cell.
-                            e.CellStyle.ForegroundImage = Image.FromFile(txtImage)
+                            ' The file is read from disk once and reused on later style fetches.
+                            e.CellStyle.ForegroundImage = getCachedImage(txtImage)
                             e.CellStyle.ForeGroundPicturePosition = CType(2, C1.Win.C1TrueDBGrid.ForeGroundPicturePositionEnum)
                         Catch ex As Exception
 

@@ -812,6 +812,57 @@ Public Class AdminScreenTests
             e.ende()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The grid style of a drop-down (frmEditGridDropDownRes, Grid Style): the button of a caption colour
+    ''' (CaptionBackColor) opens the colour editor, not the text editor of the captions.
+    ''' </summary>
+    <Fact>
+    Public Sub GridDropDownCaptionColour()
+        Dim f = Main()
+        Dim e = FormResources(f)
+        Try
+            e.mnuSettings.DropDownItems.Find("ProjectSettings", True).First().PerformClick()
+            Dim s = Shown(Of frmEditSettings)()
+            Try
+                Menu(s, clsMenuTag.SystemMenuID.EditFormResource)
+                e.mnuGrid.DropDownItems(0).PerformClick()
+                Dim g = Shown(Of frmEditGridRes)()
+                Dialog(Of frmEditDropDown)(Sub() CellButton(g.grid, RowOf(g.grid, "DataField", "Value"), "DropDownTable"),
+                    Sub(d)
+                        d.txtDatabase.Text = Path.Combine(Env.appPath, "System", "Storage.mdb")
+                        d.cboTable.Text = "JoData"
+                        d.cboField.Text = "JobName"
+                        d.btnOK.PerformClick()
+                    End Sub)
+                g.mnuSave.PerformClick()
+                Menu(s, clsMenuTag.SystemMenuID.EditFormResource)
+                e.mnuGrid.DropDownItems.Cast(Of ToolStripItem).First(Function(i) TypeOf i.Tag Is clsGridDropDownRes).PerformClick()
+                Dim dd = Shown(Of frmEditGridDropDownRes)()
+                Try
+                    dd.mnuGridStyle.PerformClick()
+                    ' Each dialog that opens is noted and closed.
+                    Dim opened As New List(Of String)
+                    Dim note As Action(Of Form) = Nothing
+                    note = Sub(x)
+                               opened.Add(x.GetType().Name)
+                               x.Close()
+                               Env.DialogAction = note
+                           End Sub
+                    Env.DialogAction = note
+                    CellButton(dd.grid, 0, "CaptionBackColor")
+                    Env.DialogAction = Nothing
+                    Assert.Equal({"frmEditColor"}, opened)
+                Finally
+                    dd.ende()
+                End Try
+            Finally
+                s.Close()
+            End Try
+        Finally
+            e.ende()
+        End Try
+    End Sub
 End Class
 
 ''' <summary>A COM object of a user function, made by its ProgId.</summary>
