@@ -423,6 +423,7 @@ Friend Class frmEditGridDropDownRes
                 connectVar = frmColor.setConnectVar
                 getFarbe = 1
             End If
+            frmColor.Dispose()
 
 
         Catch ex As Exception
@@ -471,6 +472,7 @@ Friend Class frmEditGridDropDownRes
                     End If
 
                 End If
+                frmEditUserText.Dispose()
             End If
 
             If e.Column.DataColumn.DataField = "BackColor" Then
@@ -703,7 +705,7 @@ Friend Class frmEditGridDropDownRes
             If Propertie = "Image" Then
                 Dim txtImage As String = e.Column.DataColumn.CellText(e.Row)
                 If txtImage <> "" Then
-                    txtImage = appPath & "\Bilder\" & txtImage
+                    txtImage = System.IO.Path.Combine(appPath & "\Bilder", txtImage)
                     If System.IO.File.Exists(txtImage) Then
                         Try
                             ' The file is read from disk once and reused on later style fetches.

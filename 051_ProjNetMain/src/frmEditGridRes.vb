@@ -14,6 +14,18 @@ Friend Class frmEditGridRes
     Dim clsR As clsGridRes
     Dim resName As String
     Dim flagEditCol As Boolean ' true: Columnproperties false: Gridproperties
+    Private imageCache As New System.Collections.Generic.Dictionary(Of String, Image)(StringComparer.OrdinalIgnoreCase)
+
+    Private Function getCachedImage(ByVal path As String) As Image
+        Dim img As Image = Nothing
+        If Not imageCache.TryGetValue(path, img) Then
+            Using fileImg As Image = Image.FromFile(path)
+                img = New Bitmap(fileImg)
+            End Using
+            imageCache(path) = img
+        End If
+        Return img
+    End Function
     ''' <summary>
     ''' Any form and grid resources from an earlier call are closed first, so switching modes does
     ''' not keep two open.
@@ -369,7 +381,7 @@ Friend Class frmEditGridRes
 
     ''' <summary>
     ''' UpdateData commits the cell still being edited to the bound table before clsR.update runs;
-    ''' without it the last typed value would not be saved. If anything throws, nothing is reported
+    ''' without it the last typed value would not be saved. If anything throws, the error is reported
     ''' and the form stays open.
     ''' </summary>
     Private Sub SaveToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSave.Click
@@ -380,7 +392,7 @@ Friend Class frmEditGridRes
 
             Call Me.Close()
         Catch ex As Exception
-
+            cLog.msgBoxComm(ex, True)
         End Try
     End Sub
 
@@ -432,6 +444,7 @@ Friend Class frmEditGridRes
                 connectVar = eFarbe.setConnectVar
                 getFarbe = 1
             End If
+            eFarbe.Dispose()
         Catch ex As Exception
 
         End Try
@@ -456,6 +469,7 @@ Friend Class frmEditGridRes
             If eTabStops.OK Then
                 tabStops = eTabStops.txtInput1.Text
             End If
+            eTabStops.Dispose()
 
         Catch ex As Exception
 
@@ -491,6 +505,7 @@ Friend Class frmEditGridRes
                 End Try
 
             End If
+            eFrozen.Dispose()
         Catch ex As Exception
 
         End Try
@@ -591,6 +606,7 @@ Friend Class frmEditGridRes
                     grid(Me.grid.Row, "Property") = edUserText.setProperty.ToString
 
                 End If
+                edUserText.Dispose()
 
             End If
 
@@ -625,6 +641,7 @@ Friend Class frmEditGridRes
                         res.addResourceVal(edUserText.setUserText, sKeySplitCaption, True)
                     End If
                 End If
+                edUserText.Dispose()
 
 
 
@@ -827,6 +844,7 @@ Friend Class frmEditGridRes
                 If edDv.OK Then
                     grid(grid.Row, e.ColIndex) = edDv.setDataView
                 End If
+                edDv.Dispose()
             End If
 
             If e.Column.DataColumn.DataField = "Font" Then
@@ -840,6 +858,7 @@ Friend Class frmEditGridRes
                 If eFont.OK Then
                     grid(grid.Row, e.ColIndex) = eFont.setFontSize
                 End If
+                eFont.Dispose()
             End If
 
 
@@ -1035,13 +1054,13 @@ Friend Class frmEditGridRes
             If field = "Image" Then
                 sFarbe = e.Column.DataColumn.CellText(e.Row)
                 If Not sFarbe = "" Then
-                    ' Stored image paths are read as relative to appPath\Bilder. A missing file
-                    ' resets the foreground image, so the cell shows no picture instead of one
-                    ' left from an earlier fetch.
-                    sFarbe = appPath & "\Bilder\" & sFarbe
+                    ' Relative image paths are read as relative to appPath\Bilder; full paths are
+                    ' used as stored. A missing file resets the foreground image, so the cell
+                    ' shows no picture instead of one left from an earlier fetch.
+                    sFarbe = System.IO.Path.Combine(appPath & "\Bilder", sFarbe)
                     If System.IO.File.Exists(sFarbe) Then
                         Try
-                            e.CellStyle.ForegroundImage = Image.FromFile(sFarbe)
+                            e.CellStyle.ForegroundImage = getCachedImage(sFarbe)
                             e.CellStyle.ForeGroundPicturePosition = ForeGroundPicturePositionEnum.TopLeft
                         Catch ex As Exception
 
