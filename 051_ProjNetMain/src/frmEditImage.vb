@@ -104,10 +104,10 @@ Partial Friend Class frmEditImage
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         Try
-            fnameImage = aktImg
-            plcImage = txtPlcVar.Text
             ' Val yields 0 for empty or non-numeric text.
             ImgSize = Val(txtImageSize.Text.Trim)
+            fnameImage = aktImg
+            plcImage = txtPlcVar.Text
             Me.Close()
         Catch ex As Exception
 
@@ -116,7 +116,7 @@ Partial Friend Class frmEditImage
 
     Private Sub btnDelImg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelImg.Click
         Try
-            btnImage.Image = Nothing
+            releaseImage()
             aktImg = ""
         Catch ex As Exception
 
@@ -133,6 +133,7 @@ Partial Friend Class frmEditImage
 
     Private Sub frmEditImage_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
+            releaseImage()
             cFormRes.close()
             cFormRes = Nothing
         Catch ex As Exception
@@ -147,9 +148,9 @@ Partial Friend Class frmEditImage
 
         End Try
 
-        ' aktImgFile holds the resolved path that edit last loaded successfully, so the preview is
+        ' aktImg holds the name that edit last loaded successfully, so the preview is
         ' rebuilt from it.
-        showImage(aktImgFile)
+        showImage(aktImg)
     End Sub
     Private Sub frmEditImage_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Try
@@ -167,7 +168,7 @@ Partial Friend Class frmEditImage
     Private Sub cboDefImages_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboDefImages.SelectedIndexChanged
         Try
             If cboDefImages.SelectedItem.ToString.Length > 0 Then
-                For i = 1 To 299
+                For i = 1 To 300
                     Dim name As String = CType(i, projStyleIcons.StyleIcons.DefIconNames).ToString
                     If name = cboDefImages.SelectedItem Then
                         showImage("$$$\" & CType(i, projStyleIcons.StyleIcons.DefIconNames).ToString)
@@ -182,7 +183,7 @@ Partial Friend Class frmEditImage
     Private Sub showImage(ByVal imgPath As String)
         Try
             ' Cleared first so the check below reflects only this load attempt.
-            btnImage.Image = Nothing
+            releaseImage()
             If imgPath <> "" Then
                 aktImg = imgPath
                 If imgPath.StartsWith("$$$") Then
@@ -217,5 +218,12 @@ Partial Friend Class frmEditImage
         Catch ex As Exception
 
         End Try
+    End Sub
+    Private Sub releaseImage()
+        Dim oldImg As Image = btnImage.Image
+        btnImage.Image = Nothing
+        If oldImg IsNot Nothing AndAlso Not aktImgFile.StartsWith("$$$") Then
+            oldImg.Dispose()
+        End If
     End Sub
 End Class
