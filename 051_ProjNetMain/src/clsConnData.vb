@@ -368,7 +368,8 @@ NoPLCVars:
 
 
         Catch ex As Exception
-
+            cLog.msgBoxComm(ex, True)
+            result = 1
         End Try
         Try
             modConnBuilder.cWriteMaschdat.writeMaschdat(connDataSet.Tables("ConnTable"))
@@ -438,7 +439,8 @@ NoPLCVars:
             cRow = connDataSet.Tables("ConnTable").Rows(row)
 
         Catch ex As Exception
-
+            cLog.msgBoxComm(ex, True)
+            result = 1
         End Try
         Try
             modConnBuilder.cWriteMaschdat.writeMaschdat(cRow)

@@ -134,13 +134,13 @@ Friend Class frmEditPLCComm
     Private Sub SaveToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSave.Click
         Try
             ProgressBar1.Visible = True
-            ' If saving throws, Close is not reached, the form stays open, the bar stays visible
-            ' and no message appears.
+            ' If saving throws, Close is not reached and the form stays open.
             cConnData.saveConnData(ProgressBar1)
             ProgressBar1.Visible = False
             Me.Close()
         Catch ex As Exception
-
+            ProgressBar1.Visible = False
+            cLog.msgBoxComm(ex, True)
         End Try
     End Sub
 
@@ -275,7 +275,7 @@ Friend Class frmEditPLCComm
 
                 End Select
             Catch ex As Exception
-
+                cLog.msgBoxComm(ex, True)
             End Try
         End If
 
@@ -385,11 +385,11 @@ Friend Class frmEditPLCComm
     ''' the matching ConnTable rows. It returns silently if the file or data table is missing.
     ''' </summary>
     Public Sub import(ByVal file As String, ByVal reg As clsConnBuilder.enumRegion)
+        Dim conn As OleDbConnection = Nothing
         Try
 
             Dim p As Integer
             Dim ds As DataSet
-            Dim conn As OleDbConnection
             Dim da As OleDbDataAdapter
             Dim table As String
             Dim selfile As String
@@ -629,6 +629,7 @@ Friend Class frmEditPLCComm
             ds.Clear()
             conn.Close()
         Catch ex As Exception
+            If Not (conn Is Nothing) Then conn.Close()
             cLog.msgBoxComm(ex, "Error Import from old Project!", True)
         End Try
 
