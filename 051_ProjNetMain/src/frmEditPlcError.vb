@@ -208,9 +208,11 @@ Friend Class frmEditPlcError
             grid.Update()
             grid.UpdateData()
             ' Writes the changed rows of the bound table back to the database, so each finished
-            ' cell edit is stored at once.
-            aktEditClsConn.DbAdap.Update(aktEditClsConn.DbDataSet, aktEditClsConn.DBtable)
+            ' cell edit is stored at once. A list read from XML has no adapter and keeps the edit
+            ' in the loaded table.
+            If Not (aktEditClsConn.DbAdap Is Nothing) Then aktEditClsConn.DbAdap.Update(aktEditClsConn.DbDataSet, aktEditClsConn.DBtable)
         Catch ex As Exception
+            cLog.msgBoxComm(ex, True)
         End Try
         ' Every exception in the save is caught above, so the guard is always cleared here and the
         ' next edit is saved.
