@@ -40,9 +40,9 @@ Friend Class frmEditResource
                 ds.Tables(dsName).DefaultView.RowFilter = ""
                 FilterKeyVal.Text = ""
                 FilterAreaVal.Text = ""
+                FilterGermanVal.Text = ""
 
             Catch ex As Exception
-                FilterGermanVal.Text = ""
             End Try
 
             grid.DataSource = ds.Tables(dsName).DefaultView
@@ -652,6 +652,8 @@ Friend Class frmEditResource
             End If
             C1FlexGrid1.LoadExcel(f)
         Catch ex As Exception
+            cLog.msgBoxComm(ex, "ImportError", True)
+            Exit Function
         End Try
         Try
             importDS = ds.Clone
@@ -701,6 +703,7 @@ Friend Class frmEditResource
                 Dim val As String = C1FlexGrid1(i, colIdxLang).ToString
                 Dim valL As String = ""
                 For Each cl As clsColLang In cLang
+                    valL = ""
                     Try
                         If C1FlexGrid1.IsCellValid(i, cl.idx) Then
                             valL = C1FlexGrid1(i, cl.idx).ToString
@@ -820,7 +823,7 @@ Friend Class frmEditResource
                     dlgSave.OverwritePrompt = True
                     dlgSave.RestoreDirectory = True
                     dlgSave.FileName = appPath & "\System" & "\LanguageStrings.xls"
-                    dlgSave.ShowDialog()
+                    If dlgSave.ShowDialog() <> DialogResult.OK Then Exit Sub
                     If dlgSave.FileName = "" Then Exit Sub
                     exportF = dlgSave.FileName
                     ' The old file is deleted first, so the File.Exists check after ExportToExcel
@@ -848,6 +851,7 @@ Friend Class frmEditResource
                 Cursor.Current = Cursors.Default
             Catch e1 As Exception
             End Try
+            cLog.msgBoxComm(ex, "Error: Excel File not generated! " & exportF, True)
         End Try
     End Sub
     Friend Sub exportToXml(Optional ByVal datum As String = "")
@@ -1338,7 +1342,7 @@ Friend Class frmEditResource
                         Dim cDat As Date
                         Select Case CType(col1("DATA_TYPE"), OleDb.OleDbType)
                             Case OleDb.OleDbType.Date
-                                cDat = Date.Parse(valSel2Where.val)
+                                If valSel2Where.val <> "" Then cDat = Date.Parse(valSel2Where.val)
                                 strSelect = Format(cDat, "#yyyy-MM-dd HH:mm:ss#")
                                 strSelect = "Update " & selTab & " Set " & valSel2Where.tab & "." & valSel2Where.col & "=" & strSelect
                                 If valSel2Where.val = "" Then
