@@ -28,7 +28,11 @@ Friend Class frmEditSettings
             Me.Close()
 
         Catch ex As Exception
+            Try
+                cBuild.msgBoxComm(ex, "Error save MySettings!")
+            Catch ex2 As Exception
 
+            End Try
         End Try
     End Sub
 
@@ -319,8 +323,12 @@ Friend Class frmEditSettings
                 Dim farbe As String = ""
                 Dim connectVar As String = ""
                 farbe = CStr(grid.Item(grid.Row, grid.Col).ToString)
-                getFarbe(farbe, connectVar)
-                grid.Item(grid.Row, grid.Col) = farbe
+                If getFarbe(farbe, connectVar) = 1 Then
+                    If connectVar <> "" Then
+                        farbe = farbe & "#" & connectVar
+                    End If
+                    grid.Item(grid.Row, grid.Col) = farbe
+                End If
             End If
 
             If colName.ToUpper.EndsWith("CONNECTIONSTRING") Then
@@ -376,6 +384,7 @@ Friend Class frmEditSettings
                 getFarbe = 1
 
             End If
+            dlg.Dispose()
         Catch ex As Exception
 
         End Try
