@@ -172,6 +172,10 @@ Friend Class frmEditUser
             ' Non-numeric text resets the user to Guest only.
             MemberTextBox.Text = ""
             clbRights.SetItemChecked(0, True)
+            clbRights.SetItemChecked(1, False)
+            clbRights.SetItemChecked(2, False)
+            clbRights.SetItemChecked(3, False)
+            clbRights.SetItemChecked(4, False)
         End Try
     End Sub
 
