@@ -220,10 +220,10 @@ Friend Class frmEditUserFkt
             Try
                 Dim tmpStr As String = txtPath.Text
                 If tmpStr = "" Then Exit Try
-                ' Unlike the COM block, the early start-up check box is not tested here, so every
-                ' ShowUserCtrl path is registered while a slot is free. The slot rules match the
+                ' As in the COM block, a ShowUserCtrl path is registered only when the early
+                ' start-up check box is ticked and a slot is free. The slot rules match the
                 ' class slots above.
-                If cboSubFkt.Text = "ShowUserCtrl" Then
+                If cboSubFkt.Text = "ShowUserCtrl" And chkEarlyInit.Checked Then
                     DStr = projSettings.item("EarlyInit1UserCtrl")
                     If DStr <> "" Then
                         If DStr.ToUpper = tmpStr.ToUpper Then Exit Try

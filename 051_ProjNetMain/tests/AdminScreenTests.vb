@@ -814,6 +814,29 @@ Public Class AdminScreenTests
     End Sub
 
     ''' <summary>
+    ''' A user control function (Shell~ShowUserCtrl~path) given in frmEditUserFkt with its early start-up box
+    ''' left unticked is not put in the early start-up settings (EarlyInit1..3UserCtrl).
+    ''' </summary>
+    <Fact>
+    Public Sub UserCtrlFunctionWithoutEarlyStart()
+        Dim f = Main()
+        Dim e = FormResources(f)
+        Try
+            Dialog(Of frmEditUserFkt)(Sub() CellButton(e.grid, RowOf(e.grid, "Name", "mnuCNC"), "UserFkt"),
+                Sub(u)
+                    u.cboFkt.Text = "Shell"
+                    u.cboSubFkt.Text = "ShowUserCtrl"
+                    u.txtPath.Text = "AdminTests.Ctrl"
+                    Assert.False(u.chkEarlyInit.Checked)
+                    u.btnOK.PerformClick()
+                End Sub)
+            Assert.DoesNotContain("AdminTests.Ctrl", {1, 2, 3}.Select(Function(i) modConnBuilder.projSettings.item("EarlyInit" & i & "UserCtrl")))
+        Finally
+            e.ende()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The grid style of a drop-down (frmEditGridDropDownRes, Grid Style): the button of a caption colour
     ''' (CaptionBackColor) opens the colour editor, not the text editor of the captions.
     ''' </summary>
