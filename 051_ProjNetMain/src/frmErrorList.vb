@@ -15,6 +15,18 @@ Friend Class frmErrorList
     Private col As Integer
     Private colHist As Integer
     Private resGHist As clsGridRes
+    Private picCache As New System.Collections.Generic.Dictionary(Of String, Image)
+
+    Private Function getPic(ByVal filename As String) As Image
+        Dim img As Image = Nothing
+        If Not picCache.TryGetValue(filename, img) Then
+            Using fs As New FileStream(filename, FileMode.Open, FileAccess.Read), src As Image = Image.FromStream(fs)
+                img = New Bitmap(src)
+            End Using
+            picCache(filename) = img
+        End If
+        Return img
+    End Function
 
     Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuExit.Click
         Try
@@ -114,6 +126,15 @@ Friend Class frmErrorList
             resGHist = Nothing
             resF.close()
             resF = Nothing
+        Catch ex As Exception
+
+        End Try
+
+        Try
+            For Each img As Image In picCache.Values
+                img.Dispose()
+            Next
+            picCache.Clear()
         Catch ex As Exception
 
         End Try
@@ -422,6 +443,7 @@ Friend Class frmErrorList
         Dim frmEditPlcErr As New frmEditPlcError
 
         frmEditPlcErr.ShowDialog()
+        frmEditPlcErr.Dispose()
 
     End Sub
 
@@ -498,7 +520,7 @@ Friend Class frmErrorList
                         filename = appPath & "\Bilder\" & filename
                         If File.Exists(filename) Then
                             Try
-                                e.CellStyle.ForegroundImage = Bitmap.FromFile(filename)
+                                e.CellStyle.ForegroundImage = getPic(filename)
                                 e.CellStyle.ForeGroundPicturePosition = C1.Win.C1TrueDBGrid.ForeGroundPicturePositionEnum.PictureOnly
                             Catch ex As Exception
                             End Try
@@ -514,7 +536,7 @@ Friend Class frmErrorList
                         filename = appPath & "\Bilder\" & filename
                         If File.Exists(filename) Then
                             Try
-                                e.CellStyle.ForegroundImage = Bitmap.FromFile(filename)
+                                e.CellStyle.ForegroundImage = getPic(filename)
                                 e.CellStyle.ForeGroundPicturePosition = C1.Win.C1TrueDBGrid.ForeGroundPicturePositionEnum.PictureOnly
                             Catch ex As Exception
                             End Try
@@ -571,7 +593,7 @@ Friend Class frmErrorList
                         filename = appPath & "\Bilder\" & filename
                         If File.Exists(filename) Then
                             Try
-                                e.CellStyle.ForegroundImage = Bitmap.FromFile(filename)
+                                e.CellStyle.ForegroundImage = getPic(filename)
                             Catch ex As Exception
                             End Try
                             Exit Sub
@@ -585,7 +607,7 @@ Friend Class frmErrorList
                         filename = appPath & "\Bilder\" & filename
                         If File.Exists(filename) Then
                             Try
-                                e.CellStyle.ForegroundImage = Bitmap.FromFile(filename)
+                                e.CellStyle.ForegroundImage = getPic(filename)
                             Catch ex As Exception
                             End Try
                         End If
