@@ -711,7 +711,14 @@ Friend Class frmEditFrmRes
                             If IO.File.Exists(userC) = True Then
                                 Try
 
-                                    e.CellStyle.ForegroundImage = cAppData.ScalImageSize(Image.FromFile(userC), 32, 32, False)
+                                    ' Each file is loaded once, as the cell is fetched on every paint.
+                                    Static pics As New Dictionary(Of String, Image)
+                                    If Not pics.ContainsKey(userC) Then
+                                        Using src As Image = Image.FromFile(userC)
+                                            pics(userC) = cAppData.ScalImageSize(New Bitmap(src), 32, 32, False)
+                                        End Using
+                                    End If
+                                    e.CellStyle.ForegroundImage = pics(userC)
 
                                     e.CellStyle.ForeGroundPicturePosition = C1.Win.C1TrueDBGrid.ForeGroundPicturePositionEnum.LeftOfText
                                 Catch ex As Exception

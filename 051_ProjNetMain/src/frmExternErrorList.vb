@@ -26,6 +26,31 @@ Friend Class frmExternErrorList
     Private col As Integer
     Private colHist As Integer
     Private resGHist As clsGridRes
+    Private picCache As New Dictionary(Of String, Image)
+
+    Private Function loadPic(ByVal pic As String) As Image
+        Dim img As Image = Nothing
+        If Not picCache.TryGetValue(pic, img) Then
+            Using fs As New System.IO.FileStream(pic, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
+                Using src As Image = Image.FromStream(fs)
+                    img = New Bitmap(src)
+                End Using
+            End Using
+            picCache(pic) = img
+        End If
+        Return img
+    End Function
+
+    Private Sub frmExternErrorList_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        Try
+            For Each img As Image In picCache.Values
+                img.Dispose()
+            Next
+            picCache.Clear()
+        Catch ex As Exception
+
+        End Try
+    End Sub
 
 
     ''' <summary>
@@ -155,6 +180,7 @@ Friend Class frmExternErrorList
 
         Try
             ' Stops a pending read before the form goes away.
+            work.WorkerSupportsCancellation = True
             work.CancelAsync()
             work.Dispose()
         Catch ex As Exception
@@ -357,7 +383,7 @@ Friend Class frmExternErrorList
 
 
             gridHist.Splits(0).HeadingStyle.GradientMode = GradientModeEnum.DiagonalBackward
-            grid.Splits(0).HeadingStyle.BackColor = Color.OrangeRed
+            gridHist.Splits(0).HeadingStyle.BackColor = Color.OrangeRed
             gridHist.Splits(0).HeadingStyle.BackColor2 = Color.Indigo
             gridHist.Splits(0).HeadingStyle.ForeColor = Color.Black
             gridHist.Splits(0).HeadingStyle.Borders.BorderType = C1.Win.C1TrueDBGrid.BorderTypeEnum.None
@@ -510,7 +536,7 @@ Friend Class frmExternErrorList
                         pic = appPath + "\Bilder\" + pic
                         If System.IO.File.Exists(pic) Then
                             Try
-                                e.CellStyle.ForegroundImage = Image.FromFile(pic)
+                                e.CellStyle.ForegroundImage = loadPic(pic)
                                 e.CellStyle.ForeGroundPicturePosition = C1.Win.C1TrueDBGrid.ForeGroundPicturePositionEnum.TopLeft
                             Catch ex As Exception
                             End Try
@@ -526,7 +552,7 @@ Friend Class frmExternErrorList
                         pic = appPath + "\Bilder\" + pic
                         If System.IO.File.Exists(pic) Then
                             Try
-                                e.CellStyle.ForegroundImage = Image.FromFile(pic)
+                                e.CellStyle.ForegroundImage = loadPic(pic)
                                 e.CellStyle.ForeGroundPicturePosition = C1.Win.C1TrueDBGrid.ForeGroundPicturePositionEnum.TopLeft
                             Catch ex As Exception
                             End Try
@@ -567,7 +593,7 @@ Friend Class frmExternErrorList
                         pic = appPath + "\Bilder\" + pic
                         If System.IO.File.Exists(pic) Then
                             Try
-                                e.CellStyle.ForegroundImage = Image.FromFile(pic)
+                                e.CellStyle.ForegroundImage = loadPic(pic)
                             Catch ex As Exception
                             End Try
                             Exit Try
@@ -579,7 +605,7 @@ Friend Class frmExternErrorList
                         pic = appPath + "\Bilder\" + pic
                         If System.IO.File.Exists(pic) Then
                             Try
-                                e.CellStyle.ForegroundImage = Image.FromFile(pic)
+                                e.CellStyle.ForegroundImage = loadPic(pic)
                             Catch ex As Exception
                             End Try
 
@@ -842,7 +868,7 @@ formExit:
             ' thread here, so updateCap may touch the controls.
             If Not (e.Error Is Nothing) Then
                 MessageBox.Show(e.Error.Message)
-            ElseIf e.Cancelled Then
+            ElseIf e.Cancelled OrElse work.CancellationPending Then
             Else
                 doWorkUpdate()
             End If
@@ -886,7 +912,7 @@ formExit:
 
                 ' lesen und display error's
 
-                readData()
+                Me.Invoke(New MethodInvoker(AddressOf readData))
 
 
             End If
@@ -901,7 +927,7 @@ formExit:
 
 #End Region
     ''' <summary>
-    ''' Runs inside DoWork and fills the tables the grids are bound to; the captions are refreshed
+    ''' Invoked from DoWork onto the UI thread and fills the tables the grids are bound to; the captions are refreshed
     ''' afterwards in RunWorkerCompleted.
     ''' </summary>
     Private Sub readData()
@@ -919,6 +945,7 @@ formExit:
             Else
                 ' With no file, the table is cleared and refilled on every pass, so it always
                 ' holds exactly one placeholder row.
+                lastAccessErr = ""
                 errTbl.Rows.Clear()
                 Dim r As DataRow = errTbl.NewRow
                 r.Item("Meldetext") = "No Error comunication active!"
@@ -941,6 +968,7 @@ formExit:
             Else
                 ' The history table has no primary key, so the ID here only matches the layout of
                 ' the current table.
+                lastAccessHist = ""
                 errTblHist.Rows.Clear()
                 Dim r As DataRow = errTblHist.NewRow
                 r.Item("ID") = 1

@@ -535,6 +535,34 @@ Public Class AdminScreenTests
     End Sub
 
     ''' <summary>
+    ''' The extern fault list rereads the station's fault file when it is back after a while away,
+    ''' also with its old write time (a copy that keeps its time).
+    ''' </summary>
+    <Fact>
+    Public Sub ExternFaultListRereadsAFileThatIsBack()
+        Env.Start()
+        Dim station As String = Path.Combine(Env.Folder(), "Station3")
+        Dim errFile As String = Path.Combine(station, "XML", "CurrendErrList.xml")
+        Directory.CreateDirectory(Path.GetDirectoryName(errFile))
+        Dim xml As String = "<errDataSet><errTable><ID>7</ID><Lfd-Nr>1</Lfd-Nr><Meldetext>Schutztuer offen</Meldetext><Date>2026-12-14 08:00:00</Date></errTable></errDataSet>"
+        File.WriteAllText(errFile, xml)
+        Dim written As Date = File.GetLastWriteTime(errFile)
+        Dim x As New frmExternErrorList With {.errorPath = station}
+        x.showErrorList()
+        Dim shows = Function(text As String) Env.WarteAuf(Function() x.grid.Rows.Count = 1 AndAlso Convert.ToString(x.grid(0, "Meldetext")) = text)
+        Try
+            Assert.True(shows("Schutztuer offen"))
+            File.Delete(errFile)
+            Assert.True(shows("No Error comunication active!"))
+            File.WriteAllText(errFile, xml)
+            File.SetLastWriteTime(errFile, written)
+            Assert.True(shows("Schutztuer offen"))
+        Finally
+            x.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' PLC fault history: messages the program logs with history (a login) appear in the history grid
     ''' of frmErrorList, Delete History empties it.
     ''' </summary>
