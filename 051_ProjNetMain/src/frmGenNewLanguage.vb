@@ -60,6 +60,7 @@ Friend Class frmGenNewLanguage
                 If res.langImplemeted(cLanguage) Then Me.Close()
             End If
         Catch ex As Exception
+            cLog.msgBoxComm(ex, True)
         End Try
     End Sub
 
