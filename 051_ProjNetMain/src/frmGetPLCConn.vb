@@ -156,17 +156,19 @@ Partial Friend Class frmGetPLCConn
             ' Closing brackets in the table name are doubled so the name stays inside the
             ' bracketed identifier.
             Dim da As New OleDbDataAdapter("Select * from [" & Replace(table, "]", "]]") & "]", cn)
+            Try
+                ' FillSchema reads only the column definitions; no rows are loaded.
+                da.FillSchema(ds, SchemaType.Source, table)
 
-            ' FillSchema reads only the column definitions; no rows are loaded.
-            da.FillSchema(ds, SchemaType.Source, table)
+                For Each column As DataColumn In ds.Tables(table).Columns
+                    Me.cboField.Items.Add(column.ColumnName)
+                Next
 
-            For Each column As DataColumn In ds.Tables(table).Columns
-                Me.cboField.Items.Add(column.ColumnName)
-            Next
-
-            ds.Clear()
-
-            cn.Close()
+                ds.Clear()
+            Finally
+                da.Dispose()
+                cn.Close()
+            End Try
         Catch ex As Exception
 
         End Try
@@ -198,7 +200,7 @@ Partial Friend Class frmGetPLCConn
 
                     curfield = ""
                     ' Fields beyond the number of PLC entries are dropped, and missing ones become
-                    ' "". The XMLFile value is not attached to items in this branch.
+                    ' "". Every item in this branch gets the XMLFile value.
                     If Not fieldList.GetUpperBound(0) < i Then
                         curfield = fieldList(i)
                     End If
@@ -213,6 +215,7 @@ Partial Friend Class frmGetPLCConn
                     Dim a As New clsListData
                     a.plc = curplc
                     a.field = curfield
+                    a.xmlfile = XMLFILE
 
                     Me.lstConn.Items.Add(a)
 
@@ -253,7 +256,7 @@ Partial Friend Class frmGetPLCConn
             For Each li As clsListData In Me.lstConn.Items
 
 
-                If allPLC = "" Then
+                If li Is Me.lstConn.Items(0) Then
                     allPLC = li.plc
                     allField = li.field
                     allFilenames = li.xmlfile
@@ -265,7 +268,7 @@ Partial Friend Class frmGetPLCConn
 
             ' Entries are joined with "~" in list order, and only the first entry's XML file is
             ' written. Example: items A/F1 and B/@F2 give Name="A~B" Field="F1~@F2".
-            ret = "<PLCVar Name=" & Chr(34) & allPLC & Chr(34) & " Field=" & Chr(34) & allField & Chr(34) & " XMLFile=" & Chr(34) & allFilenames & Chr(34) & "/>"
+            ret = "<PLCVar Name=" & Chr(34) & System.Security.SecurityElement.Escape(allPLC) & Chr(34) & " Field=" & Chr(34) & System.Security.SecurityElement.Escape(allField) & Chr(34) & " XMLFile=" & Chr(34) & System.Security.SecurityElement.Escape(allFilenames) & Chr(34) & "/>"
 
 
         End If
@@ -301,7 +304,7 @@ Partial Friend Class frmGetPLCConn
         Dim s As New clsListData
         Dim f As String
         ' This reads the selected list entry rather than any text typed into the box.
-        f = Me.cboField.SelectedItem.ToString
+        f = Convert.ToString(Me.cboField.SelectedItem)
         s.plc = Me.txtPLCVar.Text
 
         ' "@" is added only to a non-empty field, so an empty field never becomes "@".
@@ -392,6 +395,7 @@ Partial Friend Class frmGetPLCConn
                                 Me.chkLanguage.Checked = True
                                 Me.cboField.SelectedItem = CurrentItemInList.field.Substring(1)
                             Else
+                                Me.chkLanguage.Checked = False
                                 Me.cboField.SelectedItem = CurrentItemInList.field
                             End If
                         Catch ex As Exception
@@ -411,6 +415,7 @@ Partial Friend Class frmGetPLCConn
                                     Me.chkLanguage.Checked = True
                                     Me.cboField.SelectedItem = CurrentItemInList.field.Substring(1)
                                 Else
+                                    Me.chkLanguage.Checked = False
                                     Me.cboField.SelectedItem = CurrentItemInList.field
                                 End If
                             Catch ex As Exception

@@ -842,6 +842,23 @@ Public Class AdminScreenTests
     End Sub
 
     ''' <summary>
+    ''' PLC link of a table (frmEditPLCComm's PLCVar cell, frmGetPLCConn): OK on a link list keeps
+    ''' its XML file.
+    ''' </summary>
+    <Fact>
+    Public Sub PlcLinkListKeepsItsXmlFile()
+        Env.Start()
+        Dim t As New DataTable
+        For Each c In {"Region", "File", "Table", "Path"}
+            t.Columns.Add(c)
+        Next
+        Dim link As String = "<PLCVar Name=""A~B"" Field=""F1~F2"" XMLFile=""Achsen.xml""/>"
+        Dim ret As String = Nothing
+        Dialog(Of frmGetPLCConn)(Sub() ret = New frmGetPLCConn().edit(link, t.Rows.Add("Maschdat", "MData.xml", "Achsen", "")), Sub(g) g.btnOK.PerformClick())
+        Assert.Equal(link, ret)
+    End Sub
+
+    ''' <summary>
     ''' A user control function (Shell~ShowUserCtrl~path) given in frmEditUserFkt with its early start-up box
     ''' left unticked is not put in the early start-up settings (EarlyInit1..3UserCtrl).
     ''' </summary>
