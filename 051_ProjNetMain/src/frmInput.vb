@@ -122,7 +122,7 @@ Friend Class frmInput
             ' Only the top-row digit keys count here; NumPad0 to NumPad9 are neither Num nor Alph
             ' and are never blocked.
             If e.KeyCode >= Keys.D0 And e.KeyCode <= Keys.D9 Then Num = True
-            If e.KeyCode >= Keys.A And e.KeyCode <= Keys.Z Then Alph = True
+            If e.KeyCode >= Keys.A And e.KeyCode <= Keys.Z And Not e.Control Then Alph = True
 
             Select Case typName.ToUpper
                 Case "DOUBLE", "SINGLE"
