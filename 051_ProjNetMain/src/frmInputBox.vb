@@ -664,6 +664,8 @@ Friend Class frmInputBox
                 End If
             End If
         Catch ex As Exception
+            ' The dialog stays open so the entries can be confirmed again.
+            Exit Sub
         End Try
 
         Try
@@ -714,6 +716,19 @@ Friend Class frmInputBox
         End Try
         Try
             cLog.frmInpBox_HideForAMoment()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub frmInputBox_Disposed(sender As Object, e As System.EventArgs) Handles Me.Disposed
+        Try
+            For Each b As Button In New Button() {btnFunc1, btnFunc2, btnFunc3, btnFunc4, btnFunc5}
+                Dim img As Image = b.Image
+                If img IsNot Nothing Then
+                    b.Image = Nothing
+                    img.Dispose()
+                End If
+            Next
         Catch ex As Exception
         End Try
     End Sub
