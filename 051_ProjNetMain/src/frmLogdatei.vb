@@ -441,7 +441,7 @@ Friend Class frmLogdatei
 	Private Sub GetEventHistory(ByVal t As DataTable)
 		Dim r As DataRow
 		Dim nrow As Long
-		Dim mLogWatcher As EventLog
+		Dim mLogWatcher As EventLog = Nothing
 		Dim sSource As String
 
 		Dim sEvent As String = My.Application.Info.Title.ToUpper
@@ -490,6 +490,8 @@ Friend Class frmLogdatei
 			Next
 		Catch ex As Exception
 			cLog.msgBoxComm(ex, True)
+		Finally
+			If Not mLogWatcher Is Nothing Then mLogWatcher.Dispose()
 		End Try
 
 		Try
@@ -646,6 +648,8 @@ Friend Class frmLogdatei
 
 			Catch ex As Exception
 			End Try
+
+			If Not Image Is Nothing Then Image.Dispose()
 
 			' remember to set Handled to True, or else GridLines will overwrite drawing
 			' and we won't see the bars...
