@@ -77,9 +77,8 @@ Partial Class frmMain
                 End Try
             End If
             If delete Then
-                ' After a delete nothing is highlighted. Only the remembered row index is reset to
-                ' 0.
-                lastRow = 0
+                ' After a delete nothing is highlighted. Only the remembered row index is cleared.
+                lastRow = -1
             Else
                 i = flex.RowSel
                 If i >= 0 Then
@@ -234,7 +233,7 @@ nextNode:
                             End Select
                         End If
                     Catch ex As Exception
-
+                        cLog.msgBoxComm(ex, "Error Export Selection", True)
                     End Try
 
                 End If
