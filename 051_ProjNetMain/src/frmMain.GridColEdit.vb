@@ -21,9 +21,11 @@ Partial Friend Class frmMain
                         Case "ShowWindow"
                             Try
                                 Dim winID As String = ""
+                                Dim winFunc As String = ""
                                 ' ID and Func are both read in the same call, so one notification
                                 ' can open a window by ID and also run a Func.
                                 cAds.ReadFromPLC(".ShowWindow.ID", winID, False)
+                                cAds.ReadFromPLC(".ShowWindow.Func", winFunc, False)
                                 If winID <> "" Then
                                     ' The ID must be a key in colWindowID. The screen is rebound
                                     ' to that connection's id.
@@ -45,10 +47,11 @@ Partial Friend Class frmMain
                                         cAds.WriteToPLC(".ShowWindow.show", False, False)
                                         cAds.WriteToPLC(".ShowWindow.ID", "", False)
                                         cAds.WriteToPLC(".ShowWindow.Func", "", False)
-                                        cLog.msgBoxComm("Error Show WindowID <" & wId & "> not found !")
+                                        winFunc = ""
+                                        cLog.msgBoxComm("Error Show WindowID <" & winID & "> not found !")
                                     End If
                                 End If
-                                cAds.ReadFromPLC(".ShowWindow.Func", winID, False)
+                                winID = winFunc
                                 If winID <> "" Then
 
                                     ' Func is compared in upper case, so the controller may send
