@@ -71,7 +71,7 @@ Partial Friend Class frmMain
                             ' look up their dictionary by data field name.
                             If e.Column.DataColumn.DataField = "Bezeichnung" Then Exit Sub
                             column = grid1.Splits(0).DisplayColumns(e.Col)
-                            Dim cDrop As Collection = grid1.Columns("DropDown").Value
+                            Dim cDrop As Collection = grid1.Columns("DropDown").CellValue(0)
                             If cDrop.Contains(grid1.Columns(e.Col).DataField) Then
                                 colDropD = cDrop(grid1.Columns(e.Col).DataField)
                             End If
@@ -116,6 +116,7 @@ Partial Friend Class frmMain
                                                     End Try
                                                     e.Graphics.DrawString(s, e.Style.Font, textBrush, r, strF)
                                                     textBrush.Dispose()
+                                                    strF.Dispose()
                                                     ' Without this the grid also draws the stored value
                                                     ' over the dropdown text. Cells whose text is not a
                                                     ' dictionary key keep default drawing.
