@@ -94,6 +94,8 @@ sprung:
                     If c.visibleRights <> "" Then
                         If cUser.getVisibleAccess(c.visibleRights) Then
                             grid1.Visible = True
+                        Else
+                            grid1.Visible = False
                         End If
                     Else
                         grid1.Visible = True
@@ -137,6 +139,7 @@ sprung:
                         cWriteMaschdat.writeMaschdat(cConnData.getConnDataRow(c))
                     End If
                 Catch ex As Exception
+                    cLog.msgBoxComm(ex, True)
                 End Try
                 ' Each step has its own Try, so a failing download does not stop cellDataChanged
                 ' or the closing of cGridRes.
