@@ -188,7 +188,9 @@ Partial Friend Class frmMain
                 Else
                     SplitGridPic.Panel2Collapsed = False
                     Try
+                        Dim oldImg As System.Drawing.Image = SplitGridPic.Panel2.BackgroundImage
                         SplitGridPic.Panel2.BackgroundImage = System.Drawing.Image.FromFile(appPath & "\Bilder\" & newCls.picture)
+                        If Not oldImg Is Nothing Then oldImg.Dispose()
                         SplitGridPic.Panel2.BackgroundImageLayout = ImageLayout.Zoom
                     Catch ex As Exception
                     End Try
