@@ -5,6 +5,7 @@ Partial Friend Class frmMain
         ' This static flag drops any call made while a rebuild is still running. Every step below
         ' is wrapped in Try, so the reset at the end is always reached.
         Static busy As Boolean = False
+        Static iconCache As New Dictionary(Of String, Image)
         Dim i As Integer
         Dim areaParts() As String
         Dim areaName As String
@@ -221,13 +222,16 @@ Partial Friend Class frmMain
                     ' This runs even when the controller is not running. flagvisibleVar is only
                     ' set while rows are read from the controller, so without a running controller
                     ' the visible-vars file is always emptied here.
-                    If flagInvisible = False Then
-                        IO.File.WriteAllText(appPath & TreeConfigFile, "")
-                    End If
-                    If flagvisibleVar = False Then
-                        IO.File.WriteAllText(appPath & VisibleVarsConfigFile, "")
+                    Try
+                        If flagInvisible = False Then
+                            IO.File.WriteAllText(appPath & TreeConfigFile, "")
+                        End If
+                        If flagvisibleVar = False Then
+                            IO.File.WriteAllText(appPath & VisibleVarsConfigFile, "")
 
-                    End If
+                        End If
+                    Catch ex As Exception
+                    End Try
                     Try
                         Cursor.Current = c0
                     Catch ex As Exception
@@ -399,7 +403,7 @@ Partial Friend Class frmMain
                                                         End If
                                                     End If
                                                     If parentPath <> "" Then
-                                                        If s.StartsWith(parentPath, StringComparison.OrdinalIgnoreCase) Then
+                                                        If s.Equals(parentPath, StringComparison.OrdinalIgnoreCase) OrElse s.StartsWith(parentPath & "\", StringComparison.OrdinalIgnoreCase) Then
                                                             found = ii
                                                         End If
                                                     End If
@@ -523,7 +527,13 @@ label14:
                                             If p0.icon <> "" Then
                                                 Try
                                                     If IO.File.Exists(appPath & "\Bilder\" & p0.icon) Then
-                                                        flex.SetCellImage(i, 0, Image.FromFile(appPath & "\Bilder\" & p0.icon))
+                                                        Dim iconPath As String = appPath & "\Bilder\" & p0.icon
+                                                        If Not iconCache.ContainsKey(iconPath) Then
+                                                            Using fileImg As Image = Image.FromFile(iconPath)
+                                                                iconCache(iconPath) = New Bitmap(fileImg)
+                                                            End Using
+                                                        End If
+                                                        flex.SetCellImage(i, 0, iconCache(iconPath))
                                                     Else
                                                         ' An icon named in the connection but missing on
                                                         ' disk falls back to the default icon built from z0.
