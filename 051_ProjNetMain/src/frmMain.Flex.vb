@@ -301,7 +301,7 @@ Partial Friend Class frmMain
                 Select Case currendRegion
                     Case clsConnBuilder.enumRegion.Maschdat
                         If Not aConn.clsIdMaschdat Is Nothing Then
-                            If aConn.clsIdMaschdat.id = aktClsConn.id Then
+                            If Not aktClsConn Is Nothing AndAlso aConn.clsIdMaschdat.id = aktClsConn.id Then
                                 flex.Focus()
                                 Exit Sub
                             End If
@@ -310,7 +310,7 @@ Partial Friend Class frmMain
                         End If
                     Case clsConnBuilder.enumRegion.Maschkonst
                         If Not aConn.clsIdMaschkonst Is Nothing Then
-                            If aConn.clsIdMaschkonst.id = aktClsConn.id Then
+                            If Not aktClsConn Is Nothing AndAlso aConn.clsIdMaschkonst.id = aktClsConn.id Then
                                 flex.Focus()
                                 Exit Sub
                             End If
@@ -319,7 +319,7 @@ Partial Friend Class frmMain
                         End If
                     Case clsConnBuilder.enumRegion.SPSHand
                         If Not aConn.clsIdSPSHand Is Nothing Then
-                            If aConn.clsIdSPSHand.id = aktClsConn.id Then
+                            If Not aktClsConn Is Nothing AndAlso aConn.clsIdSPSHand.id = aktClsConn.id Then
                                 flex.Focus()
                                 Exit Sub
                             End If
@@ -333,7 +333,7 @@ Partial Friend Class frmMain
                 ' to bind.
                 If TabMain.SelectedTab Is TabPageMaschdat Then
                     If Not aConn.clsIdMaschdat Is Nothing Then
-                        If aConn.clsIdMaschdat.id = aktClsConn.id Then
+                        If Not aktClsConn Is Nothing AndAlso aConn.clsIdMaschdat.id = aktClsConn.id Then
                             flex.Focus()
                             Exit Sub
                         End If
@@ -343,7 +343,7 @@ Partial Friend Class frmMain
                 End If
                 If TabMain.SelectedTab Is TabPageMaschkonst Then
                     If Not aConn.clsIdMaschkonst Is Nothing Then
-                        If aConn.clsIdMaschkonst.id = aktClsConn.id Then
+                        If Not aktClsConn Is Nothing AndAlso aConn.clsIdMaschkonst.id = aktClsConn.id Then
                             flex.Focus()
                             Exit Sub
                         End If
@@ -356,7 +356,7 @@ Partial Friend Class frmMain
                     ' 1.
                     If flagSPSHandOnOff = 1 Then
                         If Not aConn.clsIdSPSHand Is Nothing Then
-                            If aConn.clsIdSPSHand.id = aktClsConn.id Then
+                            If Not aktClsConn Is Nothing AndAlso aConn.clsIdSPSHand.id = aktClsConn.id Then
                                 flex.Focus()
                                 Exit Sub
                             End If
