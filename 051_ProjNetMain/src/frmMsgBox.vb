@@ -76,7 +76,9 @@ Partial Friend Class frmMsgBox
                     End If
                     If (sPic <> "") Then
                         Try
-                            picMsg.Image = Image.FromFile(sPic)
+                            Using img As Image = Image.FromFile(sPic)
+                                picMsg.Image = New Bitmap(img)
+                            End Using
                         Catch ex As Exception
                             sPic = ""
                         End Try
@@ -331,14 +333,23 @@ Partial Friend Class frmMsgBox
         Catch ex As Exception
 
         End Try
+        Try
+            If (picMsg.Image IsNot Nothing) Then
+                Dim img As Image = picMsg.Image
+                picMsg.Image = Nothing
+                img.Dispose()
+            End If
+        Catch ex As Exception
+
+        End Try
 
     End Sub
     Private Sub frmMsgBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' Solange es eine KeyState-Taste ist, nicht als Ende werten.
-        If (e.KeyCode = Keys.Control) Or _
+        If (e.KeyCode = Keys.ControlKey) Or _
             (e.KeyCode = Keys.Shift) Or _
             (e.KeyCode = Keys.ShiftKey) Or _
-            (e.KeyCode = Keys.Alt) Then
+            (e.KeyCode = Keys.Menu) Then
             Exit Sub
         End If
         ' Alle anderen Keys als Aufforderung zum Schliessen nehmen.
