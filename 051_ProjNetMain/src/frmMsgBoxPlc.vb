@@ -445,6 +445,22 @@ Friend Class frmMsgBoxPlc
 
         Catch ex As Exception
         End Try
+        Try
+            releaseImage(btnFunc0)
+            releaseImage(btnFunc1)
+            releaseImage(btnFunc2)
+            releaseImage(btnFunc3)
+            releaseImage(btnFunc4)
+
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub releaseImage(ByVal btn As Button)
+        Dim img As Image = btn.Image
+        If img Is Nothing Then Return
+        btn.Image = Nothing
+        img.Dispose()
     End Sub
 
     Private Sub frmMsgBoxPlc_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
