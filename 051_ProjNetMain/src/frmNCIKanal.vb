@@ -12,6 +12,7 @@ Friend Class frmNCIKanal
     Private resGRPara1 As clsGridRes
     Private resGRPara2 As clsGridRes
     Friend capHeight As Integer = 145
+    Private ReadOnly capFont As New Font(New FontFamily("Courier New"), 10)
 
     Private Sub frmMCIKanal_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
@@ -29,6 +30,10 @@ Friend Class frmNCIKanal
                 Exit Sub
             End If
         Catch ex As Exception
+            If e.CloseReason = CloseReason.UserClosing Then
+                Me.Hide()
+                Exit Sub
+            End If
         End Try
         '' The CloseReason property of the FormClosingEventArgs allows the developer to determine the reason the form is being closed.
         Try
@@ -121,7 +126,7 @@ Friend Class frmNCIKanal
             'gridKanal
             gridKanal1.Caption = ""
             gridKanal1.Splits(0).Caption = ""
-            gridKanal1.Splits(0).CaptionStyle.Font = New Font(New FontFamily("Courier New"), 10)
+            gridKanal1.Splits(0).CaptionStyle.Font = capFont
             gridKanal1.Splits(0).CaptionStyle.VerticalAlignment = AlignVertEnum.Top
             gridKanal1.Splits(0).CaptionStyle.HorizontalAlignment = AlignHorzEnum.Near
             gridKanal1.Splits(0).CaptionStyle.Wrap = TextWrapping.Wrap
@@ -136,7 +141,7 @@ Friend Class frmNCIKanal
 
             gridKanal2.Caption = ""
             gridKanal2.Splits(0).Caption = ""
-            gridKanal2.Splits(0).CaptionStyle.Font = New Font(New FontFamily("Courier New"), 10)
+            gridKanal2.Splits(0).CaptionStyle.Font = capFont
             gridKanal2.Splits(0).CaptionStyle.VerticalAlignment = AlignVertEnum.Top
             gridKanal2.Splits(0).CaptionStyle.HorizontalAlignment = AlignHorzEnum.Near
             gridKanal2.Splits(0).CaptionStyle.Wrap = TextWrapping.Wrap
