@@ -653,6 +653,13 @@ Class frmPlcMan
             flex.Enabled = False
             flex.Visible = False
             If flex.Rows.Count > 1 Then
+                For rowImg As Integer = flex.Rows.Fixed To flex.Rows.Count - 1
+                    Dim oldImg As Image = flex.GetCellImage(rowImg, 0)
+                    If oldImg IsNot Nothing Then
+                        flex.SetCellImage(rowImg, 0, Nothing)
+                        oldImg.Dispose()
+                    End If
+                Next
                 ' RemoveRange also drops the fixed header row, so the fixed row and column counts
                 ' are set again right after.
                 flex.Rows.RemoveRange(0, flex.Rows.Count)
@@ -755,8 +762,10 @@ Class frmPlcMan
                                                     ' without an image and does not stop the fill.
                                                     If IO.File.Exists(appPath & "\Bilder\" & c.icon) Then
                                                         Try
-                                                            Dim p As Image = Image.FromFile(appPath & "\Bilder\" & c.icon)
-                                                            flex.SetCellImage(insRow, 0, p)
+                                                            Using fileImg As Image = Image.FromFile(appPath & "\Bilder\" & c.icon)
+                                                                Dim p As Image = New Bitmap(fileImg)
+                                                                flex.SetCellImage(insRow, 0, p)
+                                                            End Using
                                                         Catch ex As Exception
                                                         End Try
                                                     End If
@@ -969,9 +978,9 @@ Class frmPlcMan
             Select Case c.Type
                 Case clsHandTreeData.enHandTreeTypen.hft   ' Handtree
                     Dim leaveText As String
-                    leaveText = c.plcVar & c.plcOffset
-                    ' Every operated hft item is remembered under plcVar followed by plcOffset,
-                    ' for example plcVar "X" with offset 3 gives key "X3". Latching and momentary
+                    leaveText = c.plcVar & "|" & c.plcOffset
+                    ' Every operated hft item is remembered under plcVar and plcOffset joined by "|",
+                    ' for example plcVar "X" with offset 3 gives key "X|3". Latching and momentary
                     ' bits are both kept here, so leaving the screen writes False to toggled bits
                     ' as well. Only the first item per key is kept.
                     If Not colSetLeave.Contains(leaveText) Then
