@@ -35,10 +35,7 @@ Friend Class frmRefresh
         Catch
         End Try
 nach:
-        Try
-            MyBase.WndProc(m)
-        Catch
-        End Try
+        MyBase.WndProc(m)
     End Sub
     Private Sub frmRefresh_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
         Try
