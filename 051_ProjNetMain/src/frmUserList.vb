@@ -174,6 +174,7 @@ Friend Class frmUserList
         Dim strSize As SizeF
         Dim c As Image = Nothing
         Dim infoFont As Font
+        Dim ownBitmap As Boolean = False
         Try
             If e.Column.DataColumn.DataField = "Language" Then
                 s = grid(e.Row, e.Col).ToString
@@ -194,6 +195,7 @@ Friend Class frmUserList
                 s = grid(e.Row, e.Col).ToString
                 If s <> "" Then
                     c = Icon.ToBitmap
+                    ownBitmap = True
                 Else
                     t = "..."
                 End If
@@ -215,6 +217,7 @@ Friend Class frmUserList
             '---------------------------------------------------------------------------
             '-   draw the content
             e.Graphics.FillRectangle(lg, e.CellRect)
+            lg.Dispose()
             '---------------------------------------------------------------------------
             '-   draw the content runText
             If t <> "" Then
@@ -237,6 +240,7 @@ Friend Class frmUserList
 
                 e.Graphics.DrawString(t, infoFont, sb, cr, sf)
                 sb.Dispose()
+                infoFont.Dispose()
                 ' The extra 4 pixels push the image below the caption. Without a caption, strSize
                 ' stays zero and the image is centred in the whole cell.
                 strSize.Height = strSize.Height + 4
@@ -285,6 +289,9 @@ Friend Class frmUserList
         Catch ex As Exception
 
         End Try
+        If ownBitmap AndAlso Not c Is Nothing Then
+            c.Dispose()
+        End If
 
         ' This is set even after a failure, so the grid never paints its default content over the
         ' cell.
