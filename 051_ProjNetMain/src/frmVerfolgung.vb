@@ -439,6 +439,9 @@ Friend Class frmVerfolgung
             If cDel.dragRow >= 0 And cDel.dragCol >= 0 Then
                 ' e.g. min 1, maxCol 4, row 2, col 3 gives 1 + 3 + 8 = 12.
                 Dim ziel As Integer = cVerf.min + cDel.dragCol + cDel.dragRow * cVerf.maxCol
+                If cVerf.spiegeln Then
+                    ziel = cVerf.max - ziel + cVerf.min
+                End If
                 res.resName = "System"
                 Dim st As String = res.resStr("Wollen Sie die Teiledaten wirklich löschen ?", "~msg.txt~VerfolgungFrageInitPos")
                 Dim dlg As MsgBoxResult = MsgBox(st & vbCrLf & vbCrLf & " Position: " & CStr(ziel), MsgBoxStyle.OkOnly _
@@ -462,6 +465,9 @@ Friend Class frmVerfolgung
 
             If cDel.dragRow >= 0 And cDel.dragCol >= 0 Then
                 ziel = cVerf.min + cDel.dragCol + cDel.dragRow * cVerf.maxCol
+                If cVerf.spiegeln Then
+                    ziel = cVerf.max - ziel + cVerf.min
+                End If
                 res.resName = "System"
                 st = res.resStr("Position:", "~msg.txt~VerfolgungInsTeileposition")
                 st = st & CStr(ziel) & vbCrLf
@@ -486,6 +492,7 @@ Friend Class frmVerfolgung
                     cVerf.cAds.WriteToPLC(cVerf.plcAnwWertEingVal, st, False)
                     cVerf.cAds.WriteToPLC(cVerf.plcAnwWertEing, True, False)
                 End If
+                frm.Dispose()
             End If
         Catch ex As Exception
         End Try
@@ -495,6 +502,9 @@ Friend Class frmVerfolgung
         Try
             If cDel.dragRow >= 0 And cDel.dragCol >= 0 Then
                 Dim ziel As Integer = cVerf.min + cDel.dragCol + cDel.dragRow * cVerf.maxCol
+                If cVerf.spiegeln Then
+                    ziel = cVerf.max - ziel + cVerf.min
+                End If
                 res.resName = "System"
                 Dim st As String = res.resStr("Wollen Sie die Teiledaten wirklich löschen ?", "~msg.txt~VerfolgungFrageInitPos")
                 Dim dlg As MsgBoxResult = MsgBox(st & vbCrLf & vbCrLf & " Position: " & CStr(ziel), MsgBoxStyle.OkOnly _
@@ -547,7 +557,7 @@ Friend Class frmVerfolgung
                 ' a move of about 2 pixels starts the drag.
                 Dim r As New Rectangle(cDrag.ptStartDrag, Size.Empty)
                 r.Inflate(2, 2)
-                If Not r.Contains(e.X, e.Y) Then
+                If Not cDrag.Drag AndAlso Not r.Contains(e.X, e.Y) Then
                     cDrag.start()
                 End If
             End If
@@ -567,6 +577,10 @@ Friend Class frmVerfolgung
                         ' sends nothing.
                         Dim quelle As Integer = cVerf.min + cDrag.dragCol + cDrag.dragRow * cVerf.maxCol
                         Dim ziel As Integer = cVerf.min + col + row * cVerf.maxCol
+                        If cVerf.spiegeln Then
+                            quelle = cVerf.max - quelle + cVerf.min
+                            ziel = cVerf.max - ziel + cVerf.min
+                        End If
                         If Not ziel = quelle Then
                             ringMove(quelle, ziel)
 

@@ -106,6 +106,24 @@ Public Class PlcScreenTests
         Assert.Contains("<Value>10</Value>", File.ReadAllText(Path.Combine(Env.Folder(), "System", "ProjectSettings.xse")))
     End Sub
 
+    ''' <summary>
+    ''' Part tracking shown mirrored (PositionsanzeigenSpiegeln): "Init position" from the pop-up menu of a
+    ''' cell sends the position that cell shows, as its double-click does (row 0, column 1: 2, mirrored 8).
+    ''' </summary>
+    <Fact>
+    Public Sub TeileverfolgungMirroredInitsTheShownPosition()
+        Env.Start()
+        Env.cBuild.showTeileverfolgung(1)
+        Dim f = Offen(Of frmVerfolgung)()
+        f.cVerf.spiegeln = True
+        Dim zelle = f.grid.GetCellDisplayRectangle(1, 0, False)
+        GetType(frmVerfolgung).GetMethod("grid_MouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f,
+            {f.grid, New MouseEventArgs(MouseButtons.Right, 1, zelle.X + 2, zelle.Y + 2, 0)})
+        f.mnuInitPos.PerformClick()
+        Assert.Equal(8, CInt(Env.client.ReadSymbol("ringservice.aktTeilePosition", GetType(Integer), False)))
+        Assert.True(CBool(Env.client.ReadSymbol("ringservice.initposition", GetType(Boolean), False)))
+    End Sub
+
 End Class
 
 ''' <summary>Orders the test classes so the PLC screens (which add the SPS-Hand area) come last.</summary>
