@@ -321,9 +321,9 @@ Friend Class frmVerfolgungShowTeile
             If e.fktName = "Teileverfolgung" Then
                 Select Case e.subFktName
                     Case "ShowTeile"
-                    ' Unlike ende(), this hides without saving resF or closing cVerfPos.
+                    ' Like Escape, this goes through ende(), which saves resF and closes cVerfPos.
                     Case "EndeTeile"
-                        Me.Hide()
+                        ende()
                     Case "EditOnOff"
                         mnuEditOnOff.PerformClick()
                     Case "InitPos"
@@ -459,7 +459,9 @@ Friend Class frmVerfolgungShowTeile
             frm.ShowDialog()
             ' The text is read even on cancel, but it is written only when frm.OK is set.
             value = frm.txtInput1.Text
-            If frm.OK Then
+            Dim inputOk As Boolean = frm.OK
+            frm.Dispose()
+            If inputOk Then
                 ' The position and value are written before the trigger flag plcAnwWertEing, so it
                 ' is set last.
                 cVerf.cAds.WriteToPLC(cVerf.plcAnwTeilePos, lPos, False)
