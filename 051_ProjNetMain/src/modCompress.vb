@@ -48,7 +48,13 @@ Module modCompress
                                 Client = Nothing
                             End If
                         Catch ex As Exception
-
+                            If Not IO.File.Exists(fProg) AndAlso IO.File.Exists(fProg & ".mdb") Then
+                                IO.File.Move(fProg & ".mdb", fProg)
+                            End If
+                            If Not Client Is Nothing Then
+                                System.Runtime.InteropServices.Marshal.ReleaseComObject(Client)
+                                Client = Nothing
+                            End If
                         End Try
                     End If
                 End If
