@@ -503,13 +503,12 @@ Partial Public Class clsConnBuilder
                                             End If
                                         End If
                                         Try
-                                            ' The limit is checked before the add, so colData can
-                                            ' hold one entry more than maxTreeEntrys. With a limit
-                                            ' of 500, the 501st entry is still added and the next
-                                            ' one stops the loop. Exit For leaves only the node
-                                            ' loop of this file; later files and folders are still
-                                            ' loaded.
-                                            If colData.Count > maxTreeEntrys Then
+                                            ' The limit is checked before the add, so colData
+                                            ' holds at most maxTreeEntrys entries. With a limit of
+                                            ' 500, the 501st entry stops the loop. Exit For leaves
+                                            ' only the node loop of this file; later files and
+                                            ' folders are still loaded.
+                                            If colData.Count >= maxTreeEntrys Then
                                                 cLog.msgBoxComm("Max count of maschdat entrys reached !")
                                                 Exit For
                                             End If

@@ -324,38 +324,41 @@ Partial Module modConnBuilder
                     Catch ex As Exception
                     End Try
 
+                    Dim overCap As Boolean = False
                     Try
                         ' The cap is checked after the row has been added and filled, so a row
-                        ' over the cap stays in the table without a Cls object and without the
-                        ' VisibleVar check. With maxTreeEntrys = 100, adds happen while the count
-                        ' is 0..100, so 101 entries get in. The message shows only while
+                        ' over the cap stays in the table without a Cls object, but still gets
+                        ' the VisibleVar check. With maxTreeEntrys = 100, adds happen while the
+                        ' count is 0..99, so 100 entries get in. The message shows only while
                         ' maxHandMsgDone is still False.
-                        If colHand.Count > maxTreeEntrys Then
+                        If colHand.Count >= maxTreeEntrys Then
                             If Not maxHandMsgDone Then
                                 cLog.msgBoxComm("Max count of manual variables reached !")
                                 maxHandMsgDone = True
                             End If
-                            Exit Sub
+                            overCap = True
                         End If
                     Catch ex As Exception
                     End Try
 
-                    Try
-                        dr("Cls") = tcls
-                    Catch ex As Exception
-                    End Try
-
-                    ' The Input flag is set if either input is present; trNode.input marks the
-                    ' tree node as having inputs.
-                    If sInp1 <> "" Or sInp2 <> "" Then
-                        dr("Input") = "1"
+                    If Not overCap Then
                         Try
-                            trNode.input = True
+                            dr("Cls") = tcls
                         Catch ex As Exception
                         End Try
-                    End If
 
-                    colHand.Add(tcls)
+                        ' The Input flag is set if either input is present; trNode.input marks the
+                        ' tree node as having inputs.
+                        If sInp1 <> "" Or sInp2 <> "" Then
+                            dr("Input") = "1"
+                            Try
+                                trNode.input = True
+                            Catch ex As Exception
+                            End Try
+                        End If
+
+                        colHand.Add(tcls)
+                    End If
 
                 End If
                 Try

@@ -16,9 +16,9 @@ Partial Module modConnBuilder
         Dim bereich As clsBereichAnzeige = Nothing
 
         Try
-            ' The count is checked before each add, so the collection can reach maxTreeEntrys + 1
+            ' The count is checked before each add, so the collection holds at most maxTreeEntrys
             ' entries. The message is shown once, because the flag is not reset here.
-            If colWatch.Count > maxTreeEntrys Then
+            If colWatch.Count >= maxTreeEntrys Then
                 If Not maxWatchMsgDone Then
                     cLog.msgBoxComm("Max count of Watchvariables reached !")
                     maxWatchMsgDone = True
