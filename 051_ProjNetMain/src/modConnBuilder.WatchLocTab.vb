@@ -164,9 +164,6 @@ Partial Module modConnBuilder
                                         Try
                                             Select Case xAttr.Value
 
-                                                Case TypeCode.Int32.ToString
-                                                    cWatchData.type = TypeCode.String
-
                                                 Case TypeCode.Boolean.ToString
                                                     cWatchData.type = TypeCode.Boolean
 
