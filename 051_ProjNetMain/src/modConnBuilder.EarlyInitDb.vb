@@ -433,23 +433,24 @@ cont:
         wFirst = True
         For Each column As DataColumn In c.DbDataSet.Tables(c.DBtable).Columns
             If wFirst Then
-                cmd = cmd & column.ColumnName & "=? "
+                cmd = cmd & "((? = 1 AND " & column.ColumnName & " IS NULL) OR (" & column.ColumnName & " = ?)) "
             Else
-                cmd = cmd & " And " & column.ColumnName & "=? "
+                cmd = cmd & " And ((? = 1 AND " & column.ColumnName & " IS NULL) OR (" & column.ColumnName & " = ?)) "
             End If
             wFirst = False
         Next
         ' The SQL uses positional ? markers, so parameters bind by order, not by name. The first
-        ' pass supplies current values for the SET list and the second pass supplies Original
-        ' values for the WHERE list, which is why both passes repeat the same names. Example: for
-        ' table T with columns A and B the command is "Update T Set A=?, B=? Where A=? And B=? "
-        ' and takes four parameters, A, B, A(Original), B(Original).
+        ' pass supplies current values for the SET list and the second pass supplies, per column,
+        ' a null indicator and the Original value for the WHERE list, which is why both passes
+        ' repeat the same names. Example: for table T with columns A and B the command is
+        ' "Update T Set A=?, B=? Where ((? = 1 AND A IS NULL) OR (A = ?)) And ((? = 1 AND B IS NULL) OR (B = ?)) "
+        ' and takes six parameters, A, B, IsNull_A, A(Original), IsNull_B, B(Original).
         For Each column As DataColumn In c.DbDataSet.Tables(c.DBtable).Columns
 
             Dim param As New OleDbParameter
             param.ParameterName = "@" & column.ColumnName
             param.SourceColumn = column.ColumnName
-            param.SourceColumnNullMapping = True
+            param.SourceColumnNullMapping = False
             param.OleDbType = GetOleDbType(column.DataType)
 
             c.DbAdap.UpdateCommand.Parameters.Add(param)
@@ -457,10 +458,18 @@ cont:
         ' Add the Original column parameter.
         For Each column As DataColumn In c.DbDataSet.Tables(c.DBtable).Columns
 
+            Dim nullParam As New OleDbParameter
+            nullParam.ParameterName = "@IsNull_" & column.ColumnName
+            nullParam.SourceColumn = column.ColumnName
+            nullParam.SourceColumnNullMapping = True
+            nullParam.OleDbType = OleDbType.Integer
+            nullParam.SourceVersion = DataRowVersion.Original
+            c.DbAdap.UpdateCommand.Parameters.Add(nullParam)
+
             Dim param As New OleDbParameter
             param.ParameterName = "@" & column.ColumnName
             param.SourceColumn = column.ColumnName
-            param.SourceColumnNullMapping = True
+            param.SourceColumnNullMapping = False
             param.OleDbType = GetOleDbType(column.DataType)
             param.SourceVersion = DataRowVersion.Original
 

@@ -315,3 +315,36 @@ Public Class SettingsFavoriteTests
         s.close()
     End Sub
 End Class
+
+Public Class MdbTableTests
+
+    ''' <summary>
+    ''' A table without a primary key is written back through the hand-built update command: the row
+    ''' (with an empty column) is found and takes the new value.
+    ''' </summary>
+    <Fact>
+    Public Sub TableWithoutKeyIsUpdated()
+        Dim db As String = Path.Combine(TestEnv.newAppPath(), "System", "NoKey.mdb")
+        Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & db)
+            conn.Open()
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand("CREATE TABLE Werte (Wert INTEGER, Text TEXT); INSERT INTO Werte VALUES (5, NULL)", conn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim c As New clsConn With {.DBtable = "Werte", .DbDataSet = New DataSet}
+        c.DbConn = Activator.CreateInstance(GetType(clsConn).Assembly.GetType("System.Data.OleDb.OleDbConnection"), modPublic.getConnString(db))
+        c.DbAdap = Activator.CreateInstance(GetType(clsConn).Assembly.GetType("System.Data.OleDb.OleDbDataAdapter"), "Select * from Werte", c.DbConn)
+        c.DbAdap.Fill(c.DbDataSet, "Werte")
+        c.DbAdap.UpdateCommand = c.DbConn.CreateCommand()
+        c.DbAdap.UpdateCommand.CommandText = modConnBuilder.getUpdateCommand(c)
+
+        c.DbDataSet.Tables("Werte").Rows(0)("Wert") = 7
+        Assert.Equal(1, c.DbAdap.Update(c.DbDataSet, "Werte"))
+        Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & db)
+            conn.Open()
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand("SELECT Wert FROM Werte", conn)
+                Assert.Equal(7L, cmd.ExecuteScalar())
+            End Using
+        End Using
+    End Sub
+End Class
