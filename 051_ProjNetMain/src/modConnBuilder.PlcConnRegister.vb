@@ -63,7 +63,7 @@ Partial Module modConnBuilder
     End Function
 
     ''' <summary>
-    ''' Always returns 1 and swallows errors, so callers cannot tell whether the file was written.
+    ''' Returns 1 when the file was written and 0 when an error occurred.
     ''' </summary>
     Friend Function saveTableAsXml(ByVal ds As DataSet, ByVal table As String, ByVal fName As String) As Long
         Dim ret As Long
@@ -94,7 +94,7 @@ Partial Module modConnBuilder
             ds.WriteXml(fName)
 
         Catch ex As Exception
-
+            ret = 0
         End Try
 
         Return ret
@@ -150,7 +150,7 @@ Partial Module modConnBuilder
 
 
     ''' <summary>
-    ''' Always returns 1. Clearing and the language update each have their own Try, so a failure
+    ''' Returns 1, or 0 when an entry could not be connected. Clearing and the language update each have their own Try, so a failure
     ''' there still lets the connections be built.
     ''' </summary>
     Friend Function connectPLCError() As Long
@@ -176,10 +176,11 @@ Partial Module modConnBuilder
 
         End Try
 
-        ' One Try covers the whole loop: an exception on one entry skips every entry after it.
+        ' Each entry has its own Try: an exception on one entry skips only that entry.
         ' colData must hold only clsConn items.
         Try
             For Each c In colData
+                Try
                 If c.region = clsConnBuilder.enumRegion.SPSFehler Then
                     i = cConnData.getPLCVars(c)
 
@@ -209,6 +210,9 @@ Partial Module modConnBuilder
                         End If
                     End If
                 End If
+                Catch ex As Exception
+                    ret = 0
+                End Try
             Next
         Catch ex As Exception
 
