@@ -87,8 +87,9 @@ Partial Module modConnBuilder
                             Try
                                 ' This XPath lookup is case-sensitive, unlike the upper-cased
                                 ' Select Case. Only an attribute named exactly MSGBOX stops the
-                                ' forced pop-up. Without one, a RESET message always pops up.
-                                If n.SelectSingleNode("@MSGBOX") Is Nothing Then
+                                ' forced pop-up. Without one, a RESET message pops up unless it
+                                ' is already a dialog.
+                                If n.SelectSingleNode("@MSGBOX") Is Nothing AndAlso Not msgBoxSetAsUserSettings Then
                                     r.Item("MsgBoxOutput") = 1
                                 End If
                             Catch ex As Exception
