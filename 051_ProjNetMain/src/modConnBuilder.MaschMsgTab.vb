@@ -110,11 +110,9 @@ Partial Module modConnBuilder
                                             Dim pair() As String = entry.Split("="c)
                                             If Not pair.Count < 2 Then
                                                 If pair(0) <> "" And pair(1) <> "" Then
-                                                    ' A repeated key inside one DROPDOWN value throws
-                                                    ' here. The Try around this attribute then catches
-                                                    ' it, and none of that attribute's choices are
-                                                    ' stored.
-                                                    dict.Add(pair(0), pair(1))
+                                                    ' A repeated value replaces the earlier text for
+                                                    ' that value.
+                                                    dict(pair(0)) = pair(1)
                                                     Try
                                                         modResource.res.resName = "System"
                                                         modResource.res.resStr(pair(1), clsResourceKeys.cellText)

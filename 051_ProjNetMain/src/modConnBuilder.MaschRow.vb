@@ -67,7 +67,10 @@ Partial Module modConnBuilder
                     ' had.
                     If Not nVAr Is Nothing Then
                         If nVAr.Value <> "" Then
-                            tab.tabRow = CInt(nVAr.Value)
+                            Try
+                                tab.tabRow = CInt(nVAr.Value)
+                            Catch ex As Exception
+                            End Try
                         End If
                     End If
 
@@ -331,10 +334,9 @@ Partial Module modConnBuilder
                                             vals = s.Split(CType("=", Char))
                                             If vals.Count >= 2 Then
                                                 If vals(0) <> "" And vals(1) <> "" Then
-                                                    ' A repeated value makes Dictionary.Add throw. The
-                                                    ' catch below then skips the assignment, so the row
-                                                    ' gets no dropdown at all.
-                                                    derg.Add(vals(0), vals(1))
+                                                    ' A repeated value replaces the earlier text for
+                                                    ' that value.
+                                                    derg(vals(0)) = vals(1)
 
                                                     Try
                                                         modResource.res.resName = "System"
@@ -564,7 +566,7 @@ Partial Module modConnBuilder
                                             vals = s.Split(CType("=", Char))
                                             If vals.Count >= 2 Then
                                                 If vals(0) <> "" And vals(1) <> "" Then
-                                                    derg.Add(vals(0), vals(1))
+                                                    derg(vals(0)) = vals(1)
 
                                                     Try
                                                         modResource.res.resName = "System"
