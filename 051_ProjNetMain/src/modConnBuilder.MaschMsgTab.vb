@@ -84,16 +84,14 @@ Partial Module modConnBuilder
             If Not dt.Columns.Contains("Node") Then dt.Columns.Add("Node", GetType(Object))
             If Not dt.Columns.Contains("DropDown") Then dt.Columns.Add("DropDown", GetType(Object))
 
-            ' The row offset is tabRow minus tabLBOUND, and only one row is appended per call. The
-            ' new row lands at that offset only when entries arrive in ascending order with no
-            ' gaps. For example, tabLBOUND 1 and tabRow 3 give offset 2, which needs rows 0 and 1
-            ' to exist already.
-            If Not dt.Rows.Count > tab.tabRow - tab.tabLBOUND Then
+            ' The row offset is tabRow minus tabLBOUND. Empty rows are appended until the offset
+            ' is a valid index, so entries may arrive in any order. For example, tabLBOUND 1 and
+            ' tabRow 3 give offset 2, and rows 0 and 1 are created if missing.
+            While Not dt.Rows.Count > tab.tabRow - tab.tabLBOUND
                 dr = dt.NewRow
                 dt.Rows.Add(dr)
-            Else
-                dr = dt.Rows(tab.tabRow - tab.tabLBOUND)
-            End If
+            End While
+            dr = dt.Rows(tab.tabRow - tab.tabLBOUND)
 
             Try
                 If tab.n.Attributes IsNot Nothing Then
@@ -309,9 +307,12 @@ Partial Module modConnBuilder
 
             dr("MsgId") = msgId
             dr("Node") = tab.n.ParentNode
-            ' This always adds one to tabRow, whatever tabLBOUND is. The caption in addMaschTab
-            ' adds one only when tabLBOUND is 0.
-            dr("TAB") = tab.sNode & " " & CStr(tab.tabRow + 1)
+            ' Like the caption in addMaschTab, this adds one to tabRow only when tabLBOUND is 0.
+            If tab.tabLBOUND = 0 Then
+                dr("TAB") = tab.sNode & " " & CStr(tab.tabRow + 1)
+            Else
+                dr("TAB") = tab.sNode & " " & CStr(tab.tabRow)
+            End If
 
             dr("PlcVarName") = varName
             Try
