@@ -253,13 +253,15 @@ Module modResource
                         e.handled = True
                     End If
                 Case "ShowDynForm"
-                    ' subFktName carries the form name. Errors are ignored and e.handled is not
+                    ' subFktName carries the form name. Errors are reported and e.handled is
                     ' set.
                     Try
                         Call createFormConstr()
                         Call cConstr.showConstrForm(e.subFktName)
                     Catch ex As Exception
+                        cLog.msgBoxComm(ex, "Error show form :" & e.subFktName, True)
                     End Try
+                    e.handled = True
                 Case Else
 
             End Select
@@ -343,6 +345,8 @@ Module modResource
                                 End If
                             End If
                         Catch Exp As Exception
+                        Finally
+                            conn.Dispose()
                         End Try
                     End If
 
