@@ -448,8 +448,8 @@ closeForm:
 
     ''' <summary>
     ''' Copies values from compFile into sourceFile and saves sourceFile. It returns 0 when compFile
-    ''' does not exist, so the new scan is used unchanged. A load failure also returns 0, and the
-    ''' caller then copies the unmerged scan.
+    ''' does not exist or cannot be loaded, so the new scan is used unchanged. A sourceFile that
+    ''' cannot be loaded returns 1, and the caller keeps its file.
     ''' </summary>
     Public Function mergeTpyFiles(ByVal sourceFile As String, ByVal compFile As String) As Long
         mergeTpyFiles = 0
@@ -471,6 +471,7 @@ closeForm:
                 sXmlDoc.Load(sourceFile)
             Catch ex As Exception
                 msgBoxComm("Error Load Merge File :" & sourceFile & vbCrLf & ex.ToString)
+                mergeTpyFiles = 1
                 Exit Function
             End Try
             Try
@@ -631,9 +632,9 @@ closeForm:
                                                     End Try
                                                 End If
                                             Else
-                                                If chNode.InnerXml.Trim <> sVal Then
+                                                If chNode.InnerText.Trim <> sVal Then
                                                     Try
-                                                        chNode.InnerXml = sVal
+                                                        chNode.InnerText = sVal
                                                     Catch ex As Exception
                                                         msgBoxComm("Error Merging Nodes SetVal!" & chNode.Name & vbCrLf & ex.ToString)
                                                     End Try

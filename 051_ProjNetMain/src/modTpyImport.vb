@@ -64,11 +64,14 @@ Module modTpyImport
                         Exit Sub
                     End If
 
-                    cAds.writeSymbolToFile(vSymbolName, aDateiname, "")
+                    If cAds.writeSymbolToFile(vSymbolName, aDateiname, "") <> 0 Then
+                        cLog.msgBoxComm("Error write Symbol " & vSymbolName & " to File: " & aDateiname)
+                    End If
 
                 End If
             End If
         Catch ex As Exception
+            cLog.msgBoxComm(ex, True)
         End Try
 
     End Sub
@@ -137,6 +140,7 @@ Module modTpyImport
         Try
             ' Fired even if an earlier step threw, so listeners always hear about a finished
             ' attempt past the rights check.
+            plcTpyFile = projSettings("PLC-TpyFile")
             cBuild.fireUserTextEvent("TpyScanDone", plcTpyFile)
         Catch ex As Exception
         End Try
@@ -365,7 +369,7 @@ cleanUp:
                 sdoc.Load(sourceFile)
             Catch ex As Exception
                 cLog.msgBoxComm(ex, "Error Load Merge File :" & sourceFile, True)
-                Exit Function
+                Return 1
             End Try
             Try
                 cdoc.Load(compFile)
@@ -374,11 +378,10 @@ cleanUp:
                 Exit Function
             End Try
 
-            ' FirstChild is the first node of each document, which is the XML declaration if
-            ' present, so both files must begin with the same kind of node for the walk to line
-            ' up.
-            sNode = sdoc.FirstChild
-            cNode = cdoc.FirstChild
+            ' The walk starts at the root element of each document, so any XML declaration
+            ' before it is skipped.
+            sNode = sdoc.DocumentElement
+            cNode = cdoc.DocumentElement
 
             ' The merged result overwrites the new source file in place, and only on success. The
             ' caller copies this file afterwards.
@@ -476,10 +479,10 @@ cleanUp:
                                             End If
                                         Else
                                             ' The new node is empty, so the existing text is
-                                            ' written as InnerXml and parsed as markup, not as
-                                            ' plain text.
-                                            If childNode.InnerXml.Trim <> Value Then
-                                                childNode.InnerXml = Value
+                                            ' written as InnerText, as plain text, not as
+                                            ' markup.
+                                            If childNode.InnerText.Trim <> Value Then
+                                                childNode.InnerText = Value
                                             End If
                                         End If
                                     End If
