@@ -716,6 +716,7 @@ nurGehrung:
                     End If
                 End If
             End While
+            rd.Close()
             Dim files() As String
             files = System.IO.Directory.GetFiles(prodDir)
             ' Every file is checked, not just ReCut files, so a file named "15" also raises the
@@ -740,6 +741,7 @@ nurGehrung:
     ''' the entries, reloads the list and reports the change. An empty table writes nothing.
     ''' </summary>
     Private Sub insertEdit()
+        Dim saved As Boolean = False
         Try
             Dim i As Integer
             Dim table As DataTable
@@ -764,7 +766,8 @@ nurGehrung:
             Dim cmd As New OleDb.OleDbCommand(sql, conn)
             Dim reader As OleDb.OleDbDataReader = cmd.ExecuteReader()
             reader.Read()
-            lastID = CInt(reader("Anzahl"))
+            If IsDBNull(reader("Anzahl")) Then lastID = 0 Else lastID = CInt(reader("Anzahl"))
+            reader.Close()
             lastID = lastID + 1
             StabIDold = -1
             '******************** LosName anlegen ********************
@@ -779,7 +782,8 @@ nurGehrung:
             cmd = New OleDb.OleDbCommand(sql, conn)
             reader = cmd.ExecuteReader()
             reader.Read()
-            lastID = CInt(reader("Anzahl"))
+            If IsDBNull(reader("Anzahl")) Then lastID = 0 Else lastID = CInt(reader("Anzahl"))
+            reader.Close()
             lastID = lastID + 1
             ' A new StabDaten row is written only when StabNr differs from the previous row's, so
             ' the pieces of one bar must be contiguous in the table. For StabNr 1,1,2 this writes
@@ -848,15 +852,15 @@ nurGehrung:
 
 
             Next
+            saved = True
 
 
         Catch ex As Exception
             app.msgBoxComm(ex)
         End Try
-        ' The entry rows are cleared whether or not the inserts above succeeded, because this runs
-        ' in its own Try block.
+        ' The entry rows are cleared only when all inserts above succeeded.
         Try
-            dsEditProd.Tables("EditProd").Rows.Clear()
+            If saved Then dsEditProd.Tables("EditProd").Rows.Clear()
         Catch ex As Exception
             app.msgBoxComm(ex)
         End Try

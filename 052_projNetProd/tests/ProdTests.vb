@@ -72,6 +72,27 @@ Public Class ProdTests
     End Sub
 
     <Fact>
+    Public Sub EditProdInsertsTheFirstLotIntoEmptyLotTables()
+        Dim p = Start()
+        ' The lots are put aside for the other tests and brought back afterwards.
+        Sql("prog.mdb", "CREATE TABLE L0 AS SELECT * FROM LosNamen; CREATE TABLE S0 AS SELECT * FROM StabDaten; DELETE FROM LosNamen; DELETE FROM StabDaten;")
+        Try
+            p.editProddaten()
+            DialogAction = Sub(d)
+                               Dim b = CType(d, projNetProd.frmInsertBar)
+                               b.cboProf.Text = "P98"
+                               b.txtTeil.Text = "900"
+                               b.btnOK.PerformClick()
+                           End Sub
+            Fkt(projNetProd.modNetProd.fEditProd, "EditProduktion", "NewBar")
+            Fkt(projNetProd.modNetProd.fEditProd, "EditProduktion", "Insert")
+            Assert.Equal(1, Sql("prog.mdb", "SELECT LosName FROM StabDaten WHERE ProfilName='P98'").Rows.Count)
+        Finally
+            Sql("prog.mdb", "DELETE FROM LosNamen; DELETE FROM StabDaten; INSERT INTO LosNamen SELECT * FROM L0; INSERT INTO StabDaten SELECT * FROM S0; DROP TABLE L0; DROP TABLE S0;")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub NachfertigungWritesTheSelectedPieceAsReCutJobFile()
         Dim p = Start()
         p.showNachf()
