@@ -428,7 +428,7 @@ Friend Class frmFlexProdanzeige
 
                 If queryFilter.StartsWith("losname") Then queryFilter = "losnamen." & queryFilter
                 If queryFilter.Contains(" losname") Then queryFilter = queryFilter.Replace(" losname", " losnamen.losname")
-                If queryFilter.Contains(" teilenr") Then queryFilter = queryFilter.Replace("teilenr", "teiledaten.teilenr")
+                If queryFilter.Contains(" teilenr") Then queryFilter = queryFilter.Replace(" teilenr", " teiledaten.teilenr")
 
                 sSelect = app.sqlGetString(sSelect, queryFilter)
 
