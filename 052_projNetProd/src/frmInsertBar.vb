@@ -59,6 +59,7 @@ Friend Class frmInsertBar
                 While rstProf.Read
                     cboProf.Items.Add(rstProf("Profilname").ToString)
                 End While
+                rstProf.Close()
             Catch ex As Exception
             End Try
 
@@ -77,6 +78,7 @@ Friend Class frmInsertBar
                     End Try
 
                 End While
+                rstProf.Close()
             Catch ex As Exception
 
             End Try
