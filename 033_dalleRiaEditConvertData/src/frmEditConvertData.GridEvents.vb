@@ -27,7 +27,7 @@ Partial Friend Class frmEditConvertData
                         ' numeric columns below are converted to text and match by prefix. For
                         ' example, filter text 12 on an Int32 column keeps 12, 120 and 1234 but
                         ' not 312.
-                        filterStr.Append(cCol.DataField & " LIKE '%" & cCol.FilterText & "%'")
+                        filterStr.Append(cCol.DataField & " LIKE '%" & cCol.FilterText.Replace("'", "''") & "%'")
                     ElseIf cCol.DataType Is GetType(Int16) Then
                         filterStr.Append("Convert(" & cCol.DataField & ", 'System.String') LIKE '" & cCol.FilterText & "*'")
                     ElseIf cCol.DataType Is GetType(Int32) Then

@@ -456,6 +456,7 @@ Friend Class frmNachfertigung
             For Each col In gridWahl.Columns
                 s = ""
                 s = col.FilterText
+                s = s.Replace("'", "''")
                 If s <> "" Then
                     If sf <> "" Then
                         sf = sf & " and "
@@ -471,8 +472,6 @@ Friend Class frmNachfertigung
                     End If
                 End If
             Next
-            ' A single quote in a filter text makes the expression invalid. The exception is shown
-            ' and the previous filter stays.
             dsNachfView.RowFilter = sf
         Catch ex As Exception
             app.msgBoxComm(ex)

@@ -255,7 +255,7 @@ Friend Class frmReorderJob
         End Try
         Try
             If resGChild1 IsNot Nothing Then resGChild1.close()
-            If resGChild2 IsNot Nothing Then resGChild3.close()
+            If resGChild2 IsNot Nothing Then resGChild2.close()
             If resGChild3 IsNot Nothing Then resGChild3.close()
         Catch ex As Exception
 
@@ -579,6 +579,7 @@ Friend Class frmReorderJob
             For Each cc In gridWahl.Columns
                 f = ""
                 f = cc.FilterText
+                f = f.Replace("'", "''")
                 If f <> "" Then
                     If flt <> "" Then
                         flt &= " and "
@@ -809,6 +810,7 @@ Friend Class frmReorderJob
                     End If
                 End If
             Loop
+            drLos.Close()
             ' Files are checked too, so a job file that is not yet registered in LosNamen still
             ' reserves its number.
             f = System.IO.Directory.GetFiles(prodDir)
@@ -900,10 +902,12 @@ Friend Class frmReorderJob
                                 If addStahlTeil(clsStahlTeile.orgLos, clsStahlTeile.orgStahlTeil, clsStahlTeile.los, clsStahlTeile.teil, teilNr, sTeil) = 0 Then
                                     sXml &= sTeil & vbCrLf
                                     teilNr = teilNr + 1
+                                Else
+                                    genErr = True
                                 End If
                             End If
                         Catch ex As Exception
-
+                            genErr = True
 
                         End Try
                     Next
@@ -940,6 +944,7 @@ Friend Class frmReorderJob
             End Try
 
         Catch ex As Exception
+            genErr = True
             app.msgBoxComm(ex, "Error genReorderJob: ")
         End Try
         ' Parts are deleted only after a successful save. The order of the OleDb parameters must
@@ -1607,6 +1612,11 @@ Friend Class frmReorderJob
         Catch ex As Exception
             ret = 1
             app.msgBoxComm(ex, "Error generate ReCut (addTeil) !")
+        Finally
+            If drDruckDaten IsNot Nothing Then drDruckDaten.Close()
+            If drWerk IsNot Nothing Then drWerk.Close()
+            If drStab IsNot Nothing Then drStab.Close()
+            If drTeil IsNot Nothing Then drTeil.Close()
         End Try
         Return ret
     End Function
@@ -1868,16 +1878,19 @@ Friend Class frmReorderJob
 
                     End If
 
+                    s &= "</StahlTeiledaten>" & vbCrLf
+                    s &= "</StahlStabdaten>" & vbCrLf
                 End If
-
-                s &= "</StahlTeiledaten>" & vbCrLf
-                s &= "</StahlStabdaten>" & vbCrLf
 
             End If
 
         Catch ex As Exception
             app.msgBoxComm(ex, "Error generate ReCut (addStahlTeil) !")
             ret = 1
+        Finally
+            If drWerk IsNot Nothing Then drWerk.Close()
+            If drStab IsNot Nothing Then drStab.Close()
+            If drTeil IsNot Nothing Then drTeil.Close()
         End Try
         Return ret
     End Function

@@ -54,6 +54,7 @@ Partial Friend Class frmBearbeitungen
             For Each col In grid.Columns
                 mFilter = ""
                 mFilter = col.FilterText
+                mFilter = mFilter.Replace("'", "''")
                 If mFilter <> "" Then
                     If filter <> "" Then filter = filter & " and "
                     If col.DataType.Name = "String" Then
@@ -71,8 +72,8 @@ Partial Friend Class frmBearbeitungen
                     End If
                 End If
             Next
-            ' Filter text is inserted unescaped. If the expression is invalid, RowFilter throws,
-            ' the catch reports it and the previous filter stays.
+            ' Quotes in the filter text are doubled. If the expression is still invalid, RowFilter
+            ' throws, the catch reports it and the previous filter stays.
             gridViewTab.RowFilter = filter
         Catch ex As Exception
             app.msgBoxComm(ex)

@@ -1722,6 +1722,7 @@ Loop_1:
                 For Each dcol In grid.Columns
                     filt = ""
                     filt = dcol.FilterText
+                    filt = filt.Replace("'", "''")
                     If filt <> "" Then
                         If op2 <> "" Then op2 = op2 & " and "
                         ' String columns use a contains match when the typed text is numeric and a
