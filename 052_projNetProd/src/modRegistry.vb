@@ -23,7 +23,7 @@ Module modRegistry
 
   ''' <summary>
   ''' Writes value as a string, creating the key when it is missing. Writing below HKLM needs write
-  ''' rights there, and any failure is swallowed.
+  ''' rights there. Returns 0 when written and -1 on a failure, as 050's and 051's copies do.
   ''' </summary>
   Friend Function writeOptionRegistry(ByVal path As String, ByVal key As String, ByVal value As String) As Long
     Dim KH As RegistryKey
@@ -36,6 +36,7 @@ Module modRegistry
       KH.Close()
     Catch ex As Exception
       test = ""
+      writeOptionRegistry = -1
     End Try
   End Function
 
