@@ -21,12 +21,12 @@ Public Class clsNetProfilData
         Return dummy
     End Function
     Public Function getProfileLage() As Short
-        ' Falls back to 0 on any failure.
+        ' Passes any failure on to the caller.
         Dim dummy As Short = 0
         Try
             dummy = cProf.getProfileLage
         Catch ex As Exception
-
+            Throw
         End Try
         Return dummy
     End Function
