@@ -77,7 +77,7 @@ Public Class clsNetProfil
         Dim ret As String = ""
 
         Try
-            ret = getProfPath(profName, "", withExtension)
+            ret = getProfPath(profName, profHersteller, withExtension)
         Catch ex As Exception
 
         End Try
