@@ -118,7 +118,7 @@ Friend Class clsProfilExport
                                 ' Passing the filters above is not enough; only columns listed
                                 ' in colBearbListeFields end up as attributes.
                                 If colBearbListeFields.Contains(Feldname) Then
-                                    BezArbeitung = BezArbeitung & " " & Feldname & "=" & Chr(34) & val & Chr(34)
+                                    BezArbeitung = BezArbeitung & " " & Feldname & "=" & Chr(34) & System.Security.SecurityElement.Escape(val) & Chr(34)
                                 End If
                             End If
                         Else
@@ -416,7 +416,7 @@ Friend Class clsProfilExport
                         ' Empty values are skipped, and the column name is used as the element
                         ' name.
                         If val <> "" Then
-                            val = "<" & coltext & ">" & val & "</" & coltext & ">"
+                            val = "<" & coltext & ">" & System.Security.SecurityElement.Escape(val) & "</" & coltext & ">"
                             If exportExpBearb Then xml.AppendLine(val)
                         End If
                     Else
@@ -492,7 +492,7 @@ Friend Class clsProfilExport
                                     Dim val As String = ""
                                     val = rr(coltext).ToString
                                     If val <> "" Then
-                                        val = "<" & coltext & ">" & val & "</" & coltext & ">"
+                                        val = "<" & coltext & ">" & System.Security.SecurityElement.Escape(val) & "</" & coltext & ">"
                                         xml.AppendLine(val)
                                     End If
                                 Else
@@ -545,7 +545,7 @@ Friend Class clsProfilExport
                                     Dim val As String = ""
                                     val = rr(coltext).ToString
                                     If val <> "" Then
-                                        val = "<" & coltext & ">" & val & "</" & coltext & ">"
+                                        val = "<" & coltext & ">" & System.Security.SecurityElement.Escape(val) & "</" & coltext & ">"
                                         xml.AppendLine(val)
                                     End If
                                 Else
@@ -795,8 +795,8 @@ Friend Class clsProfilExport
                     End If
                 End If
 
-                If gridkopf.Columns(gridkopf.Col).DataField.GetType.Name = "String" Then
-                    retstr = "<" & ExportParaName & ">" & val & "</" & ExportParaName & ">"
+                If gridkopf.Columns(gridkopf.Col).DataType.Name = "String" Then
+                    retstr = "<" & ExportParaName & ">" & System.Security.SecurityElement.Escape(val) & "</" & ExportParaName & ">"
                 Else
                     retstr = "<" & ExportParaName & ">" & CDbl(val) & "</" & ExportParaName & ">"
                 End If
@@ -858,13 +858,13 @@ Friend Class clsProfilExport
                 retstr = "<"
                 retstr = retstr & gridBearb.Item(gridBearb.Row, "Bezeichnung").ToString
                 If Not onlyValue Then
-                    retstr = retstr & "Bezeichnung=" & gridBearb.Item(gridBearb.Row, "Bezeichnung").ToString
+                    retstr = retstr & " Bezeichnung=" & Chr(34) & gridBearb.Item(gridBearb.Row, "Bezeichnung").ToString & Chr(34)
                 End If
 
                 retstr = retstr & " Wkz=" & Chr(34) & CLng(gridBearb.Item(gridBearb.Row, "Wkz")) & Chr(34)
                 retstr = retstr & " BNr=" & Chr(34) & CLng(gridBearb.Item(gridBearb.Row, "BNr")) & Chr(34)
-                If gridVal.Columns(gridVal.Col).DataField.GetType.Name = "String" Then
-                    retstr = retstr & " " & ExportParaName & "=" & Chr(34) & val & Chr(34)
+                If gridVal.Columns(gridVal.Col).DataType.Name = "String" Then
+                    retstr = retstr & " " & ExportParaName & "=" & Chr(34) & System.Security.SecurityElement.Escape(val) & Chr(34)
                 Else
                     retstr = retstr & " " & ExportParaName & "=" & Chr(34) & CDbl(val) & Chr(34)
                 End If
@@ -1010,7 +1010,7 @@ Friend Class clsProfilExport
                             retStr = retStr & "<"
                             retStr = retStr & gridBearb.Item(gridBearb.Row, "Bezeichnung").ToString
                             If Not onlyValue Then
-                                retStr = retStr & "Bezeichnung=" & gridBearb.Item(gridBearb.Row, "Bezeichnung").ToString
+                                retStr = retStr & " Bezeichnung=" & Chr(34) & gridBearb.Item(gridBearb.Row, "Bezeichnung").ToString & Chr(34)
                             End If
 
                             retStr = retStr & " Wkz=" & Chr(34) & CLng(gridBearb.Item(gridBearb.Row, "Wkz")) & Chr(34)

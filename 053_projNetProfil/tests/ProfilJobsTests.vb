@@ -242,6 +242,22 @@ Public Class ProfilJobsTests
         Assert.Equal(7500.0, CDbl(Wert("SELECT Wert FROM [NC-ParameterListe] WHERE IDParameter=3 AND IDParameterName=1")))
     End Sub
 
+    <Fact>
+    Public Sub ExportKeepsAHeaderTextWithAnAmpersand()
+        Sql("INSERT INTO ProfilListe (IDHersteller, Profilname, Bezeichnung) VALUES (1, 'E10', 'Rahmen & Co')")
+        Dim f = Liste("E10")
+        Dim datei = Path.Combine(Env.appPath, "E10.xml")
+        Dialog("frmExport", Sub(d)
+                                Env.Datei = datei
+                                DirectCast(d, frmExport).btnSave.PerformClick()
+                            End Sub)
+        f.mnuExportKopfBearb.PerformClick()
+        Env.WarteAuf(Function() File.ReadAllText(datei).Contains("E10"))
+        Dim xml As New Xml.XmlDocument
+        xml.Load(datei)
+        Assert.Equal("Rahmen & Co", xml.SelectSingleNode("//Profilkopf/Bezeichnung").InnerText)
+    End Sub
+
     ''' <summary>
     ''' A header formula saved in the formula editor with "all profiles" ticked is kept (Profil\Formeln.xml, the
     ''' formula tables) and "calculate all profiles" writes its value into every profile.
