@@ -337,10 +337,11 @@ Friend Class clsProfilFormeln
             Dim profData As DataRow = Nothing
 
             Dim ph As Double
+            Dim flagKomplett As Boolean = True
             Try
                 ' If this Select throws, the function leaves with the context already reset and no
                 ' variables set.
-                profDatas = dsProfilListe.Tables(sProfilListe).Select("Profilname='" & profil & "'")
+                profDatas = dsProfilListe.Tables(sProfilListe).Select("Profilname='" & Replace(profil, "'", "''") & "'")
             Catch ex As Exception
                 Exit Function
             End Try
@@ -360,7 +361,7 @@ Friend Class clsProfilFormeln
                 cfC.InsertVar("PH", ph)
                 lastPH = ph
             Catch ex As Exception
-
+                flagKomplett = False
             End Try
             Try
                 ph = 0
@@ -368,7 +369,7 @@ Friend Class clsProfilFormeln
                 cfC.InsertVar("PB", ph)
                 lastPB = ph
             Catch ex As Exception
-
+                flagKomplett = False
             End Try
             Try
                 ph = 0
@@ -378,11 +379,11 @@ Friend Class clsProfilFormeln
                 cfC.InsertVar("UE", ph)
                 lastUE = ph
             Catch ex As Exception
-
+                flagKomplett = False
             End Try
             initFormelnKontext = True
-            ' The cache is recorded only once all three values have been attempted.
-            lastProfil = profil
+            ' The cache is recorded only once all three values have been loaded.
+            If flagKomplett Then lastProfil = profil
         Catch ex As Exception
 
         End Try
@@ -2004,7 +2005,7 @@ Friend Class clsProfilFormeln
                     ' For "all" the old entry is not removed first; setFormel overwrites the
                     ' mapping on the target key.
                     If formelData.profil <> "all" Then
-                        deleteFormel(formelData.bez, formelData.wkz, formelData.BNr, formelData.Spalte, formelData.profil, "", enumFormelDelStatus.delFormelDirectNoMsg)
+                        deleteFormel(oldbez, oldwkz, oldBNr, formelData.Spalte, formelData.profil, "", enumFormelDelStatus.delFormelDirectNoMsg)
                     End If
                     setFormel(formelData.bez, formelData.wkz, formelData.BNr, formelData.Spalte, formelData.profil, formelData.formelName, formelData.formel)
                 Catch ex As Exception
@@ -3165,11 +3166,13 @@ Friend Class clsProfilFormeln
                                     Else
                                         val = Nothing
                                         flagOk = False
+                                        dr.Close()
                                         Exit For
                                     End If
                                 Else
                                     val = Nothing
                                     flagOk = False
+                                    dr.Close()
                                     Exit For
                                 End If
                                 dr.Close()
@@ -3204,11 +3207,13 @@ Friend Class clsProfilFormeln
                                         Else
                                             val = Nothing
                                             flagOk = False
+                                            dr.Close()
                                             Exit For
                                         End If
                                     Else
                                         val = Nothing
                                         flagOk = False
+                                        dr.Close()
                                         Exit For
                                     End If
                                     dr.Close()
@@ -3242,11 +3247,13 @@ Friend Class clsProfilFormeln
                                             Else
                                                 val = Nothing
                                                 flagOk = False
+                                                dr.Close()
                                                 Exit For
                                             End If
                                         Else
                                             val = Nothing
                                             flagOk = False
+                                            dr.Close()
                                             Exit For
                                         End If
                                         dr.Close()

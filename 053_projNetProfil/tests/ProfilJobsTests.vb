@@ -137,6 +137,28 @@ Public Class ProfilJobsTests
         f.Hide()
     End Sub
 
+    <Fact>
+    Public Sub ParameterTickedAndThenHiddenBySearchIsInserted()
+        Liste("F80").mnuBearbeitungen.PerformClick()
+        Env.WarteAuf(Function() modNetProfil.fBearbeitungen.Visible AndAlso modNetProfil.fBearbeitungen.grid.RowCount > 0)
+        Dim f = modNetProfil.fBearbeitungen
+        f.grid.Row = 0
+        Dim idPara = CLng(f.grid(0, "IDParameter"))
+        Dialog("frmInsParam", Sub(d)
+                                  Dim p = DirectCast(d, frmInsParam)
+                                  For i As Integer = 0 To p.grid.RowCount - 1
+                                      If p.grid(i, "ParameterName").ToString = "Vorschub" Then Env.Klick(p.grid, i, p.grid.Columns(CInt(GetType(frmInsParam).GetField("colPara", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(p))).DataField)
+                                  Next
+                                  p.mnuTextSuche.Text = "Dreh"
+                                  p.btnOK.PerformClick()
+                              End Sub)
+        f.mnuEditParameter.PerformClick()
+        Env.WarteAuf(Function() CLng(Wert("SELECT COUNT(*) FROM [NC-ParameterListe] WHERE IDParameter=" & idPara & " AND IDParameterName=2")) = 1)
+        modNetProfil.fInsParamBearb.mnuTextSuche.Text = ""
+        Assert.Equal(1L, CLng(Wert("SELECT COUNT(*) FROM [NC-ParameterListe] WHERE IDParameter=" & idPara & " AND IDParameterName=2")))
+        f.Hide()
+    End Sub
+
     ''' <summary>A new profile, without machinings yet, gets its first one from the catalogue ("Neue Bearbeitung").</summary>
     <Fact>
     Public Sub NewProfileGetsItsFirstMachiningFromTheCatalogue()
@@ -174,6 +196,18 @@ Public Class ProfilJobsTests
                          CDbl(Wert("SELECT Tiefe FROM Bearbeitungsdaten WHERE IDParameter=1")) = tiefe)
         Assert.Equal("Rahmen 70", Wert("SELECT Bezeichnung FROM ProfilListe WHERE Profilname='P70'"))
         Assert.Equal(tiefe, CDbl(Wert("SELECT Tiefe FROM Bearbeitungsdaten WHERE IDParameter=1")))
+    End Sub
+
+    <Fact>
+    Public Sub ImportReadsAFileThatStartsWithAnXmlDeclaration()
+        Dim f = Liste("P70")
+        Dim datei = Path.Combine(Env.appPath, "X20.xml")
+        File.WriteAllText(datei, "<?xml version=""1.0"" encoding=""utf-8""?>" & vbLf &
+                          "<Datei><Profildaten ProfilName=""X20"" Profilhersteller=""Muster""><Profilkopf><Bezeichnung>Import 20</Bezeichnung></Profilkopf></Profildaten></Datei>")
+        Env.Datei = datei
+        f.mnuImport.PerformClick()
+        Env.WarteAuf(Function() Env.Abfrage("SELECT * FROM ProfilListe WHERE Profilname='X20'").Rows.Count = 1)
+        Assert.True("Import 20" = Wert("SELECT Bezeichnung FROM ProfilListe WHERE Profilname='X20'").ToString, String.Join(" | ", Env.Meldungen))
     End Sub
 
     <Fact>
@@ -256,6 +290,37 @@ Public Class ProfilJobsTests
         Dim xml As New Xml.XmlDocument
         xml.Load(datei)
         Assert.Equal("Rahmen & Co", xml.SelectSingleNode("//Profilkopf/Bezeichnung").InnerText)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteManufacturerKeepsTheSameNamedProfileOfAnother()
+        Sql("INSERT INTO HerstellerListe (Hersteller, ProfilHersteller) VALUES ('Dritter', 'Dritter')")
+        Sql("INSERT INTO ProfilListe (IDHersteller, Profilname) SELECT IDHersteller, 'X10' FROM HerstellerListe WHERE ProfilHersteller='Dritter'")
+        Sql("INSERT INTO ProfilListe (IDHersteller, Profilname) VALUES (1, 'X10')")
+        Dim f = Liste("P70")
+        Dialog("frmGetHersteller", Sub(d)
+                                       Dim h = DirectCast(d, frmGetHersteller)
+                                       For i As Integer = 0 To h.grid.RowCount - 1
+                                           If h.grid(i, "ProfilHersteller").ToString = "Dritter" Then h.grid.Row = i
+                                       Next
+                                       h.mnuDeleteHersteller.PerformClick()
+                                       h.btnCancel.PerformClick()
+                                   End Sub)
+        f.mnuRenameHersteller.PerformClick()
+        Env.WarteAuf(Function() CLng(Wert("SELECT COUNT(*) FROM HerstellerListe WHERE ProfilHersteller='Dritter'")) = 0)
+        Assert.Equal(0L, CLng(Wert("SELECT COUNT(*) FROM HerstellerListe WHERE ProfilHersteller='Dritter'")))
+        Assert.Equal(1L, CLng(Wert("SELECT COUNT(*) FROM ProfilListe WHERE Profilname='X10' AND IDHersteller=1")))
+    End Sub
+
+    ''' <summary>A profile without an overlap (Ueberschlag) gets the same result each time, not the last profile's UE.</summary>
+    <Fact>
+    Public Sub FormulaOfAProfileWithoutOverlapKeepsItsResult()
+        Sql("INSERT INTO ProfilListe (IDHersteller, Profilname, ProfilBreite, ProfilHoehe) VALUES (1, 'U10', 50, 60)")
+        Liste("U10")
+        Dim cF = modNetProfil.cFormel
+        Assert.Equal("10", cF.evalFormel("P70", "", 0, 0, "UE"))
+        Dim erst = cF.evalFormel("U10", "", 0, 0, "UE")
+        Assert.Equal(erst, cF.evalFormel("U10", "", 0, 0, "UE"))
     End Sub
 
     ''' <summary>
