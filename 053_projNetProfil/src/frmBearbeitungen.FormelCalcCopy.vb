@@ -34,7 +34,7 @@ Partial Friend Class frmBearbeitungen
                 End Try
             Next
             '' Parameter
-            For intI = 0 To gridPara.Columns.Count - 1   '21.06.06
+            For intI = 0 To gridPara.RowCount - 1   '21.06.06
                 Try
                     ' Parameters are evaluated in the context of the operation row, so
                     ' Bezeichnung, Wkz and BNr still come from grid, not from gridPara.
