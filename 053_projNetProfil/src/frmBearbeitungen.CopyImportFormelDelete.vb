@@ -31,7 +31,8 @@ Partial Friend Class frmBearbeitungen
                     Call showStatus(Me, "", False)
 
                 Catch ex As Exception
-
+                    Call showStatus(Me, "", False)
+                    app.msgBoxComm(ex)
                 End Try
                 ' In its own Try so the new target profile is still opened when the copy itself
                 ' failed.
@@ -77,7 +78,8 @@ Partial Friend Class frmBearbeitungen
                         Call showStatus(Me, "", False)
 
                     Catch ex As Exception
-
+                        Call showStatus(Me, "", False)
+                        app.msgBoxComm(ex)
                     End Try
                     Try
                         If fExport.flagEditNew Then Call showBearb(fExport.zielProfil)
@@ -119,7 +121,8 @@ Partial Friend Class frmBearbeitungen
                         Call showStatus(Me, "", False)
 
                     Catch ex As Exception
-
+                        Call showStatus(Me, "", False)
+                        app.msgBoxComm(ex)
                     End Try
                     Try
                         If fExport.flagEditNew Then Call showBearb(fExport.zielProfil)
