@@ -38,7 +38,7 @@ Partial Class frmBearbeitungen
                 gridPara.Refresh()
             End If
         Catch ex As Exception
-
+            app.msgBoxComm(ex)
         End Try
 
     End Sub
@@ -530,7 +530,7 @@ Partial Class frmBearbeitungen
             grid.Refresh()
             gridPara.Refresh()
         Catch ex As Exception
-
+            app.msgBoxComm(ex)
         End Try
     End Sub
 
