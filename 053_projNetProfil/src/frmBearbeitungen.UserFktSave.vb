@@ -403,8 +403,8 @@ Partial Class frmBearbeitungen
 
 
     ''' <summary>
-    ''' Each step has its own Try, so a failure in one step does not stop the later ones. Failures
-    ''' are silent and no message is shown.
+    ''' Each step has its own Try, so a failure in one step does not stop the later ones. A failure
+    ''' while saving the grids is reported; other failures are silent.
     ''' </summary>
     Private Sub save()
         Try
@@ -427,7 +427,7 @@ Partial Class frmBearbeitungen
             resGPara.Save()
 
         Catch ex As Exception
-
+            app.msgBoxComm(ex)
         End Try
 
 
