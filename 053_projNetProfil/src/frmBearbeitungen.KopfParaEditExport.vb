@@ -72,7 +72,8 @@ Partial Friend Class frmBearbeitungen
             End If
 
         Catch ex As Exception
-
+            app.msgBoxComm(ex.Message)
+            mnuRefresh.PerformClick()
         End Try
         Try
             If Not cFormel Is Nothing Then
@@ -126,7 +127,8 @@ Partial Friend Class frmBearbeitungen
 
             End If
         Catch ex As Exception
-
+            app.msgBoxComm(ex.Message)
+            mnuRefresh.PerformClick()
         End Try
 
 
@@ -200,7 +202,8 @@ Partial Friend Class frmBearbeitungen
                 mnuRefresh.PerformClick()
             End If
         Catch ex As Exception
-
+            app.msgBoxComm(ex.Message)
+            mnuRefresh.PerformClick()
         End Try
         Try
             ' The drawing preview is redrawn after every parameter edit, even when the save failed
@@ -262,7 +265,8 @@ Partial Friend Class frmBearbeitungen
                 mnuRefresh.PerformClick()
             End If
         Catch ex As Exception
-
+            app.msgBoxComm(ex.Message)
+            mnuRefresh.PerformClick()
         End Try
         Try
             showDXF()
@@ -324,12 +328,12 @@ Partial Friend Class frmBearbeitungen
                                 Try
                                     For Each aktrow As Integer In grid.SelectedRows
                                         ' A Wkz or BNr cell that cannot be converted to Long
-                                        ' throws here. The catch then skips that field's remaining
-                                        ' rows without any message.
+                                        ' throws here. The catch then passes the error on, which
+                                        ' ends the export with a message.
                                         cExport.writeBearbToFile(Me, exportFile, profil, kopFld, CType(grid(aktrow, "Wkz"), Long), CType(grid(aktrow, "BNr"), Long))
                                     Next
                                 Catch ex As Exception
-
+                                    Throw
                                 End Try
                             Else
                                 cExport.writeBearbToFile(Me, exportFile, profil, kopFld, CType(grid(grid.Row, "Wkz"), Long), CType(grid(grid.Row, "BNr"), Long))
@@ -348,7 +352,8 @@ Partial Friend Class frmBearbeitungen
                     showStatus(Me, "", False)
 
                 Catch ex As Exception
-
+                    showStatus(Me, "", False)
+                    app.msgBoxComm(ex.Message)
                 End Try
 
             End If
