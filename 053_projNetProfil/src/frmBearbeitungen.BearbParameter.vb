@@ -34,7 +34,8 @@ Partial Friend Class frmBearbeitungen
                     End If
                     Call showStatus(Me, "", False)
                 Catch ex As Exception
-
+                    Call showStatus(Me, "", False)
+                    app.msgBoxComm(ex)
                 End Try
             End If
 
@@ -95,7 +96,8 @@ Partial Friend Class frmBearbeitungen
                     End If
                     Call showStatus(Me, "", False)
                 Catch ex As Exception
-
+                    Call showStatus(Me, "", False)
+                    app.msgBoxComm(ex)
                 End Try
             End If
 
@@ -393,6 +395,8 @@ Partial Friend Class frmBearbeitungen
 
                         If colExport.Count > 0 Then
                             For Each prog In colExport
+                                ' With a target it only copies or calculates the formulas (and returns ""); each
+                                ' program gets the string sline built before the dialog.
                                 cExport.getExportValAllParamStr(pf, prog, grid, gridPara, True)
                                 cExport.writeBearbValToFile(Me, sline, exportFile, pf, prog)
                             Next
@@ -401,7 +405,8 @@ Partial Friend Class frmBearbeitungen
                         End If
                         Call showStatus(Me, "", False)
                     Catch ex As Exception
-
+                        Call showStatus(Me, "", False)
+                        app.msgBoxComm(ex)
                     End Try
                 End If
             End If
@@ -434,6 +439,8 @@ Partial Friend Class frmBearbeitungen
 
                         If colExport.Count > 0 Then
                             For Each prog In colExport
+                                ' With a target it only copies or calculates the formulas (and returns ""); each
+                                ' program gets the string sline built before the dialog.
                                 Call cExport.getExportValParamStr(pf, prog, grid, gridPara, True)
                                 Call cExport.writeBearbValToFile(Me, sline, exportFile, pf, prog)
                             Next
@@ -442,7 +449,8 @@ Partial Friend Class frmBearbeitungen
                         End If
                         Call showStatus(Me, "", False)
                     Catch ex As Exception
-
+                        Call showStatus(Me, "", False)
+                        app.msgBoxComm(ex)
                     End Try
                 End If
             End If
