@@ -162,7 +162,7 @@ Friend Class frmEditFormel
             Catch
             End Try
             Try
-                Me.Close()
+                Me.Dispose()
             Catch
             End Try
             Try
@@ -199,6 +199,7 @@ Friend Class frmEditFormel
             ' before the assignment is stored.
             If btnFormelOk.Visible Then
                 btnFormelOk.PerformClick()
+                If btnFormelOk.Visible Then Exit Sub
             End If
         Catch ex As Exception
 
@@ -314,7 +315,9 @@ Friend Class frmEditFormel
             Try
                 lblFound1.Text = ""
                 txtFormel.Text = txtFormel.Text.Trim
+                RemoveHandler cboFormelname.TextChanged, AddressOf cboFormelname_TextChanged
                 cboFormelname.Text = cboFormelname.Text.Trim
+                AddHandler cboFormelname.TextChanged, AddressOf cboFormelname_TextChanged
             Catch ex As Exception
 
             End Try
