@@ -531,9 +531,10 @@ Friend Class frmExport
                                 If mr = MsgBoxResult.Cancel Then
                                     exportFile = ""
                                     colExport.Clear()
+                                Else
+                                    colExport.Clear()
+                                    colExport.Add(vProfile, vProfile)
                                 End If
-                                colExport.Clear()
-                                colExport.Add(vProfile, vProfile)
                             Catch ex As Exception
                             End Try
                         Case enumCopyExportKind.MultiExport
@@ -587,7 +588,7 @@ Friend Class frmExport
             If (SaveFileDialog1.FileName <> "") Then
                 exportFile = SaveFileDialog1.FileName
                 If System.IO.File.Exists(exportFile) Then
-                    Dim fq As New frmQuestMsg
+                    Using fq As New frmQuestMsg
                     fq.prompt = app.resStr("Exportfile existiert!") & vbNewLine & _
                     app.resStr("Daten überschreiben?")
                     fq.title = app.resStr("Export")
@@ -609,6 +610,7 @@ Friend Class frmExport
                         End Try
 
                     End If
+                    End Using
                 End If
                 shift = False
                 Me.Hide()
@@ -776,9 +778,9 @@ Friend Class frmExport
                 Dim mark As Boolean
                 Dim rowFrom As Integer
                 Dim rowTo As Integer
-                If lastSelect + 1 > grid.Row Then
+                If lastSelect >= grid.Row Then
                     rowFrom = grid.Row
-                    rowTo = lastSelect + 1
+                    rowTo = lastSelect - 1
                 Else
                     rowFrom = lastSelect + 1
                     rowTo = grid.Row
