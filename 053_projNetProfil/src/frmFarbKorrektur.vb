@@ -873,7 +873,6 @@ Friend Class frmFarbKorrektur
                         Else
                             If reader.Item("Bezeichnung").ToString = "" Then
                                 If readerFlag.HasRows Then
-                                    readerFlag.Read()
                                     If Not readerFlag.Item("Bezeichnung").ToString = "" Then
                                         Dim bezeichnung As String = readerFlag.Item("Bezeichnung").ToString
                                         sql = "Update FarbKorrekturListe Set Bezeichnung=? where IDProfilname=" & id & " and Farbe=?"
@@ -969,7 +968,6 @@ Friend Class frmFarbKorrektur
                             Else
                                 If reader.Item("Bezeichnung").ToString = "" Then
                                     If reader1.HasRows Then
-                                        reader1.Read()
                                         If Not reader1.Item("Bezeichnung").ToString = "" Then
                                             bezeichnung = reader1.Item("Bezeichnung").ToString
                                             sql = "Update FarbKorrekturListe Set Bezeichnung=? where IDProfilname=" & id & " and Farbe=?"
