@@ -697,7 +697,7 @@ Friend Class frmGetHersteller
         End If
 
         Dim objOleDbCommand As OleDbCommand
-        Dim objOleDBDataReader As OleDbDataReader
+        Dim objOleDBDataReader As OleDbDataReader = Nothing
 
         Try
 
@@ -733,9 +733,9 @@ Friend Class frmGetHersteller
                      While objOleDBDataReader.Read
                          myMsgRes = MsgBox("Delete Profil:" & objOleDBDataReader("Profilname").tostring & "?", vbOKCancel + vbSystemModal)
                          If myMsgRes = MsgBoxResult.Ok Then
-                             tmpstr = "Delete * from Profilliste where Profilname=?"
+                             tmpstr = "Delete * from Profilliste where IDProfilname=?"
                              objOleDbCommand = New OleDbCommand(tmpstr, connProf)
-                             objOleDbCommand.Parameters.AddWithValue("@Profilname", objOleDBDataReader("Profilname").tostring)
+                             objOleDbCommand.Parameters.AddWithValue("@IDProfilname", objOleDBDataReader("IDProfilname"))
 
                              objOleDbCommand.ExecuteNonQuery()
 
@@ -767,7 +767,9 @@ Friend Class frmGetHersteller
             ' The reload also clears the selection, so a deleted name cannot be returned.
             refreshFrm(True)
         Catch ex As Exception
-
+            If objOleDBDataReader IsNot Nothing AndAlso Not objOleDBDataReader.IsClosed Then objOleDBDataReader.Close()
+            app.msgBoxComm(ex)
+            refreshFrm(True)
         End Try
 
     End Sub
