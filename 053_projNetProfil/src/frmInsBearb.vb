@@ -1172,6 +1172,13 @@ eh2:
                 grid.Splits.Item(0).DisplayColumns("Visible").Visible = mnuVisibleOnOff.Checked
             Catch
             End Try
+            Try
+                If flagInsSingleKontur Then
+                    grid.Splits.Item(0).DisplayColumns("Wkz").Visible = False
+                    grid.Splits.Item(0).DisplayColumns("BNr").Visible = False
+                End If
+            Catch
+            End Try
             ' The key column is forced read-only after the loop, whatever the rights table says.
             grid.Splits.Item(0).DisplayColumns("IDBearbeitung").AllowFocus = False
             grid.Splits.Item(0).DisplayColumns("IDBearbeitung").Locked = True
