@@ -143,7 +143,7 @@ Friend Class frmInsParam
         dsInsParam = New DataSet(qInsParam)
         adapInsParam.Fill(dsInsParam, qInsParam)
       Catch ex As Exception
-
+        app.msgBoxComm(ex)
       End Try
     Catch ex As Exception
     End Try
@@ -250,6 +250,7 @@ Friend Class frmInsParam
       Try
         gridview = dsInsParam.Tables(qInsParam).DefaultView
         gridview.Sort = "Sort ASC"
+        If mnuTextSuche.Text <> "" Then gridview.RowFilter = "ParameterName like '%" & Replace(mnuTextSuche.Text, "'", "''") & "%'"
         grid.DataSource = gridview
         grid.DataMember = ""
       Catch ex As Exception
@@ -702,15 +703,15 @@ Friend Class frmInsParam
       Dim f As Boolean
       f = True
       For Each drParam In dsInsParam.Tables(qInsParam).Rows
-        aParaName = grid(idx, "ParameterName").ToString
+        aParaName = drParam("ParameterName").ToString
         If colInsParam.Contains(aParaName) Then
           Try
-            aZusatz = grid(idx, "Zusatz").ToString
+            aZusatz = drParam("Zusatz").ToString
           Catch ex As Exception
             aZusatz = ""
           End Try
           Try
-            aWert = grid(idx, "Wert").ToString
+            aWert = drParam("Wert").ToString
           Catch ex As Exception
             aWert = ""
           End Try
@@ -737,16 +738,16 @@ Friend Class frmInsParam
       Dim f As Boolean
       f = True
       For Each drParam In dsInsParam.Tables(qInsParam).Rows
-        aParaName = grid(idx, "ParameterName").ToString
+        aParaName = drParam("ParameterName").ToString
         If colInsStdParam.Contains(aParaName) Then
           Try
-            aStdZusatz = grid(idx, "StdZusatz").ToString
+            aStdZusatz = drParam("StdZusatz").ToString
           Catch ex As Exception
             aStdZusatz = ""
           End Try
           Try
             ' CDbl throws on an empty or DBNull cell, and the value is then 0.
-            aStdWert = CDbl(grid(idx, "StdWert"))
+            aStdWert = CDbl(drParam("StdWert"))
           Catch ex As Exception
             aStdWert = 0
           End Try
@@ -1096,15 +1097,15 @@ Friend Class frmInsParam
       Dim aStdZusatz As String
       Dim idx As Integer = 0
       For Each drParam In dsInsParam.Tables(qInsParam).Rows
-        aParaName = grid(idx, "ParameterName").ToString
+        aParaName = drParam("ParameterName").ToString
         If colInsStdParam.Contains(aParaName) Then
           Try
-            aStdZusatz = grid(idx, "StdZusatz").ToString
+            aStdZusatz = drParam("StdZusatz").ToString
           Catch ex As Exception
             aStdZusatz = ""
           End Try
           Try
-            aStdWert = CDbl(grid(idx, "StdWert"))
+            aStdWert = CDbl(drParam("StdWert"))
           Catch ex As Exception
             aStdWert = 0
           End Try
