@@ -341,6 +341,7 @@ Friend Class frmKopfdaten
         End Try
 
         Try
+            If e.fktName = "Profilliste" And e.subFktName = "EditFarben" Then editFarben()
             If e.fktName = "ProfilKopf" Then
                 Select Case e.subFktName
                     Case "ProfilListe"
@@ -756,13 +757,17 @@ Friend Class frmKopfdaten
             ' Fields listed in colKopfColumn go to the table in colKopfColumnTab and the column in
             ' colKopfColumn. All other fields are written to ProfilListe under their own name.
             ' Both writes filter on idProfil, not on the grid row.
+            Dim done As Boolean
             If colKopfColumn.Contains(spalte) = True Then
-                updateAccess(connProf, colKopfColumnTab(spalte).ToString, "IDProfilName=" & idProfil, colKopfColumn(spalte).ToString, wert, profil)
+                done = updateAccess(connProf, colKopfColumnTab(spalte).ToString, "IDProfilName=" & idProfil, colKopfColumn(spalte).ToString, wert, profil)
             Else
-                updateAccess(connProf, "ProfilListe", "IDProfilName=" & idProfil, spalte, wert, profil)
+                done = updateAccess(connProf, "ProfilListe", "IDProfilName=" & idProfil, spalte, wert, profil)
             End If
+            ' A failed write reloads the header data, so the grid shows the stored value instead
+            ' of the refused edit.
+            If Not done Then updateKopf()
         Catch ex As Exception
-
+            app.msgBoxComm(ex)
         End Try
         ' The grid is redrawn only when initFormelnKontext reports a change, so the cell colours
         ' follow the new value.
@@ -803,11 +808,15 @@ Friend Class frmKopfdaten
             Catch ex As Exception
 
             End Try
+            Dim done As Boolean
             If colKopfColumn.Contains(spalte) = True Then
-                updateAccess(connProf, colKopfColumnTab(spalte).ToString, "IDProfilName=" & idProfil, colKopfColumn(spalte).ToString, wert, profil)
+                done = updateAccess(connProf, colKopfColumnTab(spalte).ToString, "IDProfilName=" & idProfil, colKopfColumn(spalte).ToString, wert, profil)
             Else
-                updateAccess(connProf, "ProfilListe", "IDProfilName=" & idProfil, spalte, wert, profil)
+                done = updateAccess(connProf, "ProfilListe", "IDProfilName=" & idProfil, spalte, wert, profil)
             End If
+            ' A failed write reloads the header data, so the grid shows the stored value instead
+            ' of the refused edit.
+            If Not done Then updateKopf()
 
         Catch ex As Exception
 
@@ -869,7 +878,7 @@ Friend Class frmKopfdaten
                     End If
                     showStatus(Me, "", False)
                 Catch ex As Exception
-
+                    showStatus(Me, "", False)
                 End Try
 
             End If
@@ -998,7 +1007,7 @@ Friend Class frmKopfdaten
             ' In the inverted view, captions start at 200 and values at 100 pixels, and each grows
             ' to the widest measured text.
             If grid.DataView = C1.Win.C1TrueDBGrid.DataViewEnum.Inverted Then
-                Dim lbl As New System.Windows.Forms.Label
+                Using lbl As New System.Windows.Forms.Label
                 grid.ViewCaptionWidth = 200
                 grid.ViewColumnWidth = 100
                 ' Each visible column is one field row here. Its caption is measured from the
@@ -1023,6 +1032,7 @@ Friend Class frmKopfdaten
 
                 Next
                 result = grid.ViewCaptionWidth + grid.ViewColumnWidth
+                End Using
             Else
                 For Each col In grid.Splits(0).DisplayColumns
                     ' Owner-drawn columns get 20 extra pixels each.
