@@ -29,6 +29,7 @@ Friend Class frmNewBearb
         ' call.
         If e.CloseReason = CloseReason.UserClosing Then
             e.Cancel = True
+            init()
             Me.Hide()
         Else
             'Handled by Btn LeaveMenu
