@@ -77,6 +77,7 @@ Public Class frmNewStahl
 
     Private Sub frmNewStahl_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
+            Me.KeyPreview = True
             insAll = False
             stahlname = ""
             bez = ""
