@@ -151,7 +151,8 @@ Partial Class frmProfilListe
         '
         Me.mnuLoescheFilter.AccessibleName = "LoescheFilter"
         Me.mnuLoescheFilter.Name = "mnuLoescheFilter"
-        Me.mnuLoescheFilter.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.K), System.Windows.Forms.Keys)
+        Me.mnuLoescheFilter.ShortcutKeys = CType(((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Shift) _
+            Or System.Windows.Forms.Keys.K), System.Windows.Forms.Keys)
         Me.mnuLoescheFilter.Size = New System.Drawing.Size(85, 23)
         Me.mnuLoescheFilter.Text = "Lösche Filter"
         '
