@@ -430,7 +430,7 @@ Friend Class frmProfilListe
         Try
             If (editProfil <> "") Then
                 Try
-                    Dim rows() As DataRow = dsProfilListe.Tables(sProfilListe).Select("ProfilName='" & editProfil & "'")
+                    Dim rows() As DataRow = dsProfilListe.Tables(sProfilListe).Select("ProfilName='" & editProfil.Replace("'", "''") & "'")
                     If rows.Count > 0 Then
                         Dim ids(1) As Object
                         Dim idx As Integer = 0
@@ -591,7 +591,7 @@ Friend Class frmProfilListe
             If profilName <> "" Then
                 If profilName <> grid.Columns("Profilname").Text Then
                     Try
-                        Dim rows() As DataRow = dsProfilListe.Tables(sProfilListe).Select("ProfilName='" & profilName & "'")
+                        Dim rows() As DataRow = dsProfilListe.Tables(sProfilListe).Select("ProfilName='" & profilName.Replace("'", "''") & "'")
                         If rows.Count > 0 Then
                             Dim ids(1) As Object
                             Dim idx As Integer = 0
@@ -980,7 +980,7 @@ Friend Class frmProfilListe
             grid.Refresh()
             If prof <> "" Then
                 Try
-                    Dim rows() As DataRow = dsProfilListe.Tables(sProfilListe).Select("ProfilName='" & prof & "'")
+                    Dim rows() As DataRow = dsProfilListe.Tables(sProfilListe).Select("ProfilName='" & prof.Replace("'", "''") & "'")
                     If rows.Count > 0 Then
                         Dim ids(1) As Object
                         Dim idx As Integer = 0
@@ -1118,7 +1118,7 @@ Friend Class frmProfilListe
     Private Sub mnuImport_Click(sender As Object, e As EventArgs) Handles mnuImport.Click
         Dim prof As String
         Try
-            Dim fDialog As New OpenFileDialog
+            Using fDialog As New OpenFileDialog
             ' FileName is cleared first, so cancelling the dialog leaves it empty and nothing is
             ' imported.
             fDialog.FileName = ""
@@ -1134,6 +1134,7 @@ Friend Class frmProfilListe
                 Catch ex As Exception
                 End Try
             End If
+            End Using
         Catch ex As Exception
             app.msgBoxComm("Wrong Selection !")
         End Try
@@ -1556,14 +1557,16 @@ Loop_1:
                 If rTmp.HasRows Then
                     Call app.msgBoxComm(app.resStr("Profil existiert bereits! " & newName))
                 Else
+                    rTmp.Close()
                     sql = "Update ProfilListe Set Profilname=? where IDProfilname=" & CStr(id)
                     cTmp = New OleDb.OleDbCommand(sql, connProf)
                     cTmp.Parameters.AddWithValue("Profilname", newName)
-                    rTmp = cTmp.ExecuteReader
+                    cTmp.ExecuteNonQuery()
                     Call updateProfilListe(newName)
                     ' Formula entries are keyed by profile name, so they are renamed after the
                     ' database row.
                     If cFormel IsNot Nothing Then Call cFormel.renameProfil(profilname, newName)
+                    profilname = newName
                 End If
                 rTmp.Close()
             End If
@@ -1656,9 +1659,9 @@ Loop_1:
                     ' flagProfilListeSuche is 0; otherwise refreshFrm hides it and the filter bar
                     ' is used.
                     If mnuTextSuche.Text.StartsWith("*") Then
-                        filter = "Profilname like '%" & mnuTextSuche.Text.Substring(1) & "%'"
+                        filter = "Profilname like '%" & mnuTextSuche.Text.Substring(1).Replace("'", "''") & "%'"
                     Else
-                        filter = "Profilname like '" & mnuTextSuche.Text & "%'"
+                        filter = "Profilname like '" & mnuTextSuche.Text.Replace("'", "''") & "%'"
                     End If
                 End If
                 gridViewListe.RowFilter = filter
@@ -1686,7 +1689,7 @@ Loop_1:
             gridViewListe.RowFilter = ""
             If profilName <> "" Then
                 Try
-                    Dim rows() As DataRow = dsProfilListe.Tables(sProfilListe).Select("ProfilName='" & profilName & "'")
+                    Dim rows() As DataRow = dsProfilListe.Tables(sProfilListe).Select("ProfilName='" & profilName.Replace("'", "''") & "'")
                     If rows.Count > 0 Then
                         Dim ids(1) As Object
                         Dim idx As Integer = 0
