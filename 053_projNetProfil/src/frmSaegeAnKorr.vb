@@ -94,6 +94,9 @@ Friend Class frmSaegeAnKorr
             If (prodFile = "") Then
                 prodFile = appPath & "\system\" & "konvert" & ".mdb"
             End If
+            If (conn IsNot Nothing) Then
+                conn.Close()
+            End If
             conn = New OleDb.OleDbConnection
             conn.ConnectionString = getConnString(prodFile)
         Catch ex As Exception
@@ -325,6 +328,7 @@ Friend Class frmSaegeAnKorr
                         If (filter <> "") Then
                             filter &= " and "
                         End If
+                        fText = likeText(fText)
                         If (col.DataType.Name = "String") Then
                             If (IsNumeric(fText)) Then
                                 filter &= "[" & col.DataField & "] Like '%" & fText & "%'"
@@ -446,9 +450,11 @@ Friend Class frmSaegeAnKorr
                     ' Duplicate descriptions are refused. Bezeichnung must stay unique because an
                     ' ID edit locates its row by it.
                     If (reader.HasRows) Then
+                        reader.Close()
                         app.msgBoxComm("Description " & sBez & " already declared!")
                         Exit Sub
                     End If
+                    reader.Close()
                     ' An empty table gives a null MAX, which the catch turns into 0, so the first
                     ' ID is 1. A maximum of 41 gives 42.
                     qry = "Select MAX(ID) as MID from [" & sTabelle & "] "
@@ -674,5 +680,24 @@ Friend Class frmSaegeAnKorr
         If (Double.TryParse(val, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, d)) Then Return d
         If (Boolean.TryParse(val, b)) Then Return b
         Return val
+    End Function
+
+    ''' <summary>
+    ''' Makes filter text literal inside a RowFilter Like pattern: quotes are doubled and the
+    ''' characters *, %, [ and ] are enclosed in brackets.
+    ''' </summary>
+    Private Function likeText(ByVal s As String) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each c As Char In s
+            Select Case c
+                Case "'"c
+                    sb.Append("''")
+                Case "*"c, "%"c, "["c, "]"c
+                    sb.Append("[").Append(c).Append("]")
+                Case Else
+                    sb.Append(c)
+            End Select
+        Next
+        Return sb.ToString
     End Function
 End Class
