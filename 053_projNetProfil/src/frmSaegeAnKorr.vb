@@ -202,9 +202,11 @@ Friend Class frmSaegeAnKorr
                     app.msgBoxComm(ex, "Error fill dataset!")
                 End Try
 
-                ' Rows are sorted by ID ascending.
+                ' Rows are sorted by ID ascending when the table has ID.
                 dsKovertdatenView = dsKovertdaten.Tables(sTableKonvertdaten).DefaultView
-                dsKovertdatenView.Sort = konvertsort
+                If dsKovertdatenView.Table.Columns.Contains("ID") Then
+                    dsKovertdatenView.Sort = konvertsort
+                End If
 
                 grid.DataSource = dsKovertdatenView
                 grid.DataMember = ""

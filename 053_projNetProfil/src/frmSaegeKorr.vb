@@ -149,8 +149,10 @@ Friend Class frmSaegeKorr
 
                 dsSaegeKorr = dsSaegeKorrektur.Tables(sTableSaegeKorrektur).DefaultView
 
-                ' The view is sorted by ID no matter what ORDER BY sSql uses.
-                dsSaegeKorr.Sort = konvertsort
+                ' When the table has ID, the view is sorted by ID no matter what ORDER BY sSql uses.
+                If dsSaegeKorr.Table.Columns.Contains("ID") Then
+                    dsSaegeKorr.Sort = konvertsort
+                End If
                 grid.DataSource = dsSaegeKorr
                 grid.DataMember = ""
                 grid.Refresh()
@@ -293,12 +295,12 @@ Friend Class frmSaegeKorr
                             ' Numeric-looking text on a string column gets the field name in
                             ' brackets; other text uses the bare field name.
                             If IsNumeric(sTxt) Then
-                                sFltr = sFltr & "[" & C1Col.DataField & "] Like '%" & sTxt & "%'"
+                                sFltr = sFltr & "[" & C1Col.DataField & "] Like '%" & escapeLike(sTxt) & "%'"
                             Else
-                                sFltr = sFltr & C1Col.DataField & " Like '%" & sTxt & "%'"
+                                sFltr = sFltr & C1Col.DataField & " Like '%" & escapeLike(sTxt) & "%'"
                             End If
                         Else
-                            sFltr = sFltr & "Convert(" & C1Col.DataField & ", 'System.String') Like '%" & sTxt & "%'"
+                            sFltr = sFltr & "Convert(" & C1Col.DataField & ", 'System.String') Like '%" & escapeLike(sTxt) & "%'"
                         End If
                     End If
                 End If
@@ -397,9 +399,11 @@ Friend Class frmSaegeKorr
                     ' A description that already exists is refused. Leaving here also skips the
                     ' reload below.
                     If readerDB.HasRows Then
+                        readerDB.Close()
                         app.msgBoxComm("Description " & sBez & " already declared!")
                         Exit Sub
                     End If
+                    readerDB.Close()
 
                     ' The next ID is MAX(ID)+1. On an empty table MAX is null, the cast fails, and
                     ' the new ID becomes 1.
@@ -581,5 +585,20 @@ Friend Class frmSaegeKorr
         If Boolean.TryParse(val, bVal) Then Return bVal
         If IsNumeric(val) Then Return CDbl(val)
         Return val
+    End Function
+
+    Private Function escapeLike(s As String) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each ch As Char In s
+            Select Case ch
+                Case "*"c, "%"c, "["c, "]"c
+                    sb.Append("[").Append(ch).Append("]")
+                Case "'"c
+                    sb.Append("''")
+                Case Else
+                    sb.Append(ch)
+            End Select
+        Next
+        Return sb.ToString
     End Function
 End Class
