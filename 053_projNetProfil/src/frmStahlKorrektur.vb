@@ -653,6 +653,7 @@ Friend Class frmStahlKorrektur
             reader.Close()
             readerP.Close()
         Catch ex As Exception
+            app.msgBoxComm(ex)
         End Try
         ' The connection is always closed and reopened here, whether or not the writes above
         ' succeeded. An open failure is shown to the user.
@@ -736,7 +737,6 @@ Friend Class frmStahlKorrektur
                         Else
                             If reader("Bezeichnung").ToString = "" Then
                                 If reader1.HasRows Then
-                                    reader1.Read()
                                     If reader1("Bezeichnung").ToString <> "" Then
                                         Dim bez1 As String = reader1("Bezeichnung").ToString
                                         sqlStr = "Update Stahldaten Set Bezeichnung=? where IDProfilname=" & id & " and Stahlname=?"
@@ -823,7 +823,6 @@ Friend Class frmStahlKorrektur
                             Else
                                 If reader("Bezeichnung").ToString = "" Then
                                     If reader2.HasRows Then
-                                        reader2.Read()
                                         If reader2("Bezeichnung").ToString <> "" Then
                                             Dim bez1 As String = reader2("Bezeichnung").ToString()
                                             sqlStr = "Update Stahldaten Set Bezeichnung=? where IDProfilname=" & id & " and Stahlname=?"
