@@ -379,7 +379,7 @@ Module modNetProfil
 		Try
 			If Not (cFormel Is Nothing) Then cFormel.save(False, False)
 		Catch ex As Exception
-
+			downlProfil = ""
 		End Try
 		Try
 			If downlProfil <> "" Then
