@@ -802,7 +802,7 @@ Module modProfil
                 rTmp.Close()
 
                 If Not sqlVal = "" Then
-                    sql = "Update [Bearbeitungsdaten] Set " & sqlVal & " where IDProfilname=" & idProfil & " and IDBearbeitung=" & idBearb & " and Wkz=" & wkzNr & " and BNr=" & bNr
+                    sql = "Update [Bearbeitungsdaten] Set " & sqlVal & " where IDProfilname=" & idProfil & " and IDParameter=" & idParameter
                     cTmp = profCmd(sql, sqlValues.ToArray)
                     Try
                         cTmp.ExecuteNonQuery()
@@ -976,7 +976,7 @@ Module modProfil
 
                 If Not sql = "" Then
                     cTmp = profCmd(sql, wert)
-                    rTmp = cTmp.ExecuteReader
+                    cTmp.ExecuteNonQuery()
                     updateStdParam = 0
                 End If
             Catch ex As Exception
@@ -1548,8 +1548,8 @@ Module modProfil
                 Case enumDeleteUpdateKonturTyp.bez
                     sql = "Select * from [NC-ProgrammeListe] where Bezeichnung=?"
                     keyValue = valueName
-                    ' For bez, altValue starts as the old name. For the other types it takes the
-                    ' first row's Bezeichnung, so formulas are renamed only when the Bezeichnung
+                    ' For bez, altValue starts as the old name. For the other types it takes
+                    ' each row's Bezeichnung, so formulas are renamed only when the Bezeichnung
                     ' itself changes.
                     altValue = valueName 'getVal
                 Case enumDeleteUpdateKonturTyp.upr
@@ -1588,7 +1588,7 @@ Module modProfil
                     End Try
 
                     Try
-                        If altValue = "" Then altValue = konturStr
+                        If Not typ = enumDeleteUpdateKonturTyp.bez Then altValue = konturStr
                     Catch
                     End Try
 
