@@ -62,7 +62,7 @@ Module modXML
             Dim xmlDoc As New XmlDocument
             xmlDoc.XmlResolver = Nothing
             xmlDoc.Load(file)
-            LoadDomNode(xmlDoc.ChildNodes(0))
+            LoadDomNode(xmlDoc.DocumentElement)
         Catch ex As Exception
             app.msgBoxComm(ex)
         End Try
@@ -160,6 +160,7 @@ Module modXML
                         flagInsProfilKopf = False
                         flagInsStahlKopf = False
                         flagInsFarbKopf = False
+                        ignoreChild = False
                     End If
                     If int_level = 1 Then
                         aktProfilName = ""
@@ -171,7 +172,7 @@ Module modXML
                 Next i
             End If
         End If
-        If Not flagInsProfilKopf Then
+        If Not (flagInsProfilKopf Or flagInsStahlKopf Or flagInsFarbKopf) Then
             'reset
             ignoreChild = False
         End If
@@ -257,10 +258,14 @@ Module modXML
                         End If
                     Else
                         If flagInsStahlKopf Then
-                            insStahlKopf(xml_node, xml_node.Attributes)
+                            If Not ignoreChild Then
+                                insStahlKopf(xml_node, xml_node.Attributes)
+                            End If
                         Else
                             If flagInsFarbKopf Then
-                                insFarbKopf(xml_node, xml_node.Attributes)
+                                If Not ignoreChild Then
+                                    insFarbKopf(xml_node, xml_node.Attributes)
+                                End If
                             Else
                                 If flagInsProfil Then
                                     insBearbeitung(xml_node.Name, xml_node.Attributes)
@@ -527,10 +532,12 @@ Err_Kon:
                                             Case MsgBoxResult.No
                                                 overwriteMsg = enumXMLLoadState.doNotOverwrite
                                                 ignoreChild = True
+                                                rTmp.Close()
                                                 Exit Sub
                                             Case MsgBoxResult.Cancel
                                                 overwriteMsg = enumXMLLoadState.abbruch
                                                 ignoreChild = True
+                                                rTmp.Close()
                                                 Exit Sub
                                         End Select
                                     End If
@@ -548,6 +555,7 @@ Err_Kon:
                                     rTmp.Read()
                                     If CInt(rTmp("Profilbreite")) <> 0 Or CInt(rTmp("Profilhoehe")) <> 0 Then
                                         ignoreChild = True
+                                        rTmp.Close()
                                         Exit Sub
                                     End If
                                 End If
@@ -605,10 +613,12 @@ Err_Kon:
                                             Case MsgBoxResult.No
                                                 overwriteMsg = enumXMLLoadState.doNotOverwrite
                                                 ignoreChild = True
+                                                rTmp.Close()
                                                 Exit Sub
                                             Case MsgBoxResult.Cancel
                                                 overwriteMsg = enumXMLLoadState.abbruch
                                                 ignoreChild = True
+                                                rTmp.Close()
                                                 Exit Sub
                                         End Select
                                     End If
@@ -626,6 +636,7 @@ Err_Kon:
                                     rTmp.Read()
                                     If rTmp("Stahlname").ToString = aktStahlName Then
                                         ignoreChild = True
+                                        rTmp.Close()
                                         Exit Sub
                                     End If
                                 End If
@@ -644,6 +655,7 @@ Err_Kon:
             If rTmp.HasRows Then
                 rTmp.Close()
             Else
+                rTmp.Close()
                 sql = "Insert into Stahldaten (Stahlname,IDProfilname) Values ('" & Replace(aktStahlName, "'", "''") & "', " & aktIdProfilName & ")"
                 cTmp = New OleDbCommand(sql, connProf)
                 cTmp.ExecuteNonQuery()
@@ -693,10 +705,12 @@ Err_Kon:
                                             Case MsgBoxResult.No
                                                 overwriteMsg = enumXMLLoadState.doNotOverwrite
                                                 ignoreChild = True
+                                                rTmp.Close()
                                                 Exit Sub
                                             Case MsgBoxResult.Cancel
                                                 overwriteMsg = enumXMLLoadState.abbruch
                                                 ignoreChild = True
+                                                rTmp.Close()
                                                 Exit Sub
                                         End Select
                                     End If
@@ -714,6 +728,7 @@ Err_Kon:
                                     rTmp.Read()
                                     If rTmp("Farbe").ToString = aktFarbe Then
                                         ignoreChild = True
+                                        rTmp.Close()
                                         Exit Sub
                                     End If
                                 End If
@@ -734,6 +749,7 @@ Err_Kon:
             If rTmp.HasRows Then
                 rTmp.Close()
             Else
+                rTmp.Close()
                 sql = "Insert into FarbKorrekturListe (Farbe,IDProfilname) Values ('" & Replace(aktFarbe, "'", "''") & "', " & aktIdProfilName & ")"
                 cTmp = New OleDbCommand(sql, connProf)
                 cTmp.ExecuteNonQuery()
@@ -825,6 +841,7 @@ Err_Kon:
                 End If
             End If
             rTmp.Close()
+            aktIdBearbeitung = idBearbeitung
             If idBearbeitung <> 0 Then
                 For index = 0 To xml_namedNodeMap.Count - 1
                     insAttr = xml_namedNodeMap.Item(index)
@@ -919,6 +936,10 @@ Err_Kon:
                             idParameterName = 1
                         End Try
                         rTmp.Close()
+                        sql = "Insert into [NC-ParameterNamen] (IDParameterName,ParameterName) Values (" & idParameterName & ", ?)"
+                        cTmp = New OleDbCommand(sql, connProf)
+                        cTmp.Parameters.AddWithValue("?", bezeichnung)
+                        cTmp.ExecuteNonQuery()
                     Else
                         app.msgBoxComm(app.resStr("Parameter nicht angelegt !", "ParameterNichtAngelegt") & " " & bezeichnung)
                         Exit Function
