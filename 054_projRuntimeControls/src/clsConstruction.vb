@@ -100,6 +100,7 @@ Public Class clsConstruction
         Try
             deleteForm(sender.tag)
         Catch ex As Exception
+            cBuild.msgBoxComm(ex)
 
         End Try
     End Sub
@@ -111,6 +112,7 @@ Public Class clsConstruction
                 addForm(frmname)
             End If
         Catch ex As Exception
+            cBuild.msgBoxComm(ex)
 
         End Try
     End Sub

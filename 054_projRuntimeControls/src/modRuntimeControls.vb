@@ -125,7 +125,7 @@ Module modRuntimeControls
                 End If
             End If
         Catch ex As Exception
-            cForm.msgBoxComm(ex, "Error delete File:" + flName)
+            cBuild.msgBoxComm(ex, "Error delete File:" + flName)
         End Try
 
 
@@ -491,7 +491,7 @@ Module modRuntimeControls
         Try
             If colForm.Contains(formName) = True Then
                 ' Beende Sub wenn Form bereits vorhanden 
-                cForm.msgBoxComm("Name: " + formName + " allready existing!")
+                cBuild.msgBoxComm("Name: " + formName + " allready existing!")
                 Exit Sub
             End If
             Dim frm As Form
@@ -523,6 +523,7 @@ Module modRuntimeControls
             End Try
 
         Catch ex As Exception
+            cBuild.msgBoxComm(ex, "Error add DynForm:" + formName)
         End Try
 
     End Sub
