@@ -921,7 +921,7 @@ Friend Class clsFktButton
             showFktButton()
 
             If e.KeyCode >= 112 And e.KeyCode <= 123 Then
-                ' The same action lookup runs on release as on press, with up set to True.
+                ' handleButton is also called on release, with up set to True, and runs no action then.
                 handleFkey(e.KeyCode - 112 + 1, e.Shift, e.Control, True)
             End If
 
@@ -934,7 +934,7 @@ Friend Class clsFktButton
     Private Function handleButton(btnName As String, up As Boolean, mouseClick As Boolean) As Long
 
         handleButton = 0
-        If flagOnOff = False Then Return handleButton
+        If flagOnOff = False Or up Then Return handleButton
 
         Dim r As DataRow = Nothing
 
@@ -1056,7 +1056,7 @@ Friend Class clsFktButton
 
         Try
 
-            If e.Button = Windows.Forms.MouseButtons.Left Then
+            If e.Button = Windows.Forms.MouseButtons.Left AndAlso flagOnOff Then
                 Dim r As DataRow = sender.tag.r
                 Dim s As String = r.Item("ClickEvent")
 
@@ -1265,7 +1265,11 @@ Friend Class clsFktButton
             ' Picture holds a path relative to appPathPicture. An empty value tests the folder
             ' itself, which is not a file, so the image is cleared.
             If System.IO.File.Exists(appPathPicture & "\" & r.Item("Picture").ToString) Then
-                b.Image = Image.FromFile(appPathPicture & "\" & r.Item("Picture").ToString)
+                Dim oldImg As Image = b.Image
+                Using img As Image = Image.FromFile(appPathPicture & "\" & r.Item("Picture").ToString)
+                    b.Image = New Bitmap(img)
+                End Using
+                If oldImg IsNot Nothing Then oldImg.Dispose()
             Else
                 Try
                     b.Image.Dispose()
