@@ -60,7 +60,10 @@ Public Class clsFormConstruction
 
         Try
             frmStart = frmStartUp
-            If Not nfIcon Is Nothing Then mnuNotify = New ContextMenuStrip
+            nfIcon = New NotifyIcon
+            mnuNotify = New ContextMenuStrip
+            nfIcon.Icon = frmStart.Icon
+            nfIcon.Visible = True
         Catch ex As Exception
 
         End Try
@@ -196,6 +199,15 @@ Public Class clsFormConstruction
             ' Setting the controller to Nothing means a repeated FormClosing, such as after a
             ' cancelled close, skips close().
             If Not cAdsCtrl Is Nothing Then cAdsCtrl.close() : cAdsCtrl = Nothing
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Private Sub frmStart_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles frmStart.FormClosed
+        Try
+            ' The tray icon goes with the start form, so none is left behind in the tray.
+            If Not nfIcon Is Nothing Then nfIcon.Dispose() : nfIcon = Nothing
         Catch ex As Exception
 
         End Try
