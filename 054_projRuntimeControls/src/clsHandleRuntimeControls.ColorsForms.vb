@@ -245,7 +245,11 @@ Partial Friend Class clsHandleRuntimeControls
             pic = CStr(data)
             If InStr(pic, ":") = 0 Then pic = appPathPicture & "\" & pic
             If pic <> "" Then
-                If System.IO.File.Exists(pic) Then userHandle.image = System.Drawing.Image.FromFile(pic)
+                If System.IO.File.Exists(pic) Then
+                    Dim oldImg As Object = userHandle.image
+                    userHandle.image = System.Drawing.Image.FromFile(pic)
+                    If oldImg IsNot Nothing Then oldImg.Dispose()
+                End If
             End If
 
         Catch ex As Exception
@@ -331,10 +335,11 @@ Partial Friend Class clsHandleRuntimeControls
                         End If
                         Exit Sub
                     End If
-                    ' File.Copy without an overwrite flag throws if the target exists, so the
-                    ' delete must come first.
+                    ' File.Move throws if the target exists, so the delete must come before
+                    ' the move.
+                    System.IO.File.Copy(myOpenFileDialog.FileName, dbName & ".tmp", True)
                     System.IO.File.Delete(dbName)
-					System.IO.File.Copy(myOpenFileDialog.FileName, dbName)
+					System.IO.File.Move(dbName & ".tmp", dbName)
 					If baseFormName <> frmName Then
 						 loadDataSetSetting(ds, frmName, True)
 					Else
