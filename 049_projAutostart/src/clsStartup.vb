@@ -931,10 +931,12 @@ nextProcess:
             Next
             str.AppendLine("</StartUpFunctions>")
 
+            ' Written aside first, so a failed write keeps the old list.
+            File.WriteAllText(cnfFile & ".tmp", str.ToString())
             If File.Exists(cnfFile) Then
                 File.Delete(cnfFile)
             End If
-            File.WriteAllText(cnfFile, str.ToString())
+            File.Move(cnfFile & ".tmp", cnfFile)
 
         Catch ex As Exception
             msgboxComm("!**** Error Save StartUp File :" & ex.Message & vbCrLf & "===>> " & cnfFile, True)

@@ -15,12 +15,13 @@ Class clsStartup
             Try
                 ' Paths under appPath are stored relative with a leading "#", compared without
                 ' regard to case. The +1 also drops the separator, so with appPath "C:\App",
-                ' "C:\App\bin\x.exe" becomes "#bin\x.exe".
-                If fname.ToUpper.StartsWith(cStartUp.appPath.ToUpper) Then
+                ' "C:\App\bin\x.exe" becomes "#bin\x.exe"; "C:\App2\x.exe" stays as it is.
+                Dim n As Integer = cStartUp.appPath.Length
+                If fname.ToUpper.StartsWith(cStartUp.appPath.ToUpper) AndAlso fname.Length > n AndAlso "\/".Contains(fname.Chars(n)) Then
                     fname = fname.Remove(0, cStartUp.appPath.Length + 1)
                     fname = "#" & fname
                 End If
-                If parameter.ToUpper.StartsWith(cStartUp.appPath.ToUpper) Then
+                If parameter.ToUpper.StartsWith(cStartUp.appPath.ToUpper) AndAlso parameter.Length > n AndAlso "\/".Contains(parameter.Chars(n)) Then
                     parameter = parameter.Remove(0, cStartUp.appPath.Length + 1)
                     parameter = "#" & parameter
                 End If
@@ -266,8 +267,10 @@ Class clsStartup
 
             txt.AppendLine("</StartUpFunctions>")
 
+            ' Written aside first, so a failed write keeps the old list.
+            IO.File.WriteAllText(cnfFile & ".tmp", txt.ToString)
             If IO.File.Exists(cnfFile) Then IO.File.Delete(cnfFile)
-            IO.File.WriteAllText(cnfFile, txt.ToString)
+            IO.File.Move(cnfFile & ".tmp", cnfFile)
 
         Catch ex As Exception
             cLog.msgBoxComm(ex, "Error Save StartUp File: " & cnfFile, True)
@@ -320,11 +323,16 @@ Class clsStartup
                 Dim newIndex As String = InputBox("Move to Line (" & lst.SelectedIndex + 1 & "):", (lst.SelectedIndex + 1).ToString, "")
                 If newIndex <> "" Then
                     ' Non-numeric input throws and is swallowed. newI counts positions after the
-                    ' entry has been removed, so moving entry 2 of 5 to 4 leaves it fourth.
+                    ' entry has been removed, so moving entry 2 of 5 to 4 leaves it fourth; a line
+                    ' past the others puts it last.
                     Dim newI As Integer = CInt(newIndex)
                     If newI > 0 Then
                         colStartup.Remove(data.ToString)
-                        colStartup.Add(data, data.ToString, newI)
+                        If newI > colStartup.Count Then
+                            colStartup.Add(data, data.ToString)
+                        Else
+                            colStartup.Add(data, data.ToString, newI)
+                        End If
                         fillLst(lst)
                     End If
                 End If

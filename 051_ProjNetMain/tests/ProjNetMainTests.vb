@@ -246,6 +246,33 @@ Public Class StartupTests
         Loop
         Assert.True(File.Exists(marker))
     End Sub
+
+    ''' <summary>An entry moved past the last line of the start-up list (line asked in an InputBox) stays, as the last.</summary>
+    <Fact>
+    Public Sub StartupEntryMovedPastTheLastLineStays()
+        Dim p As String = TestEnv.newAppPath()
+        Dim cStart As New clsStartup(p)
+        modConnBuilder.cStartUp = cStart
+        cStart.add(clsStartup.enumStartUpTyp.startExe, p & "\A.exe", "", False)
+        cStart.add(clsStartup.enumStartUpTyp.startExe, p & "\B.exe", "", False)
+        Dim lst As New ListBox
+        cStart.fillLst(lst)
+        lst.SelectedIndex = 0
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Modal)
+                                If f Is Nothing Then Return
+                                tm.Stop()
+                                f.Controls.OfType(Of TextBox)().Single().Text = "3"
+                                f.AcceptButton.PerformClick()
+                            End Sub
+        tm.Start()
+        cStart.moveStartup(lst)
+        tm.Dispose()
+        cStart.fillLst(lst)
+        Assert.Equal(2, lst.Items.Count)
+        Assert.Contains("#A.exe", lst.Items(1).ToString)
+    End Sub
 End Class
 
 Public Class UserFunctionTests
