@@ -742,8 +742,11 @@ Module modPublic
                             If System.IO.File.Exists(fnnewName) Then
                                 locImage = Image.FromFile(fnnewName, True)
                             Else
-                                Dim newImage As Bitmap = New Bitmap(Image.FromFile(fName, True), minImageSize, minImageSize)
-                                newImage.Save(fnnewName, System.Drawing.Imaging.ImageFormat.Png)
+                                Using srcImage As Image = Image.FromFile(fName, True)
+                                    Using newImage As Bitmap = New Bitmap(srcImage, minImageSize, minImageSize)
+                                        newImage.Save(fnnewName, System.Drawing.Imaging.ImageFormat.Png)
+                                    End Using
+                                End Using
                                 locImage = Image.FromFile(fnnewName, True)
                             End If
                         End If
@@ -754,8 +757,11 @@ Module modPublic
                 If System.IO.File.Exists(fnnewName) Then
                     locImage = Image.FromFile(fnnewName, True)
                 Else
-                    Dim newImage As Bitmap = New Bitmap(Image.FromFile(fName, True), size, size)
-                    newImage.Save(fnnewName, System.Drawing.Imaging.ImageFormat.Png)
+                    Using srcImage As Image = Image.FromFile(fName, True)
+                        Using newImage As Bitmap = New Bitmap(srcImage, size, size)
+                            newImage.Save(fnnewName, System.Drawing.Imaging.ImageFormat.Png)
+                        End Using
+                    End Using
                     locImage = Image.FromFile(fnnewName, True)
                 End If
             End If
