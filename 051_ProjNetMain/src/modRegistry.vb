@@ -42,6 +42,7 @@ Module modRegistry
             tempRegistryHKLM.Close()
         Catch Ex As Exception
             RetVal = ""
+            RetValDouble = 1
         End Try
 
         writeOptionRegistry = RetValDouble
@@ -65,7 +66,7 @@ Module modRegistry
                 tempRegistryHKLM = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Beckhoff\TWinCat-Application\" & path)
             End If
 
-            tempRegistryHKLM.DeleteValue(key)
+            tempRegistryHKLM.DeleteValue(key, False)
 
             tempRegistryHKLM.Close()
         Catch Ex As Exception
@@ -215,7 +216,7 @@ Module modRegistry
                         tempRegistryHKLM.Close()
 
                     Catch ex As Exception
-
+                        retOk = False
                     Finally
                         If tempRegistryHKLM IsNot Nothing Then tempRegistryHKLM.Close()
                     End Try
@@ -237,7 +238,7 @@ Module modRegistry
                         tempRegistryHKLM.Close()
 
                     Catch ex As Exception
-
+                        retOk = False
                     Finally
                         If tempRegistryHKLM IsNot Nothing Then tempRegistryHKLM.Close()
                     End Try
