@@ -755,10 +755,10 @@ Friend Class frmNachfertigung
                     If loDaten <> "" And i1 > 0 Then
                         s = ""
 
-                        ' iTeileNr rises only on a zero return, so recut numbers run 1, 2, 3 over
-                        ' the parts written. addTeil uses the same number for both StabNr and
-                        ' TeileNr.
-                        If addTeil(loDaten, i1, sNachfName, iTeileNr, s, colStahl) = 0 Then
+                        ' iTeileNr rises only when a part was written, so recut numbers run 1, 2,
+                        ' 3 over the parts written. addTeil uses the same number for both StabNr
+                        ' and TeileNr.
+                        If addTeil(loDaten, i1, sNachfName, iTeileNr, s, colStahl) = 0 AndAlso s <> "" Then
                             sXml = sXml & s & vbNewLine
                             iTeileNr += 1
                         End If
@@ -1147,7 +1147,7 @@ clLength:
                         ' An UPR whose NC file exists in the source lot's backup folder gets a new
                         ' name with a running suffix. For example, "L100" becomes "L1001" and the
                         ' next copied program "K5" becomes "K52". The counter starts at 1 on every
-                        ' addTeil call.
+                        ' addTeil call; a name already in the recut job's folder is skipped.
                         Do While rW.Read
                             sUpr = ""
                             sNeu = ""
@@ -1158,6 +1158,10 @@ clLength:
                                         sUpr = sNeu
                                         sNeu = sNeu & loCopy
                                         loCopy += 1
+                                        Do While IO.File.Exists(prodBakNCDir & "\" & losReCut & "\" & sNeu & ".nc")
+                                            sNeu = sUpr & loCopy
+                                            loCopy += 1
+                                        Loop
                                     End If
                                 End If
                             Catch ex As Exception
@@ -1312,6 +1316,8 @@ clLength:
                     End If
                     s = s & "</Teiledaten>" & vbNewLine
                     s = s & "</Stabdaten>" & vbNewLine
+                    rW.Close()
+                    rDr.Close()
                     ' Schnittbild
                     Try
                         ' The drawing is copied from los\teil to losReCut\stabRecut. If that file
@@ -1349,7 +1355,9 @@ clLength:
                     Catch ex As Exception
                     End Try
                 End If
+                reader.Close()
             End If
+            rD.Close()
 
 
         Catch ex As Exception
@@ -1572,10 +1580,13 @@ stLength:
                         Loop
                         s = s & "</StahlWerkzeugdaten>" & vbNewLine
                     End If
+                    rW.Close()
+                    s = s & "</StahlTeiledaten>" & vbNewLine
+                    s = s & "</StahlStabdaten>" & vbNewLine
                 End If
-                s = s & "</StahlTeiledaten>" & vbNewLine
-                s = s & "</StahlStabdaten>" & vbNewLine
+                reader.Close()
             End If
+            rD.Close()
         Catch ex As Exception
             app.msgBoxComm(ex, "Error generate ReCut (addStahlTeil) !")
             addStahlTeil = 1

@@ -855,7 +855,7 @@ Friend Class frmReorderJob
             End If
             sXml &= "Name=""" & lNeu & """>" & vbCrLf
             ' Parts in the new job are numbered from 1 in the row order of the selection table.
-            ' The number only advances when addTeil returns 0.
+            ' The number only advances when addTeil returns 0 with a part written.
             teilNr = 1
 
             For Each dr In dsReorderJob.Tables(ReorderJobTableName).Rows
@@ -870,7 +870,7 @@ Friend Class frmReorderJob
                         sTeil = ""
                         If addTeil(losName, fNr, lNeu, teilNr, sTeil, colS) = 0 Then
                             sXml &= sTeil & vbCrLf
-                            teilNr = teilNr + 1
+                            If sTeil <> "" Then teilNr = teilNr + 1
                         Else
                             genErr = True
                         End If
