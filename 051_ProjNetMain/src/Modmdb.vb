@@ -463,8 +463,8 @@ Module modMDB
 
             'Where suchen
             i = InStr(sMove, "WHERE")
-            ' When a WHERE exists, everything after it except a GROUP tail is dropped, including
-            ' ORDER BY. Clearing sMove stops the later searches.
+            ' When a WHERE exists, everything after it except a GROUP (or else ORDER) tail is
+            ' dropped. Clearing sMove stops the later searches.
             If i > 0 Then
                 'There is an Begin sWHERE Found
                 sMove = Right$(sSql, Len(sSql) - i - 5)
@@ -472,6 +472,7 @@ Module modMDB
 
                 'GROUP BY
                 i = InStr(1, sMove, "GROUP", CompareMethod.Text)
+                If i = 0 Then i = InStr(1, sMove, "ORDER", CompareMethod.Text)
                 If i > 0 Then
                     'There is an Begin sGroup Found
                     sGroup = Right$(sMove, Len(sMove) - i + 1)

@@ -322,8 +322,9 @@ fehler1:
         part = Right(sqlStr, Len(sqlStr) - pos - 5)
         sqlStr = Left(sqlStr, pos - 1)
 
-        ' part keeps its original case here, so GROUP is searched without regard to case.
+        ' part keeps its original case here, so GROUP or ORDER is searched without regard to case.
         pos = InStr(1, part, "GROUP", CompareMethod.Text)
+        If pos = 0 Then pos = InStr(1, part, "ORDER", CompareMethod.Text)
         If pos > 0 Then
           order = Right(part, Len(part) - pos + 1)
           part = Left(part, pos - 1)
@@ -373,7 +374,6 @@ fehler1:
     Dim los As String
     Dim StabNr As Integer = 0
     Dim lostr As String = ""
-    Dim connProd As System.Data.OleDb.OleDbConnection = Nothing
     Dim conn1 As System.Data.OleDb.OleDbConnection = Nothing
     Dim reader As System.Data.OleDb.OleDbDataReader = Nothing
     Dim reader1 As System.Data.OleDb.OleDbDataReader = Nothing
@@ -435,12 +435,12 @@ fehler1:
           Try
             If los <> "" Then
               sqlStr = "SELECT * from StabDaten where LosName=?"
-              command = New System.Data.OleDb.OleDbCommand(sqlStr, connProd)
+              command = New System.Data.OleDb.OleDbCommand(sqlStr, conn)
               command.Parameters.AddWithValue("@LosName", los)
               reader1 = command.ExecuteReader
               If reader1.HasRows = False Then
-                sqlStr = "Delete * LosNamen where LosName=?"
-                command = New System.Data.OleDb.OleDbCommand(sqlStr, connProd)
+                sqlStr = "Delete * from LosNamen where LosName=?"
+                command = New System.Data.OleDb.OleDbCommand(sqlStr, conn)
                 command.Parameters.AddWithValue("@LosName", los)
                 command.ExecuteNonQuery()
               End If
