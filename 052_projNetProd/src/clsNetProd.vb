@@ -738,12 +738,12 @@ Public Class clsNetProd
     Public Function ladeAuftrag(Optional ByVal path As String = "", Optional ByVal extension As String = "") As Boolean
         ladeAuftrag = True
         Try
-            Dim dlgOpen As New System.Windows.Forms.OpenFileDialog
+            Using dlgOpen As New System.Windows.Forms.OpenFileDialog
             Dim Result As DialogResult
             If path <> "" Then
-                ' A path without a drive is taken as relative to the application folder. An empty
-                ' path opens in avDir, whose default is "A:".
-                If InStr(path, ":") = 0 And InStr(path, "//") = 0 Then
+                ' A path with no drive and no "\\" or "//" share is taken as relative to the
+                ' application folder. An empty path opens in avDir, whose default is "A:".
+                If InStr(path, ":") = 0 And InStr(path, "//") = 0 And InStr(path, "\\") = 0 Then
                     path = app.appPath & "\" & path
                 End If
                 dlgOpen.InitialDirectory = path
@@ -770,6 +770,7 @@ Public Class clsNetProd
                 Next
 
             End If
+            End Using
 
         Catch exc As Exception
             app.msgBoxComm(exc)
