@@ -19,17 +19,6 @@ Friend Class frmEditGridDropDownRes
     Private resName As String
     Private imgCache As New System.Collections.Generic.Dictionary(Of String, Image)(StringComparer.OrdinalIgnoreCase)
 
-    Private Function getCachedImage(ByVal path As String) As Image
-        Dim img As Image = Nothing
-        If Not imgCache.TryGetValue(path, img) Then
-            Using src As Image = Image.FromFile(path)
-                img = New Bitmap(src)
-            End Using
-            imgCache(path) = img
-        End If
-        Return img
-    End Function
-
     ''' <summary>
     ''' Binds the column table's DefaultView, sorted by DataField. Each call closes the previous
     ''' cFormRes and cGridRes before creating new ones, so switching views keeps only one of each.
@@ -324,10 +313,7 @@ Friend Class frmEditGridDropDownRes
 
         End Try
         Try
-            For Each img As Image In imgCache.Values
-                img.Dispose()
-            Next
-            imgCache.Clear()
+            clearImageCache(imgCache)
         Catch ex As Exception
 
         End Try
@@ -709,7 +695,7 @@ Friend Class frmEditGridDropDownRes
                     If System.IO.File.Exists(txtImage) Then
                         Try
                             ' The file is read from disk once and reused on later style fetches.
-                            e.CellStyle.ForegroundImage = getCachedImage(txtImage)
+                            e.CellStyle.ForegroundImage = getCachedImage(imgCache, txtImage)
                             e.CellStyle.ForeGroundPicturePosition = CType(2, C1.Win.C1TrueDBGrid.ForeGroundPicturePositionEnum)
                         Catch ex As Exception
 

@@ -15,17 +15,6 @@ Friend Class frmEditGridRes
     Dim resName As String
     Dim flagEditCol As Boolean ' true: Columnproperties false: Gridproperties
     Private imageCache As New System.Collections.Generic.Dictionary(Of String, Image)(StringComparer.OrdinalIgnoreCase)
-
-    Private Function getCachedImage(ByVal path As String) As Image
-        Dim img As Image = Nothing
-        If Not imageCache.TryGetValue(path, img) Then
-            Using fileImg As Image = Image.FromFile(path)
-                img = New Bitmap(fileImg)
-            End Using
-            imageCache(path) = img
-        End If
-        Return img
-    End Function
     ''' <summary>
     ''' Any form and grid resources from an earlier call are closed first, so switching modes does
     ''' not keep two open.
@@ -1060,7 +1049,7 @@ Friend Class frmEditGridRes
                     sFarbe = System.IO.Path.Combine(appPath & "\Bilder", sFarbe)
                     If System.IO.File.Exists(sFarbe) Then
                         Try
-                            e.CellStyle.ForegroundImage = getCachedImage(sFarbe)
+                            e.CellStyle.ForegroundImage = getCachedImage(imageCache, sFarbe)
                             e.CellStyle.ForeGroundPicturePosition = ForeGroundPicturePositionEnum.TopLeft
                         Catch ex As Exception
 

@@ -17,17 +17,6 @@ Friend Class frmErrorList
     Private resGHist As clsGridRes
     Private picCache As New System.Collections.Generic.Dictionary(Of String, Image)
 
-    Private Function getPic(ByVal filename As String) As Image
-        Dim img As Image = Nothing
-        If Not picCache.TryGetValue(filename, img) Then
-            Using fs As New FileStream(filename, FileMode.Open, FileAccess.Read), src As Image = Image.FromStream(fs)
-                img = New Bitmap(src)
-            End Using
-            picCache(filename) = img
-        End If
-        Return img
-    End Function
-
     Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuExit.Click
         Try
             ' Grid layouts are saved only on this menu exit. A failed save still lets the form
@@ -131,10 +120,7 @@ Friend Class frmErrorList
         End Try
 
         Try
-            For Each img As Image In picCache.Values
-                img.Dispose()
-            Next
-            picCache.Clear()
+            clearImageCache(picCache)
         Catch ex As Exception
 
         End Try
@@ -520,7 +506,7 @@ Friend Class frmErrorList
                         filename = appPath & "\Bilder\" & filename
                         If File.Exists(filename) Then
                             Try
-                                e.CellStyle.ForegroundImage = getPic(filename)
+                                e.CellStyle.ForegroundImage = getCachedImage(picCache, filename)
                                 e.CellStyle.ForeGroundPicturePosition = C1.Win.C1TrueDBGrid.ForeGroundPicturePositionEnum.PictureOnly
                             Catch ex As Exception
                             End Try
@@ -536,7 +522,7 @@ Friend Class frmErrorList
                         filename = appPath & "\Bilder\" & filename
                         If File.Exists(filename) Then
                             Try
-                                e.CellStyle.ForegroundImage = getPic(filename)
+                                e.CellStyle.ForegroundImage = getCachedImage(picCache, filename)
                                 e.CellStyle.ForeGroundPicturePosition = C1.Win.C1TrueDBGrid.ForeGroundPicturePositionEnum.PictureOnly
                             Catch ex As Exception
                             End Try
@@ -593,7 +579,7 @@ Friend Class frmErrorList
                         filename = appPath & "\Bilder\" & filename
                         If File.Exists(filename) Then
                             Try
-                                e.CellStyle.ForegroundImage = getPic(filename)
+                                e.CellStyle.ForegroundImage = getCachedImage(picCache, filename)
                             Catch ex As Exception
                             End Try
                             Exit Sub
@@ -607,7 +593,7 @@ Friend Class frmErrorList
                         filename = appPath & "\Bilder\" & filename
                         If File.Exists(filename) Then
                             Try
-                                e.CellStyle.ForegroundImage = getPic(filename)
+                                e.CellStyle.ForegroundImage = getCachedImage(picCache, filename)
                             Catch ex As Exception
                             End Try
                         End If

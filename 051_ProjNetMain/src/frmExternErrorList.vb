@@ -28,25 +28,9 @@ Friend Class frmExternErrorList
     Private resGHist As clsGridRes
     Private picCache As New Dictionary(Of String, Image)
 
-    Private Function loadPic(ByVal pic As String) As Image
-        Dim img As Image = Nothing
-        If Not picCache.TryGetValue(pic, img) Then
-            Using fs As New System.IO.FileStream(pic, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
-                Using src As Image = Image.FromStream(fs)
-                    img = New Bitmap(src)
-                End Using
-            End Using
-            picCache(pic) = img
-        End If
-        Return img
-    End Function
-
     Private Sub frmExternErrorList_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         Try
-            For Each img As Image In picCache.Values
-                img.Dispose()
-            Next
-            picCache.Clear()
+            clearImageCache(picCache)
         Catch ex As Exception
 
         End Try
@@ -536,7 +520,7 @@ Friend Class frmExternErrorList
                         pic = appPath + "\Bilder\" + pic
                         If System.IO.File.Exists(pic) Then
                             Try
-                                e.CellStyle.ForegroundImage = loadPic(pic)
+                                e.CellStyle.ForegroundImage = getCachedImage(picCache, pic)
                                 e.CellStyle.ForeGroundPicturePosition = C1.Win.C1TrueDBGrid.ForeGroundPicturePositionEnum.TopLeft
                             Catch ex As Exception
                             End Try
@@ -552,7 +536,7 @@ Friend Class frmExternErrorList
                         pic = appPath + "\Bilder\" + pic
                         If System.IO.File.Exists(pic) Then
                             Try
-                                e.CellStyle.ForegroundImage = loadPic(pic)
+                                e.CellStyle.ForegroundImage = getCachedImage(picCache, pic)
                                 e.CellStyle.ForeGroundPicturePosition = C1.Win.C1TrueDBGrid.ForeGroundPicturePositionEnum.TopLeft
                             Catch ex As Exception
                             End Try
@@ -593,7 +577,7 @@ Friend Class frmExternErrorList
                         pic = appPath + "\Bilder\" + pic
                         If System.IO.File.Exists(pic) Then
                             Try
-                                e.CellStyle.ForegroundImage = loadPic(pic)
+                                e.CellStyle.ForegroundImage = getCachedImage(picCache, pic)
                             Catch ex As Exception
                             End Try
                             Exit Try
@@ -605,7 +589,7 @@ Friend Class frmExternErrorList
                         pic = appPath + "\Bilder\" + pic
                         If System.IO.File.Exists(pic) Then
                             Try
-                                e.CellStyle.ForegroundImage = loadPic(pic)
+                                e.CellStyle.ForegroundImage = getCachedImage(picCache, pic)
                             Catch ex As Exception
                             End Try
 

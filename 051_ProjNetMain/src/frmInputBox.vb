@@ -723,11 +723,7 @@ Friend Class frmInputBox
     Private Sub frmInputBox_Disposed(sender As Object, e As System.EventArgs) Handles Me.Disposed
         Try
             For Each b As Button In New Button() {btnFunc1, btnFunc2, btnFunc3, btnFunc4, btnFunc5}
-                Dim img As Image = b.Image
-                If img IsNot Nothing Then
-                    b.Image = Nothing
-                    img.Dispose()
-                End If
+                releaseImage(b)
             Next
         Catch ex As Exception
         End Try

@@ -456,13 +456,6 @@ Friend Class frmMsgBoxPlc
         End Try
     End Sub
 
-    Private Sub releaseImage(ByVal btn As Button)
-        Dim img As Image = btn.Image
-        If img Is Nothing Then Return
-        btn.Image = Nothing
-        img.Dispose()
-    End Sub
-
     Private Sub frmMsgBoxPlc_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Dim KeyCode As Short = eventArgs.KeyCode
 

@@ -720,6 +720,38 @@ Module modPublic
         End Try
     End Function
 
+    ''' <summary>
+    ''' Returns the picture of fName from cache. On first use it is loaded as a copy, so the file is
+    ''' not held open; clearImageCache disposes the copies.
+    ''' </summary>
+    Friend Function getCachedImage(ByVal cache As Dictionary(Of String, Image), ByVal fName As String) As Image
+        Dim img As Image = Nothing
+        If Not cache.TryGetValue(fName, img) Then
+            Using fs As New System.IO.FileStream(fName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
+                Using src As Image = Image.FromStream(fs)
+                    img = New Bitmap(src)
+                End Using
+            End Using
+            cache(fName) = img
+        End If
+        Return img
+    End Function
+    Friend Sub clearImageCache(ByVal cache As Dictionary(Of String, Image))
+        For Each img As Image In cache.Values
+            img.Dispose()
+        Next
+        cache.Clear()
+    End Sub
+    ''' <summary>
+    ''' Takes the image off the button and disposes it.
+    ''' </summary>
+    Friend Sub releaseImage(ByVal btn As Button)
+        Dim img As Image = btn.Image
+        If img Is Nothing Then Return
+        btn.Image = Nothing
+        img.Dispose()
+    End Sub
+
     Friend Function getImage(ByVal fName As String, ByVal size As Integer, ByVal minDim As Boolean, ByVal minImageSize As Integer) As Image
         getImage = Nothing
         Dim locImage As System.Drawing.Image = Nothing
