@@ -330,7 +330,7 @@ Friend Class frmSaegeAnKorr
                         If (filter <> "") Then
                             filter &= " and "
                         End If
-                        fText = likeText(fText)
+                        fText = escapeLikeValue(fText)
                         If (col.DataType.Name = "String") Then
                             If (IsNumeric(fText)) Then
                                 filter &= "[" & col.DataField & "] Like '%" & fText & "%'"
@@ -682,24 +682,5 @@ Friend Class frmSaegeAnKorr
         If (Double.TryParse(val, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, d)) Then Return d
         If (Boolean.TryParse(val, b)) Then Return b
         Return val
-    End Function
-
-    ''' <summary>
-    ''' Makes filter text literal inside a RowFilter Like pattern: quotes are doubled and the
-    ''' characters *, %, [ and ] are enclosed in brackets.
-    ''' </summary>
-    Private Function likeText(ByVal s As String) As String
-        Dim sb As New System.Text.StringBuilder
-        For Each c As Char In s
-            Select Case c
-                Case "'"c
-                    sb.Append("''")
-                Case "*"c, "%"c, "["c, "]"c
-                    sb.Append("[").Append(c).Append("]")
-                Case Else
-                    sb.Append(c)
-            End Select
-        Next
-        Return sb.ToString
     End Function
 End Class

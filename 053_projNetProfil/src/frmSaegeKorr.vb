@@ -295,12 +295,12 @@ Friend Class frmSaegeKorr
                             ' Numeric-looking text on a string column gets the field name in
                             ' brackets; other text uses the bare field name.
                             If IsNumeric(sTxt) Then
-                                sFltr = sFltr & "[" & C1Col.DataField & "] Like '%" & escapeLike(sTxt) & "%'"
+                                sFltr = sFltr & "[" & C1Col.DataField & "] Like '%" & escapeLikeValue(sTxt) & "%'"
                             Else
-                                sFltr = sFltr & C1Col.DataField & " Like '%" & escapeLike(sTxt) & "%'"
+                                sFltr = sFltr & C1Col.DataField & " Like '%" & escapeLikeValue(sTxt) & "%'"
                             End If
                         Else
-                            sFltr = sFltr & "Convert(" & C1Col.DataField & ", 'System.String') Like '%" & escapeLike(sTxt) & "%'"
+                            sFltr = sFltr & "Convert(" & C1Col.DataField & ", 'System.String') Like '%" & escapeLikeValue(sTxt) & "%'"
                         End If
                     End If
                 End If
@@ -585,20 +585,5 @@ Friend Class frmSaegeKorr
         If Boolean.TryParse(val, bVal) Then Return bVal
         If IsNumeric(val) Then Return CDbl(val)
         Return val
-    End Function
-
-    Private Function escapeLike(s As String) As String
-        Dim sb As New System.Text.StringBuilder
-        For Each ch As Char In s
-            Select Case ch
-                Case "*"c, "%"c, "["c, "]"c
-                    sb.Append("[").Append(ch).Append("]")
-                Case "'"c
-                    sb.Append("''")
-                Case Else
-                    sb.Append(ch)
-            End Select
-        Next
-        Return sb.ToString
     End Function
 End Class

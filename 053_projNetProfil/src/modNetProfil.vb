@@ -602,6 +602,25 @@ Module modNetProfil
 		Return ret
 	End Function
 
+	''' <summary>
+	''' Makes filter text literal inside a RowFilter Like pattern: quotes are doubled and the
+	''' characters *, %, [ and ] are enclosed in brackets.
+	''' </summary>
+	Friend Function escapeLikeValue(ByVal s As String) As String
+		Dim sb As New System.Text.StringBuilder
+		For Each c As Char In s
+			Select Case c
+				Case "'"c
+					sb.Append("''")
+				Case "*"c, "%"c, "["c, "]"c
+					sb.Append("[").Append(c).Append("]")
+				Case Else
+					sb.Append(c)
+			End Select
+		Next
+		Return sb.ToString
+	End Function
+
 	Friend Function getImageDef(key As String) As Image
 		Dim bmp As Image = Nothing
 		Try
