@@ -91,7 +91,7 @@ Partial Friend Class clsHandleRuntimeControls
             End If
             Dim c As DataColumn = dt.Columns("ID")
             ' If the file holds duplicate IDs, setting the key throws. The rest of this block is
-            ' then skipped, and tCtrl, tFkt and rBase keep their previous values.
+            ' then skipped, and tCtrl, tFkt and rBase are cleared.
             If Not dt.PrimaryKey.Contains(c) Then
                 col(0) = dt.Columns("ID")
                 dt.PrimaryKey = col
@@ -320,6 +320,9 @@ Partial Friend Class clsHandleRuntimeControls
 
 
         Catch ex As Exception
+            tCtrl = Nothing
+            tFkt = Nothing
+            rBase = Nothing
         End Try
         '>> end marker Load Control Settings from File
 
@@ -330,7 +333,11 @@ Partial Friend Class clsHandleRuntimeControls
             ' the conversion throws and the previous image stays.
             pp = rBase("Anlagenbild")
             If pp <> "" Then
+                Dim oldImage As Image = picAnlage.Image
                 picAnlage.Image = Image.FromFile(appPathPicture & "\" & pp)
+                If Not oldImage Is Nothing Then
+                    oldImage.Dispose()
+                End If
             Else
                 If Not picAnlage.Image Is Nothing Then
                     picAnlage.Image.Dispose()
@@ -523,6 +530,10 @@ repeat:
 
 
         Try
+            If Not tmr Is Nothing Then
+                tmr.Stop()
+                tmr.Dispose()
+            End If
             tmr = New System.Windows.Forms.Timer
             tmr.Interval = 1000
             tmr.Enabled = True
