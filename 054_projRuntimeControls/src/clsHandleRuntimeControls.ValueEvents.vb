@@ -39,7 +39,7 @@ Partial Friend Class clsHandleRuntimeControls
                                     If e.Control = True Then
                                         ' A bare Ctrl press is consumed and ends the whole
                                         ' handler, so no element is moved.
-                                        If e.KeyCode = Keys.None Then
+                                        If e.KeyCode = Keys.ControlKey Then
                                             e.Handled = True
                                             Exit Sub
                                         End If
