@@ -113,11 +113,11 @@ Partial Class clsHandleRuntimeControls
 
                     Select Case mEdge
                         Case EdgeEnum.TopLeft
-                            c.SetBounds(c.Left + e.X, c.Top + e.X, c.Width - e.X, c.Height - e.X)
-                            nRow("Xpos") = System.Convert.ToInt64((c.Left + e.X) / X)
-                            nRow("Ypos") = System.Convert.ToInt64((c.Top + e.X) / Y)
-                            nRow("Width") = System.Convert.ToInt64((c.Width - e.X) / X)
-                            nRow("Height") = System.Convert.ToInt64((c.Height - e.X) / Y)
+                            c.SetBounds(c.Left + e.X, c.Top + e.Y, c.Width - e.X, c.Height - e.Y)
+                            nRow("Xpos") = System.Convert.ToInt64((c.Left) / X)
+                            nRow("Ypos") = System.Convert.ToInt64((c.Top) / Y)
+                            nRow("Width") = System.Convert.ToInt64((c.Width) / X)
+                            nRow("Height") = System.Convert.ToInt64((c.Height) / Y)
                             ' MIN_WH limits only the stored value. The control's on-screen size
                             ' was already set by SetBounds.
                             If nRow("Width") < MIN_WH Then nRow("Width") = MIN_WH
@@ -127,11 +127,11 @@ Partial Class clsHandleRuntimeControls
                         Case EdgeEnum.TopRight
                             Dim mt As Long = e.Y
 
-                            c.SetBounds(c.Left + mt, c.Top + mt, c.Width - mt, c.Height - mt)
-                            nRow("Xpos") = System.Convert.ToInt64((c.Left + mt) / X)
-                            nRow("Ypos") = System.Convert.ToInt64((c.Top + mt) / Y)
-                            nRow("Width") = System.Convert.ToInt64((c.Width - mt) / X)
-                            nRow("Height") = System.Convert.ToInt64((c.Height - mt) / Y)
+                            c.SetBounds(c.Left, c.Top + mt, e.X, c.Height - mt)
+                            nRow("Xpos") = System.Convert.ToInt64((c.Left) / X)
+                            nRow("Ypos") = System.Convert.ToInt64((c.Top) / Y)
+                            nRow("Width") = System.Convert.ToInt64((c.Width) / X)
+                            nRow("Height") = System.Convert.ToInt64((c.Height) / Y)
 
                             If nRow("Width") < MIN_WH Then nRow("Width") = MIN_WH
                             If nRow("Height") < MIN_WH Then nRow("Height") = MIN_WH
@@ -139,25 +139,22 @@ Partial Class clsHandleRuntimeControls
 
                         Case EdgeEnum.ButtonLeft
                             Dim mt As Long = e.X
-                            c.SetBounds(c.Left + mt, c.Top + mt, c.Width - mt, c.Height - mt)
-                            nRow("Xpos") = System.Convert.ToInt64((c.Left + mt) / X)
-                            nRow("Ypos") = System.Convert.ToInt64((c.Top + mt) / Y)
-                            nRow("Width") = System.Convert.ToInt64((c.Width - mt) / X)
-                            nRow("Height") = System.Convert.ToInt64((c.Height - mt) / Y)
+                            c.SetBounds(c.Left + mt, c.Top, c.Width - mt, e.Y)
+                            nRow("Xpos") = System.Convert.ToInt64((c.Left) / X)
+                            nRow("Ypos") = System.Convert.ToInt64((c.Top) / Y)
+                            nRow("Width") = System.Convert.ToInt64((c.Width) / X)
+                            nRow("Height") = System.Convert.ToInt64((c.Height) / Y)
                             If nRow("Width") < MIN_WH Then nRow("Width") = MIN_WH
                             If nRow("Height") < MIN_WH Then nRow("Height") = MIN_WH
                             flagSave = True
 
                         Case EdgeEnum.ButtonRight
-                            Dim TmpTop As Long
-                            TmpTop = e.X - c.Width
-                            TmpTop = e.Y - c.Height
                             c.SetBounds(c.Left, c.Top, e.X,
                                e.Y)
-                            nRow("Xpos") = System.Convert.ToInt64((c.Left + TmpTop) / X)
-                            nRow("Ypos") = System.Convert.ToInt64((c.Top + TmpTop) / Y)
-                            nRow("Width") = System.Convert.ToInt64((c.Width - TmpTop) / X)
-                            nRow("Height") = System.Convert.ToInt64((c.Height - TmpTop) / Y)
+                            nRow("Xpos") = System.Convert.ToInt64((c.Left) / X)
+                            nRow("Ypos") = System.Convert.ToInt64((c.Top) / Y)
+                            nRow("Width") = System.Convert.ToInt64((c.Width) / X)
+                            nRow("Height") = System.Convert.ToInt64((c.Height) / Y)
                             If nRow("Width") < MIN_WH Then nRow("Width") = MIN_WH
                             If nRow("Height") < MIN_WH Then nRow("Height") = MIN_WH
                             flagSave = True
@@ -165,9 +162,9 @@ Partial Class clsHandleRuntimeControls
                         Case EdgeEnum.Left
                             c.SetBounds(c.Left + e.X, c.Top,
                                c.Width - e.X, c.Height)
-                            nRow("Xpos") = System.Convert.ToInt64((c.Left + e.X) / X)
+                            nRow("Xpos") = System.Convert.ToInt64((c.Left) / X)
                             nRow("Ypos") = System.Convert.ToInt64((c.Top) / Y)
-                            nRow("Width") = System.Convert.ToInt64((c.Width - e.X) / X)
+                            nRow("Width") = System.Convert.ToInt64((c.Width) / X)
                             nRow("Height") = System.Convert.ToInt64((c.Height) / Y)
                             If nRow("Width") < MIN_WH Then nRow("Width") = MIN_WH
                             If nRow("Height") < MIN_WH Then nRow("Height") = MIN_WH
@@ -177,7 +174,7 @@ Partial Class clsHandleRuntimeControls
                             c.SetBounds(c.Left, c.Top, c.Width - (c.Width - e.X - 2), c.Height)
                             nRow("Xpos") = System.Convert.ToInt64((c.Left) / X)
                             nRow("Ypos") = System.Convert.ToInt64((c.Top) / Y)
-                            nRow("Width") = System.Convert.ToInt64((c.Width - (c.Width - e.X)) / X)
+                            nRow("Width") = System.Convert.ToInt64((c.Width) / X)
                             nRow("Height") = System.Convert.ToInt64((c.Height) / Y)
                             If nRow("Width") < MIN_WH Then nRow("Width") = MIN_WH
                             If nRow("Height") < MIN_WH Then nRow("Height") = MIN_WH
@@ -186,9 +183,9 @@ Partial Class clsHandleRuntimeControls
                         Case EdgeEnum.Top
                             c.SetBounds(c.Left, c.Top + e.Y, c.Width, c.Height - e.Y)
                             nRow("Xpos") = System.Convert.ToInt64((c.Left) / X)
-                            nRow("Ypos") = System.Convert.ToInt64((c.Top + e.Y) / Y)
+                            nRow("Ypos") = System.Convert.ToInt64((c.Top) / Y)
                             nRow("Width") = System.Convert.ToInt64((c.Width) / X)
-                            nRow("Height") = System.Convert.ToInt64((c.Height - e.Y) / Y)
+                            nRow("Height") = System.Convert.ToInt64((c.Height) / Y)
                             If nRow("Width") < MIN_WH Then nRow("Width") = MIN_WH
                             If nRow("Height") < MIN_WH Then nRow("Height") = MIN_WH
                             flagSave = True
