@@ -77,10 +77,12 @@ Partial Friend Class clsHandleRuntimeControls
 
                             Try
                                 If IO.File.Exists(appPathPicture & "\" & row("Picture").ToString) Then
+                                    Dim oldImg As Image = frm.Image
                                     With frm
                                         .Image = Image.FromFile(appPathPicture & "\" & row("Picture").ToString)
                                         .Refresh()
                                     End With
+                                    If oldImg IsNot Nothing Then oldImg.Dispose()
                                 Else
                                     Try
                                         If frm.image IsNot Nothing Then
@@ -222,7 +224,9 @@ Partial Friend Class clsHandleRuntimeControls
                     Dim emSize As Single = f * zoomX
                     ' Font size scales with horizontal zoom, with a floor of 4 pt.
                     If emSize < 4 Then emSize = 4
-                    ctrl.Font = New Font(ctrl.Font.FontFamily, emSize, FontStyle.Bold)
+                    Dim oldFont As Font = ctrl.Font
+                    ctrl.Font = New Font(oldFont.FontFamily, emSize, FontStyle.Bold)
+                    If oldFont IsNot pic.Font Then oldFont.Dispose()
 
                     Try
                         y = CDbl(row("YPos"))
@@ -283,6 +287,7 @@ Partial Friend Class clsHandleRuntimeControls
                         Try
                             bc = Color.FromArgb(CInt(row("BackColor")))
                         Catch ex As Exception
+                            bc = ctrl.BackColor
                             row("BackColor") = ctrl.BackColor.ToArgb
                             flagSave = True
                         End Try
