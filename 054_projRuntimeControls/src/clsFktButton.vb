@@ -1157,6 +1157,7 @@ Friend Class clsFktButton
             If frmProp.flagOk Then
                 flagSave = True
             End If
+            frmProp.Dispose()
         Catch ex As Exception
 
         End Try

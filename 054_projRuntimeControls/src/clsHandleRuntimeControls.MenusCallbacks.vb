@@ -282,6 +282,7 @@ Partial Friend Class clsHandleRuntimeControls
             If ff.flagOk Then
                 save()
             End If
+            ff.Dispose()
         Catch ex As Exception
         End Try
 
