@@ -7,7 +7,7 @@ Imports ProjNetMain
 ''' </summary>
 ''' <remarks></remarks>
 Friend Class clsFktButton
-    Private Declare Function GetAsyncKeyState Lib "user32.dll" (ByVal vKey As Long) As Integer
+    Private Declare Function GetAsyncKeyState Lib "user32.dll" (ByVal vKey As Integer) As Integer
     ' Gibt das handle zur Anwendung zurück die im Vordergrund läuft
     Private Declare Function GetForegroundWindow Lib "user32" () As Long
 

@@ -52,10 +52,10 @@ Partial Friend Class clsHandleRuntimeControls
     ''' GetAsyncKeyState reports the key's physical state when it is called, not the state of a
     ''' queued message. The most significant bit of the result is set while the key is down.
     ''' </summary>
-    Private Declare Function GetAsyncKeyState Lib "user32.dll" (ByVal vKey As Long) As Integer
+    Private Declare Function GetAsyncKeyState Lib "user32.dll" (ByVal vKey As Integer) As Integer
     ''' <summary>
     ''' The result is the handle of the window that currently has user input, which may belong to
     ''' another process.
     ''' </summary>
-    Private Declare Function GetForegroundWindow Lib "user32" () As Long
+    Private Declare Function GetForegroundWindow Lib "user32" () As IntPtr
 End Class
