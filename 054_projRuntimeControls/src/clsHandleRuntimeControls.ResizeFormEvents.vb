@@ -42,7 +42,7 @@ Partial Friend Class clsHandleRuntimeControls
                 Dim x As Double
                 Dim y As Double
                 Dim f, r As Double
-                Dim id As Short = 0
+                Dim id As Integer = 0
                 Dim txt As String = ""
                 Dim bc As Color
 
@@ -101,7 +101,7 @@ Partial Friend Class clsHandleRuntimeControls
                     ' Any missing or invalid field gets a default written back to the row, and
                     ' flagSave is set so the close handler saves it.
                     Try
-                        id = CShort(row("ID"))
+                        id = CInt(row("ID"))
                     Catch ex As Exception
                         id = 0
                         row("ID") = 0

@@ -455,7 +455,7 @@ Friend Class frmEditProp
                 txtADSGlobalRuntime.Text = ""
                 txtADSGlobalNetId.Text = ""
             Else
-                Dim id As Short = r("ID")
+                Dim id As Integer = r("ID")
                 Dim cADS As String = r("ADS")
 
                 txtAdsRuntime.Text = ""
@@ -665,11 +665,11 @@ Friend Class frmEditProp
 
                 ' TextBox darf nicht Transparent sein
                 '************************************
-                If ctrl.Name = "myTextBox" Or _
+                If ctrl.GetType.Name = "myTextBox" Or _
                     (ctrl.Name.StartsWith("btnF")) Or (ctrl.Name.StartsWith("btnStrgF")) Or (ctrl.Name.StartsWith("btnShftF")) Then
                     ' The replacement colour is written into r while the form loads, so it stays
                     ' in the row even if the dialog is cancelled.
-                    If ctrl.Name = "myTextBox" Then
+                    If ctrl.GetType.Name = "myTextBox" Then
                         colB = Color.White
                     Else
                         colB = Color.Beige
@@ -773,6 +773,7 @@ Friend Class frmEditProp
             'Setzt das Bild einund selektiert den Pfad
             '**********************************
             Try
+                Dim oldImg As Image = picture.Image
                 If System.IO.File.Exists(appPathPicture & "\" & pic) Then
                     ' Image.FromFile keeps the file open until the image is disposed. btnResize
                     ' disposes it before writing a new file next to it.
@@ -780,6 +781,7 @@ Friend Class frmEditProp
                 Else
                     picture.Image = Nothing
                 End If
+                If oldImg IsNot Nothing Then oldImg.Dispose()
             Catch ex As Exception
             End Try
 
@@ -988,11 +990,10 @@ Friend Class frmEditProp
             End If
 
             Try
-                If rBase IsNot Nothing Then
+                If rBase IsNot Nothing AndAlso Me.file <> "" Then
                     Try
                         ' An empty field is stored as an empty string with no prefix. When file is
-                        ' empty the fields are hidden and blank, so the request in rBase is
-                        ' written as empty.
+                        ' empty the fields are hidden, so the request in rBase is left as it is.
                         If rBase("PLCFormRequest") <> s Then Me.flagReconnect = True
                     Catch ex As Exception
                     End Try
@@ -1018,7 +1019,7 @@ Friend Class frmEditProp
             End If
 
             Try
-                If rBase IsNot Nothing Then
+                If rBase IsNot Nothing AndAlso Me.file <> "" Then
                     Try
                         If rBase("PLCFormResponse") <> s Then Me.flagReconnect = True
                     Catch ex As Exception
@@ -1063,7 +1064,7 @@ Friend Class frmEditProp
                     If cText <> "" Then
                         cApp.resStr(cText, clsResourceKeys.dynamicText.ToString("", cText), txtText.Text, clsResourceKeys.dynamicText.ToString("", txtText.Text))
                     Else
-                        cApp.setLanguageResStr(txtText.Text, clsResourceKeys.dynamicText.ToString("", cText), "German")
+                        cApp.setLanguageResStr(txtText.Text, clsResourceKeys.dynamicText.ToString("", txtText.Text), "German")
                     End If
                     ' cText takes the new text so that a later translation is keyed to it.
                     cText = txtText.Text
@@ -1072,8 +1073,7 @@ Friend Class frmEditProp
             End Try
 
             r("Text") = Me.txtText.Text
-            ' Zero width and height mean default picture size. The toggle's Click handler already
-            ' zeros them on every click, whichever way it toggles.
+            ' Zero width and height mean default picture size.
             If Me.btnDefPicSize.Checked Then
                 r("Width") = 0
                 r("Height") = 0
@@ -1133,10 +1133,9 @@ Friend Class frmEditProp
         Try
             If rBase IsNot Nothing Then
                 If cAdsProp IsNot Nothing Then
-                    Dim x As Short
+                    Dim x As Integer
 
-                    ' If ID does not fit in a Short, the conversion throws and no ADS entry is
-                    ' registered at all. ID 0 gets no entry of its own. The base entry always uses
+                    ' ID 0 gets no entry of its own. The base entry always uses
                     ' an empty key together with the base variable.
                     x = r("ID")
                     If x <> 0 Then
@@ -1185,7 +1184,7 @@ Friend Class frmEditProp
         Try
             Dim s As String
 
-            s = r("Picture")
+            s = pic
             s = appPathPicture & "\" & s
 
             Try
@@ -1193,11 +1192,10 @@ Friend Class frmEditProp
                 picture.Image = Nothing
             Catch ex As Exception
             End Try
-            ' The resized copy is saved as the old name plus ".bmp", and the row points to that
-            ' copy. Resizing again appends another ".bmp".
+            ' The resized copy is saved as the old name plus ".bmp", and pic points to that
+            ' copy, which OK stores. Resizing again appends another ".bmp".
             ReSizeImage(s, s & ".bmp", txtWidth.Text, txtHeight.Text, True)
-            r("Picture") = r("Picture") & ".bmp"
-            pic = r("Picture")
+            pic = pic & ".bmp"
             refreshIt()
 
         Catch ex As Exception
@@ -1332,9 +1330,7 @@ Friend Class frmEditProp
 
     Private Sub btnDefPicSize_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDefPicSize.Click
         Try
-            ' This changes the row at once, so Cancel does not undo it.
-            r("Width") = 0
-            r("Height") = 0
+            ' The row is written by btnOK, which zeros width and height while this is checked.
         Catch ex As Exception
             Exit Sub
         End Try
