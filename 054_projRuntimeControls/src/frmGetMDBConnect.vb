@@ -118,7 +118,7 @@ Public Class frmGetMDBConnect
 
                 ' Tables whose attributes carry any of these bits are not listed.
                 If (Not CBool(db.TableDefs(ix).Attributes And &H80000002)) Then
-                    If (Not (db.TableDefs(ix).Attributes And 1)) Then
+                    If (Not CBool(db.TableDefs(ix).Attributes And 1)) Then
                         ' Names are uppercased, so a table picked from this list is saved in upper
                         ' case.
                         StrTable = UCase(db.TableDefs(ix).Name)
@@ -221,7 +221,10 @@ Public Class frmGetMDBConnect
 
             rs = db.OpenRecordset(aktTable)
 
-            If rs Is Nothing Then Exit Sub
+            If rs Is Nothing Then
+                db.Close()
+                Exit Sub
+            End If
             ' On an empty table this raises, and Resume Next continues; EOF is then true and no
             ' lines are added.
             rs.MoveFirst()
