@@ -652,8 +652,8 @@ repeat:
 
 
     ''' <summary>
-    ''' Writes all three tables to dbName. Does nothing while Disabled. Write errors are swallowed,
-    ''' so the caller never learns that the save failed.
+    ''' Writes all three tables to dbName. Does nothing while Disabled. A write error is shown to
+    ''' the user.
     ''' </summary>
     Friend Sub save()
         Try
@@ -668,7 +668,7 @@ repeat:
 
             ds.WriteXml(dbName)
         Catch ex As Exception
-
+            cBuild.msgBoxComm(ex)
         End Try
 
     End Sub

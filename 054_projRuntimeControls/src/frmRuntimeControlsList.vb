@@ -52,6 +52,7 @@ Friend Class frmRuntimeControlsList
             cCtrl.save()
 
         Catch ex As Exception
+            cBuild.msgBoxComm(ex)
 
         End Try
     End Sub
