@@ -128,7 +128,7 @@ Module modControls
                 ' to the named Color.Transparent, even with the same ARGB value.
                 l.BackColor = Color.FromArgb(r.Item("BackColor"))
 
-                If CType(l.backcolor, Color) = Color.Transparent Then
+                If Color.FromArgb(r.Item("BackColor")).ToArgb = Color.Transparent.ToArgb Then
                     l.backcolor = Color.Transparent
                 End If
 
@@ -246,6 +246,12 @@ Module modControls
             Catch ex As Exception
             End Try
 
+            ' A row without a back color gets the fill color set above.
+            Try
+                If IsDBNull(r.Item("BackColor")) Then r.Item("BackColor") = EllipseBackColor.ToArgb
+            Catch ex As Exception
+            End Try
+
             ' initControl runs last so that values from the row override the defaults set above.
             Try
                 initControl("Ellipse", Me, ctrlC, r, cont)
@@ -351,7 +357,7 @@ Module modControls
         End Property
 
         ''' <summary>
-        ''' Order matters: fill, image and text come first, then the base paint, then the frame last
+        ''' Order matters: fill, image and text come first, then the Paint event, then the frame last
         ''' so nothing covers it.
         ''' </summary>
         Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -359,9 +365,10 @@ Module modControls
 
             Try
 
-                Dim myBrush As SolidBrush = New SolidBrush(EllipseBackColor)
-                aktEllipseBackColor = EllipseBackColor
-                e.Graphics.FillEllipse(myBrush, rect)
+                Using myBrush As SolidBrush = New SolidBrush(EllipseBackColor)
+                    aktEllipseBackColor = EllipseBackColor
+                    e.Graphics.FillEllipse(myBrush, rect)
+                End Using
 
                 'Image
                 If Not Image Is Nothing Then
@@ -375,20 +382,20 @@ Module modControls
 
             'and here the text
             Try
-                Dim myTextBrush As SolidBrush = New SolidBrush(ForeColor)
-                Dim sf As StringFormat = New StringFormat
+                Using myTextBrush As SolidBrush = New SolidBrush(ForeColor), sf As StringFormat = New StringFormat
 
-                aktCtrlText = CtrlText
-                sf.LineAlignment = StringAlignment.Center
-                sf.Alignment = StringAlignment.Center
+                    aktCtrlText = CtrlText
+                    sf.LineAlignment = StringAlignment.Center
+                    sf.Alignment = StringAlignment.Center
 
-                e.Graphics.DrawString(aktCtrlText, Font, myTextBrush, rect, sf)
+                    e.Graphics.DrawString(aktCtrlText, Font, myTextBrush, rect, sf)
+                End Using
             Catch ex As Exception
 
             End Try
 
             Try
-                MyBase.OnPaint(e)
+                RaisePaintEvent(Me, e)
             Catch ex As Exception
             End Try
 
@@ -658,7 +665,7 @@ Module modControls
                     Try
                         ' Setting CheckState to its current value raises no CheckedChanged, so the
                         ' event is raised here and ctrlC.CheckedChanged runs on every assignment.
-                        If CheckState = v Then
+                        If CheckState = If(v = -1, 1, v) Then
                             OnCheckedChanged(New EventArgs())
                         End If
                     Catch ex As Exception
@@ -1409,27 +1416,32 @@ Module modControls
 
                                     ' On an empty recordset MoveFirst raises an error, which the
                                     ' outer Catch swallows, leaving the list empty.
-                                    rs.MoveFirst()
-                                    Do While (Not rs.EOF)
+                                    Try
+                                        rs.MoveFirst()
+                                        Do While (Not rs.EOF)
 
-                                        Try
-                                            Dim dummy As String = ""
-                                            ' CStr of a null field throws. The inner Catch skips
-                                            ' that record and the loop continues with the next
-                                            ' one.
-                                            dummy = CStr(rs.Fields(params(2)).Value)
+                                            Try
+                                                Dim dummy As String = ""
+                                                ' CStr of a null field throws. The inner Catch skips
+                                                ' that record and the loop continues with the next
+                                                ' one.
+                                                dummy = CStr(rs.Fields(params(2)).Value)
 
-                                            If dummy <> "" Then
-                                                If Me.Items.Contains(dummy) = False Then
-                                                    Me.Items.Add(dummy)
+                                                If dummy <> "" Then
+                                                    If Me.Items.Contains(dummy) = False Then
+                                                        Me.Items.Add(dummy)
+                                                    End If
                                                 End If
-                                            End If
 
-                                        Catch ex2 As Exception
-                                        End Try
+                                            Catch ex2 As Exception
+                                            End Try
 
-                                        rs.MoveNext()
-                                    Loop
+                                            rs.MoveNext()
+                                        Loop
+                                    Finally
+                                        rs.Close()
+                                        db.Close()
+                                    End Try
 
                                 End If
                             Catch exMe As Exception
