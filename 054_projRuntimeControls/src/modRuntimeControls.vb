@@ -239,7 +239,7 @@ Module modRuntimeControls
                     ' Fehler das clsConnBuilder noch nicht erzeugt 
                     MsgBox("clsConnBuilder not found! Please initialize clsConnBuilder first !", MsgBoxStyle.SystemModal)
                     Try
-                        cBuild = New clsConnBuilder(appPath, "UnitView")
+                        cBuild = New clsConnBuilder(cApp.appPath, "UnitView")
                     Catch ex As Exception
                     End Try
                 End If
@@ -450,6 +450,7 @@ Module modRuntimeControls
                                     f.Name = st(1)
                                     ts = ""
                                     colForm.Add(f, st(1))       ' add new form to collection
+                                End If                      ' names in collection
                                     'Prüfe ob Control Daten vorhanden 
                                     ' 05.08.2009   lesen des PLCFormRequest Base Name
                                     Try
@@ -474,7 +475,6 @@ Module modRuntimeControls
                                     End Try
 
 
-                                End If                      ' names in collection
                             End If                              ' Name !=""
                         End If
                     End If                                  ' Is(formname)
@@ -650,6 +650,7 @@ Module modRuntimeControls
 
                 If (Not (sglMDBconnString Is Nothing)) Then
                     updateAccess(sglMDBconnString, stDevice, daten(2) + "=" + daten(3), daten(4), val)
+                    sglMDBconnString.Dispose()
                 End If
             End If
         Catch ex As Exception
@@ -680,6 +681,7 @@ Module modRuntimeControls
 
                 If (Not (sglMDBconnString Is Nothing)) Then
                     res = readAccess(sglMDBconnString, stDevice, daten(2) + "=" + daten(3), daten(4))
+                    sglMDBconnString.Dispose()
                 End If
             End If
         Catch ex As Exception
@@ -698,31 +700,23 @@ Module modRuntimeControls
         Dim rowsAffected As Int32
         Dim sglDBcommand As OleDbCommand
         Try
-            SQL = "Update " & table & " Set " & Column & "='" & val & "' Where " & where
+            SQL = "Update " & table & " Set " & Column & "=? Where " & where
 
             If conn.State <> ConnectionState.Open Then conn.Open()
             sglDBcommand = New OleDbCommand(SQL, conn)
+            sglDBcommand.Parameters.AddWithValue("?", val)
 
             rowsAffected = sglDBcommand.ExecuteNonQuery()
         Catch ex As Exception
             Try
-                SQL = "Update " & table & " Set " & Column & "=" & val & " Where " & where
-
+                ' a number column: the value as a number
                 If conn.State <> ConnectionState.Open Then conn.Open()
                 sglDBcommand = New OleDbCommand(SQL, conn)
+                sglDBcommand.Parameters.AddWithValue("?", Double.Parse(val, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture))
 
                 rowsAffected = sglDBcommand.ExecuteNonQuery()
             Catch ex1 As Exception
-                Try
-                    SQL = "Update " & table & " Set " & Column & "=""" & val & """ Where " & where
 
-                    If conn.State <> ConnectionState.Open Then conn.Open()
-                    sglDBcommand = New OleDbCommand(SQL, conn)
-
-                    rowsAffected = sglDBcommand.ExecuteNonQuery()
-                Catch
-
-                End Try
             End Try
 
         End Try
@@ -747,6 +741,7 @@ Module modRuntimeControls
                 res = reader(Column).ToString
 
             End If
+            reader.Close()
 
         Catch ex As Exception
 
@@ -814,7 +809,7 @@ Module modRuntimeControls
             Catch ex As Exception
                 Try
                     img = bmpOrig
-                    bmpOrig.Dispose()
+                    bmpThumb.Dispose()
                     Return (img)
                 Catch Exception1 As Exception
                 End Try
@@ -879,7 +874,7 @@ Module modRuntimeControls
                     'Fill newly created bitmap with: 
                     g.DrawImage(bmpOrig, New Rectangle(0, 0, _
                                     nImageX, nImageY))
-                    bmpOrig.Save(newFileName, System.Drawing.Imaging.ImageFormat.Wmf)
+                    bmpThumb.Save(newFileName, bmpOrig.RawFormat)
                     bmpOrig.Dispose()
                 End Using 'g, handle disposing. 
             Catch ex As Exception
@@ -915,6 +910,10 @@ Module modRuntimeControls
             g.DrawEllipse(outlinePen, _
                                       CInt(outlineWidth / 2),
                                       CInt(outlineWidth / 2), c.Width - outlineWidth, c.Height - outlineWidth)
+            outlinePen.Dispose()
+            f.Dispose()
+            solidBrush.Dispose()
+            brushBlack.Dispose()
         Catch ex As Exception
 
         End Try
