@@ -718,6 +718,8 @@ Partial Public Class StyleIcons
     ''' </summary>
     Private iconSizeWin7 As Integer = 32
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
     ' #### properties ####
 
 
@@ -1075,9 +1077,14 @@ Partial Public Class StyleIcons
                         If Not oImg Is Nothing Then
                             ' GetHicon is a Bitmap method, so the scaled Image is first copied
                             ' into a Bitmap.
-                            Dim bmpImg As New System.Drawing.Bitmap(oImg)
-                            Dim tmpIcon As System.Drawing.Icon = Drawing.Icon.FromHandle(bmpImg.GetHicon)
-                            oRet = Drawing.Icon.FromHandle(bmpImg.GetHicon)
+                            Using bmpImg As New System.Drawing.Bitmap(oImg)
+                                Dim hIcon As IntPtr = bmpImg.GetHicon
+                                Using tmpIcon As System.Drawing.Icon = Drawing.Icon.FromHandle(hIcon)
+                                    oRet = CType(tmpIcon.Clone, System.Drawing.Icon)
+                                End Using
+                                oImg.Dispose()
+                                DestroyIcon(hIcon)
+                            End Using
                         End If
                     Catch ex As Exception
                     End Try
