@@ -207,8 +207,12 @@ Public Class frmImageViewer
                 ListViewWin7.Visible = False
                 ListViewBkf.Visible = False
                 ' Detaching the image lists hides them, but the items stay until the next Clear.
+                imgList32Win7 = ListViewWin7.LargeImageList
+                imgList32Bkf = ListViewBkf.LargeImageList
                 ListViewWin7.LargeImageList = Nothing
                 ListViewBkf.LargeImageList = Nothing
+                If imgList32Win7 IsNot Nothing Then imgList32Win7.Dispose()
+                If imgList32Bkf IsNot Nothing Then imgList32Bkf.Dispose()
                 Me.WindowState = FormWindowState.Normal
                 Button1.Text = "Kachel On"
             End If
