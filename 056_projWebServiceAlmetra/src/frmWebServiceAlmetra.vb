@@ -264,11 +264,9 @@ Public Class frmWebServiceAlmetra
                     loc_StateDataSource = 1
                 End If
             End If
-            ' The setting is converted to Integer implicitly. A non-numeric value raises here, and
-            ' because the Catch is silent, no PLC variable is registered at all. After saving
-            ' settings the value goes through GetCheckedSettingParameter with the range 0#99
-            ' instead.
-            loc_WriteStateModeToMx = formSettings.add(FRMRES_WRITESTATEMODETOMX, "0").Trim()
+            ' The setting goes through GetCheckedSettingParameter with the range 0#99, as it does
+            ' after saving settings.
+            loc_WriteStateModeToMx = modABTools.GetCheckedSettingParameter(formSettings.add(FRMRES_WRITESTATEMODETOMX, "0"), 0, "0#99")
 
             '- init PLC-Com
             Dim calc As Boolean = False
@@ -281,7 +279,8 @@ Public Class frmWebServiceAlmetra
                     calc = calc Or setVarState(formSettings.add(FRMRES_PLCVAR_STATUS, "").Trim(), plcFeedbackVars.MachineState, PLC_UPDATEHDL.MACHINE_STATE)
             End Select
 
-        Catch
+        Catch ex As Exception
+            logEntryAdd("", MSGFUNC_INITPLC, "Error: " & ex.Message)
         End Try
     End Sub
 
@@ -932,6 +931,7 @@ Public Class frmWebServiceAlmetra
                             lokSELL &= " - " & "Station: " & mx02RepItem.Station.ToString()
                         Catch
                         End Try
+                        Dim mx02Msg As projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client = Nothing
                         Try
                             'M40:
                             If Not (bWithoutMx Or bTmpWithoutMx) Then
@@ -942,14 +942,14 @@ Public Class frmWebServiceAlmetra
                                 If loc_EndpointMode = 0 Then
                                     ' exit if no address
                                     If loc_RemoteEndpointAddress.Length > 0 Then
-                                        Dim mx02Msg As New projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client("BasicHttpBinding_IInterfacesMachiningCenterToMx02", loc_RemoteEndpointAddress)
+                                        mx02Msg = New projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client("BasicHttpBinding_IInterfacesMachiningCenterToMx02", loc_RemoteEndpointAddress)
                                         mx02Msg.ReportItemsOrRemnantsDone(mx02RepItem)
                                         mx02Msg.Close()
                                     End If
                                 Else
                                     ' exit if no address
                                     If loc_EndpointConfigName.Length > 0 Then
-                                        Dim mx02Msg As New projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client(loc_EndpointConfigName)
+                                        mx02Msg = New projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client(loc_EndpointConfigName)
                                         mx02Msg.ReportItemsOrRemnantsDone(mx02RepItem)
                                         mx02Msg.Close()
                                     End If
@@ -959,6 +959,7 @@ Public Class frmWebServiceAlmetra
                             ' The line is logged as sent even when MX is off or no address is set.
                             logEntryAdd("", MSGFUNC_PFEEDBACK, lokSELL, msgToWrite.TimeStamp)
                         Catch ex As Exception
+                            If mx02Msg IsNot Nothing Then mx02Msg.Abort()
                             logEntryAdd("", MSGFUNC_PFEEDBACK, lokSELL & " Error: " & ex.Message, msgToWrite.TimeStamp)
                         End Try
                     Else
@@ -1090,8 +1091,8 @@ Public Class frmWebServiceAlmetra
                                     Catch
                                     End Try
                                     Try
-                                        mx02RepItem.Items(0).LengthHundredthMM = CInt(Format(msgToWrite.pieceData.Laenge, "#.##")) * 100
-                                        lokSELL &= " - " & CInt(Format(msgToWrite.pieceData.Laenge, "#.##")) * 100
+                                        mx02RepItem.Items(0).LengthHundredthMM = CInt(msgToWrite.pieceData.Laenge * 100)
+                                        lokSELL &= " - " & CInt(msgToWrite.pieceData.Laenge * 100)
                                     Catch
                                     End Try
                                     Try
@@ -1121,19 +1122,20 @@ Public Class frmWebServiceAlmetra
                                         lokSELL &= " - " & "Station: " & mx02RepItem.Station.ToString()
                                     Catch
                                     End Try
+                                    Dim mx02Msg As projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client = Nothing
                                     Try
                                         If Not (bWithoutMx Or bTmpWithoutMx) Then
                                             If loc_EndpointMode = 0 Then
                                                 ' exit if no address
                                                 If loc_RemoteEndpointAddress.Length > 0 Then
-                                                    Dim mx02Msg As New projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client("BasicHttpBinding_IInterfacesMachiningCenterToMx02", loc_RemoteEndpointAddress)
+                                                    mx02Msg = New projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client("BasicHttpBinding_IInterfacesMachiningCenterToMx02", loc_RemoteEndpointAddress)
                                                     mx02Msg.ReportItemsOrRemnantsDone(mx02RepItem)
                                                     mx02Msg.Close()
                                                 End If
                                             Else
                                                 ' exit if no address
                                                 If loc_EndpointConfigName.Length > 0 Then
-                                                    Dim mx02Msg As New projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client(loc_EndpointConfigName)
+                                                    mx02Msg = New projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client(loc_EndpointConfigName)
                                                     mx02Msg.ReportItemsOrRemnantsDone(mx02RepItem)
                                                     mx02Msg.Close()
                                                 End If
@@ -1142,6 +1144,7 @@ Public Class frmWebServiceAlmetra
 
                                         logEntryAdd("", MSGFUNC_PFEEDBACK, lokSELL, msgToWrite.TimeStamp)
                                     Catch ex As Exception
+                                        If mx02Msg IsNot Nothing Then mx02Msg.Abort()
                                         logEntryAdd("", MSGFUNC_PFEEDBACK, lokSELL & " Error: " & ex.Message, msgToWrite.TimeStamp)
 
                                     End Try
@@ -1465,6 +1468,7 @@ Public Class frmWebServiceAlmetra
             ' send fails is not sent again until the state changes.
             lastState = msgToWrite.stateData
 
+            Dim mx02Msg As projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client = Nothing
             Try
                 '- write machState to MxS if endpoint defined and state is to be written
                 If Not (bWithoutMx Or bTmpWithoutMx) Then
@@ -1472,14 +1476,14 @@ Public Class frmWebServiceAlmetra
                         If loc_EndpointMode = 0 Then
                             ' exit if no address
                             If loc_RemoteEndpointAddress.Length > 0 Then
-                                Dim mx02Msg As New projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client("BasicHttpBinding_IInterfacesMachiningCenterToMx02", loc_RemoteEndpointAddress)
+                                mx02Msg = New projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client("BasicHttpBinding_IInterfacesMachiningCenterToMx02", loc_RemoteEndpointAddress)
                                 mx02Msg.ReportRunningMode(mx02RepState)
                                 mx02Msg.Close()
                             End If
                         Else
                             ' exit if no address
                             If loc_EndpointConfigName.Length > 0 Then
-                                Dim mx02Msg As New projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client(loc_EndpointConfigName)
+                                mx02Msg = New projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client(loc_EndpointConfigName)
                                 mx02Msg.ReportRunningMode(mx02RepState)
                                 mx02Msg.Close()
                             End If
@@ -1488,6 +1492,7 @@ Public Class frmWebServiceAlmetra
                 End If
 
             Catch ex As Exception
+                If mx02Msg IsNot Nothing Then mx02Msg.Abort()
                 logEntryAdd("", MSGFUNC_MXREQ, "State Error: " & ex.Message)
             End Try
 
@@ -1648,6 +1653,7 @@ Public Class frmWebServiceAlmetra
                 ' Taking the last entry returns the buffer to the empty state.
                 If PullIndex = PushIndex Then
                     PullIndex = -1
+                    PushIndex = 0
                     If Elements.Length > INITIAL_CAPACITY Then
                         ReDim Elements(INITIAL_CAPACITY - 1)
                     End If
