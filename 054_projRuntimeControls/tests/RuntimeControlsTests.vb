@@ -125,4 +125,32 @@ Public Class RuntimeControlsTests
     Private Shared Function Zeile(screen As String, id As String) As XElement
         Return Xcon(screen).Root.Elements("CtrlSetting").First(Function(z) z.<ID>.Value = id)
     End Function
+
+    <Fact>
+    Public Sub ResizesAControlByEachCornerAndStoresWhatItShows()
+        Dim frm As Form = Zeige("Demo")
+        Dim lbl As Control = Element(frm, "1")
+        Dim pic As Control = lbl.Parent
+        Dim basis As XElement = Xcon("Demo").Root.<CtrlSettingBase>.First()
+        Dim X As Double = pic.Width / CDbl(basis.<XBase>.Value), Y As Double = pic.Height / CDbl(basis.<YBase>.Value)
+        Punkt(pic.ContextMenuStrip.Items, "mnuVerschiebungOnOff").PerformClick()
+        ' top left, top right, bottom left, bottom right: grabbed 1 px inside, dragged 20 px out sideways, 10 px up or down
+        For Each ecke As Drawing.Point In {New Drawing.Point(0, 0), New Drawing.Point(1, 0), New Drawing.Point(0, 1), New Drawing.Point(1, 1)}
+            Dim gegenueber As New Drawing.Point(If(ecke.X = 1, lbl.Left, lbl.Right), If(ecke.Y = 1, lbl.Top, lbl.Bottom))
+            Dim griffX As Integer = If(ecke.X = 1, lbl.Width - 1, 1), griffY As Integer = If(ecke.Y = 1, lbl.Height - 1, 1)
+            Ereignis(lbl, "OnMouseMove", Maus(MouseButtons.None, griffX, griffY))
+            Ereignis(lbl, "OnMouseDown", Maus(MouseButtons.Left, griffX, griffY))
+            Dim zuX As Integer = If(ecke.X = 1, lbl.Width + 20, -20), zuY As Integer = If(ecke.Y = 1, lbl.Height + 10, -10)
+            Dim zeiger As New Drawing.Point(lbl.Left + zuX, lbl.Top + zuY)
+            Ereignis(lbl, "OnMouseMove", Maus(MouseButtons.Left, zuX, zuY))
+            Ereignis(lbl, "OnMouseUp", Maus(MouseButtons.Left, zuX, zuY))
+            ' the grabbed corner follows the pointer, the opposite one stays, and the row holds what the screen shows
+            Assert.Equal(zeiger, New Drawing.Point(If(ecke.X = 1, lbl.Right, lbl.Left), If(ecke.Y = 1, lbl.Bottom, lbl.Top)))
+            Assert.Equal(gegenueber, New Drawing.Point(If(ecke.X = 1, lbl.Left, lbl.Right), If(ecke.Y = 1, lbl.Top, lbl.Bottom)))
+            Dim r As DataRow = CObj(lbl).crow
+            Assert.Equal({CLng(lbl.Left / X), CLng(lbl.Top / Y), CLng(lbl.Width / X), CLng(lbl.Height / Y)},
+                         {CLng(r("XPos")), CLng(r("YPos")), CLng(r("Width")), CLng(r("Height"))})
+        Next
+        Punkt(pic.ContextMenuStrip.Items, "mnuVerschiebungOnOff").PerformClick()
+    End Sub
 End Class
