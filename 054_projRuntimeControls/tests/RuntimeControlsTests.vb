@@ -153,4 +153,31 @@ Public Class RuntimeControlsTests
         Next
         Punkt(pic.ContextMenuStrip.Items, "mnuVerschiebungOnOff").PerformClick()
     End Sub
+
+    <Fact>
+    Public Sub CancelKeepsTheSizeAfterTheDefaultSizeToggle()
+        Dim frm As Form = Zeige("Demo")
+        Dim lbl As Control = Element(frm, "1")
+        Dim zeile As DataRow = CObj(lbl).crow
+        Dim breite As String = CStr(zeile("Width"))
+        Dialoge("frmEditProp") = Sub(d)
+                                     Ereignis(d.Controls.Find("btnDefPicSize", True)(0), "OnClick", EventArgs.Empty)
+                                     Ereignis(d.Controls.Find("btnCancel", True)(0), "OnClick", EventArgs.Empty)
+                                 End Sub
+        Kontext(lbl, "mnuCtrlSetProp")
+        Assert.Equal(breite, CStr(zeile("Width")))
+    End Sub
+
+    <Fact>
+    Public Sub KeepsIdAndAdsTargetOfAControlWithALargeId()
+        Dim frm As Form = Zeige("Fkt")
+        Dim lbl As Control = Element(frm, "1")
+        Dim zeile As DataRow = CObj(lbl).crow
+        zeile("ID") = "40000"
+        zeile("ADS") = "5.6.7.8.1.1#852"
+        Dialoge("frmEditProp") = Sub(d) Ereignis(d.Controls.Find("btnOK", True)(0), "OnClick", EventArgs.Empty)
+        Kontext(lbl, "mnuCtrlSetProp")
+        Assert.Equal("5.6.7.8.1.1#852", CStr(zeile("ADS")))
+        Assert.Equal("40000", CStr(zeile("ID")))
+    End Sub
 End Class
