@@ -180,4 +180,29 @@ Public Class RuntimeControlsTests
         Assert.Equal("5.6.7.8.1.1#852", CStr(zeile("ADS")))
         Assert.Equal("40000", CStr(zeile("ID")))
     End Sub
+
+    <Fact>
+    Public Sub InsertedEllipseKeepsTheFillItShows()
+        Start()
+        ' a new screen, named in the input box of the administrator's menu
+        Dialoge("Form") = Sub(d)
+                              d.Controls.OfType(Of TextBox)().First().Text = "Kreis"
+                              d.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                          End Sub
+        Menue.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text = " Insert new Form").PerformClick()
+        Dim frm As Form = Nothing
+        Assert.True(WarteAuf(Function()
+                                 frm = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = "Kreis" AndAlso f.Visible)
+                                 Return frm IsNot Nothing
+                             End Function))
+        Dim pic As Control = frm.Controls.Find("panPic", True)(0).Controls(0).Controls.OfType(Of PictureBox)().First()
+        Punkt(pic.ContextMenuStrip.Items, "mnuInsEllipse").PerformClick()
+        Dim kreis As Control = Element(frm, "1")
+        ' white as shown, also in the stored screen
+        Assert.Equal(CStr(Drawing.Color.White.ToArgb), Zeile("Kreis", "1").<BackColor>.Value)
+        Using bmp As New Drawing.Bitmap(kreis.Width, kreis.Height)
+            kreis.DrawToBitmap(bmp, New Drawing.Rectangle(0, 0, kreis.Width, kreis.Height))
+            Assert.Equal(Drawing.Color.White.ToArgb, bmp.GetPixel(kreis.Width \ 2, kreis.Height \ 2).ToArgb)
+        End Using
+    End Sub
 End Class
