@@ -205,4 +205,32 @@ Public Class RuntimeControlsTests
             Assert.Equal(Drawing.Color.White.ToArgb, bmp.GetPixel(kreis.Width \ 2, kreis.Height \ 2).ToArgb)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub WritesATextWithQuotesToTheDatabase()
+        Dim frm As Form = Zeige("Edit")
+        Dim txt As Control = Element(frm, "2")
+        Dim id As String = Zeile("Edit", "2").<MDBWriteText>.Value.Split("#"c)(3)
+        txt.Text = "Rohr 3/4"" d'Acier"
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(appPath, "System", "Visu.mdb"))
+            c.Open()
+            Assert.Equal("Rohr 3/4"" d'Acier", CStr(New Mono.Data.Sqlite.SqliteCommand("SELECT Wert FROM Texte WHERE ID = " & id, c).ExecuteScalar()))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PlcShowsAScreenAfterAScreenWasAdded()
+        Dim frm As Form = Zeige("Demo")
+        frm.Hide()
+        ' the administrator's "Insert new Form": the name is typed into the input box
+        Dialoge("Form") = Sub(d)
+                              d.Controls.OfType(Of TextBox)().First().Text = "Neu"
+                              d.DialogResult = DialogResult.OK
+                          End Sub
+        Menue.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text = " Insert new Form").PerformClick()
+        Assert.True(WarteAuf(Function() Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Name = "Neu" AndAlso f.Visible)))
+        ' the PLC asks for a screen that was there before
+        sps.WriteSymbol(".HMIShowForm.Demo.Show", True, False)
+        Assert.True(WarteAuf(Function() frm.Visible))
+    End Sub
 End Class
