@@ -116,4 +116,43 @@ Public Class WebServiceTests
         SetSetting("MachineNumber", "1000")
         cBuild.reloadSettings("WebFeedbackConfig")
     End Sub
+
+    <Fact>
+    Public Sub RemnantWithFractionalMillimetresIsSentInHundredths()
+        Start()
+        ' The PLC's text is read in the current culture: the program's German one (Env's Vorbereiten sets it for the first test only).
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Dim vorher = Mx.ItemsDone.Length
+        SetPlc("MAIN.stPieceFeedback.value", "OP1#FBCODE#L42#0#FB_RESTDATA#2#850,25")
+        SetPlc("MAIN.stPieceFeedback.bReq", True)
+        WarteAuf(Function() Mx.ItemsDone.Length > vorher)
+        Assert.Equal(85025, Mx.ItemsDone.Last().LengthHundredthMM)
+    End Sub
+
+    <Fact>
+    Public Sub FeedbackIsStillSentAfterMoreThanTenQueuedMessagesAreDrained()
+        Start()
+        Dim tmr = Ctrl(Of Timer)("tmrWriteMsg")
+        Dim vorher = Mx.ItemsDone.Length
+        ' Eleven reports while the sender waits (the queue grows), ten sent, nine more, all sent, then one more.
+        tmr.Stop()
+        Melde(11)
+        tmr.Start()
+        WarteAuf(Function() Mx.ItemsDone.Length >= vorher + 10)
+        tmr.Stop()
+        Melde(9)
+        tmr.Start()
+        WarteAuf(Function() Mx.ItemsDone.Length >= vorher + 20)
+        Melde(1)
+        WarteAuf(Function() Mx.ItemsDone.Length >= vorher + 21)
+        Assert.Equal(vorher + 21, Mx.ItemsDone.Length)
+    End Sub
+
+    Private Shared Sub Melde(anzahl As Integer)
+        For i As Integer = 1 To anzahl
+            SetPlc("MAIN.stPieceFeedback.value", "OP1#FBCODE#L42#8")
+            SetPlc("MAIN.stPieceFeedback.bReq", True)
+            WarteAuf(Function() Not CBool(client_Read("MAIN.stPieceFeedback.bReq")))
+        Next
+    End Sub
 End Class
