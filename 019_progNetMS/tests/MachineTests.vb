@@ -385,6 +385,9 @@ Public Class MachineTests
         StartTests.Maschine()
         plc.WriteSymbol("GVL.GlobalDataRequest", False, False)
         Assert.True(Bis(Function() Bit("GVL.GlobalDataRequest")))
+        ' an earlier import's write of the list's value to the PLC lands first
+        Dim liste As String = XDocument.Load(Path.Combine(machine, "Maschdat", "MData.xml")).Root.Element("MAIN").Element("Accel").Value
+        Bis(Function() CStr(plc.ReadSymbol("MAIN.Accel", GetType(Integer), False)) = liste)
         plc.WriteSymbol("MAIN.Accel", 42, False)
         plc.WriteSymbol("GVL.GlobalDataReadRequest", True, False)
         Assert.True(Bis(Function() Bit("GVL.GlobalDataReadResponse") AndAlso Not Bit("GVL.GlobalDataReadRequest")))
