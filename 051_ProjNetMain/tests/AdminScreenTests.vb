@@ -796,6 +796,29 @@ Public Class AdminScreenTests
     End Function
 
     ''' <summary>
+    ''' Gives the settings grid's Value column the job names as its drop-down table (frmEditDropDown, saved)
+    ''' and opens that drop-down's resource from the Grid menu of the form resource editor.
+    ''' </summary>
+    Private Shared Function JobNameDropDown(e As frmEditFrmRes, s As frmEditSettings) As frmEditGridDropDownRes
+        Menu(s, clsMenuTag.SystemMenuID.EditFormResource)
+        e.mnuGrid.DropDownItems(0).PerformClick()
+        Dim g = Shown(Of frmEditGridRes)()
+        Dialog(Of frmEditDropDown)(Sub() CellButton(g.grid, RowOf(g.grid, "DataField", "Value"), "DropDownTable"),
+            Sub(d)
+                d.txtDatabase.Text = Path.Combine(Env.appPath, "System", "Storage.mdb")
+                d.cboTable.Text = "JoData"
+                d.cboField.Text = "JobName"
+                d.btnOK.PerformClick()
+            End Sub)
+        g.mnuSave.PerformClick()
+        Menu(s, clsMenuTag.SystemMenuID.EditFormResource)
+        Dim item As ToolStripItem = e.mnuGrid.DropDownItems.Cast(Of ToolStripItem).FirstOrDefault(Function(i) TypeOf i.Tag Is clsGridDropDownRes)
+        Assert.True(item IsNot Nothing, "no drop-down in the Grid menu")
+        item.PerformClick()
+        Return Shown(Of frmEditGridDropDownRes)()
+    End Function
+
+    ''' <summary>
     ''' Drop-down lists: a column given a table in frmEditDropDown (DropDownTable button of the grid
     ''' resource) gets its drop-down on saving; the Grid menu of the form resource editor lists it
     ''' and opens frmEditGridDropDownRes, where a changed column caption reaches the drop-down.
@@ -808,22 +831,7 @@ Public Class AdminScreenTests
             e.mnuSettings.DropDownItems.Find("ProjectSettings", True).First().PerformClick()
             Dim s = Shown(Of frmEditSettings)()
             Try
-                Menu(s, clsMenuTag.SystemMenuID.EditFormResource)
-                e.mnuGrid.DropDownItems(0).PerformClick()
-                Dim g = Shown(Of frmEditGridRes)()
-                Dialog(Of frmEditDropDown)(Sub() CellButton(g.grid, RowOf(g.grid, "DataField", "Value"), "DropDownTable"),
-                    Sub(d)
-                        d.txtDatabase.Text = Path.Combine(Env.appPath, "System", "Storage.mdb")
-                        d.cboTable.Text = "JoData"
-                        d.cboField.Text = "JobName"
-                        d.btnOK.PerformClick()
-                    End Sub)
-                g.mnuSave.PerformClick()
-                Menu(s, clsMenuTag.SystemMenuID.EditFormResource)
-                Dim item As ToolStripItem = e.mnuGrid.DropDownItems.Cast(Of ToolStripItem).FirstOrDefault(Function(i) TypeOf i.Tag Is clsGridDropDownRes)
-                Assert.True(item IsNot Nothing, "no drop-down in the Grid menu")
-                item.PerformClick()
-                Dim dd = Shown(Of frmEditGridDropDownRes)()
+                Dim dd = JobNameDropDown(e, s)
                 Dialog(Of frmEditUserText)(Sub() CellButton(dd.grid, RowOf(dd.grid, "DataField", "JobName"), "Caption"),
                     Sub(t)
                         t.txtUserText.Text = "Auftrag"
@@ -893,20 +901,7 @@ Public Class AdminScreenTests
             e.mnuSettings.DropDownItems.Find("ProjectSettings", True).First().PerformClick()
             Dim s = Shown(Of frmEditSettings)()
             Try
-                Menu(s, clsMenuTag.SystemMenuID.EditFormResource)
-                e.mnuGrid.DropDownItems(0).PerformClick()
-                Dim g = Shown(Of frmEditGridRes)()
-                Dialog(Of frmEditDropDown)(Sub() CellButton(g.grid, RowOf(g.grid, "DataField", "Value"), "DropDownTable"),
-                    Sub(d)
-                        d.txtDatabase.Text = Path.Combine(Env.appPath, "System", "Storage.mdb")
-                        d.cboTable.Text = "JoData"
-                        d.cboField.Text = "JobName"
-                        d.btnOK.PerformClick()
-                    End Sub)
-                g.mnuSave.PerformClick()
-                Menu(s, clsMenuTag.SystemMenuID.EditFormResource)
-                e.mnuGrid.DropDownItems.Cast(Of ToolStripItem).First(Function(i) TypeOf i.Tag Is clsGridDropDownRes).PerformClick()
-                Dim dd = Shown(Of frmEditGridDropDownRes)()
+                Dim dd = JobNameDropDown(e, s)
                 Try
                     dd.mnuGridStyle.PerformClick()
                     ' Each dialog that opens is noted and closed.
