@@ -1328,14 +1328,6 @@ Friend Class frmEditProp
         End Try
     End Sub
 
-    Private Sub btnDefPicSize_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDefPicSize.Click
-        Try
-            ' The row is written by btnOK, which zeros width and height while this is checked.
-        Catch ex As Exception
-            Exit Sub
-        End Try
-    End Sub
-
     Private Sub cboLanguage_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cboLanguage.SelectedIndexChanged
         Try
             If Me.cboLanguage.Text <> "" Then
