@@ -186,7 +186,7 @@ Partial Public Class clsADS
                                                         End If
                                                     End If
                                                     If newColor <> data.ctrl.BackColor Then
-                                                        DirectCast(data.ctrl, System.Windows.Forms.Control).BackColor = newColor
+                                                        data.ctrl.BackColor = newColor
                                                     End If
                                                 End If
                                             Else
@@ -200,7 +200,7 @@ Partial Public Class clsADS
                                         ' current BackColor.
                                         Try
                                             If data.ctrl2 IsNot Nothing Then
-                                                DirectCast(data.ctrl2, Control).BackColor = data.ctrl.BackColor
+                                                data.ctrl2.BackColor = data.ctrl.BackColor
                                             End If
                                         Catch
                                         End Try
@@ -224,13 +224,13 @@ Partial Public Class clsADS
                                                         End If
                                                     End If
                                                     If newColor <> data.ctrl.BackColor Then
-                                                        DirectCast(data.ctrl, System.Windows.Forms.Control).BackColor = newColor
+                                                        data.ctrl.BackColor = newColor
                                                     End If
                                                     ' ForeColor is recalculated from the colour actually
                                                     ' set, so text stays readable against the new
                                                     ' background.
                                                     Try
-                                                        DirectCast(data.ctrl, System.Windows.Forms.Control).ForeColor = modPublic.ContrastForeColor(DirectCast(data.ctrl, System.Windows.Forms.Control).BackColor)
+                                                        data.ctrl.ForeColor = modPublic.ContrastForeColor(data.ctrl.BackColor)
                                                     Catch
                                                     End Try
                                                 End If
@@ -244,8 +244,8 @@ Partial Public Class clsADS
 
                                         Try
                                             If data.ctrl2 IsNot Nothing Then
-                                                DirectCast(data.ctrl2, Control).BackColor = data.ctrl.BackColor
-                                                DirectCast(data.ctrl2, Control).ForeColor = data.ctrl.ForeColor
+                                                data.ctrl2.BackColor = data.ctrl.BackColor
+                                                data.ctrl2.ForeColor = data.ctrl.ForeColor
                                             End If
                                         Catch
                                         End Try
