@@ -69,7 +69,7 @@ Friend Class frmMsgBoxPlc
 
 
                 ' Defaults to OK/Cancel. If the read throws, the catch sets 1 again.
-                msgTyp = 1
+                msgTyp = enumMsgTyp.OkCancel
                 'buttons ok, abbrechen, hilfe anpassen = Type vom console standardmässig  auf = ok-abbruch
 
                 picMsg.Visible = False
@@ -85,19 +85,19 @@ Friend Class frmMsgBoxPlc
                 errCode = modADS.cAds.ReadFromPLC(cData.plcVar + ".msgTyp", msgTyp, False)
                 ' Values follow enumMsgTyp. Types 1 and 3 keep the OK and Cancel captions.
                 Select Case msgTyp
-                    Case 0 'MsgType.OKOnly
+                    Case enumMsgTyp.OKOnly
                         btnCancel.Visible = False
-                    Case 1 'MsgType.OKCancel
+                    Case enumMsgTyp.OkCancel
                     ' Only type 4 renames Cancel to No. btnCancel_Click reports No for this type
                     ' alone.
-                    Case 4 'MsgType.YesNo 
+                    Case enumMsgTyp.YesNo
                         btnCancel.Text = cBuild.resStr("No")
-                    Case 3 'MsgType.YesNoCancel
+                    Case enumMsgTyp.YesNoCancel
                 End Select
 
             Catch ex As Exception
                 'kein msgType
-                msgTyp = 1
+                msgTyp = enumMsgTyp.OkCancel
             End Try
 
             'setzen aller plc buttons auf false
@@ -500,7 +500,7 @@ Friend Class frmMsgBoxPlc
         Try
             result = MsgBoxResult.Cancel
             ' Types 1 and 3 report Cancel here. Only type 4 reports No.
-            If msgTyp = 4 Then
+            If msgTyp = enumMsgTyp.YesNo Then
                 result = MsgBoxResult.No
             End If
 
