@@ -38,8 +38,8 @@ Partial Class frmMain
     ''' </summary>
     Private Sub flex_VisibleChanged(sender As Object, e As System.EventArgs) Handles flex.VisibleChanged
         Try
-            Dim if1 As C1.Win.C1FlexGrid.C1FlexGrid = CType(sender, C1.Win.C1FlexGrid.C1FlexGrid)
-            If if1.Visible And showTree Then
+            Dim senderGrid As C1.Win.C1FlexGrid.C1FlexGrid = CType(sender, C1.Win.C1FlexGrid.C1FlexGrid)
+            If senderGrid.Visible And showTree Then
                 Try
                     flex.Tree.Show(modConnBuilder.treeLevel)
                 Catch ex As Exception
