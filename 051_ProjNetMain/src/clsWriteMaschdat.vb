@@ -1028,7 +1028,7 @@ Friend Class clsWriteMaschdat
         Try
 
             Dim connDataTable As DataTable
-            Dim dar1(1) As System.Data.DataColumn
+            Dim keyColumns(1) As System.Data.DataColumn
             Dim dc As DataColumn
             connDataTable = Nothing
             If Not dsTmp.Tables.Contains("ConnTable") Then
@@ -1036,12 +1036,12 @@ Friend Class clsWriteMaschdat
                 dc = New DataColumn("Region")
                 connDataTable.Columns.Add(dc)
                 dc = New DataColumn("Path")
-                dar1(0) = dc
+                keyColumns(0) = dc
                 connDataTable.Columns.Add(dc)
                 dc = New DataColumn("File")
                 connDataTable.Columns.Add(dc)
                 dc = New DataColumn("Table")
-                dar1(1) = dc
+                keyColumns(1) = dc
                 connDataTable.Columns.Add(dc)
                 dc = New DataColumn("PLCVar")
                 connDataTable.Columns.Add(dc)
@@ -1058,7 +1058,7 @@ Friend Class clsWriteMaschdat
                 connDataTable.Columns.Add(dc)
                 dc = New DataColumn("XMLDocument", GetType(Object))
                 connDataTable.Columns.Add(dc)
-                connDataTable.PrimaryKey = dar1
+                connDataTable.PrimaryKey = keyColumns
                 dsTmp.Tables.Add(connDataTable)
             Else
                 connDataTable = dsTmp.Tables("ConnTable")
