@@ -146,7 +146,7 @@ Friend Class clsFktButton
     Private Function addFktButton(ByVal cont As Control) As Long
         Dim ctl As Control
         Dim i As Short
-        Dim l0 As Label
+        Dim keyLabel As Label
         Dim b As Button
         Dim l As Integer
         Dim MyFontSize As Font = Nothing
@@ -299,32 +299,32 @@ Friend Class clsFktButton
 
                     l = minSize
 
-                    l0 = New Label
-                    l0.Top = 0
-                    l0.Height = l
-                    l0.Text = "F" & CStr(i + 1)
-                    l0.Visible = True
-                    l0.Name = "lblF" & Format(i + 1, "00")
-                    l0.BackColor = lblCol
-                    l0.ForeColor = lblFontColor
-                    l0.TextAlign = ContentAlignment.MiddleCenter
-                    l0.Font = MyFontSize
+                    keyLabel = New Label
+                    keyLabel.Top = 0
+                    keyLabel.Height = l
+                    keyLabel.Text = "F" & CStr(i + 1)
+                    keyLabel.Visible = True
+                    keyLabel.Name = "lblF" & Format(i + 1, "00")
+                    keyLabel.BackColor = lblCol
+                    keyLabel.ForeColor = lblFontColor
+                    keyLabel.TextAlign = ContentAlignment.MiddleCenter
+                    keyLabel.Font = MyFontSize
                     ' For styles 3 and up the label is hidden and its text is painted inside the
                     ' button. l = 0 lets the buttons fill the full height.
                     If fktButtonStyle >= 3 Then
-                        l0.AutoSize = True
+                        keyLabel.AutoSize = True
                         l = 0
                     Else
-                        l0.AutoSize = False
+                        keyLabel.AutoSize = False
                     End If
-                    l0.TabIndex = 0
-                    cont.Controls.Add(l0)
-                    LKey.Add(l0)
+                    keyLabel.TabIndex = 0
+                    cont.Controls.Add(keyLabel)
+                    LKey.Add(keyLabel)
 
                     'FKey:
                     If fktButtonStyle >= 3 Then
                         b = New myButton3(Me, "F" & CStr(i + 1))
-                        l0.Visible = False
+                        keyLabel.Visible = False
                     Else
                         b = New myButton1(Me, "F" & CStr(i + 1))
                     End If
@@ -349,7 +349,7 @@ Friend Class clsFktButton
                     b.FlatStyle = fs
                     ' The Tag links each button to its F-key label and layer (0 plain, 1 Shift, 2
                     ' Ctrl) for btn_BackColorChanged.
-                    b.Tag = New clsButtonTag(l0, 0)
+                    b.Tag = New clsButtonTag(keyLabel, 0)
 
                     cont.Controls.Add(b)
                     ' Key is CStr(i), 0-based. Insertion order makes the 1-based position i + 1.
@@ -359,7 +359,7 @@ Friend Class clsFktButton
                     ' ShftFKey:
                     If fktButtonStyle >= 3 Then
                         b = New myButton3(Me, "F" & CStr(i + 1))
-                        l0.Visible = False
+                        keyLabel.Visible = False
                     Else
                         b = New myButton1(Me, "F" & CStr(i + 1))
                     End If
@@ -383,7 +383,7 @@ Friend Class clsFktButton
                     b.FlatAppearance.BorderColor = borderCol
                     b.FlatAppearance.BorderSize = btnBorderSizeOffset
                     b.FlatStyle = fs
-                    b.Tag = New clsButtonTag(l0, 1)
+                    b.Tag = New clsButtonTag(keyLabel, 1)
 
                     cont.Controls.Add(b)
                     FKeyShft.Add(b, CStr(i))
@@ -391,7 +391,7 @@ Friend Class clsFktButton
                     ' StrgFKey:
                     If fktButtonStyle >= 3 Then
                         b = New myButton3(Me, "F" & CStr(i + 1))
-                        l0.Visible = False
+                        keyLabel.Visible = False
                     Else
                         b = New myButton1(Me, "F" & CStr(i + 1))
                     End If
@@ -413,7 +413,7 @@ Friend Class clsFktButton
                     b.FlatAppearance.BorderColor = borderCol
                     b.FlatAppearance.BorderSize = btnBorderSizeOffset
                     b.FlatStyle = fs
-                    b.Tag = New clsButtonTag(l0, 2)
+                    b.Tag = New clsButtonTag(keyLabel, 2)
 
                     cont.Controls.Add(b)
                     FKeyCtrl.Add(b, CStr(i))
@@ -612,7 +612,7 @@ Friend Class clsFktButton
         Dim b1 As Button
         Dim b2 As Button
         Dim b3 As Button
-        Dim l0 As Label
+        Dim keyLabel As Label
 
         resizeFktButton = 0
 
@@ -644,20 +644,20 @@ Friend Class clsFktButton
             w = Fix(cont.Width / FKey.Count)
             l = 0
             For i = 1 To FKey.Count
-                l0 = LKey.Item(i)
+                keyLabel = LKey.Item(i)
                 b1 = FKey.Item(i)
-                l0.Left = l
+                keyLabel.Left = l
                 If fktButtonStyle < 3 Then
                     ' ButtonBorderSizeOffset is 0 for styles 0 and 1 and -1 otherwise. Shift and
                     ' Ctrl buttons add it again on top of b1.Width, so with -1 they are one pixel
                     ' narrower than the plain button.
-                    l0.Width = w + ButtonBorderSizeOffset
+                    keyLabel.Width = w + ButtonBorderSizeOffset
                 End If
                 b1.Left = l
                 b1.Width = w + ButtonBorderSizeOffset
                 If i = LKey.Count Then
                     b1.Width = cont.Width - l
-                    l0.Width = cont.Width - l
+                    keyLabel.Width = cont.Width - l
                 End If
                 b2 = FKeyShft.Item(i)
                 b2.Left = b1.Left
@@ -682,7 +682,7 @@ Friend Class clsFktButton
         Dim b1 As Button
         Dim b2 As Button
         Dim b3 As Button
-        Dim l0 As Label
+        Dim keyLabel As Label
         ' aktShift is set before the early returns. btn_BackColorChanged then follows the
         ' requested layer even when nothing is repainted.
         aktShift = shift
@@ -705,17 +705,17 @@ Friend Class clsFktButton
                 b2 = FKeyShft.Item(i)
                 b3 = FKeyCtrl.Item(i)
                 If fktButtonStyle >= 3 Then
-                    l0 = LKey.Item(i)
+                    keyLabel = LKey.Item(i)
                     Select Case shift
                         Case 1
-                            l0.BackColor = b2.BackColor
-                            l0.ForeColor = b2.ForeColor
+                            keyLabel.BackColor = b2.BackColor
+                            keyLabel.ForeColor = b2.ForeColor
                         Case 2
-                            l0.BackColor = b3.BackColor
-                            l0.ForeColor = b3.ForeColor
+                            keyLabel.BackColor = b3.BackColor
+                            keyLabel.ForeColor = b3.ForeColor
                         Case Else
-                            l0.BackColor = b1.BackColor
-                            l0.ForeColor = b1.ForeColor
+                            keyLabel.BackColor = b1.BackColor
+                            keyLabel.ForeColor = b1.ForeColor
                     End Select
                 End If
                 Select Case shift
