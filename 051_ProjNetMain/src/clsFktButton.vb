@@ -856,7 +856,7 @@ Friend Class clsFktButton
 
     Private Function handleButton(ByVal btnName As String, ByVal up As Boolean, ByVal mouseClick As Boolean) As Long
         Dim cRow As DataRow
-        Dim res0 As String
+        Dim rowRights As String
         Dim fireEvent As Boolean
         Dim mrp As MsgBoxResult
         Dim msg As String
@@ -1029,16 +1029,16 @@ Friend Class clsFktButton
                             End Try
                             If fireEvent Then
                                 Try
-                                    res0 = cRow.Item("UserRights").ToString()
+                                    rowRights = cRow.Item("UserRights").ToString()
                                 Catch ex As Exception
-                                    res0 = ""
+                                    rowRights = ""
                                 End Try
                                 ' On the down path an empty UserRights field means no restriction.
-                                If res0 = "" Then
+                                If rowRights = "" Then
                                     EvUserFktArg.userRightsResult = True
                                 Else
                                     Try
-                                        EvUserFktArg.userRightsResult = cUser.getUserRightsAccess(res0)
+                                        EvUserFktArg.userRightsResult = cUser.getUserRightsAccess(rowRights)
                                     Catch ex As Exception
                                         EvUserFktArg.userRightsResult = False
                                     End Try
@@ -1066,17 +1066,17 @@ Friend Class clsFktButton
 
             EvUserFktArg = New clsFormRes.evUserFktArgs
             Try
-                res0 = cRow.Item("UserRights").ToString()
+                rowRights = cRow.Item("UserRights").ToString()
             Catch ex As Exception
-                res0 = Nothing
+                rowRights = Nothing
             End Try
-            ' Only a failed read leaves res0 Nothing. An empty UserRights field is still passed to
+            ' Only a failed read leaves rowRights Nothing. An empty UserRights field is still passed to
             ' getUserRightsAccess.
-            If res0 Is Nothing Then
+            If rowRights Is Nothing Then
                 EvUserFktArg.userRightsResult = True
             Else
                 Try
-                    EvUserFktArg.userRightsResult = cUser.getUserRightsAccess(res0)
+                    EvUserFktArg.userRightsResult = cUser.getUserRightsAccess(rowRights)
                 Catch ex As Exception
                     EvUserFktArg.userRightsResult = False
                 End Try
