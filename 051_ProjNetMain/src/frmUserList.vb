@@ -169,7 +169,7 @@ Friend Class frmUserList
     Public Sub drawCell(ByVal e As C1.Win.C1TrueDBGrid.OwnerDrawCellEventArgs)
         Dim sf As New System.Drawing.StringFormat
         Dim s As String = ""
-        Dim linGr1 As Drawing.Color
+        Dim gradientColor As Drawing.Color
         Dim t As String = ""
         Dim strSize As SizeF
         Dim c As Image = Nothing
@@ -212,7 +212,7 @@ Friend Class frmUserList
 
             Dim p1 As Point = New Point(0, e.CellRect.Y)
             Dim p2 As Point = New Point(0, e.CellRect.Bottom)
-            Dim lg As Drawing2D.LinearGradientBrush = New Drawing2D.LinearGradientBrush(p1, p2, linGr1, Color.White)
+            Dim lg As Drawing2D.LinearGradientBrush = New Drawing2D.LinearGradientBrush(p1, p2, gradientColor, Color.White)
             Dim cr As RectangleF = New RectangleF(e.CellRect.X, e.CellRect.Y, e.CellRect.Width, e.CellRect.Height)
             '---------------------------------------------------------------------------
             '-   draw the content
@@ -260,7 +260,7 @@ Friend Class frmUserList
 
                 Dim s1 As New SizeF(cr.Width, cr.Height)
 
-                Dim sb As New SolidBrush(ContrastColor(linGr1))
+                Dim sb As New SolidBrush(ContrastColor(gradientColor))
 
                 If infoFont Is Nothing Then
                     e.Graphics.DrawString(s, e.Style.Font, sb, cr, sf)
