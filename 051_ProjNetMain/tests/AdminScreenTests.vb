@@ -200,8 +200,7 @@ Public Class AdminScreenTests
     Private Shared Function FormResources(f As frmMain) As frmEditFrmRes
         Admin()
         Menu(f, clsMenuTag.SystemMenuID.EditFormResource)
-        Dim e = Shown(Of frmEditFrmRes)()
-        Return e
+        Return Shown(Of frmEditFrmRes)()
     End Function
 
     ''' <summary>A click on the button of a grid cell (the grid's own event path).</summary>

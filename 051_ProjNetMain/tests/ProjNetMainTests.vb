@@ -199,7 +199,7 @@ Public Class AdsTests
         TwinCAT.Ads.PlcRuntime.LoadTpy(tpy, "", 861)
         Dim ads As New clsADS("", 861, "Test", False)
         Try
-            Assert.Equal(0L, ads.WriteToPLC("MAIN.Count", CInt(42)))
+            Assert.Equal(0L, ads.WriteToPLC("MAIN.Count", 42))
             Dim i As Integer = 0
             Assert.Equal(0L, ads.ReadFromPLC("MAIN.Count", i))
             Assert.Equal(42, i)
