@@ -48,12 +48,11 @@ Partial Friend Class frmMain
                     End Try
                     Try
                         Dim bOb As Boolean = True
-                        Dim connEntry As clsConn
+                        Dim conn As clsConn
                         ' Without a running ADS connection, no controller reads are made and the
                         ' hidden lists are not rebuilt.
                         If Not (cAds.isRunning) Then bOb = False
-                        For Each connEntry In colFlex.Values
-                            Dim conn As clsConn = connEntry
+                        For Each conn In colFlex.Values
                             If conn.visibleVar <> "" Then flagInvisible = True
                             If bOb Then
                                 Try
@@ -150,9 +149,8 @@ Partial Friend Class frmMain
                         Next
                         If bOb Then
                             Try
-                                Dim connEntry2 As clsConn
-                                For Each connEntry2 In colFlex.Values
-                                    Dim conn2 As clsConn = connEntry2
+                                Dim conn2 As clsConn
+                                For Each conn2 In colFlex.Values
                                     Try
                                         If conn2.viewType = clsConn.enumViewType.dom Then
                                             For Each invTab In colInvisibleTabs
