@@ -73,8 +73,7 @@ Public Class clsBereichAnzeige
         Dim strReturn As String = ""
         Try
             Dim strTmp As String = ""
-            For Each x As String In v
-                Dim strCompare As String = x
+            For Each strCompare As String In v
                 If strTmp <> "" Then
                     strTmp &= " / " & strCompare
                 Else
