@@ -47,14 +47,14 @@ Partial Friend Class frmMain
                     Catch ex As Exception
                     End Try
                     Try
-                        Dim bOb As Boolean = True
+                        Dim adsRunning As Boolean = True
                         Dim conn As clsConn
                         ' Without a running ADS connection, no controller reads are made and the
                         ' hidden lists are not rebuilt.
-                        If Not (cAds.isRunning) Then bOb = False
+                        If Not (cAds.isRunning) Then adsRunning = False
                         For Each conn In colFlex.Values
                             If conn.visibleVar <> "" Then flagInvisible = True
-                            If bOb Then
+                            If adsRunning Then
                                 Try
                                     If conn.visibleVar <> "" Then
                                         Dim pb As Boolean = True
@@ -147,7 +147,7 @@ Partial Friend Class frmMain
                             End If
 
                         Next
-                        If bOb Then
+                        If adsRunning Then
                             Try
                                 Dim conn2 As clsConn
                                 For Each conn2 In colFlex.Values
