@@ -303,7 +303,7 @@ Partial Public Class clsFormRes
                     lastActiveForm = frmMain
                 End If
                 prevActiveForm = lastActiveForm
-                lastActiveForm = CType(frmMain, Form)
+                lastActiveForm = frmMain
             End If
         Catch ex As Exception
 
