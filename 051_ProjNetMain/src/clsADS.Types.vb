@@ -382,7 +382,7 @@ End Class
 
         ''' <summary>Splits "&lt;netId&gt;#&lt;runtime&gt;" as add does; without a '#' both stay empty.</summary>
         Public Sub split(ByVal sADS As String, ByRef Netid As String, ByRef Runtime As String)
-            Dim xx() As String = CStr(sADS).Split("#"c)
+            Dim xx() As String = sADS.Split("#"c)
             Netid = "" : Runtime = ""
             If xx.Length >= 2 Then Netid = xx(0) : Runtime = xx(1)
         End Sub
@@ -408,7 +408,7 @@ End Class
                 If v IsNot Nothing Then
                     v.vADS = sADS
                     v.vVarName = varName
-                    Dim xx() As String = CStr(sADS).Split("#"c)
+                    Dim xx() As String = sADS.Split("#"c)
                     ' Without a '#', the net id, runtime and vADS are cleared, but varName is
                     ' kept.
                     If xx.Length < 2 Then

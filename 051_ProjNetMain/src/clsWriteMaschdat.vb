@@ -300,8 +300,8 @@ Friend Class clsWriteMaschdat
                     End Try
                 Else
                     If isMaschdat Then
-                        Dim sFile As String = CStr(appPath + "\" + regionName + "\" + dr.Item("File").ToString)
-                        Dim sTable As String = CStr(dr.Item("Table").ToString)
+                        Dim sFile As String = appPath + "\" + regionName + "\" + dr.Item("File").ToString
+                        Dim sTable As String = dr.Item("Table").ToString
                         ' An existing .xml file is written as a whole. Anything else is read as an
                         ' Access or Excel table through OLE DB.
                         If File.Exists(sFile) AndAlso Path.GetExtension(sFile).ToUpper = ".XML" Then
@@ -406,7 +406,7 @@ Friend Class clsWriteMaschdat
                                                 sTable = dr.Item("Table").ToString
                                                 'version Access & Excel
                                                 Dim msConn = New OleDbConnection
-                                                msConn.ConnectionString = getConnString(CStr(sFile))
+                                                msConn.ConnectionString = getConnString(sFile)
                                                 Dim dsdata = New DataSet("dataentry")
                                                 ' Closing brackets are removed so the name cannot
                                                 ' end the bracketed identifier early.

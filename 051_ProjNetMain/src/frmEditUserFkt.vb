@@ -157,7 +157,7 @@ Friend Class frmEditUserFkt
 
                     DStr = projSettings.item("EarlyInit1Class")
                     If DStr = "" Then
-                        DStr = CStr(txtPath.Text)
+                        DStr = txtPath.Text
                         ' The setting is written and saved even when creating the object fails
                         ' below.
                         projSettings.item("EarlyInit1Class") = DStr
@@ -179,7 +179,7 @@ Friend Class frmEditUserFkt
                     End If
                     DStr = projSettings.item("EarlyInit2Class")
                     If DStr = "" Then
-                        DStr = CStr(txtPath.Text)
+                        DStr = txtPath.Text
                         projSettings.item("EarlyInit2Class") = DStr
                         DStr = DStr.ToUpper
                         If Not colObj.Contains(DStr) Then
@@ -197,7 +197,7 @@ Friend Class frmEditUserFkt
                     End If
                     DStr = projSettings.item("EarlyInit3Class")
                     If DStr = "" Then
-                        DStr = CStr(txtPath.Text)
+                        DStr = txtPath.Text
                         projSettings.item("EarlyInit3Class") = DStr
                         DStr = DStr.ToUpper
                         If Not colObj.Contains(DStr) Then
@@ -241,7 +241,7 @@ Friend Class frmEditUserFkt
 
                     DStr = projSettings.item("EarlyInit1UserCtrl")
                     If DStr = "" Then
-                        DStr = CStr(txtPath.Text)
+                        DStr = txtPath.Text
                         projSettings.item("EarlyInit1UserCtrl") = DStr
                         DStr = DStr.ToUpper
                         If Not colObj.Contains(DStr) Then
@@ -259,7 +259,7 @@ Friend Class frmEditUserFkt
                     End If
                     DStr = projSettings.item("EarlyInit2UserCtrl")
                     If DStr = "" Then
-                        DStr = CStr(txtPath.Text)
+                        DStr = txtPath.Text
                         projSettings.item("EarlyInit2UserCtrl") = DStr
                         DStr = DStr.ToUpper
                         If Not colObj.Contains(DStr) Then
@@ -277,7 +277,7 @@ Friend Class frmEditUserFkt
                     End If
                     DStr = projSettings.item("EarlyInit3UserCtrl")
                     If DStr = "" Then
-                        DStr = CStr(txtPath.Text)
+                        DStr = txtPath.Text
                         projSettings.item("EarlyInit3UserCtrl") = DStr
                         DStr = DStr.ToUpper
                         If Not colObj.Contains(DStr) Then
