@@ -555,7 +555,7 @@ ende:
                             r = r Or 2
                         End If
 
-                        theAchs.Item("Frg") = CInt(r)
+                        theAchs.Item("Frg") = r
                     Else
                         theAchs.Item("Frg") = "Error: " & adsRet
                     End If

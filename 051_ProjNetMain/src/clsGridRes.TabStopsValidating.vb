@@ -163,7 +163,7 @@ Partial Public Class clsGridRes
                             Exit Sub
                         End If
                         'geschrieben werden dürfen nur Zellen, die nicht locked sind.
-                        If grd.Splits(0).DisplayColumns(CInt(zcol)).Locked = True Then
+                        If grd.Splits(0).DisplayColumns(zcol).Locked = True Then
                             escape = False
                             Exit Sub
                         End If

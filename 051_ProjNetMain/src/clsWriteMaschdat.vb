@@ -1066,7 +1066,7 @@ Friend Class clsWriteMaschdat
 
             Dim dr As System.Data.DataRow = Nothing
             Try
-                dr = connDataTable.Rows.Find({CStr(regionName), ""})
+                dr = connDataTable.Rows.Find({regionName, ""})
             Catch ex As Exception
                 dr = Nothing
             End Try
