@@ -213,7 +213,7 @@ Friend Class clsHelpToolTips
     Private Sub clickOnHelp(ByVal sender As Object, ByVal e As MouseEventArgs)
         Try
             If e.Button = Windows.Forms.MouseButtons.Right Then
-                Dim ctlName As String = CType(sender, Object).name
+                Dim ctlName As String = sender.name
 
                 Using frm As New frmQuestToolTip(ctlName)
                     frm.ShowDialog()
