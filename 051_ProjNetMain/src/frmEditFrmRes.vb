@@ -841,7 +841,7 @@ Friend Class frmEditFrmRes
             dlg.Filter = "xse|Verfolgung~Buffer?.xse"
             Dim r As DialogResult = dlg.ShowDialog
             If r = Windows.Forms.DialogResult.OK Then
-                Dim string1 As New System.Text.StringBuilder
+                Dim bufferText As New System.Text.StringBuilder
                 For Each p As String In dlg.FileNames
                     Dim nameE As String = System.IO.Path.GetFileNameWithoutExtension(p)
                     Dim machName As String = InputBox("Maschinenname für " & nameE)
@@ -849,7 +849,7 @@ Friend Class frmEditFrmRes
                     If machName <> "" Then
                         machName = machName.Trim
                         machName = machName.Replace(" ", "")
-                        string1.Append(System.IO.File.ReadAllText(p))
+                        bufferText.Append(System.IO.File.ReadAllText(p))
                         Dim t() As String = nameE.Split("~")
                         ' Names with no "~" or more than one "~" are skipped.
                         If t.GetUpperBound(0) = 1 Then
@@ -858,12 +858,12 @@ Friend Class frmEditFrmRes
                             Dim bufferNameOrg As String = name & "_x007E_" & subMenu
                             Dim bufferNameTo As String = name & "_x007E_" & machName & subMenu
                             Dim filename As String = appPath & "\System\" & name & "~" & machName & subMenu & ".xse"
-                            string1.Replace(bufferNameOrg, bufferNameTo)
+                            bufferText.Replace(bufferNameOrg, bufferNameTo)
                             ' An existing file of the same name is replaced.
                             If IO.File.Exists(filename) Then
                                 IO.File.Delete(filename)
                             End If
-                            IO.File.WriteAllText(filename, string1.ToString)
+                            IO.File.WriteAllText(filename, bufferText.ToString)
                             bufferNameTo = machName & subMenu
 
                             bufferNameOrg = name & "~" & bufferNameTo
