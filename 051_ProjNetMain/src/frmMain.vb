@@ -234,7 +234,7 @@ Partial Friend Class frmMain
                         ' manualSetBitRule is above 1 and the grid has focus. KeyUp clears the bit
                         ' without checking the rule or the focus, so the bit stays set only while
                         ' the key is held.
-                        If e.KeyCode = 13 Then
+                        If e.KeyCode = Keys.Enter Then
                             cHand.setBit(grid1.Row)
                             e.Handled = True
                         End If
@@ -254,7 +254,7 @@ Partial Friend Class frmMain
         Try
             If aktClsConn Is Nothing Then Exit Sub
             If aktClsConn.region = clsConnBuilder.enumRegion.SPSHand Then
-                If e.KeyCode = 13 Then
+                If e.KeyCode = Keys.Enter Then
                     cHand.clearBit()
                     If grid1.Focused Then
                         e.Handled = True
