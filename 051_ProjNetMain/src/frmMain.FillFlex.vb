@@ -486,8 +486,8 @@ label14:
                                     ' Level1 style. Intermediate rows get Level0.
                                     If j = areaParts.GetUpperBound(0) Then
                                         Dim p0 As clsConn
-                                        Dim z0 As Integer
-                                        z0 = 0
+                                        Dim iconMask As Integer
+                                        iconMask = 0
                                         p0 = p
                                         ' The first area part is passed to the menus. For a path
                                         ' starting with "\", that part is empty.
@@ -498,15 +498,15 @@ label14:
 
                                         If Not p0.clsIdMaschdat Is Nothing Then
                                             fillToolMenu(p0.clsIdMaschdat, bp0, areaName)
-                                            ' z0 is a bit mask: 1 for data, 2 for constants, 4 for
+                                            ' iconMask is a bit mask: 1 for data, 2 for constants, 4 for
                                             ' manual operation. It selects the default icon, so
                                             ' data plus manual operation gives 5 and
                                             ' "Maschdat5.png".
-                                            z0 = z0 Or 1
+                                            iconMask = iconMask Or 1
                                         End If
                                         If Not p0.clsIdMaschkonst Is Nothing Then
                                             fillToolMenu(p0.clsIdMaschkonst, bp0, areaName)
-                                            z0 = z0 Or 2
+                                            iconMask = iconMask Or 2
                                         End If
 
                                         If Not p0.clsIdSPSHand Is Nothing Then
@@ -516,7 +516,7 @@ label14:
                                             If flagSPSHandOnOff = 1 Or mnuVisibleOnOff.Checked = True Then
 
                                                 fillToolMenu(p0.clsIdSPSHand, bp0, areaName)
-                                                z0 = z0 Or 4
+                                                iconMask = iconMask Or 4
                                             End If
 
                                         End If
@@ -534,7 +534,7 @@ label14:
                                                         flex.SetCellImage(i, 0, iconCache(iconPath))
                                                     Else
                                                         ' An icon named in the connection but missing on
-                                                        ' disk falls back to the default icon built from z0.
+                                                        ' disk falls back to the default icon built from iconMask.
                                                         GoTo labelSetArea
                                                     End If
                                                 Catch ex As Exception
@@ -545,16 +545,16 @@ labelSetArea:
                                                     ' The image list is chosen by tree font size. Below
                                                     ' 6 no image is set.
                                                     If treeFontSize >= 12 Then
-                                                        flex.SetCellImage(i, 0, fRefresh.imgMaschdat.Images("Maschdat" & z0 & ".png"))
+                                                        flex.SetCellImage(i, 0, fRefresh.imgMaschdat.Images("Maschdat" & iconMask & ".png"))
                                                     Else
                                                         If treeFontSize >= 10 Then
-                                                            flex.SetCellImage(i, 0, fRefresh.imgMaschdat24.Images("Maschdat" & z0 & ".png"))
+                                                            flex.SetCellImage(i, 0, fRefresh.imgMaschdat24.Images("Maschdat" & iconMask & ".png"))
                                                         Else
                                                             If treeFontSize >= 8 Then
-                                                                flex.SetCellImage(i, 0, fRefresh.imgMaschdat20.Images("Maschdat" & z0 & ".png"))
+                                                                flex.SetCellImage(i, 0, fRefresh.imgMaschdat20.Images("Maschdat" & iconMask & ".png"))
                                                             Else
                                                                 If treeFontSize >= 6 Then
-                                                                    flex.SetCellImage(i, 0, fRefresh.imgMaschdat16.Images("Maschdat" & z0 & ".png"))
+                                                                    flex.SetCellImage(i, 0, fRefresh.imgMaschdat16.Images("Maschdat" & iconMask & ".png"))
                                                                 End If
                                                             End If
                                                         End If
