@@ -323,7 +323,7 @@ Partial Module modConnBuilder
                 'to allow multiple dimensions
                 Dim sp() As String
                 Dim ss As Boolean
-                Dim sr1 As Boolean
+                Dim useRealTab As Boolean
                 Dim bdesc As String
 
                 Dim sF As Boolean
@@ -389,21 +389,21 @@ Partial Module modConnBuilder
                     ''Overwrites all other
                     If bez.StartsWith("%") Then
                         bez = bez.Substring(1)
-                        sr1 = True
+                        useRealTab = True
                         sF = True
                     End If
                     ' "?" undoes an earlier "%". The path is then built from tab.desc instead of
                     ' tab.tab.
                     If bez.StartsWith("?") Then
                         bez = bez.Substring(1)
-                        sr1 = False
+                        useRealTab = False
                         sF = True
                     End If
 
 
                     If sF Then
 
-                        If sr1 Then
+                        If useRealTab Then
                             ''use real tabname and real plcVar
                             bdesc = tab.tab & "\" & tab.n.Name
                         Else
