@@ -261,13 +261,13 @@ Partial Friend Class clsHandleRuntimeControls
         Catch ex As Exception
         End Try
 
-        ' The PLC signal stays set while the left mouse button is held. GetAsyncKeyState(1)
+        ' The PLC signal stays set while the left mouse button is held. GetAsyncKeyState(VK_LBUTTON)
         ' returns 0 once the button is up, and only then is the signal released.
         If checkTast <> "" Then
             Dim n As Integer
 
             Try
-                n = GetAsyncKeyState(1)
+                n = GetAsyncKeyState(VK_LBUTTON)
             Catch ex As Exception
                 ' If the key state cannot be read, it counts as released, so the signal is never
                 ' left set.
