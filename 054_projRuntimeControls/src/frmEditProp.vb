@@ -224,7 +224,7 @@ Friend Class frmEditProp
 
     Private Sub frmEditProp_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim a() As String
-        Dim a1() As String
+        Dim fktLines() As String
         Dim s As String
         Dim flag As Boolean
         Dim subFkt As clsSubFkt
@@ -297,8 +297,8 @@ Friend Class frmEditProp
         ' "a~b", path "dir" and parameter "p".
         Try
             s = cApp.getFkt()
-            a1 = s.Split(CChar(vbCr))
-            For Each s In a1
+            fktLines = s.Split(CChar(vbCr))
+            For Each s In fktLines
                 flag = False
                 a = s.Split(CChar("~"))
 
