@@ -212,7 +212,7 @@ Friend Class frmGetHersteller
                 Dim rows() As DataRow
                 ' Quotes are doubled for the filter expression, so O'Neil becomes 'O''Neil'.
                 rows = dsInsHerst.Tables(qInsHerst).Select( _
-                    "ProfilHersteller='" & CStr(defHerst).Replace("'", "''") & "'")
+                    "ProfilHersteller='" & defHerst.Replace("'", "''") & "'")
                 If rows.Count > 0 Then
 
                     Dim rowKey(0) As Object
@@ -319,7 +319,7 @@ Friend Class frmGetHersteller
             ' A name already chosen with selectit takes precedence. Only when none was chosen is
             ' the current row used.
             If getHerstellerStr = "" Then
-                getHerstellerStr = CStr(grid(grid.Row, "ProfilHersteller").ToString)
+                getHerstellerStr = grid(grid.Row, "ProfilHersteller").ToString
             End If
             Me.Hide()
 
@@ -334,7 +334,7 @@ Friend Class frmGetHersteller
             Dim tmpstr As String
 
             tmpstr = ""
-            tmpstr = CStr(grid(grid.Row, "ProfilHersteller").ToString)
+            tmpstr = grid(grid.Row, "ProfilHersteller").ToString
             ' An empty cell does not overwrite an earlier selection.
             If tmpstr <> "" Then
                 getHerstellerStr = tmpstr
@@ -375,7 +375,7 @@ Friend Class frmGetHersteller
         doEvent = True
         Try
             tmpField = e.Column.DataColumn.DataField
-            tmpValue = CStr(grid(grid.Row, e.ColIndex).ToString)
+            tmpValue = grid(grid.Row, e.ColIndex).ToString
             tmpID = CInt(grid(grid.Row, "IDHersteller"))
 
         Catch ex As Exception
@@ -485,7 +485,7 @@ Friend Class frmGetHersteller
             Dim aktiv As Boolean = False
             Dim tmpProfFree As String = ""
 
-            tmpProfFree = CStr(grid(e.Row, "ProfilHersteller").ToString)
+            tmpProfFree = grid(e.Row, "ProfilHersteller").ToString
             If tmpProfFree <> "" Then
                 If getHerstellerStr = tmpProfFree Then
                     aktiv = True
@@ -549,7 +549,7 @@ Friend Class frmGetHersteller
             End If
             Dim tmpNEW As Long = 0
 
-            Call insHersteller(CStr(ret), tmpNEW, True)
+            Call insHersteller(ret, tmpNEW, True)
 
             'Reload Grid
             refreshFrm(True, ret)

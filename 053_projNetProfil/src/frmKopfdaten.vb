@@ -1268,7 +1268,7 @@ Friend Class frmKopfdaten
             Try
                 idProfil = grid.Columns("IDProfilname").Text
                 Try
-                    hers = CStr(grid.Columns("Hersteller").Text)
+                    hers = grid.Columns("Hersteller").Text
                 Catch ex As Exception
                     hers = ""
                 End Try
@@ -1296,7 +1296,7 @@ Friend Class frmKopfdaten
             Try
                 idProfil = grid.Columns("IDProfilname").Text
                 Try
-                    Hersteller = CStr(grid.Columns("Hersteller").Text)
+                    Hersteller = grid.Columns("Hersteller").Text
                 Catch ex As Exception
                     Hersteller = ""
                 End Try
@@ -1526,7 +1526,7 @@ Friend Class frmKopfdaten
             bnr = "0"
             Feld = grid.Columns(col).DataField
             Wert = grid.Columns(col).CellText(row)
-            Profil = CStr(grid.Item(row, "ProfilName").ToString)
+            Profil = grid.Item(row, "ProfilName").ToString
             newValue = ""
             ' PROFILBREITE, PROFILHOEHE, UEBERSCHLAG, PROFILNAME, PROFILHERSTELLER and BEZEICHNUNG
             ' are never calculated. The field name is compared in upper case.
@@ -1781,7 +1781,7 @@ Friend Class frmKopfdaten
     Private Sub mnuPopUpKopfFormelKopieren_Click(sender As System.Object, e As System.EventArgs) Handles mnuPopUpKopfFormelKopieren.Click
 
         Try
-            Dim Profil As String = CStr(grid.Item(0, "ProfilName").ToString)
+            Dim Profil As String = grid.Item(0, "ProfilName").ToString
             Dim row As Integer = grid.Row
             Dim col As Integer = grid.Col
             Dim Wert As String = grid.Columns(col).CellText(row)
@@ -1810,7 +1810,7 @@ Friend Class frmKopfdaten
 
         Try
 
-            Profil = CStr(grid.Item(0, "ProfilName").ToString)
+            Profil = grid.Item(0, "ProfilName").ToString
             Dim row As Integer = grid.Row
             Dim col As Integer = grid.Col
 

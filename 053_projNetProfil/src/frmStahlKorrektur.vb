@@ -25,9 +25,9 @@ Friend Class frmStahlKorrektur
             Dim profil As String
             Dim profilPath As String
             Dim profilName As String = ""
-            profilName = CStr(grid.Columns.Item("Stahlname").Text)
+            profilName = grid.Columns.Item("Stahlname").Text
             profilName = appPath & "\Bilder\Profile\Stahl\" & profilName & profilExt
-            If System.IO.File.Exists(CStr(profilName)) Then
+            If System.IO.File.Exists(profilName) Then
                 If flagProfilLageStahl Then
                     CtrlNetSlide1.FileName = profilName & ":" & flagProfilLageStahl
                 Else
@@ -573,8 +573,8 @@ Friend Class frmStahlKorrektur
             fNewStahl = New frmNewStahl
         End If
         With fNewStahl
-            .txtBez.Text = CStr(grid.Columns.Item("Bezeichnung").Text)
-            .txtStahlname.Text = CStr(grid.Columns.Item("Stahlname").Text)
+            .txtBez.Text = grid.Columns.Item("Bezeichnung").Text
+            .txtStahlname.Text = grid.Columns.Item("Stahlname").Text
             Dim stahlname As String = .txtStahlname.Text
             If stahlname = "" Then Exit Sub
             .editbez = True
@@ -888,10 +888,10 @@ Friend Class frmStahlKorrektur
     ''' </summary>
     Private Sub delStahlZeile()
         Try
-            Dim msg As String = app.resStr("Delete Stahlkorrektur:") & CStr(grid.Columns.Item("Stahlname").Text)
+            Dim msg As String = app.resStr("Delete Stahlkorrektur:") & grid.Columns.Item("Stahlname").Text
             Dim reply As MsgBoxResult = MsgBox(msg, MsgBoxStyle.OkCancel + MsgBoxStyle.SystemModal)
             If reply = MsgBoxResult.Ok Then
-                delStahl(idProfil, CStr(grid.Columns.Item("Stahlname").Text))
+                delStahl(idProfil, grid.Columns.Item("Stahlname").Text)
             End If
         Catch ex As Exception
         End Try

@@ -755,7 +755,7 @@ Module modProfil
                                             End If
 
                                         Case "String"
-                                            v2 = CStr(el.Value).ToString
+                                            v2 = el.Value.ToString
                                         Case "Double"
                                             v2 = CDbl(el.Value.ToString).ToString
 
