@@ -364,8 +364,8 @@ Friend Class frmFlexProdanzeige
 
 
         Try
-            ' The OleDb stand-in is linked into each part, so 051 takes its own connection class:
-            ' it gets one on the same file.
+            ' getQueryText takes ProjNetMain's own OleDbConnection class, so a connection of that
+            ' class is opened on the same file.
             Dim connMain As Object = Activator.CreateInstance(GetType(ProjNetMain.clsAppData).Assembly.GetType("System.Data.OleDb.OleDbConnection"), conn.ConnectionString)
             connMain.Open()
             sQuery = app.getQueryText(connMain, QueryName, defQueryText)
