@@ -200,8 +200,8 @@ Friend Class frmKopfdaten
                 resF.setFktButtonText(Keys.F3, 0, "Editiere Farben", getImageDef("ProfildatenEditFarbe"), "Profilliste", "EditFarben", False)
                 resF.setFktButtonText(Keys.F11, 0, "Save", getImageDef("Save"), "ProfilKopf", "Save", False)
                 resF.setFktButtonText(Keys.F12, 0, "Exit", getImageDef("Exit"), "ProfilKopf", "Exit", False)
-                resF.addUserFkt("ProfilKopf", "EditStahldaten", False, CType(0, StyleIcons.DefIconNames))
-                resF.addUserFkt("ProfilKopf", "Bereich", False, CType(0, StyleIcons.DefIconNames))
+                resF.addUserFkt("ProfilKopf", "EditStahldaten", False, StyleIcons.DefIconNames.NULL)
+                resF.addUserFkt("ProfilKopf", "Bereich", False, StyleIcons.DefIconNames.NULL)
             Catch ex As Exception
 
             End Try
@@ -213,7 +213,7 @@ Friend Class frmKopfdaten
                 For Each Bereich In colKopfBereiche
                     If aktBereich = "" Then aktBereich = Bereich
                     If col <= 10 Then
-                        If Bereich <> "" Then resF.addUserFkt("ProfilKopf", "Bereich~" & Bereich, False, CType(0, StyleIcons.DefIconNames))
+                        If Bereich <> "" Then resF.addUserFkt("ProfilKopf", "Bereich~" & Bereich, False, StyleIcons.DefIconNames.NULL)
                     End If
                     col = col + 1
                 Next
