@@ -227,7 +227,7 @@ Partial Friend Class frmBearbeitungen
 
     End Sub
 
-    Private Sub RowToolStripMemnuPopUpBearbFormelDeleteRow_Click(sender As Object, e As EventArgs) Handles mnuPopUpBearbFormelDeleteRow.Click
+    Private Sub mnuPopUpBearbFormelDeleteRow_Click(sender As Object, e As EventArgs) Handles mnuPopUpBearbFormelDeleteRow.Click
         Try
             Dim row, col, value, para, bnr As String
             Dim zeile, spalte As Integer
