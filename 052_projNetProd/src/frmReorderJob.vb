@@ -280,7 +280,7 @@ Friend Class frmReorderJob
     ''' <summary>
     ''' KeyPreview is set, so Escape reaches the form even while the grid has focus.
     ''' </summary>
-    Private Sub frmReorderJobertigung_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmReorderJob_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         Try
             If e.KeyCode = Keys.Escape Then
                 e.Handled = True
