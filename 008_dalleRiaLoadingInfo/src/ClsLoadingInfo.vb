@@ -102,7 +102,7 @@ Public Class ClsLoadingInfo
                    Optional ByVal trgPathname As String = "", _
                    Optional ByVal subPath As String = "", _
                    Optional ByVal trgFileschema As String = "", _
-                   Optional ByVal displMode As Integer = 1, _
+                   Optional ByVal displMode As Integer = INFOModes.PVCLoading, _
                    Optional ByVal queryNameDisplFields As String = "", _
                    Optional ByVal maxRowCount As Integer = DEFMODE1_MAXROWS)
 
@@ -275,7 +275,7 @@ Public Class ClsLoadingInfo
 
     Private Function setLoadingDisplFields_Mode_1(ByVal qName As String, ByVal maxRowCount As Integer) As Integer
 
-        Dim iRes As Integer = 1
+        Dim iRes As Integer = INSTResults.MISSING_DBCFG
 
         Try
             Dim dbCon As New OleDbConnection
@@ -312,7 +312,7 @@ Public Class ClsLoadingInfo
                 End If
 
                 queryName = qName
-                displMode = 1
+                displMode = INFOModes.PVCLoading
 
                 maxRows = maxRowCount
 
@@ -597,7 +597,7 @@ Public Class ClsLoadingInfo
 
     Private Function setLoadingStateFields(ByVal qName As String) As Integer
 
-        Dim iRes As Integer = 1
+        Dim iRes As Integer = INSTResults.MISSING_DBCFG
 
         Try
             Dim dbCon As New OleDbConnection
@@ -733,7 +733,7 @@ Public Class ClsLoadingInfo
 
                         While dbReader.Read()
                             newRow = dataSet.Tables(xmlRowName).NewRow
-                            newRow(0) = iRow
+                            newRow(STATE_COLUMNIDS.INDEX) = iRow
                             For Each kvColumn In barFields
                                 Try
                                     If withBarInputQuit Then
@@ -741,7 +741,7 @@ Public Class ClsLoadingInfo
                                             If kvColumn.Key = "BarInput" Then
                                                 If dbReader("BarInput").ToString.Length > 0 Then
                                                     newRow(kvColumn.Value.TrgFieldName) = dbReader(kvColumn.Key)
-                                                    newRow(1) = 1
+                                                    newRow(STATE_COLUMNIDS.ATT_ACK) = 1
                                                 End If
                                             Else
                                                 newRow(kvColumn.Value.TrgFieldName) = dbReader(kvColumn.Key)
