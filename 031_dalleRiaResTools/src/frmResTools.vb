@@ -826,7 +826,7 @@ Public Class frmResTools
     Private Sub cMnuToPage_4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cMnuToPage_4.Click
         Call SetParamToPage("4")
     End Sub
-    Private Sub ToolStripMenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cMnuToPage_5.Click
+    Private Sub cMnuToPage_5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cMnuToPage_5.Click
         Call SetParamToPage("5")
     End Sub
 
@@ -856,7 +856,7 @@ Public Class frmResTools
     End Sub
 
 
-    Private Sub cMnuProfilkopfParamDelPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cMnuProfilkopfParamToPage.Click
+    Private Sub cMnuProfilkopfParamToPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cMnuProfilkopfParamToPage.Click
         Dim AskResult As DialogResult
         Try
             AskResult = MessageBox.Show(cBase.resStr(resToolsMsg(RESTOOLSMSGID.QUEST_WRITE)), _
