@@ -345,7 +345,7 @@ Public Class frmResTools
         Public Function GetSelectedPage(ByVal selIndex As Integer, ByVal pageKey As String) As Integer
             Dim retval As Integer = 0
             Dim selPage As String
-            Dim sk As Boolean
+            Dim showRow As Boolean
             Dim newRow As System.Data.DataRow
 
             Try
@@ -366,7 +366,7 @@ Public Class frmResTools
                         For i As Integer = 0 To .Rows.Count - 1
                             ' Fields whose name contains "ID" are never shown on the base page and
                             ' never get a page from the settings.
-                            sk = (.Rows(i)("DataField").IndexOf("ID", 0) < 0)
+                            showRow = (.Rows(i)("DataField").IndexOf("ID", 0) < 0)
                             If selIndex > 0 Then
                                 If Not .Rows(i)("Page") Is Nothing Then
                                     If .Rows(i)("Page").ToString.Length > 0 Then
@@ -374,11 +374,11 @@ Public Class frmResTools
                                         ' if it matches that page. A row with an empty page keeps
                                         ' the result of the "ID" test and so appears on every
                                         ' page; this is what "in alle Bereiche" produces.
-                                        sk = (.Rows(i)("Page") = selPage)
+                                        showRow = (.Rows(i)("Page") = selPage)
                                     End If
                                 End If
                             End If
-                            If sk Then
+                            If showRow Then
 
                                 newRow = PKDataView.NewRow()
                                 newRow("DataField") = .Rows(i)("DataField")
