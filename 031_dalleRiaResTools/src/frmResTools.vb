@@ -556,8 +556,8 @@ Public Class frmResTools
                                 .Rows(paramIndex)("BackColor2") = ""
                             Else
                                 ' The colour is kept as the signed ARGB integer in text form, e.g.
-                                ' opaque red is "-16711936" for green (-16711936) or "-65536" for
-                                ' red. grid_FetchRowStyle reads it back only when it is numeric.
+                                ' "-65536" for opaque red. grid_FetchRowStyle reads it back only
+                                ' when it is numeric.
                                 .Rows(paramIndex)("BackColor2") = backcolor.ToArgb.ToString
                             End If
                             PKDescriptionChanged = True
