@@ -121,7 +121,7 @@ Public Class frmImageViewer
     ''' <summary>
     ''' This is bound to the Click of picToEnd and jumps to the last entry.
     ''' </summary>
-    Private Sub picUp_DoubleClick(sender As Object, e As EventArgs) Handles picToEnd.Click
+    Private Sub picToEnd_Click(sender As Object, e As EventArgs) Handles picToEnd.Click
         Try
             cmbSelect.SelectedIndex = cmbSelect.Items.Count - 1
         Catch ex As Exception
@@ -129,7 +129,7 @@ Public Class frmImageViewer
         End Try
     End Sub
 
-    Private Sub picDown_DoubleClick(sender As Object, e As EventArgs) Handles picToFirst.Click
+    Private Sub picToFirst_Click(sender As Object, e As EventArgs) Handles picToFirst.Click
         Try
             cmbSelect.SelectedIndex = 0
         Catch ex As Exception
