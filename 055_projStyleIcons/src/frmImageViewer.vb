@@ -20,14 +20,14 @@ Public Class frmImageViewer
     End Sub
     Private Sub initDropDownSelections()
         Try
-            Dim ppD As StyleIcons.DefIconNames
+            Dim iconName As StyleIcons.DefIconNames
 
             cmbSelect.Items.Clear()
 
             ' The list runs from About to the last member before MAX, so a combo index maps to About plus that
             ' index. A value with no named member is listed as its number.
-            For ppD = StyleIcons.DefIconNames.About To StyleIcons.DefIconNames.MAX - 1
-                cmbSelect.Items.Add(ppD.ToString)
+            For iconName = StyleIcons.DefIconNames.About To StyleIcons.DefIconNames.MAX - 1
+                cmbSelect.Items.Add(iconName.ToString)
             Next
 
         Catch ex As Exception
@@ -37,7 +37,7 @@ Public Class frmImageViewer
     Private Sub cmbSelect_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles cmbSelect.SelectedIndexChanged
         Try
             Dim strA() As String
-            Dim ppD As StyleIcons.DefIconNames
+            Dim iconName As StyleIcons.DefIconNames
 
             ' All boxes and labels are cleared first, so an icon that fails to load shows empty
             ' instead of keeping the previous icon's picture.
@@ -56,39 +56,39 @@ Public Class frmImageViewer
             If cmbSelect.SelectedItem.ToString.Length > 0 Then
 
                 ' Finds the enum value whose name equals the selected text. If nothing matches,
-                ' ppD is left at MAX - 1 when the loop ends.
-                For ppD = StyleIcons.DefIconNames.About To StyleIcons.DefIconNames.MAX - 2
-                    If ppD.ToString = cmbSelect.SelectedItem Then
+                ' iconName is left at MAX - 1 when the loop ends.
+                For iconName = StyleIcons.DefIconNames.About To StyleIcons.DefIconNames.MAX - 2
+                    If iconName.ToString = cmbSelect.SelectedItem Then
                         Exit For
                     End If
                 Next
                 ' The coloured and grey variants have separate Try blocks, so a failure in one
                 ' still lets the other load.
                 Try
-                    picWin.Image = picLists.GetImageFromStyleImageList(False, ppD, -1)
+                    picWin.Image = picLists.GetImageFromStyleImageList(False, iconName, -1)
                     ' The label shows the real size of the image returned for -1. If no image
                     ' comes back, this line throws and the smaller boxes stay empty.
                     lblWinPic.Text = picWin.Image.Size.Width.ToString + " x " + picWin.Image.Size.Height.ToString
 
-                    picWin32.Image = picLists.GetImageFromStyleImageList(False, ppD, 32)
-                    picWin16.Image = picLists.GetImageFromStyleImageList(False, ppD, 16)
+                    picWin32.Image = picLists.GetImageFromStyleImageList(False, iconName, 32)
+                    picWin16.Image = picLists.GetImageFromStyleImageList(False, iconName, 16)
                 Catch ex As Exception
 
                 End Try
                 Try
-                    picBkf.Image = picLists.GetImageFromStyleImageList(True, ppD, -1)
+                    picBkf.Image = picLists.GetImageFromStyleImageList(True, iconName, -1)
                     lblBkfPic.Text = picBkf.Image.Size.Width.ToString + " x " + picBkf.Image.Size.Height.ToString
 
-                    picBkf48.Image = picLists.GetImageFromStyleImageList(True, ppD, 48)
-                    picBkf32.Image = picLists.GetImageFromStyleImageList(True, ppD, 32)
-                    picBkf16.Image = picLists.GetImageFromStyleImageList(True, ppD, 16)
+                    picBkf48.Image = picLists.GetImageFromStyleImageList(True, iconName, 48)
+                    picBkf32.Image = picLists.GetImageFromStyleImageList(True, iconName, 32)
+                    picBkf16.Image = picLists.GetImageFromStyleImageList(True, iconName, 16)
 
                 Catch ex As Exception
 
                 End Try
 
                 ' The group title uses the first two elements of the returned array.
-                strA = picLists.GetImageNameData(ppD.ToString)
+                strA = picLists.GetImageNameData(iconName.ToString)
                 grpPic.Text = "Piclist-" & strA(0) + " / " & strA(1)
 
             End If
@@ -142,7 +142,7 @@ Public Class frmImageViewer
             Dim boundsSize As Size
             Dim imgList32Win7 As ImageList
             Dim imgList32Bkf As ImageList
-            Dim ppD As StyleIcons.DefIconNames
+            Dim iconName As StyleIcons.DefIconNames
 
             ' bShowAll switches the tiled overview on and off.
             If bShowAll = False Then
@@ -173,20 +173,20 @@ Public Class frmImageViewer
                 ListViewBkf.Visible = True
                 ListViewWin7.Visible = True
 
-                For ppD = StyleIcons.DefIconNames.About To StyleIcons.DefIconNames.MAX - 2
+                For iconName = StyleIcons.DefIconNames.About To StyleIcons.DefIconNames.MAX - 2
                     Try
                         Try
                             ' The image key and the item's image key are the same name, which
                             ' links each tile to its picture. The item is added only if adding the
                             ' image did not throw.
-                            imgList32Win7.Images.Add(ppD.ToString, picLists.GetImageFromStyleImageList(False, ppD, 32))
-                            ListViewWin7.Items.Add(ppD.ToString, ppD.ToString)
+                            imgList32Win7.Images.Add(iconName.ToString, picLists.GetImageFromStyleImageList(False, iconName, 32))
+                            ListViewWin7.Items.Add(iconName.ToString, iconName.ToString)
                         Catch ex As Exception
 
                         End Try
                         Try
-                            imgList32Bkf.Images.Add(ppD.ToString, picLists.GetImageFromStyleImageList(True, ppD, 32))
-                            ListViewBkf.Items.Add(ppD.ToString, ppD.ToString)
+                            imgList32Bkf.Images.Add(iconName.ToString, picLists.GetImageFromStyleImageList(True, iconName, 32))
+                            ListViewBkf.Items.Add(iconName.ToString, iconName.ToString)
                         Catch ex As Exception
 
                         End Try
