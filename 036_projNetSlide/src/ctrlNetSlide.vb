@@ -680,30 +680,30 @@ Public Class ctrlNetSlide
                         Dim ImgLeft As Double = 0
                         Dim ImgFactor As Double = 0
                         Dim flagLenHeight As Boolean = False
-                        Dim flag As RotateFlipType = RotateFlipType.RotateNoneFlipNone
+                        Dim rotateFlip As RotateFlipType = RotateFlipType.RotateNoneFlipNone
 
                         ' Codes 1, 3, 6 and 8 turn the picture by a quarter, so width and height
                         ' trade places. Code 4 and unknown codes draw it unrotated.
                         Select Case direction
                             Case 1 '90 rechtsdrehen
                                 flagLenHeight = True
-                                flag = RotateFlipType.Rotate270FlipNone
+                                rotateFlip = RotateFlipType.Rotate270FlipNone
                             Case 2
-                                flag = RotateFlipType.Rotate180FlipNone
+                                rotateFlip = RotateFlipType.Rotate180FlipNone
                             Case 3
                                 flagLenHeight = True
-                                flag = RotateFlipType.Rotate90FlipNone
+                                rotateFlip = RotateFlipType.Rotate90FlipNone
                             Case 4
                             Case 5 'gespiegelt
-                                flag = RotateFlipType.RotateNoneFlipX
+                                rotateFlip = RotateFlipType.RotateNoneFlipX
                             Case 6
                                 flagLenHeight = True
-                                flag = RotateFlipType.Rotate270FlipX
+                                rotateFlip = RotateFlipType.Rotate270FlipX
                             Case 7
-                                flag = RotateFlipType.Rotate180FlipX
+                                rotateFlip = RotateFlipType.Rotate180FlipX
                             Case 8
                                 flagLenHeight = True
-                                flag = RotateFlipType.Rotate90FlipX
+                                rotateFlip = RotateFlipType.Rotate90FlipX
                             Case Else
                                 direction = 0
                         End Select
@@ -741,8 +741,8 @@ Public Class ctrlNetSlide
                         Else
                             bmp = New Bitmap(img, ImgWidth, ImgHeight)
                         End If
-                        If flag <> RotateFlipType.RotateNoneFlipNone Then
-                            bmp.RotateFlip(flag)
+                        If rotateFlip <> RotateFlipType.RotateNoneFlipNone Then
+                            bmp.RotateFlip(rotateFlip)
                         End If
                         g.DrawImage(bmp, CInt(ImgLeft), CInt(ImgTop))
                     Catch ex As Exception
