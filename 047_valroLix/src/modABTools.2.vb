@@ -1226,12 +1226,12 @@ Public Module modABTools
                             dMin = CDbl(arrRange(1))
                             dMax = CDbl(arrRange(0))
                         End If
-                        If tmpVal >= dMin AndAlso tmpVal <= dMax Then dFlag = CDbl(tmpVal)
+                        If tmpVal >= dMin AndAlso tmpVal <= dMax Then dFlag = tmpVal
                     Else
-                        dFlag = CDbl(tmpVal)
+                        dFlag = tmpVal
                     End If
                 Else
-                    dFlag = CDbl(tmpVal)
+                    dFlag = tmpVal
                 End If
             End If
         Catch
@@ -1257,7 +1257,7 @@ Public Module modABTools
             ' Returns True only when the target actually changed. An equal value leaves the target
             ' untouched and returns False.
             If targetVar <> blnNewValue Then
-                targetVar = CBool(blnNewValue)
+                targetVar = blnNewValue
                 blnFlag = True
             End If
         Catch
@@ -1286,7 +1286,7 @@ Public Module modABTools
             ' VB string comparison treats Nothing as "", so a Nothing target and an empty result
             ' count as equal and nothing is assigned.
             If targetVar <> blnNewValue Then
-                targetVar = CStr(blnNewValue)
+                targetVar = blnNewValue
                 blnFlag = True
             End If
         Catch
@@ -1313,7 +1313,7 @@ Public Module modABTools
             ' A value rejected by rangeStr becomes defValue. If the target held something else,
             ' that counts as a change.
             If targetVar <> tmpValue Then
-                targetVar = CInt(tmpValue)
+                targetVar = tmpValue
                 blnFlag = True
             End If
         Catch
@@ -1337,7 +1337,7 @@ Public Module modABTools
         Try
             Dim newValue As Double = GetCheckedSettingParameter(paramValue, defValue, rangeStr)
             If targetVar <> newValue Then
-                targetVar = CDbl(newValue)
+                targetVar = newValue
                 blnFlag = True
             End If
         Catch
@@ -1405,12 +1405,12 @@ Public Module modABTools
             Select Case tmpTypeName
                 Case "String"
                     If objFlag = Nothing OrElse objFlag = "" Then
-                        objFlag = CObj(defValue)
+                        objFlag = defValue
                     End If
 
                 Case Else
                     If objFlag = 0 Then
-                        objFlag = CObj(defValue)
+                        objFlag = defValue
                     End If
             End Select
 
@@ -3120,7 +3120,7 @@ Public Module modABTools
                 infotext.ShowInTaskBar = True
                 Dim meldebox As New MyQuestionBox(infotext)
                 meldebox.ShowDialog()
-                retval = CType(meldebox.DialogResult, System.Windows.Forms.DialogResult)
+                retval = meldebox.DialogResult
                 meldebox.Dispose()
             Catch
             End Try
