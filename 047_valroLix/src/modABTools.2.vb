@@ -1525,8 +1525,7 @@ Public Module modABTools
             Dim xmldoc As New XmlDocument()
             xmldoc.XmlResolver = Nothing
             xmldoc.Load(fullPath)
-            Dim xlibItems As XmlNodeList = xmldoc.SelectNodes(xPath)
-            Return xlibItems
+            Return xmldoc.SelectNodes(xPath)
         Catch ex As Exception
             Return Nothing
         End Try
