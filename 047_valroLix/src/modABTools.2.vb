@@ -1282,11 +1282,11 @@ Public Module modABTools
 
         Dim blnFlag As Boolean = False
         Try
-            Dim blnNewValue As String = GetCheckedSettingParameter(paramValue, defValue)
+            Dim newValue As String = GetCheckedSettingParameter(paramValue, defValue)
             ' VB string comparison treats Nothing as "", so a Nothing target and an empty result
             ' count as equal and nothing is assigned.
-            If targetVar <> blnNewValue Then
-                targetVar = blnNewValue
+            If targetVar <> newValue Then
+                targetVar = newValue
                 blnFlag = True
             End If
         Catch
