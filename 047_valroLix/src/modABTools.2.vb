@@ -2083,9 +2083,9 @@ Public Module modABTools
     ''' Prüft die Berechtigung aus der XML-Benutzerliste
     ''' </summary>
     ''' <param name="userName">Benutzername</param>
-    ''' <param name="p">Kennwort</param>
+    ''' <param name="password">Kennwort</param>
     ''' <returns>Rückgabe</returns>
-    Private Function readUserListEntrys(ByVal xmlNodes As XmlNodeList, ByVal userName As String, ByRef r As Integer, ByRef p As String) As Boolean
+    Private Function readUserListEntrys(ByVal xmlNodes As XmlNodeList, ByVal userName As String, ByRef userRights As Integer, ByRef password As String) As Boolean
         ' Expected layout is dataentry holding UserList elements with UserName, Password and
         ' Member children. The first UserList whose UserName matches, ignoring case, ends the
         ' search.
@@ -2138,11 +2138,11 @@ Public Module modABTools
                                                 ' ist Kennwort und Level vorhanden
                                                 Try
                                                     ' A missing or non-numeric Member gives rights 1.
-                                                    r = CInt(userListRights)
+                                                    userRights = CInt(userListRights)
                                                 Catch ex As Exception
-                                                    r = 1
+                                                    userRights = 1
                                                 End Try
-                                                p = ""
+                                                password = ""
                                                 ' The Password text holds decimal character codes
                                                 ' separated by "#", and its first element is
                                                 ' skipped: "x#65#66" yields "AB". Codes that do not
@@ -2150,7 +2150,7 @@ Public Module modABTools
                                                 arr_pw = userListPW.Split("#"c)
                                                 For x = 1 To arr_pw.Length() - 1
                                                     Try
-                                                        p += Chr(CInt(arr_pw(x)))
+                                                        password += Chr(CInt(arr_pw(x)))
                                                     Catch
                                                     End Try
                                                 Next
@@ -2273,7 +2273,7 @@ Public Module modABTools
 
 #Region "Registry-Abfragen"
 
-    Private Function readUserregEntrys(ByVal regNode As String, ByVal userName As String, ByRef r As Integer, ByRef p As String) As Boolean
+    Private Function readUserregEntrys(ByVal regNode As String, ByVal userName As String, ByRef userRights As Integer, ByRef password As String) As Boolean
         Dim blnFlag As Boolean = False
         Try
             Using regKey As RegistryKey = Registry.LocalMachine.OpenSubKey(regNode & userName)
@@ -2282,8 +2282,8 @@ Public Module modABTools
 
                         ' A missing Password value yields Nothing; a missing PasswordFlags value
                         ' yields 0 through CInt(Nothing).
-                        p = regKey.GetValue("Password")
-                        r = CInt(regKey.GetValue("PasswordFlags"))
+                        password = regKey.GetValue("Password")
+                        userRights = CInt(regKey.GetValue("PasswordFlags"))
 
                         blnFlag = True
                     End If
