@@ -2297,10 +2297,10 @@ Public Module modABTools
     End Function
 
     ''' <summary>
-    ''' Appends subkey names to c without clearing it. The result is True whenever c ends non-empty,
-    ''' even when the key is missing but c already held items.
+    ''' Appends subkey names to cUserlist without clearing it. The result is True whenever cUserlist
+    ''' ends non-empty, even when the key is missing but cUserlist already held items.
     ''' </summary>
-    Private Function getUserregEntrys(ByVal regNode As String, ByRef c As Collection) As Boolean
+    Private Function getUserregEntrys(ByVal regNode As String, ByRef cUserlist As Collection) As Boolean
         Dim blnFlag As Boolean = False
         Try
 
@@ -2311,10 +2311,10 @@ Public Module modABTools
                         Dim result() As String = regKey.GetSubKeyNames()
 
                         For Each strU As String In result
-                            c.Add(strU)
+                            cUserlist.Add(strU)
                         Next
                     End If
-                    blnFlag = (c.Count <> 0)
+                    blnFlag = (cUserlist.Count <> 0)
 
                 Catch
                 End Try
