@@ -2490,23 +2490,23 @@ Public Module modABTools
         Try
             With grid
 
-                Dim cStyle As Single = .CaptionStyle.Font.Size
-                Dim hStyle As Single = .HeadingStyle.Font.Size
+                Dim captionFontSize As Single = .CaptionStyle.Font.Size
+                Dim headingFontSize As Single = .HeadingStyle.Font.Size
                 ' The row font is half the row height, rounded half to even and clamped to 10..16.
                 ' RowHeight 24 gives 12 and returns 0; 40 gives 20, is cut to 16 and returns 1; 16
                 ' gives 8, is raised to 10 and returns -1. Caption and heading keep their sizes
                 ' but take the Normal style's font family.
-                Dim rStyle As Single = CInt(.RowHeight * 0.5)
+                Dim rowFontSize As Single = CInt(.RowHeight * 0.5)
 
-                If rStyle < 10 Then
-                    rStyle = 10 : Grid_SetDiplayFont = -1
-                ElseIf rStyle > 16 Then
-                    rStyle = 16 : Grid_SetDiplayFont = 1
+                If rowFontSize < 10 Then
+                    rowFontSize = 10 : Grid_SetDiplayFont = -1
+                ElseIf rowFontSize > 16 Then
+                    rowFontSize = 16 : Grid_SetDiplayFont = 1
                 End If
 
-                .Styles("Normal").Font = New Font(.Styles("Normal").Font.FontFamily, rStyle, FontStyle.Regular)
-                .CaptionStyle.Font = New Font(.Styles("Normal").Font.FontFamily, cStyle)
-                .HeadingStyle.Font = New Font(.Styles("Normal").Font.FontFamily, hStyle)
+                .Styles("Normal").Font = New Font(.Styles("Normal").Font.FontFamily, rowFontSize, FontStyle.Regular)
+                .CaptionStyle.Font = New Font(.Styles("Normal").Font.FontFamily, captionFontSize)
+                .HeadingStyle.Font = New Font(.Styles("Normal").Font.FontFamily, headingFontSize)
             End With
         Catch
         End Try
