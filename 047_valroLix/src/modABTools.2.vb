@@ -2888,12 +2888,12 @@ Public Module modABTools
                 ' Adds a current-cell style. It does not accumulate across calls because all cell
                 ' styles were cleared at the top.
                 If withCellStyle Then
-                    Dim evenStyle As New Style()
-                    evenStyle.BackColor = colorSchemaData.getDataFromSchema(clsColorSchema.SCHEMADATA_ID.CELLSELECTCOLOR, , , BaseGridDisplFormat.DefaultGridSelectedCellColor)
-                    evenStyle.BackColor2 = colorSchemaData.getDataFromSchema(clsColorSchema.SCHEMADATA_ID.CELLSELECTCOLOR2, , , BaseGridDisplFormat.DefaultGridSelectedCellColor2)
-                    evenStyle.GradientMode = GradientModeEnum.None
-                    evenStyle.VerticalAlignment = AlignVertEnum.Center
-                    .AddCellStyle(CellStyleFlag.CurrentCell, evenStyle)
+                    Dim currentCellStyle As New Style()
+                    currentCellStyle.BackColor = colorSchemaData.getDataFromSchema(clsColorSchema.SCHEMADATA_ID.CELLSELECTCOLOR, , , BaseGridDisplFormat.DefaultGridSelectedCellColor)
+                    currentCellStyle.BackColor2 = colorSchemaData.getDataFromSchema(clsColorSchema.SCHEMADATA_ID.CELLSELECTCOLOR2, , , BaseGridDisplFormat.DefaultGridSelectedCellColor2)
+                    currentCellStyle.GradientMode = GradientModeEnum.None
+                    currentCellStyle.VerticalAlignment = AlignVertEnum.Center
+                    .AddCellStyle(CellStyleFlag.CurrentCell, currentCellStyle)
                 End If
             End With
         Catch ex As Exception
