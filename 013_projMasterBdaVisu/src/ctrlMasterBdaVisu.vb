@@ -238,7 +238,7 @@ Public Class ctrlMasterBdaVisu
             Else
                 actTimePerPiece = sValue
             End If
-            sValue = actTimePerPiece & getResText(6)
+            sValue = actTimePerPiece & getResText(MASTERBDAMSGID.TXT_TPP)
         Catch ex As Exception
 
         End Try
@@ -431,7 +431,7 @@ Public Class ctrlMasterBdaVisu
                         Loop
 
                         ' Indexes 19, 13 and 6 are TTL_CYCLETIMES1, TXT_DEF and TXT_TPP.
-                        chartTimings.Titles.Item("Title1").Text = getResText(19) & " (" & getResText(13) & ": " & CStr(bdaCycletime) & getResText(6) & ")"
+                        chartTimings.Titles.Item("Title1").Text = getResText(MASTERBDAMSGID.TTL_CYCLETIMES1) & " (" & getResText(MASTERBDAMSGID.TXT_DEF) & ": " & CStr(bdaCycletime) & getResText(MASTERBDAMSGID.TXT_TPP) & ")"
                         setMarkDefTimePerPiece()
 
                     Catch Ex As Exception
@@ -749,7 +749,7 @@ Public Class ctrlMasterBdaVisu
                 .Titles("Title0").Text = getResText(MASTERBDAMSGID.TTL_CYCLETIMES)
                 ' Shows the current bdaCycletime with the TXT_DEF label, e.g. "(Default:
                 ' 25s/Teil)".
-                .Titles("Title1").Text = getResText(MASTERBDAMSGID.TTL_CYCLETIMES1) & " " & "(" & getResText(13) & ": " & CStr(bdaCycletime) & getResText(6) & ")"
+                .Titles("Title1").Text = getResText(MASTERBDAMSGID.TTL_CYCLETIMES1) & " " & "(" & getResText(MASTERBDAMSGID.TXT_DEF) & ": " & CStr(bdaCycletime) & getResText(MASTERBDAMSGID.TXT_TPP) & ")"
                 .Titles("Title2").Text = getResText(MASTERBDAMSGID.TTL_CYCLETIMES2)
             End With
         Catch ex As Exception
@@ -1529,7 +1529,7 @@ Public Class ctrlMasterBdaVisu
                         'Aber nur für die eigentliche Maschine
 
                         .IsVisibleInLegend = True
-                        .LegendText = getResText(MASTERBDAMSGID.TXT_CYCLEFAST) & ": " & CStr(bdaCycletimeFast) & getResText(6)
+                        .LegendText = getResText(MASTERBDAMSGID.TXT_CYCLEFAST) & ": " & CStr(bdaCycletimeFast) & getResText(MASTERBDAMSGID.TXT_TPP)
                         .Color = .Points(0).Color
 
                         ' The axis grows to 1.25 times a new extreme that exceeds it: a slowest
