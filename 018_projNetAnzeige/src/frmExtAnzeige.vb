@@ -644,14 +644,14 @@ Bauteil:
       Dim r As DataRow
       Dim t As DataTable
       Dim c As DataColumnCollection
-      Dim obtain As String
+      Dim picFile As String
       Dim divpos As Integer
       ' This local rectangle shadows the border panel of the form. Inside this method the panel
       ' must be reached as Me.border.
       Dim border As Rectangle
       Dim bx As Boolean
       Dim links As Integer
-      Dim i1x As Integer
+      Dim rowTop As Integer
       Dim s As String = ""
       Try
          ' The flag is cleared before readBauteile runs, because readBauteile calls refreshPic
@@ -678,12 +678,12 @@ Bauteil:
             ' Each visible row gets an equal share of the height. 639 pixels over 3 rows give 213.
             hoehe = Panel1.Height / displRows
          End If
-         i1x = 0
+         rowTop = 0
       Catch ex As Exception
          cBuild.msgBoxComm(ex, " Panel Width :" & Panel1.Width & " Height:" & Panel1.Height & "  DisplRows:" & displRows & vbCrLf & ex.StackTrace & vbCrLf & ex.Message)
          prcWidth = 200
          hoehe = 200
-         i1x = 0
+         rowTop = 0
          GoTo left
       End Try
 
@@ -719,34 +719,34 @@ Bauteil:
                                     breite = 100
                                  End Try
                                  pic(i).Width = breite - 6
-                                 pic(i).Top = i1x + 6
+                                 pic(i).Top = rowTop + 6
                                  pic(i).Height = hoehe - 12
 
-                                 obtain = ""
+                                 picFile = ""
                                  Try
-                                    obtain = r(1).ToString
-                                    If obtain <> "" Then
+                                    picFile = r(1).ToString
+                                    If picFile <> "" Then
                                        ' Only a colon at position 1 or 2, as after a drive letter,
                                        ' marks an absolute path. Any other name is taken as
                                        ' relative to the Bilder folder under appPath.
-                                       divpos = InStr(obtain, ":")
+                                       divpos = InStr(picFile, ":")
                                        If divpos = 0 Or divpos > 2 Then
-                                          obtain = appPath & "\Bilder\" & obtain
+                                          picFile = appPath & "\Bilder\" & picFile
                                        End If
-                                       If i = 0 Then s = obtain
+                                       If i = 0 Then s = picFile
                                     End If
                                     If flagUrl = 0 Then
-                                       pic(i).FileName = obtain
+                                       pic(i).FileName = picFile
                                        If i = 0 Then
-                                          sb = "<" & obtain & ">"
+                                          sb = "<" & picFile & ">"
                                        End If
 
                                     Else
                                        If i = 0 Then
-                                          sb = "<" & obtain & ">"
+                                          sb = "<" & picFile & ">"
                                        End If
-                                       pic(i).navigate(obtain, False)
-                                       If obtain = "" Then
+                                       pic(i).navigate(picFile, False)
+                                       If picFile = "" Then
                                           pic(i).visible = False
                                        Else
 
@@ -776,7 +776,7 @@ Bauteil:
                            If ID.Count - 1 >= i Then
                               If Not ID(i) Is Nothing Then
                                  ID(i).Left = 6
-                                 ID(i).Top = i1x + 6
+                                 ID(i).Top = rowTop + 6
 
                                  ID(i).AutoSize = True
                                  If firstRow + i <> selectLine Then
@@ -795,7 +795,7 @@ Bauteil:
                                  If currRow = firstRow + i Then
                                     ID(i).ForeColor = Color.Black
                                     bx = True
-                                    border.Location = New Point(0, i1x)
+                                    border.Location = New Point(0, rowTop)
                                     border.Size = New Size(Me.Width, hoehe)
                                  Else
                                     ID(i).ForeColor = Color.Black ' Black
@@ -818,7 +818,7 @@ Bauteil:
                                  If cell.Count - 1 >= ix Then
                                     If Not cell(ix) Is Nothing Then
                                        cell(ix).Left = links
-                                       cell(ix).Top = i1x + 6
+                                       cell(ix).Top = rowTop + 6
                                        cell(ix).Height = hoehe - 12
                                        ' Only the last text column loses 6 pixels, leaving a right
                                        ' margin.
@@ -846,7 +846,7 @@ Bauteil:
                         End If
                         ' Top of the next row. Rows without data are never reached, because the
                         ' loop leaves for the fallback first.
-                        i1x = hoehe * (i + 1)
+                        rowTop = hoehe * (i + 1)
                      End If
 
                   Next
@@ -890,7 +890,7 @@ left:
             If ID.Count - 1 >= i Then
                ID(i).Left = 0
                ID(i).Text = firstRow + i + 1
-               ID(i).Top = i1x
+               ID(i).Top = rowTop
                ID(i).BackColor = Color.AliceBlue
                ID(i).BringToFront()
                ID(i).AutoSize = True
@@ -898,7 +898,7 @@ left:
             If pic.Count - 1 >= i Then
                pic(i).Left = 0
                pic(i).Width = prcWidth
-               pic(i).Top = i1x
+               pic(i).Top = rowTop
                pic(i).Height = hoehe
                Try
                   If flagUrl = 0 Then
@@ -917,7 +917,7 @@ left:
                ix = i * (maxCol - 1) + j
                If cell.Count - 1 >= ix Then
                   cell(ix).Left = links
-                  cell(ix).Top = i1x
+                  cell(ix).Top = rowTop
                   cell(ix).Clear()
                   cell(ix).Height = hoehe - 6
                   cell(ix).Width = prcWidth
@@ -925,7 +925,7 @@ left:
                End If
                links = links + prcWidth
             Next
-            i1x = hoehe * (i + 1)
+            rowTop = hoehe * (i + 1)
          Next
          Me.Text = "Externe Anzeige Error!"
       Catch ex As Exception
