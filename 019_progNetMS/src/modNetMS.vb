@@ -46,10 +46,8 @@ Module modNetMS
     ''' the caller's variable.
     ''' </summary>
     Public Function getConString(ByRef fileName As String) As String
-        Dim strRes As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & _
+        Return "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & _
         fileName & ";Persist Security Info=False"
-
-        Return strRes
     End Function
 
     ''' <summary>
