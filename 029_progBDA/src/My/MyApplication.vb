@@ -58,7 +58,7 @@ Namespace My
                 Next
             Else
                 ' With no arguments, "/App" is added so the action loop still runs once. Flags
-                ' 90-92 also make that start silent, so no splash is shown.
+                ' set below also make that start silent, so no splash is shown.
                 argList.Add("/App")
             End If
 
