@@ -440,7 +440,7 @@ Public Class clsRezeptAnzeige
         Dim nameOut As String = n.Name
         Dim nOuter As String = n.ParentNode.Name
 
-        Dim nOuter2 = tree.FullPath
+        Dim treePath = tree.FullPath
 
         Try
             Try
@@ -457,12 +457,12 @@ Public Class clsRezeptAnzeige
 
         Try
 
-            If Not ds.Tables.Contains(nOuter2) Then
+            If Not ds.Tables.Contains(treePath) Then
 
                 ' One table per tree node, named by that node's FullPath; showTreeTab finds it
                 ' again through tag.tab. The Aktuell and VarAktuell columns exist only if aktPLC
                 ' was set when the table was first created.
-                tab = ds.Tables.Add(nOuter2)
+                tab = ds.Tables.Add(treePath)
 
                 tab.Columns.Add("index")
 
@@ -484,7 +484,7 @@ Public Class clsRezeptAnzeige
 
 
             Else
-                tab = ds.Tables(nOuter2)
+                tab = ds.Tables(treePath)
             End If
 
 
