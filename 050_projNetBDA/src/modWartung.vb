@@ -143,7 +143,7 @@ Module modWartung
                     msgTitle = app.resStr("Maintenance for Tool No:")
                     msgText = app.resStr("should be done please!")
                     Dim msgInfo As New ProjNetMain.clsMsgBoxFunc
-                    msgInfo.fkt2Callback = AddressOf func1
+                    msgInfo.fkt2Callback = AddressOf openWartungChart
                     msgInfo.fkt2Prompt = "Wartung"
                     msgInfo.fkt2Image = fRefresh.ImgFkt.Images("Wartung32.png")
                     msgInfo.fkt2CloseAfterPress = True
@@ -195,7 +195,7 @@ Module modWartung
     ''' <summary>
     ''' This always returns 0.
     ''' </summary>
-    Private Function func1() As Integer
+    Private Function openWartungChart() As Integer
         Dim result As Integer = 0
         Try
             fShowWartungChart.showWartung(False)
