@@ -1354,7 +1354,7 @@ Partial Friend Class frmBDAStart
                 ' With flagZeitbasis 1, time per bar and per part is based on the production span,
                 ' or on automatic time when the span is 0. Any other setting uses automatic time.
                 Select Case flagZeitbasis
-                    Case 1
+                    Case enumZeitbasis.produktion
                         If fertigungsdauer > 0 Then
                             tempt = fertigungsdauer
                         Else
