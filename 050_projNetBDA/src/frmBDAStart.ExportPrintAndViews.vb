@@ -169,31 +169,31 @@ Partial Friend Class frmBDAStart
     Static oldQ As String = ""
 
     Dim gruppField As String = ""
-    Dim nus As String = ""
+    Dim sql As String = ""
 
     Try
       If mnuProdanzeigeGroup.Checked = False Or newBDA = False Then
-        nus = "Select * from BarReady "
+        sql = "Select * from BarReady "
       Else
 
-        nus = "SELECT MsgDate,Min(MsgTime) as MsgTime, "
+        sql = "SELECT MsgDate,Min(MsgTime) as MsgTime, "
 
         ' MsgDate always leads the grouping, so in grouped mode gruppField is never empty and
         ' MsgTime can only appear aggregated, as Min.
         gruppField &= "MsgDate"
         If mnuProdanzeigeGroupJob.Checked Then
-          nus &= "Job,"
+          sql &= "Job,"
           If gruppField <> "" Then gruppField &= ","
           gruppField &= "Job"
         End If
         If mnuProdanzeigeGroupProfile.Checked Then
-          nus &= "ProfileName,"
+          sql &= "ProfileName,"
           If gruppField <> "" Then gruppField &= ","
           gruppField &= "ProfileName"
         End If
 
         If mnuProdanzeigeGroupColor.Checked Then
-          nus &= "Color,"
+          sql &= "Color,"
           If gruppField <> "" Then gruppField &= ","
           gruppField &= "Color"
         End If
@@ -201,11 +201,11 @@ Partial Friend Class frmBDAStart
           ' SQL Server and Jet need different hour functions, and both branches must yield the
           ' same Stunde column.
           If flagSqlServer Then
-            nus &= "DatePart(hh,MsgTime) AS Stunde,"
+            sql &= "DatePart(hh,MsgTime) AS Stunde,"
             If gruppField <> "" Then gruppField &= ","
             gruppField &= "DatePart(hh,MsgTime)"
           Else
-            nus &= "Format([MsgTime],""hh"") AS Stunde,"
+            sql &= "Format([MsgTime],""hh"") AS Stunde,"
             If gruppField <> "" Then gruppField &= ","
             gruppField &= "Format([MsgTime],""hh"")"
           End If
@@ -213,14 +213,14 @@ Partial Friend Class frmBDAStart
         ' A BarReady table without a Bars column counts one bar per BarNo row instead of summing.
         ' This variant also returns no Duration column.
         If hasBars Then
-          nus &= "Sum(Bars) AS Bars, Sum(Pieces) AS Pieces, Sum(BarLength) AS BarLength, " &
+          sql &= "Sum(Bars) AS Bars, Sum(Pieces) AS Pieces, Sum(BarLength) AS BarLength, " &
               "Sum(PieceLength) AS PieceLength, Sum(RestLength) AS RestLength, " &
               "Sum(WasteLength) AS WasteLength, Sum(Duration) AS Duration, Sum(AutomaticDuration) AS AutomaticDuration, " &
               "Sum(FaultDuration) AS FaultDuration, Sum(StopDuration) AS StopDuration, " &
               "Sum(ReasonedDuration) AS ReasonedDuration, Sum(PauseDuration) AS PauseDuration " &
               "FROM BarReady "
         Else
-          nus &= "Count(BarNo) AS Bars, Sum(Pieces) AS Pieces, Sum(BarLength) AS BarLength, " &
+          sql &= "Count(BarNo) AS Bars, Sum(Pieces) AS Pieces, Sum(BarLength) AS BarLength, " &
           "Sum(PieceLength) AS PieceLength, Sum(RestLength) AS RestLength, " &
           "Sum(WasteLength) AS WasteLength, " &
           "Sum(AutomaticDuration) AS AutomaticDuration, " &
@@ -231,26 +231,26 @@ Partial Friend Class frmBDAStart
       End If
       ' Only the select and from part is compared, because the where clause is appended
       ' afterwards. A new date keeps gResProd open, while a change of grouping columns closes it.
-      If Not oldQ = nus Then
+      If Not oldQ = sql Then
         If Not (gResProd Is Nothing) Then
 
           gResProd.close()
           gResProd = Nothing
         End If
-        oldQ = nus
+        oldQ = sql
       End If
 
-      nus = nus & " Where " & aktWhere
+      sql = sql & " Where " & aktWhere
       If mnuProdanzeigeGroup.Checked = False Or newBDA = False Then
-        nus &= " Order By MsgDate,MsgTime"
+        sql &= " Order By MsgDate,MsgTime"
       Else
         If gruppField <> "" Then
           ' The group fields are repeated as expressions rather than the alias Stunde, because
           ' GROUP BY cannot name a select alias. Sorting uses the same list.
-          nus = nus & " Group By " & gruppField & " Order By " & gruppField
+          sql = sql & " Group By " & gruppField & " Order By " & gruppField
         End If
       End If
-      adapProd = New OleDb.OleDbDataAdapter(nus, conn)
+      adapProd = New OleDb.OleDbDataAdapter(sql, conn)
 
       ' The old table is removed so Fill builds a fresh schema instead of merging rows into the
       ' columns of the previous grouping.
@@ -259,7 +259,7 @@ Partial Friend Class frmBDAStart
 
     Catch co As Exception
       anzErr = co.ToString()
-      app.msgBoxComm(co, "SQL Error BarReady :" & nus)
+      app.msgBoxComm(co, "SQL Error BarReady :" & sql)
     End Try
   End Sub  'showBarReady
 
@@ -303,7 +303,7 @@ Partial Friend Class frmBDAStart
     Static oldQ As String = ""
 
     Dim gruppField As String = ""
-    Dim nus As String = ""
+    Dim sql As String = ""
 
     ' Without a PieceReady table (see testNewBda) there is nothing to query, and the PieceReady
     ' table already in dsAnz is left as it is.
@@ -313,66 +313,66 @@ Partial Friend Class frmBDAStart
     If flagProdZahlen = "PieceReady" Or excel = True Then
       Try
         If Not mnuTeileanzeigeGroup.Checked Then
-          nus = "Select * from PieceReady "
+          sql = "Select * from PieceReady "
         Else
-          nus = "SELECT "
+          sql = "SELECT "
 
           ' Job comes first, so it needs no separating comma in gruppField.
           If mnuTeileanzeigeGroupJob.Checked Then
-            nus &= "Job AS Job,"
+            sql &= "Job AS Job,"
             gruppField &= "Job"
           End If
           If mnuTeileanzeigeGroupProfil.Checked Then
-            nus &= "ProfileName AS ProfileName,"
+            sql &= "ProfileName AS ProfileName,"
             If gruppField <> "" Then gruppField &= ","
             gruppField &= "ProfileName"
           End If
 
           If mnuTeileanzeigeGroupColor.Checked Then
-            nus &= "Color AS Color,"
+            sql &= "Color AS Color,"
             If gruppField <> "" Then gruppField &= ","
             gruppField &= "Color"
           End If
 
           If mnuTeileanzeigeGroupCommission.Checked Then
-            nus &= "Commission AS Commission,"
+            sql &= "Commission AS Commission,"
             If gruppField <> "" Then gruppField &= ","
             gruppField &= "Commission"
           End If
 
           If mnuTeileanzeigeGroupDesignation.Checked Then
-            nus &= "Designation AS Designation,"
+            sql &= "Designation AS Designation,"
             If gruppField <> "" Then gruppField &= ","
             gruppField &= "Designation"
           End If
 
-          nus &= " Sum(Pieces) AS Pieces, Sum(PieceLength) AS PieceLength, " _
+          sql &= " Sum(Pieces) AS Pieces, Sum(PieceLength) AS PieceLength, " _
                                  & "Sum(AutomaticDuration) AS AutomaticDuration, Sum(FaultDuration) AS FaultDuration, " _
                                  & "Sum(StopDuration) AS StopDuration, Sum(ReasonedDuration) AS ReasonedDuration, Sum(PauseDuration) AS PauseDuration " _
            & "FROM(PieceReady)"
         End If
         ' As in showBarReady, only a change of the column list resets gResPieceReady, since the
         ' where clause is added after the comparison.
-        If Not oldQ = nus Then
+        If Not oldQ = sql Then
           If Not (gResPieceReady Is Nothing) Then
 
             gResPieceReady.close()
             gResPieceReady = Nothing
           End If
-          oldQ = nus
+          oldQ = sql
         End If
 
-        nus = nus & " Where " & aktWhere
+        sql = sql & " Where " & aktWhere
         If Not mnuTeileanzeigeGroup.Checked Then
-          nus &= " Order By MsgDate,MsgTime"
+          sql &= " Order By MsgDate,MsgTime"
         Else
           ' With grouping on but no field checked, gruppField is empty and the query returns a
           ' single row of sums over the whole where clause.
           If gruppField <> "" Then
-            nus = nus & " Group By " & gruppField & " Order By " & gruppField
+            sql = sql & " Group By " & gruppField & " Order By " & gruppField
           End If
         End If
-        adapPieceReady = New OleDb.OleDbDataAdapter(nus, conn)
+        adapPieceReady = New OleDb.OleDbDataAdapter(sql, conn)
 
         If dsAnz.Tables.Contains("PieceReady") Then dsAnz.Tables.Remove("PieceReady")
         adapPieceReady.Fill(dsAnz, "PieceReady")
