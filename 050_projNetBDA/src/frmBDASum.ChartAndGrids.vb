@@ -440,18 +440,18 @@ Partial Friend Class frmBDASum
 
     Private Sub gMeld_OwnerDrawCell(sender As Object, e As OwnerDrawCellEventArgs) Handles gMeld.OwnerDrawCell
         Try
-            Dim iIsTariff As Integer = 0
+            Dim cellValue As Integer = 0
             Dim displayCol As C1.Win.C1TrueDBGrid.C1DisplayColumn = Me.gMeld.Splits(0).DisplayColumns(e.Col)
             Dim s As String = displayCol.DataColumn.CellText(e.Row)
             If e.Column.DataColumn.DataType.Name <> "String" Then
                 ' Non-string columns are taken as whole numbers. Empty or non-numeric text throws
                 ' here before e.Handled is set, so the grid draws that cell itself.
-                iIsTariff = System.Convert.ToInt32(s)
+                cellValue = System.Convert.ToInt32(s)
                 s = modBDA.formatDuration(System.Convert.ToInt32(s))
             End If
             Dim b As Brush
             ' Negative values get a red background; all others keep the style's background.
-            If iIsTariff < 0 Then
+            If cellValue < 0 Then
                 b = New SolidBrush(Color.Red)
                 e.Graphics.FillRectangle(b, e.CellRect)
                 ' Each brush is disposed right after use because this runs for every drawn cell.
@@ -461,9 +461,9 @@ Partial Friend Class frmBDASum
                 e.Graphics.FillRectangle(b, e.CellRect)
                 b.Dispose()
             End If
-            ' Values of 900 and above are written in red. String columns keep iIsTariff at 0 and
+            ' Values of 900 and above are written in red. String columns keep cellValue at 0 and
             ' so use the normal colours.
-            If iIsTariff >= 900 Then
+            If cellValue >= 900 Then
                 b = New SolidBrush(Color.Red)
             Else
                 b = New SolidBrush(e.Style.ForeColor)
