@@ -233,7 +233,7 @@ Public Class ctrlMasterBdaVisu
         getTimePerPiece = sValue
         Try
             Dim actTimePerPiece As String
-            If bdaMode = 2 Then
+            If bdaMode = BDA_MODES.BDA_MACHINE Then
                 actTimePerPiece = getTimePerPieceInformation(getStringDate(selDate))
             Else
                 actTimePerPiece = sValue
@@ -298,8 +298,8 @@ Public Class ctrlMasterBdaVisu
                 ' reads the machine file.
                 If CType(cBdaSettings.item("BDAOnOff"), Boolean) Then
 
-                    bdaMode = 1             'Normal-Mode = Pfad-Mode 
-                    If CType(cBdaSettings.item("MachineVersion"), Boolean) Then bdaMode = 2  'MachinenVersion ist aktiv.
+                    bdaMode = BDA_MODES.BDA_OFFICE             'Normal-Mode = Pfad-Mode 
+                    If CType(cBdaSettings.item("MachineVersion"), Boolean) Then bdaMode = BDA_MODES.BDA_MACHINE  'MachinenVersion ist aktiv.
 
                     'Maschineneinstellungen übernehmen
                     '###################################
@@ -316,7 +316,7 @@ Public Class ctrlMasterBdaVisu
                         bdaDbConnectionString = cBdaSettings.item("MachineDBConnectionString").Trim
                     End If
 
-                    If Not tmrRefresh.Enabled Then tmrRefresh.Enabled = (bdaMode <> 0)
+                    If Not tmrRefresh.Enabled Then tmrRefresh.Enabled = (bdaMode <> BDA_MODES.BDA_OFF)
 
                     ' getSelectedMaschine may overwrite bdaCycletime and sets bdaDbPathFile, so it
                     ' must run before initDBConnection.
@@ -325,7 +325,7 @@ Public Class ctrlMasterBdaVisu
                     initDBConnection()
 
                     'AutomatikMsg zusätzliche Button für Maintenance-Msg unterhalb
-                    If bdaMode <> 2 Then
+                    If bdaMode <> BDA_MODES.BDA_MACHINE Then
                         tblLayoutAddButtoms.Visible = False
                         btnCallMaintenanceTable.Visible = False
                     Else
@@ -335,15 +335,15 @@ Public Class ctrlMasterBdaVisu
 
                     setMarkDefTimePerPiece()
                 Else
-                    bdaMode = 0
+                    bdaMode = BDA_MODES.BDA_OFF
                 End If
 
             Catch ex As Exception
                 ' Any failure in the settings turns the whole visualisation off. The Finally block
                 ' then shows only lblBdaHint.
-                bdaMode = 0
+                bdaMode = BDA_MODES.BDA_OFF
             Finally
-                switchOnOffVisu(bdaMode <> 0)
+                switchOnOffVisu(bdaMode <> BDA_MODES.BDA_OFF)
             End Try
 
 
@@ -388,7 +388,7 @@ Public Class ctrlMasterBdaVisu
     Private Sub getSelectedMaschine()
         Try
             Try
-                If bdaMode = 1 Then
+                If bdaMode = BDA_MODES.BDA_OFFICE Then
                     bdaDbPathFile = ""
                     Dim sdr As System.IO.StreamReader = Nothing
                     Try
@@ -525,7 +525,7 @@ Public Class ctrlMasterBdaVisu
                     aktConn.ConnectionString = modABTools.DB_GetConString(bdaDbPathFile, False)
                 End If
             Catch ex As Exception
-                bdaMode = 0
+                bdaMode = BDA_MODES.BDA_OFF
             End Try
         Catch ex As Exception
         End Try
@@ -840,7 +840,7 @@ Public Class ctrlMasterBdaVisu
         ' Static, so the count survives between ticks.
         Static refreshTicker As ULong
         Try
-            If bdaMode >= 1 Then
+            If bdaMode >= BDA_MODES.BDA_OFFICE Then
                 ' The watcher only raises a flag. The machine file is reread and the connection
                 ' rebuilt here, on the UI thread.
                 If bdaMachineSelectChanged Then
@@ -944,7 +944,7 @@ Public Class ctrlMasterBdaVisu
         Try
             ' The callbacks are optional. Nothing happens when the mode is 0 or the host assigned
             ' none.
-            If bdaMode <> 0 Then
+            If bdaMode <> BDA_MODES.BDA_OFF Then
                 If showVisuBdaTable IsNot Nothing Then showVisuBdaTable.Invoke()
             End If
         Catch ex As Exception
@@ -955,7 +955,7 @@ Public Class ctrlMasterBdaVisu
 
     Private Sub btnCallMaintenanceTable_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCallMaintenanceTable.Click
         Try
-            If bdaMode <> 0 Then
+            If bdaMode <> BDA_MODES.BDA_OFF Then
                 If showVisuWartung IsNot Nothing Then showVisuWartung.Invoke()
             End If
         Catch ex As Exception
@@ -966,7 +966,7 @@ Public Class ctrlMasterBdaVisu
 
     Private Sub btnPauseStart_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPauseStart.Click
         Try
-            If bdaMode <> 0 Then
+            If bdaMode <> BDA_MODES.BDA_OFF Then
                 If machineStartPause IsNot Nothing Then machineStartPause.Invoke()
             End If
         Catch ex As Exception
@@ -977,7 +977,7 @@ Public Class ctrlMasterBdaVisu
 
     Private Sub btnPauseStop_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPauseStop.Click
         Try
-            If bdaMode <> 0 Then
+            If bdaMode <> BDA_MODES.BDA_OFF Then
                 If machineStopPause IsNot Nothing Then machineStopPause.Invoke()
             End If
         Catch ex As Exception
@@ -988,7 +988,7 @@ Public Class ctrlMasterBdaVisu
 
     Private Sub btnReason_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnReason.Click
         Try
-            If bdaMode <> 0 Then
+            If bdaMode <> BDA_MODES.BDA_OFF Then
                 If machineCallReason IsNot Nothing Then machineCallReason.Invoke()
             End If
         Catch ex As Exception
@@ -1042,7 +1042,7 @@ Public Class ctrlMasterBdaVisu
     Private Sub getBdaData(Optional ByVal reSizeCol As Boolean = False)
 
         Select Case bdaMode
-            Case 1, 2
+            Case BDA_MODES.BDA_OFFICE, BDA_MODES.BDA_MACHINE
                 Try
                     ' An empty selection means today. For a past day the user name text is cleared
                     ' and the signal turns gray.
@@ -1786,7 +1786,7 @@ Public Class ctrlMasterBdaVisu
 
             Try
 
-                If bdaMode = 2 AndAlso bdaMaschName.Length = 0 Then
+                If bdaMode = BDA_MODES.BDA_MACHINE AndAlso bdaMaschName.Length = 0 Then
                     'Nur von der Hauptmaschine lesen ( Hardware Keys )
                     bdaData.reader = bdaData.cmdRead.ExecuteReader()
 
