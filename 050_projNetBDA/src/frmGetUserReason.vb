@@ -729,7 +729,7 @@ Friend Class frmGetUserReason
     Private Sub frmGetUserReason_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
         Try
             ' Esc reaches the form even when the grid has focus, because KeyPreview is set.
-            If e.KeyCode = 27 Then 'Esc
+            If e.KeyCode = Keys.Escape Then 'Esc
                 Try
                     e.Handled = True
                     writeResponse("")
