@@ -186,11 +186,11 @@ Public Class frmListDir
     Private Sub tmrRefresh_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrRefresh.Tick
         Try
             Static i As Integer = 0
-            Dim improved As Int16 = 10
+            Dim rowsLeft As Int16 = 10
             Dim dateiname As String = ""
 
             ' Resumes at the row the previous tick reached, because the Static counter keeps its
-            ' value between ticks. Each tick updates at most 11 rows (improved counts down from 10
+            ' value between ticks. Each tick updates at most 11 rows (rowsLeft counts down from 10
             ' to 0) and then leaves through Exit Try, so the window stays responsive on long
             ' lists.
             Do While i < t.Rows.Count
@@ -201,8 +201,8 @@ Public Class frmListDir
 
                 c.Item("Date") = dateiname
                 i = i + 1
-                If improved <= 0 Then Exit Try
-                improved -= 1
+                If rowsLeft <= 0 Then Exit Try
+                rowsLeft -= 1
             Loop
 
 
