@@ -75,11 +75,11 @@ Friend Module modMsg
             ' Create a image from ScreenGraphics
             ctlImage = New Bitmap(Area.Width, Area.Height, grf)
             ' Copy screen from actual control position
-            Dim injector As Graphics = Graphics.FromImage(ctlImage)
+            Dim screenGraphics As Graphics = Graphics.FromImage(ctlImage)
             ' Copies screen pixels at the form's position, so windows overlapping it are captured
             ' too.
-            injector.CopyFromScreen(frmMain.Location.X, frmMain.Location.Y, 0, 0, Area)
-            injector.Dispose()
+            screenGraphics.CopyFromScreen(frmMain.Location.X, frmMain.Location.Y, 0, 0, Area)
+            screenGraphics.Dispose()
             grf.Dispose()
             ' Check if path exists
             If Not IO.Directory.Exists(path) Then IO.Directory.CreateDirectory(path)
