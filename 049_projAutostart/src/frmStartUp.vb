@@ -225,8 +225,8 @@ Friend Class frmStartup
     ''' </summary>
     Private Function TwinCATStartUp(Optional ByRef lnkFile As String = Nothing) As Boolean
         Dim target As String = ""
-        Dim bit As Short = 0
-        Dim rc As Short = 0
+        Dim twincat As Short = 0
+        Dim xmlDataSvr As Short = 0
         Dim admin As Boolean = False
 
         ' Blank first, so a caller gets "" if no path could be built.
@@ -236,8 +236,8 @@ Friend Class frmStartup
 
         TwinCATStartUp = False
         Try
-            getSystemType(bit, rc)
-            If bit = 3 Then  'TC3
+            getSystemType(twincat, xmlDataSvr)
+            If twincat = 3 Then  'TC3
                 target = "C:\TwinCAT\3.1\Target\StartUp"
                 Try
                     Dim reg As Microsoft.Win32.RegistryKey = Nothing
@@ -286,8 +286,8 @@ Friend Class frmStartup
             End If
         Catch ex As Exception
             ' A failure while detecting the system type falls through to the TC2 lookup.
-            rc = 0
-            bit = 0
+            xmlDataSvr = 0
+            twincat = 0
         End Try
 
         ' TC2
