@@ -4,7 +4,7 @@ Imports System
 
 Public Class frmCompressMdb
     Private appPath As String = Application.StartupPath
-    Private c As New OpenFileDialog
+    Private dlgOpen As New OpenFileDialog
     Private msg As Boolean = True
 
     Private Sub frmCompressMdb_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -20,15 +20,15 @@ Public Class frmCompressMdb
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Try
-            c.InitialDirectory = appPath
-            c.Filter = "(*.mdb)|*.mdb"
-            c.Multiselect = True
-            Dim r As DialogResult = c.ShowDialog
+            dlgOpen.InitialDirectory = appPath
+            dlgOpen.Filter = "(*.mdb)|*.mdb"
+            dlgOpen.Multiselect = True
+            Dim r As DialogResult = dlgOpen.ShowDialog
             If r = Windows.Forms.DialogResult.OK Then
                 ' Each file goes through format check and compaction twice: a silent pass with msg
                 ' False, then a pass that shows message boxes, so the second check reports the
                 ' format left by the first.
-                For Each f As String In c.FileNames
+                For Each f As String In dlgOpen.FileNames
                     msg = False
                     CheckDBFormat(f)
                     compressMDB(f)
