@@ -448,7 +448,6 @@ Public Class frmXMLEditor
             ' this works only on tables built by showXML. The edit goes into the XmlDocument
             ' loaded there, not into ds.
             Dim n As XmlNode = DataGrid1(DataGrid1.Row, 2)
-            Dim xp As String
             Try
                 ' Text and CDATA nodes take Value. Setting Value on an element throws, so empty
                 ' elements fall back to InnerText. Any other failure is dropped without notice.
@@ -460,9 +459,8 @@ Public Class frmXMLEditor
 
                 End Try
             End Try
-            xp = fname
             ' The whole owner document is saved to the opened file after every single cell edit.
-            n.OwnerDocument.Save(xp)
+            n.OwnerDocument.Save(fname)
         Catch ex As Exception
 
         End Try
