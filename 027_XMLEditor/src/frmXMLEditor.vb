@@ -5,10 +5,10 @@ Imports TCXMLDATASRVLib
 Public Class frmXMLEditor
     Private WithEvents ds As DataSet
     ''' <summary>
-    ''' f is the file last read without error and is used by Save and Read Values. fname is the last
-    ''' file chosen in Open and is used by Reload and grid edit saves.
+    ''' loadedFile is the file last read without error and is used by Save and Read Values. fname is
+    ''' the last file chosen in Open and is used by Reload and grid edit saves.
     ''' </summary>
-    Dim f As String
+    Dim loadedFile As String
     Dim fname As String
     Public Sub New()
         On Error Resume Next
@@ -24,12 +24,12 @@ Public Class frmXMLEditor
     End Sub
 
     Private Sub SaveToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripMenuItem.Click
-        If f <> "" Then
+        If loadedFile <> "" Then
             Dim d As XmlDocument = EditedDocument()
             If d IsNot Nothing Then
-                d.Save(f)
+                d.Save(loadedFile)
             Else
-                ds.WriteXml(f)
+                ds.WriteXml(loadedFile)
             End If
         End If
     End Sub
@@ -53,7 +53,7 @@ Public Class frmXMLEditor
             ds = New DataSet
             ds.ReadXml(fname)
             If Err.Number = 0 Then
-                f = fname
+                loadedFile = fname
                 DataGrid1.DataSource = ds
 
                 TreeView1.Nodes.Clear()
@@ -91,7 +91,7 @@ Public Class frmXMLEditor
             ds = New DataSet
             ds.ReadXml(ofd.FileName)
             If Err.Number = 0 Then
-                f = ofd.FileName
+                loadedFile = ofd.FileName
                 fname = ofd.FileName
                 DataGrid1.DataSource = ds
 
@@ -315,18 +315,18 @@ Public Class frmXMLEditor
         Dim tx As TCXMLDATASRVLib.TcXmlDataSrv
         tx = New TCXMLDATASRVLib.TcXmlDataSrv
         On Error Resume Next
-        If f = "" Then Exit Sub
+        If loadedFile = "" Then Exit Sub
         Err.Clear()
         tx.IgnoreOrder = True
         ' This overwrites the opened file with the controller's current values and then reloads
         ' it.
-        tx.WriteSymbolToXmlFile("", 801, "", f, "", True)
+        tx.WriteSymbolToXmlFile("", 801, "", loadedFile, "", True)
         If Err.Number Then
             MsgBox("Error:" & Err.Number & "/" & Err.Description)
         Else
-            If f <> "" Then
+            If loadedFile <> "" Then
                 ds = New DataSet
-                ds.ReadXml(f)
+                ds.ReadXml(loadedFile)
                 DataGrid1.DataSource = ds
 
                 TreeView1.Nodes.Clear()
