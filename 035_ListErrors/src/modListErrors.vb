@@ -386,8 +386,7 @@ Public Module modListErrors
         Try
             Dim identity As System.Security.Principal.WindowsIdentity = System.Security.Principal.WindowsIdentity.GetCurrent()
             Dim principal As New System.Security.Principal.WindowsPrincipal(identity)
-            Dim Admin As Boolean = principal.IsInRole(System.Security.Principal.WindowsBuiltInRole.Administrator)
-            retVal = Admin
+            retVal = principal.IsInRole(System.Security.Principal.WindowsBuiltInRole.Administrator)
         Catch ex As Exception
 
         End Try
