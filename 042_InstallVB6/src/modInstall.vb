@@ -573,8 +573,7 @@ Public Module modInstall
         Try
             Dim identity As WindowsIdentity = WindowsIdentity.GetCurrent()
             Dim principal As New WindowsPrincipal(identity)
-            Dim result As Boolean = principal.IsInRole(WindowsBuiltInRole.Administrator)
-            isAdmin = result
+            isAdmin = principal.IsInRole(WindowsBuiltInRole.Administrator)
         Catch ex As Exception
         End Try
         Return isAdmin
