@@ -886,19 +886,19 @@ Public Module modInstall
 
 
     End Sub
-    Private Sub copy(s As String, ss As String, ov As Boolean, Optional stopSys As Boolean = False, Optional allways As Boolean = True)
+    Private Sub copy(source As String, target As String, overwrite As Boolean, Optional stopSys As Boolean = False, Optional allways As Boolean = True)
 
         Try
             Dim myres As MsgBoxResult = MsgBoxResult.No
-            If Not File.Exists(s) Then
+            If Not File.Exists(source) Then
                 Exit Sub
 
             End If
-            If Not File.Exists(ss) Then
+            If Not File.Exists(target) Then
                 myres = MsgBoxResult.Ok
             Else
-                Dim dat1 As Date = File.GetLastWriteTime(s)
-                Dim dat2 As Date = File.GetLastWriteTime(ss)
+                Dim dat1 As Date = File.GetLastWriteTime(source)
+                Dim dat2 As Date = File.GetLastWriteTime(target)
                 Dim dayDiff As Long = DateDiff("d", dat2, dat1)
                 If allways Then
                     myres = MsgBoxResult.Ok
@@ -917,12 +917,12 @@ Public Module modInstall
 
                     End Try
                 End If
-                If Not simulation Then File.Copy(s, ss, ov)
-                fInstall.inst("OK => Copy: " & ss)
+                If Not simulation Then File.Copy(source, target, overwrite)
+                fInstall.inst("OK => Copy: " & target)
             End If
         Catch exp As Exception
             Try
-                fInstall.inst("Error => Copy: " & ss & "    " & exp.ToString)
+                fInstall.inst("Error => Copy: " & target & "    " & exp.ToString)
             Catch ex As Exception
             End Try
         End Try
