@@ -19,12 +19,12 @@ Public Class frmEditSetting
             If Grid.IsCurrentCellInEditMode Then
                 Try
                     Grid.SuspendLayout()
-                    Dim z As DataGridViewCell = Grid.CurrentCell
+                    Dim aktCell As DataGridViewCell = Grid.CurrentCell
                     ' Clearing the current cell forces a pending edit to be committed to the data
                     ' source before saving, and the selection is restored afterwards.
                     Grid.CurrentCell = Nothing
                     Grid.EndEdit()
-                    Grid.CurrentCell = z
+                    Grid.CurrentCell = aktCell
                     Grid.ResumeLayout()
                 Catch ex As Exception
 
@@ -94,25 +94,25 @@ Public Class frmEditSetting
     Private Sub Grid_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles Grid.CellClick
 
         Try
-            Dim r As String = Convert.ToString(Grid(0, e.RowIndex).Value)
+            Dim aktText As String = Convert.ToString(Grid(0, e.RowIndex).Value)
 
             ' Column 0 holds the entry name, and names ending in FILE or DATEI open a file picker
             ' whose result goes into the clicked cell.
-            If r.ToUpper.EndsWith("FILE") Or r.ToUpper.EndsWith("DATEI") Then
-                Using o As New OpenFileDialog()
-                Dim p As String = Convert.ToString(Grid(e.ColumnIndex, e.RowIndex).Value)
-                If p <> "" Then
+            If aktText.ToUpper.EndsWith("FILE") Or aktText.ToUpper.EndsWith("DATEI") Then
+                Using ofd As New OpenFileDialog()
+                Dim aktValue As String = Convert.ToString(Grid(e.ColumnIndex, e.RowIndex).Value)
+                If aktValue <> "" Then
                     ' A stored value without a drive colon is taken as relative to the application
                     ' folder.
-                    If Not p.Contains(":") Then p = c.appPath + "\" + p
-                    p = IO.Path.GetDirectoryName(p)
+                    If Not aktValue.Contains(":") Then aktValue = c.appPath + "\" + aktValue
+                    aktValue = IO.Path.GetDirectoryName(aktValue)
                 Else
-                    p = c.appPath
+                    aktValue = c.appPath
                 End If
-                o.InitialDirectory = p
-                o.ShowDialog()
-                If o.FileName <> "" Then
-                    Dim neu As String = o.FileName
+                ofd.InitialDirectory = aktValue
+                ofd.ShowDialog()
+                If ofd.FileName <> "" Then
+                    Dim neu As String = ofd.FileName
                     If neu.Contains(":") Then
                         ' Paths inside the application folder are stored relative to it, compared
                         ' case-insensitively; for example "C:\App\cfg\a.xml" with appPath "C:\App"
