@@ -395,7 +395,7 @@ Public Class CLS_PlcVarLoader
             Dim PosTestwert As Int16 = -1
             ' This must run before any CreateTreeNode call, because FindType calls ToUpper on the
             ' view type.
-            If CType(_ViewType, String) = Nothing Then _ViewType = ""
+            If _ViewType = Nothing Then _ViewType = ""
             ' Names such as "MAIN.x" are grouped under a top node named by the part before the
             ' first dot. That node is created on first use, even if every child is later filtered
             ' out.
@@ -415,7 +415,7 @@ Public Class CLS_PlcVarLoader
             Else
                 ' Top-level names without a dot are filtered by exact type name. CreateTreeNode
                 ' filters by icon instead.
-                If Type.Name.ToUpper() = CType(_ViewType, String).ToUpper() Or CType(_ViewType, String) = "" Then
+                If Type.Name.ToUpper() = _ViewType.ToUpper() Or _ViewType = "" Then
                     M = CreateTreeNode(Name, Type)
                     If Not M Is Nothing Then TV.Nodes.Add(M)
                 End If
@@ -638,7 +638,7 @@ Public Class CLS_PlcVarLoader
         N.Tag = Name
         ' The filter compares icons, not names. Unknown types all map to icon 0, so a "Big" view
         ' type also admits every unknown type.
-        If FindType(_ViewType) = N.SelectedImageIndex Or CType(_ViewType, String) = "" Then
+        If FindType(_ViewType) = N.SelectedImageIndex Or _ViewType = "" Then
             Return N
         Else
             Return Nothing
