@@ -23,11 +23,11 @@ Public Class FormMain
 #Region " Menu Series"
 
     Private Sub mnuTableInfo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTableInfo.Click
-        Dim pThisForm2 As New FormTableInfo
-        ' Only one table info window is opened while _Form2Show is set.
-        If (Not Variablen._Form2Show) Then
-            pThisForm2.Show()
-            Variablen._Form2Show = True
+        Dim pThisFormTableInfo As New FormTableInfo
+        ' Only one table info window is opened while _FormTableInfoShow is set.
+        If (Not Variablen._FormTableInfoShow) Then
+            pThisFormTableInfo.Show()
+            Variablen._FormTableInfoShow = True
         Else
         End If
     End Sub

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Lists the columns of the table in the main grid with their data type and the number of rows
-''' read. Only one window is open at a time (Variablen._Form2Show).
+''' read. Only one window is open at a time (Variablen._FormTableInfoShow).
 ''' </summary>
 Public Class FormTableInfo
 
@@ -16,7 +16,7 @@ Public Class FormTableInfo
     End Sub
 
     Private Sub FormTableInfo_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        Variablen._Form2Show = False
+        Variablen._FormTableInfoShow = False
     End Sub
 
 End Class

@@ -24,7 +24,7 @@ Module Variablen
     Public changed_column_where_Value_Steel As String = String.Empty
 
     Public _LastTable As String = ""
-    Public _Form2Show As Boolean = False
+    Public _FormTableInfoShow As Boolean = False
     ''' <summary>
     ''' (0) 1 while a column is frozen, (1) the frozen column, (2) the last right-clicked column.
     ''' </summary>
