@@ -33,17 +33,17 @@ Friend Class clsSchneideauftraege
         k = cb.teileNr & "#" & cb.Lamellenlaenge
         ' Item raises an error for an unknown key. Under On Error Resume Next, that error, not a
         ' Nothing check, signals a new key.
-        Dim ikey As clsLamellenballen = m_ballen.Item(k)
+        Dim eintrag As clsLamellenballen = m_ballen.Item(k)
         If Err.Number = 0 Then
             'Teilenummer mit Teillänge schon vorhanden
             'addieren
-            ikey.AnzahlLamellen += cb.AnzahlLamellen
+            eintrag.AnzahlLamellen += cb.AnzahlLamellen
         Else
             ' ^ schlug fehl, k ist neu
-            ikey = New clsLamellenballen(conf)
-            ikey.copy(cb)
-            ikey.AnzahlLamellen = cb.AnzahlLamellen
-            ikey.Lamellenlaenge = cb.Lamellenlaenge
+            eintrag = New clsLamellenballen(conf)
+            eintrag.copy(cb)
+            eintrag.AnzahlLamellen = cb.AnzahlLamellen
+            eintrag.Lamellenlaenge = cb.Lamellenlaenge
             'Eingefügt an die richtige Stelle (nach Laenge sortieren)
             Dim i As Int16
             ' Stops at the first entry at least as long as the new one, so the new entry goes
@@ -55,9 +55,9 @@ Friend Class clsSchneideauftraege
                 End If
             Next
             If i > m_ballen.Count Then
-                m_ballen.Add(ikey, k)
+                m_ballen.Add(eintrag, k)
             Else
-                m_ballen.Add(ikey, k, i)
+                m_ballen.Add(eintrag, k, i)
             End If
             Err.Clear()
         End If
