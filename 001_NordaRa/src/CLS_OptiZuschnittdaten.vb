@@ -136,7 +136,7 @@ Public Class CLS_OptiZuschnittdaten
     Public Function WriteProgMdb(ByVal conn As OleDb.OleDbConnection, ByVal Flags As CLS_Datei.S_WriteProgMdbFlags) As String
         Dim ret As String = Nothing
         Try
-            If Flags.Level < 1 Then Return ret
+            If Flags.Level < CLS_Datei.E_WriteLevel.Los Then Return ret
             If Not Me._Optidaten Is Nothing AndAlso Me._Optidaten.Length > 0 Then
                 For Each Datei As CLS_Optidaten In Me._Optidaten
                     ' Returns Nothing on success. The first lot that returns a message stops the

@@ -247,7 +247,7 @@ Public Class CLS_ProfilBearb
         Try
             ' Below level 4 nothing is written and Nothing is returned, as on success. Only a
             ' failure returns text.
-            If Flags.Level < 4 Then Exit Function
+            If Flags.Level < CLS_Datei.E_WriteLevel.Bearbeitungen Then Exit Function
             Dim SQL As New CLS_SQLStringBuilder
 
             SQL.AddValueParameter("LosName", Losname)

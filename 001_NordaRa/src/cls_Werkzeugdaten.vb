@@ -112,7 +112,7 @@
         Dim ret As String = Nothing
 
         Try
-            If Flags.Level < 4 Then Return ret
+            If Flags.Level < CLS_Datei.E_WriteLevel.Bearbeitungen Then Return ret
 
             If IsNothing(_ProfilBearb) = False AndAlso _ProfilBearb.Length > 0 Then
                 For i As Integer = 0 To _ProfilBearb.Length - 1
