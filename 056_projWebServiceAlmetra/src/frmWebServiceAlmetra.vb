@@ -107,7 +107,6 @@ Public Class frmWebServiceAlmetra
 
     Private Sub frm_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) _
         Handles Me.FormClosing
-        'M20
         Try
             ' A user close of the visible form only hides it, so the timer and the PLC callbacks
             ' keep running. Any other close, or a close while hidden, falls through and closes the
@@ -125,7 +124,6 @@ Public Class frmWebServiceAlmetra
             resF.close()
         Catch
         End Try
-        'M40
     End Sub
 
     Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click
@@ -933,7 +931,6 @@ Public Class frmWebServiceAlmetra
                         End Try
                         Dim mx02Msg As projWebServiceAlmetra.MX_Service.InterfacesMachiningCenterToMx02Client = Nothing
                         Try
-                            'M40:
                             If Not (bWithoutMx Or bTmpWithoutMx) Then
                                 ' A new client is created and closed for every message. Mode 0
                                 ' uses the named binding with the configured address, and mode 1
@@ -1417,7 +1414,7 @@ Public Class frmWebServiceAlmetra
 
             End Select
 
-            'M30: set DefaultCode for msg
+            ' set DefaultCode for msg
 
             Try
                 ' DefaultCode and DefaultLabel are only set for a non-zero state code. Code 0
