@@ -2666,7 +2666,7 @@ Friend Class frmInpMaintenance
     '-----------------------------------------------------
     Private Function GetStringDate(ByVal dTc As DateTime) As String   ' 2018-08-14
         '-----------------------------------------------------------------
-        Dim retStr As String = FormatDateTime(dTc, DateFormat.ShortDate).ToString
+        Dim retStr As String = FormatDateTime(dTc, DateFormat.ShortDate)
         ' The date goes through the culture's short date text and back; if that conversion fails,
         ' the short date text itself is returned.
         Try
@@ -2684,7 +2684,7 @@ Friend Class frmInpMaintenance
     ''' </summary>
     Private Function GetStringDateTime(ByVal dTc As DateTime, Optional ByVal setTimeTo As String = Nothing, Optional ByRef outdT As DateTime = Nothing) As String   ' 2018-08-14
         '-----------------------------------------------------------------
-        Dim retStr As String = FormatDateTime(dTc, DateFormat.ShortDate).ToString
+        Dim retStr As String = FormatDateTime(dTc, DateFormat.ShortDate)
         Try
             Dim stime As DateTime = CDate(FormatDateTime(dTc, DateFormat.ShortDate))
             retStr = Format(stime.Year, "0000") & "-" & Format(stime.Month, "00") & "-" & Format(stime.Day, "00")
