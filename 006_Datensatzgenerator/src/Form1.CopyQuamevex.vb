@@ -225,7 +225,7 @@ Partial Public Class Form1
             For i = 0 To CInt(txtQuamevexAnzahl.Text) - 1
                 ' The check runs before each row is added, so a position equal to Laenge is
                 ' accepted. At the first position past the end, rows already added stay and
-                ' Visualisierung.t is not called. Example: Laenge 800, Anfang 100, Schritte 300
+                ' Visualisierung.ZeichneTeil is not called. Example: Laenge 800, Anfang 100, Schritte 300
                 ' and Anzahl 4 add 100, 400, 700 and stop at 1000.
                 If AktuellePosition > Teil.Laenge Then
                     MessageBox.Show("Bearbeitungsposition liegt ausserhalb des Teiles !", "Fehler", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -245,7 +245,7 @@ Partial Public Class Form1
         End If
 
 
-        Visualisierung.t()
+        Visualisierung.ZeichneTeil()
 
     End Sub
 
@@ -259,7 +259,7 @@ Partial Public Class Form1
         Teil = CType(CType(TeiledatenBindingSource.Current, DataRowView).Row, DataSet1.TeiledatenRow)
 
         ' Only the Keine and Abstand options add rows here. With any other option, nothing is
-        ' added but Visualisierung.t still runs.
+        ' added but Visualisierung.ZeichneTeil still runs.
         If optBabposKeine.Checked Then
             Dim Bearbeitungsposition = DataSet1.Bearbeitungen.NewBearbeitungenRow()
             Bearbeitungsposition.TeilID = Teil.TeilID
@@ -292,7 +292,7 @@ Partial Public Class Form1
 
         End If
 
-        Visualisierung.t()
+        Visualisierung.ZeichneTeil()
     End Sub
 
     Private Sub cmdQuamevexMitte_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdQuamevexMitte.Click
@@ -335,11 +335,11 @@ Partial Public Class Form1
             Next
         End If
 
-        Visualisierung.t()
+        Visualisierung.ZeichneTeil()
     End Sub
 
     Private Sub Start_Visualisierung() Handles dgvTeiledaten.SelectionChanged
-        Visualisierung.t()
+        Visualisierung.ZeichneTeil()
     End Sub
 
     Private Sub cmdQuamevexKopieren_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdQuamevexKopieren.Click

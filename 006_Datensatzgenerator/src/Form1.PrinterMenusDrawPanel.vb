@@ -494,7 +494,7 @@ Partial Public Class Form1
             ' only for display.
             _XMarkPos += (CDbl(e.Delta) / CDbl(SystemInformation.MouseWheelScrollDelta)) / 4.375
             txtmouse.Text = CStr(Math.Round((4.375 * _XMarkPos) - 20.0))
-            Visualisierung.t()
+            Visualisierung.ZeichneTeil()
 
         End If
     End Sub
@@ -525,19 +525,19 @@ Partial Public Class Form1
     End Sub
 
     Private Sub _Zeichnen(sender As Object, e As PaintEventArgs) Handles panZeichen.Paint
-        Visualisierung.t()
+        Visualisierung.ZeichneTeil()
     End Sub
 
     Private Sub _Marker()
         If _XMark Then
             _XMark = False
-            Visualisierung.t()
+            Visualisierung.ZeichneTeil()
         Else
             _XMark = True
             ' Turning the marker on moves it to the clicked X; turning it off keeps _XMarkPos for
             ' the right double-click.
             _XMarkPos = _ClickMouseEvent.X
-            Visualisierung.t()
+            Visualisierung.ZeichneTeil()
         End If
 
     End Sub

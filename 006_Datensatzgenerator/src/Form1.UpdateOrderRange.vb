@@ -455,7 +455,7 @@ Partial Public Class Form1
                     position += CDbl(txtQuamevexSchritte.Text)
                 Next
             End If
-            Visualisierung.t()
+            Visualisierung.ZeichneTeil()
         End If
     End Sub
 

@@ -5,7 +5,7 @@ Module Visualisierung
     ''' CreateGraphics. Nothing is kept, so a repaint of the panel erases it and this must be called
     ''' again. Any exception ends drawing silently, leaving a partial or blank preview.
     ''' </summary>
-    Public Sub t()
+    Public Sub ZeichneTeil()
         ' The panel is cleared before any checks, so a zero length or a missing current row leaves
         ' it empty rather than showing the previous part.
         Dim g As Graphics = Form1.panZeichen.CreateGraphics
