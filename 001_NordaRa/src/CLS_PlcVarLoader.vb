@@ -219,14 +219,12 @@ Public Class CLS_PlcVarLoader
 
         Public Overrides Function ToString() As String
             Dim T As String = ""
-            Dim U As String
             If Decoration <> "" Then T = Decoration & ": "
             T &= Name
             T = T.PadRight(40)
             If IsDefinedInLibrary = 1 Then T += " <LIB>"
             If FbParameter <> "" Then T &= " <" & FbParameter & "(" & VarClass & ")>"
-            U = T
-            Return U
+            Return T
         End Function
     End Structure
 

@@ -4,8 +4,7 @@ Module MOD_GetNodeName
     ''' The node text is the label, a colon and the value, e.g. "Länge: 120".
     ''' </summary>
     Public Function GetNodeName(ByVal Deutsch As String, ByVal Value As String) As TreeNode
-        Dim T As New TreeNode(Deutsch & ": " & Value)
-        Return T
+        Return New TreeNode(Deutsch & ": " & Value)
     End Function
 
 End Module

@@ -48,8 +48,7 @@ Public Module Mod_Resourcen
     End Function
     Public Function Base64ToImage(ByVal S As String) As Image
         Dim StrMemory As MemoryStream = New MemoryStream(Convert.FromBase64String(S))
-        Dim Image As Image = New Bitmap(StrMemory)
-        Return Image
+        Return New Bitmap(StrMemory)
     End Function
 
     Public Function GetVersionFromResource() As String
