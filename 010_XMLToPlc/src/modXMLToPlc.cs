@@ -51,8 +51,8 @@ namespace XMLToPlc
 			DataSet xmlData = null;
 			DataSet dataSet = new DataSet("dataentry");
 			bool first = false;
-			int num = 0;
-			string text = "";
+			int barNo = 0;
+			string jobName = "";
 			destJobPath = "";
 			result = 0;
 			sErr = "";
@@ -99,7 +99,7 @@ namespace XMLToPlc
 				{
 					xmlData.ReadXml(xmlReader);
 				}
-				text = Path.GetFileNameWithoutExtension(fName);
+				jobName = Path.GetFileNameWithoutExtension(fName);
 				try
 				{
 					renameColumns(xmlData);
@@ -132,8 +132,8 @@ namespace XMLToPlc
 				}
 				try
 				{
-					aktJob = text;
-					insertJobName(xmlData, text);
+					aktJob = jobName;
+					insertJobName(xmlData, jobName);
 				}
 				catch (Exception ex11)
 				{
@@ -249,16 +249,16 @@ namespace XMLToPlc
 						}
 						try
 						{
-							int num2 = 40;
-							while (num2 > 0)
+							int waitCount = 40;
+							while (waitCount > 0)
 							{
 								if (!Directory.Exists(destJobPath))
 								{
-									num2 = 0;
+									waitCount = 0;
 									break;
 								}
 								Thread.Sleep(100);
-								num2--;
+								waitCount--;
 							}
 						}
 						catch (Exception ex23)
@@ -297,11 +297,11 @@ namespace XMLToPlc
 							DataRow dataRow = (DataRow)enumerator.Current;
 							try
 							{
-								text = Conversions.ToString(dataRow["job"]);
-								num = Conversions.ToInteger(dataRow["BarNo"]);
-								if (Strings.StrComp(text, "", CompareMethod.Text) != 0 & num != 0)
+								jobName = Conversions.ToString(dataRow["job"]);
+								barNo = Conversions.ToInteger(dataRow["BarNo"]);
+								if (Strings.StrComp(jobName, "", CompareMethod.Text) != 0 & barNo != 0)
                                 {
-                                    writeBarsXML(ref first, text, dataSet, num);
+                                    writeBarsXML(ref first, jobName, dataSet, barNo);
                                 }
                             }
 							catch (Exception ex29)
@@ -321,11 +321,11 @@ namespace XMLToPlc
 							DataRow dataRow2 = (DataRow)enumerator2.Current;
 							try
 							{
-								string text2 = Conversions.ToString(dataRow2["job"]);
-								int num2 = Conversions.ToInteger(dataRow2["PieceNo"]);
-								if (Strings.StrComp(text2, "", CompareMethod.Text) != 0 & num2 != 0)
+								string printJob = Conversions.ToString(dataRow2["job"]);
+								int pieceNo = Conversions.ToInteger(dataRow2["PieceNo"]);
+								if (Strings.StrComp(printJob, "", CompareMethod.Text) != 0 & pieceNo != 0)
                                 {
-                                    writePrintXML(ref first, text2, dataSet, num2);
+                                    writePrintXML(ref first, printJob, dataSet, pieceNo);
                                 }
                             }
 							catch (Exception ex31)
@@ -369,14 +369,14 @@ namespace XMLToPlc
 					sErr = ex37.ToString();
 					ProjectData.ClearProjectError();
 				}
-				string text3 = sErr;
+				string firstErrLine = sErr;
 				string[] array;
-				array = text3.Split(new char[]
+				array = firstErrLine.Split(new char[]
 				{
 					'\r'
 				});
-				text3 = array[0];
-				Interaction.MsgBox(" Error generate XML data: " + fName + "\r\n" + text3, MsgBoxStyle.SystemModal, null);
+				firstErrLine = array[0];
+				Interaction.MsgBox(" Error generate XML data: " + fName + "\r\n" + firstErrLine, MsgBoxStyle.SystemModal, null);
 				string path = fName + ".er.txt";
 				if (Strings.StrComp(destJobPath, "", CompareMethod.Text) != 0)
 				{
@@ -454,19 +454,19 @@ namespace XMLToPlc
 				DataView dataView2 = new DataView();
 				DataView dataView3 = new DataView();
 				DataSet dataSet = new DataSet("dataentry");
-				int num = 0;
-				double num2 = 0.0;
-				double num3 = 0.0;
+				int rowIndex = 0;
+				double givenRestLength = 0.0;
+				double restLength = 0.0;
 				dataView = tds.Tables["Bar"].DefaultView;
 				dataView.RowFilter = "BarNo=" + Conversions.ToString(bar);
 				try
 				{
-					num2 = Conversion.Val(dataView[0]["RestLength"].ToString());
+					givenRestLength = Conversion.Val(dataView[0]["RestLength"].ToString());
 				}
 				catch (Exception ex3)
 				{
 					ProjectData.SetProjectError(ex3);
-					num2 = 0.0;
+					givenRestLength = 0.0;
 					ProjectData.ClearProjectError();
 				}
 				tbl = dataView.ToTable();
@@ -477,29 +477,29 @@ namespace XMLToPlc
 					dataView2 = tds.Tables["Piece"].DefaultView;
 					dataView2.RowFilter = "BarNo=" + Conversions.ToString(bar);
 					tbl2 = dataView2.ToTable();
-					num = 0;
+					rowIndex = 0;
 					System.Collections.IEnumerator enumerator = tbl2.Rows.GetEnumerator();
 					while (enumerator.MoveNext())
 					{
 						DataRow dataRow = (DataRow)enumerator.Current;
-						dataRow["index"] = num;
-						num = checked(num + 1);
-						num3 += Conversion.Val(RuntimeHelpers.GetObjectValue(dataRow["Length"])) + 10.0;
+						dataRow["index"] = rowIndex;
+						rowIndex = checked(rowIndex + 1);
+						restLength += Conversion.Val(RuntimeHelpers.GetObjectValue(dataRow["Length"])) + 10.0;
 					}
 					dataSet.Tables.Add(tbl2);
-					if (num2 > 0.0)
+					if (givenRestLength > 0.0)
 					{
-						num3 = num2;
+						restLength = givenRestLength;
 					}
 					else
 					{
-						num3 = Conversion.Val(tbl.Rows[0]["Length"].ToString()) - num3;
-						if (num3 == -10.0)
+						restLength = Conversion.Val(tbl.Rows[0]["Length"].ToString()) - restLength;
+						if (restLength == -10.0)
 						{
-							num3 = 0.0;
+							restLength = 0.0;
 						}
 					}
-					tbl.Rows[0]["RestLength"] = num3;
+					tbl.Rows[0]["RestLength"] = restLength;
 				}
 				if (tds.Tables.Contains("Tool"))
 				{
@@ -519,13 +519,13 @@ namespace XMLToPlc
 					dataView3 = tds.Tables["Tool"].DefaultView;
 					dataView3.RowFilter = rowFilter;
 					tbl3 = dataView3.ToTable();
-					num = 0;
+					rowIndex = 0;
 					System.Collections.IEnumerator enumerator3 = tbl3.Rows.GetEnumerator();
 					while (enumerator3.MoveNext())
 					{
 						DataRow dataRow2 = (DataRow)enumerator3.Current;
-						dataRow2["index"] = num;
-						num = checked(num + 1);
+						dataRow2["index"] = rowIndex;
+						rowIndex = checked(rowIndex + 1);
 					}
 					dataSet.Tables.Add(tbl3);
 				}
@@ -550,7 +550,7 @@ namespace XMLToPlc
 				DataView dataView2 = new DataView();
 				DataView dataView3 = new DataView();
 				DataSet dataSet = new DataSet("dataentry");
-				int num = 0;
+				int rowIndex = 0;
 				if (tds.Tables.Contains("Piece"))
 				{
 					dataView2 = tds.Tables["Piece"].DefaultView;
@@ -564,13 +564,13 @@ namespace XMLToPlc
 					dataView3 = tds.Tables["Tool"].DefaultView;
 					dataView3.RowFilter = "PieceNo=" + Conversions.ToString(piece);
 					tbl3 = dataView3.ToTable();
-					num = 0;
+					rowIndex = 0;
 					System.Collections.IEnumerator enumerator = tbl3.Rows.GetEnumerator();
 					while (enumerator.MoveNext())
 					{
 						DataRow dataRow = (DataRow)enumerator.Current;
-						dataRow["index"] = num;
-						num = checked(num + 1);
+						dataRow["index"] = rowIndex;
+						rowIndex = checked(rowIndex + 1);
 					}
 					dataSet.Tables.Add(tbl3);
 				}
@@ -674,9 +674,9 @@ namespace XMLToPlc
 				DataTable dataTable = null;
 				DataView dataView = new DataView();
 				DataSet dataSet = new DataSet("dataentry");
-				int num = 0;
+				int rowIndex = 0;
 				ArrayList arrayList = new ArrayList();
-				int num2 = 0;
+				int barCount = 0;
 				dataView = ds.Tables["Bar"].DefaultView;
 				dataView.RowFilter = "";
 				arrayList.Add("Job");
@@ -698,7 +698,7 @@ namespace XMLToPlc
 					dataColumn2.ColumnMapping = MappingType.Attribute;
 					dataTable.Columns.Add(dataColumn2);
 				}
-				num = 0;
+				rowIndex = 0;
 				System.Collections.IEnumerator enumerator = dataTable.Rows.GetEnumerator();
 				while (enumerator.MoveNext())
 				{
@@ -715,12 +715,12 @@ namespace XMLToPlc
 						Conversions.ToString(Conversion.Val(dataRow["Length"].ToString()))
 					});
 					dataRow["Count"] = dataView.Count;
-					dataRow["index"] = num;
-					num = checked(num + 1);
-					num2 = checked(num2 + dataView.Count);
+					dataRow["index"] = rowIndex;
+					rowIndex = checked(rowIndex + 1);
+					barCount = checked(barCount + dataView.Count);
 				}
 				dataView.RowFilter = "";
-				if (num2 != dataView.Count)
+				if (barCount != dataView.Count)
 				{
 					sErr = "Error write SumBars Count not equal!";
 				}
@@ -821,22 +821,22 @@ namespace XMLToPlc
 						while (enumerator2.MoveNext())
 						{
 							DataColumn dataColumn = (DataColumn)enumerator2.Current;
-							bool flag = false;
+							bool isDecimal = false;
 							string key = dataColumn.Caption.ToUpper();
 							if (colDecimalEq.ContainsKey(key))
 							{
-								flag = true;
+								isDecimal = true;
 							}
 							Dictionary<string, string>.KeyCollection.Enumerator enumerator3 = colDecimalIn.Keys.GetEnumerator();
 							while (enumerator3.MoveNext())
 							{
-								string text = enumerator3.Current;
-								if (key.IndexOf(text) >= 0)
+								string namePart = enumerator3.Current;
+								if (key.IndexOf(namePart) >= 0)
 								{
-									flag = true;
+									isDecimal = true;
 								}
 							}
-							if (flag)
+							if (isDecimal)
 							{
 								System.Collections.IEnumerator enumerator4 = dataTable.Rows.GetEnumerator();
 								while (enumerator4.MoveNext())
@@ -873,32 +873,32 @@ namespace XMLToPlc
 		{
 			try
 			{
-				string text = row[cap].ToString();
-				double num = 0.0;
-				if (Strings.Len(text) > 0)
+				string value = row[cap].ToString();
+				double number = 0.0;
+				if (Strings.Len(value) > 0)
 				{
 					if (Operators.CompareString(CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator, ",", false) == 0)
 					{
-						num = Conversions.ToDouble(row[cap].ToString().Replace(".", ","));
+						number = Conversions.ToDouble(row[cap].ToString().Replace(".", ","));
 					} else {
-						num = Conversions.ToDouble(row[cap].ToString().Replace(",", "."));
+						number = Conversions.ToDouble(row[cap].ToString().Replace(",", "."));
 					}
-					row[cap] = num;
+					row[cap] = number;
 				}
 			}
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				string text = "";
+				string rowLabel = "";
 				try
 				{
 					if (row.Table.Columns.Contains("BarNo"))
 					{
-						text = "Bar=" + row["BarNo"].ToString();
+						rowLabel = "Bar=" + row["BarNo"].ToString();
 					}
 					if (row.Table.Columns.Contains("PieceNo"))
 					{
-						text = " Piece=" + row["PieceNo"].ToString();
+						rowLabel = " Piece=" + row["PieceNo"].ToString();
 					}
 				}
 				catch (Exception ex3)
@@ -910,7 +910,7 @@ namespace XMLToPlc
 				{
 					row.Table.TableName,
 					"  ",
-					text,
+					rowLabel,
 					"  ",
 					cap,
 					"=",
@@ -988,8 +988,8 @@ namespace XMLToPlc
 					DataTable dataTable = (DataTable)enumerator.Current;
 					try
 					{
-						string text = dataTable.TableName.ToUpper();
-						switch (text)
+						string tableName = dataTable.TableName.ToUpper();
+						switch (tableName)
 						{
 							case "DATEI":
 							case "FILE":
@@ -1477,7 +1477,7 @@ namespace XMLToPlc
 
 		private static void addRelVal(DataSet ds, string tName, string cap, bool recurs)
 		{
-			bool flag = false;
+			bool columnAdded = false;
 			try
 			{
 				if (ds.Tables.Contains(tName))
@@ -1490,7 +1490,7 @@ namespace XMLToPlc
 							dataColumn.DefaultValue = "";
 							dataColumn.ColumnMapping = MappingType.Element;
 							ds.Tables[tName].Columns.Add(dataColumn);
-							flag = true;
+							columnAdded = true;
 						}
 					}
 					catch (Exception ex)
@@ -1508,7 +1508,7 @@ namespace XMLToPlc
 							DataRow dataRow = (DataRow)enumerator.Current;
 							try
 							{
-								if (!flag)
+								if (!columnAdded)
 								{
 									string val = dataRow[cap].ToString();
 									modXMLToPlc.setRelCapValue(dataRow, cap, val, recurs);
@@ -1520,11 +1520,11 @@ namespace XMLToPlc
 									{
 										if (ds.Tables[tName].Columns.Contains("PieceNo"))
 										{
-											string text = dataRow["PieceNo"].ToString();
+											string pieceNo = dataRow["PieceNo"].ToString();
 											try
 											{
-												dataRow["BarNo"] = text;
-												modXMLToPlc.setRelCapValue(dataRow, cap, text, recurs);
+												dataRow["BarNo"] = pieceNo;
+												modXMLToPlc.setRelCapValue(dataRow, cap, pieceNo, recurs);
 											}
 											catch (Exception ex3)
 											{
@@ -1627,7 +1627,7 @@ namespace XMLToPlc
 		{
 			try
 			{
-				int num = 0;
+				int rowIndex = 0;
 				if (tbl.ChildRelations.Count == 0)
 				{
 					string tableName = tbl.TableName;
@@ -1641,20 +1641,20 @@ namespace XMLToPlc
 							tbl.Columns.Add(dataColumn);
 						}
 						row["Macro"] = tableName;
-						row["index"] = num;
+						row["index"] = rowIndex;
 					}
 				} else {
-					int num2 = tbl.ChildRelations.Count - 1;
-					while (num2 >= 0)
+					int relationIndex = tbl.ChildRelations.Count - 1;
+					while (relationIndex >= 0)
 					{
-						DataRelation dataRelation = tbl.ChildRelations[num2];
+						DataRelation dataRelation = tbl.ChildRelations[relationIndex];
 						try
 						{
-							string tableName2 = dataRelation.ChildTable.TableName;
-							if (Operators.CompareString(tableName2, "", false) != 0)
+							string childTableName = dataRelation.ChildTable.TableName;
+							if (Operators.CompareString(childTableName, "", false) != 0)
 							{
-								string a = tableName2.ToUpper();
-								if ((Operators.CompareString(a, "PROFILEHEADER", false) != 0 && Operators.CompareString(a, "PROFILESTEELHEADER", false) != 0 && Operators.CompareString(a, "PROFILESTEELDATA", false) != 0 && Operators.CompareString(a, "TOOL", false) != 0 && Operators.CompareString(a, "STEELTOOL", false) != 0) && row.GetChildRows(dataRelation.RelationName).Length > 0)
+								string upperName = childTableName.ToUpper();
+								if ((Operators.CompareString(upperName, "PROFILEHEADER", false) != 0 && Operators.CompareString(upperName, "PROFILESTEELHEADER", false) != 0 && Operators.CompareString(upperName, "PROFILESTEELDATA", false) != 0 && Operators.CompareString(upperName, "TOOL", false) != 0 && Operators.CompareString(upperName, "STEELTOOL", false) != 0) && row.GetChildRows(dataRelation.RelationName).Length > 0)
 								{
 									if (!dataRelation.ChildTable.Columns.Contains("Macro"))
 									{
@@ -1667,13 +1667,13 @@ namespace XMLToPlc
 									for (int i = 0; i < childRows.Length; i++)
 									{
 										DataRow dataRow = childRows[i];
-										dataRow["Macro"] = tableName2;
-										dataRow["index"] = num;
-										num = checked(num + 1);
+										dataRow["Macro"] = childTableName;
+										dataRow["index"] = rowIndex;
+										rowIndex = checked(rowIndex + 1);
 									}
 									if (Operators.CompareString(copyToTbl, "", false) != 0)
 									{
-										modXMLToPlc.copyRow(dataRelation, copyToTbl, tableName2);
+										modXMLToPlc.copyRow(dataRelation, copyToTbl, childTableName);
 									}
 								}
 							}
@@ -1683,7 +1683,7 @@ namespace XMLToPlc
 							ProjectData.SetProjectError(ex);
 							ProjectData.ClearProjectError();
 						}
-						num2 = checked(num2 - 1);
+						relationIndex = checked(relationIndex - 1);
 					}
 				}
 			}
@@ -1747,7 +1747,7 @@ namespace XMLToPlc
 					dataColumn4.ColumnMapping = MappingType.Attribute;
 					dataTable.Columns.Add(dataColumn4);
 				}
-				int num = 0;
+				int rowIndex = 0;
 				System.Collections.IEnumerator enumerator2 = rel.ChildTable.Rows.GetEnumerator();
 				while (enumerator2.MoveNext())
 				{
@@ -1770,9 +1770,9 @@ namespace XMLToPlc
 							}
 						}
 						dataRow2["Macro"] = upr;
-						dataRow2["index"] = num;
+						dataRow2["index"] = rowIndex;
 						dataTable.Rows.Add(dataRow2);
-						num = checked(num + 1);
+						rowIndex = checked(rowIndex + 1);
 					}
 					catch (Exception ex5)
 					{
@@ -1783,11 +1783,11 @@ namespace XMLToPlc
 				}
 				try
 				{
-					int num2 = rel.ChildTable.ChildRelations.Count - 1;
-					while (num2 >= 0)
+					int relationIndex = rel.ChildTable.ChildRelations.Count - 1;
+					while (relationIndex >= 0)
 					{
-						modXMLToPlc.delConstrain(rel.ChildTable.ChildRelations[num2].ChildTable);
-						num2 = checked(num2 - 1);
+						modXMLToPlc.delConstrain(rel.ChildTable.ChildRelations[relationIndex].ChildTable);
+						relationIndex = checked(relationIndex - 1);
 					}
 				}
 				catch (Exception ex7)
@@ -1821,11 +1821,11 @@ namespace XMLToPlc
 			{
 				if (tbl.ChildRelations.Count > 0)
 				{
-					for (short num = checked((short)(tbl.ChildRelations.Count - 1)); num >= 0; num = checked((short)(num - 1)))
+					for (short relationIndex = checked((short)(tbl.ChildRelations.Count - 1)); relationIndex >= 0; relationIndex = checked((short)(relationIndex - 1)))
 					{
 						try
 						{
-							tbl.ChildRelations[(int)num].ChildTable.Constraints.Remove(tbl.ChildRelations[(int)num].RelationName);
+							tbl.ChildRelations[(int)relationIndex].ChildTable.Constraints.Remove(tbl.ChildRelations[(int)relationIndex].RelationName);
 						}
 						catch (Exception ex)
 						{
@@ -1834,7 +1834,7 @@ namespace XMLToPlc
 						}
 						try
 						{
-							tbl.ChildRelations.RemoveAt((int)num);
+							tbl.ChildRelations.RemoveAt((int)relationIndex);
 						}
 						catch (Exception ex3)
 						{
@@ -1870,7 +1870,7 @@ namespace XMLToPlc
 						}
 						try
 						{
-							tbl.DataSet.Tables.Remove(tbl.ChildRelations[(int)num].ChildTable.TableName);
+							tbl.DataSet.Tables.Remove(tbl.ChildRelations[(int)relationIndex].ChildTable.TableName);
 						}
 						catch (Exception ex11)
 						{
@@ -1918,13 +1918,13 @@ namespace XMLToPlc
 		{
 			try
 			{
-				int num = 0;
+				int rowIndex = 0;
 				System.Collections.IEnumerator enumerator = rows.GetEnumerator();
 				while (enumerator.MoveNext())
 				{
 					DataRow dataRow = (DataRow)enumerator.Current;
-					dataRow["index"] = num;
-					num = checked(num + 1);
+					dataRow["index"] = rowIndex;
+					rowIndex = checked(rowIndex + 1);
 				}
 			}
 			catch (Exception ex)
@@ -2028,27 +2028,27 @@ namespace XMLToPlc
 				while (enumerator.MoveNext())
 				{
 					KeyValuePair<string, string> keyValuePair = enumerator.Current;
-					bool flag = false;
-					bool flag2 = false;
+					bool equalMatch = false;
+					bool validMark = false;
 					string c = keyValuePair.Value;
 					c = c.Trim();
 					if (c == "*")
 					{
-						flag = false;
-						flag2 = true;
+						equalMatch = false;
+						validMark = true;
 					}
 					else if (c == "=")
 					{
-						flag = true;
-						flag2 = true;
+						equalMatch = true;
+						validMark = true;
 					}
 					else
 					{
-						flag2 = false;
+						validMark = false;
 					}
-					if (flag2)
+					if (validMark)
 					{
-						if (flag)
+						if (equalMatch)
 						{
 							colDecimalEq.Add(keyValuePair.Key, keyValuePair.Key);
 						}
@@ -2148,7 +2148,7 @@ namespace XMLToPlc
 
 		private static void createConfigSection(string sSection, string sKey, string sVal, ref Dictionary<string, string> col, Dictionary<string, string> colInsert)
 		{
-			string text = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile;
+			string configFile = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile;
 			try
 			{
 				col = new Dictionary<string, string>();
@@ -2161,7 +2161,7 @@ namespace XMLToPlc
 			try
 			{
 				Configuration configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None);
-				text = configuration.FilePath;
+				configFile = configuration.FilePath;
 			}
 			catch (Exception ex3)
 			{
@@ -2172,9 +2172,9 @@ namespace XMLToPlc
 			{
 				XmlDocument xmlDocument = new XmlDocument();
 				xmlDocument.XmlResolver = null;
-				if (File.Exists(text))
+				if (File.Exists(configFile))
 				{
-					xmlDocument.Load(text);
+					xmlDocument.Load(configFile);
 				}
 				if (xmlDocument.SelectSingleNode("//configuration") == null)
 				{
@@ -2281,7 +2281,7 @@ namespace XMLToPlc
 					ProjectData.SetProjectError(ex11);
 					ProjectData.ClearProjectError();
 				}
-				xmlDocument.Save(text);
+				xmlDocument.Save(configFile);
 				ConfigurationManager.RefreshSection("appconfig/" + sSection);
 			}
 			catch (Exception ex9)
