@@ -1515,8 +1515,7 @@ namespace XMLToPlc
 								}
 								else
 								{
-									string a = cap;
-									if (a == "BarNo")
+									if (cap == "BarNo")
 									{
 										if (ds.Tables[tName].Columns.Contains("PieceNo"))
 										{
