@@ -343,20 +343,20 @@ closeForm:
     ''' error is swallowed.
     ''' </summary>
     Public Function deleteMsgTask(ByVal tpyFile As String)
-        Dim t2pe As String = ""
+        Dim tpeFile As String = ""
         deleteMsgTask = 0
         Try
-            t2pe = System.IO.Path.GetFileNameWithoutExtension(tpyFile)
-            t2pe &= ".tpe"
-            t2pe = System.IO.Path.GetDirectoryName(tpyFile) & "\" & t2pe
+            tpeFile = System.IO.Path.GetFileNameWithoutExtension(tpyFile)
+            tpeFile &= ".tpe"
+            tpeFile = System.IO.Path.GetDirectoryName(tpyFile) & "\" & tpeFile
         Catch ex As Exception
 
         End Try
         Try
-            If File.Exists(t2pe) Then File.Delete(t2pe)
+            If File.Exists(tpeFile) Then File.Delete(tpeFile)
             ' ARRAY[0..99] holds 100 entries, which matches collect_msg_max_msg := 100. Change
             ' both together.
-            File.WriteAllText(t2pe, "<PlcGivenDataInfo><ProjectInfo><Path /><IsLibrary>0</IsLibrary><Title /><Author>TwinCAT TPE Import</Author><Version>1.0</Version><Description>Automatically created by TwinCAT TPE Import</Description></ProjectInfo><DataTypes />" & _
+            File.WriteAllText(tpeFile, "<PlcGivenDataInfo><ProjectInfo><Path /><IsLibrary>0</IsLibrary><Title /><Author>TwinCAT TPE Import</Author><Version>1.0</Version><Description>Automatically created by TwinCAT TPE Import</Description></ProjectInfo><DataTypes />" & _
                                     "<TaskInfos><Task><Name>collect_msg_task</Name><CycleTime>100</CycleTime><Priority>3</Priority><Calls><ProgramCall>COLLECT_MSG</ProgramCall></Calls></Task>" & _
                                     "</TaskInfos><PouInfos><Pou><Name ReplaceExisting=""1"" ReadOnly=""0"">COLLECT_MSG</Name><Interface><![CDATA[PROGRAM COLLECT_MSG" & vbCrLf & "VAR" & vbCrLf & _
                                     "   msgCounter : UDINT;" & vbCrLf & "END_VAR]]></Interface><Implementation><ST>;</ST></Implementation></Pou></PouInfos><Symbols /><WorksheetInfos>" & _
@@ -364,7 +364,7 @@ closeForm:
                                      "collect_msg_current_array : ARRAY[0..99] OF UDINT;" & vbCrLf & "   collect_msg_max_msg : UDINT := 100;" & vbCrLf & "   collect_msg_cur_index : UDINT;" & vbCrLf & _
                                      "   collect_msg_current_prior : DWORD;" & vbCrLf & "END_VAR]]></Interface></GlobalWorksheet></WorksheetInfos></PlcGivenDataInfo>")
             Dim tfrm As New frmMsgBox("Logoff and Logon your Projekt to get effect!" & vbCrLf & "Click OK, when done!", Nothing)
-            If File.Exists(t2pe) Then File.Delete(t2pe)
+            If File.Exists(tpeFile) Then File.Delete(tpeFile)
         Catch ex As Exception
             msgBoxComm("Error deleteMsgTask" & vbCrLf & ex.ToString)
         End Try
