@@ -107,13 +107,13 @@ namespace HMI.Core.AdsConnectivity
         {
             if (ClientPortNo == 851)
             {
-                DeleteAdsNotification("TwinCAT_SystemInfoVarList._AppInfo.OnlineChangeCnt", new TcAdsValueChangedEventHandler(OnOnlineChangeCount));
-                AddAdsNotification(new TcAdsNotificationItem("TwinCAT_SystemInfoVarList._AppInfo.OnlineChangeCnt", new TcAdsValueChangedEventHandler(OnOnlineChangeCount), 400, AdsTransMode.OnChange, null, true));
+                DeleteAdsNotification(PlcConstants.SystemInfoOnlineChangeCountTC3, new TcAdsValueChangedEventHandler(OnOnlineChangeCount));
+                AddAdsNotification(new TcAdsNotificationItem(PlcConstants.SystemInfoOnlineChangeCountTC3, new TcAdsValueChangedEventHandler(OnOnlineChangeCount), 400, AdsTransMode.OnChange, null, true));
             }
             else
             {
-                DeleteAdsNotification(".SystemInfo.onlineChangeCount", new TcAdsValueChangedEventHandler(OnOnlineChangeCount));
-                AddAdsNotification(new TcAdsNotificationItem(".SystemInfo.onlineChangeCount", new TcAdsValueChangedEventHandler(OnOnlineChangeCount), 400, AdsTransMode.OnChange, null, true));
+                DeleteAdsNotification(PlcConstants.SystemInfoOnlineChangeCount, new TcAdsValueChangedEventHandler(OnOnlineChangeCount));
+                AddAdsNotification(new TcAdsNotificationItem(PlcConstants.SystemInfoOnlineChangeCount, new TcAdsValueChangedEventHandler(OnOnlineChangeCount), 400, AdsTransMode.OnChange, null, true));
             }
 
             return base.OnConnect();
