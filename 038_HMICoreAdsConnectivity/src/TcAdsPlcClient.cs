@@ -137,8 +137,8 @@ namespace HMI.Core.AdsConnectivity
 			this.binReadPlcConnect = new AdsBinaryReader(adsStreamPlcConnect);
 			this.CreateSymbolInfoLoader();
 
-            this.DeletePlcDeviceNotification(".SystemInfo.onlineChangeCount", OnOnlineChangeCount);
-			this.AddPlcDeviceNotification(new TcAdsNotificationItem(".SystemInfo.onlineChangeCount", OnOnlineChangeCount, 400, AdsTransMode.OnChange, null));
+            this.DeletePlcDeviceNotification(PlcConstants.SystemInfoOnlineChangeCount, OnOnlineChangeCount);
+			this.AddPlcDeviceNotification(new TcAdsNotificationItem(PlcConstants.SystemInfoOnlineChangeCount, OnOnlineChangeCount, 400, AdsTransMode.OnChange, null));
 
 			this.adsClient.AdsNotification -= OnAdsNotification;
 			this.adsClient.AdsNotification += OnAdsNotification;
@@ -258,7 +258,7 @@ namespace HMI.Core.AdsConnectivity
 
 		private void OnDisConnectPlcObjects() {
 			lock (plcNotificationListLock) {
-				foreach (TcAdsNotificationItem plcVar in plcNotificationList.Where(plcVar => plcVar.Name != ".SystemInfo.onlineChangeCount")) {
+				foreach (TcAdsNotificationItem plcVar in plcNotificationList.Where(plcVar => plcVar.Name != PlcConstants.SystemInfoOnlineChangeCount)) {
 					this.DeleteDeviceNotification(plcVar.NotificationHandle);
 					plcVar.NotificationHandle = 0;
 					plcVar.Symbol = null;
