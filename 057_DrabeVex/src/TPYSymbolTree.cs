@@ -44,9 +44,9 @@ namespace DrabeVex
 			Hashtable knownTypes = new Hashtable();
 			TPYType knownType;
 
-			TPYSymbolTreeNode symbolTreeNode = null, symbolTreeNode2 = null;
+			TPYSymbolTreeNode symbolTreeNode = null, rootNode = null;
 
-			XmlAttribute atype;
+			XmlAttribute decorationAttribute;
 
 			int pos;
 
@@ -80,10 +80,10 @@ namespace DrabeVex
 				// size of 0.
 				size         = long.Parse(bitSizeNode.FirstChild.Value) / 8;
 
-				atype = typeNode.Attributes["Decoration"];
-				if(atype != null)
+				decorationAttribute = typeNode.Attributes["Decoration"];
+				if(decorationAttribute != null)
 				{
-					decoration = atype.Value;
+					decoration = decorationAttribute.Value;
 					typeId = TPYTools.getTypeIdByDecoration(decoration);
 				}
 				else
@@ -118,15 +118,15 @@ namespace DrabeVex
 					// they are stored below the "VAR_GLOBAL" node.
 					//
 					
-					string[] _names = name.Substring(1).Split('.');
+					string[] segments = name.Substring(1).Split('.');
 
-					names = new string[_names.Length+1];
+					names = new string[segments.Length+1];
 					
 					names[0]= "VAR_GLOBAL";
 					
 					for(int i=1;i<names.Length;i++)
 					{
-						names[i] = _names[i-1];
+						names[i] = segments[i-1];
 					}
 				}
 				else
@@ -134,19 +134,19 @@ namespace DrabeVex
 					names = name.Split('.');
 				}
 
-				symbolTreeNode2 = null;
+				rootNode = null;
 				// Only the first segment is looked up, so the tree has one root per name, and the
 				// full path is passed on for the descendants to be inserted.
-				symbolTreeNode2 = this.GetSymbol(names[0]);
-				if(symbolTreeNode2 != null)
+				rootNode = this.GetSymbol(names[0]);
+				if(rootNode != null)
 				{
-					symbolTreeNode2.AddSubSymbols(names,1,symbolTreeNode);
+					rootNode.AddSubSymbols(names,1,symbolTreeNode);
 				}
 				else
 				{
-					symbolTreeNode2 = new TPYSymbolTreeNode(names[0]);
-					this._symbolList.Add(symbolTreeNode2);
-					symbolTreeNode2.AddSubSymbols(names,1,symbolTreeNode);
+					rootNode = new TPYSymbolTreeNode(names[0]);
+					this._symbolList.Add(rootNode);
+					rootNode.AddSubSymbols(names,1,symbolTreeNode);
 				}
 
 			}
@@ -160,22 +160,22 @@ namespace DrabeVex
 		public TPYSymbolTreeNode GetSymbol(string name)
 		{
 			string[] names = name.Split('.');
-			string _name = null;
+			string rootName = null;
 
 			// A leading "." maps to the VAR_GLOBAL root, but names[0] is then empty, so the lookup
 			// below still starts at index 1 with the first real segment.
 			if(name.StartsWith(".")) 
 			{
-				_name = "VAR_GLOBAL";
+				rootName = "VAR_GLOBAL";
 			}
 			else 
 			{
-				_name = names[0];
+				rootName = names[0];
 			}
 			TPYSymbolTreeNode node;
 			foreach(TPYSymbolTreeNode symbolNode in this._symbolList)
 			{
-				if(symbolNode.Name.Equals(_name))
+				if(symbolNode.Name.Equals(rootName))
 				{
 					if(names.Length == 1)
 					{
