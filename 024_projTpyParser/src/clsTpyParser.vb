@@ -204,10 +204,10 @@ closeForm:
                 ' The dump is written even when loadTpy failed, as <name>-<TAG>.dbg beside the
                 ' .tpy file.
                 If debugMode = True Then
-                    Dim ccmp As String = Path.GetDirectoryName(tpyFileName)
-                    ccmp &= "\" & System.IO.Path.GetFileNameWithoutExtension(tpyFile) & "-" & findProp & ".dbg"
-                    If File.Exists(ccmp) Then File.Delete(ccmp)
-                    File.WriteAllText(ccmp, xml.sBD.ToString)
+                    Dim dbgFile As String = Path.GetDirectoryName(tpyFileName)
+                    dbgFile &= "\" & System.IO.Path.GetFileNameWithoutExtension(tpyFile) & "-" & findProp & ".dbg"
+                    If File.Exists(dbgFile) Then File.Delete(dbgFile)
+                    File.WriteAllText(dbgFile, xml.sBD.ToString)
                 End If
             Catch ex As Exception
 
@@ -257,14 +257,14 @@ closeForm:
                                 If cTypParser.TwinCATVersion = 3 Then
                                     System.Diagnostics.Process.Start(New System.Diagnostics.ProcessStartInfo(xml.msgCommand, "open"))
                                 Else
-                                    Dim ccmp As String = Path.GetDirectoryName(tpyFileName)
-                                    ccmp &= "\" & System.IO.Path.GetFileNameWithoutExtension(tpyFile) & ".tpe"
-                                    If File.Exists(ccmp) Then File.Delete(ccmp)
+                                    Dim tpeFile As String = Path.GetDirectoryName(tpyFileName)
+                                    tpeFile &= "\" & System.IO.Path.GetFileNameWithoutExtension(tpyFile) & ".tpe"
+                                    If File.Exists(tpeFile) Then File.Delete(tpeFile)
                                     ' testPro has to be set before the dialog, because autoClose
                                     ' tests that project name.
-                                    If testTwinCatOpen(System.IO.Path.GetFileNameWithoutExtension(ccmp) & ".pro") = True Then
-                                        testPro = System.IO.Path.GetFileNameWithoutExtension(ccmp) & ".pro"
-                                        closeTwinCatWindow(System.IO.Path.GetFileNameWithoutExtension(ccmp) & ".pro")
+                                    If testTwinCatOpen(System.IO.Path.GetFileNameWithoutExtension(tpeFile) & ".pro") = True Then
+                                        testPro = System.IO.Path.GetFileNameWithoutExtension(tpeFile) & ".pro"
+                                        closeTwinCatWindow(System.IO.Path.GetFileNameWithoutExtension(tpeFile) & ".pro")
                                         Dim tfrm As New frmMsgBox("Save and close your PLC Projekt!" & vbCrLf & "Click OK, when done!" & vbCrLf & "Afterwards the PLC will be started automaticly to import the MSG-Task!", AddressOf autoClose)
                                     End If
                                     If File.Exists("C:\TwinCAT\Plc\TCatPlcCtrl.exe") Then
@@ -275,15 +275,15 @@ closeForm:
                                 End If
                             End If
                         Else
-                            Dim ccmp As String = Path.GetDirectoryName(tpyFileName)
-                            ccmp &= "\" & System.IO.Path.GetFileNameWithoutExtension(tpyFile) & ".tpe"
+                            Dim tpeFile As String = Path.GetDirectoryName(tpyFileName)
+                            tpeFile &= "\" & System.IO.Path.GetFileNameWithoutExtension(tpyFile) & ".tpe"
                             ' This path expects a .tpe file beside the .tpy. It is deleted once
                             ' the dialog has been created.
-                            If File.Exists(ccmp) Then
+                            If File.Exists(tpeFile) Then
                                 Dim tfrm As New frmMsgBox("Logoff and Logon your Projekt to import the MSG-Task!" & vbCrLf & "Click OK, when done!" & vbCrLf & "Otherwise your data will be lost!", Nothing)
-                                File.Delete(ccmp)
+                                File.Delete(tpeFile)
                             Else
-                                msgBoxComm("Error Generate MSG-Task! " & vbCrLf & "File:" & ccmp & " not found!")
+                                msgBoxComm("Error Generate MSG-Task! " & vbCrLf & "File:" & tpeFile & " not found!")
                             End If
                         End If
                     End If
