@@ -66,26 +66,18 @@ Module modKonvertData
     Public Function GetTables(ByVal conn As System.Data.OleDb.OleDbConnection) As DataTable
         ' The restrictions are catalog, schema, table name and table type. "TABLE" keeps only user
         ' tables.
-        Dim dt = conn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
-
-        Return dt
+        Return conn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
     End Function
     Public Function GetQuerys(ByVal conn As System.Data.OleDb.OleDbConnection) As DataTable
-        Dim dt = conn.GetOleDbSchemaTable(OleDbSchemaGuid.Views, New Object(2) {})
-
-        Return dt
+        Return conn.GetOleDbSchemaTable(OleDbSchemaGuid.Views, New Object(2) {})
     End Function
     Public Function GetProcedures(ByVal conn As System.Data.OleDb.OleDbConnection) As DataTable
-        Dim dt = conn.GetOleDbSchemaTable(OleDbSchemaGuid.Procedures, New Object(2) {})
-
-        Return dt
+        Return conn.GetOleDbSchemaTable(OleDbSchemaGuid.Procedures, New Object(2) {})
     End Function
 
     Public Function GetDBObjects(ByVal conn As System.Data.OleDb.OleDbConnection) As DataTable
         ' Without a type restriction, every object type that the schema lists is returned.
-        Dim dt = conn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object(2) {})
-
-        Return dt
+        Return conn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object(2) {})
     End Function
     ''' <summary>
     ''' Returns the stored SQL of the named query, or "" if it is not found.
