@@ -114,30 +114,22 @@ Module modEvdaNia
     End Function
 
     Public Function GetTables(ByVal conn As OleDbConnection) As DataTable
-        Dim result As DataTable
         ' The fourth restriction "TABLE" limits the list to user tables.
-        result = conn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
-        Return result
+        Return conn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
     End Function
 
     Public Function GetQuerys(ByVal conn As OleDbConnection) As DataTable
-        Dim result As DataTable
-        result = conn.GetOleDbSchemaTable(OleDbSchemaGuid.Views, New Object(2) {})
-        Return result
+        Return conn.GetOleDbSchemaTable(OleDbSchemaGuid.Views, New Object(2) {})
     End Function
 
 
     Public Function GetProcedures(ByVal conn As OleDbConnection) As DataTable
-        Dim result As DataTable
-        result = conn.GetOleDbSchemaTable(OleDbSchemaGuid.Procedures, New Object(2) {})
-        Return result
+        Return conn.GetOleDbSchemaTable(OleDbSchemaGuid.Procedures, New Object(2) {})
     End Function
 
     Public Function GetDBObjects(ByVal conn As OleDbConnection) As DataTable
-        Dim result As DataTable
         ' Without a type restriction, every table type is listed, not only user tables.
-        result = conn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object(2) {})
-        Return result
+        Return conn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object(2) {})
     End Function
 
     Public Function getQueryText(ByVal conn As OleDbConnection, ByVal queryName As String, Optional ByVal defaultSelectString As String = "") As String
