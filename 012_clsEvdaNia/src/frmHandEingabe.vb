@@ -34,7 +34,7 @@ Friend Class frmHandEingabe
     Private Sub frmHandEingabe_Load(sender As Object, e As EventArgs) Handles MyBase.Load
     End Sub
 
-    Private Sub frmNachfertigung_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub frmHandEingabe_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         Try
             ' A user close only hides the window, so data, clipboard row and instance stay alive
             ' for the next showHandEingabe. Other close reasons release fRes and resG.
