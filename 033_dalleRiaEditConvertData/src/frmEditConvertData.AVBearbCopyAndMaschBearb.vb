@@ -109,14 +109,14 @@ Partial Friend Class frmEditConvertData
                 adapConvert.Dispose()
                 gridSetSelection(gridAVBearb, txtAVBearbNr, "", "")
 
-                infoText = getResText(19, Nothing)
+                infoText = getResText(LOCAL_TEXTID.TXT_AVBAB, Nothing)
                 infoText += " " & txtAVBearbNr & " "
-                infoText += getResText(23, Nothing)
+                infoText += getResText(LOCAL_TEXTID.HINT_INSERT, Nothing)
                 setInfoText()
 
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:202>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:202>")
         End Try
     End Sub
 
@@ -156,14 +156,14 @@ Partial Friend Class frmEditConvertData
                 reloadProfilTab()
                 gridSetSelection(gridProfile, txtProfil, txtFarbe, "")
 
-                infoText = getResText(19, Nothing)
+                infoText = getResText(LOCAL_TEXTID.TXT_AVBAB, Nothing)
                 infoText += " "
-                infoText += getResText(23, Nothing)
+                infoText += getResText(LOCAL_TEXTID.HINT_INSERT, Nothing)
                 setInfoText()
 
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:202-2>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:202-2>")
         End Try
     End Sub
 
@@ -183,14 +183,14 @@ Partial Friend Class frmEditConvertData
                 reloadProfilTab()
                 gridSetSelection(gridProfile, txtProfil, txtFarbe, "")
 
-                infoText = getResText(19, Nothing)
+                infoText = getResText(LOCAL_TEXTID.TXT_AVBAB, Nothing)
                 infoText += " "
-                infoText += getResText(23, Nothing)
+                infoText += getResText(LOCAL_TEXTID.HINT_INSERT, Nothing)
                 setInfoText()
 
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:202-2>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:202-2>")
         End Try
     End Sub
 
@@ -313,7 +313,7 @@ Partial Friend Class frmEditConvertData
             End If
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:202-4>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:202-4>")
         End Try
     End Sub
 
@@ -321,7 +321,7 @@ Partial Friend Class frmEditConvertData
         Dim sconfirm As String
 
         Try
-            sconfirm = getResText(20, Nothing)
+            sconfirm = getResText(LOCAL_TEXTID.TXT_QUAMEVEX, Nothing)
             'grid is empty
             If gridConvertData.Item(gridConvertData.Row, "ID").ToString.Length > 0 Then
                 ' A negative ID marks a row that was added locally with -1 and has no database ID
@@ -331,11 +331,11 @@ Partial Friend Class frmEditConvertData
                 Else
                     'only one element is selected
                     If gridConvertData.SelectedRows.Count <= 1 Then
-                        sconfirm = getResText(20, ":")
+                        sconfirm = getResText(LOCAL_TEXTID.TXT_QUAMEVEX, ":")
                         sconfirm += " " & gridConvertData.Item(gridConvertData.Row, "BearbNr").ToString
                         sconfirm += " / ID:" & gridConvertData.Item(gridConvertData.Row, "ID").ToString
                     End If
-                    Dim answer As DialogResult = valroLix.modABTools.questionAndAnswer(cBase, getResText(17, Nothing).Replace("%s", sconfirm), Nothing, Me.Text, Nothing, Nothing)
+                    Dim answer As DialogResult = valroLix.modABTools.questionAndAnswer(cBase, getResText(LOCAL_TEXTID.QUEST_DEL, Nothing).Replace("%s", sconfirm), Nothing, Me.Text, Nothing, Nothing)
                     If answer = Windows.Forms.DialogResult.Yes Then
 
                         Dim cnt As Integer
@@ -361,7 +361,7 @@ Partial Friend Class frmEditConvertData
                                     .UpdateData()
                                     adapConvertData.Update(dsConvertData.Tables(dsConvertDataTabName))
                                 Next
-                                infoText += getResText(20, Nothing)
+                                infoText += getResText(LOCAL_TEXTID.TXT_QUAMEVEX, Nothing)
 
                                 'geÃ¤ndert am 01.02.2016
                                 'nach dem LÃ¶schen vom Gridinhalt muss man auch die selektion lÃ¶schen
@@ -371,7 +371,7 @@ Partial Friend Class frmEditConvertData
                                 .SelectedRows.Clear()
 
                             Else
-                                infoText = getResText(20, Nothing)
+                                infoText = getResText(LOCAL_TEXTID.TXT_QUAMEVEX, Nothing)
                                 infoText += " " & gridConvertData.Item(gridConvertData.Row, "BearbNr").ToString & " "
 
                                 adapConvertData.DeleteCommand.CommandText = cmdDel & gridConvertData.Item(gridConvertData.Row, "ID").ToString & ";"
@@ -384,7 +384,7 @@ Partial Friend Class frmEditConvertData
                             ' rows were already written one by one inside the loop.
                             adapConvertData.Update(dsConvertData.Tables(dsConvertDataTabName))
 
-                            infoText += getResText(25, Nothing)
+                            infoText += getResText(LOCAL_TEXTID.HINT_DELETED, Nothing)
                             setInfoText()
                         End With
                     Else
@@ -394,7 +394,7 @@ Partial Friend Class frmEditConvertData
             End If
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:303>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:303>")
         End Try
 
 
@@ -428,7 +428,7 @@ Partial Friend Class frmEditConvertData
 
                             '0111:
                             With editEntryBox
-                                preSetMyInputBox(editEntryBox, getResText(7, Nothing), label, Nothing, False)
+                                preSetMyInputBox(editEntryBox, getResText(LOCAL_TEXTID.LBL_NEWBAB, Nothing), label, Nothing, False)
 
                                 .ShowDialog()
 
@@ -442,7 +442,7 @@ Partial Friend Class frmEditConvertData
                 End If
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:304>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:304>")
         End Try
 
     End Sub
@@ -466,7 +466,7 @@ Partial Friend Class frmEditConvertData
                         values(1) = gridConvertData.Item(gridConvertData.Row, "XOffset").ToString
 
                         With copyEntryBox
-                            preSetMyInputBox(copyEntryBox, getResText(10, Nothing).Replace("%s", gridConvertData.Item(gridConvertData.Row, "BearbNr").ToString), label, values, False)
+                            preSetMyInputBox(copyEntryBox, getResText(LOCAL_TEXTID.LBL_CPYBAB, Nothing).Replace("%s", gridConvertData.Item(gridConvertData.Row, "BearbNr").ToString), label, values, False)
 
                             .ShowDialog()
 
@@ -485,7 +485,7 @@ Partial Friend Class frmEditConvertData
 
                 Else
                     'ask for copy the selection
-                    Dim answer As DialogResult = valroLix.modABTools.questionAndAnswer(cBase, getResText(11, Nothing).Replace("%s", gridConvertData.SelectedRows.Count.ToString), Nothing, Me.Text, Nothing, Nothing)
+                    Dim answer As DialogResult = valroLix.modABTools.questionAndAnswer(cBase, getResText(LOCAL_TEXTID.LBL_DBLBAB, Nothing).Replace("%s", gridConvertData.SelectedRows.Count.ToString), Nothing, Me.Text, Nothing, Nothing)
 
                     If answer = Windows.Forms.DialogResult.Yes Then
                         copy_MaschBearb()
@@ -496,7 +496,7 @@ Partial Friend Class frmEditConvertData
 
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:302>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:302>")
         End Try
     End Sub
 
@@ -513,11 +513,11 @@ Partial Friend Class frmEditConvertData
 
                     With copyEntryBox
                         If gridConvertData.SelectedRows.Count = 0 Then
-                            preSetMyInputBox(copyEntryBox, getResText(10, Nothing).Replace("%s", gridConvertData.Item(gridConvertData.Row, "BearbNr").ToString), label, Nothing, False)
+                            preSetMyInputBox(copyEntryBox, getResText(LOCAL_TEXTID.LBL_CPYBAB, Nothing).Replace("%s", gridConvertData.Item(gridConvertData.Row, "BearbNr").ToString), label, Nothing, False)
                         Else
                             ' With a multi-row selection the title carries no BearbNr and the
                             ' input field starts empty.
-                            preSetMyInputBox(copyEntryBox, getResText(10, Nothing).Replace("%s", "").ToString, label, values, False)
+                            preSetMyInputBox(copyEntryBox, getResText(LOCAL_TEXTID.LBL_CPYBAB, Nothing).Replace("%s", "").ToString, label, values, False)
                         End If
 
                         .ShowDialog()
@@ -533,7 +533,7 @@ Partial Friend Class frmEditConvertData
             End If
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:302-2>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:302-2>")
         End Try
     End Sub
 
@@ -584,13 +584,13 @@ Partial Friend Class frmEditConvertData
 
                 gridConvertData.Rebind(True)
 
-                infoText = getResText(20, Nothing)
+                infoText = getResText(LOCAL_TEXTID.TXT_QUAMEVEX, Nothing)
                 infoText += " " & txtBearbNr & " "
-                infoText += getResText(23, Nothing)
+                infoText += getResText(LOCAL_TEXTID.HINT_INSERT, Nothing)
                 setInfoText()
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:304>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:304>")
         End Try
     End Sub
 
@@ -634,13 +634,13 @@ Partial Friend Class frmEditConvertData
 
                 gridConvertData.Rebind(True)
 
-                infoText = getResText(20, Nothing)
+                infoText = getResText(LOCAL_TEXTID.TXT_QUAMEVEX, Nothing)
                 infoText += " " & txtBearbNr & " "
-                infoText += getResText(23, Nothing)
+                infoText += getResText(LOCAL_TEXTID.HINT_INSERT, Nothing)
                 setInfoText()
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:303>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:303>")
         End Try
     End Sub
 
@@ -694,13 +694,13 @@ Partial Friend Class frmEditConvertData
             ' the database assigned.
             adapConvertData.Fill(dsConvertData.Tables(dsConvertDataTabName))
 
-            infoText = getResText(20, Nothing)
+            infoText = getResText(LOCAL_TEXTID.TXT_QUAMEVEX, Nothing)
             infoText += " "
-            infoText += getResText(23, Nothing)
+            infoText += getResText(LOCAL_TEXTID.HINT_INSERT, Nothing)
             setInfoText()
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:303-1>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:303-1>")
         End Try
     End Sub
 
@@ -744,7 +744,7 @@ Partial Friend Class frmEditConvertData
 
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:303-2>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:303-2>")
         End Try
     End Sub
 

@@ -177,7 +177,7 @@ Partial Friend Class frmEditConvertData
         Try
             setFrmColorSchema(0)
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV: 90>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV: 90>")
         End Try
     End Sub
 #End Region
@@ -243,12 +243,12 @@ Partial Friend Class frmEditConvertData
             Else
                 Call lockAllEditFuncs()
                 If aktConn Is Nothing Then
-                    infoText = getResText(31, Nothing)
+                    infoText = getResText(LOCAL_TEXTID.HINT_NOCONVDB, Nothing)
                 End If
             End If
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV: 100>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV: 100>")
             aktConn = Nothing
         End Try
 
@@ -558,7 +558,7 @@ Partial Friend Class frmEditConvertData
                         dsConvertData.Tables(dsConvertDataTabName).Clear()
                         Call adapConvertData.Fill(dsConvertData.Tables(dsConvertDataTabName))
                     Catch ex As Exception
-                        cBase.msgBoxComm(ex, getResText(29, Nothing))
+                        cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing))
                     End Try
 
                     ' The refill resets the grid layout, so restyling is queued through the timer.
@@ -669,7 +669,7 @@ Partial Friend Class frmEditConvertData
 
                     End Select
                 Catch ex As Exception
-                    cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:81>")
+                    cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:81>")
                 End Try
 
 

@@ -78,9 +78,9 @@ Partial Friend Class frmEditConvertData
                     If myGrid.DataMember = dsConvertFormelTabName Then
                         ' The generated key is the resource text, a hyphen and the current date
                         ' and time.
-                        myGrid.Item(myGrid.Row, 0) = getResText(22, "") & "-" & Now
+                        myGrid.Item(myGrid.Row, 0) = getResText(LOCAL_TEXTID.TXT_FORMEL, "") & "-" & Now
                     Else
-                        myGrid.Item(myGrid.Row, 0) = getResText(21, "") & "-" & Now
+                        myGrid.Item(myGrid.Row, 0) = getResText(LOCAL_TEXTID.TXT_MAKRO, "") & "-" & Now
                     End If
                 End If
             End If
@@ -96,9 +96,9 @@ Partial Friend Class frmEditConvertData
             Dim myGrid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = sender
             If myGrid.Item(myGrid.Row, 0).ToString.Length = 0 Then
                 If myGrid.DataMember = dsConvertFormelTabName Then
-                    myGrid.Item(myGrid.Row, 0) = getResText(22, "") & "-" & Now
+                    myGrid.Item(myGrid.Row, 0) = getResText(LOCAL_TEXTID.TXT_FORMEL, "") & "-" & Now
                 Else
-                    myGrid.Item(myGrid.Row, 0) = getResText(21, "") & "-" & Now
+                    myGrid.Item(myGrid.Row, 0) = getResText(LOCAL_TEXTID.TXT_MAKRO, "") & "-" & Now
                 End If
             End If
         Catch ex As Exception
@@ -290,15 +290,15 @@ Partial Friend Class frmEditConvertData
                     If selRows.Count > 0 Then
                         selectFound = True
                         If selStr2.Length > 0 Then
-                            If withMsg Then ShowHintMsgBox(getResText(18, "") & getResText(26, Nothing).Replace("%s", selStr1 & "/" & selStr2), Nothing, Text, Me, "$1000$", 20)
+                            If withMsg Then ShowHintMsgBox(getResText(LOCAL_TEXTID.TXT_PRF, "") & getResText(LOCAL_TEXTID.HINT_NAMEEXIST, Nothing).Replace("%s", selStr1 & "/" & selStr2), Nothing, Text, Me, "$1000$", 20)
                         Else
-                            If withMsg Then ShowHintMsgBox(getResText(18, "") & getResText(26, Nothing).Replace("%s", selStr1), Nothing, Text, Me, "$1000$", 20)
+                            If withMsg Then ShowHintMsgBox(getResText(LOCAL_TEXTID.TXT_PRF, "") & getResText(LOCAL_TEXTID.HINT_NAMEEXIST, Nothing).Replace("%s", selStr1), Nothing, Text, Me, "$1000$", 20)
                         End If
                     End If
                 Case dsConvertAVBearbTabName
                     selRows = dsConvertData.Tables(dsConvertAVBearbTabName).Select("AVBearbNr='" & selStr1 & "'")
                     If selRows.Count > 0 Then
-                        If withMsg Then ShowHintMsgBox(getResText(19, "") & getResText(26, Nothing).Replace("%s", selStr1), Nothing, Text, Me, "$1000$", 20)
+                        If withMsg Then ShowHintMsgBox(getResText(LOCAL_TEXTID.TXT_AVBAB, "") & getResText(LOCAL_TEXTID.HINT_NAMEEXIST, Nothing).Replace("%s", selStr1), Nothing, Text, Me, "$1000$", 20)
                         selectFound = True
                     End If
                 Case dsConvertDataTabName
@@ -307,7 +307,7 @@ Partial Friend Class frmEditConvertData
                         If selStr2.Length > 0 Then
                             selRows = dsConvertData.Tables(dsConvertProfilTabName).Select("ProfilName='" & selStr1 & "' AND Farbe='" & selStr2 & "'")
                             If selRows.Count > 0 Then
-                                If withMsg Then ShowHintMsgBox(getResText(18, "") & getResText(26, Nothing).Replace("%s", selStr1 & "/" & selStr2), Nothing, Text, Me, "$1000$", 20)
+                                If withMsg Then ShowHintMsgBox(getResText(LOCAL_TEXTID.TXT_PRF, "") & getResText(LOCAL_TEXTID.HINT_NAMEEXIST, Nothing).Replace("%s", selStr1 & "/" & selStr2), Nothing, Text, Me, "$1000$", 20)
                                 selectFound = True
                             End If
                             If selectFound AndAlso selStr3.Length > 0 Then
@@ -326,13 +326,13 @@ Partial Friend Class frmEditConvertData
                 Case dsConvertFormelTabName
                     selRows = dsConvertData.Tables(dsConvertFormelTabName).Select("Formelname='" & selStr1 & "'")
                     If selRows.Count > 0 Then
-                        If withMsg Then ShowHintMsgBox(getResText(22, "") & getResText(26, Nothing).Replace("%s", selStr1), Nothing, "Hint", Nothing, "$1000$", 20)
+                        If withMsg Then ShowHintMsgBox(getResText(LOCAL_TEXTID.TXT_FORMEL, "") & getResText(LOCAL_TEXTID.HINT_NAMEEXIST, Nothing).Replace("%s", selStr1), Nothing, "Hint", Nothing, "$1000$", 20)
                         selectFound = True
                     End If
                 Case dsConvertMacroNameTabName
                     selRows = dsConvertData.Tables(dsConvertMacroNameTabName).Select("Macro='" & selStr1 & "'")
                     If selRows.Count > 0 Then
-                        If withMsg Then ShowHintMsgBox(getResText(21, "") & getResText(26, Nothing).Replace("%s", selStr1), Nothing, "Hint", Nothing, "$1000$", 20)
+                        If withMsg Then ShowHintMsgBox(getResText(LOCAL_TEXTID.TXT_MAKRO, "") & getResText(LOCAL_TEXTID.HINT_NAMEEXIST, Nothing).Replace("%s", selStr1), Nothing, "Hint", Nothing, "$1000$", 20)
                         selectFound = True
                     End If
             End Select

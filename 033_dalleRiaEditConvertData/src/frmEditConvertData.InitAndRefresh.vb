@@ -132,7 +132,7 @@ Partial Friend Class frmEditConvertData
                 ' showProfilTab then receives Nothing.
                 aktConn.Open()
                 ' The %s placeholder in resource text 30 is replaced by the database file name.
-                infoText = getResText(30).Replace("%s", "konvert.mdb")
+                infoText = getResText(LOCAL_TEXTID.HINT_CONVDB).Replace("%s", "konvert.mdb")
             Catch
                 aktConn = Nothing
             End Try
@@ -141,7 +141,7 @@ Partial Friend Class frmEditConvertData
             aktEditGrid = gridProfile.DataMember
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29) & " <CONV:10-1")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR) & " <CONV:10-1")
         End Try
     End Sub
 #End Region
@@ -205,13 +205,13 @@ Partial Friend Class frmEditConvertData
                 If txtEditor IsNot Nothing Then txtEditor.BackColor = CType(colorSchemaData.getDataFromSchema(SCHEMADATA_ID.clrBackSelectCell, False, 25, BaseGridDisplFormat.DefaultGridSelectedCellColor), System.Drawing.Color)
 
                 '* set the grid-style from changed schema
-                If gridProfile IsNot Nothing Then Call modABTools.Grid_SetToColorSchema(gridProfile, colorSchemaData, init_call, getResText(0), dsCaptionHeight)
+                If gridProfile IsNot Nothing Then Call modABTools.Grid_SetToColorSchema(gridProfile, colorSchemaData, init_call, getResText(LOCAL_TEXTID.TXT_HEADER_PRF), dsCaptionHeight)
                 ' The AV and convert grids get no caption text, only the caption height. The
                 ' formula and macro grids below get a caption text but no height.
                 If gridAVBearb IsNot Nothing Then Call modABTools.Grid_SetToColorSchema(gridAVBearb, colorSchemaData, init_call, , dsCaptionHeight)
                 If gridConvertData IsNot Nothing Then Call modABTools.Grid_SetToColorSchema(gridConvertData, colorSchemaData, init_call, , dsCaptionHeight)
-                If gridFormeln IsNot Nothing Then Call modABTools.Grid_SetToColorSchema(gridFormeln, colorSchemaData, init_call, getResText(3))
-                If gridMacroName IsNot Nothing Then Call modABTools.Grid_SetToColorSchema(gridMacroName, colorSchemaData, init_call, getResText(4))
+                If gridFormeln IsNot Nothing Then Call modABTools.Grid_SetToColorSchema(gridFormeln, colorSchemaData, init_call, getResText(LOCAL_TEXTID.TXT_HEADER_FORMELN))
+                If gridMacroName IsNot Nothing Then Call modABTools.Grid_SetToColorSchema(gridMacroName, colorSchemaData, init_call, getResText(LOCAL_TEXTID.TXT_HEADER_MACRONAME))
             End If
 
             ' Fonts are applied on every call, even when the schema was not reloaded. Only the
@@ -333,7 +333,7 @@ Partial Friend Class frmEditConvertData
         Try
             If aktConn IsNot Nothing Then
                 ' The profile grid caption is set only when the DB connection is open.
-                If gridProfile IsNot Nothing Then gridProfile.Caption = getResText(0)
+                If gridProfile IsNot Nothing Then gridProfile.Caption = getResText(LOCAL_TEXTID.TXT_HEADER_PRF)
             End If
             Call setFixFieldText()
         Catch
@@ -431,7 +431,7 @@ Partial Friend Class frmEditConvertData
                 ' to the DB, using the current column.
                 If gridProfile.RowCount > 0 Then
                     If gridConvertData.DataChanged Then
-                        Dim ret = questionAndAnswer(cBase, getResText(27), Nothing, Me.Text)
+                        Dim ret = questionAndAnswer(cBase, getResText(LOCAL_TEXTID.HINT_WRCHG), Nothing, Me.Text)
                         If ret = Windows.Forms.DialogResult.Yes Then Call updateDBFromGrid(gridConvertData.Col)
                     End If
                 End If

@@ -28,9 +28,9 @@ Partial Friend Class frmEditConvertData
 #Region "Form Settings"
 
     ''' <summary>
-    ''' Keep the order of this list. Zero-based, entry 29 is the internal-error text, and ShowMenue
-    ''' passes 29 for its error message, so inserting or removing an entry shifts every later
-    ''' position. %s marks where a value goes into the text.
+    ''' Keep the order of this list: entry n is the text of LOCAL_TEXTID member n (zero-based, entry
+    ''' 29 is HINT_INTERNALERR, the internal-error text), so inserting or removing an entry shifts
+    ''' every later position. %s marks where a value goes into the text.
     ''' </summary>
     Private Local_Text() As String = {"Profilliste", "AV-Bearbeitungen", _
                         "Bearbeitungskonvertierungstabelle", "Formeltabelle", "Makronamentabelle", _
@@ -101,7 +101,7 @@ Partial Friend Class frmEditConvertData
 
 
         Catch ex As Exception
-            Call cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:10>")
+            Call cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:10>")
 
         Finally
             ' The cursor is reset in Finally so an error in the display steps cannot leave the

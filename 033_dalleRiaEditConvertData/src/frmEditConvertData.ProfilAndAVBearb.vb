@@ -122,15 +122,15 @@ Partial Friend Class frmEditConvertData
 
                     gridSetSelection(gridProfile, txtProfilName, txtFarbe, "")
 
-                    infoText = getResText(18, Nothing) 'kopiert:
+                    infoText = getResText(LOCAL_TEXTID.TXT_PRF, Nothing) 'kopiert:
                     infoText &= " " & txtProfilName & "/" & txtFarbe & " "
-                    infoText &= getResText(23, Nothing) 'geändert
+                    infoText &= getResText(LOCAL_TEXTID.HINT_INSERT, Nothing) 'geändert
                     setInfoText()
 
                 End If
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:102>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:102>")
         End Try
     End Sub
 
@@ -146,17 +146,17 @@ Partial Friend Class frmEditConvertData
                 reloadProfilTab()
 
                 'Infotext
-                infoText = recsAff.ToString & " " & getResText(20, Nothing) 'gelöscht! 
+                infoText = recsAff.ToString & " " & getResText(LOCAL_TEXTID.TXT_QUAMEVEX, Nothing) 'gelöscht! 
                 infoText &= " "
-                infoText &= getResText(25, Nothing) 'gelöscht
+                infoText &= getResText(LOCAL_TEXTID.HINT_DELETED, Nothing) 'gelöscht
                 setInfoText()
 
                 cBase.msgBoxComm(infoText, enumLogEntry.ApplicationLog, EventLogEntryType.Information, False)
-                ShowHintMsgBox(getResText(33, Nothing), Nothing, Me.Text, Nothing, "$1000$", 20)
+                ShowHintMsgBox(getResText(LOCAL_TEXTID.HINT_PLEASERESTART, Nothing), Nothing, Me.Text, Nothing, "$1000$", 20)
             End If
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:104>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:104>")
         End Try
     End Sub
 
@@ -236,14 +236,14 @@ Partial Friend Class frmEditConvertData
                     ' Reloaded once, after all deletes.
                     reloadProfilTab()
 
-                    infoText = getResText(18, Nothing) '!$12$! gelöscht:
+                    infoText = getResText(LOCAL_TEXTID.TXT_PRF, Nothing) '!$12$! gelöscht:
                     infoText &= " "
-                    infoText &= getResText(25, Nothing) '!$7$! gelöscht
+                    infoText &= getResText(LOCAL_TEXTID.HINT_DELETED, Nothing) '!$7$! gelöscht
                     setInfoText()
                 End With
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:103>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:103>")
         End Try
     End Sub
 
@@ -286,8 +286,8 @@ Partial Friend Class frmEditConvertData
             If gridAVBearb.RowCount = 0 Then 'keine AVBearb - alles leer - zurück
 
                 gridReload(gridConvertData)
-                gridConvertData.Caption = getResText(2, Nothing) 'Konvertierdaten
-                gridAVBearb.Caption = getResText(1, Nothing) 'AVBearb:
+                gridConvertData.Caption = getResText(LOCAL_TEXTID.TXT_HEADER_QUAMEVEX, Nothing) 'Konvertierdaten
+                gridAVBearb.Caption = getResText(LOCAL_TEXTID.TXT_HEADER_AVBAB, Nothing) 'AVBearb:
 
             End If
 
@@ -313,7 +313,7 @@ Partial Friend Class frmEditConvertData
                         items(1) = gridConvertData.Splits(0).DisplayColumns("Bezeichnung").Name & ": "
                         items(2) = gridConvertData.Splits(0).DisplayColumns("BearbNr").Name & ": "
 
-                        preSetMyInputBox(inpbox, getResText(6, Nothing), items, Nothing, False)
+                        preSetMyInputBox(inpbox, getResText(LOCAL_TEXTID.LBL_NEWAVBAB, Nothing), items, Nothing, False)
                         getAVBearbNrDropDownList(inpbox.cmbLabel0)
                         inpbox.ShowDialog()
                         If inpbox.DialogResult = Windows.Forms.DialogResult.OK Then
@@ -334,15 +334,15 @@ Partial Friend Class frmEditConvertData
             If gridProfile.RowCount > 0 Then
                 Dim i As Integer
                 Dim mb1 As System.Windows.Forms.DialogResult
-                Dim msgText As String = getResText(19, Nothing) 'AVBearbeitung
+                Dim msgText As String = getResText(LOCAL_TEXTID.TXT_AVBAB, Nothing) 'AVBearbeitung
                 ' The step number is named only for a single step; with several selected, the
                 ' prompt shows the label alone.
                 If gridAVBearb.SelectedRows.Count <= 1 Then
-                    msgText = getResText(19, ":")
+                    msgText = getResText(LOCAL_TEXTID.TXT_AVBAB, ":")
                     msgText &= " " & gridAVBearb(gridAVBearb.Row, "AVBearbNr").ToString
                 End If
 
-                mb1 = questionAndAnswer(cBase, getResText(17, Nothing).Replace("%s", msgText), Nothing, Me.Text, Nothing, Nothing)
+                mb1 = questionAndAnswer(cBase, getResText(LOCAL_TEXTID.QUEST_DEL, Nothing).Replace("%s", msgText), Nothing, Me.Text, Nothing, Nothing)
                 If mb1 = Windows.Forms.DialogResult.Yes Then
                     With gridAVBearb
                         ' The profile and colour always come from the current profile row, for
@@ -385,7 +385,7 @@ Partial Friend Class frmEditConvertData
                 Dim values() As String = {""}
                 items(0) = gridAVBearb.Splits(0).DisplayColumns("AVBearbNr").Name & ":"
                 values(0) = gridAVBearb(gridAVBearb.Row, "AVBearbNr").ToString
-                preSetMyInputBox(inpbox, getResText(13, Nothing).Replace("%s", gridAVBearb(gridAVBearb.Row, "AVBearbNr").ToString), items, values, False)
+                preSetMyInputBox(inpbox, getResText(LOCAL_TEXTID.LBL_RENAVBAB, Nothing).Replace("%s", gridAVBearb(gridAVBearb.Row, "AVBearbNr").ToString), items, values, False)
                 getAVBearbNrDropDownList(inpbox.cmbLabel0)
                 inpbox.ShowDialog()
                 If inpbox.DialogResult = Windows.Forms.DialogResult.OK Then
@@ -408,7 +408,7 @@ Partial Friend Class frmEditConvertData
                     Dim values() As String = {""}
                     items(0) = gridAVBearb.Splits(0).DisplayColumns("AVBearbNr").Name & ":"
                     values(0) = gridAVBearb(gridAVBearb.Row, "AVBearbNr").ToString
-                    preSetMyInputBox(inpbox, getResText(9, Nothing).Replace("%s", gridAVBearb(gridAVBearb.Row, "AVBearbNr").ToString), items, values, False)
+                    preSetMyInputBox(inpbox, getResText(LOCAL_TEXTID.LBL_CPYAVBAB, Nothing).Replace("%s", gridAVBearb(gridAVBearb.Row, "AVBearbNr").ToString), items, values, False)
                     getAVBearbNrDropDownList(inpbox.cmbLabel0)
                     inpbox.ShowDialog()
                     If inpbox.DialogResult = Windows.Forms.DialogResult.OK Then
@@ -432,9 +432,9 @@ Partial Friend Class frmEditConvertData
                 If gridConvertData.SelectedRows.Count = 0 Then
                     items(0) = gridProfile.Splits(0).DisplayColumns("ProfilName").Name & ": "
                     items(1) = gridProfile.Splits(0).DisplayColumns("Farbe").Name & ": "
-                    preSetMyInputBox(inpbox, getResText(9, Nothing).Replace("%s", gridConvertData(gridConvertData.Row, "AVBearbNr").ToString), items, values, False)
+                    preSetMyInputBox(inpbox, getResText(LOCAL_TEXTID.LBL_CPYAVBAB, Nothing).Replace("%s", gridConvertData(gridConvertData.Row, "AVBearbNr").ToString), items, values, False)
                 Else
-                    preSetMyInputBox(inpbox, getResText(9, Nothing).Replace("%s", "").ToString, items, values, False)
+                    preSetMyInputBox(inpbox, getResText(LOCAL_TEXTID.LBL_CPYAVBAB, Nothing).Replace("%s", "").ToString, items, values, False)
                 End If
                 getProfilDropDownList(inpbox.cmbLabel0)
                 inpbox.ShowDialog()
@@ -445,7 +445,7 @@ Partial Friend Class frmEditConvertData
             End Using
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:202>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:202>")
         End Try
     End Sub
 
@@ -453,8 +453,8 @@ Partial Friend Class frmEditConvertData
         Try
             Using inpbox As New valroLix.MyDataInputBox
                 Dim items() As String = {""}
-                items(0) = getResText(0, Nothing) 'Profilliste
-                preSetMyInputBox(inpbox, getResText(9, Nothing).Replace("%s", "").ToString, items, Nothing, True)
+                items(0) = getResText(LOCAL_TEXTID.TXT_HEADER_PRF, Nothing) 'Profilliste
+                preSetMyInputBox(inpbox, getResText(LOCAL_TEXTID.LBL_CPYAVBAB, Nothing).Replace("%s", "").ToString, items, Nothing, True)
                 getProfilSelectList(inpbox.gridSelectList)
                 inpbox.ShowDialog()
                 If inpbox.DialogResult = Windows.Forms.DialogResult.OK Then
@@ -513,9 +513,9 @@ Partial Friend Class frmEditConvertData
 
                     ' The info line is shown only when at least one target was chosen.
                     If aRowDic.Count > 0 Then
-                        infoText = getResText(19, Nothing) '!$1$! hinzugefügt:
+                        infoText = getResText(LOCAL_TEXTID.TXT_AVBAB, Nothing) '!$1$! hinzugefügt:
                         infoText &= " "
-                        infoText &= getResText(23, Nothing) '!$3$! geändert
+                        infoText &= getResText(LOCAL_TEXTID.HINT_INSERT, Nothing) '!$3$! geändert
                         setInfoText()
                     End If
 
@@ -527,7 +527,7 @@ Partial Friend Class frmEditConvertData
             End Using
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:203>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:203>")
         End Try
     End Sub
 
@@ -574,14 +574,14 @@ Partial Friend Class frmEditConvertData
 
                     gridSetSelection(gridAVBearb, txtAVBearbNr, "", "")
 
-                    infoText = getResText(19, Nothing) '!$1$! hinzugefügt:
+                    infoText = getResText(LOCAL_TEXTID.TXT_AVBAB, Nothing) '!$1$! hinzugefügt:
                     infoText &= " " & txtAVBearbNr & " "
-                    infoText &= getResText(23, Nothing) '!$3$! geändert
+                    infoText &= getResText(LOCAL_TEXTID.HINT_INSERT, Nothing) '!$3$! geändert
                     setInfoText()
                 End If
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:204>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:204>")
         End Try
     End Sub
 
@@ -645,9 +645,9 @@ Partial Friend Class frmEditConvertData
                     gridSetSelection(gridAVBearb, txtAVBearbNr, "", "")
 
 
-                    infoText = getResText(19, Nothing) '!$1$! hinzugefügt:
+                    infoText = getResText(LOCAL_TEXTID.TXT_AVBAB, Nothing) '!$1$! hinzugefügt:
                     infoText &= " " & txtAVBearbNr & " "
-                    infoText &= getResText(24, Nothing) '!$4$! umbenannt
+                    infoText &= getResText(LOCAL_TEXTID.HINT_RENAMED, Nothing) '!$4$! umbenannt
                     setInfoText()
 
 
@@ -655,7 +655,7 @@ Partial Friend Class frmEditConvertData
             End If
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:201>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:201>")
         End Try
     End Sub
 
@@ -687,13 +687,13 @@ Partial Friend Class frmEditConvertData
             ' Each call reloads the step grid, so a multi-delete reloads once per step.
             reloadAVBearbTab()
 
-            infoText = getResText(19, Nothing) '!$1$! hinzugefügt:
+            infoText = getResText(LOCAL_TEXTID.TXT_AVBAB, Nothing) '!$1$! hinzugefügt:
             infoText &= " " & txtAVBearbNr & " "
-            infoText &= getResText(25, Nothing) '!$5$! gelöscht
+            infoText &= getResText(LOCAL_TEXTID.HINT_DELETED, Nothing) '!$5$! gelöscht
             setInfoText()
 
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:203>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:203>")
         End Try
     End Sub
 

@@ -38,7 +38,7 @@ Partial Friend Class frmEditConvertData
                 readerDB.Close()
 
             Catch excToAll As Exception
-                cBase.msgBoxComm(excToAll, getResText(29, Nothing)) 'RESTEXT
+                cBase.msgBoxComm(excToAll, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing)) 'RESTEXT
 
             Finally
                 If Not actConInner Is Nothing Then
@@ -113,7 +113,7 @@ Partial Friend Class frmEditConvertData
                 readerDB.Close()
 
             Catch excToAll As Exception
-                cBase.msgBoxComm(excToAll, getResText(29, Nothing)) 'RESTEXT
+                cBase.msgBoxComm(excToAll, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing)) 'RESTEXT
 
             Finally
                 If Not actConInner Is Nothing Then
@@ -157,7 +157,7 @@ Partial Friend Class frmEditConvertData
                 readerDB.Close()
 
             Catch excToAll As Exception
-                cBase.msgBoxComm(excToAll, getResText(29, Nothing)) 'RESTEXT
+                cBase.msgBoxComm(excToAll, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing)) 'RESTEXT
 
             Finally
                 If Not actConInner Is Nothing Then
@@ -287,8 +287,8 @@ Partial Friend Class frmEditConvertData
                 ' captions fall back to their base text.
                 If gridProfile.RowCount = 0 Then
                     Call gridConvertDataSetDisplColunms(True, False)
-                    gridConvertData.Caption = getResText(2, Nothing)
-                    gridAVBearb.Caption = getResText(1, Nothing)
+                    gridConvertData.Caption = getResText(LOCAL_TEXTID.TXT_HEADER_QUAMEVEX, Nothing)
+                    gridAVBearb.Caption = getResText(LOCAL_TEXTID.TXT_HEADER_AVBAB, Nothing)
                 End If
                 gridShowSelect(gridProfile, True)
             End If
@@ -417,12 +417,12 @@ Partial Friend Class frmEditConvertData
             gridAVBearb.DataMember = dsConvertAVBearbTabName
             gridAVBearb.Rebind(False)
             gridAVBearb.Update()
-            gridAVBearb.Caption = getResText(1, Nothing)
+            gridAVBearb.Caption = getResText(LOCAL_TEXTID.TXT_HEADER_AVBAB, Nothing)
             Grid_GetColumnsText(gridAVBearb, cBase, "~Column")
             dsConvertData.Tables(dsConvertAVBearbTabName).Clear()
             showMaschinenBearb()
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:200>") 'RESTEXT
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:200>") 'RESTEXT
         End Try
     End Sub
     ''' <summary>
@@ -483,7 +483,7 @@ Partial Friend Class frmEditConvertData
                     gridAVBearb.Enabled = True
                     gridAVBearb.Update()
 
-                    gridAVBearb.Caption = getResText(1, Nothing) & caption2
+                    gridAVBearb.Caption = getResText(LOCAL_TEXTID.TXT_HEADER_AVBAB, Nothing) & caption2
 
                     Try
                         For Each currCol In gridAVBearb.Splits(0).DisplayColumns
@@ -505,11 +505,11 @@ Partial Friend Class frmEditConvertData
                     ' Shown again on failure. flagAVBearbLoaded stays False, so no conversion rows
                     ' are loaded for this selection.
                     gridAVBearb.Visible = True
-                    cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:201>") 'RESTEXT
+                    cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:201>") 'RESTEXT
                 End Try
             End If
         Catch excOuter As Exception
-            cBase.msgBoxComm(excOuter, getResText(29, Nothing) & " <CONV:201-1>") 'RESTEXT
+            cBase.msgBoxComm(excOuter, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:201-1>") 'RESTEXT
         End Try
     End Sub
 
@@ -606,7 +606,7 @@ Partial Friend Class frmEditConvertData
                     ' The key columns are hidden and locked, because the caption already shows the
                     ' selected profile, colour and AV number.
                     gridConvertDataSetDisplColunms(True, False)
-                    gridConvertData.Caption = getResText(2, Nothing) & caption
+                    gridConvertData.Caption = getResText(LOCAL_TEXTID.TXT_HEADER_QUAMEVEX, Nothing) & caption
                     gridConvertData.AllowArrows = True
                     gridConvertData.WrapCellPointer = True
                     gridConvertData.DirectionAfterEnter = C1.Win.C1TrueDBGrid.DirectionAfterEnterEnum.MoveRight
@@ -617,14 +617,14 @@ Partial Friend Class frmEditConvertData
                     ' Set only after a successful load.
                     flagConvDataLoaded = True
                 Catch ex As Exception
-                    cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:301>") 'RESTEXT
+                    cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:301>") 'RESTEXT
                 Finally
                     ' The grid is shown again even when the load fails.
                     gridConvertData.Visible = True
                 End Try
             End If
         Catch excOuter As Exception
-            cBase.msgBoxComm(excOuter, getResText(29, Nothing) & " <CONV:301-1>") 'RESTEXT
+            cBase.msgBoxComm(excOuter, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:301-1>") 'RESTEXT
         End Try
     End Sub
 
@@ -654,11 +654,11 @@ Partial Friend Class frmEditConvertData
 
             gridSetColumsLocked(gridConvertData, mnuEditOnOff.Checked, Not mnuEditOnOff.Checked, True)
             gridConvertDataSetDisplColunms(True, False)
-            gridConvertData.Caption = getResText(2, Nothing)
+            gridConvertData.Caption = getResText(LOCAL_TEXTID.TXT_HEADER_QUAMEVEX, Nothing)
             Grid_GetColumnsText(gridConvertData, cBase, "~Column")
             dsConvertData.Tables(dsConvertDataTabName).Clear()
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:300>") 'RESTEXT
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:300>") 'RESTEXT
         Finally
             gridConvertData.Visible = True
         End Try

@@ -63,7 +63,7 @@ Partial Friend Class frmEditConvertData
             gridConvertData.Update()
             gridSetColumsLocked(gridConvertData, mnuEditOnOff.Checked, (Not mnuEditOnOff.Checked), True)
 
-            gridConvertData.Caption = getResText(2, Nothing)
+            gridConvertData.Caption = getResText(LOCAL_TEXTID.TXT_HEADER_QUAMEVEX, Nothing)
             gridConvertData.Caption &= vbNewLine & "(Service)"
             gridConvertData.AllowArrows = True
 
@@ -75,7 +75,7 @@ Partial Friend Class frmEditConvertData
             ' the tag CONV:302 and returns False.
             showServiceTab = True
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:302>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:302>")
         End Try
 
     End Function
@@ -141,7 +141,7 @@ Partial Friend Class frmEditConvertData
         Catch ex As Exception
             ' A failure shows a hint naming the table, without the exception text, and the
             ' function returns False.
-            ShowHint(getResText(28, Nothing).Replace("%s", getResText(3, Nothing)), Nothing, Me.Text, True)
+            ShowHint(getResText(LOCAL_TEXTID.HINT_MISSING, Nothing).Replace("%s", getResText(LOCAL_TEXTID.TXT_HEADER_FORMELN, Nothing)), Nothing, Me.Text, True)
         End Try
 
     End Function
@@ -205,7 +205,7 @@ Partial Friend Class frmEditConvertData
 
             showMacroNameTab = True
         Catch ex As Exception
-            ShowHint(getResText(28, Nothing).Replace("%s", getResText(4, Nothing)), Nothing, Me.Text, True)
+            ShowHint(getResText(LOCAL_TEXTID.HINT_MISSING, Nothing).Replace("%s", getResText(LOCAL_TEXTID.TXT_HEADER_MACRONAME, Nothing)), Nothing, Me.Text, True)
         End Try
 
     End Function
@@ -382,8 +382,8 @@ Partial Friend Class frmEditConvertData
                 ' alle anderen löschen:
                 gridReload(gridAVBearb)
                 gridReload(gridConvertData)
-                gridConvertData.Caption = getResText(2, Nothing)
-                gridAVBearb.Caption = getResText(1, Nothing)
+                gridConvertData.Caption = getResText(LOCAL_TEXTID.TXT_HEADER_QUAMEVEX, Nothing)
+                gridAVBearb.Caption = getResText(LOCAL_TEXTID.TXT_HEADER_AVBAB, Nothing)
                 getBackgroundImage("")
                 setDataEditEnable(False)
 
@@ -406,7 +406,7 @@ Partial Friend Class frmEditConvertData
                         lblBox(1) = gridProfile.Splits(0).DisplayColumns("Farbe").Name & ": "
                         lblBox(2) = gridAVBearb.Splits(0).DisplayColumns("AVBearbNr").Name & ": "
 
-                        preSetMyInputBox(inpBox, getResText(5, Nothing), lblBox)
+                        preSetMyInputBox(inpBox, getResText(LOCAL_TEXTID.LBL_NEWPRF, Nothing), lblBox)
 
                         With inpBox
                             ' Profilname = cmbLabel0
@@ -433,7 +433,7 @@ Partial Friend Class frmEditConvertData
         Try
 
             Dim msgAns As Windows.Forms.DialogResult
-            Dim txt As String = getResText(18, Nothing)
+            Dim txt As String = getResText(LOCAL_TEXTID.TXT_PRF, Nothing)
             ' An empty profile grid asks nothing and deletes nothing.
             If gridProfile.RowCount > 0 Then
                 ' Profilname löschen ==> älltere AVBearbNr zulässig !
@@ -441,11 +441,11 @@ Partial Friend Class frmEditConvertData
 
                 If Not gridProfile.SelectedRows.Count > 1 Then
                     ' nur 1 Eintrag
-                    txt = getResText(18, ":")
+                    txt = getResText(LOCAL_TEXTID.TXT_PRF, ":")
                     txt &= " " & gridProfile(gridProfile.Row, "ProfilName").ToString
                 End If
 
-                msgAns = questionAndAnswer(Me.cBase, getResText(17, Nothing).Replace("%s", txt), Nothing, Me.Text, Nothing, Nothing)
+                msgAns = questionAndAnswer(Me.cBase, getResText(LOCAL_TEXTID.QUEST_DEL, Nothing).Replace("%s", txt), Nothing, Me.Text, Nothing, Nothing)
                 If msgAns = Windows.Forms.DialogResult.Yes Then
                     delete_Profil()
                 End If
@@ -459,7 +459,7 @@ Partial Friend Class frmEditConvertData
         Try
 
             Dim msgAns As Windows.Forms.DialogResult
-            msgAns = questionAndAnswer(Me.cBase, getResText(17, Nothing).Replace("%s", getResText(20, Nothing)), Nothing, "Question", Nothing, Nothing)
+            msgAns = questionAndAnswer(Me.cBase, getResText(LOCAL_TEXTID.QUEST_DEL, Nothing).Replace("%s", getResText(LOCAL_TEXTID.TXT_QUAMEVEX, Nothing)), Nothing, "Question", Nothing, Nothing)
             If msgAns = Windows.Forms.DialogResult.Yes Then
                 delete_ProfilList()
             End If
@@ -482,7 +482,7 @@ Partial Friend Class frmEditConvertData
 
                 ' The caption names the profile being renamed, and the fields start with its
                 ' current name and colour.
-                preSetMyInputBox(inpBox, getResText(12, Nothing).Replace("%s", gridProfile(gridProfile.Row, "ProfilName").ToString), lblBox, _
+                preSetMyInputBox(inpBox, getResText(LOCAL_TEXTID.LBL_RENPRF, Nothing).Replace("%s", gridProfile(gridProfile.Row, "ProfilName").ToString), lblBox, _
                                  contBox, False)
 
                 With inpBox
@@ -508,7 +508,7 @@ Partial Friend Class frmEditConvertData
                 contBox(0) = gridProfile(gridProfile.Row, "ProfilName").ToString
                 contBox(1) = gridProfile(gridProfile.Row, "Farbe").ToString
 
-                preSetMyInputBox(inpBox, getResText(8, Nothing), lblBox, contBox, False)
+                preSetMyInputBox(inpBox, getResText(LOCAL_TEXTID.LBL_CPYPRF, Nothing), lblBox, contBox, False)
 
                 With inpBox
                     ' Profilname 
@@ -560,9 +560,9 @@ Partial Friend Class frmEditConvertData
 
                     gridSetSelection(gridProfile, txtProfilName, txtFarbe, "")
 
-                    infoText = getResText(18, Nothing)
+                    infoText = getResText(LOCAL_TEXTID.TXT_PRF, Nothing)
                     infoText &= " " & txtProfilName & "/" & txtFarbe & " "
-                    infoText &= getResText(23, Nothing)
+                    infoText &= getResText(LOCAL_TEXTID.HINT_INSERT, Nothing)
 
                     setInfoText()
 
@@ -572,15 +572,15 @@ Partial Friend Class frmEditConvertData
                     Try
                         ' If the display column cannot be read, the hint falls back to the plain
                         ' field name.
-                        ShowHintMsgBox(getResText(32, Nothing).Replace("%s", gridAVBearb.Splits(0).DisplayColumns("AVBearbNr").Name), Nothing, Me.Text, Nothing, "$1000$", 20)
+                        ShowHintMsgBox(getResText(LOCAL_TEXTID.HINT_MISPARAM, Nothing).Replace("%s", gridAVBearb.Splits(0).DisplayColumns("AVBearbNr").Name), Nothing, Me.Text, Nothing, "$1000$", 20)
                     Catch ex As Exception
-                        ShowHintMsgBox(getResText(32, Nothing).Replace("%s", "AVBearbNr"), Nothing, Me.Text, Nothing, "$1000$", 20)
+                        ShowHintMsgBox(getResText(LOCAL_TEXTID.HINT_MISPARAM, Nothing).Replace("%s", "AVBearbNr"), Nothing, Me.Text, Nothing, "$1000$", 20)
                     End Try
 
                 End If
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:101>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:101>")
         End Try
     End Sub
 
@@ -651,16 +651,16 @@ Partial Friend Class frmEditConvertData
                     ladapterConvertData.Dispose()
                     gridSetSelection(gridProfile, txtProfilName, txtFarbe, "")
 
-                    infoText = getResText(18, Nothing)
+                    infoText = getResText(LOCAL_TEXTID.TXT_PRF, Nothing)
                     infoText &= " " & txtProfilName & "/" & txtFarbe & " "
-                    infoText &= getResText(24, Nothing)
+                    infoText &= getResText(LOCAL_TEXTID.HINT_RENAMED, Nothing)
 
                     setInfoText()
 
                 End If
             End If
         Catch ex As Exception
-            cBase.msgBoxComm(ex, getResText(29, Nothing) & " <CONV:101>")
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <CONV:101>")
         End Try
     End Sub
 
