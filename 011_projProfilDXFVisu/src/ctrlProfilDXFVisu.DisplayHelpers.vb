@@ -288,11 +288,11 @@ Partial Public Class ctrlProfilDXFVisu
 
             If withGrid Then
 
-                cMnuToggleGrid.Text = cAppData.resStr(Local_Text(1))
+                cMnuToggleGrid.Text = cAppData.resStr(Local_Text(LOCAL_TEXTID.SHOWBG_CROSS))
 
             Else
 
-                cMnuToggleGrid.Text = cAppData.resStr(Local_Text(0))
+                cMnuToggleGrid.Text = cAppData.resStr(Local_Text(LOCAL_TEXTID.SHOWBG_GRID))
 
             End If
 
@@ -305,9 +305,9 @@ Partial Public Class ctrlProfilDXFVisu
         Try
 
             If isOn Then
-                cMnuToggleAddData.Text = cAppData.resStr(Local_Text(5))
+                cMnuToggleAddData.Text = cAppData.resStr(Local_Text(LOCAL_TEXTID.SWITCHADDMNU_OFF))
             Else
-                cMnuToggleAddData.Text = cAppData.resStr(Local_Text(4))
+                cMnuToggleAddData.Text = cAppData.resStr(Local_Text(LOCAL_TEXTID.SWITCHADDMNU_ON))
             End If
 
         Catch ex As Exception 'this is allowed
@@ -319,9 +319,9 @@ Partial Public Class ctrlProfilDXFVisu
         Try
 
             If isOn Then
-                cMnuToggleView.Text = cAppData.resStr(Local_Text(3))
+                cMnuToggleView.Text = cAppData.resStr(Local_Text(LOCAL_TEXTID.SWITCHMIRROR_OFF))
             Else
-                cMnuToggleView.Text = cAppData.resStr(Local_Text(2))
+                cMnuToggleView.Text = cAppData.resStr(Local_Text(LOCAL_TEXTID.SWITCHMIRROR_ON))
             End If
 
         Catch ex As Exception 'this is allowed
