@@ -596,7 +596,7 @@ Partial Public Class ctrlProfilDXFVisu
 
                     Try
 
-                        Call VisuPics_Clear(picVisuDxf, 128 + 1)
+                        Call VisuPics_Clear(picVisuDxf, funcImages.DISPOSE_PROFIL)
 
                         profilPic.dxfData.ImportModus = 0
 
@@ -648,11 +648,11 @@ Partial Public Class ctrlProfilDXFVisu
                                     Call ShowOnlyText("Error DXF: " & addText & " !", False)
                             End Select
                         Case Else
-                            Call VisuPics_Clear(picVisuDxf, 8)
+                            Call VisuPics_Clear(picVisuDxf, funcImages.RESET_VISUBOX)
                     End Select
                 End If
             Else
-                Call VisuPics_Clear(picVisuDxf, 8)
+                Call VisuPics_Clear(picVisuDxf, funcImages.RESET_VISUBOX)
             End If
         Catch ex As Exception 'this is allowed
         End Try

@@ -437,7 +437,7 @@ Partial Public Class ctrlProfilDXFVisu
         ' profilPic is left as it is.
         Try
             If Not verodern Then
-                VisuPics_Clear(picVisuDxf, 31)
+                VisuPics_Clear(picVisuDxf, funcImages.RESET_ALLPICS)
                 profilPic = emptyDxfLoaded
                 Show_OnlyText(picVisuDxf, text, 16, Nothing)
             Else
@@ -485,7 +485,7 @@ Partial Public Class ctrlProfilDXFVisu
             actLoading = New visualingData
             actVisual = New visualingData
 
-            VisuPics_Clear(picVisuDxf, 31)
+            VisuPics_Clear(picVisuDxf, funcImages.RESET_ALLPICS)
             ' The stored process data is reset as well, so a later redraw cannot show the old tool
             ' position.
             resetActualProcessData()

@@ -367,7 +367,7 @@ Partial Public Class ctrlProfilDXFVisu
     Private Sub refreshVisuPicture(Optional ByVal resetVisu As Boolean = False)
 
         Try
-            VisuPics_Clear(picVisuDxf, 8)
+            VisuPics_Clear(picVisuDxf, funcImages.RESET_VISUBOX)
             Show_ProfilAndTool(picVisuDxf, profilPic.dxfData.RefData, actVisual, resetVisu, New MouseInfoPoint)
         Catch ex As Exception
         End Try
@@ -400,7 +400,7 @@ Partial Public Class ctrlProfilDXFVisu
                 Paint_ProfilDXF(picVisuDxf, dxf.dxfData, actVisuData, sCvDxfPath, "")
             Else
                 'Dateifehler 
-                VisuPics_Clear(picVisuDxf, 2 + 4 + 16)
+                VisuPics_Clear(picVisuDxf, funcImages.RESET_WKZVISU)
             End If
 
         Catch ex As Exception

@@ -794,7 +794,7 @@ Partial Public Class ctrlProfilDXFVisu
                                 visuActualProcessData.Valid = False
 
                                 'dxf-data daten löschen
-                                VisuPics_Clear(picVisuDxf, 22)
+                                VisuPics_Clear(picVisuDxf, funcImages.RESET_WKZVISU)
 
                                 ' With BNr 0 the tool stages 52 and 53 are skipped, and the
                                 ' profile is only redrawn.

@@ -430,23 +430,23 @@ Module modDxf
     ''' conversion bitmap. The default 31 leaves the conversion bitmap alone, and 32 on its own
     ''' touches nothing the screen shows.
     ''' </summary>
-    Public Sub VisuPics_Clear(Optional ByVal picB As System.Windows.Forms.PictureBox = Nothing, Optional ByVal clearFunc As Integer = 31)
+    Public Sub VisuPics_Clear(Optional ByVal picB As System.Windows.Forms.PictureBox = Nothing, Optional ByVal clearFunc As Integer = funcImages.RESET_ALLPICS)
         Try
-            If clearFunc And 1 Then clearBitmap(bmpProfil, Color.Transparent)
-            If clearFunc And 2 Then clearBitmap(bmpTool, Color.Transparent)
+            If clearFunc And funcImages.RESET_PROFIL Then clearBitmap(bmpProfil, Color.Transparent)
+            If clearFunc And funcImages.RESET_WKZ Then clearBitmap(bmpTool, Color.Transparent)
             If picB IsNot Nothing Then
-                If clearFunc And 8 Then
+                If clearFunc And funcImages.RESET_VISUBOX Then
                     clearBitmap(picB.Image, Color.Transparent)
                     picB.Invalidate()
                 End If
             End If
-            If clearFunc And 16 Then
+            If clearFunc And funcImages.RESET_VISUDATA Then
                 visuData.InfoText = ""
             End If
-            If clearFunc And 32 Then clearBitmap(bmpCnvProfil, Color.Transparent)
+            If clearFunc And funcImages.RESET_CNVBMP Then clearBitmap(bmpCnvProfil, Color.Transparent)
             ' The test evaluates as clearFunc And 129, so bit 1 or 128 recreates bmpProfil at base
             ' size.
-            If clearFunc And 128 + 1 Then
+            If clearFunc And funcImages.DISPOSE_PROFIL Then
                 createBitmap(bmpProfil, visuData.BaseBmpSize.Width, visuData.BaseBmpSize.Height)
             End If
         Catch exc As Exception
@@ -2260,7 +2260,7 @@ Module modDxf
                                         ' reason bmpCnvProfil is cleared on its own (mask 32).
                                         Dim vData As VisuRefData : vData = Nothing
                                         Call getMinMaxForVisu(convertDxfData.DxfData, .Name(.ReadIndex), 0)
-                                        VisuPics_Clear(clearFunc:=32)
+                                        VisuPics_Clear(clearFunc:=funcImages.RESET_CNVBMP)
                                         Paint_Dxf(convertDxfData.DxfData, bmpCnvProfil)
                                         vData = visuData : scalPicToVisuData(trgSize, convertDxfData.DxfData.RefData, vData, True)
                                         saveConvertedDxf(convertDxfData.DxfData, bmpCnvProfil, vData, .trgDxfPath, srcExtension, .trgWithPicSize, .trgWithProfillage)
