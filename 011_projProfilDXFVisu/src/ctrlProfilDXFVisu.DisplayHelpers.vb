@@ -452,11 +452,11 @@ Partial Public Class ctrlProfilDXFVisu
             Call getDisplayDataSettings(True)
 
             If iConfigDataSelection = 0 Then
-                errState = 1010
+                errState = visuDxf_ReturnIds.FUNC_NOTENABLED
             ElseIf sDxfPath.Trim.Length <= 0 Then
-                errState = 1002
+                errState = visuDxf_ReturnIds.MIS_EXCEPTION
             ElseIf sCvDxfPath.Trim.Length <= 0 Then
-                errState = 1002
+                errState = visuDxf_ReturnIds.MIS_EXCEPTION
 
             ElseIf Not modDxf.ConvertDxfProfil_Runs Then
 
@@ -536,18 +536,18 @@ Partial Public Class ctrlProfilDXFVisu
 
                     Else
 
-                        errState = 1002
+                        errState = visuDxf_ReturnIds.MIS_EXCEPTION
                     End If
                 Else
-                    errState = 1002
+                    errState = visuDxf_ReturnIds.MIS_EXCEPTION
                 End If
             Else
-                errState = 1003
+                errState = visuDxf_ReturnIds.BGA_EXCEPTION
             End If
 
 
         Catch ex As Exception
-            errState = 1000
+            errState = visuDxf_ReturnIds.GEN_EXCEPTION
         End Try
 
         Return errState
@@ -640,11 +640,11 @@ Partial Public Class ctrlProfilDXFVisu
 
                         Case "1", "TXT", "MSG"
                             Select Case errState
-                                Case 1000
+                                Case visuDxf_ReturnIds.GEN_EXCEPTION
                                     Call ShowOnlyText("Data generate: " & addText & " !", False)
-                                Case 1002
+                                Case visuDxf_ReturnIds.MIS_EXCEPTION
                                     Call ShowOnlyText("Missing DXF: " & addText & " !", False)
-                                Case 1001
+                                Case visuDxf_ReturnIds.PIC_EXCEPTION
                                     Call ShowOnlyText("Error DXF: " & addText & " !", False)
                             End Select
                         Case Else

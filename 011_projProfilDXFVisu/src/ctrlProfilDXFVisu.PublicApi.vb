@@ -286,7 +286,7 @@ Partial Public Class ctrlProfilDXFVisu
                 End With
             End If
         Catch
-            iErr = 1000
+            iErr = visuDxf_ReturnIds.GEN_EXCEPTION
         End Try
 
         ' iErr is changed only when an exception is caught, so this returns 0 even when nothing
@@ -413,7 +413,7 @@ Partial Public Class ctrlProfilDXFVisu
                 End With
             End If
         Catch
-            iErr = 1000
+            iErr = visuDxf_ReturnIds.GEN_EXCEPTION
         End Try
 
         Return iErr
@@ -560,19 +560,19 @@ Partial Public Class ctrlProfilDXFVisu
                                 End If
                             End If
                         Else
-                            iErr = 1002
+                            iErr = visuDxf_ReturnIds.MIS_EXCEPTION
                         End If
                     Else
-                        iErr = 1003
+                        iErr = visuDxf_ReturnIds.BGA_EXCEPTION
                     End If
                 Else
-                    iErr = 1002
+                    iErr = visuDxf_ReturnIds.MIS_EXCEPTION
                 End If
             Else
-                iErr = 1010
+                iErr = visuDxf_ReturnIds.FUNC_NOTENABLED
             End If
         Catch
-            iErr = 1000
+            iErr = visuDxf_ReturnIds.GEN_EXCEPTION
         End Try
 
         Return iErr

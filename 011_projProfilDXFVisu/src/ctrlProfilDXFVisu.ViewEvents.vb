@@ -772,7 +772,7 @@ Partial Public Class ctrlProfilDXFVisu
                                         'Datei wurde nicht geladen. Dann auch die Visuauswahl zurücksetzen.
                                         actVisual = New visualingData()
 
-                                        showErrorMsg(1001, actLoading.PrfName)
+                                        showErrorMsg(visuDxf_ReturnIds.PIC_EXCEPTION, actLoading.PrfName)
                                     End If
 
                                     ' This is set even after a failed load, so the next profile
@@ -785,7 +785,7 @@ Partial Public Class ctrlProfilDXFVisu
                                     'Visu-Auswahl zurücksetzen.
                                     actVisual = New visualingData()
 
-                                    showErrorMsg(1002, actLoading.PrfName)
+                                    showErrorMsg(visuDxf_ReturnIds.MIS_EXCEPTION, actLoading.PrfName)
                                 End If
 
                             Else
@@ -1014,7 +1014,7 @@ Partial Public Class ctrlProfilDXFVisu
             ' timer interval is left as it was.
             flagTimerEventCalled = False
             actVisual.BackgroundState = 0
-            showErrorMsg(1000, "")
+            showErrorMsg(visuDxf_ReturnIds.GEN_EXCEPTION, "")
         End Try
     End Sub
 
