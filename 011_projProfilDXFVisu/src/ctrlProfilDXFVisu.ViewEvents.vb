@@ -875,9 +875,9 @@ Partial Public Class ctrlProfilDXFVisu
                         'Import abwarten
 
                         If Not ImportDxfProfil_Runs(profilPic.dxfData) Then
-                            ' Only ImportResult 3 continues to the picture stage. Any other result
+                            ' Only ImportResult IMPORT_OK continues to the picture stage. Any other result
                             ' returns to idle without drawing.
-                            If profilPic.dxfData.ImportResult = 3 Then
+                            If profilPic.dxfData.ImportResult = DxfImportData.importState.IMPORT_OK Then
                                 If actVisual.BNr = 0 Then
                                     resetActualProcessData()
                                 End If
