@@ -598,7 +598,7 @@ Partial Public Class ctrlProfilDXFVisu
 
                         Call VisuPics_Clear(picVisuDxf, funcImages.DISPOSE_PROFIL)
 
-                        profilPic.dxfData.ImportModus = 0
+                        profilPic.dxfData.ImportModus = importModi.DXF
 
                         Try
                             ' sCvDxfPath is joined without a separator, so it must end with one. A

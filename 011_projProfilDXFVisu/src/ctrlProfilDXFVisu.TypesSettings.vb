@@ -394,7 +394,7 @@ Partial Public Class ctrlProfilDXFVisu
         Try
             ' A non-zero ImportModus is treated as a file error, and the picture is cleared
             ' instead of drawn. The labels are cleared only when drawing.
-            If dxf.dxfData.ImportModus = 0 Then
+            If dxf.dxfData.ImportModus = importModi.DXF Then
                 lblKoordinaten.Text = ""
                 lblParameterVal.Text = ""
                 Paint_ProfilDXF(picVisuDxf, dxf.dxfData, actVisuData, sCvDxfPath, "")

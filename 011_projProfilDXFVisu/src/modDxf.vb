@@ -264,7 +264,7 @@ Module modDxf
                 importDxfData = Nothing
                 importDxfData = New DxfImportData
                 importDxfData.filePath = filePathDXF
-                If filePathDXF.ToLower.Contains(".bmp") Then importDxfData.ImportModus = 1
+                If filePathDXF.ToLower.Contains(".bmp") Then importDxfData.ImportModus = importModi.CVDXF
                 importDxfData.State = DxfImportData.importState.IS_STARTED
                 importDxfWorker.RunWorkerAsync()
                 importDxfData.Runs = True
@@ -286,7 +286,7 @@ Module modDxf
                 importDxfData = Nothing
                 importDxfData = New DxfImportData
                 importDxfData.filePath = filePathbitmap
-                importDxfData.ImportModus = 2
+                importDxfData.ImportModus = importModi.BITMAP
                 importDxfData.State = DxfImportData.importState.IS_STARTED
                 importDxfWorker.RunWorkerAsync()
                 importDxfData.Runs = True
@@ -688,7 +688,7 @@ Module modDxf
         Dim Pm2 As PointMillimeter
         Try
             Select Case importModus
-                Case 0
+                Case importModi.DXF
                     getMinMaxFromDXf(dxf, Pm1, Pm2)
                     dxf.RefData.MinFrame = VISU_PICFRAME
                     If (Pm1.Ok AndAlso Pm2.Ok) Then
@@ -865,7 +865,7 @@ Module modDxf
         Dim xykomm As String
         Dim imFormat As ImageFormat
         Try
-            If (dxf.ImportModus = 0) AndAlso (vData.Ok) AndAlso (cvPath.Length > 0) Then
+            If (dxf.ImportModus = importModi.DXF) AndAlso (vData.Ok) AndAlso (cvPath.Length > 0) Then
                 Using bmpPack As Bitmap = New Bitmap(vData.srcRectangle.Width, vData.srcRectangle.Height)
                     ' PropertyItem has no public constructor, so an item from a resource image
                     ' serves as a template. If that image has no property items, the exception
@@ -1119,7 +1119,7 @@ Module modDxf
                             Using gp As Graphics = Graphics.FromImage(bmpPic)
                                 gp.DrawImage(bmp_saved, iI, y)
                             End Using
-                            dxfImport.ImportModus = 1
+                            dxfImport.ImportModus = importModi.CVDXF
                             importBitmapProfilPic = True
                         End With
                     End If
@@ -1127,7 +1127,7 @@ Module modDxf
                     Select Case dxfImport.ImportModus
                         ' The image size becomes the bounds at the DPI of bmpPic. At 192 dpi a 960
                         ' x 480 px image is 127 x 63.5 mm.
-                        Case 1, 2 ' Umschlusspicture held the minMax
+                        Case importModi.CVDXF, importModi.BITMAP ' Umschlusspicture held the minMax
                             clearBitmap(bmpPic, Color.Transparent)
                             Using gp As Graphics = Graphics.FromImage(bmpPic)
                                 With dxfImport.DxfData
@@ -1139,7 +1139,7 @@ Module modDxf
                                 End With
                                 gp.DrawImage(bmp_saved, iI, y)
                             End Using
-                            dxfImport.ImportModus = 2
+                            dxfImport.ImportModus = importModi.BITMAP
                             importBitmapProfilPic = True
                         Case Else
                     End Select
@@ -2158,9 +2158,9 @@ Module modDxf
         Try
             importDxfData.State = DxfImportData.importState.IS_ACTIVE
             Select Case importDxfData.ImportModus
-                Case 0
+                Case importModi.DXF
                     retValBoll = ImportDXF(importDxfData.filePath, importDxfData.DxfData)
-                Case 1, 2
+                Case importModi.CVDXF, importModi.BITMAP
                     retValBoll = importBitmapProfilPic(importDxfData.filePath, importDxfData, bmpProfil)
                 Case Else
             End Select
