@@ -383,8 +383,11 @@ Public Class MachineTests
     <Fact>
     Public Sub ReadRequestTakesThePlcValuesIntoTheList()
         StartTests.Maschine()
-        plc.WriteSymbol("GVL.GlobalDataRequest", False, False)
-        Assert.True(Bis(Function() Bit("GVL.GlobalDataRequest")))
+        ' The first answer can still be the one to the earlier import's write, whose request then follows it; the second is this one's.
+        For Each anfrage In {1, 2}
+            plc.WriteSymbol("GVL.GlobalDataRequest", False, False)
+            Assert.True(Bis(Function() Bit("GVL.GlobalDataRequest")))
+        Next
         ' an earlier import's write of the list's value to the PLC lands first
         Dim liste As String = XDocument.Load(Path.Combine(machine, "Maschdat", "MData.xml")).Root.Element("MAIN").Element("Accel").Value
         Bis(Function() CStr(plc.ReadSymbol("MAIN.Accel", GetType(Integer), False)) = liste)
