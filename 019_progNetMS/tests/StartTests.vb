@@ -49,6 +49,9 @@ Friend Module Env
         Zeitgeber.Start()
         app = New progNetMS.My.MyApplication
         rufe("MyApplication_Startup", New StartupEventArgs(New ReadOnlyCollection(Of String)(New List(Of String))))
+        ' Mono's Windows Forms has one X connection for all threads: the print server thread's DoEvents (001, whose tests
+        ' run it) takes X events the UI thread waits for, which hangs or aborts this process now and then; it ends here.
+        NordaRa.Mod_Main.PrintServer.Close()
     End Sub
 
     ''' <summary>A copy of machine/ as it ships.</summary>
