@@ -174,7 +174,7 @@ Partial Public Class clsADS
 
                         Case AdsDatatypeId.ADST_INT8
                             size = AdsSymbolInfo1.Size
-                            typName = "Byte"
+                            typName = "SByte"
 
                         Case AdsDatatypeId.ADST_UINT16
                             size = AdsSymbolInfo1.Size / 2
@@ -190,7 +190,7 @@ Partial Public Class clsADS
 
                         Case AdsDatatypeId.ADST_UINT8
                             size = AdsSymbolInfo1.Size
-                            typName = "SByte"
+                            typName = "Byte"
 
                         Case AdsDatatypeId.ADST_REAL32
                             size = AdsSymbolInfo1.Size / 4
@@ -434,7 +434,7 @@ Partial Public Class clsADS
                             val = Convert.ToInt64(value)
 
                         Case AdsDatatypeId.ADST_INT8
-                            val = Convert.ToByte(value)
+                            val = Convert.ToSByte(value)
 
                         Case AdsDatatypeId.ADST_UINT16
                             val = Convert.ToUInt16(value)

@@ -37,7 +37,7 @@ Module modADS
                 Case TwinCAT.Ads.AdsDatatypeId.ADST_REAL32 : ty = System.Type.GetType("System.Single")
                 Case TwinCAT.Ads.AdsDatatypeId.ADST_REAL64 : ty = System.Type.GetType("System.Double")
                 Case TwinCAT.Ads.AdsDatatypeId.ADST_BIT : ty = System.Type.GetType("System.Boolean")
-                Case TwinCAT.Ads.AdsDatatypeId.ADST_INT8 : ty = System.Type.GetType("System.Byte")
+                Case TwinCAT.Ads.AdsDatatypeId.ADST_INT8 : ty = System.Type.GetType("System.SByte")
                 Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT8 : ty = System.Type.GetType("System.Byte")
                 Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT16 : ty = System.Type.GetType("System.UInt16")
                 Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT32 : ty = System.Type.GetType("System.UInt32")
@@ -52,7 +52,7 @@ Module modADS
                         Case "REAL" : ty = System.Type.GetType("System.Single")
                         Case "LREAL" : ty = System.Type.GetType("System.Double")
                         Case "BOOL" : ty = System.Type.GetType("System.Boolean")
-                        Case "SINT" : ty = System.Type.GetType("System.Byte")
+                        Case "SINT" : ty = System.Type.GetType("System.SByte")
                         Case "BYTE" : ty = System.Type.GetType("System.Byte")
                         Case "WORD" : ty = System.Type.GetType("System.UInt16")
                         Case "DWORD" : ty = System.Type.GetType("System.UInt32")
@@ -111,9 +111,9 @@ Module modADS
                         ty = System.Type.GetType("System.Boolean[]")
                         isArr = True
                     End If
-                Case TwinCAT.Ads.AdsDatatypeId.ADST_INT8 : ty = System.Type.GetType("System.Byte")
+                Case TwinCAT.Ads.AdsDatatypeId.ADST_INT8 : ty = System.Type.GetType("System.SByte")
                     If sym.Type.ToUpper.Contains("ARRAY") Then
-                        ty = System.Type.GetType("System.Byte[]")
+                        ty = System.Type.GetType("System.SByte[]")
                         isArr = True
                     End If
                 Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT8 : ty = System.Type.GetType("System.Byte")
@@ -178,9 +178,9 @@ Module modADS
                                 isArr = True
                             End If
                         Case "SINT"
-                            ty = System.Type.GetType("System.Byte")
+                            ty = System.Type.GetType("System.SByte")
                             If sym.Type.ToUpper.Contains("ARRAY") Then
-                                ty = System.Type.GetType("System.Byte[]")
+                                ty = System.Type.GetType("System.SByte[]")
                                 isArr = True
                             End If
                         Case "BYTE"

@@ -215,6 +215,35 @@ Public Class AdsTests
             ads.close()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' A signed byte (SINT) keeps a negative value both ways and is named SByte, an unsigned one (USINT) Byte.
+    ''' </summary>
+    <Fact>
+    Public Sub SignedAndUnsignedBytes()
+        Dim p As String = TestEnv.newAppPath()
+        Dim tpy As String = Path.Combine(p, "Test.tpy")
+        File.WriteAllText(tpy, "<PlcProjectInfo><Symbols>" &
+            "<Symbol><Name>MAIN.Offset</Name><Type>SINT</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>8</BitSize></Symbol>" &
+            "<Symbol><Name>MAIN.Count</Name><Type>USINT</Type><IGroup>16448</IGroup><IOffset>1</IOffset><BitSize>8</BitSize></Symbol>" &
+            "</Symbols></PlcProjectInfo>")
+        TwinCAT.Ads.PlcRuntime.LoadTpy(tpy, "", 862)
+        Dim ads As New clsADS("", 862, "Test", False)
+        Try
+            Dim typName As String = "", size As Integer
+            ads.getSymbol("MAIN.Offset", typName, size)
+            Assert.Equal("SByte", typName)
+            ads.getSymbol("MAIN.Count", typName, size)
+            Assert.Equal("Byte", typName)
+
+            Assert.Equal(0L, ads.WriteToPLC("MAIN.Offset", -5))
+            Dim v As Object = Nothing
+            Assert.Equal(0L, ads.ReadFromPLC("MAIN.Offset", v))
+            Assert.Equal(-5, CInt(v))
+        Finally
+            ads.close()
+        End Try
+    End Sub
 End Class
 
 Public Class StartupTests
