@@ -935,8 +935,9 @@ Friend Class frmPrintformat
 
             lpath = aktAppPath + LBLFORMAT_DATAFOLDER
             ' Built from the editor before the dialog opens. It is "" when building fails, for
-            ' example on a non-numeric ident.
+            ' example on a non-numeric ident; then nothing is saved.
             sXMLData = getXMLStringForFile()
+            If sXMLData.Length = 0 Then Exit Sub
             If withQuestion Then
                 Using fileNamedlg As New SaveFileDialog()
                     With fileNamedlg

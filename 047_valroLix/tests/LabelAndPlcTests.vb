@@ -41,6 +41,24 @@ Public Class LabelAndPlcTests
         Assert.Equal("^XA^FDNeu^FS^XZ", doc.Root.Element("LabelFormat").Element("DisplayText").Value)
     End Sub
 
+    ''' <summary>A save with a non-numeric ident keeps the listed format file as it was.</summary>
+    <Fact>
+    Public Sub SaveWithNonNumericIdentKeepsTheFormatFile()
+        Dim p As String = Env.Start()
+        ShowComObject("valroLix.clsLabelFunc", "ShowLabelFormatMnu", "frmPrintformat")
+        Dim f As Form = Env.OpenForm("frmPrintformat")
+        Dim ident As ToolStripTextBox = Ctl(Of ToolStripTextBox)(f, "txtFormatIdent")
+        Env.WarteAuf(Function() ident.Text <> "")
+        Dim datei As String = Path.Combine(p, "System", "LABELFORMAT", Ctl(Of String)(f, "aktFilename"))
+        Dim vorher As String = File.ReadAllText(datei)
+        Dim alt As String = ident.Text
+        ident.Text = "x"
+        Click(f, "mnuSave")
+        Assert.Equal(vorher, File.ReadAllText(datei))
+        ident.Text = alt
+        Click(f, "mnuSave")
+    End Sub
+
     ''' <summary>
     ''' A value goes to a PLC structure with the request handshake; a name the PLC lacks is refused.
     ''' </summary>
