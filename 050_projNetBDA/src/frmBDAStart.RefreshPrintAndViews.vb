@@ -667,7 +667,6 @@ Partial Class frmBDAStart
             Dim l As Integer = Convert.ToInt32(s)
             Dim f As String = e.Column.DataColumn.DataField.ToUpper
             s = formatTime(l)
-            l = 0 ' für Test
             Dim bBrush As Brush
             If l >= 900 Then
                 bBrush = New SolidBrush(Color.Red)

@@ -568,8 +568,6 @@ Partial Friend Class frmBDASum
 
             text = formatTime(Convert.ToInt32(text))
 
-            value = 0
-
             If value >= 900 Then
                 m = New System.Drawing.SolidBrush(System.Drawing.Color.Red)
                 e.Graphics.FillRectangle(m, e.CellRect)
@@ -603,8 +601,6 @@ Partial Friend Class frmBDASum
             text = col.DataColumn.CellText(e.Row)
             value = Convert.ToInt32(text)
             text = formatTime(Convert.ToInt32(text))
-
-            value = 0
 
             If value >= 900 Then
                 m = New System.Drawing.SolidBrush(System.Drawing.Color.Red)

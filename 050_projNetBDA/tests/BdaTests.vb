@@ -143,6 +143,33 @@ Public Class BdaTests
     End Sub
 
     <Fact>
+    Public Sub MaintenanceFiguresShowATimeOf900OrMoreInRed()
+        Dim bda = Start()
+        Sql("ProductionLog.mdb", "INSERT INTO ToolReady (Machine, Area, ToolNo, ToolDescription, TreatmentNo, TreatmentDescription, TreatmentCounter, MaxTreatmentCounter, TreatmentTime, MaxTreatmentTime, Visible) " &
+            "VALUES ('Machine1', 'A1', 20, 'Fraeser', -1, 'Wechsel', 0, 10, 0, 1200, -1)")
+        bda.showBDA()
+        WarteAuf(Function() fBDA.canRefresh())
+        fBDA.mnuProdanzeigeWartungszahlen.PerformClick()
+        Assert.Equal(Drawing.Color.Red.ToArgb(), Farbe(fBDA, fBDA.gTool))
+        fBDA.mnuWoche.PerformClick()
+        Assert.Equal(Drawing.Color.Red.ToArgb(), Farbe(fBDASum, fBDASum.gTool))
+        fBDA.mnuProdanzeigeProduktionszahlen.PerformClick()
+    End Sub
+
+    ''' <summary>The colour that a grid draws in the MaxTreatmentTime cell of tool 20, on a window wide enough to show it.</summary>
+    Private Shared Function Farbe(f As Form, g As C1.Win.C1TrueDBGrid.C1TrueDBGrid) As Integer
+        WarteAuf(Function() g.Visible AndAlso Enumerable.Range(0, g.RowCount).Any(Function(r) g.Columns("ToolNo").CellText(r) = "20"))
+        Dim zeile = Enumerable.Range(0, g.RowCount).First(Function(r) g.Columns("ToolNo").CellText(r) = "20")
+        f.Width = 2000
+        Warte()
+        Dim zelle = g.GetCellDisplayRectangle(g.Columns.IndexOf("MaxTreatmentTime"), zeile, False)
+        Using bild As New Drawing.Bitmap(g.Width, g.Height)
+            g.DrawToBitmap(bild, New Drawing.Rectangle(0, 0, bild.Width, bild.Height))
+            Return bild.GetPixel(zelle.X + 2, zelle.Y + 2).ToArgb()
+        End Using
+    End Function
+
+    <Fact>
     Public Sub StartSeedsTheReasonsAndEditedReasonsAreSaved()
         Dim bda = Start()
         Assert.Equal(8, Sql("BDA-UserTexte.mdb", "SELECT * FROM UserReasons").Rows.Count)
