@@ -75,7 +75,7 @@ Partial Public Class AdsConnection
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_INT64
                         plcValue = Convert.ToInt64(value)
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_INT8
-                        plcValue = Convert.ToByte(value)
+                        plcValue = Convert.ToSByte(value)
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT16
                         plcValue = Convert.ToUInt16(value)
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT32

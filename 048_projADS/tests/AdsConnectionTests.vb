@@ -47,4 +47,22 @@ Public Class AdsConnectionTests
             PlcRuntime.SetState("", 851, AdsState.Run)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub WriteToPLC_NegativeValueToSignedByte_IsWritten()
+        ' A SINT of the PLC takes a negative value.
+        Dim tpy = IO.Path.Combine(IO.Path.GetTempPath(), "projADS.Tests.sint.tpy")
+        IO.File.WriteAllText(tpy, "<PlcProjectInfo><Symbols><Symbol><Name>MAIN.nTemp</Name><Type>SINT</Type><IGroup>16448</IGroup><IOffset>2</IOffset><BitSize>8</BitSize></Symbol></Symbols></PlcProjectInfo>")
+        PlcRuntime.LoadTpy(tpy, "", 851)
+        Dim plc As New TcAdsClient()
+        plc.Connect(851)
+        Dim ads As New AdsConnection("", -1, "", 851, "test")
+        Try
+            Assert.Equal(0L, ads.WriteToPLC("MAIN.nTemp", -5, True))
+            Assert.Equal(CSByte(-5), plc.ReadSymbol("MAIN.nTemp", GetType(SByte), False))
+        Finally
+            ads.close()
+            plc.Dispose()
+        End Try
+    End Sub
 End Class
