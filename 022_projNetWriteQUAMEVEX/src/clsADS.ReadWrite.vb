@@ -81,7 +81,7 @@ Partial Public Class clsADS
 
 
                     Case AdsDatatypeId.ADST_INT8
-                        plcValue = Convert.ToByte(value)
+                        plcValue = Convert.ToSByte(value)
 
                     Case AdsDatatypeId.ADST_UINT16
 

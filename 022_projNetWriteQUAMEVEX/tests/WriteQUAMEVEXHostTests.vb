@@ -157,4 +157,18 @@ Public Class WriteQUAMEVEXHostTests
         confirm.Dispose()
         plc852.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub WriteToPLC_NegativeValueToSignedByte_IsWritten()
+        ' A SINT of the PLC takes a negative value.
+        Dim tpy As String = Path.Combine(Path.GetTempPath(), "projNetWriteQUAMEVEX.Tests.sint.tpy")
+        File.WriteAllText(tpy, "<PlcProjectInfo><Symbols><Symbol><Name>MAIN.nTemp</Name><Type>SINT</Type><IGroup>16448</IGroup><IOffset>200</IOffset><BitSize>8</BitSize></Symbol></Symbols></PlcProjectInfo>")
+        PlcRuntime.LoadTpy(tpy, "", 851)
+        Dim cAds As New projNetWriteQUAMEVEX.clsADS("", 851, "test", False)
+        Dim bRequest As Boolean
+        Assert.True(pumpUntil(Function() cAds.ReadFromPLC("MAIN.QUAMEVEX.bRequest", bRequest, True) = 0))
+        Assert.Equal(0L, cAds.WriteToPLC("MAIN.nTemp", -5, True))
+        Assert.Equal("-5", plcValue("MAIN.nTemp"))
+        cAds.close()
+    End Sub
 End Class
