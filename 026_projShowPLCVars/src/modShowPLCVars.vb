@@ -193,6 +193,7 @@ Module modShowPLCVars
         Dim lRow As Integer
         Dim vCol As Column
         Dim sName As String
+        Dim sValue As String = ""
         Dim cData As clsRowNodeData
         Dim erg As Long
 
@@ -221,8 +222,9 @@ Module modShowPLCVars
                             cData.plc = sName
                             flex.SetUserData(i, vCol.Index, cData)
                         End If
-                        ' This replaces the cell's shown value with the variable path.
-                        flex.Rows(i).Item(vCol.Index) = sName
+                        ' This replaces the cell's shown value with the variable's PLC value.
+                        erg = cAds.ReadFromPLC(sName, sValue)
+                        flex.Rows(i).Item(vCol.Index) = sValue
                     End If
 
                 Next
