@@ -1376,13 +1376,12 @@ namespace AxADSOCXLib {
         /// <summary>
         ///Invokes method AdsSyncReadDeviceInfoReq.
         ///</summary>
-        public virtual int AdsSyncReadDeviceInfoReq(string pDevName, ref int pVersion) {
+        public virtual int AdsSyncReadDeviceInfoReq(ref string pDevName, ref int pVersion) {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AdsSyncReadDeviceInfoReq", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            // pDevName is passed by value, so the name cannot be returned through it. Only
-            // pVersion is filled in.
-            return this.ocx.AdsSyncReadDeviceInfoReq(pDevName, ref pVersion);
+            // Both pDevName and pVersion are filled in through the ref parameters.
+            return this.ocx.AdsSyncReadDeviceInfoReq(ref pDevName, ref pVersion);
         }
         
         /// <summary>

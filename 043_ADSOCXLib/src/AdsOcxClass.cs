@@ -142,7 +142,7 @@ namespace ADSOCXLib
 			DispId(0x3e),
 			MethodImpl(MethodImplOptions.InternalCall | MethodImplOptions.PreserveSig)
 		]
-		public virtual extern int AdsSyncReadDeviceInfoReq([MarshalAs(UnmanagedType.BStr)] string pDevName, ref int pVersion);
+		public virtual extern int AdsSyncReadDeviceInfoReq([MarshalAs(UnmanagedType.BStr)] ref string pDevName, ref int pVersion);
 		/// <summary>
 		/// nRefreshType and nCycleTime are declared as short in these older connect methods, so the
 		/// cycle time cannot exceed 32767. The data is passed by ref and sets up a link that a

@@ -181,12 +181,12 @@ namespace ADSOCXLib
         int AdsSyncReadStateReq(ref int pAdsState, ref int pDeviceState);
         
         /// <summary>
-        /// pDevName is passed by value as a BSTR and not by ref, so a name written by the control
-        /// does not reach the caller through this parameter. Only pVersion comes back by ref.
+        /// pDevName and pVersion are passed by ref, so the name and the version written by the
+        /// control come back to the caller.
         /// </summary>
         [System.Runtime.InteropServices.DispIdAttribute(62)]
         [System.Runtime.CompilerServices.MethodImplAttribute((System.Runtime.CompilerServices.MethodImplOptions.InternalCall | System.Runtime.CompilerServices.MethodImplOptions.PreserveSig))]
-        int AdsSyncReadDeviceInfoReq([System.Runtime.InteropServices.MarshalAsAttribute(System.Runtime.InteropServices.UnmanagedType.BStr)] string pDevName, ref int pVersion);
+        int AdsSyncReadDeviceInfoReq([System.Runtime.InteropServices.MarshalAsAttribute(System.Runtime.InteropServices.UnmanagedType.BStr)] ref string pDevName, ref int pVersion);
         
         /// <summary>
         /// The Connect calls tie the caller's ref variable to a cyclic link. The matching
