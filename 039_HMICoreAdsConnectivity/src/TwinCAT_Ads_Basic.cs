@@ -19,6 +19,7 @@ namespace HMI.Core.AdsConnectivity {
         #endregion
 
         private TcAdsClient			adsSystemClient;
+        private object				clientLock = new object();
 		private AdsState			adsState;
         private AmsNetId			systemNetId;
 
@@ -47,20 +48,23 @@ namespace HMI.Core.AdsConnectivity {
         }
         public bool IsConnected {
             get {
-                if(this.adsSystemClient == null)
-                    return false;
-                if(this.adsSystemClient.IsLocal) {
-                    return this.adsSystemClient.IsConnected;
-                } else {
-                    try {
-                        StateInfo st;
-                        this.adsSystemClient.TryReadState(out st);
-                        // For a remote system, connected means the runtime answers in Run or
-                        // Config mode; any exception counts as not connected.
-                        return st.AdsState == AdsState.Run || st.AdsState == AdsState.Config;
-                    }
-                    catch {
+                // The timer's reconnect disposes and drops the client only under this lock.
+                lock(this.clientLock) {
+                    if(this.adsSystemClient == null)
                         return false;
+                    if(this.adsSystemClient.IsLocal) {
+                        return this.adsSystemClient.IsConnected;
+                    } else {
+                        try {
+                            StateInfo st;
+                            this.adsSystemClient.TryReadState(out st);
+                            // For a remote system, connected means the runtime answers in Run or
+                            // Config mode; any exception counts as not connected.
+                            return st.AdsState == AdsState.Run || st.AdsState == AdsState.Config;
+                        }
+                        catch {
+                            return false;
+                        }
                     }
                 }
             }
@@ -211,13 +215,15 @@ namespace HMI.Core.AdsConnectivity {
                 // Raises a Stop state change even when the client is kept for a reconnect.
                 this.SetAdsState(AdsState.Stop);
 
-                if(this.adsSystemClient != null && disconnectAdsClient) {
-                    // Remove Notification Callback
-                    this.adsSystemClient.AmsRouterNotification -= new AmsRouterNotificationEventHandler(TcSystemClient_AmsRouterNotification);
+                lock(this.clientLock) {
+                    if(this.adsSystemClient != null && disconnectAdsClient) {
+                        // Remove Notification Callback
+                        this.adsSystemClient.AmsRouterNotification -= new AmsRouterNotificationEventHandler(TcSystemClient_AmsRouterNotification);
 
-                    // Dispose AdsClient
-                    this.adsSystemClient.Dispose();
-                    this.adsSystemClient = null;
+                        // Dispose AdsClient
+                        this.adsSystemClient.Dispose();
+                        this.adsSystemClient = null;
+                    }
                 }
             }
             catch(Exception e) {
