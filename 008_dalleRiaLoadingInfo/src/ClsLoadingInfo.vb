@@ -481,8 +481,12 @@ Public Class ClsLoadingInfo
 
                                     End Try
                                 Else
+                                    If kvColumn.Value.Type Is GetType(String) Then
+                                        subStr = "'" & subStr & "'"
+                                    End If
                                     Try
-                                        dbCmd.CommandText = dbCmd.CommandText.Replace(subStr, dbReader(kvColumn.Key))
+                                        dbCmd.CommandText = dbCmd.CommandText.Replace(subStr, "?")
+                                        dbCmd.Parameters.AddWithValue("@" & kvColumn.Key, dbReader(kvColumn.Key))
                                     Catch exc As Exception
                                     End Try
                                 End If
