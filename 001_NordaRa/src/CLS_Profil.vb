@@ -333,6 +333,7 @@ End Property
                 extension.read(Reader)
             Next
         End While
+        Reader.Close()
 
     End Sub
 
