@@ -10,6 +10,7 @@ Module DBLesen
             cnText.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & System.IO.Path.Combine(PfadDatenbank, "Profildatenbank.mdb")
             cmText.Connection = cnText
             cmText.CommandText = "select * from [" & changed_Table & "]" & Filter.Filter_setzen(False)
+            For Each _Value In Filter._Values : cmText.Parameters.AddWithValue("?", _Value) : Next
 
             tablehersteller = New DataTable
             FormMain.dgvHerstellerListe.Columns.Clear()
@@ -45,6 +46,7 @@ Module DBLesen
             cnText.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & System.IO.Path.Combine(PfadDatenbank, "Profildatenbank.mdb")
             cmText.Connection = cnText
             cmText.CommandText = "select * from " & changed_Table & " " & Filter.Filter_setzen(False)
+            For Each _Value In Filter._Values : cmText.Parameters.AddWithValue("?", _Value) : Next
 
             FormMain.StatusBarText.Text = cmText.CommandText
             tablemain = New DataTable
@@ -151,6 +153,7 @@ Module DBLesen
                                         "INNER JOIN Bearbeitungsdaten ON [NC-ParameterListe].IDParameter = Bearbeitungsdaten.IDParameter) " &
                                         "INNER JOIN ProfilListe ON Bearbeitungsdaten.IDProfilname = ProfilListe.IDProfilname)" &
                                         Filter.Filter_setzen(False)
+            For Each _Value In Filter._Values : cmText.Parameters.AddWithValue("?", _Value) : Next
 
             tablemain = New DataTable
             FormMain.dgvMain.Columns.Clear()

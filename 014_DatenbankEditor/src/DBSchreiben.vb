@@ -52,6 +52,7 @@ Module DBSchreiben
 
 
             End If
+            For Each _Value In Filter._Values : cmText.Parameters.AddWithValue("?", _Value) : Next
             FormMain.StatusBarText.Text = cmText.CommandText
 
 

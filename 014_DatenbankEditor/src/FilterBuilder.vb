@@ -1,4 +1,6 @@
 Class FilterBuilder
+    ' Die Zahlenwerte des letzten Filter_setzen, in der Reihenfolge seiner ?-Parameter.
+    Public _Values As New List(Of Object)
     Public Function Filter_setzen(Optional _SenderHersteller As Boolean = False) As String
         Dim _Header_F1 As String
         Dim _Header_F2 As String
@@ -9,6 +11,7 @@ Class FilterBuilder
         Dim _Value_F3 As String
 
         Dim _Filter As String = String.Empty
+        _Values.Clear()
 
 
         'De/Aktivierung von Filtern bei leerem Suchwert und check suche:
@@ -67,13 +70,13 @@ Class FilterBuilder
         _Header_F3 = FormMain.lstFilter3.Text
 
         If FormMain.chkFilter1.Checked = True Then
-            If _ColDataType(FormMain.lstFilter1.Text) Is GetType(String) Then _Value_F1 = "'" & Replace(FormMain.lstFilter1_vergleich.Text, "'", "''") & "'" Else _Value_F1 = FormMain.lstFilter1_vergleich.Text
+            If _ColDataType(FormMain.lstFilter1.Text) Is GetType(String) Then _Value_F1 = "'" & Replace(FormMain.lstFilter1_vergleich.Text, "'", "''") & "'" Else _Value_F1 = "?" : _Values.Add(_ColValue(FormMain.lstFilter1_vergleich.Text))
         End If
         If FormMain.chkFilter2.Checked = True Then
-            If _ColDataType(FormMain.lstFilter2.Text) Is GetType(String) Then _Value_F2 = "'" & Replace(FormMain.lstFilter2_vergleich.Text, "'", "''") & "'" Else _Value_F2 = FormMain.lstFilter2_vergleich.Text
+            If _ColDataType(FormMain.lstFilter2.Text) Is GetType(String) Then _Value_F2 = "'" & Replace(FormMain.lstFilter2_vergleich.Text, "'", "''") & "'" Else _Value_F2 = "?" : _Values.Add(_ColValue(FormMain.lstFilter2_vergleich.Text))
         End If
         If FormMain.chkFilter3.Checked = True Then
-            If _ColDataType(FormMain.lstFilter3.Text) Is GetType(String) Then _Value_F3 = "'" & Replace(FormMain.lstFilter3_vergleich.Text, "'", "''") & "'" Else _Value_F3 = FormMain.lstFilter3_vergleich.Text
+            If _ColDataType(FormMain.lstFilter3.Text) Is GetType(String) Then _Value_F3 = "'" & Replace(FormMain.lstFilter3_vergleich.Text, "'", "''") & "'" Else _Value_F3 = "?" : _Values.Add(_ColValue(FormMain.lstFilter3_vergleich.Text))
         End If
 
         If FormMain.chkFilter1.Checked = True Or FormMain.chkFilter2.Checked = True Or FormMain.chkFilter3.Checked = True Then
@@ -125,6 +128,10 @@ Class FilterBuilder
         Next
         Return Tempint
     End Function
+    ' Ein Zahlenwert wie im SQL-Literal: Dezimalpunkt, ohne Tausendertrennzeichen.
+    Public Function _ColValue(_Text As String) As Double
+        Return Double.Parse(_Text, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture)
+    End Function
     Public Function _ColDataType(_Header As String) As System.Type
         If tablemain.Columns.Contains(_Header) = False AndAlso tablehersteller.Columns.Contains(_Header) Then Return tablehersteller.Columns(_Header).DataType
         Return tablemain.Columns(_Header).DataType
@@ -173,13 +180,13 @@ Class FilterBuilder
         _Header_F3 = FormMain.lstFilter3.Text
 
         If FormMain.chkFilter1.Checked = True Then
-            If _ColDataType(FormMain.lstFilter1.Text) Is GetType(String) Then _Value_F1 = "'" & Replace(FormMain.lstFilter1_vergleich.Text, "'", "''") & "'" Else _Value_F1 = FormMain.lstFilter1_vergleich.Text
+            If _ColDataType(FormMain.lstFilter1.Text) Is GetType(String) Then _Value_F1 = "'" & Replace(FormMain.lstFilter1_vergleich.Text, "'", "''") & "'" Else _Value_F1 = _ColValue(FormMain.lstFilter1_vergleich.Text).ToString(Globalization.CultureInfo.InvariantCulture)
         End If
         If FormMain.chkFilter2.Checked = True Then
-            If _ColDataType(FormMain.lstFilter2.Text) Is GetType(String) Then _Value_F2 = "'" & Replace(FormMain.lstFilter2_vergleich.Text, "'", "''") & "'" Else _Value_F2 = FormMain.lstFilter2_vergleich.Text
+            If _ColDataType(FormMain.lstFilter2.Text) Is GetType(String) Then _Value_F2 = "'" & Replace(FormMain.lstFilter2_vergleich.Text, "'", "''") & "'" Else _Value_F2 = _ColValue(FormMain.lstFilter2_vergleich.Text).ToString(Globalization.CultureInfo.InvariantCulture)
         End If
         If FormMain.chkFilter3.Checked = True Then
-            If _ColDataType(FormMain.lstFilter3.Text) Is GetType(String) Then _Value_F3 = "'" & Replace(FormMain.lstFilter3_vergleich.Text, "'", "''") & "'" Else _Value_F3 = FormMain.lstFilter3_vergleich.Text
+            If _ColDataType(FormMain.lstFilter3.Text) Is GetType(String) Then _Value_F3 = "'" & Replace(FormMain.lstFilter3_vergleich.Text, "'", "''") & "'" Else _Value_F3 = _ColValue(FormMain.lstFilter3_vergleich.Text).ToString(Globalization.CultureInfo.InvariantCulture)
         End If
 
         If FormMain.chkFilter1.Checked = True Or FormMain.chkFilter2.Checked = True Or FormMain.chkFilter3.Checked = True Then

@@ -79,8 +79,10 @@ Public Class DatenbankEditorTests
         f.cmbFilter3_vergleich.Text = "="
         f.lstFilter3_vergleich.Text = "2"
         f.cmdlesenmain.PerformClick()
-        ' the third filter joins with "and", as its Or box is not ticked
-        Assert.Equal(" where  [Profilname] = 'P70' or [ProfilHoehe] < 50 and [IDHersteller] = 2", New FilterBuilder().Filter_setzen(False))
+        ' the third filter joins with "and", as its Or box is not ticked; the numbers go as parameters
+        Dim Filter As New FilterBuilder
+        Assert.Equal(" where  [Profilname] = 'P70' or [ProfilHoehe] < ? and [IDHersteller] = ?", Filter.Filter_setzen(False))
+        Assert.Equal(New Object() {50.0, 2.0}, Filter._Values.ToArray())
     End Sub
 
     <Fact>
