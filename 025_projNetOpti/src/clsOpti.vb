@@ -187,7 +187,7 @@ Public Class clsOpti
                 End If
                 rohLaenge = lamDat.Fields("rohLaenge").Value
                 profilDicke = lamDat.Fields("Profilhoehe").Value
-                verschnAbzug = lamDat.Fields("conf.optiVerschnitt").Value
+                verschnAbzug = lamDat.Fields("OptiVerschnitt").Value
             End If
 
             lamDat.Close()
