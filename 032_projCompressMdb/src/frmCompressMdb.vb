@@ -79,10 +79,10 @@ Public Class frmCompressMdb
                                         If File.Exists(fProg) Then
                                             System.IO.File.Delete(fProg)
                                         End If
+                                        System.IO.File.Move(fProg & ".mdb.mdb", fProg)
                                         If File.Exists(fProg & ".mdb") Then
                                             System.IO.File.Delete(fProg & ".mdb")
                                         End If
-                                        System.IO.File.Move(fProg & ".mdb.mdb", fProg)
                                         openDB(fProg)
                                         ' With msg False, failures and successes alike pass
                                         ' without any message.
@@ -110,8 +110,10 @@ Public Class frmCompressMdb
             If msg Then MsgBox("Error Compress MDB (2)" & ex.ToString, MsgBoxStyle.SystemModal)
         End Try
         ' Both temp names are removed on every exit path, including after a failed compaction or a
-        ' skipped file.
+        ' skipped file. If the original was deleted but the output not moved in, the copy takes its
+        ' name back first.
         Try
+            If Not File.Exists(fProg) AndAlso File.Exists(fProg & ".mdb") Then System.IO.File.Move(fProg & ".mdb", fProg)
             If System.IO.File.Exists((fProg & ".mdb")) Then
                 System.IO.File.Delete(fProg & ".mdb")
             End If
