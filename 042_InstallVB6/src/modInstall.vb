@@ -1060,7 +1060,7 @@ checkFolder:
                     Else
                         If Sid = userEsa Then
                             Try
-                                If Rule.RegistryRights = System.Security.AccessControl.RegistryRights.FullControl Then
+                                If Rule.RegistryRights = System.Security.AccessControl.RegistryRights.ReadKey Then
                                     esa = True
                                 End If
 
@@ -1103,7 +1103,7 @@ checkFolder:
                         Dim rsw As System.Security.AccessControl.RegistrySecurity = Reg1.GetAccessControl()
                         ' Specify the operation to be performed
                         Dim ObjRegistryAccessRuleOne As System.Security.AccessControl.RegistryAccessRule = New System.Security.AccessControl.RegistryAccessRule(userEsa,
-                     System.Security.AccessControl.RegistryRights.FullControl,
+                     System.Security.AccessControl.RegistryRights.ReadKey,
                      System.Security.AccessControl.InheritanceFlags.ContainerInherit _
                     Or System.Security.AccessControl.InheritanceFlags.ObjectInherit,
                     System.Security.AccessControl.PropagationFlags.None,
