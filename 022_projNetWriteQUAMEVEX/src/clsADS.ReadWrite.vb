@@ -529,7 +529,7 @@ Partial Public Class clsADS
 
                 Case AdsDatatypeId.ADST_INT8
                     size = symbol.Size
-                    typName = "Byte"
+                    typName = "SByte"
 
                 Case AdsDatatypeId.ADST_UINT16
 
@@ -548,7 +548,7 @@ Partial Public Class clsADS
 
                 Case AdsDatatypeId.ADST_UINT8
                     size = symbol.Size
-                    typName = "SByte"
+                    typName = "Byte"
 
                 Case AdsDatatypeId.ADST_REAL32
                     size = symbol.Size / 4

@@ -96,7 +96,7 @@ Module modADS
     ''' <summary>
     ''' Maps by the ADS data type id first, and BIGTYPE symbols by their exact, case-sensitive type
     ''' name. Returns Nothing for anything unmapped and on any exception, including a Nothing sym.
-    ''' Both 8-bit ids map to System.Byte.
+    ''' A signed 8-bit id maps to System.SByte, an unsigned one to System.Byte.
     ''' </summary>
     Friend Function getTypeFromADSType(ByVal sym As ITcAdsSymbol) As Type
         getTypeFromADSType = Nothing
@@ -115,7 +115,7 @@ Module modADS
                 Case AdsDatatypeId.ADST_BIT
                     getTypeFromADSType = Type.GetType("System.Boolean")
                 Case AdsDatatypeId.ADST_INT8
-                    getTypeFromADSType = Type.GetType("System.Byte")
+                    getTypeFromADSType = Type.GetType("System.SByte")
                 Case AdsDatatypeId.ADST_UINT8
                     getTypeFromADSType = Type.GetType("System.Byte")
                 Case AdsDatatypeId.ADST_UINT16
@@ -140,7 +140,7 @@ Module modADS
                             Case "BOOL"
                                 getTypeFromADSType = Type.GetType("System.Boolean")
                             Case "SINT"
-                                getTypeFromADSType = Type.GetType("System.Byte")
+                                getTypeFromADSType = Type.GetType("System.SByte")
                             Case "BYTE"
                                 getTypeFromADSType = Type.GetType("System.Byte")
                             Case "WORD"
@@ -211,9 +211,9 @@ Module modADS
                         isArr = True
                     End If
                 Case AdsDatatypeId.ADST_INT8
-                    getAnyTypeFromADSType = Type.GetType("System.Byte")
+                    getAnyTypeFromADSType = Type.GetType("System.SByte")
                     If sym.Type.ToUpper.Contains("ARRAY") Then
-                        getAnyTypeFromADSType = Type.GetType("System.Byte[]")
+                        getAnyTypeFromADSType = Type.GetType("System.SByte[]")
                         isArr = True
                     End If
                 Case AdsDatatypeId.ADST_UINT8
@@ -280,9 +280,9 @@ Module modADS
                                     isArr = True
                                 End If
                             Case "SINT"
-                                getAnyTypeFromADSType = Type.GetType("System.Byte")
+                                getAnyTypeFromADSType = Type.GetType("System.SByte")
                                 If sym.Type.ToUpper.Contains("ARRAY") Then
-                                    getAnyTypeFromADSType = Type.GetType("System.Byte[]")
+                                    getAnyTypeFromADSType = Type.GetType("System.SByte[]")
                                     isArr = True
                                 End If
                             Case "BYTE"

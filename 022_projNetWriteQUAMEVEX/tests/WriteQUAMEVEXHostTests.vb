@@ -169,6 +169,11 @@ Public Class WriteQUAMEVEXHostTests
         Assert.True(pumpUntil(Function() cAds.ReadFromPLC("MAIN.QUAMEVEX.bRequest", bRequest, True) = 0))
         Assert.Equal(0L, cAds.WriteToPLC("MAIN.nTemp", -5, True))
         Assert.Equal("-5", plcValue("MAIN.nTemp"))
+        Dim v As Object = Nothing, typName As String = "", size As Integer
+        Assert.Equal(0L, cAds.ReadFromPLC("MAIN.nTemp", v, True))
+        Assert.Equal(-5, CInt(v))
+        cAds.getSymbol("MAIN.nTemp", typName, size)
+        Assert.Equal("SByte", typName)
         cAds.close()
     End Sub
 End Class

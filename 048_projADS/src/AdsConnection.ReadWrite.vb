@@ -423,7 +423,7 @@ Partial Public Class AdsConnection
                         typName = "Int64"
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_INT8
                         size = SPS_symbol.Size
-                        typName = "Byte"
+                        typName = "SByte"
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT16
                         size = CInt(SPS_symbol.Size / 2)
                         typName = "UInt16"
@@ -435,7 +435,7 @@ Partial Public Class AdsConnection
                         typName = "UInt64"
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_UINT8
                         size = SPS_symbol.Size
-                        typName = "SByte"
+                        typName = "Byte"
                     Case TwinCAT.Ads.AdsDatatypeId.ADST_REAL32
                         size = CInt(SPS_symbol.Size / 4)
                         typName = "Single"

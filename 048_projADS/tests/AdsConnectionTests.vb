@@ -60,6 +60,9 @@ Public Class AdsConnectionTests
         Try
             Assert.Equal(0L, ads.WriteToPLC("MAIN.nTemp", -5, True))
             Assert.Equal(CSByte(-5), plc.ReadSymbol("MAIN.nTemp", GetType(SByte), False))
+            Dim typName As String = "", size As Integer
+            ads.getSymbol("MAIN.nTemp", typName, size)
+            Assert.Equal("SByte", typName)
         Finally
             ads.close()
             plc.Dispose()
