@@ -28,7 +28,7 @@ Public Class LoadingInfoTests
     Public Sub Mode1WritesTheLoadingLines()
         Dim app As String = Nothing, db As String = Nothing
         Programm(app, db, "INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Farbe, RohLaenge) VALUES " &
-                "(1,'A1',1,'P70','weiss',6000),(2,'A1',2,'P70','weiss',6000),(3,'A1',3,'P70','weiss',6000),(4,'A1',4,'P80','grau',6500)")
+                "(1,'A1',1,'P70','Eiche d''Or',6000),(2,'A1',2,'P70','Eiche d''Or',6000),(3,'A1',3,'P70','Eiche d''Or',6000),(4,'A1',4,'P80','grau',6500)")
 
         Dim t As New DataTable
         t.Columns.Add("LosName") : t.Columns.Add("StabNr") : t.Columns.Add("Teilelaenge") : t.Columns.Add("TeileZahl")
@@ -50,34 +50,11 @@ Public Class LoadingInfoTests
         Dim zeilen As DataTable = ds.Tables("Line")
         Assert.Equal(2, zeilen.Rows.Count)
         Dim z1 As DataRow = zeilen.Rows(0)
-        Assert.Equal({"1", "2", "2", "3", "1200", "2", "P70", "weiss"},
+        Assert.Equal({"1", "2", "2", "3", "1200", "2", "P70", "Eiche d'Or"},
                      {z1("LineNr"), z1("StabNr"), z1("BarRunNr"), z1("BarCounter"), z1("PieceLengths"), z1("PieceCounter"), z1("ProfilName"), z1("Farbe")}.Select(Function(v) Convert.ToString(v)).ToArray())
         Dim z2 As DataRow = zeilen.Rows(1)
         Assert.Equal({"2", "4", "1", "1", "P80"},
                      {z2("LineNr"), z2("StabNr"), z2("BarRunNr"), z2("BarCounter"), z2("ProfilName")}.Select(Function(v) Convert.ToString(v)).ToArray())
-    End Sub
-
-    <Fact>
-    Public Sub Mode1CountsTheBarsOfAColourWithAnApostrophe()
-        Dim app As String = Nothing, db As String = Nothing
-        Programm(app, db, "INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Farbe, RohLaenge) VALUES " &
-                "(1,'A1',1,'P70','Eiche d''Or',6000),(2,'A1',2,'P70','Eiche d''Or',6000)")
-        Dim t As New DataTable
-        t.Columns.Add("LosName") : t.Columns.Add("StabNr") : t.Columns.Add("Teilelaenge") : t.Columns.Add("TeileZahl")
-        t.Rows.Add("A1", "2", "1200", "2")
-        Dim grid As New C1TrueDBGrid With {.DataSource = t}
-        Dim f As New Form
-        f.Controls.Add(grid)
-        f.Show()
-
-        Dim info As New dalleRiaLoadingInfo.ClsLoadingInfo(app, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db)
-        Assert.True(info.WriteActualData(grid), String.Join("|", Env.Meldungen))
-        f.Close()
-
-        Dim ds As New DataSet
-        ds.ReadXml(Path.Combine(app, "PVCLoading", "PVCLoading.XML"))
-        Dim z As DataRow = ds.Tables("Line").Rows(0)
-        Assert.Equal({"2", "2", "Eiche d'Or"}, {z("BarRunNr"), z("BarCounter"), z("Farbe")}.Select(Function(v) Convert.ToString(v)).ToArray())
     End Sub
 
     ''' <summary>
