@@ -186,7 +186,8 @@ Public Class AdsTests
 
     ''' <summary>
     ''' The ADS wrapper writes controller variables and reads them back (PLC stand-in in memory, on a
-    ''' port of its own, apart from the running program of the screen tests).
+    ''' port of its own, apart from the running program of the screen tests); a signed byte (SINT)
+    ''' keeps a negative value both ways and is named SByte, an unsigned one (USINT) Byte.
     ''' </summary>
     <Fact>
     Public Sub WriteAndReadPlcVariables()
@@ -195,6 +196,8 @@ Public Class AdsTests
         File.WriteAllText(tpy, "<PlcProjectInfo><Symbols>" &
             "<Symbol><Name>MAIN.Count</Name><Type>DINT</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>32</BitSize></Symbol>" &
             "<Symbol><Name>MAIN.On</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>4</IOffset><BitSize>8</BitSize></Symbol>" &
+            "<Symbol><Name>MAIN.Offset</Name><Type>SINT</Type><IGroup>16448</IGroup><IOffset>5</IOffset><BitSize>8</BitSize></Symbol>" &
+            "<Symbol><Name>MAIN.Small</Name><Type>USINT</Type><IGroup>16448</IGroup><IOffset>6</IOffset><BitSize>8</BitSize></Symbol>" &
             "</Symbols></PlcProjectInfo>")
         TwinCAT.Ads.PlcRuntime.LoadTpy(tpy, "", 861)
         Dim ads As New clsADS("", 861, "Test", False)
@@ -209,37 +212,18 @@ Public Class AdsTests
             Assert.Equal(0L, ads.ReadFromPLC("MAIN.On", b))
             Assert.True(b)
 
-            ' An unknown variable is refused.
-            Assert.NotEqual(0L, ads.WriteToPLC(".Missing", 1, True))
-        Finally
-            ads.close()
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' A signed byte (SINT) keeps a negative value both ways and is named SByte, an unsigned one (USINT) Byte.
-    ''' </summary>
-    <Fact>
-    Public Sub SignedAndUnsignedBytes()
-        Dim p As String = TestEnv.newAppPath()
-        Dim tpy As String = Path.Combine(p, "Test.tpy")
-        File.WriteAllText(tpy, "<PlcProjectInfo><Symbols>" &
-            "<Symbol><Name>MAIN.Offset</Name><Type>SINT</Type><IGroup>16448</IGroup><IOffset>0</IOffset><BitSize>8</BitSize></Symbol>" &
-            "<Symbol><Name>MAIN.Count</Name><Type>USINT</Type><IGroup>16448</IGroup><IOffset>1</IOffset><BitSize>8</BitSize></Symbol>" &
-            "</Symbols></PlcProjectInfo>")
-        TwinCAT.Ads.PlcRuntime.LoadTpy(tpy, "", 862)
-        Dim ads As New clsADS("", 862, "Test", False)
-        Try
             Dim typName As String = "", size As Integer
             ads.getSymbol("MAIN.Offset", typName, size)
             Assert.Equal("SByte", typName)
-            ads.getSymbol("MAIN.Count", typName, size)
+            ads.getSymbol("MAIN.Small", typName, size)
             Assert.Equal("Byte", typName)
-
             Assert.Equal(0L, ads.WriteToPLC("MAIN.Offset", -5))
             Dim v As Object = Nothing
             Assert.Equal(0L, ads.ReadFromPLC("MAIN.Offset", v))
             Assert.Equal(-5, CInt(v))
+
+            ' An unknown variable is refused.
+            Assert.NotEqual(0L, ads.WriteToPLC(".Missing", 1, True))
         Finally
             ads.close()
         End Try
