@@ -83,6 +83,10 @@ Public Class ShowPLCVarsTests
         Flex(c).Tree.Show(9) ' the user opens the tree (it starts collapsed; only visible rows refresh)
         client.WriteSymbol("MAIN.nSpeed", CShort(42), False)
         Assert.True(WarteAuf(Function() CStr(Flex(c)(r, 1)) = "42"), CStr(Flex(c)(r, 1)))
+        ' the value refresh of the visible rows reads the PLC at once
+        client.WriteSymbol("MAIN.nSpeed", CShort(43), False)
+        c.GetType().Assembly.GetType("projShowPLCVars.modShowPLCVars").GetMethod("updateFlexValues", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {Flex(c)})
+        Assert.Equal("43", CStr(Flex(c)(r, 1)))
         ' an edit of the value goes to the PLC
         Flex(c)(r, 1) = "17"
         Flex(c).Row = r
@@ -123,22 +127,6 @@ Public Class ShowPLCVarsTests
         Dim c As projShowPLCVars.clsShowPLCVars = CType(Feld(f, "Panel4"), Panel).Controls.OfType(Of projShowPLCVars.clsShowPLCVars).Single
         Assert.True(WarteAuf(Function() Zeile(Flex(c), "NSPEED") > 0), "tree row of Watch\Achsen.xml")
         Assert.True(Flex(c).Visible And Flex(c).Enabled)
-        f.Dispose()
-    End Sub
-
-    <Fact>
-    Public Sub UpdateFlexValuesShowsThePlcValues()
-        Dim f = Start()
-        Dim c As projShowPLCVars.clsShowPLCVars = CType(Feld(f, "Panel4"), Panel).Controls.OfType(Of projShowPLCVars.clsShowPLCVars).Single
-        Assert.True(WarteAuf(Function() Zeile(Flex(c), "NSPEED") > 0), "tree row of Watch\Achsen.xml")
-        Dim r As Integer = Zeile(Flex(c), "NSPEED")
-        Flex(c).Tree.Show(9)
-        client.WriteSymbol("MAIN.nSpeed", CShort(42), False)
-        Assert.True(WarteAuf(Function() CStr(Flex(c)(r, 1)) = "42"), CStr(Flex(c)(r, 1)))
-        ' the value refresh of the visible rows reads the PLC at once
-        client.WriteSymbol("MAIN.nSpeed", CShort(43), False)
-        c.GetType().Assembly.GetType("projShowPLCVars.modShowPLCVars").GetMethod("updateFlexValues", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {Flex(c)})
-        Assert.Equal("43", CStr(Flex(c)(r, 1)))
         f.Dispose()
     End Sub
 End Class
