@@ -859,10 +859,15 @@ Public Class CLS_PlcVarLoader
     End Sub
 
     ''' <summary>
-    ''' Every text change, including typing, starts a load attempt.
+    ''' A text that the code sets (the first Paint) starts a load at once; a path typed into the box starts one when
+    ''' the box is left (Validated), not at every key.
     ''' </summary>
     Private Sub CMB_Filenames_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CMB_Filenames.TextChanged
-        Call CMB_Filenames_SelectedIndexChanged(sender, e)
+        If CMB_Filenames.ContainsFocus = False Then Call CMB_Filenames_SelectedIndexChanged(sender, e)
+    End Sub
+
+    Private Sub CMB_Filenames_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles CMB_Filenames.Validated
+        If CMB_Filenames.Text <> _LastFileName Then Call CMB_Filenames_SelectedIndexChanged(sender, e)
     End Sub
 
 End Class

@@ -321,13 +321,24 @@ Public Class NordaRaTests
         Assert.StartsWith("Fehler in CLS_QUAMEVEX_Server_Puffer", CStr(plc.ReadSymbol("MAIN.QuamevexStab.FehlerS", GetType(String), False)))
     End Sub
 
-    ''' <summary>The PLC variable browser reads the .TPY beside a PLC project (the sample machine's Maschine.pro) and lists its symbols.</summary>
+    ''' <summary>The PLC variable browser reads the .TPY beside a PLC project (the sample machine's Maschine.pro), whose
+    ''' path is typed into its box, once the box is left, and lists its symbols; the keys typed before load nothing.</summary>
     <Fact>
     Public Sub PlcVarLoader_ListsSymbolsOfTpy()
         Dim f As New CLS_PlcVarLoader(Nothing, "")
         f.Show()
-        f.Load_PLC(Path.Combine(Env.Start(), "Maschine.pro"), "")
+        Dim pro As String = Path.Combine(Env.Start(), "Maschine.pro")
         Dim tv As TreeView = CType(f.Controls.Find("TreeView1", True)(0), TreeView)
+        Dim cmb As ComboBox = CType(f.Controls.Find("CMB_Filenames", True)(0), ComboBox)
+        Dim meldungen As Integer = Env.Meldungen.Count
+        cmb.Focus()
+        For i As Integer = pro.Length - 6 To pro.Length
+            cmb.Text = pro.Substring(0, i)
+        Next
+        tv.Focus()
+        Env.Warte()
+        Assert.Equal(meldungen, Env.Meldungen.Count)
+        Assert.Equal({pro}, cmb.Items.Cast(Of String)())
         Dim namen As New List(Of String)
         Dim sammle As Action(Of TreeNodeCollection) = Sub(nodes)
                                                            For Each n As TreeNode In nodes
