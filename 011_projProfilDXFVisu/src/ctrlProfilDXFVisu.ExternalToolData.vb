@@ -409,7 +409,7 @@ Partial Public Class ctrlProfilDXFVisu
         Dim fsWrite As StreamWriter = Nothing
         Dim fContext As New F_IP.Context(Nothing)
 
-        Dim dblValue1 As Long
+        Dim dblValue1 As Double
         Dim fExpr As F_IP.Expression
 
         spzCfgValid = False

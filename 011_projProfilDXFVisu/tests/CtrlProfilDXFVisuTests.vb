@@ -48,4 +48,27 @@ Public Class CtrlProfilDXFVisuTests
         Assert.Equal(-12.5, Val(data.Entities(60).Data(0).Value))
         Assert.Equal({30.5, 150.25}, {Val(data.Entities(61).Data(3).Value), Val(data.Entities(61).Data(4).Value)})
     End Sub
+
+    ''' <summary>
+    ''' The clamp table of a plant whose module list names Frs, built from that module's tool table with the default
+    ''' formula WkzNr/10: clamp tool 125 with depth 30 is written as 12.5.
+    ''' </summary>
+    <Fact>
+    Public Sub ClampTableTakesTheToolNumberByTheFormula()
+        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While Not Directory.Exists(Path.Combine(d.FullName, "machine"))
+            d = d.Parent
+        End While
+        Dim app As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"))
+        Process.Start("cp", "-a " & Path.Combine(d.FullName, "machine") & " " & app).WaitForExit()
+        File.WriteAllText(Path.Combine(app, "System", "DxfToolMdl.txt"), "Frs" & vbCrLf)
+        Directory.CreateDirectory(Path.Combine(app, "Bilder", "Profile", "SpzBearb"))
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(app, "Maschdat", "Anlage_Frs.mdb"))
+            c.Open()
+            Call New Mono.Data.Sqlite.SqliteCommand("CREATE TABLE Frs_Wkz (WkzNr INTEGER, OffsetSPZ REAL, Visible BIT); INSERT INTO Frs_Wkz VALUES (125, 30, -1);", c).ExecuteNonQuery()
+        End Using
+        Dim visu As New projProfilDXFVisu.ctrlProfilDXFVisu With {.UseProperties = True, .ProfildatenDBConnectionString = "", .DataApplicationPath = app, .DxfProfilFilePath = Path.Combine(app, "Bilder", "Profile"), .DxfProfilEditor = 1}
+        Dim datei As String = Directory.GetFiles(Path.Combine(app, "Bilder", "Profile", "SpzBearb"), "DxfSpzCfg-*.txt").Single()
+        Assert.Contains(CStr(12.5) & ";30;", File.ReadAllLines(datei))
+    End Sub
 End Class
