@@ -89,10 +89,13 @@ Class frmProdData
 
         End Try
         Try
-            If losFilter <> "" Then
+            If losFilter <> "" AndAlso mnuJobFilter.Text <> losFilter Then
                 ' This is set after Show, so TextChanged applies the filter to the view that
                 ' initFrm has just bound.
                 mnuJobFilter.Text = losFilter
+            ElseIf mnuJobFilter.Text <> "" Then
+                ' An unchanged text raises no TextChanged, so the box's filter is applied here.
+                mnuJobFilter_TextChanged(mnuJobFilter, EventArgs.Empty)
             End If
         Catch ex As Exception
 

@@ -81,6 +81,17 @@ Public Class EvdaNiaTests
         Next
         Assert.Contains("A1", lose)
         Assert.Contains("B2", lose)
+        ' A lot typed into the filter box stays there when the list is left and opened again, and so does its filter.
+        Dim m As MenuStrip = CType(g.FindForm().Controls.Find("MenuStrip1", True)(0), MenuStrip)
+        m.Items("mnuJobFilter").Text = "A1"
+        m.Items("mnuExit").PerformClick()
+        Fire("DRE~showProdData")
+        lose.Clear()
+        For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+            lose.Add(Convert.ToString(g(r, "LosName")))
+        Next
+        Assert.Contains("A1", lose)
+        Assert.DoesNotContain("B2", lose)
     End Sub
 
     ''' <summary>The conversion table shows only the active rows of konvert.mdb until editing is switched on.</summary>
