@@ -1072,6 +1072,7 @@ Friend Class frmPrintformat
                     Dim xNode As Xml.XmlNode = selectXMLNode(openfile.FileName, "//dataentry/LabelFormat", 16)
 
                     If Not IsNothing(xNode) Then
+                        Dim prevFilename As String = aktFilename
                         aktFilename = System.IO.Path.GetFileName(openfile.FileName)
                         ' A missing prefix is added so the list filter finds the file. With
                         ' "#FMT_", "label.xml" becomes "#FMT_label.xml". Only files that contain
@@ -1081,10 +1082,13 @@ Friend Class frmPrintformat
                         End If
                         Try
                             ' CopyFile does not overwrite; an existing target name throws, and the
-                            ' list is not reloaded.
+                            ' current name, the editor and the list stay as they were. The copy is
+                            ' loaded, so the editor holds the file that the current name points to.
                             My.Computer.FileSystem.CopyFile(openfile.FileName, aktAppPath + LBLFORMAT_DATAFOLDER + aktFilename)
+                            loadFormatDataFile(aktAppPath + LBLFORMAT_DATAFOLDER, aktFilename)
                             reloadFormatFileList(aktFilename)
                         Catch
+                            aktFilename = prevFilename
                         End Try
                     End If
                 End If

@@ -8,7 +8,8 @@ Public Class LabelAndPlcTests
     ''' <summary>
     ''' F2 opens the label format editor on the shipped format (System\LABELFORMAT, which the code spells
     ''' SYSTEM) and loads it; the Ident field of its tool strip is drawn; a new format saved with F11 under
-    ''' the name the save dialog is given holds the ident and text entered and joins the list as its current row.
+    ''' the name the save dialog is given holds the ident and text entered and joins the list as its current row; a format
+    ''' file imported from elsewhere joins the folder under the prefix, shows in the editor and keeps its text on a save.
     ''' </summary>
     <Fact>
     Public Sub LabelFormatIsSavedWithF11AndListed()
@@ -26,12 +27,15 @@ Public Class LabelAndPlcTests
         Click(f, "mnuNew")
         ident.Text = "5"
         Ctl(Of TextBox)(f, "txtFormat").Text = "^XA^FDNeu^FS^XZ"
-        Env.DialogAction = Sub(d)
-                               Dim ff = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-                               Dim dlg As Object = d.GetType().GetField("owner", ff).GetValue(d)
-                               CType(GetType(FileDialog).GetField("fileNameComboBox", ff).GetValue(dlg), ComboBox).Text = "#FMT_Neu.xml"
-                               CType(GetType(FileDialog).GetField("openSaveButton", ff).GetValue(dlg), Button).PerformClick()
-                           End Sub
+        ' The file dialog is given a name and confirmed.
+        Dim dateiWahl = Function(name As String) New Action(Of Form)(
+            Sub(d)
+                Dim ff = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                Dim dlg As Object = d.GetType().GetField("owner", ff).GetValue(d)
+                CType(GetType(FileDialog).GetField("fileNameComboBox", ff).GetValue(dlg), ComboBox).Text = name
+                CType(GetType(FileDialog).GetField("openSaveButton", ff).GetValue(dlg), Button).PerformClick()
+            End Sub)
+        Env.DialogAction = dateiWahl("#FMT_Neu.xml")
         FormTaste(f, "btnF11")
         Env.WarteAuf(Function() grid.RowCount = 2)
         Assert.Equal(2, grid.RowCount)
@@ -39,6 +43,14 @@ Public Class LabelAndPlcTests
         Dim doc As XDocument = XDocument.Load(Path.Combine(p, "System", "LABELFORMAT", "#FMT_Neu.xml"))
         Assert.Equal("5", doc.Root.Element("LabelFormat").Element("Ident").Value)
         Assert.Equal("^XA^FDNeu^FS^XZ", doc.Root.Element("LabelFormat").Element("DisplayText").Value)
+
+        File.Copy(Path.Combine(p, "System", "LABELFORMAT", "#FMT_Sample.xml"), Path.Combine(p, "Etikett.xml"))
+        Env.DialogAction = dateiWahl(Path.Combine(p, "Etikett.xml"))
+        Click(f, "mnuImportFormat")
+        Assert.Contains("^FDProfil^FS", Ctl(Of TextBox)(f, "txtFormat").Text)
+        Click(f, "mnuSave")
+        doc = XDocument.Load(Path.Combine(p, "System", "LABELFORMAT", "#FMT_Etikett.xml"))
+        Assert.Contains("^FDProfil^FS", doc.Root.Element("LabelFormat").Element("DisplayText").Value)
     End Sub
 
     ''' <summary>A save with a non-numeric ident keeps the listed format file as it was.</summary>
