@@ -448,7 +448,8 @@ Friend Class frmGetSystemReason
     Private Sub writeResponse(ByVal s As String)
         ' s is a tile text of the form "<n> <idText>#<msgText>#<MsgId>", a typed reason, or empty.
         ' Only with exactly three parts is the last part taken as the ID: "3 A#B#17" gives ID 17
-        ' and text "3 A: B". Anything else gets ID 99.
+        ' and text "3 A: B". Anything else gets ID 99, and so does the current reason when the
+        ' operator declines to overwrite it (its own ID is not known here).
         Dim sVal() As String
         Dim reasonId As Integer = 99
         Try
@@ -475,6 +476,7 @@ Friend Class frmGetSystemReason
                             result = MsgBoxResult.No
 
                         End If
+                        If result = MsgBoxResult.No Then reasonId = 99
                     End If
 
                 End If

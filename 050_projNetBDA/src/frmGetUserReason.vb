@@ -416,11 +416,13 @@ Friend Class frmGetUserReason
                 s = getReasontext(s)
 
                 ' The operator is asked only when a different stop reason is already active.
-                ' Cancel counts as No.
+                ' Cancel counts as No. On No the active reason is kept; its ID is not known here,
+                ' so it goes with 99 like a text without one, not with the new tile's ID.
                 If aktuellerStopGrund <> "" Then
                     If aktuellerStopGrund <> s Then
                         msgBoxRes = app.MsgBoxModal(Me, app.resStr("Alten Stopgrund überschreiben ?") & vbCrLf & vbCrLf & app.resStr("Alt:") & " " & aktuellerStopGrund & vbCrLf & app.resStr("Neu:") & " " & s, app.resStr("Überschreiben?"))
                         If msgBoxRes = MsgBoxResult.Cancel Then msgBoxRes = MsgBoxResult.No
+                        If msgBoxRes = MsgBoxResult.No Then MsgID = 99
                     End If
                 End If
 

@@ -33,13 +33,26 @@ Public Class PlcTests
         WarteAuf(Function() f.Visible)
         Assert.True(f.Visible)
         Assert.False(CBool(PlcWert(block & ".Request", GetType(Boolean))))
-        Dim zelle = grid.GetCellDisplayRectangle(0, 0, False)
+        Dim tippe = Sub(col As Integer)
+                        Dim zelle = grid.GetCellDisplayRectangle(col, 0, False)
+                        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid,
+                            {New MouseEventArgs(MouseButtons.Left, 1, zelle.X + 5, zelle.Y + 5, 0)})
+                    End Sub
         Dim tile = grid(0, 0).ToString()
-        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid,
-            {New MouseEventArgs(MouseButtons.Left, 1, zelle.X + 5, zelle.Y + 5, 0)})
+        tippe(0)
         Assert.False(f.Visible)
         Assert.True(CBool(PlcWert(block & ".Response", GetType(Boolean))))
         Assert.Equal(tile.Split("#"c)(0) & ": " & tile.Split("#"c)(1), PlcWert(block & ".MsgText", GetType(String)))
+
+        ' That reason is active at the controller; another tile whose overwrite the operator cancels sends it again,
+        ' with the ID of a text that brings none (99), not with the other tile's.
+        plc.WriteSymbol("GVL.productionConfig.ReasonFaultText", PlcWert(block & ".MsgText", GetType(String)), False)
+        plc.WriteSymbol("GVL.productionConfig." & block & ".Request", True, False)
+        WarteAuf(Function() f.Visible)
+        Env.DialogAction = Sub(d) CType(d.Controls.Find("btnCancel", True)(0), Button).PerformClick()
+        tippe(1)
+        Assert.Equal(tile.Split("#"c)(0) & ": " & tile.Split("#"c)(1), PlcWert(block & ".MsgText", GetType(String)))
+        Assert.Equal(99, CInt(PlcWert(block & ".MsgID", GetType(Integer))))
     End Sub
 
     <Theory>
