@@ -1338,7 +1338,7 @@ Partial Friend Class frmAccessData
             param = New OleDb.OleDbParameter()
             param.ParameterName = "@" & DCol.ColumnName
             param.SourceColumn = DCol.ColumnName
-            param.SourceColumnNullMapping = True
+            param.SourceColumnNullMapping = False
             param.OleDbType = GetOleDbType(DCol.DataType)
             DBAdap.UpdateCommand.Parameters.Add(param)
 
@@ -1348,7 +1348,7 @@ Partial Friend Class frmAccessData
             param = New OleDb.OleDbParameter()
             param.ParameterName = "@" & DCol.ColumnName
             param.SourceColumn = DCol.ColumnName
-            param.SourceColumnNullMapping = True
+            param.SourceColumnNullMapping = False
             param.OleDbType = GetOleDbType(DCol.DataType)
             param.SourceVersion = DataRowVersion.Original
             DBAdap.UpdateCommand.Parameters.Add(param)
