@@ -521,6 +521,8 @@ Partial Public Class clsADS
                             ' its declared name. TIME is written as a 32-bit unsigned value.
                             Select Case (AdsSymbolInfo1.Type.ToString.ToUpper)
 
+                                Case "SINT"
+                                    val = Convert.ToSByte(value)
                                 Case "INT"
                                     val = Convert.ToInt16(value)
                                 Case "UINT"
