@@ -891,9 +891,9 @@ Friend Class clsProfilExport
         getExportValBearbStr = retstr
     End Function
     ''' <summary>
-    ''' Builds the element for the selected parameter row. A non-empty zielProfil only copies or
-    ''' calculates formulas and returns an empty string. The element is built only when
-    ''' zielProfil is empty, and then the value must convert with CDbl.
+    ''' Builds the element for the selected parameter row. A non-empty zielProfil first copies or
+    ''' calculates the formulas, and the element then holds the calculated value. The value must
+    ''' convert with CDbl.
     ''' </summary>
     Function getExportValParamStr(quellProfil As String, zielProfil As String, gridBearb As C1.Win.C1TrueDBGrid.C1TrueDBGrid, gridVal As C1.Win.C1TrueDBGrid.C1TrueDBGrid, Optional onlyValue As Boolean = True) As String
         Dim retStr As String = ""
@@ -935,18 +935,17 @@ Friend Class clsProfilExport
                             End If
                         End If
                     End If
-                Else
-                    retStr = "<"
-                    retStr = retStr & gridBearb.Item(gridBearb.Row, "Bezeichnung").ToString
-                    If Not onlyValue Then
-                        retStr = retStr & " Bezeichnung=" & Chr(34) & gridBearb.Item(gridBearb.Row, "Bezeichnung").ToString & Chr(34)
-                    End If
-
-                    retStr = retStr & " Wkz=" & Chr(34) & CLng(gridBearb.Item(gridBearb.Row, "Wkz")) & Chr(34)
-                    retStr = retStr & " BNr=" & Chr(34) & CLng(gridBearb.Item(gridBearb.Row, "BNr")) & Chr(34)
-                    retStr = retStr & " " & gridVal.Item(gridVal.Row, "ParameterName").ToString & "=" & Chr(34) & CDbl(val) & Chr(34)
-                    retStr = retStr & "/>"
                 End If
+                retStr = "<"
+                retStr = retStr & gridBearb.Item(gridBearb.Row, "Bezeichnung").ToString
+                If Not onlyValue Then
+                    retStr = retStr & " Bezeichnung=" & Chr(34) & gridBearb.Item(gridBearb.Row, "Bezeichnung").ToString & Chr(34)
+                End If
+
+                retStr = retStr & " Wkz=" & Chr(34) & CLng(gridBearb.Item(gridBearb.Row, "Wkz")) & Chr(34)
+                retStr = retStr & " BNr=" & Chr(34) & CLng(gridBearb.Item(gridBearb.Row, "BNr")) & Chr(34)
+                retStr = retStr & " " & gridVal.Item(gridVal.Row, "ParameterName").ToString & "=" & Chr(34) & CDbl(val) & Chr(34)
+                retStr = retStr & "/>"
             End If
         Catch ex As Exception
             retStr = ""
@@ -1004,20 +1003,19 @@ Friend Class clsProfilExport
                                     End If
                                 End If
                             End If
-                        Else
-                            If retStr <> "" Then retStr = retStr & vbCrLf
-
-                            retStr = retStr & "<"
-                            retStr = retStr & gridBearb.Item(gridBearb.Row, "Bezeichnung").ToString
-                            If Not onlyValue Then
-                                retStr = retStr & " Bezeichnung=" & Chr(34) & gridBearb.Item(gridBearb.Row, "Bezeichnung").ToString & Chr(34)
-                            End If
-
-                            retStr = retStr & " Wkz=" & Chr(34) & CLng(gridBearb.Item(gridBearb.Row, "Wkz")) & Chr(34)
-                            retStr = retStr & " BNr=" & Chr(34) & CLng(gridBearb.Item(gridBearb.Row, "BNr")) & Chr(34)
-                            retStr = retStr & " " & gridVal.Item(loop1, "ParameterName").ToString & "=" & Chr(34) & CDbl(val) & Chr(34)
-                            retStr = retStr & "/>"
                         End If
+                        If retStr <> "" Then retStr = retStr & vbCrLf
+
+                        retStr = retStr & "<"
+                        retStr = retStr & gridBearb.Item(gridBearb.Row, "Bezeichnung").ToString
+                        If Not onlyValue Then
+                            retStr = retStr & " Bezeichnung=" & Chr(34) & gridBearb.Item(gridBearb.Row, "Bezeichnung").ToString & Chr(34)
+                        End If
+
+                        retStr = retStr & " Wkz=" & Chr(34) & CLng(gridBearb.Item(gridBearb.Row, "Wkz")) & Chr(34)
+                        retStr = retStr & " BNr=" & Chr(34) & CLng(gridBearb.Item(gridBearb.Row, "BNr")) & Chr(34)
+                        retStr = retStr & " " & gridVal.Item(loop1, "ParameterName").ToString & "=" & Chr(34) & CDbl(val) & Chr(34)
+                        retStr = retStr & "/>"
                     End If
                 Next
             End If

@@ -395,9 +395,7 @@ Partial Friend Class frmBearbeitungen
 
                         If colExport.Count > 0 Then
                             For Each prog In colExport
-                                ' With a target it only copies or calculates the formulas (and returns ""); each
-                                ' program gets the string sline built before the dialog.
-                                cExport.getExportValAllParamStr(pf, prog, grid, gridPara, True)
+                                sline = cExport.getExportValAllParamStr(pf, prog, grid, gridPara, True)
                                 cExport.writeBearbValToFile(Me, sline, exportFile, pf, prog)
                             Next
                             cExport.writeUTF(exportFile)
@@ -439,9 +437,7 @@ Partial Friend Class frmBearbeitungen
 
                         If colExport.Count > 0 Then
                             For Each prog In colExport
-                                ' With a target it only copies or calculates the formulas (and returns ""); each
-                                ' program gets the string sline built before the dialog.
-                                Call cExport.getExportValParamStr(pf, prog, grid, gridPara, True)
+                                sline = cExport.getExportValParamStr(pf, prog, grid, gridPara, True)
                                 Call cExport.writeBearbValToFile(Me, sline, exportFile, pf, prog)
                             Next
                             cExport.writeUTF(exportFile)

@@ -67,8 +67,7 @@ Partial Friend Class frmBearbeitungen
                         Call showStatus(Me, "Copy", True)
                         If colExport.Count > 0 Then
                             For Each qprof In colExport
-                                cExport.getExportValParamStr(prof, qprof, grid, gridPara, True)
-                                ' Each target receives the string s built before the dialog.
+                                s = cExport.getExportValParamStr(prof, qprof, grid, gridPara, True)
                                 Call cExport.writeBearbValToFile(Me, s, exportFile, prof, qprof)
                             Next
                             cExport.writeUTF(exportFile)
@@ -111,7 +110,7 @@ Partial Friend Class frmBearbeitungen
                         Call showStatus(Me, "Copy", True)
                         If colExport.Count > 0 Then
                             For Each qprof In colExport
-                                cExport.getExportValAllParamStr(prof, qprof, grid, gridPara, True)
+                                s = cExport.getExportValAllParamStr(prof, qprof, grid, gridPara, True)
                                 Call cExport.writeBearbValToFile(Me, s, exportFile, prof, qprof)
                             Next
                             cExport.writeUTF(exportFile)

@@ -159,6 +159,30 @@ Public Class ProfilJobsTests
         f.Hide()
     End Sub
 
+    <Fact>
+    Public Sub ExportParamWertWritesTheCalculatedFormulaValue()
+        Sql("INSERT INTO ProfilListe (IDHersteller, Profilname) VALUES (1, 'W10')")
+        Sql("INSERT INTO Bearbeitungsdaten (IDProfilname, IDBearbeitung, Wkz, BNr) SELECT IDProfilname, 1, 1, 12 FROM ProfilListe WHERE Profilname='W10'")
+        Sql("INSERT INTO [NC-ParameterListe] (IDParameter, IDParameterName, Wert) SELECT MAX(IDParameter), 2, 2.5 FROM Bearbeitungsdaten")
+        Liste("W10").mnuBearbeitungen.PerformClick()
+        Env.WarteAuf(Function() modNetProfil.fBearbeitungen.Visible AndAlso modNetProfil.fBearbeitungen.gridPara.RowCount > 0)
+        Dim f = modNetProfil.fBearbeitungen
+        ' The file takes the value that the profile's formula gives.
+        For Each m In {f.mnuExportParamWert, f.mnuExportAllParamWert}
+            Dim wert = If(m Is f.mnuExportParamWert, "3.5", "4.5")
+            Assert.True(modNetProfil.cFormel.setFormel("Entwaesserung", 1, 12, "@Vorschub", "W10", "Vorschub" & m.Name, wert))
+            Dim datei = Path.Combine(Env.appPath, m.Name & ".xml")
+            Dialog("frmExport", Sub(d)
+                                    Env.Datei = datei
+                                    DirectCast(d, frmExport).btnSave.PerformClick()
+                                End Sub)
+            m.PerformClick()
+            Env.WarteAuf(Function() File.Exists(datei) AndAlso File.ReadAllText(datei).Contains("W10"))
+            Assert.Contains("Vorschub=""" & wert & """", File.ReadAllText(datei))
+        Next
+        f.Hide()
+    End Sub
+
     ''' <summary>A new profile, without machinings yet, gets its first one from the catalogue ("Neue Bearbeitung").</summary>
     <Fact>
     Public Sub NewProfileGetsItsFirstMachiningFromTheCatalogue()
