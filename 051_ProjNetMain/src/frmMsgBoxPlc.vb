@@ -88,9 +88,10 @@ Friend Class frmMsgBoxPlc
                     Case enumMsgTyp.OKOnly
                         btnCancel.Visible = False
                     Case enumMsgTyp.OkCancel
-                    ' Only type 4 renames Cancel to No. btnCancel_Click reports No for this type
-                    ' alone.
+                    ' Only type 4 renames OK to Yes and Cancel to No. btnOK_Click and
+                    ' btnCancel_Click report Yes and No for this type alone.
                     Case enumMsgTyp.YesNo
+                        btnOK.Text = cBuild.resStr("Yes")
                         btnCancel.Text = cBuild.resStr("No")
                     Case enumMsgTyp.YesNoCancel
                 End Select
@@ -386,6 +387,9 @@ Friend Class frmMsgBoxPlc
 
     Private Sub btnOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnOK.Click
         result = MsgBoxResult.Ok
+        If msgTyp = enumMsgTyp.YesNo Then
+            result = MsgBoxResult.Yes
+        End If
 
         ' xClose is set before Close, so the Deactivate raised while closing skips
         ' cLog.frmDeactivate.
