@@ -538,9 +538,10 @@ Friend Class clsVerfolgung
                                 End If
                                 retVal = readLoc(retVal)
                                 ' The row is written only when the text has changed, so an
-                                ' unchanged buffer does not cause grid updates.
+                                ' unchanged buffer does not cause grid updates. The write runs on
+                                ' the grid's thread, which also rebinds the table in opt.
                                 If retVal <> oldVal Then
-                                    aktRow.Item(aktVal) = retVal
+                                    grid.Invoke(New MethodInvoker(Sub() aktRow.Item(aktVal) = retVal))
                                     Changed = True
                                 End If
 
