@@ -541,7 +541,7 @@ Partial Public Class clsGridRes
                         grid.Item(row, dataCol) = cellText
                         Me.Text = cellText
                         grid.EditActive = False
-                        cRes.callUpdateAfterTouchInput(row, col)
+                        cRes.callUpdateAfterTouchInput(row, dataCol)
                     End If
                 Else
                     If flagMultiTouch > 0 Then

@@ -866,7 +866,7 @@ Partial Public Class clsGridRes
                         If ret Then
                             gridMain.Item(row, dataCol) = strObj
 
-                            RaiseEvent updateAfterTouchInput(row, col)
+                            RaiseEvent updateAfterTouchInput(row, dataCol)
                         End If
                     End If
                 End If
