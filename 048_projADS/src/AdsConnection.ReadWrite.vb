@@ -156,7 +156,7 @@ Partial Public Class AdsConnection
                                 plcValue = Convert.ToUInt32(value)
                             Case Else
                                 ' Type names not listed are written by byte size alone: 1 as Byte,
-                                ' 2 as Int16, 4 as Int32, 8 as Double. Any other size is reported
+                                ' 2 as Int16, 4 as Int32, 8 as Int64. Any other size is reported
                                 ' and nothing is written.
                                 Select Case SPS_symbol.Size
                                     Case 1
@@ -166,7 +166,7 @@ Partial Public Class AdsConnection
                                     Case 4
                                         plcValue = Convert.ToInt32(value)
                                     Case 8
-                                        plcValue = Convert.ToDouble(value)
+                                        plcValue = Convert.ToInt64(value)
                                     Case Else
                                         adsErrOut("Wrong BigType WriteToPLC", SPSVarName, SPS_symbol.Type.ToString, Nothing)
                                         Exit Function
