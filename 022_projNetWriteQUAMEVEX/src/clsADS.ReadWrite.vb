@@ -200,8 +200,8 @@ Partial Public Class clsADS
 
                             Case Else
                                 ' An unrecognised BIGTYPE is converted by its byte size. An 8-byte
-                                ' type is written as a Double, and any size other than 1, 2, 4 or
-                                ' 8 is reported with nothing written.
+                                ' type is written as a 64-bit integer, and any size other than 1,
+                                ' 2, 4 or 8 is reported with nothing written.
                                 Select Case symbol.Size
                                     Case 1
                                         plcValue = Convert.ToByte(value)
@@ -213,7 +213,7 @@ Partial Public Class clsADS
                                         plcValue = Convert.ToInt32(value)
 
                                     Case 8
-                                        plcValue = Convert.ToDouble(value)
+                                        plcValue = Convert.ToInt64(value)
                                     Case Else
                                         adsErrOut("Wrong BigType WriteToPLC", SPSVarName, symbol.Type.ToString, Nothing)
                                         Exit Function

@@ -176,4 +176,18 @@ Public Class WriteQUAMEVEXHostTests
         Assert.Equal("SByte", typName)
         cAds.close()
     End Sub
+
+    <Fact>
+    Public Sub WriteToPLC_EightByteBigType_IsWrittenAsInteger()
+        ' An LTIME of the PLC (a big type of 8 bytes) takes 5000.
+        Dim tpy As String = Path.Combine(Path.GetTempPath(), "projNetWriteQUAMEVEX.Tests.ltime.tpy")
+        File.WriteAllText(tpy, "<PlcProjectInfo><Symbols><Symbol><Name>MAIN.tRun</Name><Type>LTIME</Type><IGroup>16448</IGroup><IOffset>208</IOffset><BitSize>64</BitSize></Symbol></Symbols></PlcProjectInfo>")
+        PlcRuntime.LoadTpy(tpy, "", 851)
+        Dim cAds As New projNetWriteQUAMEVEX.clsADS("", 851, "test", False)
+        Dim bRequest As Boolean
+        Assert.True(pumpUntil(Function() cAds.ReadFromPLC("MAIN.QUAMEVEX.bRequest", bRequest, True) = 0))
+        Assert.Equal(0L, cAds.WriteToPLC("MAIN.tRun", 5000, True))
+        Assert.Equal(5000L, plc.ReadSymbol("MAIN.tRun", GetType(Long), False))
+        cAds.close()
+    End Sub
 End Class
