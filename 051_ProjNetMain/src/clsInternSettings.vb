@@ -343,11 +343,13 @@ Class clsInternSettings
         If load Then Exit Sub
         Try
             Try
-                ' loadSettings handles read errors itself. Only a failed rewrite gets here, and it
-                ' leaves load False, so the next access tries again.
+                ' loadSettings handles read errors itself. Only a failed rewrite gets here: the
+                ' settings in ds are kept for this instance and written again by Save.
                 loadSettings()
                 load = True
             Catch ex As Exception
+                load = True
+                cLog.msgBoxComm(ex, "LoadSettings:" & file, True)
             End Try
         Catch ex As Exception
             cLog.msgBoxComm(ex, True)

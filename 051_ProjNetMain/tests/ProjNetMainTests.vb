@@ -180,6 +180,18 @@ Public Class SettingsTests
         Assert.Equal(p & "\Export", s2.item("ExportPath"))
         s2.close()
     End Sub
+
+    ''' <summary>
+    ''' A settings file that cannot be written (here its folder is missing) still keeps a value set in
+    ''' this session.
+    ''' </summary>
+    <Fact>
+    Public Sub SettingsStayWhenTheirFileCannotBeWritten()
+        Env.Start()
+        Dim s As New clsInternSettings("frmTest", Path.Combine(Env.Folder(), "Fehlt", "frmTest.split"))
+        s("SplitContainer1") = "120"
+        Assert.Equal("120", s("SplitContainer1"))
+    End Sub
 End Class
 
 Public Class AdsTests
