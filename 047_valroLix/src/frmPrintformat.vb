@@ -653,11 +653,13 @@ Friend Class frmPrintformat
     ''' <summary>
     ''' The item order is the style value. SelectedIndex is stored as Style and sent to the
     ''' controller: 0 good, 1 rest, 2 waste, 3 special. The list is cleared first because
-    ''' setLanguage calls this again. An empty resource text falls back to Local_Text.
+    ''' setLanguage calls this again; the selected style is kept. An empty resource text falls
+    ''' back to Local_Text.
     ''' </summary>
     Private Sub setDropDownFields()
         Try
             Dim txtItem As String
+            Dim iSel As Integer = cmbFormatArt.SelectedIndex
 
             cmbFormatArt.Items.Clear()
             txtItem = getResText(LOCAL_TEXTID.TXT_STYLEGOOD)
@@ -684,6 +686,7 @@ Friend Class frmPrintformat
             Else
                 cmbFormatArt.Items.Add(Local_Text(LOCAL_TEXTID.TXT_STYLESPECIAL))
             End If
+            cmbFormatArt.SelectedIndex = iSel
 
         Catch ex As Exception
         End Try

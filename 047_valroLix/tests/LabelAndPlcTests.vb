@@ -7,7 +7,8 @@ Imports valroLix
 Public Class LabelAndPlcTests
     ''' <summary>
     ''' F2 opens the label format editor on the shipped format (System\LABELFORMAT, which the code spells
-    ''' SYSTEM) and loads it; the Ident field of its tool strip is drawn; a new format saved with F11 under
+    ''' SYSTEM) and loads it; the Ident field of its tool strip is drawn; a style chosen is saved also after a refresh;
+    ''' a new format saved with F11 under
     ''' the name the save dialog is given holds the ident and text entered and joins the list as its current row; a format
     ''' file imported from elsewhere joins the folder under the prefix, shows in the editor and keeps its text on a save.
     ''' </summary>
@@ -23,6 +24,11 @@ Public Class LabelAndPlcTests
         Env.WarteAuf(Function() ident.Text = "1")
         Assert.Equal("1", ident.Text)
         Assert.True(ident.TextBox.Width > 0)
+        Dim art As ToolStripComboBox = Ctl(Of ToolStripComboBox)(f, "cmbFormatArt")
+        art.SelectedIndex = 2
+        Click(f, "mnuRefresh")
+        Click(f, "mnuSave")
+        Assert.Equal("2", XDocument.Load(Path.Combine(p, "System", "LABELFORMAT", "#FMT_Sample.xml")).Root.Element("LabelFormat").Element("Style").Value)
 
         Click(f, "mnuNew")
         ident.Text = "5"
