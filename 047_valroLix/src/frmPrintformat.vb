@@ -39,8 +39,7 @@ Friend Class frmPrintformat
 
         ''' <summary>
         ''' File form of the request: it carries DisplayText, the raw editor text, but no function
-        ''' code. The element order Ident, Style, Typ, Text, DisplayText, Comment matters to
-        ''' loadFormatDataFile. Returns "" on any exception.
+        ''' code. Returns "" on any exception.
         ''' </summary>
         Public Function GetXMLDataSrvFileString() As String
             Try
@@ -877,13 +876,15 @@ Friend Class frmPrintformat
                                                 ' DisplayText overwrites whatever Text put into the
                                                 ' editor. Text is used only while the editor is
                                                 ' still empty, so files without DisplayText still
-                                                ' load. This relies on Text coming before
-                                                ' DisplayText, as GetXMLDataSrvFileString writes it.
+                                                ' load; a Text after DisplayText, or a second Text,
+                                                ' is passed over.
                                                 Case "displaytext"
                                                     txtFormat.Text = .ReadElementString
                                                 Case "text"
                                                     If txtFormat.Text.Length = 0 Then
                                                         txtFormat.Text = .ReadElementString
+                                                    Else
+                                                        .Read()
                                                     End If
                                                 Case Else
                                                     .Read()

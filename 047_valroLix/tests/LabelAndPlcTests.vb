@@ -10,7 +10,8 @@ Public Class LabelAndPlcTests
     ''' SYSTEM) and loads it; the Ident field of its tool strip is drawn; a style chosen is saved also after a refresh;
     ''' a new format saved with F11 under
     ''' the name the save dialog is given holds the ident and text entered and joins the list as its current row; a format
-    ''' file imported from elsewhere joins the folder under the prefix, shows in the editor and keeps its text on a save.
+    ''' file imported from elsewhere joins the folder under the prefix, shows in the editor and keeps its text on a save,
+    ''' also one whose DisplayText comes before its Text.
     ''' </summary>
     <Fact>
     Public Sub LabelFormatIsSavedWithF11AndListed()
@@ -57,6 +58,11 @@ Public Class LabelAndPlcTests
         Click(f, "mnuSave")
         doc = XDocument.Load(Path.Combine(p, "System", "LABELFORMAT", "#FMT_Etikett.xml"))
         Assert.Contains("^FDProfil^FS", doc.Root.Element("LabelFormat").Element("DisplayText").Value)
+
+        File.WriteAllText(Path.Combine(p, "Anzeige.xml"), "<dataentry><LabelFormat><Ident>3</Ident><DisplayText>^XA^FDA^FS^XZ</DisplayText><Text>^XA^FDT^FS^XZ</Text></LabelFormat></dataentry>")
+        Env.DialogAction = dateiWahl(Path.Combine(p, "Anzeige.xml"))
+        Click(f, "mnuImportFormat")
+        Assert.Equal("^XA^FDA^FS^XZ", Ctl(Of TextBox)(f, "txtFormat").Text)
     End Sub
 
     ''' <summary>A save with a non-numeric ident keeps the listed format file as it was.</summary>
