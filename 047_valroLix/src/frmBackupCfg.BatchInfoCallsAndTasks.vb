@@ -602,14 +602,13 @@ Partial Class frmBackupCfg
                             aktPrivalixTaskIndex = getTaskPrivalixFolderIndex()
                         End If
 
-                        ' Same folder rule as in addTask. DeleteTask with True throws for a task
-                        ' that no longer exists. The empty Catch then skips the remaining rows,
-                        ' the log message and the grid reload.
+                        ' Same folder rule as in addTask. A task that no longer exists is passed
+                        ' over; any other failure (deletion denied) is reported and the grid reloaded.
                         For Each aktRow In .SelectedRows
                             If aktTaskSchedulerVersion = 2 Then
-                                ts.RootFolder.SubFolders(aktPrivalixTaskIndex).DeleteTask(.Columns(Local_Text(LOCAL_TEXTID.COLTP_DESCR)).CellText(aktRow), True)
+                                ts.RootFolder.SubFolders(aktPrivalixTaskIndex).DeleteTask(.Columns(Local_Text(LOCAL_TEXTID.COLTP_DESCR)).CellText(aktRow), False)
                             Else
-                                ts.RootFolder.DeleteTask(.Columns(Local_Text(LOCAL_TEXTID.COLTP_DESCR)).CellText(aktRow), True)
+                                ts.RootFolder.DeleteTask(.Columns(Local_Text(LOCAL_TEXTID.COLTP_DESCR)).CellText(aktRow), False)
                             End If
                         Next
                         cBase.msgBoxComm(getResText(LOCAL_TEXTID.DONE_DEL, Nothing) & "-" & getResText(LOCAL_TEXTID.HEADERTASKS_TEXT, Nothing) & " " & zeile, clsConnBuilder.enumLogEntry.UserLog, EventLogEntryType.Information, False)
@@ -620,7 +619,8 @@ Partial Class frmBackupCfg
                 End If
             End With
         Catch ex As Exception
-
+            cBase.msgBoxComm(ex, getResText(LOCAL_TEXTID.HINT_INTERNALERR, Nothing) & " <BCFG:12>")
+            getTasksFromScheduler("")
         End Try
     End Sub
 
