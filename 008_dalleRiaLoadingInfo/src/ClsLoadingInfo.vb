@@ -363,14 +363,13 @@ Public Class ClsLoadingInfo
                             End Select
                         Next
 
-                        barQuery = "SELECT * FROM StabDaten WHERE ("
+                        ' Each condition leads with "AND ", so writeDisplData_Mode_1 can drop any of them, the first too
+                        barQuery = "SELECT * FROM StabDaten WHERE (1=1 "
                         i = 0
                         For j = 0 To dbReader.FieldCount - 1
                             ' Feld 'StabNr' nicht in Bar Query aufnehmen
                             If dbReader.GetName(j).ToLower() <> Mode1_AdditionalDisplayColumns(MODE1_ADDITIONALCOLUMNIDS.StabNr, 0).ToLower Then
-                                If i > 0 Then
-                                    barQuery &= "AND "
-                                End If
+                                barQuery &= "AND "
                                 barQuery &= dbReader.GetName(j)
                                 If dbReader.GetFieldType(j) Is GetType(String) Then
                                     barQuery &= "='#" & i & "#' "

@@ -28,12 +28,13 @@ Public Class LoadingInfoTests
     Public Sub Mode1WritesTheLoadingLines()
         Dim app As String = Nothing, db As String = Nothing
         Programm(app, db, "INSERT INTO StabDaten (ID, LosName, StabNr, ProfilName, Farbe, RohLaenge) VALUES " &
-                "(1,'A1',1,'P70','Eiche d''Or',6000),(2,'A1',2,'P70','Eiche d''Or',6000),(3,'A1',3,'P70','Eiche d''Or',6000),(4,'A1',4,'P80','grau',6500)")
+                "(1,'A1',1,'P70','Eiche d''Or',6000),(2,'A1',2,'P70','Eiche d''Or',6000),(3,'A1',3,'P70','Eiche d''Or',6000),(4,'A1',4,'P80','grau',6500),(5,'A1',5,NULL,'rot',6000),(6,'A1',6,NULL,'rot',6000)")
 
         Dim t As New DataTable
         t.Columns.Add("LosName") : t.Columns.Add("StabNr") : t.Columns.Add("Teilelaenge") : t.Columns.Add("TeileZahl")
         t.Rows.Add("A1", "2", "1200", "2")
         t.Rows.Add("A1", "4", "800", "1")
+        t.Rows.Add("A1", "6", "500", "1") ' no profile name: the bars alike are those of its other fields
         Dim grid As New C1TrueDBGrid With {.DataSource = t}
         Dim f As New Form
         f.Controls.Add(grid)
@@ -48,13 +49,14 @@ Public Class LoadingInfoTests
         ds.ReadXml(Path.Combine(app, "PVCLoading", "PVCLoading.XML"))
         Assert.Equal("PVC-Loading", ds.DataSetName)
         Dim zeilen As DataTable = ds.Tables("Line")
-        Assert.Equal(2, zeilen.Rows.Count)
+        Assert.Equal(3, zeilen.Rows.Count)
         Dim z1 As DataRow = zeilen.Rows(0)
         Assert.Equal({"1", "2", "2", "3", "1200", "2", "P70", "Eiche d'Or"},
                      {z1("LineNr"), z1("StabNr"), z1("BarRunNr"), z1("BarCounter"), z1("PieceLengths"), z1("PieceCounter"), z1("ProfilName"), z1("Farbe")}.Select(Function(v) Convert.ToString(v)).ToArray())
         Dim z2 As DataRow = zeilen.Rows(1)
         Assert.Equal({"2", "4", "1", "1", "P80"},
                      {z2("LineNr"), z2("StabNr"), z2("BarRunNr"), z2("BarCounter"), z2("ProfilName")}.Select(Function(v) Convert.ToString(v)).ToArray())
+        Assert.Equal({"6", "2", "2"}, {zeilen.Rows(2)("StabNr"), zeilen.Rows(2)("BarRunNr"), zeilen.Rows(2)("BarCounter")}.Select(Function(v) Convert.ToString(v)).ToArray())
     End Sub
 
     ''' <summary>
