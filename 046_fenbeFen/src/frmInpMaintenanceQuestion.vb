@@ -86,17 +86,21 @@ Public Class frmInpMaintenanceQuestion
                 End If
                 If .pathPictureFile.Length > 0 Then
                     If IO.File.Exists(.pathPictureFile) Then
-                        newpicture = New PictureBox
+                        Try
+                            newpicture = New PictureBox
 
-                        newpicture.Size = getSize((TableLayoutPanel1.Width - (2 * bTempLblOffset.X)), 250, TableLayoutPanel1)
-                        newpicture.Location = bTempLblLocation
-                        newpicture.Image = New Bitmap(.pathPictureFile)
-                        newpicture.Image = cAppData.ConnBuilder.StyleIcons.ImageScalToSize(newpicture.Image, newpicture.Width, newpicture.Height, False)
-                        newpicture.SizeMode = PictureBoxSizeMode.CenterImage
+                            newpicture.Size = getSize((TableLayoutPanel1.Width - (2 * bTempLblOffset.X)), 250, TableLayoutPanel1)
+                            newpicture.Location = bTempLblLocation
+                            newpicture.Image = New Bitmap(.pathPictureFile)
+                            newpicture.Image = cAppData.ConnBuilder.StyleIcons.ImageScalToSize(newpicture.Image, newpicture.Width, newpicture.Height, False)
+                            newpicture.SizeMode = PictureBoxSizeMode.CenterImage
 
-                        Me.Controls.Add(newpicture)
-                        Size = getSize(Me.Size.Width, Me.Height + newpicture.Height, Me)
-                        iscontrolOK = True
+                            Me.Controls.Add(newpicture)
+                            Size = getSize(Me.Size.Width, Me.Height + newpicture.Height, Me)
+                            iscontrolOK = True
+                        Catch
+                            ' A file that is no image shows no picture, as a missing one; the rest of the dialog is still set up.
+                        End Try
 
                     End If
                 End If

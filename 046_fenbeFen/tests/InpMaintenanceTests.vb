@@ -24,6 +24,9 @@ Public Class InpMaintenanceTests
             "('" & heute & " 06:28:41','2','E124.0 Saegeblatt'),('" & heute & " 06:35:12','2','E124.0 Saegeblatt')," &
             "('" & heute & " 07:01:00','2','E124.0 Saegeblatt'),('" & heute & " 07:02:00','1','E124.1 nur Info')")
         Dim andere = CInt(Zeile("E124.1")("Aktueller_Zähler"))
+        ' E124.0's maintenance picture is a file that is no image: the question shows without it.
+        Dim bilder = Directory.CreateDirectory(Path.Combine(appPath, "Bilder", "Wartung", "ToolPicture")).FullName
+        File.WriteAllText(Path.Combine(bilder, "E124.0.jpg"), "kein Bild")
         Zaehle()
         Dim r = Zeile("E124.0")
         Assert.Equal(3, CInt(r("Aktueller_Zähler")))
