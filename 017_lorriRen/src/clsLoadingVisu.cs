@@ -302,21 +302,20 @@ namespace lorriRen
 
 
 
-                            barQuery = @"SELECT * FROM StabDaten WHERE (";
+                            barQuery = @"SELECT * FROM StabDaten WHERE (1=1 ";
 
                             i = 0;
                             // Builds a parameter template for StabDaten with one placeholder per
                             // field of the base query, StabNr excepted. Placeholders are numbered
-                            // in field order, e.g. LosName, Farbe, StabNr gives "LosName='#0#' AND
-                            // Farbe=#1#", so the numbers match the barFields order used when they
-                            // are filled in.
+                            // in field order, e.g. LosName, Farbe, StabNr gives "1=1 AND LosName='#0#'
+                            // AND Farbe=#1#", so the numbers match the barFields order used when they
+                            // are filled in, and each condition, the first too, can be cut out.
                             for (int index = 0; index <= dbReader.FieldCount - 1; index++)
                             {
                                 //Exclude StabNr as in addfields
                                 if (string.Compare(dbReader.GetName(index).ToLower(), DISPL_AdditionalColumns[(int)DISPL_ADDITIONALCOLUMNIDS.StabNr].ToLower(), true) != 0)
                                 {
-                                    if (i > 0)
-                                        barQuery += @"AND ";
+                                    barQuery += @"AND ";
 
                                     barQuery += dbReader.GetName(index);
                                     if (dbReader.GetFieldType(index) == typeof(string))
@@ -442,9 +441,7 @@ namespace lorriRen
                                         {
                                             // Builds the exact text the template holds for this
                                             // condition so it can be cut out, leaving the filter
-                                            // open for empty or null values. The first field has
-                                            // no leading "AND ", so its placeholder stays in the
-                                            // query and the run count query for that row fails.
+                                            // open for empty or null values.
                                             curVarName = @"AND " + field.Key + @"='" + curVarName + @"'";
                                             row[field.Key] = "";
                                         }
