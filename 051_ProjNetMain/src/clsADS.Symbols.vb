@@ -539,7 +539,7 @@ Partial Public Class clsADS
                                     val = Convert.ToUInt32(value)
                                 Case Else
                                     ' Unnamed types fall back to their byte size. An 8-byte value
-                                    ' is written as Double, and any size other than 1, 2, 4 or 8
+                                    ' is written as a 64-bit integer, and any size other than 1, 2, 4 or 8
                                     ' is rejected.
                                     Select Case (AdsSymbolInfo1.Size)
                                         Case 1
@@ -549,7 +549,7 @@ Partial Public Class clsADS
                                         Case 4
                                             val = Convert.ToInt32(value)
                                         Case 8
-                                            val = Convert.ToDouble(value)
+                                            val = Convert.ToInt64(value)
                                         Case Else
                                             adsErrOut("Wrong BigType WriteToPLC", SPSVarName, AdsSymbolInfo1.Type.ToString, Nothing)
                                             Exit Function

@@ -210,6 +210,7 @@ Public Class AdsTests
             "<Symbol><Name>MAIN.On</Name><Type>BOOL</Type><IGroup>16448</IGroup><IOffset>4</IOffset><BitSize>8</BitSize></Symbol>" &
             "<Symbol><Name>MAIN.Offset</Name><Type>SINT</Type><IGroup>16448</IGroup><IOffset>5</IOffset><BitSize>8</BitSize></Symbol>" &
             "<Symbol><Name>MAIN.Small</Name><Type>USINT</Type><IGroup>16448</IGroup><IOffset>6</IOffset><BitSize>8</BitSize></Symbol>" &
+            "<Symbol><Name>MAIN.tRun</Name><Type>LTIME</Type><IGroup>16448</IGroup><IOffset>8</IOffset><BitSize>64</BitSize></Symbol>" &
             "</Symbols></PlcProjectInfo>")
         TwinCAT.Ads.PlcRuntime.LoadTpy(tpy, "", 861)
         Dim ads As New clsADS("", 861, "Test", False)
@@ -233,6 +234,10 @@ Public Class AdsTests
             Dim v As Object = Nothing
             Assert.Equal(0L, ads.ReadFromPLC("MAIN.Offset", v))
             Assert.Equal(-5, CInt(v))
+            Assert.Equal(0L, ads.WriteToPLC("MAIN.tRun", 5000))
+            Dim plc As New TwinCAT.Ads.TcAdsClient()
+            plc.Connect(861)
+            Assert.Equal(5000L, plc.ReadSymbol("MAIN.tRun", GetType(Long), False))
 
             ' An unknown variable is refused.
             Assert.NotEqual(0L, ads.WriteToPLC(".Missing", 1, True))
