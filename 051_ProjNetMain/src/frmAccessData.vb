@@ -613,7 +613,7 @@ Partial Friend Class frmAccessData
     ''' <summary>
     ''' Writes one edited cell straight to the database with a hand-built UPDATE. It returns 0 only
     ''' when an UPDATE statement was run, and 1 in every other case, including errors that are
-    ''' caught and swallowed below.
+    ''' caught and reported below.
     ''' </summary>
     Public Function updateMDB(ByVal conn As OleDb.OleDbConnection, ByVal grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid, _
                               ByVal tab As String, ByVal col As String, ByVal val As String) As Long
@@ -845,7 +845,7 @@ Partial Friend Class frmAccessData
                         Case Else
                             If sqlDefCol.val <> "" Then
                                 ' formatSqlLiteral throws for text that is neither numeric nor
-                                ' boolean. The outer handler catches this silently, so no update
+                                ' boolean. The outer handler reports this, and no update
                                 ' runs.
                                 sqlDefCol.where = " " & sqlDefCol.tab & "." & sqlDefCol.col & "=" & formatSqlLiteral(sqlDefCol.val) & ""
                             End If
@@ -917,6 +917,7 @@ Partial Friend Class frmAccessData
 
             End Try
         Catch ex As Exception
+            cBuild.msgBoxComm(ex)
         End Try
 
 

@@ -490,6 +490,30 @@ Public Class AdminScreenTests
     End Sub
 
     ''' <summary>
+    ''' A cell edit that frmAccessData can't write (a number of System\Konvert.mdb cleared: Ctrl+0, as Mono's
+    ''' grid takes no empty text for a number, then the edit ends) is reported, not left looking saved.
+    ''' </summary>
+    <Fact>
+    Public Sub FunctionButtonDatabaseEditNotWrittenIsReported()
+        Dim f = Main()
+        Env.cBuild.showPlcErrList()
+        SetButtonFunction(f, "btnF02", "Shell", "EditMDB", "System\Konvert.mdb")
+        Press(f, "btnF02")
+        Dim a = Shown(Of frmAccessData)()
+        Dim nonPublic = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Try
+            Dim r = a.gridList.GetCellDisplayRectangle(0, RowOf(a.gridList, "Name", "Konvert"), True)
+            GetType(Control).GetMethod("OnMouseUp", nonPublic).Invoke(a.gridList, {New MouseEventArgs(MouseButtons.Left, 1, r.X + 5, r.Y + 5, 0)})
+            a.grid.CurrentCell = a.grid.Rows(0).Cells("WerkzNr")
+            GetType(DataGridView).GetMethod("ProcessDataGridViewKey", nonPublic).Invoke(a.grid, {New KeyEventArgs(Keys.Control Or Keys.D0)})
+            GetType(DataGridView).GetMethod("OnCellEndEdit", nonPublic).Invoke(a.grid, {New DataGridViewCellEventArgs(a.grid.CurrentCell.ColumnIndex, 0)})
+            Assert.True(PlcScreenTests.Bis(Function() modADS.cErrorList.errTblHist.Rows.Cast(Of DataRow).Any(Function(m) Convert.ToString(m("Meldetext")).StartsWith("Invalid value"))))
+        Finally
+            a.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Print menu: PrintForm keeps a picture of the screen (Bilder\ScreenCapture, printed by the
     ''' shell's print verb where there is one); PrintGrid1 shows the print preview of the first grid.
     ''' </summary>
