@@ -159,10 +159,10 @@ Public Class WriteQUAMEVEXHostTests
     End Sub
 
     <Fact>
-    Public Sub WriteToPLC_NegativeValueToSignedByte_IsWritten()
-        ' A SINT of the PLC takes a negative value.
+    Public Sub WriteToPLC_SignedByteAndEightByteBigType_AreWritten()
+        ' A SINT of the PLC takes a negative value, an LTIME (a big type of 8 bytes) an integer.
         Dim tpy As String = Path.Combine(Path.GetTempPath(), "projNetWriteQUAMEVEX.Tests.sint.tpy")
-        File.WriteAllText(tpy, "<PlcProjectInfo><Symbols><Symbol><Name>MAIN.nTemp</Name><Type>SINT</Type><IGroup>16448</IGroup><IOffset>200</IOffset><BitSize>8</BitSize></Symbol></Symbols></PlcProjectInfo>")
+        File.WriteAllText(tpy, "<PlcProjectInfo><Symbols><Symbol><Name>MAIN.nTemp</Name><Type>SINT</Type><IGroup>16448</IGroup><IOffset>200</IOffset><BitSize>8</BitSize></Symbol><Symbol><Name>MAIN.tRun</Name><Type>LTIME</Type><IGroup>16448</IGroup><IOffset>208</IOffset><BitSize>64</BitSize></Symbol></Symbols></PlcProjectInfo>")
         PlcRuntime.LoadTpy(tpy, "", 851)
         Dim cAds As New projNetWriteQUAMEVEX.clsADS("", 851, "test", False)
         Dim bRequest As Boolean
@@ -174,18 +174,6 @@ Public Class WriteQUAMEVEXHostTests
         Assert.Equal(-5, CInt(v))
         cAds.getSymbol("MAIN.nTemp", typName, size)
         Assert.Equal("SByte", typName)
-        cAds.close()
-    End Sub
-
-    <Fact>
-    Public Sub WriteToPLC_EightByteBigType_IsWrittenAsInteger()
-        ' An LTIME of the PLC (a big type of 8 bytes) takes 5000.
-        Dim tpy As String = Path.Combine(Path.GetTempPath(), "projNetWriteQUAMEVEX.Tests.ltime.tpy")
-        File.WriteAllText(tpy, "<PlcProjectInfo><Symbols><Symbol><Name>MAIN.tRun</Name><Type>LTIME</Type><IGroup>16448</IGroup><IOffset>208</IOffset><BitSize>64</BitSize></Symbol></Symbols></PlcProjectInfo>")
-        PlcRuntime.LoadTpy(tpy, "", 851)
-        Dim cAds As New projNetWriteQUAMEVEX.clsADS("", 851, "test", False)
-        Dim bRequest As Boolean
-        Assert.True(pumpUntil(Function() cAds.ReadFromPLC("MAIN.QUAMEVEX.bRequest", bRequest, True) = 0))
         Assert.Equal(0L, cAds.WriteToPLC("MAIN.tRun", 5000, True))
         Assert.Equal(5000L, plc.ReadSymbol("MAIN.tRun", GetType(Long), False))
         cAds.close()

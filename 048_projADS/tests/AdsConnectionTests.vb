@@ -49,10 +49,10 @@ Public Class AdsConnectionTests
     End Sub
 
     <Fact>
-    Public Sub WriteToPLC_NegativeValueToSignedByte_IsWritten()
-        ' A SINT of the PLC takes a negative value.
+    Public Sub WriteToPLC_SignedByteAndEightByteBigType_AreWritten()
+        ' A SINT of the PLC takes a negative value, an LTIME (a big type of 8 bytes) an integer.
         Dim tpy = IO.Path.Combine(IO.Path.GetTempPath(), "projADS.Tests.sint.tpy")
-        IO.File.WriteAllText(tpy, "<PlcProjectInfo><Symbols><Symbol><Name>MAIN.nTemp</Name><Type>SINT</Type><IGroup>16448</IGroup><IOffset>2</IOffset><BitSize>8</BitSize></Symbol></Symbols></PlcProjectInfo>")
+        IO.File.WriteAllText(tpy, "<PlcProjectInfo><Symbols><Symbol><Name>MAIN.nTemp</Name><Type>SINT</Type><IGroup>16448</IGroup><IOffset>2</IOffset><BitSize>8</BitSize></Symbol><Symbol><Name>MAIN.tRun</Name><Type>LTIME</Type><IGroup>16448</IGroup><IOffset>8</IOffset><BitSize>64</BitSize></Symbol></Symbols></PlcProjectInfo>")
         PlcRuntime.LoadTpy(tpy, "", 851)
         Dim plc As New TcAdsClient()
         plc.Connect(851)
@@ -63,22 +63,6 @@ Public Class AdsConnectionTests
             Dim typName As String = "", size As Integer
             ads.getSymbol("MAIN.nTemp", typName, size)
             Assert.Equal("SByte", typName)
-        Finally
-            ads.close()
-            plc.Dispose()
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub WriteToPLC_EightByteBigType_IsWrittenAsInteger()
-        ' An LTIME of the PLC (a big type of 8 bytes) takes 5000.
-        Dim tpy = IO.Path.Combine(IO.Path.GetTempPath(), "projADS.Tests.ltime.tpy")
-        IO.File.WriteAllText(tpy, "<PlcProjectInfo><Symbols><Symbol><Name>MAIN.tRun</Name><Type>LTIME</Type><IGroup>16448</IGroup><IOffset>8</IOffset><BitSize>64</BitSize></Symbol></Symbols></PlcProjectInfo>")
-        PlcRuntime.LoadTpy(tpy, "", 851)
-        Dim plc As New TcAdsClient()
-        plc.Connect(851)
-        Dim ads As New AdsConnection("", -1, "", 851, "test")
-        Try
             Assert.Equal(0L, ads.WriteToPLC("MAIN.tRun", 5000, True))
             Assert.Equal(5000L, plc.ReadSymbol("MAIN.tRun", GetType(Long), False))
         Finally
