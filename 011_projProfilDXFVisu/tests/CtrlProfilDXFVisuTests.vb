@@ -4,14 +4,20 @@ Imports projProfilDXFVisu
 ''' The DXF reader behind the profile drawing, on the sample profile of the machine folder.
 ''' </summary>
 Public Class CtrlProfilDXFVisuTests
-    <Fact>
-    Public Sub ProfileDxfIsReadWithItsEntities()
+    ''' <summary>The sample machine folder of the tree.</summary>
+    Private Shared Function Machine() As String
         Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
         While Not Directory.Exists(Path.Combine(d.FullName, "machine"))
             d = d.Parent
         End While
+        Return Path.Combine(d.FullName, "machine")
+    End Function
+
+    <Fact>
+    Public Sub ProfileDxfIsReadWithItsEntities()
+        Dim m As String = Machine()
         Dim data As New modDxf.dxfData
-        Assert.True(modDxf.ImportDXF(Path.Combine(d.FullName, "machine", "Bilder", "Profile", "P70.dxf"), data, True))
+        Assert.True(modDxf.ImportDXF(Path.Combine(m, "Bilder", "Profile", "P70.dxf"), data, True))
         ' The sample profile: four lines of the outline, the dashed axis, a circle and an arc.
         Assert.Equal(7, data.Entities.Length)
     End Sub
@@ -22,11 +28,8 @@ Public Class CtrlProfilDXFVisuTests
     ''' </summary>
     <Fact>
     Public Sub LongDxfIsReadWholeWithItsDecimals()
-        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While Not Directory.Exists(Path.Combine(d.FullName, "machine"))
-            d = d.Parent
-        End While
-        Dim z As New List(Of String)(File.ReadAllLines(Path.Combine(d.FullName, "machine", "Bilder", "Profile", "P70.dxf")).TakeWhile(Function(s) s <> "ENTITIES"))
+        Dim m As String = Machine()
+        Dim z As New List(Of String)(File.ReadAllLines(Path.Combine(m, "Bilder", "Profile", "P70.dxf")).TakeWhile(Function(s) s <> "ENTITIES"))
         z.Add("ENTITIES")
         For i As Integer = 1 To 60
             z.AddRange({"  0", "LINE", "  8", "0", " 10", i & ".5", " 20", "0", " 11", i & ".5", " 21", "80"})
@@ -55,12 +58,9 @@ Public Class CtrlProfilDXFVisuTests
     ''' </summary>
     <Fact>
     Public Sub ClampTableTakesTheToolNumberByTheFormula()
-        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While Not Directory.Exists(Path.Combine(d.FullName, "machine"))
-            d = d.Parent
-        End While
+        Dim m As String = Machine()
         Dim app As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"))
-        Process.Start("cp", "-a " & Path.Combine(d.FullName, "machine") & " " & app).WaitForExit()
+        Process.Start("cp", "-a " & m & " " & app).WaitForExit()
         File.WriteAllText(Path.Combine(app, "System", "DxfToolMdl.txt"), "Frs" & vbCrLf)
         Directory.CreateDirectory(Path.Combine(app, "Bilder", "Profile", "SpzBearb"))
         Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(app, "Maschdat", "Anlage_Frs.mdb"))

@@ -8,10 +8,9 @@ Public Class LabelAndPlcTests
     ''' <summary>
     ''' F2 opens the label format editor on the shipped format (System\LABELFORMAT, which the code spells
     ''' SYSTEM) and loads it; the Ident field of its tool strip is drawn; a style chosen is saved also after a refresh;
-    ''' a new format saved with F11 under
-    ''' the name the save dialog is given holds the ident and text entered and joins the list as its current row; a format
-    ''' file imported from elsewhere joins the folder under the prefix, shows in the editor and keeps its text on a save,
-    ''' also one whose DisplayText comes before its Text.
+    ''' a new format saved with F11 under the name the save dialog is given holds the ident and text entered and joins
+    ''' the list as its current row; a format file imported from elsewhere joins the folder under the prefix, shows in
+    ''' the editor and keeps its text on a save, also one whose DisplayText comes before its Text.
     ''' </summary>
     <Fact>
     Public Sub LabelFormatIsSavedWithF11AndListed()
